@@ -1,0 +1,1687 @@
+using System;
+using System.ComponentModel;
+using System.Diagnostics;
+using System.Drawing;
+using System.IO;
+using System.Runtime.CompilerServices;
+using System.Text;
+using System.Windows.Forms;
+using Microsoft.VisualBasic;
+using Microsoft.VisualBasic.CompilerServices;
+using Microsoft.VisualBasic.FileIO;
+using ScreenSaverSetup.My.Resources;
+
+namespace ScreenSaverSetup
+{
+	[DesignerGenerated]
+	public partial class MainForm : Form
+	{
+		private IContainer components;
+
+		private TextBox _ExeTextBox;
+
+		private TextBox _OptionBeforeTextBox;
+
+		private TextBox _FileNameTextBox;
+
+		private TextBox _OptionAfterTextBox;
+
+		private Button _ShortcutLoadButton;
+
+		private OpenFileDialog _ShortcutDialog;
+
+		private Label _LinkLabel;
+
+		private Button _SaveButton;
+
+		private Button _LoadButton;
+
+		private Button _RunButton;
+
+		private PictureBox _ExePictureBox;
+
+		private PictureBox _FilePictureBox;
+
+		private System.Windows.Forms.Timer _ScreenTimer;
+
+		public bool IsShortcutLoaded;
+
+		public string ShortcutArguments;
+
+		public string ShortcutIconLocation;
+
+		public bool IsAutoClose;
+
+		public string ShortcutDescription;
+
+		public string ShortcutHotkey;
+
+		public int ShortcutWindowStyle;
+
+		public string ShortcutWorkingDirectory;
+
+		public bool IsExeOnly;
+
+		public string exePath;
+
+		private string commandLine;
+
+		private string shortcutPath;
+
+		private string settingsFolder;
+
+		private string settingsFile;
+
+		private string savedExePath;
+
+		private string savedFileName;
+
+		private string savedOptionBefore;
+
+		private string savedOptionAfter;
+
+		private string shortcutFolder;
+
+		private bool isReloadingShortcut;
+
+		private string optionBefore;
+
+		private string fileName;
+
+		private string optionAfter;
+
+		private bool hasExeIcon;
+
+		private bool hasFileIcon;
+
+		private bool isPicList;
+
+		private bool isGifList;
+
+		private bool isSaved;
+
+		public string scrFileName;
+
+		public MainForm()
+		{
+			this.FormClosing += this.MainForm_FormClosing;
+			this.Load += this.MainForm_Load;
+			this.IsShortcutLoaded = false;
+			this.IsAutoClose = false;
+			this.IsExeOnly = false;
+			this.commandLine = Interaction.Command();
+			this.settingsFolder = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) + "\\Galrero\\DragDrop";
+			this.settingsFile = this.settingsFolder + "\\ScreenSaverCommand.dat";
+			this.isReloadingShortcut = false;
+			this.hasExeIcon = false;
+			this.hasFileIcon = false;
+			this.isPicList = false;
+			this.isGifList = false;
+			this.isSaved = false;
+			this.scrFileName = "\\びゅう改スクリーンセーバー.scr";
+			this.InitializeComponent();
+		}
+
+		[DebuggerNonUserCode]
+		protected override void Dispose(bool disposing)
+		{
+			try
+			{
+				if (disposing && this.components != null)
+				{
+					this.components.Dispose();
+				}
+			}
+			finally
+			{
+				base.Dispose(disposing);
+			}
+		}
+
+		[DebuggerStepThrough]
+		private void InitializeComponent()
+		{
+			this.components = new Container();
+			this.ExeTextBox = new TextBox();
+			this.OptionBeforeTextBox = new TextBox();
+			this.FileNameTextBox = new TextBox();
+			this.OptionAfterTextBox = new TextBox();
+			this.ShortcutLoadButton = new Button();
+			this.ShortcutDialog = new OpenFileDialog();
+			this.LinkLabel = new Label();
+			this.SaveButton = new Button();
+			this.LoadButton = new Button();
+			this.RunButton = new Button();
+			this.ExePictureBox = new PictureBox();
+			this.FilePictureBox = new PictureBox();
+			this.ScreenTimer = new System.Windows.Forms.Timer(this.components);
+			((ISupportInitialize)this.ExePictureBox).BeginInit();
+			((ISupportInitialize)this.FilePictureBox).BeginInit();
+			base.SuspendLayout();
+			this.ExeTextBox.AllowDrop = true;
+			this.ExeTextBox.Location = new Point(48, 8);
+			this.ExeTextBox.Multiline = true;
+			this.ExeTextBox.Name = "TextBoxExe";
+			this.ExeTextBox.Size = new Size(448, 48);
+			this.ExeTextBox.TabIndex = 0;
+			this.OptionBeforeTextBox.AllowDrop = true;
+			this.OptionBeforeTextBox.Location = new Point(48, 56);
+			this.OptionBeforeTextBox.Multiline = true;
+			this.OptionBeforeTextBox.Name = "TextBoxOption前";
+			this.OptionBeforeTextBox.Size = new Size(448, 48);
+			this.OptionBeforeTextBox.TabIndex = 1;
+			this.FileNameTextBox.AllowDrop = true;
+			this.FileNameTextBox.Location = new Point(48, 107);
+			this.FileNameTextBox.Multiline = true;
+			this.FileNameTextBox.Name = "TextBoxFileName";
+			this.FileNameTextBox.Size = new Size(448, 48);
+			this.FileNameTextBox.TabIndex = 2;
+			this.OptionAfterTextBox.AllowDrop = true;
+			this.OptionAfterTextBox.Location = new Point(48, 160);
+			this.OptionAfterTextBox.Multiline = true;
+			this.OptionAfterTextBox.Name = "TextBoxOption後";
+			this.OptionAfterTextBox.Size = new Size(448, 48);
+			this.OptionAfterTextBox.TabIndex = 3;
+			this.ShortcutLoadButton.Location = new Point(8, 248);
+			this.ShortcutLoadButton.Name = "Button短切読込";
+			this.ShortcutLoadButton.Size = new Size(80, 40);
+			this.ShortcutLoadButton.TabIndex = 4;
+			this.ShortcutLoadButton.Text = "短切読込";
+			this.ShortcutLoadButton.UseVisualStyleBackColor = true;
+			this.ShortcutDialog.FileName = "OpenFileDialog1";
+			this.LinkLabel.Location = new Point(8, 216);
+			this.LinkLabel.Name = "LabelLink";
+			this.LinkLabel.Size = new Size(392, 23);
+			this.LinkLabel.TabIndex = 5;
+			this.LinkLabel.Text = "リンク名\r\nここのボックス上に半透明Viewerの短切をドラッグドロップして下さい";
+			this.SaveButton.Location = new Point(184, 248);
+			this.SaveButton.Name = "Button保存";
+			this.SaveButton.Size = new Size(80, 40);
+			this.SaveButton.TabIndex = 6;
+			this.SaveButton.Text = "保存";
+			this.SaveButton.UseVisualStyleBackColor = true;
+			this.LoadButton.Location = new Point(96, 248);
+			this.LoadButton.Name = "Button読込";
+			this.LoadButton.Size = new Size(80, 40);
+			this.LoadButton.TabIndex = 7;
+			this.LoadButton.Text = "読込";
+			this.LoadButton.UseVisualStyleBackColor = true;
+			this.RunButton.Location = new Point(272, 248);
+			this.RunButton.Name = "Button実行";
+			this.RunButton.Size = new Size(80, 40);
+			this.RunButton.TabIndex = 8;
+			this.RunButton.Text = "実行";
+			this.RunButton.UseVisualStyleBackColor = true;
+			this.ExePictureBox.Location = new Point(0, 8);
+			this.ExePictureBox.Name = "PictureBoxExe";
+			this.ExePictureBox.Size = new Size(48, 48);
+			this.ExePictureBox.SizeMode = PictureBoxSizeMode.Zoom;
+			this.ExePictureBox.TabIndex = 9;
+			this.ExePictureBox.TabStop = false;
+			this.FilePictureBox.Location = new Point(0, 112);
+			this.FilePictureBox.Name = "PictureBoxFile";
+			this.FilePictureBox.Size = new Size(48, 48);
+			this.FilePictureBox.SizeMode = PictureBoxSizeMode.Zoom;
+			this.FilePictureBox.TabIndex = 10;
+			this.FilePictureBox.TabStop = false;
+			this.ScreenTimer.Interval = 5000;
+			base.AutoScaleDimensions = new SizeF(6f, 12f);
+			base.AutoScaleMode = AutoScaleMode.Font;
+			base.ClientSize = new Size(505, 289);
+			base.Controls.Add(this.FilePictureBox);
+			base.Controls.Add(this.ExePictureBox);
+			base.Controls.Add(this.RunButton);
+			base.Controls.Add(this.LoadButton);
+			base.Controls.Add(this.SaveButton);
+			base.Controls.Add(this.LinkLabel);
+			base.Controls.Add(this.ShortcutLoadButton);
+			base.Controls.Add(this.OptionAfterTextBox);
+			base.Controls.Add(this.FileNameTextBox);
+			base.Controls.Add(this.OptionBeforeTextBox);
+			base.Controls.Add(this.ExeTextBox);
+			base.MaximizeBox = false;
+			base.MinimizeBox = false;
+			base.Name = "FormMain";
+			base.Opacity = 0.01;
+			this.Text = "びゅう改スクリーンセーバー";
+			base.WindowState = FormWindowState.Minimized;
+			((ISupportInitialize)this.ExePictureBox).EndInit();
+			((ISupportInitialize)this.FilePictureBox).EndInit();
+			base.ResumeLayout(false);
+			base.PerformLayout();
+		}
+
+		internal virtual TextBox ExeTextBox
+		{
+			get
+			{
+				return this._ExeTextBox;
+			}
+			// Each control setter unhooks the handlers from the old control before hooking them to
+			// the new one, so replacing a control never leaves its events firing twice or on a
+			// discarded instance.
+			[MethodImpl(MethodImplOptions.Synchronized)]
+			set
+			{
+				EventHandler value2 = this.ExeTextBox_MouseLeave;
+				DragEventHandler value3 = this.TextBox_DragDrop;
+				DragEventHandler value4 = this.TextBox_DragEnter;
+				EventHandler value5 = new EventHandler(this.ExeTextBox_TextChanged);
+				bool flag = this._ExeTextBox != null;
+				if (flag)
+				{
+					this._ExeTextBox.MouseLeave -= value2;
+					this._ExeTextBox.DragDrop -= value3;
+					this._ExeTextBox.DragEnter -= value4;
+					this._ExeTextBox.TextChanged -= value5;
+				}
+				this._ExeTextBox = value;
+				bool flag2 = this._ExeTextBox != null;
+				if (flag2)
+				{
+					this._ExeTextBox.MouseLeave += value2;
+					this._ExeTextBox.DragDrop += value3;
+					this._ExeTextBox.DragEnter += value4;
+					this._ExeTextBox.TextChanged += value5;
+				}
+			}
+		}
+
+		internal virtual TextBox OptionBeforeTextBox
+		{
+			get
+			{
+				return this._OptionBeforeTextBox;
+			}
+			[MethodImpl(MethodImplOptions.Synchronized)]
+			set
+			{
+				DragEventHandler value2 = this.TextBox_DragDrop;
+				DragEventHandler value3 = this.TextBox_DragEnter;
+				EventHandler value4 = new EventHandler(this.OptionBeforeTextBox_MouseLeave);
+				bool flag = this._OptionBeforeTextBox != null;
+				if (flag)
+				{
+					this._OptionBeforeTextBox.DragDrop -= value2;
+					this._OptionBeforeTextBox.DragEnter -= value3;
+					this._OptionBeforeTextBox.MouseLeave -= value4;
+				}
+				this._OptionBeforeTextBox = value;
+				bool flag2 = this._OptionBeforeTextBox != null;
+				if (flag2)
+				{
+					this._OptionBeforeTextBox.DragDrop += value2;
+					this._OptionBeforeTextBox.DragEnter += value3;
+					this._OptionBeforeTextBox.MouseLeave += value4;
+				}
+			}
+		}
+
+		internal virtual TextBox FileNameTextBox
+		{
+			get
+			{
+				return this._FileNameTextBox;
+			}
+			[MethodImpl(MethodImplOptions.Synchronized)]
+			set
+			{
+				DragEventHandler value2 = this.TextBox_DragDrop;
+				DragEventHandler value3 = this.TextBox_DragEnter;
+				EventHandler value4 = new EventHandler(this.FileNameTextBox_TextChanged);
+				EventHandler value5 = new EventHandler(this.FileNameTextBox_MouseLeave);
+				bool flag = this._FileNameTextBox != null;
+				if (flag)
+				{
+					this._FileNameTextBox.DragDrop -= value2;
+					this._FileNameTextBox.DragEnter -= value3;
+					this._FileNameTextBox.TextChanged -= value4;
+					this._FileNameTextBox.MouseLeave -= value5;
+				}
+				this._FileNameTextBox = value;
+				bool flag2 = this._FileNameTextBox != null;
+				if (flag2)
+				{
+					this._FileNameTextBox.DragDrop += value2;
+					this._FileNameTextBox.DragEnter += value3;
+					this._FileNameTextBox.TextChanged += value4;
+					this._FileNameTextBox.MouseLeave += value5;
+				}
+			}
+		}
+
+		internal virtual TextBox OptionAfterTextBox
+		{
+			get
+			{
+				return this._OptionAfterTextBox;
+			}
+			[MethodImpl(MethodImplOptions.Synchronized)]
+			set
+			{
+				DragEventHandler value2 = this.TextBox_DragDrop;
+				DragEventHandler value3 = this.TextBox_DragEnter;
+				EventHandler value4 = new EventHandler(this.OptionAfterTextBox_MouseLeave);
+				bool flag = this._OptionAfterTextBox != null;
+				if (flag)
+				{
+					this._OptionAfterTextBox.DragDrop -= value2;
+					this._OptionAfterTextBox.DragEnter -= value3;
+					this._OptionAfterTextBox.MouseLeave -= value4;
+				}
+				this._OptionAfterTextBox = value;
+				bool flag2 = this._OptionAfterTextBox != null;
+				if (flag2)
+				{
+					this._OptionAfterTextBox.DragDrop += value2;
+					this._OptionAfterTextBox.DragEnter += value3;
+					this._OptionAfterTextBox.MouseLeave += value4;
+				}
+			}
+		}
+
+		internal virtual Button ShortcutLoadButton
+		{
+			get
+			{
+				return this._ShortcutLoadButton;
+			}
+			[MethodImpl(MethodImplOptions.Synchronized)]
+			set
+			{
+				EventHandler value2 = new EventHandler(this.ShortcutLoadButton_Click);
+				bool flag = this._ShortcutLoadButton != null;
+				if (flag)
+				{
+					this._ShortcutLoadButton.Click -= value2;
+				}
+				this._ShortcutLoadButton = value;
+				bool flag2 = this._ShortcutLoadButton != null;
+				if (flag2)
+				{
+					this._ShortcutLoadButton.Click += value2;
+				}
+			}
+		}
+
+		internal virtual OpenFileDialog ShortcutDialog
+		{
+			get
+			{
+				return this._ShortcutDialog;
+			}
+			[MethodImpl(MethodImplOptions.Synchronized)]
+			set
+			{
+				this._ShortcutDialog = value;
+			}
+		}
+
+		internal virtual Label LinkLabel
+		{
+			get
+			{
+				return this._LinkLabel;
+			}
+			[MethodImpl(MethodImplOptions.Synchronized)]
+			set
+			{
+				this._LinkLabel = value;
+			}
+		}
+
+		internal virtual Button SaveButton
+		{
+			get
+			{
+				return this._SaveButton;
+			}
+			[MethodImpl(MethodImplOptions.Synchronized)]
+			set
+			{
+				EventHandler value2 = new EventHandler(this.SaveButton_Click);
+				bool flag = this._SaveButton != null;
+				if (flag)
+				{
+					this._SaveButton.Click -= value2;
+				}
+				this._SaveButton = value;
+				bool flag2 = this._SaveButton != null;
+				if (flag2)
+				{
+					this._SaveButton.Click += value2;
+				}
+			}
+		}
+
+		internal virtual Button LoadButton
+		{
+			get
+			{
+				return this._LoadButton;
+			}
+			[MethodImpl(MethodImplOptions.Synchronized)]
+			set
+			{
+				EventHandler value2 = new EventHandler(this.LoadButton_Click);
+				bool flag = this._LoadButton != null;
+				if (flag)
+				{
+					this._LoadButton.Click -= value2;
+				}
+				this._LoadButton = value;
+				bool flag2 = this._LoadButton != null;
+				if (flag2)
+				{
+					this._LoadButton.Click += value2;
+				}
+			}
+		}
+
+		internal virtual Button RunButton
+		{
+			get
+			{
+				return this._RunButton;
+			}
+			[MethodImpl(MethodImplOptions.Synchronized)]
+			set
+			{
+				EventHandler value2 = new EventHandler(this.RunButton_Click);
+				bool flag = this._RunButton != null;
+				if (flag)
+				{
+					this._RunButton.Click -= value2;
+				}
+				this._RunButton = value;
+				bool flag2 = this._RunButton != null;
+				if (flag2)
+				{
+					this._RunButton.Click += value2;
+				}
+			}
+		}
+
+		internal virtual PictureBox ExePictureBox
+		{
+			get
+			{
+				return this._ExePictureBox;
+			}
+			[MethodImpl(MethodImplOptions.Synchronized)]
+			set
+			{
+				this._ExePictureBox = value;
+			}
+		}
+
+		internal virtual PictureBox FilePictureBox
+		{
+			get
+			{
+				return this._FilePictureBox;
+			}
+			[MethodImpl(MethodImplOptions.Synchronized)]
+			set
+			{
+				this._FilePictureBox = value;
+			}
+		}
+
+		internal virtual System.Windows.Forms.Timer ScreenTimer
+		{
+			get
+			{
+				return this._ScreenTimer;
+			}
+			[MethodImpl(MethodImplOptions.Synchronized)]
+			set
+			{
+				EventHandler value2 = new EventHandler(this.ScreenTimer_Tick);
+				bool flag = this._ScreenTimer != null;
+				if (flag)
+				{
+					this._ScreenTimer.Tick -= value2;
+				}
+				this._ScreenTimer = value;
+				bool flag2 = this._ScreenTimer != null;
+				if (flag2)
+				{
+					this._ScreenTimer.Tick += value2;
+				}
+			}
+		}
+
+		private void MainForm_FormClosing(object sender, FormClosingEventArgs e)
+		{
+			// HasValidSettings runs first and refreshes isSaved as a side effect, so the isSaved
+			// test that follows sees current values. The prompt appears only when the settings are
+			// valid and differ from the last saved or loaded ones.
+			bool flag = !this.HasValidSettings() || this.isSaved;
+			if (!flag)
+			{
+				bool flag2 = Interaction.MsgBox("この設定を保存しますか", MsgBoxStyle.YesNo, null) == MsgBoxResult.Yes;
+				if (flag2)
+				{
+					this.SaveSettings();
+				}
+			}
+		}
+
+		[MethodImpl(MethodImplOptions.NoInlining | MethodImplOptions.NoOptimization)]
+		private void MainForm_Load(object sender, EventArgs e)
+		{
+			// The form starts minimized at opacity 0.01, so it stays effectively invisible until
+			// the last two lines of this method. Exits above happen before that point.
+			new StartupDialog().ShowDialog();
+			base.WindowState = FormWindowState.Minimized;
+			bool flag = !Directory.Exists(this.settingsFolder);
+			if (flag)
+			{
+				Directory.CreateDirectory(this.settingsFolder);
+			}
+			this.Icon = Icon.ExtractAssociatedIcon(Application.ExecutablePath);
+			this.commandLine = "";
+			bool flag2 = !Operators.CompareString(this.commandLine, "", false).Equals(0);
+			if (flag2)
+			{
+				this.RemoveQuotes(ref this.commandLine);
+				this.shortcutPath = this.commandLine;
+				this.ApplyShortcut();
+			}
+			string text = Application.StartupPath.ToLower();
+			string text2 = Environment.GetFolderPath(Environment.SpecialFolder.System).ToLower();
+			// Started from the system folder with no settings file: the timer is enabled before
+			// the message box. The box is modal, but the message loop keeps running, so the timer
+			// still ticks and ends the app after 5000 ms even if the box is never answered.
+			bool flag3 = Operators.CompareString(text, text2, false).Equals(0) && !File.Exists(this.settingsFile);
+			if (flag3)
+			{
+				this.ScreenTimer.Enabled = true;
+				Interaction.MsgBox("実行に必要な設定がありません", MsgBoxStyle.OkOnly, null);
+				this.ExitApplication();
+			}
+			// In the system folder, the tool only loads the settings, launches the target and
+			// ends. The form is never made visible.
+			bool flag4 = Operators.CompareString(text, text2, false).Equals(0);
+			if (flag4)
+			{
+				this.LoadSettings();
+				this.RunTarget();
+				ProjectData.EndApp();
+			}
+			// A yellow button marks the suggested next step: Load when settings exist, otherwise
+			// Shortcut Load when one of the two desktop shortcut folders exists.
+			bool flag5 = File.Exists(this.settingsFile);
+			string text3;
+			if (flag5)
+			{
+				this.LoadButton.BackColor = Color.Yellow;
+			}
+			else
+			{
+				text3 = Environment.GetFolderPath(Environment.SpecialFolder.Desktop) + "\\半透明ViewerIcons\\短切色々\\球状";
+				bool flag6 = Directory.Exists(text3);
+				if (flag6)
+				{
+					this.ShortcutLoadButton.BackColor = Color.Yellow;
+					this.shortcutFolder = text3;
+				}
+				else
+				{
+					text3 = Environment.GetFolderPath(Environment.SpecialFolder.Desktop) + "\\短切色々\\球状";
+					bool flag7 = Directory.Exists(text3);
+					if (flag7)
+					{
+						this.ShortcutLoadButton.BackColor = Color.Yellow;
+						this.shortcutFolder = text3;
+					}
+				}
+			}
+			base.WindowState = FormWindowState.Normal;
+			this.Opacity = 1.0;
+		}
+
+		[MethodImpl(MethodImplOptions.NoInlining | MethodImplOptions.NoOptimization)]
+		private void ExitApplication()
+		{
+			ProjectData.EndApp();
+		}
+
+		/// <summary>
+		/// Opens in the remembered shortcut folder when one was found at startup, otherwise on the
+		/// desktop. isReloadingShortcut is set only around ApplyShortcut, so the forced icon redraw
+		/// happens for this load only.
+		/// </summary>
+		private void ShortcutLoadButton_Click(object sender, EventArgs e)
+		{
+			bool flag = Operators.CompareString(this.shortcutFolder, "", false).Equals(0);
+			if (flag)
+			{
+				this.ShortcutDialog.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.Desktop);
+			}
+			else
+			{
+				this.ShortcutDialog.InitialDirectory = this.shortcutFolder;
+			}
+			this.ShortcutDialog.Filter = "*.lnk|*.lnk";
+			bool flag2 = DialogResult.Cancel.Equals(this.ShortcutDialog.ShowDialog());
+			if (!flag2)
+			{
+				this.shortcutPath = this.ShortcutDialog.FileName;
+				this.isReloadingShortcut = true;
+				this.ApplyShortcut();
+				this.isReloadingShortcut = false;
+				this.ShortcutLoadButton.BackColor = Control.DefaultBackColor;
+			}
+		}
+
+		public void ReadShortcut(string fileName, ref string TargetFile, ref string IconFile, ref bool blnInstalled)
+		{
+			object obj = RuntimeHelpers.GetObjectValue(Interaction.CreateObject("WScript.Shell", ""));
+			object obj2 = null;
+			try
+			{
+				object obj3 = obj;
+				object[] array = new object[]
+				{
+					fileName
+				};
+				object[] array2 = array;
+				object[] obj4 = array;
+				bool[] array3 = new bool[]
+				{
+					true
+				};
+				// Late-bound call into the WScript.Shell COM object. The copy-back flag lets a
+				// changed argument flow back into fileName.
+				object obj5 = NewLateBinding.LateGet(obj3, null, "createshortcut", array2, null, null, array3);
+				bool flag = array3[0];
+				if (flag)
+				{
+					fileName = (string)Conversions.ChangeType(RuntimeHelpers.GetObjectValue(obj4[0]), typeof(string));
+				}
+				obj2 = RuntimeHelpers.GetObjectValue(obj5);
+			}
+			catch (Exception ex)
+			{
+				ProjectData.SetProjectError(ex);
+				ProjectData.ClearProjectError();
+			}
+			// Target path is required. If reading it fails, every shortcut field gets a default:
+			// window style 1, and the working directory becomes the shortcut's own folder. Then
+			// the method returns before any other property is read.
+			try
+			{
+				string text = Conversions.ToString(NewLateBinding.LateGet(obj2, null, "targetpath", new object[0], null, null, null));
+				TargetFile = text;
+			}
+			catch (Exception ex2)
+			{
+				ProjectData.SetProjectError(ex2);
+				ProjectData.ClearProjectError();
+				TargetFile = "";
+				this.ShortcutArguments = "";
+				this.ShortcutDescription = "";
+				this.ShortcutHotkey = "";
+				this.ShortcutWindowStyle = 1;
+				this.ShortcutWorkingDirectory = Path.GetDirectoryName(fileName);
+				IconFile = "";
+				this.ShortcutIconLocation = "";
+				return;
+			}
+			try
+			{
+				this.ShortcutArguments = Conversions.ToString(NewLateBinding.LateGet(obj2, null, "arguments", new object[0], null, null, null));
+			}
+			catch (Exception ex3)
+			{
+				ProjectData.SetProjectError(ex3);
+				ProjectData.ClearProjectError();
+				this.ShortcutArguments = "";
+			}
+			try
+			{
+				this.ShortcutDescription = Conversions.ToString(NewLateBinding.LateGet(obj2, null, "Description", new object[0], null, null, null));
+			}
+			catch (Exception ex4)
+			{
+				ProjectData.SetProjectError(ex4);
+				ProjectData.ClearProjectError();
+				this.ShortcutDescription = "";
+			}
+			try
+			{
+				this.ShortcutHotkey = Conversions.ToString(NewLateBinding.LateGet(obj2, null, "Hotkey", new object[0], null, null, null));
+			}
+			catch (Exception ex5)
+			{
+				ProjectData.SetProjectError(ex5);
+				ProjectData.ClearProjectError();
+				this.ShortcutHotkey = "";
+			}
+			try
+			{
+				this.ShortcutWindowStyle = Conversions.ToInteger(NewLateBinding.LateGet(obj2, null, "windowstyle", new object[0], null, null, null));
+			}
+			catch (Exception ex6)
+			{
+				ProjectData.SetProjectError(ex6);
+				ProjectData.ClearProjectError();
+				this.ShortcutWindowStyle = 1;
+			}
+			try
+			{
+				this.ShortcutWorkingDirectory = Conversions.ToString(NewLateBinding.LateGet(obj2, null, "WorkingDirectory", new object[0], null, null, null));
+			}
+			catch (Exception ex7)
+			{
+				ProjectData.SetProjectError(ex7);
+				ProjectData.ClearProjectError();
+				// When the working directory cannot be read, it falls back to the target's folder.
+				this.ShortcutWorkingDirectory = Path.GetDirectoryName(TargetFile);
+			}
+			// blnInstalled is true when the target exists as either a file or a folder.
+			blnInstalled = false;
+			bool flag2 = File.Exists(TargetFile);
+			if (flag2)
+			{
+				blnInstalled = true;
+			}
+			else
+			{
+				bool flag3 = Directory.Exists(TargetFile);
+				if (flag3)
+				{
+					blnInstalled = true;
+				}
+			}
+			// This line runs only after targetpath succeeded, so obj2 is a shortcut object here. A
+			// failed createshortcut leaves obj2 null, which makes targetpath throw and return
+			// early above.
+			this.ShortcutIconLocation = NewLateBinding.LateGet(obj2, null, "Iconlocation", new object[0], null, null, null).ToString();
+			IconFile = NewLateBinding.LateGet(obj2, null, "Iconlocation", new object[0], null, null, null).ToString();
+			string text3 = IconFile;
+			int num = Strings.Len(text3);
+			int length = Strings.Len(text3);
+			// Scans backwards for the last comma and cuts there, dropping the icon index. For
+			// example, "C:\x\app.exe,2" gives num = 12 and yields "C:\x\app.exe". With no comma,
+			// num stays the full length and the string is unchanged.
+			while (length >= 1)
+			{
+				bool flag4 = Operators.CompareString(Strings.Mid(text3, length, 1), ",", false).Equals(0);
+				if (flag4)
+				{
+					num = length - 1;
+					// Setting length to 1 makes the decrement below end the loop at the first
+					// comma found from the right.
+					length = 1;
+				}
+				length--;
+			}
+			text3 = Strings.Mid(text3, 1, num);
+			IconFile = text3;
+		}
+
+		/// <summary>
+		/// Strips leading and then trailing spaces. For example, "  ab  " becomes "ab". A string of
+		/// only spaces is left as it is, because neither scan finds a non-space character.
+		/// </summary>
+		private void TrimSpaces(ref string sa)
+		{
+			bool flag = !Operators.CompareString(sa, "", false).Equals(0);
+			if (flag)
+			{
+				string a = Strings.Mid(sa, 1, 1);
+				bool flag2 = Operators.CompareString(a, " ", false).Equals(0);
+				if (flag2)
+				{
+					int num = 1;
+					int length = Strings.Len(sa);
+					int num2 = num;
+					while (num2 <= length)
+					{
+						a = Strings.Mid(sa, num2, 1);
+						bool flag3 = !Operators.CompareString(a, " ", false).Equals(0);
+						if (flag3)
+						{
+							sa = Strings.Right(sa, Strings.Len(sa) - num2 + 1);
+							// 10000 pushes the index past the length so the loop stops after the
+							// first cut.
+							num2 = 10000;
+						}
+						num2++;
+					}
+				}
+				a = Strings.Mid(sa, Strings.Len(sa), 1);
+				bool flag4 = Operators.CompareString(a, " ", false).Equals(0);
+				if (flag4)
+				{
+					for (int i = Strings.Len(sa); i >= 1; i += -1)
+					{
+						string a2 = Strings.Mid(sa, i, 1);
+						bool flag5 = !Operators.CompareString(a2, " ", false).Equals(0);
+						if (flag5)
+						{
+							sa = Strings.Left(sa, i);
+							// Setting i to 0 ends the backward loop after the first non-space
+							// character.
+							i = 0;
+						}
+					}
+				}
+			}
+		}
+
+		/// <summary>
+		/// Removes one pair of enclosing double quotes, and only when the first and last characters
+		/// are both quotes. For example, "\"C:\a b\"" becomes "C:\a b".
+		/// </summary>
+		private void RemoveQuotes(ref string sa)
+		{
+			bool flag = !Operators.CompareString(sa, "", false).Equals(0);
+			if (flag)
+			{
+				string a = Strings.Mid(sa, 1, 1);
+				string b = Strings.Mid(sa, Strings.Len(sa), 1);
+				bool flag2 = Operators.CompareString(a, b, false).Equals(0) & Operators.CompareString(a, "\"", false).Equals(0);
+				if (flag2)
+				{
+					sa = Strings.Mid(sa, 2, Strings.Len(sa) - 2);
+				}
+			}
+		}
+
+		private void SaveButton_Click(object sender, EventArgs e)
+		{
+			bool flag = !this.HasValidSettings();
+			if (flag)
+			{
+				Interaction.MsgBox("実行に必要なファイルが揃っていないので保存できません", MsgBoxStyle.OkOnly, null);
+			}
+			else
+			{
+				this.SaveSettings();
+				// The .scr is copied only when it sits beside this program. The copy happens when
+				// the system folder lacks it, or when this copy's FileVersion sorts higher as a
+				// string, not as a number.
+				string text = Application.StartupPath + this.scrFileName;
+				bool flag2 = !File.Exists(text);
+				if (!flag2)
+				{
+					string str = Environment.GetFolderPath(Environment.SpecialFolder.System);
+					string text2 = str + this.scrFileName;
+					bool flag3 = false;
+					bool flag4 = false;
+					bool flag5 = !File.Exists(text2);
+					if (flag5)
+					{
+						flag3 = true;
+					}
+					else
+					{
+						string fileVersion = FileVersionInfo.GetVersionInfo(text).FileVersion;
+						string fileVersion2 = FileVersionInfo.GetVersionInfo(text2).FileVersion;
+						bool flag6 = Operators.CompareString(fileVersion, fileVersion2, false) > 0;
+						if (flag6)
+						{
+							flag3 = true;
+							flag4 = true;
+						}
+					}
+					bool flag7 = flag3;
+					if (flag7)
+					{
+						try
+						{
+							// flag4 is set only on a newer version, so an existing older system
+							// copy is overwritten. When the file is absent, the second test covers
+							// the copy.
+							bool flag8 = flag4 || (File.Exists(text) && !File.Exists(text2));
+							if (flag8)
+							{
+								FileSystemProxy.FileSystem.CopyFile(text, text2, UIOption.OnlyErrorDialogs);
+							}
+						}
+						catch (Exception ex)
+						{
+							ProjectData.SetProjectError(ex);
+							Interaction.MsgBox(this.scrFileName + "の転送に失敗しました ", MsgBoxStyle.OkOnly, null);
+							ProjectData.ClearProjectError();
+						}
+					}
+				}
+			}
+		}
+
+		private void SaveSettings()
+		{
+			try
+			{
+				// The old file is deleted first because the writer below opens in append mode. A
+				// missing file makes the delete a no-op or throw, and either case is ignored.
+				File.Delete(this.settingsFile);
+			}
+			catch (Exception ex)
+			{
+				ProjectData.SetProjectError(ex);
+				ProjectData.ClearProjectError();
+			}
+			StreamWriter streamWriter = FileSystemProxy.FileSystem.OpenTextFileWriter(this.settingsFile, true, Encoding.Unicode);
+			// Four lines in a fixed order: program, options before, file, options after.
+			// LoadSettings reads them back in the same order.
+			streamWriter.WriteLine(this.exePath);
+			streamWriter.WriteLine(this.optionBefore);
+			streamWriter.WriteLine(this.fileName);
+			streamWriter.WriteLine(this.optionAfter);
+			streamWriter.Close();
+			this.savedExePath = this.exePath;
+			this.savedFileName = this.fileName;
+			this.savedOptionBefore = this.optionBefore;
+			this.savedOptionAfter = this.optionAfter;
+		}
+
+		private void LoadButton_Click(object sender, EventArgs e)
+		{
+			bool flag = !File.Exists(this.settingsFile);
+			if (!flag)
+			{
+				this.LoadSettings();
+				this.LoadButton.BackColor = Control.DefaultBackColor;
+			}
+		}
+
+		private void RunButton_Click(object sender, EventArgs e)
+		{
+			bool flag = !File.Exists(this.exePath);
+			if (flag)
+			{
+				Interaction.MsgBox("EXEファイルがないので実行できません", MsgBoxStyle.OkOnly, null);
+			}
+			else
+			{
+				this.RunTarget();
+			}
+		}
+
+		[MethodImpl(MethodImplOptions.NoInlining | MethodImplOptions.NoOptimization)]
+		private void RunTarget()
+		{
+			bool flag = !File.Exists(this.exePath);
+			if (flag)
+			{
+				ProjectData.EndApp();
+			}
+			// The target runs only when the program exists and the file is empty or exists.
+			// Otherwise the whole app ends here.
+			bool flag2 = Operators.CompareString(this.fileName, "", false).Equals(0) | File.Exists(this.fileName);
+			if (!flag2)
+			{
+				ProjectData.EndApp();
+			}
+			string text = "\"";
+			try
+			{
+				// Arguments are built as options-before, space, quoted file, space, options-after.
+				// For example, "-a", "C:\p.png" and "-b" give -a "C:\p.png" -b. An empty file
+				// still passes an empty quoted argument.
+				Process.Start(this.exePath, this.optionBefore + " " + text + this.fileName + text + " " + this.optionAfter);
+			}
+			catch (Exception ex)
+			{
+				ProjectData.SetProjectError(ex);
+				ProjectData.ClearProjectError();
+			}
+		}
+
+		private void LoadSettings()
+		{
+			// ReadLine returns null for any line the file lacks, so a short file leaves the later
+			// fields null.
+			StreamReader streamReader = FileSystemProxy.FileSystem.OpenTextFileReader(this.settingsFile, Encoding.Unicode);
+			this.exePath = streamReader.ReadLine();
+			this.optionBefore = streamReader.ReadLine();
+			this.fileName = streamReader.ReadLine();
+			this.optionAfter = streamReader.ReadLine();
+			streamReader.Close();
+			bool flag = File.Exists(this.exePath);
+			if (flag)
+			{
+				this.hasExeIcon = false;
+			}
+			bool flag2 = File.Exists(this.fileName);
+			if (flag2)
+			{
+				this.hasFileIcon = false;
+			}
+			// Setting Text fires TextChanged on the program and file boxes, which redraw their
+			// icons. The flags cleared above let those redraws happen.
+			this.ExeTextBox.Text = this.exePath;
+			this.OptionBeforeTextBox.Text = this.optionBefore;
+			this.FileNameTextBox.Text = this.fileName;
+			this.OptionAfterTextBox.Text = this.optionAfter;
+			// The saved copies are the baseline HasValidSettings compares against to decide
+			// whether there are unsaved changes.
+			this.savedExePath = this.exePath;
+			this.savedFileName = this.fileName;
+			this.savedOptionBefore = this.optionBefore;
+			this.savedOptionAfter = this.optionAfter;
+		}
+
+		/// <summary>
+		/// Resets the fields that the shortcut fills, then sorts the target into a box. With no
+		/// arguments, a folder or a non-.exe file goes to the file box and an .exe goes to the
+		/// program box. A target with no extension is left unplaced. With arguments naming an
+		/// existing file or folder, the target itself goes to the file box. Any other arguments are
+		/// split into the before, file and after parts.
+		/// </summary>
+		private void ApplyShortcut()
+		{
+			this.LinkLabel.Text = this.shortcutPath;
+			bool flag = false;
+			string text = "";
+			this.fileName = "";
+			this.optionBefore = "";
+			this.optionAfter = "";
+			// exePath receives the target path here, so every branch below tests it as the target
+			// rather than as a confirmed program.
+			this.ReadShortcut(this.shortcutPath, ref this.exePath, ref text, ref flag);
+			// An empty target means ReadShortcut failed, and it has already cleared the shortcut
+			// fields, so nothing is placed.
+			bool flag2 = Operators.CompareString(this.exePath, "", false).Equals(0);
+			if (!flag2)
+			{
+				bool flag3 = Operators.CompareString(this.ShortcutArguments, "", false).Equals(0);
+				if (flag3)
+				{
+					bool flag4 = Directory.Exists(this.exePath);
+					if (flag4)
+					{
+						this.hasFileIcon = false;
+						this.FileNameTextBox.Text = this.exePath;
+						return;
+					}
+					bool flag5 = File.Exists(this.exePath);
+					if (flag5)
+					{
+						string extension = Path.GetExtension(this.exePath);
+						bool flag6 = Operators.CompareString(extension, "", false).Equals(0);
+						if (flag6)
+						{
+							return;
+						}
+						bool flag7 = Operators.CompareString(extension.ToLower(), ".exe", false).Equals(0);
+						if (flag7)
+						{
+							this.hasExeIcon = false;
+							this.ExeTextBox.Text = this.exePath;
+							return;
+						}
+						this.hasFileIcon = false;
+						this.FileNameTextBox.Text = this.exePath;
+						return;
+					}
+				}
+				else
+				{
+					bool flag8 = File.Exists(this.ShortcutArguments);
+					if (flag8)
+					{
+						this.hasFileIcon = false;
+						this.FileNameTextBox.Text = this.exePath;
+					}
+					else
+					{
+						bool flag9 = Directory.Exists(this.ShortcutArguments);
+						if (flag9)
+						{
+							this.hasFileIcon = false;
+							this.FileNameTextBox.Text = this.exePath;
+						}
+						else
+						{
+							this.hasExeIcon = false;
+							this.hasFileIcon = false;
+							this.ExeTextBox.Text = this.exePath;
+							this.ParseShortcutArguments();
+							this.TrimSpaces(ref this.optionBefore);
+							this.RemoveQuotes(ref this.fileName);
+							this.TrimSpaces(ref this.optionAfter);
+							this.OptionBeforeTextBox.Text = this.optionBefore;
+							this.FileNameTextBox.Text = this.fileName;
+							this.OptionAfterTextBox.Text = this.optionAfter;
+						}
+					}
+				}
+			}
+		}
+
+		private void ExeTextBox_MouseLeave(object sender, EventArgs e)
+		{
+			this.UpdateExeIcon();
+		}
+
+		private void ExeTextBox_TextChanged(object sender, EventArgs e)
+		{
+			this.UpdateExeIcon();
+		}
+
+		/// <summary>
+		/// Copies the box into exePath on every edit or mouse leave. A missing path turns the text
+		/// red, and an empty one only clears the icon. hasExeIcon prevents extracting the icon
+		/// again while the path stays valid.
+		/// </summary>
+		private void UpdateExeIcon()
+		{
+			this.exePath = this.ExeTextBox.Text;
+			bool flag = !File.Exists(this.exePath) & !Operators.CompareString(this.exePath, "", false).Equals(0);
+			if (flag)
+			{
+				this.ExeTextBox.ForeColor = Color.Red;
+				bool flag2 = this.hasExeIcon;
+				if (flag2)
+				{
+					// A blank 32x32 bitmap replaces the old icon, clearing the picture.
+					Bitmap bitmap = new Bitmap(32, 32);
+					this.ExePictureBox.Image = (Bitmap)bitmap.Clone();
+					this.hasExeIcon = false;
+				}
+			}
+			else
+			{
+				bool flag3 = Operators.CompareString(this.exePath, "", false).Equals(0);
+				if (flag3)
+				{
+					bool flag4 = this.hasExeIcon;
+					if (flag4)
+					{
+						Bitmap bitmap2 = new Bitmap(32, 32);
+						this.ExePictureBox.Image = (Bitmap)bitmap2.Clone();
+						this.hasExeIcon = false;
+					}
+				}
+				else
+				{
+					this.ExeTextBox.ForeColor = Color.Black;
+					bool flag5 = !this.hasExeIcon;
+					if (flag5)
+					{
+						Icon icon = Icon.ExtractAssociatedIcon(this.exePath);
+						this.ExePictureBox.Image = (Bitmap)icon.ToBitmap().Clone();
+						this.hasExeIcon = true;
+					}
+				}
+			}
+		}
+
+		/// <summary>
+		/// The option values reach their fields only on mouse leave, unlike the program and file
+		/// boxes, which also update on every text change.
+		/// </summary>
+		private void OptionBeforeTextBox_MouseLeave(object sender, EventArgs e)
+		{
+			this.optionBefore = this.OptionBeforeTextBox.Text;
+		}
+
+		private void FileNameTextBox_MouseLeave(object sender, EventArgs e)
+		{
+			this.UpdateFileIcon();
+		}
+
+		/// <summary>
+		/// Same pattern as the program icon, with green marking a folder, red a missing file and
+		/// black an existing file.
+		/// </summary>
+		[MethodImpl(MethodImplOptions.NoInlining | MethodImplOptions.NoOptimization)]
+		private void UpdateFileIcon()
+		{
+			this.fileName = this.FileNameTextBox.Text;
+			bool flag = Operators.CompareString(this.fileName, "", false).Equals(0);
+			if (flag)
+			{
+				bool flag2 = this.hasFileIcon;
+				if (flag2)
+				{
+					Bitmap bitmap = new Bitmap(32, 32);
+					this.FilePictureBox.Image = (Bitmap)bitmap.Clone();
+					this.hasFileIcon = false;
+				}
+			}
+			else
+			{
+				bool flag3 = Directory.Exists(this.fileName) & !Operators.CompareString(this.fileName, "", false).Equals(0);
+				if (flag3)
+				{
+					bool flag4 = !this.hasFileIcon;
+					if (flag4)
+					{
+						string a = this.fileName;
+						bool flag5 = Strings.Len(a) > 4 && Operators.CompareString(Strings.Mid(a, Strings.Len(a), 1), "\\", false).Equals(0);
+						if (flag5)
+						{
+							a = Strings.Mid(a, 1, Strings.Len(a) - 1);
+						}
+						try
+						{
+							this.FilePictureBox.Image = (Bitmap)((Bitmap)Resources.folder.Clone());
+							this.hasFileIcon = true;
+						}
+						catch (Exception ex)
+						{
+							ProjectData.SetProjectError(ex);
+							this.hasFileIcon = false;
+							ProjectData.ClearProjectError();
+						}
+					}
+					this.FileNameTextBox.ForeColor = Color.Green;
+				}
+				else
+				{
+					bool flag6 = !File.Exists(this.fileName) & !Operators.CompareString(this.fileName, "", false).Equals(0);
+					if (flag6)
+					{
+						bool flag7 = this.hasFileIcon;
+						if (flag7)
+						{
+							Bitmap bitmap2 = new Bitmap(32, 32);
+							this.FilePictureBox.Image = (Bitmap)bitmap2.Clone();
+							this.hasFileIcon = false;
+						}
+						this.FileNameTextBox.ForeColor = Color.Red;
+					}
+					else
+					{
+						bool flag8 = File.Exists(this.fileName) & !Operators.CompareString(this.fileName, "", false).Equals(0);
+						if (flag8)
+						{
+							// isReloadingShortcut forces a redraw after loading a shortcut, even
+							// if an icon is already shown.
+							bool flag9 = !this.hasFileIcon | this.isReloadingShortcut;
+							if (flag9)
+							{
+								string extension = Path.GetExtension(this.fileName);
+								// IsImageFile also sets isPicList and isGifList, which the
+								// branches below read. Those two extensions return false, so they
+								// fall through to the stock list icons.
+								bool flag10 = this.IsImageFile(this.fileName);
+								if (flag10)
+								{
+									Bitmap bitmap3;
+									try
+									{
+										bitmap3 = (Bitmap)Image.FromFile(this.fileName);
+									}
+									catch (Exception ex2)
+									{
+										ProjectData.SetProjectError(ex2);
+										// An unreadable image falls back to a blank 48x48 picture.
+										bitmap3 = new Bitmap(48, 48);
+										ProjectData.ClearProjectError();
+									}
+									// The picture is copied into a fresh bitmap so the source can
+									// be disposed. Image.FromFile otherwise keeps the file locked
+									// while the image lives.
+									Bitmap bitmap4 = new Bitmap(bitmap3.Width, bitmap3.Height);
+									Graphics graphics = Graphics.FromImage(bitmap4);
+									graphics.DrawImage(bitmap3, 0, 0, bitmap3.Width, bitmap3.Height);
+									this.FilePictureBox.Image = (Bitmap)bitmap4.Clone();
+									bitmap4.Dispose();
+									bitmap3.Dispose();
+								}
+								else
+								{
+									bool flag11 = this.isPicList;
+									if (flag11)
+									{
+										this.FilePictureBox.Image = (Bitmap)Resources.PNG.ToBitmap().Clone();
+									}
+									else
+									{
+										bool flag12 = this.isGifList;
+										if (flag12)
+										{
+											this.FilePictureBox.Image = (Bitmap)Resources.GIF.ToBitmap().Clone();
+										}
+										else
+										{
+											try
+											{
+												Icon val = Icon.ExtractAssociatedIcon(this.fileName);
+												this.FilePictureBox.Image = (Bitmap)val.ToBitmap().Clone();
+											}
+											catch (Exception ex3)
+											{
+												ProjectData.SetProjectError(ex3);
+												this.FilePictureBox.Image = new Bitmap(48, 48);
+												ProjectData.ClearProjectError();
+											}
+										}
+									}
+								}
+								this.hasFileIcon = true;
+							}
+							this.FileNameTextBox.ForeColor = Color.Black;
+						}
+					}
+				}
+			}
+		}
+
+		/// <summary>
+		/// True for the common raster extensions, compared case-insensitively. Both list flags are
+		/// reset on every call, so they reflect only the latest path.
+		/// </summary>
+		private bool IsImageFile(object dif)
+		{
+			this.isPicList = false;
+			this.isGifList = false;
+			bool flag = Operators.ConditionalCompareObjectEqual(dif, "", false);
+			bool result;
+			if (flag)
+			{
+				result = false;
+			}
+			else
+			{
+				string extension = Path.GetExtension(Conversions.ToString(dif));
+				bool flag2 = Operators.CompareString(extension, "", false).Equals(0);
+				if (flag2)
+				{
+					result = false;
+				}
+				else
+				{
+					extension = extension.ToLower();
+					bool flag3 = false;
+					string text = extension;
+					bool flag4 = Operators.CompareString(text, ".png", false).Equals(0);
+					if (flag4)
+					{
+						flag3 = true;
+					}
+					else
+					{
+						bool flag5 = Operators.CompareString(text, ".jpg", false).Equals(0);
+						if (flag5)
+						{
+							flag3 = true;
+						}
+						else
+						{
+							bool flag6 = Operators.CompareString(text, ".bmp", false).Equals(0);
+							if (flag6)
+							{
+								flag3 = true;
+							}
+							else
+							{
+								bool flag7 = Operators.CompareString(text, ".gif", false).Equals(0);
+								if (flag7)
+								{
+									flag3 = true;
+								}
+								else
+								{
+									bool flag8 = Operators.CompareString(text, ".tiff", false).Equals(0);
+									if (flag8)
+									{
+										flag3 = true;
+									}
+									else
+									{
+										bool flag9 = Operators.CompareString(text, ".tif", false).Equals(0);
+										if (flag9)
+										{
+											flag3 = true;
+										}
+										else
+										{
+											bool flag10 = Operators.CompareString(text, ".piclist", false).Equals(0);
+											if (flag10)
+											{
+												this.isPicList = true;
+											}
+											else
+											{
+												bool flag11 = Operators.CompareString(text, ".giflist", false).Equals(0);
+												if (flag11)
+												{
+													this.isGifList = true;
+												}
+												else
+												{
+													bool flag12 = Operators.CompareString(text, ".jpeg", false).Equals(0);
+													if (flag12)
+													{
+														flag3 = true;
+													}
+													else
+													{
+														bool flag13 = Operators.CompareString(text, ".jpe", false).Equals(0);
+														if (flag13)
+														{
+															flag3 = true;
+														}
+														else
+														{
+															bool flag14 = Operators.CompareString(text, ".jfif", false).Equals(0);
+															if (flag14)
+															{
+																flag3 = true;
+															}
+															else
+															{
+																bool flag15 = Operators.CompareString(text, ".dib", false).Equals(0);
+																if (flag15)
+																{
+																	flag3 = true;
+																}
+															}
+														}
+													}
+												}
+											}
+										}
+									}
+								}
+							}
+						}
+					}
+					result = flag3;
+				}
+			}
+			return result;
+		}
+
+		private void FileNameTextBox_TextChanged(object sender, EventArgs e)
+		{
+			this.UpdateFileIcon();
+		}
+
+		private void OptionAfterTextBox_MouseLeave(object sender, EventArgs e)
+		{
+			this.optionAfter = this.OptionAfterTextBox.Text;
+		}
+
+		private void TextBox_DragEnter(object sender, DragEventArgs e)
+		{
+			// Every drag is accepted as a copy. The drop handler filters what it uses.
+			e.Effect = DragDropEffects.Copy;
+		}
+
+		/// <summary>
+		/// The dropped path is routed by its extension, not by which box received it. An .exe goes
+		/// to the program box, an .lnk is applied as a shortcut, and any other existing file goes
+		/// to the file box. An extensionless path is accepted only as an existing folder.
+		/// </summary>
+		[MethodImpl(MethodImplOptions.NoInlining | MethodImplOptions.NoOptimization)]
+		private void TextBox_DragDrop(object sender, DragEventArgs e)
+		{
+			string text = this.GetDroppedPath(RuntimeHelpers.GetObjectValue(sender), e);
+			bool flag = Operators.CompareString(text, "", false).Equals(0);
+			if (!flag)
+			{
+				// Clearing both flags makes the resulting TextChanged redraw the icons even if the
+				// same path was shown before.
+				this.hasExeIcon = false;
+				this.hasFileIcon = false;
+				string extension = Path.GetExtension(text);
+				bool flag2 = !Operators.CompareString(extension, "", false).Equals(0);
+				if (flag2)
+				{
+					bool flag3 = Operators.CompareString(extension.ToLower(), ".exe", false).Equals(0);
+					if (flag3)
+					{
+						this.ExeTextBox.Text = text;
+					}
+					else
+					{
+						bool flag4 = Operators.CompareString(extension.ToLower(), ".lnk", false).Equals(0);
+						if (flag4)
+						{
+							this.RemoveQuotes(ref text);
+							this.shortcutPath = text;
+							this.ApplyShortcut();
+						}
+						else
+						{
+							bool flag5 = File.Exists(text);
+							if (flag5)
+							{
+								this.RemoveQuotes(ref text);
+								this.FileNameTextBox.Text = text;
+							}
+						}
+					}
+				}
+				else
+				{
+					bool flag6 = Directory.Exists(text);
+					if (flag6)
+					{
+						this.RemoveQuotes(ref text);
+						this.FileNameTextBox.Text = text;
+					}
+				}
+			}
+		}
+
+		/// <summary>
+		/// Only the first of several dropped files is used. Anything other than a file drop yields
+		/// "".
+		/// </summary>
+		private string GetDroppedPath(object MyObject, DragEventArgs MyDragEvent)
+		{
+			string[] files = MyDragEvent.Data.GetData(DataFormats.FileDrop) as string[];
+			if (files == null || files.Length == 0)
+			{
+				return "";
+			}
+			// Appending CRLF and then cutting the last two characters returns files[0] unchanged.
+			string text = files[0] + "\r\n";
+			return Strings.Mid(text, 1, Strings.Len(text) - 2);
+		}
+
+		/// <summary>
+		/// Ends the app, used as the fallback exit when settings are missing.
+		/// </summary>
+		private void ScreenTimer_Tick(object sender, EventArgs e)
+		{
+			this.ExitApplication();
+		}
+
+		[MethodImpl(MethodImplOptions.NoInlining | MethodImplOptions.NoOptimization)]
+		private bool HasValidSettings()
+		{
+			// Invalid when both program and file are empty, or when the program is missing. A file
+			// entry may be empty, or name an existing file or folder.
+			bool flag = Operators.CompareString(this.exePath, "", false).Equals(0) & Operators.CompareString(this.fileName, "", false).Equals(0);
+			bool result;
+			if (flag)
+			{
+				result = false;
+			}
+			else
+			{
+				bool flag2 = !File.Exists(this.exePath);
+				if (flag2)
+				{
+					result = false;
+				}
+				else
+				{
+					bool flag3 = Operators.CompareString(this.fileName, "", false).Equals(0) | File.Exists(this.fileName) | Directory.Exists(this.fileName);
+					if (!flag3)
+					{
+						result = false;
+					}
+					else
+					{
+						// All four values matching the last save or load marks the settings as
+						// saved. The result is true either way, since validity does not depend on
+						// it.
+						bool flag4 = Operators.CompareString(this.savedExePath, this.exePath, false).Equals(0) & Operators.CompareString(this.savedFileName, this.fileName, false).Equals(0) & Operators.CompareString(this.savedOptionBefore, this.optionBefore, false).Equals(0) & Operators.CompareString(this.savedOptionAfter, this.optionAfter, false).Equals(0);
+						if (flag4)
+						{
+							this.isSaved = true;
+							result = true;
+						}
+						else
+						{
+							this.isSaved = false;
+							result = true;
+						}
+					}
+				}
+			}
+			return result;
+		}
+
+		private void InstallScreenSaver()
+		{
+			bool flag = false;
+			string text = Application.StartupPath + this.scrFileName;
+			bool flag2 = !File.Exists(text);
+			if (!flag2)
+			{
+				string str = Environment.GetFolderPath(Environment.SpecialFolder.System);
+				string text2 = str + this.scrFileName;
+				bool flag4 = !File.Exists(text2);
+				if (flag4)
+				{
+					flag = true;
+				}
+				else
+				{
+					string fileVersion = FileVersionInfo.GetVersionInfo(text).FileVersion;
+					string fileVersion2 = FileVersionInfo.GetVersionInfo(text2).FileVersion;
+					bool flag5 = Operators.CompareString(fileVersion, fileVersion2, false) > 0;
+					if (flag5)
+					{
+						flag = true;
+					}
+				}
+				bool flag6 = flag;
+				if (flag6)
+				{
+					try
+					{
+						// Here the copy runs only when the system file is absent, so a newer
+						// version sets flag but does not replace the existing file.
+						bool flag7 = File.Exists(text) && !File.Exists(text2);
+						if (flag7)
+						{
+							FileSystemProxy.FileSystem.CopyFile(text, text2, UIOption.OnlyErrorDialogs, UICancelOption.ThrowException);
+						}
+					}
+					catch (Exception ex)
+					{
+						ProjectData.SetProjectError(ex);
+						Interaction.MsgBox(this.scrFileName + "の転送に失敗しました ", MsgBoxStyle.OkOnly, null);
+						ProjectData.ClearProjectError();
+					}
+				}
+			}
+		}
+	}
+}

@@ -1,0 +1,5 @@
+''' <summary>
+''' This declares no members.
+''' </summary>
+Public Class Placeholder
+End Class

@@ -1,0 +1,4 @@
+Partial Public Class MainForm
+    Inherits System.Windows.Forms.Form
+
+End Class

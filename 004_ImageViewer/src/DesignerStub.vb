@@ -1,0 +1,5 @@
+''' <summary>
+''' Has no members or behaviour of its own.
+''' </summary>
+Public Class DesignerStub
+End Class

@@ -1,0 +1,67 @@
+Partial Class ImageBrowserForm
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents MainPictureBox As System.Windows.Forms.PictureBox
+    Friend WithEvents ActionButton As System.Windows.Forms.Button
+    Friend WithEvents RefreshTimer As System.Windows.Forms.Timer
+    Friend WithEvents StatusLabel As System.Windows.Forms.Label
+    Friend WithEvents EditContextMenu As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents OpenMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents OpenFileDialog As System.Windows.Forms.OpenFileDialog
+    Friend WithEvents CheckedMenuItemOne As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CheckedMenuItemTwo As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItemThree As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItemFour As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItemFive As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItemSix As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItemSeven As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItemEight As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItemNine As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItemTen As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItemEleven As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItemTwelve As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItemThirteen As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItemFourteen As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItemFifteen As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItemSixteen As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItemSeventeen As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItemEighteen As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItemNineteen As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItemTwenty As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItemTwentyOne As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItemTwentyTwo As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItemTwentyThree As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItemTwentyFour As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItemTwentyFive As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItemTwentySix As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SecondPictureBox As System.Windows.Forms.PictureBox
+    Friend WithEvents ContentPanel As System.Windows.Forms.Panel
+    Friend WithEvents HintLabelOne As System.Windows.Forms.Label
+    Friend WithEvents HintLabelTwo As System.Windows.Forms.Label
+    Friend WithEvents HintLabelThree As System.Windows.Forms.Label
+    Friend WithEvents ThumbnailPictureBox As System.Windows.Forms.PictureBox
+    Friend WithEvents MenuItemTwentySeven As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItemTwentyEight As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItemTwentyNine As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItemThirty As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItemThirtyOne As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ClickableLabel As System.Windows.Forms.Label
+    Friend WithEvents FirstSeparator As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents SecondSeparator As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolbarContextMenu As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents MenuItemThirtyTwo As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItemThirtyThree As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItemThirtyFour As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItemThirtyFive As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItemThirtySix As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents FooterLabelOne As System.Windows.Forms.Label
+    Friend WithEvents FooterLabelTwo As System.Windows.Forms.Label
+    Friend WithEvents MenuItemThirtySeven As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ThirdSeparator As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents FourthSeparator As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuItemThirtyEight As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PreviewPictureBox As System.Windows.Forms.PictureBox
+    Friend WithEvents MenuItemThirtyNine As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItemForty As System.Windows.Forms.ToolStripMenuItem
+
+End Class

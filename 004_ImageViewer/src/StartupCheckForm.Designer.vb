@@ -1,0 +1,60 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Public Class StartupCheckForm
+  Inherits System.Windows.Forms.Form
+
+  'Form overrides dispose to clean up the component list.
+  <System.Diagnostics.DebuggerNonUserCode()> _
+  Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
+    Try
+      If disposing Then
+        If Not (components Is Nothing) Then
+          components.Dispose()
+        End If
+      End If
+    Finally
+      MyBase.Dispose(disposing)
+    End Try
+  End Sub
+
+  'Required by the Windows Form Designer
+  Private components As System.ComponentModel.IContainer
+
+  'NOTE: The following procedure is required by the Windows Form Designer
+  'It can be modified using the Windows Form Designer.  
+  'Do not modify it using the code editor.
+  <System.Diagnostics.DebuggerStepThrough()> _
+  Private Sub InitializeComponent()
+    Me.StatusLabel = New System.Windows.Forms.Label
+    Me.SuspendLayout()
+    '
+    'Label1
+    '
+    Me.StatusLabel.Font = New System.Drawing.Font("MS UI Gothic", 24.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+    Me.StatusLabel.Location = New System.Drawing.Point(8, 8)
+    Me.StatusLabel.Name = "Label1"
+    Me.StatusLabel.Size = New System.Drawing.Size(264, 56)
+    Me.StatusLabel.TabIndex = 0
+    Me.StatusLabel.Text = "起動動作確認"
+    Me.StatusLabel.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+    '
+    'Form動作確認各EXE用
+    '
+    Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 12.0!)
+    Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+    Me.ClientSize = New System.Drawing.Size(284, 70)
+    Me.ControlBox = False
+    Me.Controls.Add(Me.StatusLabel)
+    Me.Name = "Form動作確認各EXE用"
+    Me.Opacity = 0.01
+    Me.ShowIcon = False
+    Me.ShowInTaskbar = False
+    Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
+    Me.Text = "Form動作確認"
+    Me.TopMost = True
+    Me.ResumeLayout(False)
+
+  End Sub
+
+  Friend WithEvents StatusLabel As System.Windows.Forms.Label
+
+End Class

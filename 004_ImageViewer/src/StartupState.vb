@@ -1,0 +1,9 @@
+Option Strict Off
+Option Explicit On
+
+Module StartupState
+    ''' <summary>
+    ''' Not set here; it reads as DateTime.MinValue until assigned.
+    ''' </summary>
+    Public StartTime As DateTime
+End Module

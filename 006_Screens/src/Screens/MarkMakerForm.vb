@@ -1,0 +1,690 @@
+Imports System.IO
+Imports System.Drawing.Imaging
+
+Namespace Screens
+Public Class MarkMakerForm
+
+    Private bp As New Bitmap(600, 600)
+    Private bq As New Bitmap(600, 600)
+    Private br As New Bitmap(600, 600)
+    Private bs As String = "初"
+
+    Private bt As String = Control.DefaultFont.Name
+    Private bu, bv, bw As Integer
+    Private bx As Boolean = True
+    ''' <summary>
+    ''' Overwritten on every redraw outside the sample batch.
+    ''' </summary>
+    Private bz As String = System.Environment.GetFolderPath(System.Environment.SpecialFolder.Desktop) + "\マーク.png"
+    Private ca As Color = Color.Black
+    Private cb As Color = System.Drawing.Color.FromArgb(0, 0, 0, 0)
+    Private cc As Color = Color.Black
+    Private cd As Color = Color.Yellow
+    Private ce As Boolean = True
+    Private cf As Boolean = False
+    Private cg As String = "_"
+    Private ch As New Bitmap(16, 16)
+    Private ci As String
+    Private cj As Boolean = False
+    Private ck As Boolean = True
+    Private cl As New WaitForm()
+    Private cm As Integer = 1
+    ''' <summary>
+    ''' Each entry is five characters: the glyph, then the glyph, circle, inner and outline colour
+    ''' codes, decoded by hccolor.
+    ''' </summary>
+    Private cn() As Object = {"壱黒黒白白", "弐水青赤白", "参白水青白", "四黒黒緑白", "伍桃桃紫白", "鮨青黒白白", "鯛橙桃白白", "鯵黒黒白白", "鮭黒黒橙白", "鮪黒黒桃白", "肉黒黒橙白", "飯黒黒桃白", "例白黒黄青", "茶茶茶橙白", "鏡灰灰黄白", "陸水水白青", "海青黒水白", "試赤橙黄白", "俺黒黒黄白", "僕青緑橙白", "私赤桃黄白", "我白白黒赤", "誰白白水赤", "寿黒青水白", "亀黒黒緑白", "鶴白白赤黒", "金橙黒白白", "銀灰黒白白", "銅茶黒白白"}
+    Private co() As Color = {Color.White, Color.Red, Color.Black}
+    Private cp() As Object = {
+                 "HG行書体",
+                 "HG明朝E",
+                 "HG創英ﾌﾟﾚｾﾞﾝｽEB",
+                 "HG創英角ｺﾞｼｯｸUB",
+                 "HGS明朝B",
+                 "HGP明朝E",
+                 "HGS創英ﾌﾟﾚｾﾞﾝｽEB"}
+    Private cq() As Object = {
+                "HG正楷書体",
+                "HGP祥南行書体",
+                "HGP教科書体"}
+    Private cr() As Object = {}
+
+    Private Sub Form1_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+
+    End Sub
+
+    Private Sub Form1_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+        Try
+            ' ch starts as 16×16, so nothing is saved unless a badge has been drawn. Save errors
+            ' are ignored.
+            If ch.Width > 32 Then
+                Dim filename As String = ci & "\マーク" & cg & ".png"
+                ch.Save(filename)
+            End If
+        Catch ex As Exception
+        End Try
+
+        Dim msg As String
+        msg = "フォルダを開きますか"
+        Dim tmpflg As Boolean = False
+        If cj = False Then
+            If MsgBox(msg, MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
+                tmpflg = True
+            End If
+        Else
+            tmpflg = True
+        End If
+        If tmpflg = True Then
+            Process.Start(ci)
+        End If
+        End
+    End Sub
+
+    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        Dim mw As New StartupCheckForm()
+        mw.ShowDialog()
+
+        Icon = System.Drawing.Icon.ExtractAssociatedIcon(Application.ExecutablePath) 'アイコン
+        WindowState = FormWindowState.Minimized
+        ChDir(Application.StartupPath)
+        ' DoEvents lets the wait form paint before the long font listing.
+        cl.Show()
+        Application.DoEvents()
+
+        Call hkfontlistis()
+        ck = False
+
+        ci = System.Environment.GetFolderPath(System.Environment.SpecialFolder.MyPictures)
+        ci = ci & "\Viewer保存\マーク"
+        If Not System.IO.Directory.Exists(ci) Then
+            System.IO.Directory.CreateDirectory(ci)
+        End If
+
+        Dim fs As String() = Directory.GetFiles(ci)
+        ' The set is rebuilt when the folder holds fewer files than there are samples. cj then
+        ' makes closing open the folder without asking.
+        If fs.Length < cn.Length Then
+            Call kureita_fukusyu()
+            cj = True
+        End If
+
+        Call autokakutyou()
+
+        ' Colours are reset because building the sample set overwrote them.
+        ca = Color.Black
+        cb = System.Drawing.Color.White
+        cc = Color.Black
+        cd = Color.Yellow
+        SampleText.Text = "例"
+
+        ' Swatch radius from button height. Example: 48 px gives CInt(48/2/2 - 1) = 11, a 22 px
+        ' circle whose top is at 24 - 11 = 13.
+        cm = CInt(CharColorButton.Height / 2 / 2 - 1)
+        hkamakomaka()
+
+        ce = False
+        cl.Hide()
+        WindowState = FormWindowState.Normal
+    End Sub
+    Private Sub hkamakomaka()
+
+        ' ck blocks redraws until the font list is filled during load.
+        If ck = True Then
+            Exit Sub
+        End If
+        bp = New Bitmap(600, 600)
+        Dim gra As Graphics = Graphics.FromImage(bp)
+        '楕円描画
+
+        Dim offs As Integer = 15
+        Dim hokan As Single = 0.5
+        Dim col2 As Color = cc
+        Dim ss As New SolidBrush(cd)
+        gra.FillEllipse(ss, 0 + offs, 0 + offs, bp.Width - offs - offs, bp.Height - offs - offs)
+        ' The ring is drawn twice on the same path: a 30 px pen in the outline colour, then a 26
+        ' px pen in the circle colour. This leaves a 2 px outline rim on each side.
+        gra.DrawEllipse(New Pen(cb, offs * 2 + 0), 0 + offs - hokan - 0, 0 + offs - hokan - 0, bp.Width - offs - offs + 0, bp.Height - offs - offs + 0)
+        gra.DrawEllipse(New Pen(col2, offs * 2 - 4), 0 + offs - hokan - 0, 0 + offs - hokan - 0, bp.Width - offs - offs + 0, bp.Height - offs - offs + 0)
+
+        Dim tmpmozi As String = bs
+
+        msalts()
+
+        Dim ixs As Integer = bp.Width
+        Dim iys As Integer = bp.Height
+
+        Try
+            ' The glyph square sits inside the 30 px ring plus the margin. Example: margin 50
+            ' gives offs = 80, so a 440×440 square is placed at (80 + X, 80 + Y). The maximum
+            ' margin of 200 leaves 140 px.
+            offs = offs * 2 + bu
+            gra.DrawImage(bq, offs + bv, offs + bw, ixs - offs - offs, iys - offs - offs)
+
+        Catch ex As Exception
+            Dim kj As Integer = 0
+
+
+        End Try
+
+        CircleColorButton.Refresh()
+        CircleInnerColorButton.Refresh()
+        CharColorButton.Refresh()
+        OutlineColorButton.Refresh()
+
+
+        ' While the sample set is being built, the desktop file, ch and the preview are left
+        ' alone; the batch loop saves each file itself.
+        If cf = True Then
+            Exit Sub
+        End If
+
+        ch = bp.Clone
+        Try
+            ' The file is saved before the guides are drawn, so the PNG never contains them.
+            bp.Save(bz)
+        Catch ex As Exception
+        End Try
+
+        '補助線描画
+        If bx = True Then
+            gra.DrawImage(br, offs + bv, offs + bw, ixs - offs - offs, iys - offs - offs)
+            Dim col As Color = Color.FromArgb(100, 100, 100, 100)
+            Dim p As New Pen(col, 8)
+            gra.DrawRectangle(p, offs + bv, 0, ixs - offs - offs, iys)
+            gra.DrawRectangle(p, 0, offs + bw, ixs, iys - offs - offs)
+        End If
+        PreviewPicture.Image = bp.Clone
+    End Sub
+
+    Private Sub TextBox1_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles SampleText.TextChanged
+
+        ' Empty text and text starting with an ASCII or full-width space are ignored; only the
+        ' first character is kept.
+        If SampleText.Text = "" Then Exit Sub
+        If SampleText.Text = " " Then Exit Sub
+        If SampleText.Text = "　" Then Exit Sub
+        Dim mst As String
+        mst = Mid(SampleText.Text, 1, 1)
+
+        If mst = " " Then Exit Sub
+        If mst = "　" Then Exit Sub
+
+        Dim mozibu As String = bs
+        bs = SampleText.Text
+
+        bs = Mid(bs, 1, 1)
+
+
+        ' If drawing throws, the previous character is restored and cg, used in the saved file
+        ' name, is not changed.
+        Try
+            hkamakomaka()
+            cg = bs
+        Catch ex As Exception
+            bs = mozibu
+        End Try
+    End Sub
+
+    Private Sub ListBox1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FontList.SelectedIndexChanged
+        bt = CStr(FontList.SelectedItem)
+        hkamakomaka()
+        hkkakazu(bt)
+        UsedFontList.SelectedItem = bt
+    End Sub
+    Private Sub msalts()
+        Dim g As Graphics = Graphics.FromImage(bq)
+        Dim col As Color = ca '黒
+        Dim col2 As Color = cb '白
+        Dim font1 As New Font(bt, 330)
+        '文字列の大きさを測定する
+        Dim size As SizeF
+        size = g.MeasureString(bs, font1)
+        Dim sx1 As Integer = CInt(size.Width)
+        Dim sy1 As Integer = CInt(size.Height)
+
+        ' The measuring Graphics belongs to the old bitmap; the new bitmap is sized to the
+        ' measured text.
+        bq = New Bitmap(sx1, sy1)
+        '次の行が無いと意味ありません
+        g = Graphics.FromImage(bq)
+
+        sx1 = 0
+        sy1 = 0
+        'ピクチャーを外枠付きで描画
+        Try
+            ' The outline halo is skipped when the outline alpha is 100 or less. Cancelling the
+            ' outline dialog sets alpha 1, which turns the halo off.
+            If col2.A > 100 Then
+                ' Stamps the outline colour at ±2 px on each axis, then on a 3×3 grid at ±1 px,
+                ' before the glyph goes on top.
+                For ai As Integer = -2 To 2 Step 4
+                    '（X,Y)座標にはSampleを書いて、軸に合わせて微妙にずらします
+                    g.DrawString(bs, font1, New SolidBrush(col2), sx1 - ai, sy1 - 0)
+                    g.DrawString(bs, font1, New SolidBrush(col2), sx1 - 0, sy1 - ai)
+                Next
+                For ai As Integer = -1 To 1
+                    For ai2 As Integer = -1 To 1
+                        '（X,Y)座標にはSampleを書いて、軸に合わせて微妙にずらします
+                        g.DrawString(bs, font1, New SolidBrush(col2), sx1 - ai, sy1 - ai2)
+                    Next
+                Next
+            End If
+            '（X,Y)座標にはSampleを書く
+            g.DrawString(bs, font1, New SolidBrush(col), sx1, sy1)
+        Catch ex As Exception
+            Dim hghf As Integer = 0
+        End Try
+
+        Dim sa As Integer
+        '余白部分を消去
+        Dim a As Color
+
+        Dim x As Integer, y As Integer
+        Dim x1 As Integer
+        Dim x2 As Integer
+        Dim y1 As Integer
+        Dim y2 As Integer
+        ' Bounding box of fully opaque pixels only (A = 255); anti-aliased edge pixels are left
+        ' outside the crop. Setting x or y past its loop limit ends both loops at the first hit.
+        ' If nothing is opaque, all four bounds stay 0 and the crop is 1×1 at the corner.
+        For y = bq.Height - 1 To 0 Step -1
+            For x = 0 To bq.Width - 1
+                a = bq.GetPixel(x, y)
+                '透明で無い場合
+                If a.A = 255 Then
+                    y2 = y
+                    x = 10000
+                    y = 0
+                End If
+            Next
+        Next
+        For y = 0 To bq.Height - 1
+            For x = 0 To bq.Width - 1
+                a = bq.GetPixel(x, y)
+                '透明で無い場合
+                If a.A = 255 Then
+                    y1 = y
+                    x = 10000
+                    y = 10000
+                End If
+            Next
+        Next
+        For x = 0 To bq.Width - 1
+            For y = 0 To bq.Height - 1
+                a = bq.GetPixel(x, y)
+                '透明で無い場合
+                If a.A = 255 Then
+                    x1 = x
+                    x = 10000
+                    y = 10000
+                End If
+            Next
+        Next
+        For x = bq.Width - 1 To 0 Step -1
+            For y = 0 To bq.Height - 1
+                a = bq.GetPixel(x, y)
+                '透明で無い場合
+                If a.A = 255 Then
+                    x2 = x
+                    x = 0
+                    y = 10000
+                End If
+            Next
+        Next
+
+        '切り出す範囲を指定する
+        Dim tr As New Rectangle(x1, y1, x2 - x1 + 1, y2 - y1 + 1)
+        '画像から一部を切り出す
+        Dim bmp2 As Bitmap = bq.Clone(tr, System.Drawing.Imaging.PixelFormat.Format32bppArgb)
+
+        Dim in2, in1 As Integer
+        in2 = x2 - x1
+        in1 = y2 - y1
+        Dim hh As Integer
+        ' Centre the glyph in a square of side sa, the larger span. Example: x span 199, y span
+        ' 149 gives sa = 199 and hh = 25, so the crop is drawn at (0, 25). CInt rounds half to
+        ' even, so a gap of 51 gives 26.
+        If in2 >= in1 Then
+            sa = in2
+
+            hh = CInt((in2 - in1) / 2)
+            y1 = y1 * 0 + hh
+            y2 = y2 + hh
+            x1 = 0
+        Else
+            sa = in1
+            hh = CInt((in1 - in2) / 2)
+            x1 = x1 * 0 + hh
+            x2 = x2 - hh
+            y1 = 0
+            y1 = y1 - hh / 2 * 0
+        End If
+
+        bq = New Bitmap(sa, sa)
+        g = Graphics.FromImage(bq)
+        g.DrawImage(bmp2, x1, y1)
+
+        ' br is a guide overlay of the same square size as the glyph. It is drawn into the same
+        ' rectangle, so its diagonals cross at the glyph centre.
+        br = New Bitmap(sa, sa)
+        g = Graphics.FromImage(br)
+        Dim col9 As Color = System.Drawing.Color.FromArgb(100, 100, 100, 100)
+
+        g.DrawRectangle(New Pen(col9, 8), 0, 0, sa, sa)
+        g.DrawLine(New Pen(col9, 8), 0, 0, sa, sa)
+        g.DrawLine(New Pen(col9, 8), sa, 0, 0, sa)
+    End Sub
+
+    Private Sub NumericUpDownSize_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SizeInput.ValueChanged
+        bu = Convert.ToInt32(SizeInput.Value)
+        hkamakomaka()
+    End Sub
+
+    Private Sub NumericUpDownX_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OffsetXInput.ValueChanged
+        bv = Convert.ToInt32(OffsetXInput.Value)
+        hkamakomaka()
+        PreviewPicture.Image = bp.Clone
+    End Sub
+
+    Private Sub NumericUpDownY_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OffsetYInput.ValueChanged
+        bw = Convert.ToInt32(OffsetYInput.Value)
+        hkamakomaka()
+
+    End Sub
+
+    Private Sub CheckBox補助線_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GuideCheck.CheckedChanged
+        ' ce ignores the checkbox while the form is loading.
+        If ce = True Then Exit Sub
+        bx = GuideCheck.Checked
+        hkamakomaka()
+    End Sub
+
+
+    Private Sub hkkakazu(ByVal lamojifont As String)
+
+        Dim tmpari As Boolean = False
+        Dim t As Object
+
+        For Each t In UsedFontList.Items
+            If CType(t, Object) = bt Then
+                tmpari = True
+            End If
+
+        Next
+
+        If tmpari = True Then Exit Sub
+
+        UsedFontList.Items.Add(lamojifont)
+
+    End Sub
+
+    Private Sub Button文字色_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CharColorButton.Click
+        ColorPicker.Color = ca
+        If ColorPicker.ShowDialog() = DialogResult.Cancel Then
+            Exit Sub
+        End If
+        ca = ColorPicker.Color
+        hkamakomaka()
+    End Sub
+
+    Private Sub Button円色_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CircleColorButton.Click
+        ColorPicker.Color = cc
+        If ColorPicker.ShowDialog() = DialogResult.Cancel Then
+            Exit Sub
+        End If
+        cc = ColorPicker.Color
+        hkamakomaka()
+    End Sub
+
+    Private Sub Button円内色_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CircleInnerColorButton.Click
+        ColorPicker.Color = cd
+        If ColorPicker.ShowDialog() = DialogResult.Cancel Then
+            ' Cancelling sets a nearly transparent black instead of keeping the old colour.
+            cd = System.Drawing.Color.FromArgb(1, 0, 0, 0)
+        Else
+            cd = ColorPicker.Color
+        End If
+        hkamakomaka()
+    End Sub
+
+    Private Sub Button文字枠色_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OutlineColorButton.Click
+        ' The static flag persists across calls, so only the first click resets the outline colour
+        ' to white before the dialog opens.
+        Static jtmouflg As Boolean = False
+        If jtmouflg = False Then
+            jtmouflg = True
+            cb = Color.White
+        End If
+
+        ColorPicker.Color = cb
+        If ColorPicker.ShowDialog() = DialogResult.Cancel Then
+            cb = System.Drawing.Color.FromArgb(1, 0, 0, 0)
+        Else
+            cb = ColorPicker.Color
+        End If
+        hkamakomaka()
+    End Sub
+
+    Private Sub Button文字色_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles CharColorButton.Paint
+        Dim width As Integer = CharColorButton.Width
+        Dim height As Integer = CInt(CharColorButton.Height / 2)
+        e.Graphics.FillEllipse(New SolidBrush(ca), 4, height - cm, cm + cm, cm + cm)
+    End Sub
+
+    Private Sub Button円色_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles CircleColorButton.Paint
+        Dim width As Integer = CircleColorButton.Width
+        Dim height As Integer = CInt(CircleColorButton.Height / 2)
+        e.Graphics.FillEllipse(New SolidBrush(cc), 4, height - cm, cm + cm, cm + cm)
+    End Sub
+
+    Private Sub Button円内色_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles CircleInnerColorButton.Paint
+
+        Dim width As Integer = CircleInnerColorButton.Width
+        Dim height As Integer = CInt(CircleInnerColorButton.Height / 2)
+        e.Graphics.FillEllipse(New SolidBrush(cd), 4, height - cm, cm + cm, cm + cm)
+        e.Graphics.DrawEllipse(System.Drawing.Pens.Gray, 4, height - cm, cm + cm, cm + cm)
+    End Sub
+
+    Private Sub Button文字枠色_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles OutlineColorButton.Paint
+
+        Dim width As Integer = OutlineColorButton.Width
+        Dim height As Integer = CInt(OutlineColorButton.Height / 2)
+
+        e.Graphics.FillEllipse(New SolidBrush(cb), 4, height - cm, cm + cm, cm + cm)
+    End Sub
+
+    Private Sub ListBox使った_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles UsedFontList.SelectedIndexChanged
+
+        bt = CStr(UsedFontList.SelectedItem)
+
+        FontList.SelectedItem = bt
+        hkamakomaka()
+    End Sub
+
+    Private Sub PictureBox1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PreviewPicture.Click
+
+        Dim m1 As String
+        m1 = """"
+        ' The viewer runs only if both it and the desktop file exist. Shell waits for it to exit
+        ' while this form is hidden; the quotes keep paths with spaces intact.
+        Dim str As String = Application.StartupPath & "\半透明Viewer2.exe"
+        If File.Exists(str) = False Then
+            Exit Sub
+        End If
+
+        If File.Exists(bz) = False Then
+            Exit Sub
+        End If
+        str = m1 & str & m1
+        Dim sbaito As String = m1 & bz & m1
+        Me.Hide()
+        Try
+            Shell(str & " " & sbaito, AppWinStyle.NormalFocus, True)
+        Catch ex As Exception
+            Me.Show()
+        End Try
+
+        Me.Show()
+    End Sub
+    Private Sub kureita_fukusyu()
+        ' Each sample file gets the executable's write time plus one minute per entry, set as its
+        ' write, creation and access time, so time order follows the list order.
+        Dim bproject As DateTime = System.IO.File.GetLastWriteTime(Application.ExecutablePath)
+        cf = True
+
+        Dim mfolder As String
+        mfolder = Environment.GetFolderPath(System.Environment.SpecialFolder.MyPictures)
+        mfolder = mfolder & "\Viewer保存\マーク"
+
+        If System.IO.Directory.Exists(mfolder) = False Then
+            System.IO.Directory.CreateDirectory(mfolder)
+        End If
+
+        Dim tmpfnt2 As String = "AR P勘亭流H"
+        Dim tmpfnt3 As String = "AR P行楷書体H"
+        Dim tmpfnt4 As String = "江戸勘亭流"
+        bt = ""
+
+        ' The first AR P勘亭流H or 江戸勘亭流 in the used list wins. Otherwise the last non-default font
+        ' is used, and the default font only if nothing else is listed.
+        For ai As Integer = 0 To UsedFontList.Items.Count - 1
+            Dim tmpf As String = UsedFontList.Items.Item(ai)
+            If tmpf = tmpfnt4 Then
+                bt = tmpf
+                ai = 10000
+            ElseIf tmpf = tmpfnt2 Then
+                bt = tmpf
+                ai = 10000
+            ElseIf tmpf = System.Windows.Forms.Control.DefaultFont.Name Then
+            Else
+                bt = tmpf
+            End If
+        Next
+        If bt = "" Then
+            bt = System.Windows.Forms.Control.DefaultFont.Name
+        End If
+
+        For new_i As Integer = 0 To cn.Length - 1
+
+            cl.CountLabel.Text = new_i & "/" & cn.Length - 1
+            cl.CountLabel.Refresh()
+
+            Dim moziretu As String = cn(new_i)
+            Dim mozi As String
+            Dim mozicol As String
+            Dim sakicol As String
+            Dim nakamozicol As String
+            Dim waku As String
+            mozi = Mid(moziretu, 1, 1)
+            nakamozicol = Mid(moziretu, 2, 1)
+            sakicol = Mid(moziretu, 3, 1)
+            mozicol = Mid(moziretu, 4, 1)
+            waku = Mid(moziretu, 5, 1)
+            bs = mozi
+            ca = hccolor(nakamozicol)
+            cc = hccolor(sakicol)
+            cd = hccolor(mozicol)
+            cb = hccolor(waku)
+            bproject = DateAdd(DateInterval.Minute, 1, bproject)
+
+            Dim mproject As String = mfolder & "\マーク" & mozi & "_.png"
+            ' Existing sample files are not redrawn, but their paths are still recorded. Entries
+            ' start at index 1 and PictureCount equals the highest index.
+            If System.IO.File.Exists(mproject) = False Then
+                hkamakomaka()
+                PreviewPicture.Image = bp.Clone
+                PreviewPicture.Refresh()
+                Try
+                    bp.Save(mproject)
+                Catch ex As Exception
+                End Try
+                System.IO.File.SetLastWriteTime(mproject, bproject) ' 更新時刻
+                System.IO.File.SetCreationTime(mproject, bproject) '作成日時
+                System.IO.File.SetLastAccessTime(mproject, bproject) ' アクセス時刻
+                Me.Show()
+                Application.DoEvents()
+            End If
+            ReDim Preserve AppState.PictureEntries(new_i + 1)
+            AppState.PictureEntries(new_i + 1).FilePath = mproject
+            AppState.PictureCount = new_i + 1
+        Next
+
+        cf = False
+    End Sub
+
+    Private Sub 全フォント_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+
+    End Sub
+
+    Private Sub autokakutyou()
+        Dim tmppicbase As String
+        AppState.PicListFileName = AppState.PicListFolder + "\円マーク.PicList"
+        If System.IO.Directory.Exists(ci) = False Then Exit Sub
+        ' Runs only when no list file exists yet and the mark folder has files.
+        If System.IO.File.Exists(AppState.PicListFileName) = True Then Exit Sub
+
+        Dim files As String() = Directory.GetFiles(ci)
+        If files.Length <= 0 Then Exit Sub
+
+        If System.IO.Directory.Exists(AppState.PicListFolder) = False Then
+            AppState.PicListFileName = System.Environment.GetFolderPath(System.Environment.SpecialFolder.MyPictures) + "\円マーク.PicList"
+        End If
+        ' The entries are rebuilt from the folder here, starting at index 0, with PictureCount set
+        ' to the last index.
+        If AppState.PictureCount <= 3 Then
+            AppState.PictureCount = files.Length - 1
+            ReDim AppState.PictureEntries(files.Length - 1)
+            For i As Integer = 0 To files.Length - 1
+                AppState.PictureEntries(i).FilePath = files(i)
+            Next
+        End If
+
+        tmppicbase = Mid(AppState.PicListFileName, 1, 1)
+        Dim tmpflg As Boolean = False
+        AppState.MainForm.Show()
+        AppState.MainForm.fq = tmpflg
+        AppState.MainForm.ga = AppState.PicListFileName
+        AppState.MainForm.gp()
+        AppState.MainForm.Hide()
+    End Sub
+
+    ''' <summary>
+    ''' Unknown codes give white. "空" or S gives a fully transparent colour.
+    ''' </summary>
+    Private Function hccolor(ByVal csakiresult As String) As Color
+        Dim mret As Color = Color.White
+        Select Case csakiresult
+            Case "白", "0"
+                mret = Color.White
+            Case "黒", "1"
+                mret = Color.Black
+            Case "赤", "2"
+                mret = Color.Red
+            Case "青", "3"
+                mret = Color.Blue
+            Case "緑", "4"
+                mret = Color.Lime
+            Case "黄", "5"
+                mret = Color.Yellow
+            Case "水", "6"
+                mret = Color.Cyan
+            Case "紫", "7"
+                mret = Color.Purple
+            Case "灰", "8"
+                mret = Color.Gray
+            Case "藍", "9"
+                mret = Color.Navy
+            Case "橙", "A", "a"
+                mret = Color.Orange
+            Case "空", "S", "s"
+                mret = Color.FromArgb(0, 0, 0, 0)
+            Case "桃"
+                mret = Color.LightPink
+            Case "茶"
+                mret = Color.Brown
+        End Select
+        Return mret
+    End Function
+
+End Class
+End Namespace

@@ -1,0 +1,610 @@
+Option Explicit On
+
+Imports System.IO
+
+
+Public Class TrashForm
+
+
+    Dim folderList(1) As String
+    Dim fileList(1) As String
+
+    Dim folderCount As Integer = 0
+    Dim fileCount As Integer = 0
+    Dim isPaused As Boolean = False
+    Dim quitRequested As Boolean = False
+    Dim workFolder As String
+    Dim workFile As String
+    Dim logWriter As System.IO.StreamWriter
+    Dim isBusy As Boolean = False
+
+    Public StatusText As String = "待機"
+    Public ProgressText As String = ""
+    Public LastMessage As String = ""
+    Public Detail As String
+    Public DelayMs As Integer = 100
+    Public Counter As String = ""
+    Public Progress As String = ""
+
+    Public ForceQuit As Boolean = False
+
+    Public AppDataFolder As String = System.Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData)
+    Public AppFolder As String = AppDataFolder & "\Galrero\DragDrop"
+    Public ExitFlagPath As String = AppFolder & "\終了.txt"
+    Dim selectedFolder As String = ""
+    Dim drives(0) As DriveEntry
+
+    Public Sub New()
+
+        '注意！！
+        'このソースのサンプルは１つのフォーム内へ
+        '直接コードを書いていますが、実際のアプリケーションの
+        '開発ではいろいろなオブジェクトに分割してください。
+
+        InitializeComponent()
+
+    End Sub
+
+    Public Structure DriveEntry
+        Dim DriveName As String
+        Dim IsCdRom As Boolean
+        Dim IsRemovable As Boolean
+    End Structure
+
+    Private Sub Form1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+
+        LoadDrives()
+
+        Dim i As String
+
+        ' Command() returns the whole argument string, so a path containing spaces arrives as one
+        ' value. Its surrounding quotes are removed.
+        i = Command()
+        i = StripQuotes(i)
+
+
+        If Directory.Exists(i) Then
+            MsgBox("フォルダは指定できません")
+            QuitApp()
+        End If
+
+        If i <> "" Then
+            DeleteOrTrash(i)
+            ' When a file was given, the process ends without showing the form. With no argument
+            ' the form stays open.
+            QuitApp()
+        End If
+
+    End Sub
+
+    Private Sub QuitApp()
+        End
+    End Sub
+
+    ''' <summary>
+    ''' Breadth-first walk. folderList is 1-based with slot 0 unused. Children of each folder are
+    ''' appended after the current end. For example, if the root has 3 subfolders, folderCount goes
+    ''' from 1 to 4 and they land in slots 2 to 4.
+    ''' </summary>
+    Private Sub SearchFolders(ByVal rootFolder As String)
+        StatusText = "フォルダ検索中"
+        ProgressText = ""
+        folderList(1) = rootFolder
+
+        Dim foundCount As Integer
+        Dim baseIndex As Integer
+        Dim depth As Integer
+        Dim currentFolder As String
+        Dim skipFolder As String
+        Dim index As Integer
+        Dim rootDepth As Integer
+
+        rootDepth = CountSeparators(rootFolder)
+
+        folderCount = 1
+        index = 1
+        currentFolder = rootFolder
+        foundCount = 0
+
+        Do
+            CheckAbort()
+
+            If index = 18 Then
+                index = index
+            End If
+
+            skipFolder = System.Environment.GetFolderPath(System.Environment.SpecialFolder.Personal) & "\My Music"
+            ' A media folder is still listed as its parent's child; only its own subfolders are
+            ' not enumerated. The comparison is an exact, case-sensitive string match.
+            If currentFolder = skipFolder Then
+                GoTo NextFolder
+            End If
+
+            skipFolder = System.Environment.GetFolderPath(System.Environment.SpecialFolder.Personal) & "\My Pictures"
+            If currentFolder = skipFolder Then
+                GoTo NextFolder
+            End If
+
+            skipFolder = System.Environment.GetFolderPath(System.Environment.SpecialFolder.Personal) & "\My Videos"
+            If currentFolder = skipFolder Then
+                GoTo NextFolder
+            End If
+
+
+            depth = CountSeparators(currentFolder)
+
+            baseIndex = folderCount
+
+            Dim subFolders() As String = Directory.GetDirectories(currentFolder)
+
+            foundCount = subFolders.Length
+
+            folderCount = folderCount + foundCount
+
+            ReDim Preserve folderList(folderCount)
+
+            Dim subIndex As Integer
+            For subIndex = 0 To foundCount - 1
+
+                folderList(baseIndex + subIndex + 1) = subFolders(subIndex)
+
+                ProgressText = "+" & folderCount & "  " & subFolders(subIndex)
+
+                Progress = "+" & folderCount
+                Counter = "+" & folderCount
+
+                CheckAbort()
+
+                If isPaused Then
+                    WaitWhilePaused()
+                End If
+
+            Next
+
+            baseIndex = baseIndex + foundCount
+
+NextFolder:
+
+
+            index = index + 1
+
+            If index > folderCount Then
+                Exit Do
+            End If
+
+            currentFolder = folderList(index)
+        Loop
+
+    End Sub
+
+
+    Private Sub SearchFiles()
+        StatusText = "ファイル検索中"
+        ProgressText = ""
+
+        fileCount = 0
+
+        Dim doneCount As Integer = 0
+
+        Dim index As Integer
+        Dim currentFolder As String
+        Dim skipFolder As String
+        Dim foundFiles() As String
+        Dim extension As String
+        Dim currentFile As String
+
+        For index = 1 To folderList.Length - 1
+            currentFolder = folderList(index)
+
+            ' The check is repeated because SearchFolders keeps the media folders themselves in
+            ' folderList.
+            skipFolder = System.Environment.GetFolderPath(System.Environment.SpecialFolder.Personal) & "\My Music"
+            If currentFolder = skipFolder Then
+                GoTo NextDir
+            End If
+            skipFolder = System.Environment.GetFolderPath(System.Environment.SpecialFolder.Personal) & "\My Pictures"
+            If currentFolder = skipFolder Then
+                GoTo NextDir
+            End If
+            skipFolder = System.Environment.GetFolderPath(System.Environment.SpecialFolder.Personal) & "\My Videos"
+            If currentFolder = skipFolder Then
+                GoTo NextDir
+            End If
+
+            foundFiles = System.IO.Directory.GetFiles(currentFolder)
+
+            If foundFiles.Length = 0 Then GoTo NextDir
+
+            ' fileList is 1-based, so its upper bound is kept equal to fileCount after each
+            ' folder.
+            ReDim Preserve fileList(doneCount + foundFiles.Length)
+            Dim fileIndex As Integer
+            For fileIndex = 0 To foundFiles.Length - 1
+                currentFile = foundFiles(fileIndex)
+                extension = System.IO.Path.GetExtension(currentFile).ToLower
+                fileCount = fileCount + 1
+                fileList(fileCount) = currentFile
+                ProgressText = "+" & (fileCount + folderCount) & "  " & currentFile
+
+                Counter = "+" & (fileCount + folderCount)
+                Progress = "+" & (fileCount + folderCount)
+
+                CheckAbort()
+
+                If isPaused Then
+                    WaitWhilePaused()
+                End If
+
+            Next
+
+            doneCount = fileCount
+
+NextDir:
+        Next
+
+    End Sub
+
+
+    ''' <summary>
+    ''' Polls once per second. quitRequested ends the process even while paused.
+    ''' </summary>
+    Private Sub WaitWhilePaused()
+
+WaitLoop:
+
+        If quitRequested Then End
+        Threading.Thread.Sleep(1000)
+        If isPaused Then GoTo WaitLoop
+
+    End Sub
+
+    ''' <summary>
+    ''' Runs on every step of the scans. The delay throttles the work. Creating the flag file under
+    ''' AppFolder ends the process at once, through End, without closing the form normally.
+    ''' </summary>
+    Private Sub CheckAbort()
+
+        If DelayMs > 0 Then
+            Threading.Thread.Sleep(DelayMs)
+        End If
+
+
+        If File.Exists(ExitFlagPath) Then
+            ForceQuit = True
+            MsgBox("強制終了します")
+            End
+        End If
+
+
+    End Sub
+
+
+    Private Function CountSeparators(ByVal path As String) As Integer
+
+        CountSeparators = 0
+
+        Dim i As Integer
+
+        For i = 1 To Len(path)
+
+            If Mid(path, i, 1) = "\" Then
+                CountSeparators = CountSeparators + 1
+
+            End If
+
+
+        Next
+
+
+    End Function
+
+    Private Sub UindowEnter(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles FolderButton.DragEnter
+        e.Effect = DragDropEffects.Copy
+    End Sub
+
+    Private Function StripQuotes(ByVal ets As String) As String
+
+        Dim chs As String
+
+        chs = Chr(&H22)
+
+        If Mid(ets, 1, 1) = chs Then
+            ets = Mid(ets, 2, Len(ets) - 1)
+        End If
+
+        ' The length check covers an input that was only a single quote and became empty.
+        If Len(ets) > 0 AndAlso Mid(ets, Len(ets), 1) = chs Then
+            ets = Mid(ets, 1, Len(ets) - 1)
+        End If
+
+        Return ets
+
+    End Function
+
+    Private Sub LoadDrives()
+
+
+        Dim driveNames() As String
+
+        driveNames = System.Environment.GetLogicalDrives()
+
+        ReDim drives(driveNames.Length - 1)
+
+        Dim index As Integer
+
+        Dim driveName As String
+
+        For index = 0 To driveNames.Length - 1
+            driveName = driveNames(index)
+
+            Dim DType As System.IO.DriveType = My.Computer.FileSystem.GetDriveInfo(driveName).DriveType
+
+            drives(index).DriveName = driveName
+            drives(index).IsCdRom = False
+            drives(index).IsRemovable = False
+
+
+            Dim s As String
+
+            s = DType.ToString
+
+
+            ' CD-ROM is tested first, so no entry has both flags set.
+            If s = "CDRom" Then
+                drives(index).IsCdRom = True
+
+            ElseIf s = "Removable" Then
+
+                drives(index).IsRemovable = True
+
+            End If
+
+        Next
+
+    End Sub
+
+    Private Sub ClickChild(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FolderButton.Click
+        FileDialog.InitialDirectory = System.Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
+
+        ' A file is picked only to choose its folder. That file's parent directory is processed.
+        If FileDialog.ShowDialog() = DialogResult.Cancel Then
+            Exit Sub
+        End If
+
+        selectedFolder = FileDialog.FileName
+        selectedFolder = System.IO.Path.GetDirectoryName(selectedFolder)
+
+        ProcessFolder(selectedFolder)
+    End Sub
+
+    Public Sub ProcessFolder(ByVal folder As Object)
+        SearchFolders(CStr(folder))
+        SearchFiles()
+        Dim index As Integer
+        ' Every file goes to MoveToTrashFolder regardless of drive type, unlike a command-line
+        ' file, which goes through DeleteOrTrash.
+        For index = 1 To fileList.Length - 1
+            MoveToTrashFolder(fileList(index))
+        Next
+    End Sub
+
+
+    ''' <summary>
+    ''' Same encoding as MoveToTrashFolder, but the target folder is AppGlobals.TrashBinPath.
+    ''' </summary>
+    Public Sub MoveToStaging(ByVal ets As String)
+
+        Dim chs As String
+
+        chs = ""
+
+        Dim chr As String
+        chr = ""
+
+        Dim i As Integer
+
+        For i = 1 To Len(ets)
+            chr = Mid(ets, i, 1)
+
+            If chr = "\" Then
+                chr = "￥"
+            ElseIf chr = ":" Then
+
+                chr = "："
+
+            ElseIf chr = "￥" Then
+                chr = "￥￥"
+            ElseIf chr = "：" Then
+                chr = "：："
+
+
+            End If
+            chs = chs & chr
+
+        Next
+
+        chs = AppGlobals.TrashBinPath & "\" & chs & "_"
+        File.Move(ets, chs)
+
+
+    End Sub
+
+
+    Public Sub MoveToTrashFolder(ByVal ets As String)
+
+        '送付先フォルダ設定
+        'ゴミ箱もどき
+
+        Dim sh As String
+        ' The first three characters are the drive root, so "E:\x.txt" is moved into "E:\ゴミ箱もどき".
+        ' This assumes a drive-letter path.
+        sh = Mid(ets, 1, 3) & "ゴミ箱もどき"
+
+
+        Dim hfg As String
+        hfg = ""
+
+        Dim chr As String
+        chr = ""
+
+        Dim i As Integer
+        For i = 1 To Len(ets)
+
+            chr = Mid(ets, i, 1)
+
+            ' Encodes the full source path into one file name: "\" becomes "￥", ":" becomes "：",
+            ' and an existing "￥" or "：" is doubled. For example, "E:\a\b.txt" becomes
+            ' "E：￥a￥b.txt_".
+            If chr = "\" Then
+                chr = "￥"
+
+            ElseIf chr = ":" Then
+
+                chr = "："
+
+            ElseIf chr = "￥" Then
+
+                chr = "￥￥"
+
+            ElseIf chr = "：" Then
+
+                chr = "：："
+
+            End If
+
+            hfg = hfg & chr
+
+        Next
+
+
+        If Directory.Exists(sh) = False Then
+            System.IO.Directory.CreateDirectory(sh)
+        End If
+
+        ' The trailing "_" means the stored name no longer ends in the original extension.
+        ' RestoreFromTrash strips it again.
+        hfg = sh & "\" & hfg & "_"
+        System.IO.File.Move(ets, hfg)
+
+    End Sub
+
+    ''' <summary>
+    ''' Decodes the encoded file name back into the original absolute path and moves the file there.
+    ''' </summary>
+    Public Sub RestoreFromTrash(ByVal ets As String)
+        Dim hde As String
+
+        Dim fit As String : fit = System.IO.Path.GetFileName(ets)
+
+        If Strings.Right(fit, 1) = "_" Then
+            fit = Mid(fit, 1, Len(fit) - 1)
+        End If
+
+        hde = ""
+
+        Dim chr As String : chr = ""
+
+        Dim hoi As String : hoi = ""
+
+        Dim i As Integer
+
+        For i = 1 To Len(fit)
+
+            chr = Mid(fit, i, 1)
+
+            If chr = "￥" Then
+
+                ' The padding space keeps the two-character read defined when "￥" is the last
+                ' character.
+                hoi = Mid(fit + " ", i, 2)
+
+                If hoi = "￥￥" Then
+                    chr = "￥"
+                    ' This skips the second character of a doubled pair, so the pair yields one
+                    ' literal character.
+                    i = i + 1
+                Else
+                    chr = "\"
+                End If
+
+            ElseIf chr = "：" Then
+
+                hoi = Mid(fit + " ", i, 2)
+
+                If hoi = "：：" Then
+                    chr = "："
+                    i = i + 1
+                Else
+                    chr = ":"
+                End If
+
+            End If
+
+            hde = hde & chr
+        Next
+        System.IO.File.Move(ets, hde)
+    End Sub
+
+    Public Sub DeleteOrTrash(ByVal ets As String)
+
+        'もし、フォルダだったたら終了
+        If ets = "" Then
+            Exit Sub
+
+        End If
+
+        If Directory.Exists(ets) Then
+            Exit Sub
+
+        End If
+
+        If File.Exists(ets) = False Then Exit Sub
+
+        ' drives is declared with one empty entry, and VB compares a Nothing string as equal to
+        ' "". This reloads the drives when LoadDrives has not yet filled them.
+        If drives(0).DriveName = "" Then
+            LoadDrives()
+        End If
+
+
+        'もし、フォーカスが調査ドライブなら…
+        Dim ief As Boolean : ief = False
+
+        Dim hif As String = Mid(ets, 1, 3)
+
+        Dim ik As Integer
+
+        For ik = 0 To drives.Length - 1
+
+            ' Drive names have the form "E:\", so the first three characters of the path are
+            ' compared case-insensitively.
+            If Mid(ets, 1, 3).ToLower = drives(ik).DriveName.ToLower Then
+                If drives(ik).IsCdRom = False Then
+                    If drives(ik).IsRemovable = True Then
+
+                        ief = True
+                        ' Setting the index past the bound ends the loop at the first match.
+                        ik = 10000
+
+                    End If
+                End If
+
+
+            End If
+
+        Next
+
+        'リムーバブルディスク以外なら、
+        'ファイルが残らないようにする。
+        If ief = False Then
+            My.Computer.FileSystem.DeleteFile(ets, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
+            Exit Sub
+        End If
+
+
+        'リムーバルディスク用の動き
+        MoveToTrashFolder(ets)
+
+    End Sub
+
+End Class

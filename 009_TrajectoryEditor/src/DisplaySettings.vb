@@ -1,0 +1,44 @@
+Module DisplaySettings
+    ''' <summary>
+    ''' Fields with no initializer start at 0 or False. ScaleMin, ZoomX and ZoomY are 0 until
+    ''' assigned and must be set before serving as factors or divisors.
+    ''' </summary>
+    Public ScaleMin As Single
+    Public FrameIndex As Integer
+    Public RotationSpeed As Single
+    Public ElapsedFrames As Integer
+    Public TotalFrames As Integer
+    Public OffsetX As Single
+    Public OffsetY As Single
+    Public ZoomX As Single
+    Public ZoomY As Single
+    Public AlphaStart As Single
+    Public AlphaFrames As Integer
+    Public AlphaSpeed As Single
+    Public RotationAngle As Single
+    Public PositionSpeed As Single
+    Public ScaleSpeed As Single
+    Public AlphaValue As Single
+    Public PanX As Single
+    Public PanY As Single
+    Public Mode As Integer = 0
+    Public Phase As Integer = 0
+    Public Selection As Integer = 0
+    Public Cursor As Integer = 0
+    Public IsTrailVisible As Boolean = False
+    Public IsAutoSave As Boolean = True
+    Public IsDebug As Boolean = False
+    Public DefaultDelay As Integer = 50
+    Public DefaultScale As Single = 1
+    Public LastIndex As Integer = 0
+    Public MaxSpeed As Single = 10.0
+    Public MinSpeed As Single = 10.0
+    Public MaxZoom As Single = 10.0
+    Public MinZoom As Single = 10.0
+    Public IsSmoothing As Boolean = True
+    Public IsLoop As Boolean = False
+    Public LastFilePath As String = ""
+    Public LastFolder As String = ""
+    Public RetryCount As Integer = 0
+    Public IsDirty As Boolean = False
+End Module
