@@ -22,9 +22,24 @@ Public Class LoadingForm
         RefreshStatus()
     End Sub
 
+    ''' <summary>
+    ''' Shows the current progress texts at once, between the timer's refreshes.
+    ''' </summary>
+    Sub UpdateDisplay()
+        RefreshStatus()
+    End Sub
+
+    ''' <summary>
+    ''' Centres the window again and shows the texts of the new task right after Show.
+    ''' </summary>
+    Sub ResetDisplay()
+        CenterOnScreen()
+        RefreshStatus()
+    End Sub
+
     Sub CenterOnScreen()
         Dim s_area As Rectangle
-        s_area = App.Drives.MyServices.Computer.Screen.WorkingArea
+        s_area = My.Computer.Screen.WorkingArea
         ' "/" gives a Double that is rounded when assigned to Integer, e.g. (1920 - 369) / 2 =
         ' 775.5 becomes 776.
         Dim w As Integer = (s_area.Width - Me.Width) / 2

@@ -22,6 +22,24 @@ Module SharedState
     ''' </summary>
     Public Tracker As New LoadingForm
     Public Session As New FileListForm
+
+    ''' <summary>
+    ''' The progress window that FileListForm shows while it scans, sorts, restores or deletes.
+    ''' </summary>
+    Public ReadOnly Property ProgressForm As LoadingForm
+        Get
+            Return Tracker
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' The drive chooser (the start form), hidden once the file list is shown.
+    ''' </summary>
+    Public ReadOnly Property FormArrange As DriveSelectForm
+        Get
+            Return My.Forms.DriveSelectForm
+        End Get
+    End Property
 End Module
 
 Module DisplayState
@@ -92,6 +110,25 @@ Module DisplayState
         Public IsVisible As Boolean
         Public IsRestored As Boolean
         Public IsDeleted As Boolean
+
+        ' The fields FileListForm reads and writes.
+        Public フルパス As String
+        Public フォルダー込みパス As String
+        Public ファイル名NoExt As String
+        Public ファイル名xext As String
+        Public ファイルが存在する As Boolean
+        Public フォルダー込みファイルが存在する As Boolean
+        Public チェック済 As Boolean
+        Public フォルダー As Boolean
+        Public ファイル削除 As Boolean
+        Public 通常色 As Boolean
+        Public 重複回数 As Integer
+        Public 階層の深さ As Integer
+        Public ファイルサイズ As Long
+        Public ファイルサイズstr As String
+        Public createファイル作成日時 As String
+        Public last更新日時 As String
+        Public BitmapImage As Bitmap
     End Structure
 
     ''' <summary>
@@ -110,10 +147,24 @@ Module DisplayState
         Public ExtensionColumn As Integer
         Public OwnerColumn As Integer
         Public StatusColumn As Integer
+
+        ' The display-order tables FileListForm builds in SortFiles, one per sort key.
+        Public No一フォルダ順 As Integer
+        Public No二ファイル順 As Integer
+        Public No三拡張子順 As Integer
+        Public No四create作成日時順 As Integer
+        Public No五last更新日時順 As Integer
+        Public No六階層順 As Integer
+        Public No七チェック済の数順 As Integer
+        Public No九ファイルサイズ順 As Integer
     End Structure
 
     Public Structure DriveEntry
         Public Path As String
         Public IsAvailable As Boolean
+
+        ' The fields DriveSelectForm fills.
+        Public ドライブレター As String
+        Public 起動済みのドライブ As Boolean
     End Structure
 End Module
