@@ -352,7 +352,7 @@ Public Class BigImageForm
             Else
                 ' In original-size mode the drag is bounded by the primary screen's work area.
                 ' Coming within ItemWidth/ItemHeight of the left/top edge snaps the window to 0.
-                If MainForm.ht = True Then
+                If MainForm.IsCompactLayout = True Then
 
 
                     If uX <> 0 Or uY <> 0 Then
@@ -518,9 +518,9 @@ Public Class BigImageForm
 
 
             If CGBigType >= 6 Then
-                If MainForm.Oshigoto = True Then
+                If MainForm.IsAnimated = True Then
                     表示品質 = 表示品質 + vbNewLine + vbNewLine
-                    表示品質 = 表示品質 + "フレーム数　" & MainForm.O_Byori & " 枚"
+                    表示品質 = 表示品質 + "フレーム数　" & MainForm.FrameCount & " 枚"
 
                     表示品質 = 表示品質 + vbNewLine + vbNewLine
                     表示品質 = 表示品質 + "再生秒数　" & AppState.ScaleFactor & " 秒"
@@ -672,7 +672,7 @@ Public Class BigImageForm
         OriginalSizeMenuItem.Checked = True
         BigDisplayItem.Checked = False
 
-        MainForm.ht = True
+        MainForm.IsCompactLayout = True
 
     End Sub
 
@@ -836,7 +836,7 @@ Public Class BigImageForm
 
         OriginalSizeMenuItem.Checked = False
         BigDisplayItem.Checked = True
-        MainForm.ht = False
+        MainForm.IsCompactLayout = False
 
 
         CGBigType = 0
@@ -863,15 +863,15 @@ Public Class BigImageForm
 
     Private Sub BigTimer_Tick(sender As System.Object, e As System.EventArgs) Handles BigTimer.Tick
 
-        MainForm.AppTou終了しているかどうか = True
+        MainForm.IsLocked = True
         _isLoading = True
 
-        MainForm.BackgroundWorkerTou()
+        MainForm.TickAnimation()
 
 
         ' Runs once per raise of MainForm's flag, which is cleared below. At level 1 the box gets
         ' its own clone of PlaceholderBitmap to scale; otherwise it only repaints.
-        If MainForm.O_D_500ms保留フラグ5 = True Then
+        If MainForm.HasNewFrame = True Then
 
 
             If AppState.ZoomLevel = 1 Then
@@ -882,7 +882,7 @@ Public Class BigImageForm
                 RefreshPreview()
             End If
 
-            MainForm.O_D_500ms保留フラグ5 = False
+            MainForm.HasNewFrame = False
         End If
 
         _isLoading = False
@@ -911,7 +911,7 @@ Public Class BigImageForm
 
         Dim Mx As Integer
 
-        Dim My As Integer
+        Dim My_ As Integer
 
         Dim 元画像X1 As Integer = 0
 
@@ -927,15 +927,15 @@ Public Class BigImageForm
 
 
         Mx = AppState.PlaceholderBitmap.Width
-        My = AppState.PlaceholderBitmap.Height
+        My_ = AppState.PlaceholderBitmap.Height
 
 
-        ComputeAspectFit(0, 0, Hx, Hy, 元画像X2, 元画像Y2, Mx, My)
+        ComputeAspectFit(0, 0, Hx, Hy, 元画像X2, 元画像Y2, Mx, My_)
 
-        ComputeAspectFit(Mx, My, Rx, Ry, 元画像X2, 元画像Y2, Mx, My)
+        ComputeAspectFit(Mx, My_, Rx, Ry, 元画像X2, 元画像Y2, Mx, My_)
 
 
-        MainForm.O_システム共通art_ShadowDraw(g, AppState.ZoomLevel)
+        MainForm.SetInterpolationMode(g, AppState.ZoomLevel)
 
 
         g.DrawImage(AppState.PlaceholderBitmap, Hx, Hy, (Rx - Hx), (Ry - Hy))

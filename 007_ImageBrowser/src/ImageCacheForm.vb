@@ -82,7 +82,7 @@ Public Class ImageCacheForm
             bmprFv = CreateThumbnail(bmprC, strFilePath)
 
             ' In portrait mode width and height are swapped in both the label and the stored size.
-            If AppState.PageSettings.IsPortrait = False Then
+            If AppState.PageSettings._isRotated = False Then
                 initx = bmprC.Width & " × " & bmprC.Height & " Pixel "
                 intx = bmprC.Width
                 inty = bmprC.Height
@@ -134,7 +134,7 @@ Public Class ImageCacheForm
         '評価点
         Dim inthyka As Integer
         Try
-            inthyka = AppState.UiState.GetRating(strFilePath)
+            inthyka = AppState.UiState.LoadFileDetails(strFilePath)
         Catch wwe As Exception
             inthyka = 0
         End Try
@@ -147,7 +147,7 @@ Public Class ImageCacheForm
             AppState.Entries(1).FileName = strFilePath
             AppState.Entries(1).FolderName = strNameHitu
             AppState.Entries(1).Thumbnail = bmprFv.Clone
-            AppState.Entries(1).IsSelected = AppState.IsBusy
+            AppState.Entries(1).IsBusy = AppState.IsBusy
             AppState.Entries(1).Key = strNameFull
 
             AppState.Entries(1).Source = initx
@@ -230,7 +230,7 @@ Public Class ImageCacheForm
                 AppState.Entries(AppState.CurrentPage).Key = strNameFull
                 AppState.Entries(AppState.CurrentPage).Source = initx
                 AppState.Entries(AppState.CurrentPage).IsLoaded = True '.5.1.6
-                AppState.Entries(AppState.CurrentPage).IsSelected = AppState.IsBusy
+                AppState.Entries(AppState.CurrentPage).IsBusy = AppState.IsBusy
 
                 AppState.PageStep = AppState.CurrentPage
 
@@ -248,7 +248,7 @@ Public Class ImageCacheForm
                 AppState.Entries(mae).Key = strNameFull
                 AppState.Entries(mae).Source = initx
                 AppState.Entries(mae).IsLoaded = True '.5.1.6
-                AppState.Entries(mae).IsSelected = AppState.IsBusy
+                AppState.Entries(mae).IsBusy = AppState.IsBusy
 
                 AppState.PageStep = mae
 
@@ -289,7 +289,7 @@ Public Class ImageCacheForm
         AppState.Entries(AppState.PageStep).CreatedAt = dttKc
         AppState.Entries(AppState.PageStep).Rotation = ichos
         AppState.Entries(AppState.PageStep).Priority = inthyka
-        AppState.Entries(AppState.PageStep).Note = FormatFileSize(AppState.Entries(AppState.PageStep).Rotation)
+        AppState.Entries(AppState.PageStep).FileSizeText = FormatFileSize(AppState.Entries(AppState.PageStep).Rotation)
 
         '保存日順
         Dim cakK As String
@@ -299,7 +299,7 @@ Public Class ImageCacheForm
         cakK = yearhi.Year & "/" & yearhi.Month & "/" & yearhi.Day & " 00:00:00"
         yearhi = cakK
         yearhi = DateAdd(DateInterval.Year, AppState.CurrentIndex, yearhi)
-        AppState.Entries(AppState.PageStep).ExpiresAt = yearhi
+        AppState.Entries(AppState.PageStep).LastWriteLimit = yearhi
 
         '取り込み日順
         Dim cakr As String
@@ -307,7 +307,7 @@ Public Class ImageCacheForm
         cakr = torikomi.Year & "/" & torikomi.Month & "/" & torikomi.Day & " 00:00:00"
         torikomi = cakr
         torikomi = DateAdd(DateInterval.Year, AppState.CurrentIndex, torikomi)
-        AppState.Entries(AppState.PageStep).AccessedAt = torikomi
+        AppState.Entries(AppState.PageStep).CreationLimit = torikomi
 
         ' With ShowHidden on, the entry is fully stored but the column count and the panel refresh
         ' are skipped.
@@ -428,19 +428,19 @@ Public Class ImageCacheForm
         End If
 
         Dim Degrees As Integer
-        Degrees = AppState.UiState.GetRotationDegrees(strPath)
+        Degrees = AppState.UiState.ReadAngle(strPath)
 
         Dim longSide As Integer
         Dim shortSide As Integer
 
-        longSide = AppState.UiState.AspectWidth
-        shortSide = AppState.UiState.AspectHeight
+        longSide = AppState.UiState.HorizontalResolution
+        shortSide = AppState.UiState.VerticalResolution
 
 
         '縦横回転調整 .4.4.5
         If longSide <> shortSide Then
             If Degrees <> 0 Then
-                AppState.PageSettings.RotateImage(fromImage, Degrees)
+                AppState.PageSettings.RotateByTag(fromImage, Degrees)
             End If
             Dim ha, hb, hc As Integer
             ha = intWidth : hb = intHeight
@@ -495,7 +495,7 @@ Public Class ImageCacheForm
         ' With a square aspect the finished thumbnail is rotated instead of the source.
         If (longSide = shortSide) Then
             If (Degrees <> 0) Then
-                AppState.PageSettings.RotateImage(background, Degrees)
+                AppState.PageSettings.RotateByTag(background, Degrees)
             End If
         End If
 

@@ -454,4 +454,14 @@ EXITLOADQA:
         Next
 
     End Sub
+
+    ''' <summary>
+    ''' Clears the labels and any earlier force-quit request before a list is read or written.
+    ''' </summary>
+    Private Sub PrepareListForm()
+        _cancelRequested = False
+        StatusLabel.Text = ""
+        ProgressLabel.Text = ""
+        TimestampLabel.Text = "00：00"
+    End Sub
 End Class

@@ -79,7 +79,7 @@ Partial Class MainForm
         IsInitialized = False
     End Sub
 
-    Private Sub OnCheckboxChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnCheckboxChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ExcludeDuplicatesCheckBox.CheckedChanged
         ' The checkbox works as a one-shot trigger. Unchecking it below raises this event again,
         ' which returns here.
         If Not cb_重複.Checked Then Exit Sub
@@ -88,16 +88,16 @@ Partial Class MainForm
         cb_重複.Checked = False
         cb_重複.Refresh()
     End Sub
-    Private Sub OnResetClicked(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnResetClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles ExcludeExactMatchMenuItem.Click
 
         RemoveDuplicates()
     End Sub
-    Private Sub OnRefreshClicked(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnRefreshClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles KeepDuplicatesMenuItem.Click
 
         RemoveNonDuplicates()
     End Sub
 
-    Private Sub OnFullScreenToggled(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnMultiDisplayToggled(ByVal sender As Object, ByVal e As System.EventArgs) Handles MultiDisplayCheckBox.CheckedChanged
         If cb_全画面.Checked Then
             AppState.IsLoading = True
             AppState.SelectedIndex = 1
@@ -190,7 +190,7 @@ Partial Class MainForm
         End If
         AppState.JobQueue.Opacity = 1
     End Sub
-    Private Sub LaunchPicList(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub LaunchPicList(ByVal sender As Object, ByVal e As System.EventArgs) Handles btn_PicList.Click
         If AppState.CurrentPage <= 0 Then Exit Sub
 
         Dim i, localCount, otherCount, foreignCount As Integer
@@ -256,9 +256,9 @@ Partial Class MainForm
         ' The menu form receives the path and writes the list before the viewer starts with that
         ' file, and this application then exits.
         AppState.MenuState.Show()
-        AppState.MenuState.UseOtherDrive = onOtherDrive
-        AppState.MenuState.ListFilePath = CurrentPath
-        AppState.MenuState.SaveList()
+        AppState.MenuState._replacePrefix = onOtherDrive
+        AppState.MenuState._listFilePath = CurrentPath
+        AppState.MenuState.SaveListFile()
         AppState.MenuState.Hide()
         IsRunning = True
         System.Diagnostics.Process.Start(AppState.PendingText, CurrentPath)
@@ -266,7 +266,7 @@ Partial Class MainForm
     End Sub
     Private Sub FindViewerExecutable()
         ' The button is hidden at the end if no viewer is found.
-        btn_PicList.Enabled = False
+        btn_PicList.Enabled = True
 
         '半透明Viewer.exe
         Dim StartDir As String

@@ -5,7 +5,7 @@ Partial Public Class MainForm
 
 
 
-    Private Sub OnGridMouseMove(ByVal sender As Object, ByVal e As MouseEventArgs)
+    Private Sub OnGridMouseMove(ByVal sender As Object, ByVal e As MouseEventArgs) Handles AllPictureBox.MouseMove
         ' Re-entry guard: while one call is running, further mouse-move events return at once.
         ' Every exit below must set StaticReady back to False, or the handler ignores all later
         ' moves.
@@ -139,7 +139,7 @@ Partial Public Class MainForm
 
                 ani.Text = Path.GetDirectoryName(AppState.Entries(_currentIndex).akz)
                 anj.Text = AppState.Entries(_currentIndex).ala
-                ank.Text = AppState.Entries(_currentIndex).alb
+                ank.Text = AppState.Entries(_currentIndex).Source
 
                 aos.Text = "更新日時 " & AppState.Entries(_currentIndex).ali
                 aor.Text = "作成日時 " & AppState.Entries(_currentIndex).alh
@@ -174,7 +174,7 @@ Partial Public Class MainForm
     End Sub
 
 
-    Private Sub OnGridMouseDown(ByVal sender As Object, ByVal e As MouseEventArgs)
+    Private Sub OnGridMouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles AllPictureBox.MouseUp
 
 
         ' Starts the 2-second window during which hover selection is held back.
@@ -267,7 +267,7 @@ Partial Public Class MainForm
 
         ani.Text = Path.GetDirectoryName(AppState.Entries(_currentIndex).akz)
         anj.Text = AppState.Entries(_currentIndex).ala
-        ank.Text = AppState.Entries(_currentIndex).alb
+        ank.Text = AppState.Entries(_currentIndex).Source
 
         aos.Text = "更新日時 " & AppState.Entries(_currentIndex).ali
         aor.Text = "作成日時 " & AppState.Entries(_currentIndex).alh
@@ -370,7 +370,7 @@ Partial Public Class MainForm
 
 
 
-    Private Sub PaintThumbnails(ByVal sender As Object, ByVal e As PaintEventArgs)
+    Private Sub PaintThumbnails(ByVal sender As Object, ByVal e As PaintEventArgs) Handles AllPictureBox.Paint
         If AppState.ShowGrid Then Exit Sub
 
 
@@ -407,7 +407,7 @@ Partial Public Class MainForm
                     ' The size label is filled in once from alg and cached in aln. Later paints
                     ' reuse it.
                     If AppState.Entries(index).aln = "" Then
-                        AppState.Entries(index).aln = AppState.NotificationHub.acc(AppState.Entries(index).alg)
+                        AppState.Entries(index).aln = AppState.NotificationHub.FormatFileSize(AppState.Entries(index).Rotation)
                     End If
 
                     Dim marked As Boolean = AppState.Entries(index).ald
@@ -435,7 +435,7 @@ Partial Public Class MainForm
                     End If
 
 
-                    label = AppState.Entries(index).Caption
+                    label = AppState.Entries(index).Key
 
                     Dim textBrush As New SolidBrush(Color.White)
                     ' White copies shifted by ±1 px, with black drawn on top, give the text an
@@ -494,7 +494,7 @@ Partial Public Class MainForm
                         Dim textSize As SizeF
 
 
-                        label = AppState.Entries(index).ale & "×" & AppState.Entries(index).alf
+                        label = AppState.Entries(index).Width & "×" & AppState.Entries(index).Height
 
 
                         textSize = e.Graphics.MeasureString(label, AppState.DisplayFont)
@@ -628,7 +628,7 @@ Partial Public Class MainForm
     End Sub
 
 
-    Private Sub OnGridScroll(ByVal sender As Object, ByVal e As ScrollEventArgs)
+    Private Sub OnGridScroll(ByVal sender As Object, ByVal e As ScrollEventArgs) Handles VerticalScrollBar.Scroll
         ScrollPosition = _scrollOffset
         ang.Refresh()
 
@@ -639,7 +639,7 @@ Partial Public Class MainForm
     ''' Acts as a one-shot button: it runs only while anl is checked and clears it at the end. The
     ''' 500 ms pause after Refresh blocks the UI thread so the pressed state stays visible.
     ''' </summary>
-    Private Sub CheckAllItems(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub CheckAllItems(ByVal sender As Object, ByVal e As EventArgs) Handles SelectAllCheckBox.CheckedChanged
 
         If anl.Checked = False Then Exit Sub
         anl.Refresh()
@@ -658,7 +658,7 @@ Partial Public Class MainForm
     End Sub
 
 
-    Private Sub UncheckAllItems(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub UncheckAllItems(ByVal sender As Object, ByVal e As EventArgs) Handles DeselectAllCheckBox.CheckedChanged
 
 
         If anm.Checked = False Then Exit Sub
@@ -674,7 +674,7 @@ Partial Public Class MainForm
         anm.Checked = False
     End Sub
 
-    Private Sub ToggleAllItems(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub ToggleAllItems(ByVal sender As Object, ByVal e As EventArgs) Handles InvertAllCheckBox.CheckedChanged
 
         If api.Checked = False Then Exit Sub
         api.Refresh()
@@ -689,19 +689,19 @@ Partial Public Class MainForm
         api.Checked = False
     End Sub
 
-    Private Sub MarkInvertPending(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub MarkInvertPending(ByVal sender As Object, ByVal e As EventArgs) Handles InvertSelectionMenuItem.Click
 
 
         ' Setting api.Checked is what ToggleAllItems requires before it does any work.
         api.Checked = True
     End Sub
 
-    Private Sub ResetDetailColor(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub ResetDetailColor(ByVal sender As Object, ByVal e As EventArgs) Handles DeleteLockCheckBox.CheckedChanged
         aqd.ForeColor = Control.DefaultForeColor
     End Sub
 
 
-    Private Sub OnFullscreenToggled(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub OnFullscreenToggled(ByVal sender As Object, ByVal e As EventArgs) Handles LaunchViewerCheckBox.CheckedChanged
 
         IsBusy = aql.Checked
         ' Makes the one-time layout below run once per period in which aql stays checked.

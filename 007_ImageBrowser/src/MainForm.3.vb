@@ -6,7 +6,7 @@ Partial Public Class MainForm
         v = 0
         ' Entries are 1-based, and CurrentPage is the number of entries.
         For i As Integer = 1 To AppState.CurrentPage
-            If AppState.Entries(i).選択中 Then v += 1
+            If AppState.Entries(i).IsLoaded Then v += 1
         Next
         Lbl_選択数.Text = "選択 " & v & "/" & AppState.CurrentPage
     End Sub
@@ -39,7 +39,7 @@ Partial Public Class MainForm
         End If
     End Sub
 
-    Private Sub OnLayoutModeChanged(ByVal thisform As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnLayoutModeChanged(ByVal thisform As System.Object, ByVal e As System.EventArgs) Handles ShowOriginalSizeCheckBox.CheckedChanged
         IsCompactLayout = Chk_原寸表示.Checked
         ' Exceptions from the JobQueue menu items are ignored, so ApplyWindowState below still
         ' runs.
@@ -59,7 +59,7 @@ Partial Public Class MainForm
         ApplyWindowState()
     End Sub
 
-    Private Sub AnimatePanelSlide(ByVal thisform As System.Object, ByVal e As System.EventArgs)
+    Private Sub AnimatePanelSlide(ByVal thisform As System.Object, ByVal e As System.EventArgs) Handles VerticalLabel.Click
         ' The label stays disabled for the whole animation, so a click during a slide returns here
         ' instead of starting a second loop.
         If Not Lbl_絞込開閉.Enabled Then Exit Sub
@@ -165,7 +165,7 @@ Partial Public Class MainForm
         Lbl_絞込開閉.Enabled = True
     End Sub
 
-    Private Sub OnPanelPaint(ByVal thisform As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs)
+    Private Sub OnPanelPaint(ByVal thisform As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles ContentPanel.Paint
 
     End Sub
 
@@ -251,7 +251,7 @@ Partial Public Class MainForm
         IsDragging = False
     End Sub
 
-    Private Sub OnFirstFilterToggled(ByVal thisform As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnFirstFilterToggled(ByVal thisform As System.Object, ByVal e As System.EventArgs) Handles UpdatedTimeCheckBox.CheckedChanged
         ' RefreshFilterControls sets IsDragging while it runs. Returning here keeps events raised
         ' during that refresh from recursing into it.
         If IsDragging Then Exit Sub
@@ -262,55 +262,55 @@ Partial Public Class MainForm
         If Not IsEnabled Then IsPaused = True
     End Sub
 
-    Private Sub OnSecondFilterToggled(ByVal thisform As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnSecondFilterToggled(ByVal thisform As System.Object, ByVal e As System.EventArgs) Handles DateCheckBox.CheckedChanged
         If IsDragging Then Exit Sub
         RefreshFilterControls()
         If Not IsEnabled Then IsPaused = True
     End Sub
 
-    Private Sub OnDateFilterToggledA(ByVal thisform As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnDateFilterToggledA(ByVal thisform As System.Object, ByVal e As System.EventArgs) Handles CreatedTimeCheckBox.CheckedChanged
         If IsDragging Then Exit Sub
         RefreshFilterControls()
         If Not IsEnabled Then IsDirty = True
     End Sub
 
-    Private Sub OnCheckFilterToggled1(ByVal thisform As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnCheckFilterToggled1(ByVal thisform As System.Object, ByVal e As System.EventArgs) Handles XRangeCheckBox.CheckedChanged
         If IsDragging Then Exit Sub
         RefreshFilterControls()
         If Not IsEnabled Then IsLoading = True
     End Sub
 
-    Private Sub OnCheckFilterToggled2(ByVal thisform As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnCheckFilterToggled2(ByVal thisform As System.Object, ByVal e As System.EventArgs) Handles XMinCheckBox.CheckedChanged
         If IsDragging Then Exit Sub
         RefreshFilterControls()
         If Not IsEnabled Then IsLoading = True
     End Sub
 
-    Private Sub OnCheckFilterToggled3(ByVal thisform As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnCheckFilterToggled3(ByVal thisform As System.Object, ByVal e As System.EventArgs) Handles XMaxCheckBox.CheckedChanged
         If IsDragging Then Exit Sub
         RefreshFilterControls()
         If Not IsEnabled Then IsLoading = True
     End Sub
 
-    Private Sub OnRangeFilterToggled1(ByVal thisform As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnRangeFilterToggled1(ByVal thisform As System.Object, ByVal e As System.EventArgs) Handles YRangeCheckBox.CheckedChanged
         If IsDragging Then Exit Sub
         RefreshFilterControls()
         If Not IsEnabled Then IsSelecting = True
     End Sub
 
-    Private Sub OnRangeFilterToggled2(ByVal thisform As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnRangeFilterToggled2(ByVal thisform As System.Object, ByVal e As System.EventArgs) Handles YMinCheckBox.CheckedChanged
         If IsDragging Then Exit Sub
         RefreshFilterControls()
         If Not IsEnabled Then IsSelecting = True
     End Sub
 
-    Private Sub OnRangeFilterToggled3(ByVal thisform As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnRangeFilterToggled3(ByVal thisform As System.Object, ByVal e As System.EventArgs) Handles YMaxCheckBox.CheckedChanged
         If IsDragging Then Exit Sub
         RefreshFilterControls()
         If Not IsEnabled Then IsSelecting = True
     End Sub
 
-    Private Sub OnRangeAMinChanged(ByVal thisform As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnRangeAMinChanged(ByVal thisform As System.Object, ByVal e As System.EventArgs) Handles XMinNumeric.ValueChanged
         Dim v As Integer = Nud_範囲A最小.Value
         ' A minimum above the maximum is clamped to the stored maximum. Setting Value raises
         ' ValueChanged again, and that nested call stores the clamped value in Columns. Example:
@@ -323,7 +323,7 @@ Partial Public Class MainForm
         If Not IsEnabled Then IsLoading = True
     End Sub
 
-    Private Sub OnRangeAMaxChanged(ByVal thisform As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnRangeAMaxChanged(ByVal thisform As System.Object, ByVal e As System.EventArgs) Handles XMaxNumeric.ValueChanged
         Dim v As Integer = Nud_範囲A最大.Value
         ' Mirror of the minimum check: a maximum below the minimum is raised to Columns, and the
         ' nested ValueChanged stores it.
@@ -335,7 +335,7 @@ Partial Public Class MainForm
         If Not IsEnabled Then IsLoading = True
     End Sub
 
-    Private Sub OnRangeBMinChanged(ByVal thisform As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnRangeBMinChanged(ByVal thisform As System.Object, ByVal e As System.EventArgs) Handles YMinNumeric.ValueChanged
         Dim v As Integer = Nud_範囲B最小.Value
         ' Same clamp for range B, with MaxHeight as the stored maximum and Rows as the stored
         ' minimum.
@@ -347,7 +347,7 @@ Partial Public Class MainForm
         If Not IsEnabled Then IsSelecting = True
     End Sub
 
-    Private Sub OnRangeBMaxChanged(ByVal thisform As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnRangeBMaxChanged(ByVal thisform As System.Object, ByVal e As System.EventArgs) Handles YMaxNumeric.ValueChanged
         Dim v As Integer = Nud_範囲B最大.Value
         If v < Nud_範囲B最小.Value Then
             Nud_範囲B最大.Value = Rows
@@ -357,55 +357,55 @@ Partial Public Class MainForm
         If Not IsEnabled Then IsSelecting = True
     End Sub
 
-    Private Sub OnCheckFilterToggled4(ByVal thisform As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnCheckFilterToggled4(ByVal thisform As System.Object, ByVal e As System.EventArgs) Handles RatingCheckBox.CheckedChanged
         If IsDragging Then Exit Sub
         RefreshFilterControls()
         If Not IsEnabled Then IsLoading = True
     End Sub
 
-    Private Sub OnCheckFilterToggled5(ByVal thisform As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnCheckFilterToggled5(ByVal thisform As System.Object, ByVal e As System.EventArgs) Handles NoRatingCheckBox.CheckedChanged
         If IsDragging Then Exit Sub
         RefreshFilterControls()
         If Not IsEnabled Then IsLoading = True
     End Sub
 
-    Private Sub OnCheckFilterToggled6(ByVal thisform As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnCheckFilterToggled6(ByVal thisform As System.Object, ByVal e As System.EventArgs) Handles Rating1CheckBox.CheckedChanged
         If IsDragging Then Exit Sub
         RefreshFilterControls()
         If Not IsEnabled Then IsLoading = True
     End Sub
 
-    Private Sub OnCheckFilterToggled7(ByVal thisform As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnCheckFilterToggled7(ByVal thisform As System.Object, ByVal e As System.EventArgs) Handles Rating2CheckBox.CheckedChanged
         If IsDragging Then Exit Sub
         RefreshFilterControls()
         If Not IsEnabled Then IsLoading = True
     End Sub
 
-    Private Sub OnCheckFilterToggled8(ByVal thisform As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnCheckFilterToggled8(ByVal thisform As System.Object, ByVal e As System.EventArgs) Handles Rating3CheckBox.CheckedChanged
         If IsDragging Then Exit Sub
         RefreshFilterControls()
         If Not IsEnabled Then IsLoading = True
     End Sub
 
-    Private Sub OnCheckFilterToggled9(ByVal thisform As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnCheckFilterToggled9(ByVal thisform As System.Object, ByVal e As System.EventArgs) Handles Rating4CheckBox.CheckedChanged
         If IsDragging Then Exit Sub
         RefreshFilterControls()
         If Not IsEnabled Then IsLoading = True
     End Sub
 
-    Private Sub OnCheckFilterToggled10(ByVal thisform As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnCheckFilterToggled10(ByVal thisform As System.Object, ByVal e As System.EventArgs) Handles Rating5CheckBox.CheckedChanged
         If IsDragging Then Exit Sub
         RefreshFilterControls()
         If Not IsEnabled Then IsLoading = True
     End Sub
 
-    Private Sub OnCheckFilterToggled11(ByVal thisform As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnCheckFilterToggled11(ByVal thisform As System.Object, ByVal e As System.EventArgs) Handles GifAnimationCheckBox.CheckedChanged
         If IsDragging Then Exit Sub
         RefreshFilterControls()
         If Not IsEnabled Then IsLoading = True
     End Sub
 
-    Private Sub OnDateFromBChanged(ByVal thisform As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnDateFromBChanged(ByVal thisform As System.Object, ByVal e As System.EventArgs) Handles UpdatedBeforePicker.ValueChanged
         Dim v0 As DateTime = Dtp_時刻From.Value
         ' This compares the full DateTime, unlike the day-level test in ApplyFilters. A From later
         ' than the stored To is clamped to that To.
@@ -417,7 +417,7 @@ Partial Public Class MainForm
         If Not IsEnabled Then IsPaused = True
     End Sub
 
-    Private Sub OnDateToBChanged(ByVal thisform As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnDateToBChanged(ByVal thisform As System.Object, ByVal e As System.EventArgs) Handles UpdatedAfterPicker.ValueChanged
         Dim v0 As DateTime = Dtp_時刻To.Value
         If LastCheckTime > v0 Then
             Dtp_時刻To.Value = LastCheckTime
@@ -427,7 +427,7 @@ Partial Public Class MainForm
         If Not IsEnabled Then IsPaused = True
     End Sub
 
-    Private Sub OnDateFromAChanged(ByVal thisform As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnDateFromAChanged(ByVal thisform As System.Object, ByVal e As System.EventArgs) Handles CreatedBeforePicker.ValueChanged
         Dim v0 As DateTime = Dtp_鍵時刻From.Value
         ' Here an out-of-order From is reverted to the last accepted From rather than clamped to
         ' the To.
@@ -439,7 +439,7 @@ Partial Public Class MainForm
         If Not IsEnabled Then IsDirty = True
     End Sub
 
-    Private Sub OnDateToAChanged(ByVal thisform As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnDateToAChanged(ByVal thisform As System.Object, ByVal e As System.EventArgs) Handles CreatedAfterPicker.ValueChanged
         Dim v0 As DateTime = Dtp_鍵時刻To.Value
         ' An out-of-order To is reverted to the last accepted To.
         If LastLoadTime > v0 Then
@@ -450,7 +450,7 @@ Partial Public Class MainForm
         If Not IsEnabled Then IsDirty = True
     End Sub
 
-    Private Sub OnRefreshTick(ByVal thisform As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnRefreshTick(ByVal thisform As System.Object, ByVal e As System.EventArgs) Handles RefreshTimer.Tick
         Static StaticLevel As Integer = 0
         ' The work runs only on every tenth tick, so a burst of control changes is folded into one
         ' ApplyFilters pass.
@@ -483,7 +483,7 @@ Partial Public Class MainForm
     ''' latched start turns the finished drag into _scrollVelocity, measured in pixels per Clk_Move
     ''' tick.
     ''' </summary>
-    Private Sub UpdateFlickScroll()
+    Private Sub UpdateFlickScroll() Handles RefreshTimer.Tick
         ' With no more than four rows of MaxRecent thumbnails there is nothing to scroll. Example:
         ' 5 per row and 20 entries exit here.
         If AppState.CurrentPage <= AppState.MaxRecent * 4 Then Exit Sub
@@ -622,7 +622,7 @@ Partial Public Class MainForm
             Dim CounterFromDateOrID As Integer = 0
             For i As Integer = 1 To AppState.CurrentPage
                 Dim AddsForSlide As Boolean = True
-                Dim ThisLeft As Integer = AppState.Entries(i).範囲左
+                Dim ThisLeft As Integer = AppState.Entries(i).Width
                 If MinButton Then
                     ' Bounds are inclusive: an entry whose 範囲左 equals Columns or FirstRangeMax is
                     ' kept.
@@ -659,7 +659,7 @@ Partial Public Class MainForm
             Dim CounterFromDateOrID As Integer = 0
             For i As Integer = 1 To AppState.CurrentPage
                 Dim AddsForSlide As Boolean = True
-                Dim ThisVar As Integer = AppState.Entries(i).範囲上
+                Dim ThisVar As Integer = AppState.Entries(i).Height
                 If MinButton Then
                     If Rows > ThisVar Then AddsForSlide = False
                 End If
@@ -691,7 +691,7 @@ Partial Public Class MainForm
             Dim CounterFromDateOrID As Integer = 0
             For i As Integer = 1 To AppState.CurrentPage
                 Dim AddsForSlide As Boolean = True
-                Dim ThisDT As DateTime = AppState.Entries(i).鍵時刻
+                Dim ThisDT As DateTime = AppState.Entries(i).CreationLimit
                 ' DateDiff by day ignores the time of day, so an entry on the From or To date is
                 ' kept whatever its hour. Example: From the 10th at 23:00 and an entry on the 10th
                 ' at 01:00 give D1 = 0, so the entry is kept.
@@ -722,7 +722,7 @@ Partial Public Class MainForm
             Dim CounterFromDateOrID As Integer = 0
             For i As Integer = 1 To AppState.CurrentPage
                 Dim AddsForSlide As Boolean = True
-                Dim ThisDT As DateTime = AppState.Entries(i).時刻
+                Dim ThisDT As DateTime = AppState.Entries(i).LastWriteLimit
                 Dim D1 As Long = DateDiff(DateInterval.Day, LastCheckTime, ThisDT)
                 Dim D2 As Long = DateDiff(DateInterval.Day, LastRefreshTime, ThisDT)
                 If D1 < 0 Then AddsForSlide = False
@@ -755,7 +755,7 @@ Partial Public Class MainForm
 
         Dim Checkd As Boolean = Chk_部屋絞込.Checked
         For i As Integer = 1 To AppState.CurrentPage
-            Dim fk As Integer = AppState.Entries(i).所属部屋
+            Dim fk As Integer = AppState.Entries(i).Rating
             ' 所属部屋 is used as an index into MichiRooms, so it has to lie between 0 and 5.
             If MichiRooms(fk) Then
                 Cnt3 += 1
@@ -772,7 +772,7 @@ Partial Public Class MainForm
         Dim Checkd3 As Boolean = Chk_連番.Checked
         Dim Cnt4 As Integer = 0
         For i As Integer = 1 To AppState.CurrentPage
-            If AppState.Entries(i).DL連番_ImageID Then
+            If AppState.Entries(i).IsBusy Then
                 Cnt4 += 1
             ElseIf Checkd3 Then
                 AppState.Entries(i).表示対象 = False

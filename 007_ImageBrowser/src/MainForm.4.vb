@@ -104,28 +104,28 @@ Partial Public Class MainForm
         End Try
         Dim rating As Int32
         Try
-            rating = AppState.UiState.GetRating(filePath)
+            rating = AppState.UiState.LoadFileDetails(filePath)
         Catch ex As Exception
             rating = 0
         End Try
         ' Each read above has its own fallback, so a failing read still yields a filled entry and
         ' a True result.
         AppState.Entries(index).FilePath = filePath
-        AppState.Entries(index).FileName = fileName
+        AppState.Entries(index).FolderName = fileName
         ' Bitmap.Clone gives the entry its own copy, independent of the local thumbnail.
         AppState.Entries(index).Thumbnail = thumbnail.Clone
-        AppState.Entries(index).DisplayName = displayName
-        AppState.Entries(index).SizeText = sizeText
+        AppState.Entries(index).Key = displayName
+        AppState.Entries(index).Source = sizeText
         AppState.Entries(index).IsChecked = True
         _currentIndex = index
-        AppState.Entries(_currentIndex).ImageWidth = imageWidth
-        AppState.Entries(_currentIndex).ImageHeight = imageHeight
-        AppState.Entries(_currentIndex).LastWriteTime = lastWriteTime
-        AppState.Entries(_currentIndex).CreationTime = creationTime
-        AppState.Entries(_currentIndex).FileSize = fileSize
+        AppState.Entries(_currentIndex).Width = imageWidth
+        AppState.Entries(_currentIndex).Height = imageHeight
+        AppState.Entries(_currentIndex).ModifiedAt = lastWriteTime
+        AppState.Entries(_currentIndex).CreatedAt = creationTime
+        AppState.Entries(_currentIndex).Rotation = fileSize
 
         AppState.Entries(_currentIndex).Rating = rating '星の数
-        AppState.Entries(_currentIndex).FileSizeText = AppState.NotificationHub.FormatFileSize(AppState.Entries(_currentIndex).FileSize)
+        AppState.Entries(_currentIndex).FileSizeText = AppState.NotificationHub.FormatFileSize(AppState.Entries(_currentIndex).Rotation)
         AppState.Entries(_currentIndex).IsBusy = AppState.IsBusy
 
         Dim lastWriteLimit As Date
@@ -154,7 +154,7 @@ Partial Public Class MainForm
     ''' <summary>
     ''' Only entries whose IsMatched is True change; the rest keep their check state.
     ''' </summary>
-    Private Sub OnCheckAllClick(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub OnCheckAllClick(ByVal sender As Object, ByVal e As EventArgs) Handles SelectOnlyButton.Click
         Dim answer As Int32
 
         answer = MsgBox("この条件の画像のみのチェックを(on)選択しますか", vbYesNo)
@@ -164,7 +164,7 @@ Partial Public Class MainForm
 
         For i = 1 To AppState.CurrentPage
             With AppState.Entries(i)
-                If .IsMatched = True Then
+                If .表示対象 = True Then
                     .IsChecked = True
                 End If
             End With
@@ -173,7 +173,7 @@ Partial Public Class MainForm
         UpdateSelectionCount()
     End Sub
 
-    Private Sub OnUncheckAllClick(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub OnUncheckAllClick(ByVal sender As Object, ByVal e As EventArgs) Handles ExcludeButton.Click
         Dim answer As Int32
 
         answer = MsgBox("この条件の画像のみのチェックを(off)外しますか", vbYesNo)
@@ -183,7 +183,7 @@ Partial Public Class MainForm
 
         For i = 1 To AppState.CurrentPage
             With AppState.Entries(i)
-                If .IsMatched = True Then
+                If .表示対象 = True Then
                     .IsChecked = False
                 End If
             End With
@@ -192,7 +192,7 @@ Partial Public Class MainForm
         UpdateSelectionCount()
     End Sub
 
-    Private Sub OnViewToggleClick(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub OnViewToggleClick(ByVal sender As Object, ByVal e As EventArgs) Handles EnlargeCheckBox.CheckedChanged
         If ViewToggleButton.Enabled = False Then Exit Sub
         Call AnimatePanelSlide(sender, e)
         If CompactViewItem.Checked = True Then
@@ -203,7 +203,7 @@ Partial Public Class MainForm
         Call AnimatePanelSlide(sender, e)
     End Sub
 
-    Private Sub OnSaveListClick(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub OnSaveListClick(ByVal sender As Object, ByVal e As EventArgs) Handles SaveListButton.Click
         Dim i As Int32
         Dim answer As Int32
         Dim driveLetter As String
@@ -214,7 +214,7 @@ Partial Public Class MainForm
         Dim checkedCount As Int32 = 0
         Dim firstChar As String
 
-        AppState.JobQueue.Reset()
+        AppState.JobQueue.FadeOut()
         AppState.JobQueue.Hide()
 
         headChars = ""
@@ -356,9 +356,9 @@ ShowSaveDialog:
         ' The form stays hidden while MenuState saves and is shown again afterwards.
         Me.Hide()
         AppState.MenuState.Show()
-        AppState.MenuState.IsSameDrive = sameDrive
-        AppState.MenuState.ListPath = CurrentPath
-        AppState.MenuState.SaveList()
+        AppState.MenuState._replacePrefix = sameDrive
+        AppState.MenuState._listFilePath = CurrentPath
+        AppState.MenuState.SaveListFile()
         AppState.MenuState.Hide()
         IsRunning = True
 
@@ -615,12 +615,12 @@ ShowSaveDialog:
     End Function
 
 
-    Private Sub OnFormDragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
+    Private Sub OnFormDragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles Me.DragDrop, LoadListButton.DragDrop
         'ドラッグドロップするファイルを獲得
         Dim files() As String
 
-        If AppState.JobQueue.IsActive Then
-            AppState.JobQueue.IsActive = False
+        If AppState.JobQueue.Shown Then
+            AppState.JobQueue.Shown = False
             AppState.JobQueue.Hide()
             IsBusy = False
 
@@ -655,15 +655,15 @@ ShowSaveDialog:
         HasDroppedPath = True
         DroppedPath = dropped
         Call LoadSelectedList()
-        Call UpdateStatusText()
+        Call UpdateView()
     End Sub
 
-    Private Sub OnFormDragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
+    Private Sub OnFormDragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles Me.DragEnter, LoadListButton.DragEnter
         e.Effect = DragDropEffects.Copy
     End Sub
 
-    Private Sub OnOpenClick(sender As Object, e As EventArgs)
-        AppState.JobQueue.Reset()
+    Private Sub OnOpenClick(sender As Object, e As EventArgs) Handles LoadListButton.Click
+        AppState.JobQueue.FadeOut()
         Call LoadSelectedList()
     End Sub
 
@@ -700,8 +700,8 @@ ShowSaveDialog:
 
         Me.Hide()
         AppState.MenuState.Show()
-        AppState.MenuState.ListPath = CurrentPath
-        AppState.MenuState.LoadList()
+        AppState.MenuState._listFilePath = CurrentPath
+        AppState.MenuState.AppendListFile()
         AppState.MenuState.Hide()
         Me.Show()
         If AppState.CurrentPage = 0 Then Exit Sub
@@ -718,11 +718,11 @@ ShowSaveDialog:
         'プロパティービューの更新が必要
         If _currentIndex <= 0 Then _currentIndex = 1
         FolderLabel.Text = System.IO.Path.GetDirectoryName(AppState.Entries(_currentIndex).FilePath)
-        FileNameLabel.Text = AppState.Entries(_currentIndex).FileName
-        SizeInfoLabel.Text = AppState.Entries(_currentIndex).SizeText
+        FileNameLabel.Text = AppState.Entries(_currentIndex).FolderName
+        SizeInfoLabel.Text = AppState.Entries(_currentIndex).Source
 
-        ModifiedLabel.Text = "更新日時 " & AppState.Entries(_currentIndex).LastWriteTime
-        CreatedLabel.Text = "作成日時 " & AppState.Entries(_currentIndex).CreationTime
+        ModifiedLabel.Text = "更新日時 " & AppState.Entries(_currentIndex).ModifiedAt
+        CreatedLabel.Text = "作成日時 " & AppState.Entries(_currentIndex).CreatedAt
         ' Rating is used as an index into RatingLabels, so it must lie within that array.
         RatingLabel.Text = "評価 " & AppState.RatingLabels(AppState.Entries(_currentIndex).Rating)
 
@@ -731,7 +731,7 @@ ShowSaveDialog:
         Dim ratingColor As Color = Color.Orange
         If AppState.Entries(_currentIndex).Rating = 0 Then ratingColor = DefaultForeColor
         RatingLabel.ForeColor = ratingColor
-        PreviewPictureBox.Image = AppState.Entries(_currentIndex).Thumbnail
+        CgPictureBox.Image = AppState.Entries(_currentIndex).Thumbnail
         UpdateSelectionCount()
         GridContextMenu.Enabled = True
         IsLoading = True
@@ -743,7 +743,7 @@ ShowSaveDialog:
 
         If AppState.CurrentPage >= 1 Then
             ThumbnailGrid.ContextMenuStrip = GridContextMenu
-            ActionButton.Enabled = True
+            SaveListButton.Enabled = True
 
         End If
 
@@ -770,8 +770,8 @@ ShowSaveDialog:
 BringFront:
         Me.BringToFront()
 
-        UserSettings.DisplayHelper.AppContext.ScrollBarControl.BringToFront()
+        VerticalBarPictureBox.BringToFront()
 
-        Call UpdateStatusText()
+        Call UpdateView()
     End Sub
 End Class

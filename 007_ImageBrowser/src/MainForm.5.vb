@@ -5,9 +5,9 @@ Partial Public Class MainForm
     ''' <summary>
     ''' Loads a folder, or the dropped path, and then shows the details of the current entry.
     ''' </summary>
-    Private Sub OpenFolderClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OpenFolderClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LoadFolderButton.Click
 
-        AppState.JobQueue.Up()
+        AppState.JobQueue.FadeOut()
         AppState.JobQueue.Hide()
 
         ' A dropped path is used as it is, and the folder dialog is not shown.
@@ -74,7 +74,7 @@ Partial Public Class MainForm
         ' With nothing loaded, the method stops before reading Entries, so the detail fields keep
         ' their old values.
         If _currentIndex <= 0 And AppState.CurrentPage = 0 Then
-            _currentIndex = 9 : Exit Sub
+            _currentIndex = 0 : Exit Sub
         End If
 
         TextBox11.Text = Path.GetDirectoryName(AppState.Entries(_currentIndex).FileName)
@@ -127,7 +127,7 @@ Partial Public Class MainForm
 
         End If
 
-        Call UpdateDropList()
+        Call UpdateView()
 
     End Sub
 
@@ -151,9 +151,9 @@ Partial Public Class MainForm
     ''' <summary>
     ''' Adds a single picture, or passes a list file on to OnOpenClick.
     ''' </summary>
-    Private Sub OpenFileClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OpenFileClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LoadFileButton.Click
 
-        AppState.JobQueue.Up()
+        AppState.JobQueue.FadeOut()
         AppState.JobQueue.Hide()
 
         If HasDroppedPath Then
@@ -215,7 +215,7 @@ Partial Public Class MainForm
 
         End If
 
-        Call UpdateDropList()
+        Call UpdateView()
 
     End Sub
 
@@ -223,9 +223,9 @@ Partial Public Class MainForm
     ''' Sends checked pictures on local drives to deletion and removes them from the list. Network
     ''' paths are counted but never deleted.
     ''' </summary>
-    Private Sub DeleteCheckedImages(ByVal sender As System.Object, ByVal e As System.EventArgs) 'ファイル完全削除
+    Private Sub DeleteCheckedImages(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DeleteButton.Click, TrashAllSelectedMenuItem.Click 'ファイル完全削除
 
-        AppState.JobQueue.Up()
+        AppState.JobQueue.FadeOut()
         AppState.JobQueue.Hide()
 
         CurrentImage2.Dispose()
@@ -307,10 +307,10 @@ Partial Public Class MainForm
         ' Input is disabled, and the job list and its preview are cleared, before the first file
         ' is deleted.
         FlowLayoutPanel1.Enabled = False
-        AppState.JobQueue.anivewtoolproperty.Enabled = False
-        AppState.JobQueue.Noclear()
-        AppState.JobQueue.Clear() '画面の中のリストを全クリア
-        AppState.JobQueue.PictureBox1.Image = New Drawing.Bitmap(10, 10)
+        AppState.JobQueue.BigTimer.Enabled = False
+        AppState.JobQueue.RefreshPreview()
+        AppState.JobQueue.ClearCachedImage() '画面の中のリストを全クリア
+        AppState.JobQueue.BigPictureBox.Image = New Drawing.Bitmap(10, 10)
 
         Dim deletedCount As Integer : deletedCount = 0
         For i = 1 To AppState.CurrentPage
@@ -328,14 +328,14 @@ Partial Public Class MainForm
                     ' Only paths on drive C go through the recycle bin here, and only an error
                     ' dialog can appear.
                     If firstChar = "C" Then
-                        My.Computer.FileSystem.DeleteFile(fileName, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
+                        RecycleBin.DeleteFile(fileName, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
                     ElseIf firstTwo = "\\" Then
                         removed(i) = False
                     Else
                         ' Drives other than C go through TrashBinService. An exception from it
                         ' ends only this entry's attempt, and the loop goes on.
                         Try
-                            AppGlobals.TrashBinService.DeleteFile(fileName)
+                            AppGlobals.TrashBinService.DeleteOrTrash(fileName)
                             deletedCount = deletedCount + 1
                             removed(i) = True
                         Catch ex As Exception
@@ -526,7 +526,7 @@ Partial Public Class MainForm
     ''' <summary>
     ''' Drops unchecked entries (IsLoaded False) from the list without touching the files.
     ''' </summary>
-    Private Sub ExcludeUncheckedImages()
+    Private Sub ExcludeUncheckedImages() Handles ExcludeNonSelectedMenuItem.Click
 
         Dim removed(AppState.CurrentPage) As Boolean
         Dim targetCount As Integer 'カウント変数
@@ -637,7 +637,7 @@ Partial Public Class MainForm
     ''' Drops entries with IsSelected False and keeps the selected ones. Entries whose file is
     ''' missing are neither counted nor dropped.
     ''' </summary>
-    Private Sub ExcludeAnimatedGifsKept()
+    Private Sub ExcludeAnimatedGifsKept() Handles ExcludeNonGifMenuItem.Click
 
         Dim removed(AppState.CurrentPage) As Boolean
         Dim targetCount As Integer 'カウント変数
@@ -648,7 +648,7 @@ Partial Public Class MainForm
             removed(i) = False
 
             If IO.File.Exists(AppState.Entries(i).FileName) Then
-                If AppState.Entries(i).IsSelected = False Then targetCount = targetCount + 1 'カウント加算
+                If AppState.Entries(i).IsBusy = False Then targetCount = targetCount + 1 'カウント加算
             End If
         Next
 
@@ -669,7 +669,7 @@ Partial Public Class MainForm
         Dim excludedCount As Integer : excludedCount = 0
         For i = 1 To AppState.CurrentPage
             Dim fileName As String : fileName = AppState.Entries(i).FileName 'ファイル名を所得
-            If AppState.Entries(i).IsSelected = False Then
+            If AppState.Entries(i).IsBusy = False Then
 
                 If IO.File.Exists(fileName) Then
                     excludedCount = excludedCount + 1
@@ -743,7 +743,7 @@ Partial Public Class MainForm
     ''' Drops entries whose file is missing or whose width and height are both 0. The files
     ''' themselves are left alone.
     ''' </summary>
-    Private Sub ExcludeUnreadableFiles()
+    Private Sub ExcludeUnreadableFiles() Handles ExcludeUnreadableMenuItem.Click
 
         Dim removed(AppState.CurrentPage) As Boolean
         Dim targetCount As Integer 'カウント変数
@@ -850,7 +850,7 @@ Partial Public Class MainForm
 
     End Sub
 
-    Private Sub HandleBackgroundWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs)
+    Private Sub HandleBackgroundWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles Worker.DoWork
 
     End Sub
 

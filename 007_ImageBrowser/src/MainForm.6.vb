@@ -184,7 +184,7 @@ Partial Public Class MainForm
 
     Private Sub LoadCurrentImage()
         ' Index 0 means no entry is selected.
-        If ano.Top < -20 Then Exit Sub
+        If ano.Top > -20 Then Exit Sub
         If anp.Enabled = False Then Exit Sub
         If _currentIndex = 0 Then Exit Sub
         If AppState.CurrentPage <= 0 Then Exit Sub
@@ -275,17 +275,17 @@ Partial Public Class MainForm
             Dim 角度 As Integer
             ' If the angle lookup fails, the image is treated as unrotated.
             Try
-                角度 = AppState.UiState.akd(ファイル名と場所)
+                角度 = AppState.UiState.ReadAngle(ファイル名と場所)
             Catch ex As Exception
                 角度 = 0
             End Try
-            bx = AppState.UiState.ajo
-            by = AppState.UiState.ajp
+            bx = AppState.UiState.HorizontalResolution
+            by = AppState.UiState.VerticalResolution
             ' Rotation happens before resizing. One side is scaled by the ajo/ajp ratio and the
             ' other is kept. For example, with ajo=2 and ajp=1, a 100×100 image becomes 50×100.
             If bx <> by Then
                 If (角度 <> 0) Then
-                    AppState.PageSettings.afo(AppState.PlaceholderBitmap, CStr(角度))
+                    AppState.PageSettings.RotateBitmap(AppState.PlaceholderBitmap, CStr(角度))
                 End If
                 Dim ww, www As Integer
                 Dim hh, hhh As Integer
@@ -320,7 +320,7 @@ Partial Public Class MainForm
             ' When ajo equals ajp only rotation is applied, with no resizing.
             If bx = by Then
                 If (角度 <> 0) Then
-                    AppState.PageSettings.afo(AppState.PlaceholderBitmap, CStr(角度))
+                    AppState.PageSettings.RotateBitmap(AppState.PlaceholderBitmap, CStr(角度))
                 End If
             End If
         End If
@@ -350,7 +350,7 @@ skp:
         AppState.JobQueue.CreatedAt = CStr(AppState.Entries(_currentIndex).alh)
         AppState.JobQueue.ModifiedAt = CStr(AppState.Entries(_currentIndex).ali)
         AppState.JobQueue.Rating = CStr(AppState.RatingLabels(AppState.Entries(_currentIndex).alm))
-        AppState.JobQueue.FileSize = AppState.Entries(_currentIndex).alg
+        AppState.JobQueue.FileSize = AppState.Entries(_currentIndex).Rotation
         AppState.JobQueue.FileSizeLabel = AppState.Entries(_currentIndex).aln
         AppState.JobQueue.FolderName = IO.Path.GetDirectoryName(AppState.Entries(_currentIndex).akz)
         If AppState.IsBusy = True Then sr(AppState.Entries(_currentIndex).akz)
@@ -475,7 +475,7 @@ skp:
         RequestImageRefresh()
     End Sub
 
-    Private Sub OpenInViewer(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OpenInViewer(ByVal sender As Object, ByVal e As System.EventArgs) Handles ViewInViewerMenuItem.Click
         ' ang stays disabled during the launch and the 4-second pause, so repeated clicks cannot
         ' start more viewers.
         ang.Enabled = False
@@ -514,7 +514,7 @@ skp:
     End Sub
 
 
-    Private Sub CopyImageToDesktop(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub CopyImageToDesktop(ByVal sender As Object, ByVal e As System.EventArgs) Handles CopyImageToDesktopMenuItem.Click
         Dim s, sCopy, sOjad As String
         Dim so As String
         Dim sDesktop, kc As String

@@ -1,7 +1,7 @@
 Partial Public Class MainForm
     Inherits Form
 
-    Private Sub CopySelectedToDesktop(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub CopySelectedToDesktop(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CopySelectedToDesktopMenuItem.Click
         If MsgBox("選択画像全てをデスクトップにコピーしますか", MsgBoxStyle.YesNo) = MsgBoxResult.No Then
             Exit Sub
         End If
@@ -109,8 +109,8 @@ Partial Public Class MainForm
                 'すでにファイルが存在
                 AppState.IsFullScreen = True
                 Dim sig As String
-                Dim md As String = UserSettings.DisplayHelper.AppContext.FileSignatureCalculator.ComputeSignature(fn, "", sig)
-                Dim md2 As String = UserSettings.DisplayHelper.AppContext.FileSignatureCalculator.ComputeSignature(contfn, sig, l)
+                Dim md As String = New FileFingerprint().ux(fn, "", sig)
+                Dim md2 As String = New FileFingerprint().ux(contfn, sig, l)
                 If md = md2 Then
                     Return ""
                 End If
@@ -148,7 +148,7 @@ Partial Public Class MainForm
         End Try
     End Sub
 
-    Private Sub OpenSelectedInExplorer(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OpenSelectedInExplorer(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FolderNameMenuItem.Click
         Dim fn As String = AppState.Entries(_currentIndex).FilePath
         Dim dir As String = IO.Path.GetDirectoryName(fn)
         If IO.Directory.Exists(dir) Then
@@ -163,12 +163,12 @@ Partial Public Class MainForm
     ''' unchanged.
     ''' </summary>
     Private Function FindNextByInitial(ByVal startwn As Integer, ByVal nowy As Integer, ByVal directionauto As Integer) As Integer
-        Dim nowt As String = AppState.Entries(startwn).FileName '現在の先頭の頭文字
+        Dim nowt As String = AppState.Entries(startwn).FolderName '現在の先頭の頭文字
         nowt = Mid(nowt, 1, 1).ToLower
         Dim direction As Integer = startwn '画像番号(1～)
         Dim t As String '先頭の頭文字
         Do
-            t = Mid(AppState.Entries(direction).FileName, 1, 1).ToLower
+            t = Mid(AppState.Entries(direction).FolderName, 1, 1).ToLower
             If t = nowt Then
                 direction += directionauto
                 If direction < 0 Then
@@ -185,7 +185,7 @@ Partial Public Class MainForm
         Return nowy
     End Function
 
-    Private Sub OnImagePanelMouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub OnImagePanelMouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles VerticalBarPictureBox.MouseDown
         ' The strip is split into sixteenths. The top three and bottom three bands are buttons,
         ' and the rest is the track. VB "/" rounds the result to Integer, so a height of 330 gives
         ' bands of 21.
@@ -231,15 +231,15 @@ Partial Public Class MainForm
             ' read.
             If _currentIndex <= 0 Then _currentIndex = 1
             FolderLabel.Text = IO.Path.GetDirectoryName(AppState.Entries(_currentIndex).FilePath)
-            FileNameLabel.Text = AppState.Entries(_currentIndex).FileName
-            DetailLabel.Text = AppState.Entries(_currentIndex).Detail
+            FileNameLabel.Text = AppState.Entries(_currentIndex).FolderName
+            DetailLabel.Text = AppState.Entries(_currentIndex).Source
             ModifiedLabel.Text = "更新日時 " & AppState.Entries(_currentIndex).ModifiedAt
             CreatedLabel.Text = "作成日時 " & AppState.Entries(_currentIndex).CreatedAt
-            PreviewPictureBox.Image = AppState.Entries(_currentIndex).Thumbnail
+            CgPictureBox.Image = AppState.Entries(_currentIndex).Thumbnail
             UpdateSelectionCount()
             ' Only the letter-jump bands request an image refresh, and only when AutoRefresh is
             ' on.
-            If line2 AndAlso AppState.JobQueue.AutoRefresh Then
+            If line2 AndAlso AppState.JobQueue.Shown Then
                 RequestImageRefresh()
             End If
             ScrollPanel.Refresh()
@@ -266,14 +266,14 @@ Partial Public Class MainForm
         IsAscending = False
     End Sub
 
-    Private Sub OnImagePanelMouseUp(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnImagePanelMouseUp(ByVal sender As Object, ByVal e As System.EventArgs) Handles VerticalBarPictureBox.MouseUp
         ' Clearing the flag removes the band highlight on the next paint and lets drags work
         ' again.
         IsAscending = False
         ScrollPanel.Refresh()
     End Sub
 
-    Private Sub OnImagePanelMouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub OnImagePanelMouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles VerticalBarPictureBox.MouseMove
         If e.Button = Windows.Forms.MouseButtons.None Then Exit Sub
         If IsAscending Then Exit Sub
         CurrentItemIndex = ItemCount
@@ -298,7 +298,7 @@ Partial Public Class MainForm
         End If
     End Sub
 
-    Private Sub OnImagePanelPaint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs)
+    Private Sub OnImagePanelPaint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles VerticalBarPictureBox.Paint
         Dim panelheight As Integer = ScrollPanel.Height / 16 * 1
         Dim underpos As Integer = ScrollPanel.Height / 16 * 15
         Dim panelw As Integer = ScrollPanel.Width
@@ -387,15 +387,15 @@ Partial Public Class MainForm
         e.Graphics.DrawString(str, AppState.DisplayFont, brush, px, py)
     End Sub
 
-    Private Sub OnRefreshClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnRefreshClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ExitMenuItem.Click
         ExitApplication()
     End Sub
 
-    Private Sub OnDeleteCancelClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnDeleteCancelClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ExcludeImageMenuItem.Click
         DeleteCurrentImage(False)
     End Sub
 
-    Private Sub OnDeleteClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnDeleteClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles SendImageToTrashMenuItem.Click
         ' While the lock box is checked, nothing is deleted and the box is turned red.
         If DeleteLockCheckBox.Checked Then
             DeleteLockCheckBox.ForeColor = Color.Red
@@ -412,7 +412,7 @@ Partial Public Class MainForm
         DeleteCurrentImage(True)
     End Sub
 
-    Private Sub OnSelectFolderAllClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnSelectFolderAllClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles SelectImageFolderMenuItem.Click
         Dim dupli As Integer = 0
         Dim co As Integer = SetFolderSelection(True, dupli)
         ApplyFilters()
@@ -420,7 +420,7 @@ Partial Public Class MainForm
         MsgBox(CurrentPath2 & " 内のフォルダ" & vbCrLf & dupli & "個の画像を新たに選択し" & vbCrLf & "このフォルダ内の" & vbCrLf & co & "個の画像を選択状態にしました")
     End Sub
 
-    Private Sub OnDeselectFolderAllClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnDeselectFolderAllClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles CompareImageFolderMenuItem.Click
         Dim dupli As Integer = 0
         Dim co As Integer = SetFolderSelection(False, dupli)
         ApplyFilters()
@@ -428,23 +428,23 @@ Partial Public Class MainForm
         MsgBox(CurrentPath2 & " 内のフォルダ" & vbCrLf & dupli & "個の画像を新たに非選択にし" & vbCrLf & "このフォルダ内の" & vbCrLf & co & "個の画像を非選択状態にしました")
     End Sub
 
-    Private Sub OnSelectSameNameClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnSelectSameNameClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles SelectSameFileNameMenuItem.Click
         Dim dupli As Integer = 0
         Dim co As Integer = ApplySelectionByName(1, dupli)
-        Dim filename As String = AppState.Entries(_currentIndex).FileName
+        Dim filename As String = AppState.Entries(_currentIndex).FolderName
         ApplyFilters()
         MsgBox("ファイル名 " & filename & " の画像 " & vbCrLf & dupli & "個を新たに選択し" & vbCrLf & co & "個を選択状態にしました")
     End Sub
 
-    Private Sub OnSelectSameContentClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnSelectSameContentClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles SelectSameContentMenuItem.Click
         Dim dupli As Integer = 0
-        Dim filename As String = AppState.Entries(_currentIndex).FileName
+        Dim filename As String = AppState.Entries(_currentIndex).FolderName
         Dim cc As Integer = ApplyToSameNameFiles(1, dupli)
         ApplyFilters()
         MsgBox("ファイル名 " & filename & " と内容が一致する画像 " & vbCrLf & dupli & "個を新たに選択し" & vbCrLf & cc & "個を選択状態しました")
     End Sub
 
-    Private Sub OnRefreshItemClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnRefreshItemClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ExcludeAllSelectedMenuItem.Click
         ExcludeCheckedImages()
     End Sub
 #Region "フォルダの同じファイル全て選択状態にする"

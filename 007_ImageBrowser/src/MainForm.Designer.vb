@@ -4,6 +4,7 @@ Partial Class MainForm
 
     Public Sub New()
         InitializeComponent()
+        JoinControlNames()
     End Sub
 
     'フォームがコンポーネントの一覧をクリーンアップするために dispose をオーバーライドします。
@@ -216,7 +217,7 @@ Partial Class MainForm
     Private FirstColumn As Integer = 0
     Private SecondColumn As Integer = 0
     Private IsPlaying As Boolean = False
-    Public CurrentImage2 As Bitmap
+    Public CurrentImage2 As Bitmap = New Bitmap(10, 10)
     Public FrameCount As Integer
     Public CurrentFrame As Integer = 0
     Public IsAnimated As Boolean = False

@@ -68,7 +68,7 @@ Partial Public Class MainForm
 
         Me.MinimumSize = New Size(550, 600)
         CreateCheckIcon()
-        AppState.UiState.SetExecutablePath(Application.ExecutablePath)
+        AppState.UiState.FindColumnIndexes(Application.ExecutablePath)
 
         _Today = Now
         Dim _Now As DateTime = Now
@@ -444,13 +444,13 @@ Partial Public Class MainForm
 
     End Sub
 
-    Private Sub OpenSettings(sender As Object, e As EventArgs)
+    Private Sub OpenSettings(sender As Object, e As EventArgs) Handles TrayOpenButton.Click
 
-        AppState.JobQueue.StopJobs()
+        AppState.JobQueue.FadeOut()
         AppState.JobQueue.Hide()
         AppState.PageSettings.Location = Me.Location
-        AppState.PageSettings.OwnerLeft = Me.Left
-        AppState.PageSettings.OwnerTop = Me.Top
+        AppState.PageSettings._formLeft = Me.Left
+        AppState.PageSettings._formTop = Me.Top
         AppState.PageSettings.Icon = System.Drawing.Icon.ExtractAssociatedIcon(Application.ExecutablePath)
         Me.Hide()
         ' The job queue is stopped and the main form hidden while the settings dialog is modal.
@@ -465,10 +465,10 @@ Partial Public Class MainForm
 
     End Sub
 
-    Private Sub OnDragDropToSide(sender As Object, e As DragEventArgs)
+    Private Sub OnDragDropToSide(sender As Object, e As DragEventArgs) Handles TrayOpenButton.DragDrop
 
-        If AppState.JobQueue.IsShown = True Then
-            AppState.JobQueue.IsShown = False
+        If AppState.JobQueue.Shown = True Then
+            AppState.JobQueue.Shown = False
             AppState.JobQueue.Hide()
             IsBusy = False
             ViewerCheckBox.Checked = False
@@ -477,21 +477,21 @@ Partial Public Class MainForm
         Me.Hide()
         AppState.PageSettings.Show()
         AppState.PageSettings.Location = Me.Location
-        AppState.PageSettings.OwnerLeft = Me.Left
-        AppState.PageSettings.OwnerTop = Me.Top
+        AppState.PageSettings._formLeft = Me.Left
+        AppState.PageSettings._formTop = Me.Top
         AppState.PageSettings.Icon = System.Drawing.Icon.ExtractAssociatedIcon(Application.ExecutablePath)
-        AppState.PageSettings.DropFolder(sender, e)
+        AppState.PageSettings.LoadDroppedFile(sender, e)
         AppState.PageSettings.Hide()
         Me.Show()
     End Sub
 
-    Private Sub OnDragEnterSide(sender As Object, e As DragEventArgs)
+    Private Sub OnDragEnterSide(sender As Object, e As DragEventArgs) Handles TrayOpenButton.DragEnter
         e.Effect = DragDropEffects.Copy
     End Sub
 
-    Private Sub OnDropFiles(sender As Object, e As DragEventArgs)
-        If AppState.JobQueue.IsShown = True Then
-            AppState.JobQueue.IsShown = False
+    Private Sub OnDropFiles(sender As Object, e As DragEventArgs) Handles AllPictureBox.DragDrop, LoadFileButton.DragDrop, LoadFolderButton.DragDrop
+        If AppState.JobQueue.Shown = True Then
+            AppState.JobQueue.Shown = False
             AppState.JobQueue.Hide()
             IsBusy = False
             ViewerCheckBox.Checked = False
@@ -521,7 +521,7 @@ Partial Public Class MainForm
         UpdateView()
     End Sub
 
-    Private Sub OnDragEnterList(sender As Object, e As DragEventArgs)
+    Private Sub OnDragEnterList(sender As Object, e As DragEventArgs) Handles AllPictureBox.DragEnter, LoadFileButton.DragEnter, LoadFolderButton.DragEnter
         e.Effect = DragDropEffects.Copy
     End Sub
 
@@ -599,7 +599,7 @@ Partial Public Class MainForm
         AppState.Entries(_NewPos) = fii
     End Sub
 
-    Private Sub LoadDirectory(sPath As String)
+    Friend Sub LoadDirectory(sPath As String)
         Dim _F() As String
         ' Only files directly in the folder are read. Shortcuts are followed only to files, not to
         ' folders.
@@ -623,9 +623,9 @@ Partial Public Class MainForm
             End If
             ' Progress runs from 0/N to (N-1)/N. Calling DoEvents every 20 files keeps the window
             ' responding.
-            AppState.PageSettings.ProgressText = J & "/" & _F.Length
+            AppState.PageSettings._overlayText = J & "/" & _F.Length
             Me.Text = "画像集め " & J & "/" & _F.Length
-            AppState.PageSettings.ProgressLabel.Refresh()
+            AppState.PageSettings.Thumbnail.Refresh()
             If (J Mod 20) = 0 Then
                 Application.DoEvents()
             End If
@@ -634,7 +634,7 @@ Partial Public Class MainForm
         Me.Text = "画像集め "
     End Sub
 
-    Private Sub OnResetClick(sender As Object, e As System.EventArgs)
+    Private Sub OnResetClick(sender As Object, e As System.EventArgs) Handles SortButton.Click
         ResetImageList()
     End Sub
 
@@ -717,7 +717,7 @@ Partial Public Class MainForm
             LoadButton.Enabled = True
         End If
     End Sub
-    Private Sub OnListMouseDown(sender As Object, e As MouseEventArgs)
+    Private Sub OnListMouseDown(sender As Object, e As MouseEventArgs) Handles AllPictureBox.MouseDown
         IsMarked = False
         ListPictureBox.Focus()
         Dim _X, _Y, _t, _l, _MousePos As Integer
@@ -780,7 +780,7 @@ Partial Public Class MainForm
         End If
     End Sub
 
-    Private Sub OnListLeave(sender As Object, e As EventArgs)
+    Private Sub OnListLeave(sender As Object, e As EventArgs) Handles AllPictureBox.MouseLeave
         IsMarked = False
     End Sub
 

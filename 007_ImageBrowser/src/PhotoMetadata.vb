@@ -85,7 +85,7 @@ Public Class PhotoMetadata
             My.Forms.MainForm.StatusTimer.Enabled = True
             AppState.StatusText = "実行に必要なファイルが見つかりません"
             MsgBox(AppState.StatusText)
-            My.Forms.MainForm.EndApplication()
+            My.Forms.MainForm.ExitApplication()
         End If
 
 
@@ -809,7 +809,7 @@ JumpOut_垂直方向の解像度評価:
                     My.Forms.MainForm.StatusTimer.Enabled = True
                     AppState.StatusText = "Plopaty項目一覧.dat が見つかりません"
                     MsgBox(AppState.StatusText)
-                    My.Forms.MainForm.EndApplication()
+                    My.Forms.MainForm.ExitApplication()
                 End If
             End If
         End If
@@ -900,7 +900,7 @@ JumpOut_垂直方向の解像度評価:
         My.Forms.MainForm.StatusTimer.Enabled = True
         AppState.StatusText = "Plopately項目一覧.txt が正常に読み込めません"
         MsgBox(AppState.StatusText)
-        My.Forms.MainForm.EndApplication()
+        My.Forms.MainForm.ExitApplication()
     End Sub
 #End Region
 

@@ -39,7 +39,7 @@ Public Class StartupCheckForm
         IO.File.WriteAllText(FileName, TitleText)
         My.Computer.Audio.PlaySystemSound(System.Media.SystemSounds.Asterisk)
 
-        My.Forms.MainForm.IniSettings.Dispose()
+        My.Forms.MainForm.SingleInstanceMutex.Dispose()
 
         ' The End below ends the whole process.
         Me.Close()

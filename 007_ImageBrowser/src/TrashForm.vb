@@ -597,7 +597,7 @@ WaitLoop:
         'リムーバブルディスク以外なら、
         'ファイルが残らないようにする。
         If ief = False Then
-            My.Computer.FileSystem.DeleteFile(ets, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
+            RecycleBin.DeleteFile(ets, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
             Exit Sub
         End If
 

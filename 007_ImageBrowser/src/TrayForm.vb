@@ -276,12 +276,12 @@ Public Class TrayForm
             Case ".exif"
             ' Select Case takes the first matching Case, so an extension listed above never
             ' reaches the viewer.
-            Case My.Forms.MainForm.TryRestoreExtension.ToLower, My.Forms.MainForm.TryBoxExtension.ToLower
+            Case My.Forms.MainForm.PlistExtension.ToLower, My.Forms.MainForm.GlistExtension.ToLower
                 'ビューアのフォームで見る
                 Me.Hide()
-                My.Forms.MainForm.ViewerPath = AppFlags.StoredPath
-                My.Forms.MainForm.ViewerFlag = True
-                My.Forms.MainForm.TestViewNow()
+                My.Forms.MainForm.DroppedPath = AppFlags.StoredPath
+                My.Forms.MainForm.HasDroppedPath = True
+                My.Forms.MainForm.LoadSelectedList()
                 Me.Close()
                 Return
             Case Else
@@ -300,7 +300,7 @@ Public Class TrayForm
             ' While disabled, input is blocked and Paint draws _overlayText instead of the guide.
             Me.Enabled = False
             '画像の時に処理
-            My.Forms.MainForm.TrayImageView(AppFlags.StoredPath)
+            My.Forms.MainForm.OpenPath(AppFlags.StoredPath)
             Me.Enabled = True
 
         ElseIf AppFlags.IsPaused Then
@@ -311,7 +311,7 @@ Public Class TrayForm
 
             'フォルダ！
             Me.Enabled = False
-            My.Forms.MainForm.TrayImageView(AppFlags.StoredPath)
+            My.Forms.MainForm.OpenPath(AppFlags.StoredPath)
             Me.Enabled = True
 
         Else
@@ -367,7 +367,7 @@ Public Class TrayForm
         g = Graphics.FromImage(_bmp1)
         g.DrawImage(bmp, 0, 0, bmp.Width, bmp.Height)
 
-        Dim ikol As Integer = AppState.UiState.GetOrientationProperty(CStr(imgPath))
+        Dim ikol As Integer = AppState.UiState.ReadAngle(CStr(imgPath))
 
         ' RotateBitmap replaces _bmp1 with the rotated copy. Values other than 90, 180 or 270
         ' leave it unrotated.
@@ -507,7 +507,7 @@ Public Class TrayForm
     End Sub
 
     Private Sub CloseButton_Click(sender As Object, e As EventArgs) Handles CloseButton.Click
-        My.Forms.MainForm.dragEnter3()
+        My.Forms.MainForm.UpdateView()
         Me.Close()
     End Sub
 
