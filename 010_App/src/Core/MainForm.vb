@@ -513,8 +513,8 @@ Namespace Core
             Dim MyY_Start As Integer
 
             Select Case AppGlobals._delaySeconds
-                Case 2
-                    ' Mode 2 scales the picture to the overlay width and centres it vertically; a
+                Case 1
+                    ' Mode 1 scales the picture to the overlay width and centres it vertically; a
                     ' negative start crops the top and bottom. Example: a 1920x1040 area and an
                     ' 800x600 picture give 1920x1440 drawn at y = -200.
                     MyImageWidth = myWidth / MyW * MyW
@@ -523,8 +523,8 @@ Namespace Core
                     MyX_Start = 0
                     graphicsX.DrawImage(AppGlobals._spareImage, MyX_Start, MyY_Start_Top, MyImageWidth, MyImageHeight)
 
-                Case 1
-                    ' Mode 1 scales the picture to the overlay height and centres it horizontally.
+                Case 2
+                    ' Mode 2 scales the picture to the overlay height and centres it horizontally.
                     ' Example: a 1920x1040 area and an 800x600 picture give a width of 1386.7,
                     ' stored as 1387, and x = 266.5, stored as 266.
                     MyImageWidth = myHeight / myH * MyW

@@ -88,6 +88,12 @@ Public Class TransparentForm
         src = New Bitmap(10, 10)
     End Sub
     ''' <summary>
+    ''' The name MainForm redraws the overlay by.
+    ''' </summary>
+    Public Sub ReplaceImage(ByVal src As Bitmap)
+        Call DrawBitmap(src)
+    End Sub
+    ''' <summary>
     ''' Call after changing image, opacity or position; the window keeps the last drawn picture
     ''' until then.
     ''' </summary>
