@@ -918,6 +918,11 @@ Loading:
         End If
     End Sub
 
+    ' The same step under the name its later callers use.
+    Private Sub TempFlagが残るときに削除()
+        TempFlagが残るときに消去()
+    End Sub
+
     ''' <summary>
     ''' Per-file failures are ignored. The folder is removed only when no files remain, and a delete
     ''' that fails because of subfolders is ignored.
@@ -1130,7 +1135,7 @@ Loading:
         Do
             Try
                 If System.IO.File.Exists(DeleteName) = True Then
-                    My.Computer.FileSystem.DeleteFile(DeleteName,
+                    RecycleBin.DeleteFile(DeleteName,
                                                       Microsoft.VisualBasic.FileIO.UIOption.AllDialogs,
                                                       Microsoft.VisualBasic.FileIO.RecycleOption.SendToRecycleBin)
                 End If
