@@ -372,7 +372,7 @@ Partial Public Class MainForm
         BuildOptionString()
     End Sub
     Private Sub OnSecondValueChanged(ByVal sender As Object, ByVal e As EventArgs) Handles NumericUpDown36.ValueChanged
-        AppSettings.SecondValue = CInt(NumericUpDown36.Value)
+        AppSettings.NumberValue36 = CInt(NumericUpDown36.Value)
         BuildOptionString()
     End Sub
     Private Sub OnModeCheckChanged(ByVal sender As Object, ByVal e As EventArgs) Handles CheckBox27.CheckedChanged
@@ -402,7 +402,7 @@ Partial Public Class MainForm
         NumericUpDown28.Refresh()
         BuildOptionString()
     End Sub
-    Private Sub LaunchTrajectoryTool(ByVal sender As Object, ByVal e As EventArgs) Handles Button32.Click, TrajectoryToolButton.Click
+    Private Sub LaunchTrajectoryTool(ByVal sender As Object, ByVal e As EventArgs) Handles Button32.Click, LinkLabel49.Click
         Dim toolPath As String = Application.StartupPath & "\軌跡作成.exe"
         If Not File.Exists(toolPath) Then
             ' When the exe is absent, a shortcut with the fixed name is read to get the tool

@@ -5,7 +5,7 @@ Partial Public Class MainForm
 
 #Region "スクリーンセーバーを作成する"
 
-    Private Sub SetAsScreenSaver(ByVal sender As Object, ByVal e As EventArgs) Handles ScrButton.Click
+    Private Sub SetAsScreenSaver(ByVal sender As Object, ByVal e As EventArgs) Handles LinkLabel50.Click
 
         ' Application.StartupPath and GetFolderPath return folders without a trailing separator,
         ' so CmdDatName must begin with "\" for both paths here to be valid.

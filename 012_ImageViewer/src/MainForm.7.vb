@@ -111,7 +111,7 @@ Partial Public Class MainForm
     Private Sub OnExitClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles RefreshTimer.Tick
         End
     End Sub
-    Private Sub CopyOptionsToClipboard(ByVal sender As Object, ByVal e As System.EventArgs) Handles OptionsDisplay.DoubleClick
+    Private Sub CopyOptionsToClipboard(ByVal sender As Object, ByVal e As System.EventArgs) Handles PathTextBox.DoubleClick
         If MsgBox(_commandArgument & vbNewLine + vbNewLine +
                   "このオプション文字列をクリップボードにコピーしますか？", MsgBoxStyle.YesNo) = MsgBoxResult.No Then
             Exit Sub
@@ -272,7 +272,7 @@ Partial Public Class MainForm
         BuildOptionString()
     End Sub
 
-    Private Sub OnCopyOptionsClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles CopyOptionsButton.Click
+    Private Sub OnCopyOptionsClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ResetButton.Click
         CopyOptionsToClipboard(sender, e)
     End Sub
 
@@ -390,7 +390,7 @@ Partial Public Class MainForm
         End If
     End Sub
 
-    Private Sub OnMeasureTimerTick(ByVal sender As Object, ByVal e As System.EventArgs) Handles MeasureTimer.Tick
+    Private Sub OnMeasureTimerTick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ElapsedTimer.Tick
         If IsLaunched = True Then
             ' The completion message appears only when both flags are set, and it clears
             ' IsLaunched so it is shown once.
@@ -677,7 +677,7 @@ Partial Public Class MainForm
         SearchTextBox.Refresh()
     End Sub
 
-    Private Sub CreateShortcut(ByVal sender As Object, ByVal e As System.EventArgs) Handles CreateShortcutButton.Click
+    Private Sub CreateShortcut(ByVal sender As Object, ByVal e As System.EventArgs) Handles ExportButton.Click
         If MsgBox("この条件でショートカット短切を作りますか", MsgBoxStyle.YesNo) = MsgBoxResult.No Then
             Exit Sub
         End If

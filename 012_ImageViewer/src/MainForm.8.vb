@@ -8,7 +8,7 @@ Partial Public Class MainForm
     ''' blocks, so each shortcut inherits everything set before it unless that block overrides it.
     ''' Reordering or removing a block therefore changes the options of every shortcut after it.
     ''' </summary>
-    Private Sub CreateAllShortcuts(ByVal sender As Object, ByVal e As EventArgs) Handles CreateShortcutsButton.Click
+    Private Sub CreateAllShortcuts(ByVal sender As Object, ByVal e As EventArgs) Handles CloseButton.Click
 
         ' Both counters start from zero on each run. _currentIndex feeds the "n/100" label, and
         ' 100 is a fixed denominator, not a computed total.

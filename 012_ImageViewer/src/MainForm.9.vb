@@ -614,11 +614,11 @@ Fallback:
     Function MatchesExtension(ByVal A1 As Object) As Boolean
         Dim s As Integer
 
-        ' Accepts either an extension starting with "." or a drive-letter path, which is cut down
-        ' to its extension: "C:\x\a.JPG" gives ".JPG". Other paths are compared whole and do not
-        ' match.
+        ' Accepts either an extension starting with "." or a full path (a drive-letter path, or
+        ' one from the root under Mono), which is cut down to its extension: "C:\x\a.JPG" gives
+        ' ".JPG". Other paths are compared whole and do not match.
         If Mid(CStr(A1), 1, 1) <> "." Then
-            If Mid(CStr(A1), 2, 2) = ":\" Then
+            If Path.IsPathRooted(CStr(A1)) Then
                 '拡張子のみ取り出し
                 A1 = Path.GetExtension(CStr(A1))
             End If

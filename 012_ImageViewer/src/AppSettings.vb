@@ -1,0 +1,3174 @@
+''' <summary>
+''' The program's globals. Each value has one home (a field); the other names under which the
+''' forms, the two option builders, the sample shortcuts and ConfigStore write and read it are
+''' properties that point at that field, so a value set under one name is read under the others.
+''' The fields start at working values, because InitializeComponent already runs handlers.
+''' </summary>
+Public Module AppSettings
+
+#Region "主なオプション"
+    ' 主なオプション (MainForm.6 の各ハンドラが書き、BuildCommandLine / BuildOptionString が読み、LoadOptionsFromSettings が戻し、ConfigStore が保存する)
+
+    ' 透過 FirstOptionCheckBox
+    Public FadeEnabled As Boolean
+    Public Property FirstOption As Boolean
+        Get
+            Return FadeEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            FadeEnabled = value
+        End Set
+    End Property
+    Public Property UseTransparent As Boolean
+        Get
+            Return FadeEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            FadeEnabled = value
+        End Set
+    End Property
+    Public Property Transparent As Boolean
+        Get
+            Return FadeEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            FadeEnabled = value
+        End Set
+    End Property
+    Public Property ake As Boolean
+        Get
+            Return FadeEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            FadeEnabled = value
+        End Set
+    End Property
+
+    ' 画面全体 SecondOptionCheckBox
+    Public AutoFitEnabled As Boolean
+    Public Property SecondOption As Boolean
+        Get
+            Return AutoFitEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            AutoFitEnabled = value
+        End Set
+    End Property
+    Public Property UseFullScreen As Boolean
+        Get
+            Return AutoFitEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            AutoFitEnabled = value
+        End Set
+    End Property
+    Public Property akg As Boolean
+        Get
+            Return AutoFitEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            AutoFitEnabled = value
+        End Set
+    End Property
+
+    ' 時報 ThirdOptionCheckBox
+    Public AltEnabled As Boolean
+    Public Property ThirdOption As Boolean
+        Get
+            Return AltEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            AltEnabled = value
+        End Set
+    End Property
+    Public Property UseTimeSignal As Boolean
+        Get
+            Return AltEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            AltEnabled = value
+        End Set
+    End Property
+    Public Property akl As Boolean
+        Get
+            Return AltEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            AltEnabled = value
+        End Set
+    End Property
+
+    ' フェードインアウト FourthOptionCheckBox
+    Public FormEnabled As Boolean
+    Public Property FourthOption As Boolean
+        Get
+            Return FormEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            FormEnabled = value
+        End Set
+    End Property
+    Public Property UseFadeInOut As Boolean
+        Get
+            Return FormEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            FormEnabled = value
+        End Set
+    End Property
+    Public Property akm As Boolean
+        Get
+            Return FormEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            FormEnabled = value
+        End Set
+    End Property
+
+    ' 端位置 FifthOptionCheckBox
+    Public PositionEnabled As Boolean
+    Public Property FifthOption As Boolean
+        Get
+            Return PositionEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            PositionEnabled = value
+        End Set
+    End Property
+    Public Property UseWindowMode As Boolean
+        Get
+            Return PositionEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            PositionEnabled = value
+        End Set
+    End Property
+    Public Property akn As Boolean
+        Get
+            Return PositionEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            PositionEnabled = value
+        End Set
+    End Property
+
+    ' 端位置 SelectionComboBox
+    Public PositionName As String = ""
+    Public Property SelectionText As String
+        Get
+            Return PositionName
+        End Get
+        Set(ByVal value As String)
+            PositionName = value
+        End Set
+    End Property
+    Public Property WindowMode As String
+        Get
+            Return PositionName
+        End Get
+        Set(ByVal value As String)
+            PositionName = value
+        End Set
+    End Property
+    Public Property ClockPosition As String
+        Get
+            Return PositionName
+        End Get
+        Set(ByVal value As String)
+            PositionName = value
+        End Set
+    End Property
+    Public Property aka As String
+        Get
+            Return PositionName
+        End Get
+        Set(ByVal value As String)
+            PositionName = value
+        End Set
+    End Property
+
+    ' 拡大率 SixthOptionCheckBox
+    Public ZoomEnabled As Boolean
+    Public Property SixthOption As Boolean
+        Get
+            Return ZoomEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            ZoomEnabled = value
+        End Set
+    End Property
+    Public Property UseZoom As Boolean
+        Get
+            Return ZoomEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            ZoomEnabled = value
+        End Set
+    End Property
+    Public Property ako As Boolean
+        Get
+            Return ZoomEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            ZoomEnabled = value
+        End Set
+    End Property
+
+    ' 拡大率 ValueSpinner
+    Public ZoomPercent As Integer
+    Public Property FirstValue As Integer
+        Get
+            Return ZoomPercent
+        End Get
+        Set(ByVal value As Integer)
+            ZoomPercent = value
+        End Set
+    End Property
+    Public Property ZoomRate As Integer
+        Get
+            Return ZoomPercent
+        End Get
+        Set(ByVal value As Integer)
+            ZoomPercent = value
+        End Set
+    End Property
+    Public Property akb As Integer
+        Get
+            Return ZoomPercent
+        End Get
+        Set(ByVal value As Integer)
+            ZoomPercent = value
+        End Set
+    End Property
+
+    ' 表示時間 SeventhOptionCheckBox
+    Public DisplayTimeEnabled As Boolean
+    Public Property SeventhOption As Boolean
+        Get
+            Return DisplayTimeEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            DisplayTimeEnabled = value
+        End Set
+    End Property
+    Public Property UseDisplayTime As Boolean
+        Get
+            Return DisplayTimeEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            DisplayTimeEnabled = value
+        End Set
+    End Property
+    Public Property akp As Boolean
+        Get
+            Return DisplayTimeEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            DisplayTimeEnabled = value
+        End Set
+    End Property
+
+    ' 表示時間 SecondValueSpinner
+    Public DisplayTimeSeconds As Integer
+    Public Property SecondValue As Integer
+        Get
+            Return DisplayTimeSeconds
+        End Get
+        Set(ByVal value As Integer)
+            DisplayTimeSeconds = value
+        End Set
+    End Property
+    Public Property DisplayTime As Integer
+        Get
+            Return DisplayTimeSeconds
+        End Get
+        Set(ByVal value As Integer)
+            DisplayTimeSeconds = value
+        End Set
+    End Property
+    Public Property akc As Integer
+        Get
+            Return DisplayTimeSeconds
+        End Get
+        Set(ByVal value As Integer)
+            DisplayTimeSeconds = value
+        End Set
+    End Property
+
+    ' 透明度 EighthOptionCheckBox
+    Public OpacityEnabled As Boolean
+    Public Property EighthOption As Boolean
+        Get
+            Return OpacityEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            OpacityEnabled = value
+        End Set
+    End Property
+    Public Property UseOpacity As Boolean
+        Get
+            Return OpacityEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            OpacityEnabled = value
+        End Set
+    End Property
+    Public Property ShowToneStrength As Boolean
+        Get
+            Return OpacityEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            OpacityEnabled = value
+        End Set
+    End Property
+    Public Property akq As Boolean
+        Get
+            Return OpacityEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            OpacityEnabled = value
+        End Set
+    End Property
+
+    ' 透明度 ThirdValueSpinner
+    Public OpacityPercent As Integer
+    Public Property ThirdValue As Integer
+        Get
+            Return OpacityPercent
+        End Get
+        Set(ByVal value As Integer)
+            OpacityPercent = value
+        End Set
+    End Property
+    Public Property Opacity As Integer
+        Get
+            Return OpacityPercent
+        End Get
+        Set(ByVal value As Integer)
+            OpacityPercent = value
+        End Set
+    End Property
+    Public Property TransparencyLevel As Integer
+        Get
+            Return OpacityPercent
+        End Get
+        Set(ByVal value As Integer)
+            OpacityPercent = value
+        End Set
+    End Property
+    Public Property akd As Integer
+        Get
+            Return OpacityPercent
+        End Get
+        Set(ByVal value As Integer)
+            OpacityPercent = value
+        End Set
+    End Property
+
+    ' 形状 NinthOptionCheckBox
+    Public ShapeEnabled As Boolean
+    Public Property NinthOption As Boolean
+        Get
+            Return ShapeEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            ShapeEnabled = value
+        End Set
+    End Property
+    Public Property UseClipShape As Boolean
+        Get
+            Return ShapeEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            ShapeEnabled = value
+        End Set
+    End Property
+    Public Property ShowBorder As Boolean
+        Get
+            Return ShapeEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            ShapeEnabled = value
+        End Set
+    End Property
+    Public Property akr As Boolean
+        Get
+            Return ShapeEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            ShapeEnabled = value
+        End Set
+    End Property
+
+    ' 形状 SecondSelectionComboBox
+    Public ShapeName As String = ""
+    Public Property SecondSelectionText As String
+        Get
+            Return ShapeName
+        End Get
+        Set(ByVal value As String)
+            ShapeName = value
+        End Set
+    End Property
+    Public Property ClipShape As String
+        Get
+            Return ShapeName
+        End Get
+        Set(ByVal value As String)
+            ShapeName = value
+        End Set
+    End Property
+    Public Property FrameStyle As String
+        Get
+            Return ShapeName
+        End Get
+        Set(ByVal value As String)
+            ShapeName = value
+        End Set
+    End Property
+    Public Property akf As String
+        Get
+            Return ShapeName
+        End Get
+        Set(ByVal value As String)
+            ShapeName = value
+        End Set
+    End Property
+
+    ' 大きさ TenthOptionCheckBox
+    Public SizeEnabled As Boolean
+    Public Property TenthOption As Boolean
+        Get
+            Return SizeEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            SizeEnabled = value
+        End Set
+    End Property
+    Public Property UseSize As Boolean
+        Get
+            Return SizeEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            SizeEnabled = value
+        End Set
+    End Property
+    Public Property aks As Boolean
+        Get
+            Return SizeEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            SizeEnabled = value
+        End Set
+    End Property
+
+    ' 大きさ FourthValueSpinner
+    Public SizePercent As Integer
+    Public Property FourthValue As Integer
+        Get
+            Return SizePercent
+        End Get
+        Set(ByVal value As Integer)
+            SizePercent = value
+        End Set
+    End Property
+    Public Property SizeValue As Integer
+        Get
+            Return SizePercent
+        End Get
+        Set(ByVal value As Integer)
+            SizePercent = value
+        End Set
+    End Property
+    Public Property akh As Integer
+        Get
+            Return SizePercent
+        End Get
+        Set(ByVal value As Integer)
+            SizePercent = value
+        End Set
+    End Property
+
+    ' 中心位置 EleventhOptionCheckBox
+    Public OffsetEnabled As Boolean
+    Public Property EleventhOption As Boolean
+        Get
+            Return OffsetEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            OffsetEnabled = value
+        End Set
+    End Property
+    Public Property UsePosition As Boolean
+        Get
+            Return OffsetEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            OffsetEnabled = value
+        End Set
+    End Property
+    Public Property akt As Boolean
+        Get
+            Return OffsetEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            OffsetEnabled = value
+        End Set
+    End Property
+
+    ' 中心位置 X SixthValueSpinner
+    Public OffsetX As Integer
+    Public Property SixthValue As Integer
+        Get
+            Return OffsetX
+        End Get
+        Set(ByVal value As Integer)
+            OffsetX = value
+        End Set
+    End Property
+    Public Property PositionX As Integer
+        Get
+            Return OffsetX
+        End Get
+        Set(ByVal value As Integer)
+            OffsetX = value
+        End Set
+    End Property
+    Public Property MarginX As Integer
+        Get
+            Return OffsetX
+        End Get
+        Set(ByVal value As Integer)
+            OffsetX = value
+        End Set
+    End Property
+    Public Property aki As Integer
+        Get
+            Return OffsetX
+        End Get
+        Set(ByVal value As Integer)
+            OffsetX = value
+        End Set
+    End Property
+
+    ' 中心位置 Y FifthValueSpinner
+    Public OffsetY As Integer
+    Public Property FifthValue As Integer
+        Get
+            Return OffsetY
+        End Get
+        Set(ByVal value As Integer)
+            OffsetY = value
+        End Set
+    End Property
+    Public Property PositionY As Integer
+        Get
+            Return OffsetY
+        End Get
+        Set(ByVal value As Integer)
+            OffsetY = value
+        End Set
+    End Property
+    Public Property MarginY As Integer
+        Get
+            Return OffsetY
+        End Get
+        Set(ByVal value As Integer)
+            OffsetY = value
+        End Set
+    End Property
+    Public Property akj As Integer
+        Get
+            Return OffsetY
+        End Get
+        Set(ByVal value As Integer)
+            OffsetY = value
+        End Set
+    End Property
+
+    ' 日本語 TwelfthOptionCheckBox
+    Public JapaneseStyleLabels As Boolean = True
+    Public Property TwelfthOption As Boolean
+        Get
+            Return JapaneseStyleLabels
+        End Get
+        Set(ByVal value As Boolean)
+            JapaneseStyleLabels = value
+        End Set
+    End Property
+    Public Property ajz As Boolean
+        Get
+            Return JapaneseStyleLabels
+        End Get
+        Set(ByVal value As Boolean)
+            JapaneseStyleLabels = value
+        End Set
+    End Property
+
+    ' 時間計測 TwentyFourthOptionCheckBox
+    Public MjOptionEnabled As Boolean
+    Public Property UseTimeMeasure As Boolean
+        Get
+            Return MjOptionEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            MjOptionEnabled = value
+        End Set
+    End Property
+    Public Property b処理時間計測 As Boolean
+        Get
+            Return MjOptionEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            MjOptionEnabled = value
+        End Set
+    End Property
+    Public Property aln As Boolean
+        Get
+            Return MjOptionEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            MjOptionEnabled = value
+        End Set
+    End Property
+
+    ' 即保存終了 TwentyThirdOptionCheckBox
+    Public SaveEnabled As Boolean
+    Public Property TwentyThirdOption As Boolean
+        Get
+            Return SaveEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            SaveEnabled = value
+        End Set
+    End Property
+    Public Property UseSave As Boolean
+        Get
+            Return SaveEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            SaveEnabled = value
+        End Set
+    End Property
+    Public Property bマスク As Boolean
+        Get
+            Return SaveEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            SaveEnabled = value
+        End Set
+    End Property
+    Public Property alm As Boolean
+        Get
+            Return SaveEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            SaveEnabled = value
+        End Set
+    End Property
+
+#End Region
+#Region "文字"
+    ' 文字 (テロップ)
+
+    ' 文字 ThirteenthOptionCheckBox
+    Public TextEnabled As Boolean
+    Public Property ThirteenthOption As Boolean
+        Get
+            Return TextEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            TextEnabled = value
+        End Set
+    End Property
+    Public Property UseText As Boolean
+        Get
+            Return TextEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            TextEnabled = value
+        End Set
+    End Property
+    Public Property TextColorEnabled As Boolean
+        Get
+            Return TextEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            TextEnabled = value
+        End Set
+    End Property
+    Public Property TextOverlay As Boolean
+        Get
+            Return TextEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            TextEnabled = value
+        End Set
+    End Property
+    Public Property aku As Boolean
+        Get
+            Return TextEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            TextEnabled = value
+        End Set
+    End Property
+
+    ' SearchTextBox の文字を OnMessageTextChanged が符号化したもの
+    Public MessageText As String = ""
+    Public Property TextContent As String
+        Get
+            Return MessageText
+        End Get
+        Set(ByVal value As String)
+            MessageText = value
+        End Set
+    End Property
+    Public Property OverlayText As String
+        Get
+            Return MessageText
+        End Get
+        Set(ByVal value As String)
+            MessageText = value
+        End Set
+    End Property
+    Public Property akk As String
+        Get
+            Return MessageText
+        End Get
+        Set(ByVal value As String)
+            MessageText = value
+        End Set
+    End Property
+
+    ' 文字透明度 NumericUpDown10
+    Public TextOpacity As Integer
+    Public Property NumberValue10 As Integer
+        Get
+            Return TextOpacity
+        End Get
+        Set(ByVal value As Integer)
+            TextOpacity = value
+        End Set
+    End Property
+    Public Property akv As Integer
+        Get
+            Return TextOpacity
+        End Get
+        Set(ByVal value As Integer)
+            TextOpacity = value
+        End Set
+    End Property
+
+    ' 文字色 ThirdSelectionComboBox
+    Public TextLayoutName As String = ""
+    Public Property ThirdSelectionText As String
+        Get
+            Return TextLayoutName
+        End Get
+        Set(ByVal value As String)
+            TextLayoutName = value
+        End Set
+    End Property
+    Public Property TextColorName As String
+        Get
+            Return TextLayoutName
+        End Get
+        Set(ByVal value As String)
+            TextLayoutName = value
+        End Set
+    End Property
+    Public Property akw As String
+        Get
+            Return TextLayoutName
+        End Get
+        Set(ByVal value As String)
+            TextLayoutName = value
+        End Set
+    End Property
+
+    ' その番号
+    Public TextLayoutIndex As Integer
+    Public Property TextPosition As Integer
+        Get
+            Return TextLayoutIndex
+        End Get
+        Set(ByVal value As Integer)
+            TextLayoutIndex = value
+        End Set
+    End Property
+    Public Property akx As Integer
+        Get
+            Return TextLayoutIndex
+        End Get
+        Set(ByVal value As Integer)
+            TextLayoutIndex = value
+        End Set
+    End Property
+
+    ' 色2 FourthSelectionComboBox
+    Public ExtraTextA As String = ""
+    Public Property FourthSelectionText As String
+        Get
+            Return ExtraTextA
+        End Get
+        Set(ByVal value As String)
+            ExtraTextA = value
+        End Set
+    End Property
+    Public Property TextForeColorName As String
+        Get
+            Return ExtraTextA
+        End Get
+        Set(ByVal value As String)
+            ExtraTextA = value
+        End Set
+    End Property
+    Public Property sPlayerメイン As String
+        Get
+            Return ExtraTextA
+        End Get
+        Set(ByVal value As String)
+            ExtraTextA = value
+        End Set
+    End Property
+    Public Property ShadowColorName As String
+        Get
+            Return ExtraTextA
+        End Get
+        Set(ByVal value As String)
+            ExtraTextA = value
+        End Set
+    End Property
+    Public Property aky As String
+        Get
+            Return ExtraTextA
+        End Get
+        Set(ByVal value As String)
+            ExtraTextA = value
+        End Set
+    End Property
+
+    ' その番号 (先頭の「－」を除く)
+    Public ExtraIndexA As Integer = -1
+    Public Property TextForeColorIndex As Integer
+        Get
+            Return ExtraIndexA
+        End Get
+        Set(ByVal value As Integer)
+            ExtraIndexA = value
+        End Set
+    End Property
+    Public Property iPlayerメイン As Integer
+        Get
+            Return ExtraIndexA
+        End Get
+        Set(ByVal value As Integer)
+            ExtraIndexA = value
+        End Set
+    End Property
+    Public Property ShadowColorIndex As Integer
+        Get
+            Return ExtraIndexA
+        End Get
+        Set(ByVal value As Integer)
+            ExtraIndexA = value
+        End Set
+    End Property
+    Public Property akz As Integer
+        Get
+            Return ExtraIndexA
+        End Get
+        Set(ByVal value As Integer)
+            ExtraIndexA = value
+        End Set
+    End Property
+
+    ' 色3 FifthSelectionComboBox
+    Public ExtraTextB As String = ""
+    Public Property FifthSelectionText As String
+        Get
+            Return ExtraTextB
+        End Get
+        Set(ByVal value As String)
+            ExtraTextB = value
+        End Set
+    End Property
+    Public Property TextBackColorName As String
+        Get
+            Return ExtraTextB
+        End Get
+        Set(ByVal value As String)
+            ExtraTextB = value
+        End Set
+    End Property
+    Public Property sPlayerデスクトップ As String
+        Get
+            Return ExtraTextB
+        End Get
+        Set(ByVal value As String)
+            ExtraTextB = value
+        End Set
+    End Property
+    Public Property EdgeColorName As String
+        Get
+            Return ExtraTextB
+        End Get
+        Set(ByVal value As String)
+            ExtraTextB = value
+        End Set
+    End Property
+    Public Property ala As String
+        Get
+            Return ExtraTextB
+        End Get
+        Set(ByVal value As String)
+            ExtraTextB = value
+        End Set
+    End Property
+
+    ' その番号
+    Public ExtraIndexB As Integer = -1
+    Public Property TextBackColorIndex As Integer
+        Get
+            Return ExtraIndexB
+        End Get
+        Set(ByVal value As Integer)
+            ExtraIndexB = value
+        End Set
+    End Property
+    Public Property iPlayerデスクトップ As Integer
+        Get
+            Return ExtraIndexB
+        End Get
+        Set(ByVal value As Integer)
+            ExtraIndexB = value
+        End Set
+    End Property
+    Public Property EdgeColorIndex As Integer
+        Get
+            Return ExtraIndexB
+        End Get
+        Set(ByVal value As Integer)
+            ExtraIndexB = value
+        End Set
+    End Property
+    Public Property alb As Integer
+        Get
+            Return ExtraIndexB
+        End Get
+        Set(ByVal value As Integer)
+            ExtraIndexB = value
+        End Set
+    End Property
+
+    ' フォント FifteenthOptionCheckBox
+    Public FontEnabled As Boolean
+    Public Property FifteenthOption As Boolean
+        Get
+            Return FontEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            FontEnabled = value
+        End Set
+    End Property
+    Public Property UseTextFont As Boolean
+        Get
+            Return FontEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            FontEnabled = value
+        End Set
+    End Property
+    Public Property bFont変更 As Boolean
+        Get
+            Return FontEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            FontEnabled = value
+        End Set
+    End Property
+    Public Property alc As Boolean
+        Get
+            Return FontEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            FontEnabled = value
+        End Set
+    End Property
+
+    ' StatusLabel に出るフォント名
+    Public FontName As String = Control.DefaultFont.Name
+    Public Property SelectedFontName As String
+        Get
+            Return FontName
+        End Get
+        Set(ByVal value As String)
+            FontName = value
+        End Set
+    End Property
+    Public Property TextFontName As String
+        Get
+            Return FontName
+        End Get
+        Set(ByVal value As String)
+            FontName = value
+        End Set
+    End Property
+    Public Property sテキスト用フォント名 As String
+        Get
+            Return FontName
+        End Get
+        Set(ByVal value As String)
+            FontName = value
+        End Set
+    End Property
+    Public Property ald As String
+        Get
+            Return FontName
+        End Get
+        Set(ByVal value As String)
+            FontName = value
+        End Set
+    End Property
+
+    ' フォントの初期値
+    Public DefaultFontName As String = Control.DefaultFont.Name
+    Public Property sテキスト用フォント初期値 As String
+        Get
+            Return DefaultFontName
+        End Get
+        Set(ByVal value As String)
+            DefaultFontName = value
+        End Set
+    End Property
+    Public Property alh As String
+        Get
+            Return DefaultFontName
+        End Get
+        Set(ByVal value As String)
+            DefaultFontName = value
+        End Set
+    End Property
+
+    ' 太 SixteenthOptionCheckBox
+    Public FontBold As Boolean
+    Public Property SixteenthOption As Boolean
+        Get
+            Return FontBold
+        End Get
+        Set(ByVal value As Boolean)
+            FontBold = value
+        End Set
+    End Property
+    Public Property TextBold As Boolean
+        Get
+            Return FontBold
+        End Get
+        Set(ByVal value As Boolean)
+            FontBold = value
+        End Set
+    End Property
+    Public Property bテキスト太字 As Boolean
+        Get
+            Return FontBold
+        End Get
+        Set(ByVal value As Boolean)
+            FontBold = value
+        End Set
+    End Property
+    Public Property ale As Boolean
+        Get
+            Return FontBold
+        End Get
+        Set(ByVal value As Boolean)
+            FontBold = value
+        End Set
+    End Property
+
+    ' 斜 SeventeenthOptionCheckBox
+    Public FontItalic As Boolean
+    Public Property SeventeenthOption As Boolean
+        Get
+            Return FontItalic
+        End Get
+        Set(ByVal value As Boolean)
+            FontItalic = value
+        End Set
+    End Property
+    Public Property TextItalic As Boolean
+        Get
+            Return FontItalic
+        End Get
+        Set(ByVal value As Boolean)
+            FontItalic = value
+        End Set
+    End Property
+    Public Property bテキスト斜体 As Boolean
+        Get
+            Return FontItalic
+        End Get
+        Set(ByVal value As Boolean)
+            FontItalic = value
+        End Set
+    End Property
+    Public Property alf As Boolean
+        Get
+            Return FontItalic
+        End Get
+        Set(ByVal value As Boolean)
+            FontItalic = value
+        End Set
+    End Property
+
+    ' 線 EighteenthOptionCheckBox
+    Public FontUnderline As Boolean
+    Public Property EighteenthOption As Boolean
+        Get
+            Return FontUnderline
+        End Get
+        Set(ByVal value As Boolean)
+            FontUnderline = value
+        End Set
+    End Property
+    Public Property TextUnderline As Boolean
+        Get
+            Return FontUnderline
+        End Get
+        Set(ByVal value As Boolean)
+            FontUnderline = value
+        End Set
+    End Property
+    Public Property bテキスト下線 As Boolean
+        Get
+            Return FontUnderline
+        End Get
+        Set(ByVal value As Boolean)
+            FontUnderline = value
+        End Set
+    End Property
+    Public Property alg As Boolean
+        Get
+            Return FontUnderline
+        End Get
+        Set(ByVal value As Boolean)
+            FontUnderline = value
+        End Set
+    End Property
+
+#End Region
+#Region "時計"
+
+    ' 時計 NineteenthOptionCheckBox
+    Public ClockEnabled As Boolean
+    Public Property NineteenthOption As Boolean
+        Get
+            Return ClockEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            ClockEnabled = value
+        End Set
+    End Property
+    Public Property UseClock As Boolean
+        Get
+            Return ClockEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            ClockEnabled = value
+        End Set
+    End Property
+    Public Property b複数枚重ね As Boolean
+        Get
+            Return ClockEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            ClockEnabled = value
+        End Set
+    End Property
+    Public Property ShowClock As Boolean
+        Get
+            Return ClockEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            ClockEnabled = value
+        End Set
+    End Property
+    Public Property ali As Boolean
+        Get
+            Return ClockEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            ClockEnabled = value
+        End Set
+    End Property
+
+    ' 目盛 TwentiethOptionCheckBox
+    Public ClockShowM As Boolean
+    Public Property TwentiethOption As Boolean
+        Get
+            Return ClockShowM
+        End Get
+        Set(ByVal value As Boolean)
+            ClockShowM = value
+        End Set
+    End Property
+    Public Property ClockScale As Boolean
+        Get
+            Return ClockShowM
+        End Get
+        Set(ByVal value As Boolean)
+            ClockShowM = value
+        End Set
+    End Property
+    Public Property b影 As Boolean
+        Get
+            Return ClockShowM
+        End Get
+        Set(ByVal value As Boolean)
+            ClockShowM = value
+        End Set
+    End Property
+    Public Property ShowHourHand As Boolean
+        Get
+            Return ClockShowM
+        End Get
+        Set(ByVal value As Boolean)
+            ClockShowM = value
+        End Set
+    End Property
+    Public Property alk As Boolean
+        Get
+            Return ClockShowM
+        End Get
+        Set(ByVal value As Boolean)
+            ClockShowM = value
+        End Set
+    End Property
+
+    ' 数字 TwentyFirstOptionCheckBox
+    Public ClockShowD As Boolean
+    Public Property TwentyFirstOption As Boolean
+        Get
+            Return ClockShowD
+        End Get
+        Set(ByVal value As Boolean)
+            ClockShowD = value
+        End Set
+    End Property
+    Public Property ClockDigital As Boolean
+        Get
+            Return ClockShowD
+        End Get
+        Set(ByVal value As Boolean)
+            ClockShowD = value
+        End Set
+    End Property
+    Public Property b縁取り As Boolean
+        Get
+            Return ClockShowD
+        End Get
+        Set(ByVal value As Boolean)
+            ClockShowD = value
+        End Set
+    End Property
+    Public Property ShowNumbers As Boolean
+        Get
+            Return ClockShowD
+        End Get
+        Set(ByVal value As Boolean)
+            ClockShowD = value
+        End Set
+    End Property
+    Public Property all As Boolean
+        Get
+            Return ClockShowD
+        End Get
+        Set(ByVal value As Boolean)
+            ClockShowD = value
+        End Set
+    End Property
+
+    ' 秒 TwentySecondOptionCheckBox
+    Public ClockShowB As Boolean
+    Public Property TwentySecondOption As Boolean
+        Get
+            Return ClockShowB
+        End Get
+        Set(ByVal value As Boolean)
+            ClockShowB = value
+        End Set
+    End Property
+    Public Property ClockSecondHand As Boolean
+        Get
+            Return ClockShowB
+        End Get
+        Set(ByVal value As Boolean)
+            ClockShowB = value
+        End Set
+    End Property
+    Public Property bぼかし As Boolean
+        Get
+            Return ClockShowB
+        End Get
+        Set(ByVal value As Boolean)
+            ClockShowB = value
+        End Set
+    End Property
+    Public Property ShowClockSeconds As Boolean
+        Get
+            Return ClockShowB
+        End Get
+        Set(ByVal value As Boolean)
+            ClockShowB = value
+        End Set
+    End Property
+    Public Property alj As Boolean
+        Get
+            Return ClockShowB
+        End Get
+        Set(ByVal value As Boolean)
+            ClockShowB = value
+        End Set
+    End Property
+
+#End Region
+#Region "色合い"
+    ' 色合い (CheckBox01, ComboBox02, セピア/白黒の箱)
+
+    ' 色合い CheckBox01
+    Public ColorEnabled As Boolean
+    Public Property CheckValue01 As Boolean
+        Get
+            Return ColorEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            ColorEnabled = value
+        End Set
+    End Property
+    Public Property UseColorFilter As Boolean
+        Get
+            Return ColorEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            ColorEnabled = value
+        End Set
+    End Property
+    Public Property SubOptionEnabled As Boolean
+        Get
+            Return ColorEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            ColorEnabled = value
+        End Set
+    End Property
+    Public Property ColorToneEnabled As Boolean
+        Get
+            Return ColorEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            ColorEnabled = value
+        End Set
+    End Property
+    Public Property alr As Boolean
+        Get
+            Return ColorEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            ColorEnabled = value
+        End Set
+    End Property
+
+    ' 0 通常色, 1 白黒, 2 セピア, 3～7 パレット1～5
+    Public ColorMode As Integer
+    Public Property ComboIndex02 As Integer
+        Get
+            Return ColorMode
+        End Get
+        Set(ByVal value As Integer)
+            ColorMode = value
+        End Set
+    End Property
+    Public Property ColorFilterIndex As Integer
+        Get
+            Return ColorMode
+        End Get
+        Set(ByVal value As Integer)
+            ColorMode = value
+        End Set
+    End Property
+    Public Property SubOptionIndex As Integer
+        Get
+            Return ColorMode
+        End Get
+        Set(ByVal value As Integer)
+            ColorMode = value
+        End Set
+    End Property
+    Public Property ColorTone As Integer
+        Get
+            Return ColorMode
+        End Get
+        Set(ByVal value As Integer)
+            ColorMode = value
+        End Set
+    End Property
+    Public Property amy As Integer
+        Get
+            Return ColorMode
+        End Get
+        Set(ByVal value As Integer)
+            ColorMode = value
+        End Set
+    End Property
+
+#End Region
+#Region "ディスプレイ"
+
+    ' ｻﾌﾞﾃﾞｨｽﾌﾟﾚｲ表示 CheckBox17
+    Public DisplaySelectEnabled As Boolean
+    Public Property UseSubScreen As Boolean
+        Get
+            Return DisplaySelectEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            DisplaySelectEnabled = value
+        End Set
+    End Property
+    Public Property UseDisplay As Boolean
+        Get
+            Return DisplaySelectEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            DisplaySelectEnabled = value
+        End Set
+    End Property
+    Public Property DefaultSelectionEnabled As Boolean
+        Get
+            Return DisplaySelectEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            DisplaySelectEnabled = value
+        End Set
+    End Property
+    Public Property alv As Boolean
+        Get
+            Return DisplaySelectEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            DisplaySelectEnabled = value
+        End Set
+    End Property
+
+    ' ComboBox19 の番号
+    Public DisplayIndex As Integer
+    Public Property SubScreenIndex As Integer
+        Get
+            Return DisplayIndex
+        End Get
+        Set(ByVal value As Integer)
+            DisplayIndex = value
+        End Set
+    End Property
+    Public Property DefaultSelectionIndex As Integer
+        Get
+            Return DisplayIndex
+        End Get
+        Set(ByVal value As Integer)
+            DisplayIndex = value
+        End Set
+    End Property
+    Public Property alu As Integer
+        Get
+            Return DisplayIndex
+        End Get
+        Set(ByVal value As Integer)
+            DisplayIndex = value
+        End Set
+    End Property
+
+    ' 常 AlwaysCheckBox
+    Public AlwaysDisplayEnabled As Boolean
+    Public Property DisplayAlways As Boolean
+        Get
+            Return AlwaysDisplayEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            AlwaysDisplayEnabled = value
+        End Set
+    End Property
+    Public Property AlwaysApply As Boolean
+        Get
+            Return AlwaysDisplayEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            AlwaysDisplayEnabled = value
+        End Set
+    End Property
+
+#End Region
+#Region "型"
+    ' 型 (マスク)
+
+    ' 型 CheckBox04
+    Public FormModeEnabled As Boolean
+    Public Property CheckValue04 As Boolean
+        Get
+            Return FormModeEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            FormModeEnabled = value
+        End Set
+    End Property
+    Public Property UseClockType As Boolean
+        Get
+            Return FormModeEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            FormModeEnabled = value
+        End Set
+    End Property
+    Public Property GridEnabled As Boolean
+        Get
+            Return FormModeEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            FormModeEnabled = value
+        End Set
+    End Property
+    Public Property RotateCutout As Boolean
+        Get
+            Return FormModeEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            FormModeEnabled = value
+        End Set
+    End Property
+    Public Property alo As Boolean
+        Get
+            Return FormModeEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            FormModeEnabled = value
+        End Set
+    End Property
+
+    ' 型反転 CheckBox06
+    Public FormModeExtra As Boolean
+    Public Property CheckValue06 As Boolean
+        Get
+            Return FormModeExtra
+        End Get
+        Set(ByVal value As Boolean)
+            FormModeExtra = value
+        End Set
+    End Property
+    Public Property ClockTypeAlternate As Boolean
+        Get
+            Return FormModeExtra
+        End Get
+        Set(ByVal value As Boolean)
+            FormModeExtra = value
+        End Set
+    End Property
+    Public Property GridInverted As Boolean
+        Get
+            Return FormModeExtra
+        End Get
+        Set(ByVal value As Boolean)
+            FormModeExtra = value
+        End Set
+    End Property
+    Public Property alp As Boolean
+        Get
+            Return FormModeExtra
+        End Get
+        Set(ByVal value As Boolean)
+            FormModeExtra = value
+        End Set
+    End Property
+
+    ' 型番号 NumericUpDown05
+    Public FormModeValue As Integer
+    Public Property NumberValue05 As Integer
+        Get
+            Return FormModeValue
+        End Get
+        Set(ByVal value As Integer)
+            FormModeValue = value
+        End Set
+    End Property
+    Public Property ClockType As Integer
+        Get
+            Return FormModeValue
+        End Get
+        Set(ByVal value As Integer)
+            FormModeValue = value
+        End Set
+    End Property
+    Public Property GridIndex As Integer
+        Get
+            Return FormModeValue
+        End Get
+        Set(ByVal value As Integer)
+            FormModeValue = value
+        End Set
+    End Property
+    Public Property CutoutShape As Integer
+        Get
+            Return FormModeValue
+        End Get
+        Set(ByVal value As Integer)
+            FormModeValue = value
+        End Set
+    End Property
+    Public Property alq As Integer
+        Get
+            Return FormModeValue
+        End Get
+        Set(ByVal value As Integer)
+            FormModeValue = value
+        End Set
+    End Property
+
+    ' 型最低透明度 CheckBox09
+    Public FormMinEnabled As Boolean
+    Public Property CheckValue09 As Boolean
+        Get
+            Return FormMinEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            FormMinEnabled = value
+        End Set
+    End Property
+    Public Property UseClockLowType As Boolean
+        Get
+            Return FormMinEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            FormMinEnabled = value
+        End Set
+    End Property
+    Public Property LowOpacityEnabled As Boolean
+        Get
+            Return FormMinEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            FormMinEnabled = value
+        End Set
+    End Property
+    Public Property SizeAdjustable As Boolean
+        Get
+            Return FormMinEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            FormMinEnabled = value
+        End Set
+    End Property
+    Public Property als As Boolean
+        Get
+            Return FormMinEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            FormMinEnabled = value
+        End Set
+    End Property
+
+    ' 型最低透明度 NumericUpDown11
+    Public FormMinValue As Integer
+    Public Property NumberValue11 As Integer
+        Get
+            Return FormMinValue
+        End Get
+        Set(ByVal value As Integer)
+            FormMinValue = value
+        End Set
+    End Property
+    Public Property ClockLowType As Integer
+        Get
+            Return FormMinValue
+        End Get
+        Set(ByVal value As Integer)
+            FormMinValue = value
+        End Set
+    End Property
+    Public Property LowOpacity As Integer
+        Get
+            Return FormMinValue
+        End Get
+        Set(ByVal value As Integer)
+            FormMinValue = value
+        End Set
+    End Property
+    Public Property alt As Integer
+        Get
+            Return FormMinValue
+        End Get
+        Set(ByVal value As Integer)
+            FormMinValue = value
+        End Set
+    End Property
+
+    ' 正方形 CheckBox44
+    Public SquareEnabled As Boolean
+    Public Property CheckValue44 As Boolean
+        Get
+            Return SquareEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            SquareEnabled = value
+        End Set
+    End Property
+    Public Property UseSquare As Boolean
+        Get
+            Return SquareEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            SquareEnabled = value
+        End Set
+    End Property
+    Public Property SecondaryOption As Boolean
+        Get
+            Return SquareEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            SquareEnabled = value
+        End Set
+    End Property
+    Public Property alx As Boolean
+        Get
+            Return SquareEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            SquareEnabled = value
+        End Set
+    End Property
+
+#End Region
+#Region "軌跡と角度"
+
+    ' 軌跡 CheckBox21
+    Public LineEnabled As Boolean
+    Public Property CheckValue21 As Boolean
+        Get
+            Return LineEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            LineEnabled = value
+        End Set
+    End Property
+    Public Property UseTrajectory As Boolean
+        Get
+            Return LineEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            LineEnabled = value
+        End Set
+    End Property
+    Public Property TrajectoryEnabled As Boolean
+        Get
+            Return LineEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            LineEnabled = value
+        End Set
+    End Property
+    Public Property TrackEnabled As Boolean
+        Get
+            Return LineEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            LineEnabled = value
+        End Set
+    End Property
+    Public Property aly As Boolean
+        Get
+            Return LineEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            LineEnabled = value
+        End Set
+    End Property
+
+    ' 軌跡番号 NumericUpDown20
+    Public TrajectoryNumber As Integer
+    Public Property NumberValue20 As Integer
+        Get
+            Return TrajectoryNumber
+        End Get
+        Set(ByVal value As Integer)
+            TrajectoryNumber = value
+        End Set
+    End Property
+    Public Property alz As Integer
+        Get
+            Return TrajectoryNumber
+        End Get
+        Set(ByVal value As Integer)
+            TrajectoryNumber = value
+        End Set
+    End Property
+
+    ' 対称 ComboBox47
+    Public LineMode As Integer
+    Public Property SymmetryMode As Integer
+        Get
+            Return LineMode
+        End Get
+        Set(ByVal value As Integer)
+            LineMode = value
+        End Set
+    End Property
+    Public Property TrajectoryKind As Integer
+        Get
+            Return LineMode
+        End Get
+        Set(ByVal value As Integer)
+            LineMode = value
+        End Set
+    End Property
+    Public Property ami As Integer
+        Get
+            Return LineMode
+        End Get
+        Set(ByVal value As Integer)
+            LineMode = value
+        End Set
+    End Property
+
+    ' 時間比 NumericUpDown23
+    Public LineOpacity As Integer
+    Public Property NumberValue23 As Integer
+        Get
+            Return LineOpacity
+        End Get
+        Set(ByVal value As Integer)
+            LineOpacity = value
+        End Set
+    End Property
+    Public Property TrajectoryTimeRatio As Integer
+        Get
+            Return LineOpacity
+        End Get
+        Set(ByVal value As Integer)
+            LineOpacity = value
+        End Set
+    End Property
+    Public Property RepeatCount As Integer
+        Get
+            Return LineOpacity
+        End Get
+        Set(ByVal value As Integer)
+            LineOpacity = value
+        End Set
+    End Property
+    Public Property ama As Integer
+        Get
+            Return LineOpacity
+        End Get
+        Set(ByVal value As Integer)
+            LineOpacity = value
+        End Set
+    End Property
+
+    ' 繰り返し CheckBox26
+    Public LineLoopEnabled As Boolean
+    Public Property CheckValue26 As Boolean
+        Get
+            Return LineLoopEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            LineLoopEnabled = value
+        End Set
+    End Property
+    Public Property UseTrajectoryRepeat As Boolean
+        Get
+            Return LineLoopEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            LineLoopEnabled = value
+        End Set
+    End Property
+    Public Property RepeatEnabled As Boolean
+        Get
+            Return LineLoopEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            LineLoopEnabled = value
+        End Set
+    End Property
+    Public Property amb As Boolean
+        Get
+            Return LineLoopEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            LineLoopEnabled = value
+        End Set
+    End Property
+
+    ' 回 CheckBox35
+    Public LineLoopCountEnabled As Boolean
+    Public Property CheckValue35 As Boolean
+        Get
+            Return LineLoopCountEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            LineLoopCountEnabled = value
+        End Set
+    End Property
+    Public Property TrajectoryRepeatByCount As Boolean
+        Get
+            Return LineLoopCountEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            LineLoopCountEnabled = value
+        End Set
+    End Property
+    Public Property OneWay As Boolean
+        Get
+            Return LineLoopCountEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            LineLoopCountEnabled = value
+        End Set
+    End Property
+    Public Property ame As Boolean
+        Get
+            Return LineLoopCountEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            LineLoopCountEnabled = value
+        End Set
+    End Property
+
+    ' 繰り返し回数 NumericUpDown33
+    Public LineLoopCount As Integer
+    Public Property NumberValue33 As Integer
+        Get
+            Return LineLoopCount
+        End Get
+        Set(ByVal value As Integer)
+            LineLoopCount = value
+        End Set
+    End Property
+    Public Property TrajectoryRepeatCount As Integer
+        Get
+            Return LineLoopCount
+        End Get
+        Set(ByVal value As Integer)
+            LineLoopCount = value
+        End Set
+    End Property
+    Public Property GroupValue As Integer
+        Get
+            Return LineLoopCount
+        End Get
+        Set(ByVal value As Integer)
+            LineLoopCount = value
+        End Set
+    End Property
+    Public Property amg As Integer
+        Get
+            Return LineLoopCount
+        End Get
+        Set(ByVal value As Integer)
+            LineLoopCount = value
+        End Set
+    End Property
+
+    ' 秒 CheckBox34
+    Public LineLoopSpeedEnabled As Boolean
+    Public Property CheckValue34 As Boolean
+        Get
+            Return LineLoopSpeedEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            LineLoopSpeedEnabled = value
+        End Set
+    End Property
+    Public Property TrajectoryRepeatBySeconds As Boolean
+        Get
+            Return LineLoopSpeedEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            LineLoopSpeedEnabled = value
+        End Set
+    End Property
+    Public Property RoundTrip As Boolean
+        Get
+            Return LineLoopSpeedEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            LineLoopSpeedEnabled = value
+        End Set
+    End Property
+    Public Property amf As Boolean
+        Get
+            Return LineLoopSpeedEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            LineLoopSpeedEnabled = value
+        End Set
+    End Property
+
+    ' 繰り返し秒 NumericUpDown36
+    Public LineLoopSpeed As Integer
+    Public Property NumberValue36 As Integer
+        Get
+            Return LineLoopSpeed
+        End Get
+        Set(ByVal value As Integer)
+            LineLoopSpeed = value
+        End Set
+    End Property
+    Public Property TrajectoryRepeatSeconds As Integer
+        Get
+            Return LineLoopSpeed
+        End Get
+        Set(ByVal value As Integer)
+            LineLoopSpeed = value
+        End Set
+    End Property
+    Public Property amh As Integer
+        Get
+            Return LineLoopSpeed
+        End Get
+        Set(ByVal value As Integer)
+            LineLoopSpeed = value
+        End Set
+    End Property
+
+    ' 角度 CheckBox27
+    Public KakuEnabled As Boolean
+    Public Property CheckValue27 As Boolean
+        Get
+            Return KakuEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            KakuEnabled = value
+        End Set
+    End Property
+    Public Property UseAngle As Boolean
+        Get
+            Return KakuEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            KakuEnabled = value
+        End Set
+    End Property
+    Public Property GazeEnabled As Boolean
+        Get
+            Return KakuEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            KakuEnabled = value
+        End Set
+    End Property
+    Public Property amc As Boolean
+        Get
+            Return KakuEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            KakuEnabled = value
+        End Set
+    End Property
+
+    ' 角度 NumericUpDown28
+    Public KakuValue As Integer
+    Public Property NumberValue28 As Integer
+        Get
+            Return KakuValue
+        End Get
+        Set(ByVal value As Integer)
+            KakuValue = value
+        End Set
+    End Property
+    Public Property Angle As Integer
+        Get
+            Return KakuValue
+        End Get
+        Set(ByVal value As Integer)
+            KakuValue = value
+        End Set
+    End Property
+    Public Property GazeAngle As Integer
+        Get
+            Return KakuValue
+        End Get
+        Set(ByVal value As Integer)
+            KakuValue = value
+        End Set
+    End Property
+    Public Property amd As Integer
+        Get
+            Return KakuValue
+        End Get
+        Set(ByVal value As Integer)
+            KakuValue = value
+        End Set
+    End Property
+
+#End Region
+#Region "スライドショー"
+
+    ' スライドショー CheckBox48
+    Public SlideShowEnabled As Boolean
+    Public Property CheckValue48 As Boolean
+        Get
+            Return SlideShowEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            SlideShowEnabled = value
+        End Set
+    End Property
+    Public Property UseSlideshow As Boolean
+        Get
+            Return SlideShowEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            SlideShowEnabled = value
+        End Set
+    End Property
+    Public Property GuideEnabled As Boolean
+        Get
+            Return SlideShowEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            SlideShowEnabled = value
+        End Set
+    End Property
+    Public Property ExtraFlag As Boolean
+        Get
+            Return SlideShowEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            SlideShowEnabled = value
+        End Set
+    End Property
+
+    ' スライド毎 NumericUpDown57
+    Public SlideSeconds As Integer
+    Public Property NumberValue57 As Integer
+        Get
+            Return SlideSeconds
+        End Get
+        Set(ByVal value As Integer)
+            SlideSeconds = value
+        End Set
+    End Property
+    Public Property SlideshowInterval As Integer
+        Get
+            Return SlideSeconds
+        End Get
+        Set(ByVal value As Integer)
+            SlideSeconds = value
+        End Set
+    End Property
+    Public Property amj As Integer
+        Get
+            Return SlideSeconds
+        End Get
+        Set(ByVal value As Integer)
+            SlideSeconds = value
+        End Set
+    End Property
+
+    ' SlideRotateCheckBox
+    Public SlideAlways As Boolean
+    Public Property SlideRotate As Boolean
+        Get
+            Return SlideAlways
+        End Get
+        Set(ByVal value As Boolean)
+            SlideAlways = value
+        End Set
+    End Property
+    Public Property SlideAlwaysLandscape As Boolean
+        Get
+            Return SlideAlways
+        End Get
+        Set(ByVal value As Boolean)
+            SlideAlways = value
+        End Set
+    End Property
+    Public Property anb As Boolean
+        Get
+            Return SlideAlways
+        End Get
+        Set(ByVal value As Boolean)
+            SlideAlways = value
+        End Set
+    End Property
+
+    ' SlideSingleLoopCheckBox
+    Public SlideOnce As Boolean
+    Public Property SlideSingleLoop As Boolean
+        Get
+            Return SlideOnce
+        End Get
+        Set(ByVal value As Boolean)
+            SlideOnce = value
+        End Set
+    End Property
+    Public Property SlideOneRound As Boolean
+        Get
+            Return SlideOnce
+        End Get
+        Set(ByVal value As Boolean)
+            SlideOnce = value
+        End Set
+    End Property
+    Public Property anc As Boolean
+        Get
+            Return SlideOnce
+        End Get
+        Set(ByVal value As Boolean)
+            SlideOnce = value
+        End Set
+    End Property
+
+    ' SlideRightClickExitCheckBox
+    Public SlideRightButtonEnd As Boolean
+    Public Property SlideRightClickExit As Boolean
+        Get
+            Return SlideRightButtonEnd
+        End Get
+        Set(ByVal value As Boolean)
+            SlideRightButtonEnd = value
+        End Set
+    End Property
+    Public Property ane As Boolean
+        Get
+            Return SlideRightButtonEnd
+        End Get
+        Set(ByVal value As Boolean)
+            SlideRightButtonEnd = value
+        End Set
+    End Property
+
+    ' SlideShowNumberCheckBox
+    Public SlideNumberEnabled As Boolean
+    Public Property SlideShowNumber As Boolean
+        Get
+            Return SlideNumberEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            SlideNumberEnabled = value
+        End Set
+    End Property
+    Public Property anf As Boolean
+        Get
+            Return SlideNumberEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            SlideNumberEnabled = value
+        End Set
+    End Property
+
+    ' 0 右下, 1 中央
+    Public SlideNumberPosition As Integer
+    Public Property SlidePosition As Integer
+        Get
+            Return SlideNumberPosition
+        End Get
+        Set(ByVal value As Integer)
+            SlideNumberPosition = value
+        End Set
+    End Property
+    Public Property ang As Integer
+        Get
+            Return SlideNumberPosition
+        End Get
+        Set(ByVal value As Integer)
+            SlideNumberPosition = value
+        End Set
+    End Property
+
+    ' SlideOrderComboBox
+    Public SlideOrder As Integer
+    Public Property anh As Integer
+        Get
+            Return SlideOrder
+        End Get
+        Set(ByVal value As Integer)
+            SlideOrder = value
+        End Set
+    End Property
+
+    ' 0 なし, 1 白, 2 黒, 3 灰
+    Public SlideBackground As Integer
+    Public Property BackColorIndex As Integer
+        Get
+            Return SlideBackground
+        End Get
+        Set(ByVal value As Integer)
+            SlideBackground = value
+        End Set
+    End Property
+    Public Property BackgroundColor As Integer
+        Get
+            Return SlideBackground
+        End Get
+        Set(ByVal value As Integer)
+            SlideBackground = value
+        End Set
+    End Property
+    Public Property ani As Integer
+        Get
+            Return SlideBackground
+        End Get
+        Set(ByVal value As Integer)
+            SlideBackground = value
+        End Set
+    End Property
+
+#End Region
+#Region "切取"
+    ' 切取 (値は画像の百分率)
+
+    ' 4辺 Crop4EdgeCheckBox
+    Public SnipEdgeEnabled As Boolean
+    Public Property Crop4Edge As Boolean
+        Get
+            Return SnipEdgeEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            SnipEdgeEnabled = value
+        End Set
+    End Property
+    Public Property UseCropEdges As Boolean
+        Get
+            Return SnipEdgeEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            SnipEdgeEnabled = value
+        End Set
+    End Property
+    Public Property bTrimming As Boolean
+        Get
+            Return SnipEdgeEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            SnipEdgeEnabled = value
+        End Set
+    End Property
+    Public Property amk As Boolean
+        Get
+            Return SnipEdgeEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            SnipEdgeEnabled = value
+        End Set
+    End Property
+
+    ' 中心と幅 CropCenterCheckBox
+    Public SnipSizeEnabled As Boolean
+    Public Property CropCenter As Boolean
+        Get
+            Return SnipSizeEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            SnipSizeEnabled = value
+        End Set
+    End Property
+    Public Property UseCropSize As Boolean
+        Get
+            Return SnipSizeEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            SnipSizeEnabled = value
+        End Set
+    End Property
+    Public Property bベッド表示 As Boolean
+        Get
+            Return SnipSizeEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            SnipSizeEnabled = value
+        End Set
+    End Property
+    Public Property aml As Boolean
+        Get
+            Return SnipSizeEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            SnipSizeEnabled = value
+        End Set
+    End Property
+
+    ' 上端 NumericUpDown66
+    Public SnipUp As Integer
+    Public Property NumberValue66 As Integer
+        Get
+            Return SnipUp
+        End Get
+        Set(ByVal value As Integer)
+            SnipUp = value
+        End Set
+    End Property
+    Public Property CropTop As Integer
+        Get
+            Return SnipUp
+        End Get
+        Set(ByVal value As Integer)
+            SnipUp = value
+        End Set
+    End Property
+    Public Property GuideTop As Integer
+        Get
+            Return SnipUp
+        End Get
+        Set(ByVal value As Integer)
+            SnipUp = value
+        End Set
+    End Property
+    Public Property nトリム上 As Integer
+        Get
+            Return SnipUp
+        End Get
+        Set(ByVal value As Integer)
+            SnipUp = value
+        End Set
+    End Property
+    Public Property amm As Integer
+        Get
+            Return SnipUp
+        End Get
+        Set(ByVal value As Integer)
+            SnipUp = value
+        End Set
+    End Property
+
+    ' 下端 NumericUpDown65
+    Public SnipDown As Integer
+    Public Property NumberValue65 As Integer
+        Get
+            Return SnipDown
+        End Get
+        Set(ByVal value As Integer)
+            SnipDown = value
+        End Set
+    End Property
+    Public Property CropBottom As Integer
+        Get
+            Return SnipDown
+        End Get
+        Set(ByVal value As Integer)
+            SnipDown = value
+        End Set
+    End Property
+    Public Property GuideBottom As Integer
+        Get
+            Return SnipDown
+        End Get
+        Set(ByVal value As Integer)
+            SnipDown = value
+        End Set
+    End Property
+    Public Property nトリム下 As Integer
+        Get
+            Return SnipDown
+        End Get
+        Set(ByVal value As Integer)
+            SnipDown = value
+        End Set
+    End Property
+    Public Property amn As Integer
+        Get
+            Return SnipDown
+        End Get
+        Set(ByVal value As Integer)
+            SnipDown = value
+        End Set
+    End Property
+
+    ' 左端 NumericUpDown63
+    Public SnipLeft As Integer
+    Public Property NumberValue63 As Integer
+        Get
+            Return SnipLeft
+        End Get
+        Set(ByVal value As Integer)
+            SnipLeft = value
+        End Set
+    End Property
+    Public Property CropLeft As Integer
+        Get
+            Return SnipLeft
+        End Get
+        Set(ByVal value As Integer)
+            SnipLeft = value
+        End Set
+    End Property
+    Public Property GuideLeft As Integer
+        Get
+            Return SnipLeft
+        End Get
+        Set(ByVal value As Integer)
+            SnipLeft = value
+        End Set
+    End Property
+    Public Property nトリム左 As Integer
+        Get
+            Return SnipLeft
+        End Get
+        Set(ByVal value As Integer)
+            SnipLeft = value
+        End Set
+    End Property
+    Public Property amo As Integer
+        Get
+            Return SnipLeft
+        End Get
+        Set(ByVal value As Integer)
+            SnipLeft = value
+        End Set
+    End Property
+
+    ' 右端 NumericUpDown64
+    Public SnipRight As Integer
+    Public Property NumberValue64 As Integer
+        Get
+            Return SnipRight
+        End Get
+        Set(ByVal value As Integer)
+            SnipRight = value
+        End Set
+    End Property
+    Public Property CropRight As Integer
+        Get
+            Return SnipRight
+        End Get
+        Set(ByVal value As Integer)
+            SnipRight = value
+        End Set
+    End Property
+    Public Property GuideRight As Integer
+        Get
+            Return SnipRight
+        End Get
+        Set(ByVal value As Integer)
+            SnipRight = value
+        End Set
+    End Property
+    Public Property nトリム右 As Integer
+        Get
+            Return SnipRight
+        End Get
+        Set(ByVal value As Integer)
+            SnipRight = value
+        End Set
+    End Property
+    Public Property amp As Integer
+        Get
+            Return SnipRight
+        End Get
+        Set(ByVal value As Integer)
+            SnipRight = value
+        End Set
+    End Property
+
+    ' 幅 NumericUpDown60
+    Public SnipSize As Integer
+    Public Property NumberValue60 As Integer
+        Get
+            Return SnipSize
+        End Get
+        Set(ByVal value As Integer)
+            SnipSize = value
+        End Set
+    End Property
+    Public Property CropWidth As Integer
+        Get
+            Return SnipSize
+        End Get
+        Set(ByVal value As Integer)
+            SnipSize = value
+        End Set
+    End Property
+    Public Property CropSize As Integer
+        Get
+            Return SnipSize
+        End Get
+        Set(ByVal value As Integer)
+            SnipSize = value
+        End Set
+    End Property
+    Public Property nベッド精度 As Integer
+        Get
+            Return SnipSize
+        End Get
+        Set(ByVal value As Integer)
+            SnipSize = value
+        End Set
+    End Property
+    Public Property amq As Integer
+        Get
+            Return SnipSize
+        End Get
+        Set(ByVal value As Integer)
+            SnipSize = value
+        End Set
+    End Property
+
+    ' 中心X NumericUpDown61
+    Public SnipX As Integer
+    Public Property NumberValue61 As Integer
+        Get
+            Return SnipX
+        End Get
+        Set(ByVal value As Integer)
+            SnipX = value
+        End Set
+    End Property
+    Public Property CropHorizontal As Integer
+        Get
+            Return SnipX
+        End Get
+        Set(ByVal value As Integer)
+            SnipX = value
+        End Set
+    End Property
+    Public Property CropX As Integer
+        Get
+            Return SnipX
+        End Get
+        Set(ByVal value As Integer)
+            SnipX = value
+        End Set
+    End Property
+    Public Property n位置X As Integer
+        Get
+            Return SnipX
+        End Get
+        Set(ByVal value As Integer)
+            SnipX = value
+        End Set
+    End Property
+    Public Property amr As Integer
+        Get
+            Return SnipX
+        End Get
+        Set(ByVal value As Integer)
+            SnipX = value
+        End Set
+    End Property
+
+    ' 中心Y NumericUpDown62
+    Public SnipY As Integer
+    Public Property NumberValue62 As Integer
+        Get
+            Return SnipY
+        End Get
+        Set(ByVal value As Integer)
+            SnipY = value
+        End Set
+    End Property
+    Public Property CropVertical As Integer
+        Get
+            Return SnipY
+        End Get
+        Set(ByVal value As Integer)
+            SnipY = value
+        End Set
+    End Property
+    Public Property CropY As Integer
+        Get
+            Return SnipY
+        End Get
+        Set(ByVal value As Integer)
+            SnipY = value
+        End Set
+    End Property
+    Public Property n位置Y As Integer
+        Get
+            Return SnipY
+        End Get
+        Set(ByVal value As Integer)
+            SnipY = value
+        End Set
+    End Property
+    Public Property ams As Integer
+        Get
+            Return SnipY
+        End Get
+        Set(ByVal value As Integer)
+            SnipY = value
+        End Set
+    End Property
+
+#End Region
+#Region "開始秒, 注釈, 落書き"
+
+    ' 開始秒 StartSecondCheckBox
+    Public StartSecondEnabled As Boolean
+    Public Property UseStartSeconds As Boolean
+        Get
+            Return StartSecondEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            StartSecondEnabled = value
+        End Set
+    End Property
+    Public Property ana As Boolean
+        Get
+            Return StartSecondEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            StartSecondEnabled = value
+        End Set
+    End Property
+
+    ' 開始秒 StartSecondUpDown
+    Public StartSecond As Integer
+    Public Property StartSeconds As Integer
+        Get
+            Return StartSecond
+        End Get
+        Set(ByVal value As Integer)
+            StartSecond = value
+        End Set
+    End Property
+    Public Property amz As Integer
+        Get
+            Return StartSecond
+        End Get
+        Set(ByVal value As Integer)
+            StartSecond = value
+        End Set
+    End Property
+
+    ' 注釈 CommentCheckBox
+    Public RemoveZeroEnabled As Boolean
+    Public Property CommentEnabled As Boolean
+        Get
+            Return RemoveZeroEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            RemoveZeroEnabled = value
+        End Set
+    End Property
+    Public Property UseAnnotation As Boolean
+        Get
+            Return RemoveZeroEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            RemoveZeroEnabled = value
+        End Set
+    End Property
+    Public Property UseFileName As Boolean
+        Get
+            Return RemoveZeroEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            RemoveZeroEnabled = value
+        End Set
+    End Property
+    Public Property __ As Boolean
+        Get
+            Return RemoveZeroEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            RemoveZeroEnabled = value
+        End Set
+    End Property
+
+    ' 注釈ファイル名 CommentTextBox
+    Public RemoveZeroValue As String = ""
+    Public Property CommentText As String
+        Get
+            Return RemoveZeroValue
+        End Get
+        Set(ByVal value As String)
+            RemoveZeroValue = value
+        End Set
+    End Property
+    Public Property AnnotationText As String
+        Get
+            Return RemoveZeroValue
+        End Get
+        Set(ByVal value As String)
+            RemoveZeroValue = value
+        End Set
+    End Property
+    Public Property FileName As String
+        Get
+            Return RemoveZeroValue
+        End Get
+        Set(ByVal value As String)
+            RemoveZeroValue = value
+        End Set
+    End Property
+    Public Property anj As String
+        Get
+            Return RemoveZeroValue
+        End Get
+        Set(ByVal value As String)
+            RemoveZeroValue = value
+        End Set
+    End Property
+
+    ' 落書きファイル DoodleFileCheckBox
+    Public DoodleFileEnabled As Boolean
+    Public Property UseDoodle As Boolean
+        Get
+            Return DoodleFileEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            DoodleFileEnabled = value
+        End Set
+    End Property
+    Public Property UseDoodleFile As Boolean
+        Get
+            Return DoodleFileEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            DoodleFileEnabled = value
+        End Set
+    End Property
+    Public Property ScribbleMode As Boolean
+        Get
+            Return DoodleFileEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            DoodleFileEnabled = value
+        End Set
+    End Property
+
+    ' 落書き表示 ShowDoodleCheckBox
+    Public DoodleEnabled As Boolean
+    Public Property UseDoodleDisplay As Boolean
+        Get
+            Return DoodleEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            DoodleEnabled = value
+        End Set
+    End Property
+    Public Property ShowDoodle As Boolean
+        Get
+            Return DoodleEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            DoodleEnabled = value
+        End Set
+    End Property
+
+    ' 落書き作成 CreateDoodleCheckBox
+    Public DoodleMemoryEnabled As Boolean
+    Public Property UseDoodleCreate As Boolean
+        Get
+            Return DoodleMemoryEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            DoodleMemoryEnabled = value
+        End Set
+    End Property
+    Public Property CreateDoodle As Boolean
+        Get
+            Return DoodleMemoryEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            DoodleMemoryEnabled = value
+        End Set
+    End Property
+
+    ' 落書き番号 DoodleNumberUpDown
+    Public DoodleNumber As Integer
+    Public Property DoodleDisplayLevel As Integer
+        Get
+            Return DoodleNumber
+        End Get
+        Set(ByVal value As Integer)
+            DoodleNumber = value
+        End Set
+    End Property
+
+    ' 落書きファイル DoodleComboBox
+    Public DoodleFileName As String = ""
+    Public Property amx As String
+        Get
+            Return DoodleFileName
+        End Get
+        Set(ByVal value As String)
+            DoodleFileName = value
+        End Set
+    End Property
+
+#End Region
+#Region "場所と倍率"
+
+    ' Viewer と共有するデータの場所 (004 ViewerState.AppDataFolder, 013 ViewerDataPrefixDirect と同じ)
+    Public DataFolder As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Galrero\半透明Viewer_"
+    Public Property anm As String
+        Get
+            Return DataFolder
+        End Get
+        Set(ByVal value As String)
+            DataFolder = value
+        End Set
+    End Property
+    Public Property sMyPict As String
+        Get
+            Return DataFolder
+        End Get
+        Set(ByVal value As String)
+            DataFolder = value
+        End Set
+    End Property
+    Public Property cpath2 As String
+        Get
+            Return DataFolder
+        End Get
+        Set(ByVal value As String)
+            DataFolder = value
+        End Set
+    End Property
+    Public Property SampleFolder As String
+        Get
+            Return DataFolder
+        End Get
+        Set(ByVal value As String)
+            DataFolder = value
+        End Set
+    End Property
+
+    ' スクリーンセーバー (001 の scrFileName と同じ)
+    Public CmdDatName As String = "\びゅう改スクリーンセーバー.scr"
+    Public Property HelpFileName As String
+        Get
+            Return CmdDatName
+        End Get
+        Set(ByVal value As String)
+            CmdDatName = value
+        End Set
+    End Property
+
+    ' 画面の大きさに合わせる倍率
+    Public DpiScale As Single = 1
+    Public Property ScreenScale As Single
+        Get
+            Return DpiScale
+        End Get
+        Set(ByVal value As Single)
+            DpiScale = value
+        End Set
+    End Property
+    Public Property ScaleFactor As Single
+        Get
+            Return DpiScale
+        End Get
+        Set(ByVal value As Single)
+            DpiScale = value
+        End Set
+    End Property
+    Public Property DisplayScale As Single
+        Get
+            Return DpiScale
+        End Get
+        Set(ByVal value As Single)
+            DpiScale = value
+        End Set
+    End Property
+    Public Property ZoomScale As Single
+        Get
+            Return DpiScale
+        End Get
+        Set(ByVal value As Single)
+            DpiScale = value
+        End Set
+    End Property
+    Public Property ank As Single
+        Get
+            Return DpiScale
+        End Get
+        Set(ByVal value As Single)
+            DpiScale = value
+        End Set
+    End Property
+    Public Property n表拡大幅 As Single
+        Get
+            Return DpiScale
+        End Get
+        Set(ByVal value As Single)
+            DpiScale = value
+        End Set
+    End Property
+    Public Property n表拡大高 As Single
+        Get
+            Return DpiScale
+        End Get
+        Set(ByVal value As Single)
+            DpiScale = value
+        End Set
+    End Property
+
+    ' このフォームのある画面の番号
+    Public ScreenIndex As Integer
+    Public Property CurrentItemIndex As Integer
+        Get
+            Return ScreenIndex
+        End Get
+        Set(ByVal value As Integer)
+            ScreenIndex = value
+        End Set
+    End Property
+
+    ' WebP を読めるか
+    Public WebpSupported As Boolean
+    Public Property bWebPロード As Boolean
+        Get
+            Return WebpSupported
+        End Get
+        Set(ByVal value As Boolean)
+            WebpSupported = value
+        End Set
+    End Property
+
+#End Region
+
+#Region "そのほか"
+
+    ' CalculateScaleFactor が測る文字の倍率
+    Public FontScale As Single = 1
+    ' 画面の数
+    Public NoticeCount As Integer
+    ' Viewer のフォルダで動いているか
+    Public InViewerFolder As Boolean
+    ' True で日本語の長いオプション (BuildOptionString 後半)
+    Public UseOptionCommand As Boolean
+    ' 実行時に画像を渡さない
+    Public OmitFileMode1 As Boolean
+    Public OmitFileMode2 As Boolean
+    Public OmitFileMode3 As Boolean
+    ' 長すぎる警告を点滅させない
+    Public QuietMode As Boolean
+    ' ディスプレイ設定完了の表示
+    Public bShowCompleted As Boolean
+    Public bSetdisplayCompleted As Boolean
+    ' サンプル短切の項目のうちオプションにないもの
+    Public ShowShadow As Boolean
+    Public ShowClockDifference As Boolean
+    Public ShowClockDate As Boolean
+    Public OverallDensity As Boolean
+    Public TextInCorner As Boolean
+    Public OverlapClock As Boolean
+    Public ClockInterval As Integer
+    Public TransparencyPercent As Integer
+    Public TextSize As Integer
+
+#End Region
+
+#Region "画面の一覧と共有の窓"
+
+    ' 画像を向きを補正して読む (PhotoInfo)
+    Public MaskRegistry As New PhotoInfo
+
+    ' 画面ごとの矩形の一覧。Notices が読み込み、ScreenFinder と Overlay が同じ一覧から番号を返す
+    Public Notices As New ScreenList
+    Public ReadOnly Property ScreenFinder As ScreenList
+        Get
+            Return Notices
+        End Get
+    End Property
+    Public ReadOnly Property Overlay As ScreenList
+        Get
+            Return Notices
+        End Get
+    End Property
+    Public ReadOnly Property ScreenItems As List(Of ScreenItem)
+        Get
+            Return Notices.Items
+        End Get
+    End Property
+    Public ReadOnly Property OverlayItems As List(Of ScreenItem)
+        Get
+            Return Notices.Items
+        End Get
+    End Property
+
+    ' 説明の窓は一つだけで、閉じても隠れるだけ
+    Public ReadOnly Property DescriptionWindow As DescriptionForm
+        Get
+            Return My.Forms.DescriptionForm
+        End Get
+    End Property
+    Public ReadOnly Property ActionRunner As DescriptionForm
+        Get
+            Return My.Forms.DescriptionForm
+        End Get
+    End Property
+
+    Public Function GetBitmap(ByVal path As String) As Bitmap
+        Return CType(Image.FromFile(path), Bitmap)
+    End Function
+
+    ' 起動した画面を今の画面にする
+    Public Sub InitializeSettings()
+        ScreenIndex = ScreenFinder.GetScreenIndex("今")
+    End Sub
+
+#End Region
+
+End Module
+
+''' <summary>
+''' The screens, each with its bounds. GetScreenIndex("今") and CurrentIndex give the screen under
+''' the mouse pointer, or 0 when the pointer is on none.
+''' </summary>
+Public Class ScreenList
+
+    Public Items As New List(Of ScreenItem)
+
+    Public Sub New()
+        Load()
+    End Sub
+
+    Public Sub Load()
+        Items.Clear()
+        For Each s As Screen In Screen.AllScreens
+            Items.Add(New ScreenItem(s.Bounds))
+        Next
+    End Sub
+
+    Public Function GetCount() As Integer
+        Return Items.Count
+    End Function
+
+    Public Function GetScreenIndex(ByVal mode As String) As Integer
+        For i As Integer = 0 To Items.Count - 1
+            If Items(i).Bounds.Contains(Cursor.Position) Then Return i
+        Next
+        Return 0
+    End Function
+
+    Public Function CurrentIndex() As Integer
+        Return GetScreenIndex("今")
+    End Function
+
+End Class
+
+Public Class ScreenItem
+
+    Public Bounds As Rectangle
+
+    Public Sub New(ByVal area As Rectangle)
+        Bounds = area
+    End Sub
+
+    Public ReadOnly Property Position As Point
+        Get
+            Return Bounds.Location
+        End Get
+    End Property
+    Public ReadOnly Property ItemLocation As Point
+        Get
+            Return Bounds.Location
+        End Get
+    End Property
+    Public ReadOnly Property ItemSize As Size
+        Get
+            Return Bounds.Size
+        End Get
+    End Property
+
+End Class
