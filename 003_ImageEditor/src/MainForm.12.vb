@@ -100,7 +100,7 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub OnPanelEnter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _
-        HoverTarget1.MouseEnter, HoverTarget2.MouseEnter, HoverTarget3.MouseEnter, HoverTarget4.MouseEnter, HoverTarget5.MouseEnter, HoverTarget6.MouseEnter, HoverTarget7.MouseEnter, HoverTarget8.MouseEnter, HoverTarget9.MouseEnter, HoverTarget10.MouseEnter, HoverTarget11.MouseEnter, HoverTarget12.MouseEnter
+        HoverLabel1.MouseEnter, HoverLabel2.MouseEnter, HoverLabel3.MouseEnter, InfoLabel3.MouseEnter, MainTabControl.MouseEnter, FirstTabPage.MouseEnter, SecondTabPage.MouseEnter, TabPageOne.MouseEnter, FourthTabPage.MouseEnter, TabPageTwo.MouseEnter, TabPageThree.MouseEnter, ThirdTabPage.MouseEnter
 
         IsPanelActive = True
         PreviewPictureBox.Refresh()

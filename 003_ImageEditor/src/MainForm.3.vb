@@ -401,7 +401,7 @@ Partial Public Class MainForm
 #End Region
 
 
-    Private Sub ComposeImage(sender As Object, e As EventArgs) Handles BT_ENT.Click
+    Private Sub ComposeImage(sender As Object, e As EventArgs) Handles ActionButton4.Click
 
         ActionButton10.Enabled = True
 

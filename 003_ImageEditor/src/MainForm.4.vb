@@ -5,7 +5,7 @@ Partial Public Class MainForm
     '----------------------------------------------------------------
     '画像呼び込み
 
-    Private Sub OpenImage(ByVal sender As Object, ByVal e As System.EventArgs) Handles OpenImageButton.Click
+    Private Sub OpenImage(ByVal sender As Object, ByVal e As System.EventArgs) Handles ActionButton5.Click
 
         Dim fileNameOnly As String
         Dim gfx As Graphics
@@ -406,7 +406,7 @@ Partial Public Class MainForm
         _cachedText6 = System.IO.Path.GetFileName(filePath)
     End Sub
 
-    Private Sub SavePastedImage(ByVal sender As Object, ByVal e As System.EventArgs) Handles SavePastedImageButton.Click
+    Private Sub SavePastedImage(ByVal sender As Object, ByVal e As System.EventArgs) Handles ActionButton21.Click
 
         '仮状態記録
         '---
@@ -437,7 +437,7 @@ Partial Public Class MainForm
 
     End Sub
 
-    Private Sub SaveFullImage(ByVal sender As Object, ByVal e As System.EventArgs) Handles SaveFullImageButton.Click
+    Private Sub SaveFullImage(ByVal sender As Object, ByVal e As System.EventArgs) Handles ActionButton7.Click
 
         Dim gfx As System.Drawing.Graphics
         Dim flattened As Bitmap
@@ -701,7 +701,7 @@ Partial Public Class MainForm
     End Sub
 
     '-全体消去
-    Private Sub ClearCanvas(ByVal sender As Object, ByVal e As System.EventArgs) Handles ClearCanvasButton.Click
+    Private Sub ClearCanvas(ByVal sender As Object, ByVal e As System.EventArgs) Handles ActionButton22.Click
 
 
         Dim answer As Object = MsgBox("全体を消去しますか？" + vbCrLf + vbCrLf + "画面全体を白で埋める        (はい)" + vbCrLf + "画面全体を透明色で埋める  (いいえ)", MsgBoxStyle.YesNoCancel)

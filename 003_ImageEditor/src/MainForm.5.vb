@@ -199,21 +199,21 @@ a111:
 
 	End Sub
 
-	Private Sub OnFlipHorizontalClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FlipButton.Click
+	Private Sub OnFlipHorizontalClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonFourteen.Click
 
 		FlipHorizontal()
 		PreviewPictureBox.Refresh()
 
 	End Sub
 
-	Private Sub OnEllipseFillClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EllipseFillButton.Click
+	Private Sub OnEllipseFillClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonFifteen.Click
 
 		MaskByEllipseFillInverse()
 		PreviewPictureBox.Refresh()
 
 	End Sub
 
-	Private Sub OnEllipseMaskClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EllipseMaskButton.Click
+	Private Sub OnEllipseMaskClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ActionButton13.Click
 
 		MaskByEllipseFill()
 		PreviewPictureBox.Refresh()
@@ -572,7 +572,7 @@ a111:
 
 	End Sub
 
-	Private Sub OnResetClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ResetButton1.Click, ResetButton2.Click
+	Private Sub OnResetClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ActionButton14.Click, ButtonFour.Click
 
 		' All masks and fades are discarded by restarting from _baseImage, and opacity returns to
 		' 255.
@@ -584,7 +584,7 @@ a111:
 
 	End Sub
 
-	Private Sub OnCommitClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CommitButton1.Click, CommitButton2.Click
+	Private Sub OnCommitClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ActionButton15.Click, ButtonThree.Click
 
 		' The guide is advanced before the blend is applied.
 		If MenuSelection = 5 Then
@@ -742,7 +742,7 @@ a111:
 		End If
 	End Sub
 
-	Private Sub OnRotationResetClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RotationResetButton.Click
+	Private Sub OnRotationResetClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ActionButton17.Click
 		_rotationAngle = 0
 		ActionButton12.Text = "回転 0°"
 		PreviewPictureBox.Refresh()

@@ -91,7 +91,7 @@ Partial Public Class MainForm
 #Region "説明書示"
 
     '画像詳細表示 文字列受取
-    Private Sub ShowFullImageInfo(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FullImageInfoButton.Click
+    Private Sub ShowFullImageInfo(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ActionButton24.Click
         ' The size comes from the preview bitmap, while the path and date come from
         ' _currentSource.
         Dim imgWidth As Integer = _previewBitmap.Width
@@ -114,7 +114,7 @@ Partial Public Class MainForm
     End Sub
 
     '画像詳細表示 文字列受取
-    Private Sub ShowMovedImageInfo(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MovedImageInfoButton.Click
+    Private Sub ShowMovedImageInfo(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ActionButton26.Click
         ' The full size is read from SavedSnapshot and the crop size from EditedImage; the file
         ' details come from _currentFilePath.
         Dim fullWidth As Integer = SavedSnapshot.Width
@@ -159,9 +159,9 @@ Partial Public Class MainForm
         Dim ga2 As Integer = HENSUU
 
         ' The scan runs backward from the second-last character, and setting ct = 1 ends the loop
-        ' at the first hit, so ga1 is the last backslash.
+        ' at the first hit, so ga1 is the last path separator.
         For ct = HENSUU - 1 To 1 Step -1
-            If Mid$(sm, ct, 1) = "\" Then
+            If Mid$(sm, ct, 1) = System.IO.Path.DirectorySeparatorChar Then
                 ga1 = ct
                 ct = 1
             End If
@@ -193,7 +193,7 @@ Partial Public Class MainForm
 
 #Region "バージョン情報表示"
 
-    Private Sub ShowVersionInfo(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles VersionInfoButton.Click
+    Private Sub ShowVersionInfo(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ActionButton25.Click
 
 
         Dim ppx As String = Application.ExecutablePath
@@ -218,14 +218,14 @@ Partial Public Class MainForm
         Dim len1 = Len(ppx)
         Dim ga1 As Integer = len1
         Dim ga2 As Integer = len1
-        ' Same backward scan as in ParseFileInfo: ga1 ends on the last backslash.
+        ' Same backward scan as in ParseFileInfo: ga1 ends on the last path separator.
         For ct = len1 - 1 To 1 Step -1
-            If Mid$(ppx, ct, 1) = "\" Then
+            If Mid$(ppx, ct, 1) = System.IO.Path.DirectorySeparatorChar Then
                 ga1 = ct
                 ct = 1
             End If
         Next
-        ' Keeps only the text after that backslash, which is the executable's file name.
+        ' Keeps only the text after that separator, which is the executable's file name.
         ppx = Mid$(ppx, ga1 + 1, len1 - ga1)
 
         Dim versionDialog As New ExitConfirmDialog
@@ -287,7 +287,7 @@ Partial Public Class MainForm
         InfoLabel8.Text = "戻る " + _historyLimit.ToString + "/" + _historyIndex.ToString
     End Sub
 
-    Private Sub StepForward(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ForwardButton.Click
+    Private Sub StepForward(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ActionButton27.Click
         ' Forward stops at the newest snapshot, number _historyIndex.
         If _historyLimit >= _historyIndex Then Exit Sub
         _historyLimit = _historyLimit + 1
@@ -296,7 +296,7 @@ Partial Public Class MainForm
         InfoLabel8.Text = "戻る " + _historyLimit.ToString + "/" + _historyIndex.ToString
     End Sub
 
-    Private Sub StepBack(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BackButton.Click
+    Private Sub StepBack(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ActionButton28.Click
         ' Snapshot 1 is the oldest one that can be shown.
         If _historyLimit <= 1 Then Exit Sub
         _historyLimit = _historyLimit - 1
@@ -533,7 +533,7 @@ Partial Public Class MainForm
     End Sub
 
     '標準に戻す
-    Private Sub OnResetButtonClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ResetMatrixButton.Click
+    Private Sub OnResetButtonClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LabelSix.Click
         Call ResetColorMatrix()
         PreviewPictureBox.Refresh()
         My.Computer.Audio.PlaySystemSound(System.Media.SystemSounds.Exclamation)
@@ -544,7 +544,7 @@ Partial Public Class MainForm
     End Sub
 
     '加算値Off
-    Private Sub OnClearOffsetsClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ClearOffsetsButton.Click
+    Private Sub OnClearOffsetsClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ClickLabel2.Click
         ' Only the added offsets are cleared; the channel mixing set by the other bars stays.
         _colorMatrix.Matrix40 = 0
         _colorMatrix.Matrix41 = 0
@@ -560,7 +560,7 @@ Partial Public Class MainForm
     End Sub
 
     '赤Off
-    Private Sub OnResetRedRowClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ResetRedRowButton.Click
+    Private Sub OnResetRedRowClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ClickLabel4.Click
         ' Restores the identity for input red: all of it into red, none into green or blue.
         _colorMatrix.Matrix00 = 1
         _colorMatrix.Matrix01 = 0
@@ -575,7 +575,7 @@ Partial Public Class MainForm
     End Sub
 
     '緑Off
-    Private Sub OnResetGreenRowClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ResetGreenRowButton.Click
+    Private Sub OnResetGreenRowClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ClickLabel3.Click
         ' Restores the identity for input green.
         _colorMatrix.Matrix10 = 0
         _colorMatrix.Matrix11 = 1
@@ -590,7 +590,7 @@ Partial Public Class MainForm
     End Sub
 
     '青Off
-    Private Sub OnResetBlueRowClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ResetBlueRowButton.Click
+    Private Sub OnResetBlueRowClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LabelTwo.Click
         ' Restores the identity for input blue.
         _colorMatrix.Matrix20 = 0
         _colorMatrix.Matrix21 = 0

@@ -84,7 +84,7 @@ Partial Public Class MainForm
         End If
     End Sub
 
-    Private Sub OnApplyClicked(ByVal sender As Object, ByVal e As EventArgs) Handles ColorAdjustButton.Click
+    Private Sub OnApplyClicked(ByVal sender As Object, ByVal e As EventArgs) Handles LabelSeven.Click
         ' Ignored while the adjustment dialog is already open.
         If _applyingChanges = True Then Exit Sub
         ' This guide step advances before the dialog opens; the ones below advance only after it
@@ -183,7 +183,7 @@ Partial Public Class MainForm
         Viewer.Services.AppState.Workspace.AdjustmentDialog.RefreshPreview()
     End Sub
 
-    Private Sub OnCanvasSizeChanged(ByVal sender As Object, ByVal e As EventArgs) Handles CanvasSizeButton.Click                '100（260210）
+    Private Sub OnCanvasSizeChanged(ByVal sender As Object, ByVal e As EventArgs) Handles ButtonOne.Click                '100（260210）
         ' These hold the box centre, e.g. 320 for a box 640 wide.
         _quarterWidth = PreviewPictureBox.Width / 2
         _quarterHeight = PreviewPictureBox.Height / 2
@@ -194,7 +194,7 @@ Partial Public Class MainForm
         PreviewPictureBox.Refresh()
     End Sub
 
-    Private Sub OnFitImageToCanvas(ByVal sender As Object, ByVal e As EventArgs) Handles FitButton.Click
+    Private Sub OnFitImageToCanvas(ByVal sender As Object, ByVal e As EventArgs) Handles ButtonTwo.Click
         ' Rotation is reset and the image recentred before the fitted size is worked out.
         OnRotationResetClick(sender, e)
         OnCanvasSizeChanged(sender, e)
@@ -254,7 +254,7 @@ Partial Public Class MainForm
         OnCommitClick(sender, e)
     End Sub
 
-    Private Sub InitializeWorkingImages(ByVal sender As Object, ByVal e As EventArgs) Handles ClearButton.Click 'クリアボタン
+    Private Sub InitializeWorkingImages(ByVal sender As Object, ByVal e As EventArgs) Handles ButtonSix.Click 'クリアボタン
         ' Must be set before RunRotationAnimation is called below, so that call skips its spin.
         _isEraseMode = True
         ' Each image is a separate clone, so drawing on one leaves the others unchanged.
@@ -306,7 +306,7 @@ Partial Public Class MainForm
         End If
     End Sub
 
-    Private Sub ApplyFilterToSource(ByVal sender As Object, ByVal e As EventArgs) Handles ApplyFilterButton.Click 'ふちなし設定変更ボタン
+    Private Sub ApplyFilterToSource(ByVal sender As Object, ByVal e As EventArgs) Handles ButtonFive.Click 'ふちなし設定変更ボタン
         ' The bitmap is drawn onto itself, so the colour matrix and alpha change the source image
         ' in place.
         Dim g As Graphics = Graphics.FromImage(_previewBitmap)
@@ -426,7 +426,7 @@ Partial Public Class MainForm
         OnCommitClick(sender, e)
     End Sub
 
-    Private Sub OpenTextEditor(ByVal sender As Object, ByVal e As EventArgs) Handles TextEditButton.Click 'フォント編集描画ボタン  クリア後消去
+    Private Sub OpenTextEditor(ByVal sender As Object, ByVal e As EventArgs) Handles ButtonTen.Click 'フォント編集描画ボタン  クリア後消去
         ' After text has been entered once, the confirmation is skipped; otherwise No aborts.
         If _canEditText = True Then
         ElseIf MsgBox("書き込み画面を消去して文字を編集しますか？",
@@ -576,7 +576,7 @@ Partial Public Class MainForm
         End If
     End Sub
 
-    Private Sub OnNavigationClick(ByVal sender As Object, ByVal e As EventArgs) Handles NavigationButton.Click    'ナビゲーション移動ボタン
+    Private Sub OnNavigationClick(ByVal sender As Object, ByVal e As EventArgs) Handles LabelSeventeen.Click    'ナビゲーション移動ボタン
         If MsgBox("ナビゲーションを変更しますか？", MsgBoxStyle.YesNo) = MsgBoxResult.No Then
             Exit Sub
         End If

@@ -245,7 +245,7 @@ Partial Class MainForm
     Public _manualFileName As String = "半透明貼付説明書.txt"
     Public SaveFolder As String = Environment.GetFolderPath(Environment.SpecialFolder.MyPictures) & "\半透明貼付"
     Public BaseFileName As String = "貼付CG"
-    Public ImageFilterPattern As String = "png;*.jpg;*.jpeg;*.bmp;*.tif;*.tiff;*.gif;*.dib;*.jpe;*.jfif;*.wmf;*.emf;*.exif"
+    Public ImageFilterPattern As String = "*.png;*.jpg;*.jpeg;*.bmp;*.tif;*.tiff;*.gif;*.dib;*.jpe;*.jfif;*.wmf;*.emf;*.exif"
     Public ActionCount As Integer
     Public _textStep As Integer
     Public ContrastLevel As Integer
