@@ -37,8 +37,8 @@ Public Class MainFormTests
         Raise(box, "OnDragDrop", New DragEventArgs(New DataObject(DataFormats.FileDrop, {path}), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
     End Sub
 
-    ''' <summary>Answers the next dialog with its accept button (OK, Yes).</summary>
-    Private Shared Sub AnswerNextDialog()
+    ''' <summary>Answers the next dialog with its accept button (OK, Yes); stop the timer it gives where none came.</summary>
+    Private Shared Function AnswerNextDialog() As Timer
         Dim timer As New Timer With {.Interval = 500}
         AddHandler timer.Tick, Sub()
                                    timer.Stop()
@@ -46,7 +46,8 @@ Public Class MainFormTests
                                    If dialog.AcceptButton IsNot Nothing Then dialog.AcceptButton.PerformClick()
                                End Sub
         timer.Start()
-    End Sub
+        Return timer
+    End Function
 
     Private Sub WriteSettings(ParamArray lines As String())
         Directory.CreateDirectory(Path.GetDirectoryName(SettingsFile))
@@ -204,8 +205,9 @@ Public Class MainFormTests
         Using form = StartForm()
             form.LoadButton.PerformClick()
             File.Delete(SettingsFile)
-            AnswerNextDialog()
+            Dim unasked = AnswerNextDialog()
             form.Close()
+            unasked.Stop()
             Assert.False(File.Exists(SettingsFile))
         End Using
     End Sub

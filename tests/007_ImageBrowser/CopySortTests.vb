@@ -50,6 +50,8 @@ Public Class CopySortTests
 
     <Fact>
     Public Sub SendListWritesPicList1ForTheViewer()
+        ' The button is shown and enabled where a viewer stands beside the exe.
+        Main.btn_PicList.Visible = True
         Main.btn_PicList.Enabled = True
         ' No viewer at this path: the start fails after the list is written, before the program ends.
         AppState.PendingText = Path.Combine(Folder, "半透明Viewer.exe")

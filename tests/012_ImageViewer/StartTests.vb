@@ -27,6 +27,12 @@ Public Class StartTests
         Using run = Me.Run("""" & image & """", home)
             Assert.True(run.WaitForExit(60000))
         End Using
+        ' The viewer it started may still be writing its line.
+        Dim waited = 0
+        Do While waited < 30000 AndAlso Not (File.Exists(home & "/started.txt") AndAlso File.ReadAllText(home & "/started.txt").Contains(vbLf))
+            Threading.Thread.Sleep(100)
+            waited += 100
+        Loop
         Assert.Equal("半透明Viewer2.exe" & vbTab & image & " /H50/HUTI/S=70/F", File.ReadAllText(home & "/started.txt").TrimEnd())
     End Sub
 
