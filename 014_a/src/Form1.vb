@@ -703,6 +703,22 @@ EndOfProgram:
         Return True
     End Function
 
+    ''' <summary>
+    ''' The setup: copies dwebpExeFn and the cwebp.exe beside it into dataFolder, where 004 runs them,
+    ''' writes the check file that 004's SettingsManager compares (半透明ViewerCopyX.dat) and shows
+    ''' 設定完了.
+    ''' </summary>
+    Private Sub SaveFileInfo()
+        Dim SaveDir As String = System.Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Galrero\半透明Viewer_"
+        System.IO.Directory.CreateDirectory(SaveDir)
+        System.IO.Directory.CreateDirectory(dataFolder)
+        File.Copy(dwebpExeFn, dataFolder & "\" & dwebpexeFileName, True)
+        File.Copy(System.IO.Path.GetDirectoryName(dwebpExeFn) & "\" & cwebpexeFileName, cwebpExeFn, True)
+        SaveFileInfo(SaveDir & "\半透明ViewerCopyX.dat")
+        ifShowWebpViewer = 表示状態.設定済み
+        PictureBox1.Refresh()
+    End Sub
+
     Private Sub SaveFileInfo(ByVal sender As Object)
         'ファイル情報の保存
         Dim sDD As String

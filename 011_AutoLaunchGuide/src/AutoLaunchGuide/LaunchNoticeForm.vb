@@ -92,5 +92,24 @@ Public Class LaunchNoticeForm
 
     End Sub
 
+    ''' <summary>
+    ''' Lays the form out at its designer sizes times コントロール長さ倍率, with a font of 9 pt ×
+    ''' スケール × コントロール長さ倍率 (the same as 012's NotificationForm.初期化). フラグ keeps a nested
+    ''' call out.
+    ''' </summary>
+    Private Sub Data_ReBuild()
+        If フラグ Then Exit Sub
+        フラグ = True
+        Me.ClientSize = New System.Drawing.Size(344.0F * コントロール長さ倍率, 67.0F * コントロール長さ倍率)
+        Dim LabelFont As New Font(Windows.Forms.Control.DefaultFont.Name, 9.0F * スケール * コントロール長さ倍率)
+        MessageLabel.Location = New System.Drawing.Point(16.0F * コントロール長さ倍率, 8.0F * コントロール長さ倍率)
+        MessageLabel.Size = New System.Drawing.Size(312.0F * コントロール長さ倍率, 56.0F * コントロール長さ倍率)
+        MessageLabel.Font = LabelFont
+        DetailLabel.Location = New System.Drawing.Point(16.0F * コントロール長さ倍率, 88.0F * コントロール長さ倍率)
+        DetailLabel.Size = New System.Drawing.Size(312.0F * コントロール長さ倍率, 16.0F * コントロール長さ倍率)
+        DetailLabel.Font = LabelFont
+        フラグ = False
+    End Sub
+
 End Class
 End Namespace

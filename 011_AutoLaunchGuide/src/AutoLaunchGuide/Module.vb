@@ -19,6 +19,18 @@ Module AppState
 
     Public IsFlagSet As Boolean = False
 
+    ''' <summary>
+    ''' Reads the word after "Windows" in the OS name, as the viewer's DetectWindowsVersion does:
+    ''' "Microsoft Windows 11 Pro" gives "Windows11". An OS name without "Windows" gives "不明".
+    ''' </summary>
+    Public Function DetectWindowsVersion() As String
+        Dim words() As String = Split(My.Computer.Info.OSFullName, " ")
+        For i As Integer = 0 To words.Length - 2
+            If words(i) = "Windows" Then Return "Windows" & words(i + 1)
+        Next
+        Return "不明"
+    End Function
+
 End Module
 
 
