@@ -113,6 +113,7 @@ Public Class MainFormTests
         Directory.CreateDirectory(webpFolder)
         Process.Start("ln", "-sf /usr/bin/dwebp """ & webpFolder & "/dwebp.exe""").WaitForExit()
         LoadOverlay(Dir & "/w.webp")
+        File.Delete(webpFolder & "/dwebp.exe")
         Assert.Equal(New Size(30, 20), Main.EditedImage.Size)
         Assert.Equal(Color.Red.ToArgb(), Main.EditedImage.GetPixel(15, 10).ToArgb())
     End Sub

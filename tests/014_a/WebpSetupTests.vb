@@ -23,6 +23,8 @@ Public Class WebpSetupTests
     Public Sub New()
         ' The start check (Form2) closes at once when there is no test flag.
         File.Delete(AppData & "/TestFile.Flag")
+        ' Not yet set up.
+        If Directory.Exists(Tools) Then Directory.Delete(Tools, True)
         Directory.CreateDirectory(Work & "/libwebp/bin")
         For Each tool In {"dwebp", "cwebp"}
             Process.Start("ln", "-s /usr/bin/" & tool & " " & Work & "/libwebp/bin/" & tool & ".exe").WaitForExit()

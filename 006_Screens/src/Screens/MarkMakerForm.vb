@@ -616,6 +616,25 @@ Public Class MarkMakerForm
 
     End Sub
 
+    ''' <summary>
+    ''' Lists the installed font families that can draw the badge character, puts those named in
+    ''' cp, cq and cr into the used list as well, and lists the families that fail in ErrorList.
+    ''' </summary>
+    Private Sub hkfontlistis()
+        Dim g As Graphics = Graphics.FromImage(New Bitmap(10, 10))
+        For Each ff As FontFamily In New System.Drawing.Text.InstalledFontCollection().Families
+            Try
+                g.DrawString(bs, New Font(ff.Name, 20), Brushes.Black, 0, 0)
+                FontList.Items.Add(ff.Name)
+                If cp.Contains(ff.Name) OrElse cq.Contains(ff.Name) OrElse cr.Contains(ff.Name) Then
+                    UsedFontList.Items.Add(ff.Name)
+                End If
+            Catch ex As Exception
+                ErrorList.Items.Add(ff.Name)
+            End Try
+        Next
+    End Sub
+
     Private Sub autokakutyou()
         Dim tmppicbase As String
         AppState.PicListFileName = AppState.PicListFolder + "\円マーク.PicList"
@@ -629,13 +648,13 @@ Public Class MarkMakerForm
         If System.IO.Directory.Exists(AppState.PicListFolder) = False Then
             AppState.PicListFileName = System.Environment.GetFolderPath(System.Environment.SpecialFolder.MyPictures) + "\円マーク.PicList"
         End If
-        ' The entries are rebuilt from the folder here, starting at index 0, with PictureCount set
-        ' to the last index.
+        ' The entries are rebuilt from the folder here, at indexes 1 to PictureCount, as
+        ' SaveListFile reads them.
         If AppState.PictureCount <= 3 Then
-            AppState.PictureCount = files.Length - 1
-            ReDim AppState.PictureEntries(files.Length - 1)
+            AppState.PictureCount = files.Length
+            ReDim AppState.PictureEntries(files.Length)
             For i As Integer = 0 To files.Length - 1
-                AppState.PictureEntries(i).FilePath = files(i)
+                AppState.PictureEntries(i + 1).FilePath = files(i)
             Next
         End If
 
