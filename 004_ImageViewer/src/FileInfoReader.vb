@@ -36,7 +36,7 @@ Public Class FileInfoReader
 
     Public Sub ReadFileDetails(ByVal s As String)
         getdictorynum()
-        s = App.Settings.Core.Imaging2.CanvasController.uh("", True)
+        s = App.Settings.Core.Imaging2.CanvasController.uh("計測.jpg", True)
         ViewerState.EmptyValue = s
         Dim fol As String
         Dim fil As String
@@ -479,6 +479,8 @@ Public Class FileInfoReader
     End Function
 
     Public Function ReadFileInfo(ByVal s As String) As Integer
+        FolderName = System.IO.Path.GetDirectoryName(s)
+        KindText = System.IO.Path.GetExtension(s)
         Dim mae As String
         Dim objFldr As Shell32.Folder
         Dim nmFi As Shell32.FolderItem

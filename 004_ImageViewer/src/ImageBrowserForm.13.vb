@@ -542,17 +542,17 @@ ImageRemains:
     Dim cursorPoint As Point = Cursor.Position
 
     Dim targetX, targetY, pairCount As Integer
-    Dim moveCursor As Boolean
+    Dim isCursorMoved As Boolean
     targetX = ViewerState.ViewWidth / 2 + ViewerState.GreenLevel
     targetY = ViewerState.ExportQuality / 2 + ViewerState.BlueLevel
-    moveCursor = False
+    isCursorMoved = False
 
     If IsKeyPressed(73) Then
       ViewerState.IsKeyDown = True
       ViewerState.IsModifierDown = False
       ViewerState.IsPointerMoved = False
       targetX = ViewerState.ViewWidth / 4 * 3 + ViewerState.GreenLevel
-      moveCursor = True
+      isCursorMoved = True
 
     ElseIf IsKeyPressed(80) Then
       ViewerState.IsModifierDown = True
@@ -560,7 +560,7 @@ ImageRemains:
       ViewerState.IsPointerMoved = False
 
       targetX = ViewerState.ViewWidth / 4 * 1 + ViewerState.GreenLevel
-      moveCursor = True
+      isCursorMoved = True
 
     ElseIf IsKeyPressed(79) Then
 
@@ -573,7 +573,7 @@ ImageRemains:
       ViewerState.IsModifierDown = False
       ViewerState.IsKeyDown = False
       ViewerState.IsPointerMoved = True
-      moveCursor = True
+      isCursorMoved = True
     Else
       If IsKeyPressed(37) Then
         'left
@@ -631,7 +631,7 @@ ImageRemains:
 
     ' Errors while moving the pointer and refocusing are ignored.
     Try
-      If moveCursor Then
+      If isCursorMoved Then
         ViewerState.MoveCursorTo(targetX, targetY)
         RefreshDisplay2()
         Refresh()

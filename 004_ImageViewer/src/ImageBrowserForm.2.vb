@@ -146,6 +146,7 @@ Partial Public Class ImageBrowserForm
 
         'This call is required by the Windows Form Designer.
         InitializeComponent()
+        BindControls()
 
         'Add any initialization after the InitializeComponent() call.
 

@@ -579,7 +579,7 @@ ApplySelection:
         If e.Button = MouseButtons.Right Then Exit Sub
         ProcessPointerMove(e.X, e.Y, e.Button)
     End Sub
-    Private Sub HandleMouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MainPictureBox.MouseUp
+    Friend Sub HandleMouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MainPictureBox.MouseUp
         If e.Button = MouseButtons.Right Then Exit Sub
         ProcessPointerPress(e.X, e.Y, e.Button)
 

@@ -680,4 +680,18 @@ Partial Class ImageBrowserForm
 
     End Sub
 
+    Friend WithEvents ThisImageMenuItem2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ImageTestMenuItem2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CopyToDesktopMenuItem2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SimplePrintCircleMenuItem2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DeleteCircleMenuItem2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents RecommendedSettingsMenuItem2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ImageCheckMenuItem2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SimplePrintMenuItem2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DeleteMenuItem2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SecondaryMenuItem2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents HideDescriptionCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents ForceQuitButton2 As System.Windows.Forms.Button
+
 End Class

@@ -10,13 +10,10 @@ Partial Public Class ImageBrowserForm
     ''' a new control to one of them detaches the handlers from the old instance and attaches them
     ''' to the new one. Setting a field to Nothing silently stops its handlers from firing.
     ''' </summary>
-    Friend WithEvents _mainPictureBox As System.Windows.Forms.PictureBox
-    Friend WithEvents _actionButton As System.Windows.Forms.Button
     Friend WithEvents _slideshowTimer As System.Windows.Forms.Timer
     Friend WithEvents _waitLabel As System.Windows.Forms.Label
     Friend WithEvents _circleContextMenu As System.Windows.Forms.ContextMenuStrip
     Friend WithEvents _loadImageMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents _openFileDialog As System.Windows.Forms.OpenFileDialog
     Friend WithEvents _showFileNameInCircleMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents _smoothDisplayMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents _displayOrderMenuItem As System.Windows.Forms.ToolStripMenuItem
@@ -70,8 +67,6 @@ Partial Public Class ImageBrowserForm
     Friend WithEvents _separator4 As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents _pSideBySideOriginalSizeMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents _scrollBarPictureBox As System.Windows.Forms.PictureBox
-    Friend WithEvents _thisImageMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents _copyToDesktopMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents SimplePrintMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ImageCheckMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents SecondaryMenuItem As System.Windows.Forms.ToolStripMenuItem
@@ -119,8 +114,8 @@ Partial Public Class ImageBrowserForm
     ''' them for Nothing before indexing or reading Length. Arrays meant to run in parallel must be
     ''' kept the same length by whoever fills them.
     ''' </summary>
-    Public FilePaths As String()
-    Public Captions As String()
+    Public FilePaths As String() = New String() {}
+    Public Captions As String() = New String() {}
     Public _imageFolder As String
     Public PreviewImage As Bitmap
     Public CircleRadius As Integer
@@ -133,7 +128,7 @@ Partial Public Class ImageBrowserForm
     Private _saveCount As Integer
     Private BandOffset As Integer
     Private RowIndex As Integer
-    Private PageIndex As Integer
+    Friend PageIndex As Integer
     Private _anchorX As Integer
     Private _lastPointY As Integer
     Private HoverColumn As Integer

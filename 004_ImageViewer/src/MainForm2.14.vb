@@ -6,7 +6,7 @@ Imports System.Threading
 Partial Public Class MainForm2
     Inherits Form
 
-    Private Sub RunLayerSwitch()
+    Friend Sub RunLayerSwitch()
 
         ' Static: set from ClickCount on the first call only, then updated at the end of each run
         ' to the monitor index last applied.

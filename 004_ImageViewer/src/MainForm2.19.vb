@@ -327,8 +327,8 @@ Partial Public Class MainForm2
             Else
                 modef = False
             End If
-        ElseIf 0 < PaddingLeft And 0 < PaddingTop Then
-            If PaddingLeft >= PaddingTop Then
+        ElseIf 0 < ViewerState.PaddingLeft And 0 < ViewerState.PaddingTop Then
+            If ViewerState.PaddingLeft >= ViewerState.PaddingTop Then
                 modef = True
             Else
                 modef = False
@@ -786,7 +786,7 @@ Jump2:
     Private Sub ShowPrimaryContextMenu(ByVal as1 As Object, ByVal by As EventArgs) Handles QuickMenuItem1.Click, QuickMenuItem2.Click, QuickMenuItem3.Click
         ResetContextMenu() 'まず最初に他のProcess中なら排除する
         ' IsEnabled False makes ApplyMenuLayout take the quick/layer menu branch.
-        IsEnabled = False
+        ViewerState.IsEnabled = False
         IsCursorHidden = True
         ApplyMenuLayout()
 
@@ -804,7 +804,7 @@ Jump2:
 
     Private Sub ShowSecondaryContextMenu(ByVal as1 As Object, ByVal by As EventArgs) Handles LayerMenuItem.Click
 
-        IsEnabled = False
+        ViewerState.IsEnabled = False
         IsCursorHidden = False
         '三回連続操作すると四回目にロックの不具合がある
 
@@ -832,7 +832,7 @@ Jump2:
         Dim hei As Single = 30
 
 
-        If IsEnabled Then
+        If ViewerState.IsEnabled Then
 
 
             ViewerPictureBox.ContextMenuStrip = ToolContextMenu
@@ -842,15 +842,15 @@ Jump2:
 
                 '大きさを可変にする
                 Dim konogo As Double
-                konogo = CDbl(SelectedIndex) / 1280 * 38
+                konogo = CDbl(ViewerState.SelectedIndex) / 1280 * 38
 
                 ' The font size scales with SelectedIndex against 1280 or 800. For example,
                 ' SelectedIndex=1920 and PreviousIndex=1080 give 1920/1280*30 = 45, which is then
                 ' multiplied by LabelScale.
-                If SelectedIndex > PreviousIndex Then
-                    konogo = (CDbl(SelectedIndex) / 1280) * hei
+                If ViewerState.SelectedIndex > PreviousIndex Then
+                    konogo = (CDbl(ViewerState.SelectedIndex) / 1280) * hei
                 Else
-                    konogo = (CDbl(SelectedIndex) / 800) * hei
+                    konogo = (CDbl(ViewerState.SelectedIndex) / 800) * hei
                 End If
 
                 Dim ff As New Font(System.Windows.Forms.Control.DefaultFont.Name, CSng(konogo * LabelScale))
@@ -877,10 +877,10 @@ Jump2:
 
             If IsCursorHidden Then
                 Dim takai As Single = CSng(TotalCount / 1.5 / 10 / 1.5)
-                If SelectedIndex > PreviousIndex Then
-                    takai = CSng(SelectedIndex / 1280 * hei)
+                If ViewerState.SelectedIndex > PreviousIndex Then
+                    takai = CSng(ViewerState.SelectedIndex / 1280 * hei)
                 Else
-                    takai = CSng(SelectedIndex / 800 * hei)
+                    takai = CSng(ViewerState.SelectedIndex / 800 * hei)
                 End If
 
                 Dim ff As New Font(System.Windows.Forms.Control.DefaultFont.Name, takai * LabelScale)

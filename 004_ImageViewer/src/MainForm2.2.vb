@@ -53,8 +53,8 @@ Partial Public Class MainForm2
     Friend Shared SlideCount As Integer = 0
     Friend Shared LastState As Integer = 0
     Friend Shared LastLoadTime As Date = Now
-    Private Shared _isDebugMode As Boolean = False
-    Private Shared _isLogEnabled As Boolean = False
+    Friend Shared _isDebugMode As Boolean = False
+    Friend Shared _isLogEnabled As Boolean = False
     Private Shared _isFirstRun As Boolean = False
     Private Shared _isAdjustPending As Boolean = False
     Friend Shared IsLoading As Boolean = False
@@ -71,11 +71,11 @@ Partial Public Class MainForm2
     Private Shared _lockDepth As Integer = 1
     Private Shared _isCancelRequested As Boolean = True
     Friend Shared IsPanning As Boolean = False
-    Private Shared _isAppRunning As Boolean = False
-    Private Shared _isAppIdle As Boolean = False
+    Friend Shared _isAppRunning As Boolean = False
+    Friend Shared _isAppIdle As Boolean = False
     Private Shared _isLeftButton As Boolean = False
     Friend Shared IsFocused As Boolean = False
-    Private Shared _isDoubleClickEnabled As Boolean = False
+    Friend Shared _isDoubleClickEnabled As Boolean = False
     Friend Shared IsFrameRefreshed As Boolean = False
     Friend Shared IsActivated As Boolean = False
     Friend Shared DestinationPoints As Point() = {New Point(0, 0), New Point(10, 0), New Point(0, 10)}

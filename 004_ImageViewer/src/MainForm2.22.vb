@@ -437,7 +437,7 @@ Partial Public Class MainForm2
         Original = 4
     End Enum
 
-    Public Enum DisplayMode
+    Public Enum DisplayModeKind
         Normal = 0
         FitWindow = 1
         FitWidth = 2

@@ -752,7 +752,7 @@ Partial Public Class MainForm2
 
                 ' The view recentres once, on the first call after the size has been within 5 of
                 ' both limits and then moved outside them.
-                If Math.Abs(LayoutColumns - SelectedIndex) <= 5 And Math.Abs(LayoutRows - PreviousIndex) <= 5 Then
+                If Math.Abs(LayoutColumns - ViewerState.SelectedIndex) <= 5 And Math.Abs(LayoutRows - PreviousIndex) <= 5 Then
                     IsCentered2 = True
 
                 Else
@@ -780,8 +780,8 @@ Partial Public Class MainForm2
                 Dim ck8 As Boolean = True
                 ' The centre is clamped to the middle six eighths: with SelectedIndex 800, s4 is
                 ' kept between 100 and 700.
-                If s4 < SelectedIndex / 8 Then s4 = SelectedIndex / 8 : ck8 = True
-                If s4 > SelectedIndex / 8 * 7 Then s4 = SelectedIndex / 8 * 7 : ck8 = True
+                If s4 < ViewerState.SelectedIndex / 8 Then s4 = ViewerState.SelectedIndex / 8 : ck8 = True
+                If s4 > ViewerState.SelectedIndex / 8 * 7 Then s4 = ViewerState.SelectedIndex / 8 * 7 : ck8 = True
                 If s5 < PreviousIndex / 8 Then s5 = PreviousIndex / 8 : ck8 = True
                 If s5 > PreviousIndex / 8 * 7 Then s5 = PreviousIndex / 8 * 7 : ck8 = True
 
@@ -807,8 +807,8 @@ Partial Public Class MainForm2
         SuppressRedraw = False
         IsSharpened = False
         IsSnapEnabled = False
-        IsInverted = False
-        IsGrayscale = False
+        ViewerState.IsInverted = False
+        ViewerState.IsGrayscale = False
         IsSepia = False
         IsSmoothed = False
 
@@ -844,7 +844,7 @@ Partial Public Class MainForm2
 
         If IsExportOverwrite = False And IsPasteToolFound = False Then
             ' When the size lies between both sets of bounds, the view origin is reset to 0, 0.
-            If SearchEnd <= PanX And PanX <= SelectedIndex Then
+            If SearchEnd <= PanX And PanX <= ViewerState.SelectedIndex Then
                 If ReplaceCount <= PanY And PanY <= PreviousIndex Then
                     ZoomX = 0
                     ZoomY = 0

@@ -13,7 +13,6 @@ Partial Class MainForm2
     ''' The designer maintains these declarations, so hand edits can be lost when the form is
     ''' regenerated.
     ''' </summary>
-    Friend WithEvents _pictureBoxScreen As System.Windows.Forms.PictureBox
     Friend WithEvents _openFileDialog As System.Windows.Forms.OpenFileDialog
     Friend WithEvents _opaqueMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents _pathTextBox As System.Windows.Forms.TextBox
@@ -27,7 +26,6 @@ Partial Class MainForm2
     Friend WithEvents _endSlideshowMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents _showNumberMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents _onceOnlyMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents _closeMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents _fullScreenMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents _numberToCenterMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents _numberToBottomRightMenuItem As System.Windows.Forms.ToolStripMenuItem
@@ -38,7 +36,6 @@ Partial Class MainForm2
     Friend WithEvents _waitMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents _separator13 As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents _cropContextMenu As System.Windows.Forms.ContextMenuStrip
-    Friend WithEvents _cropMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents _cropSaveMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents _restoreOriginalMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents _stopCropMenuItem As System.Windows.Forms.ToolStripMenuItem
@@ -156,7 +153,6 @@ Partial Class MainForm2
     Friend WithEvents _textCompose2MenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents _textCompositionMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents _cropMenuItem1 As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents _captureMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents _screenCaptureMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents _continuousCaptureMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents _everySecondMenuItem As System.Windows.Forms.ToolStripMenuItem
@@ -305,14 +301,12 @@ Partial Class MainForm2
     Friend WithEvents _tracingPaperHereMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents _doodleTransparencyMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents _menuItem8 As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents _transparentMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents _separator3c As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents _deleteToTrashMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents _copyToDesktopMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents _printMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents _separator17 As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents _hideScreenMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents _closeMenuItem2 As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents _normalContextMenu As System.Windows.Forms.ContextMenuStrip
     Friend WithEvents _list36RingMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents _ringDisplayMenuItem As System.Windows.Forms.ToolStripMenuItem
@@ -831,7 +825,7 @@ Partial Class MainForm2
     Private SavedIndex As Integer
     Private SavedPosition As Integer
     Private SavedOffset2 As Integer
-    Private SavedScale As Integer
+    Friend SavedScale As Integer
     Private SavedRotation As Integer
     Private CurrentFilePath2 As String
     Public IsDialogOpen As Boolean

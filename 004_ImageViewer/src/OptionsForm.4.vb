@@ -15,7 +15,7 @@ Partial Public Class OptionsForm
     Friend WithEvents PreviewPanel As Panel
     Friend WithEvents DesktopNoticeLabel As Label
     Friend WithEvents AutoHideCheck As CheckBox
-    Friend WithEvents RefreshTimer As Timer
+    Friend WithEvents RefreshTimer As System.Windows.Forms.Timer
     Friend WithEvents ShowBorderCheck As CheckBox
     Friend WithEvents ShowShadowCheck As CheckBox
     Friend WithEvents ShowGridCheck As CheckBox
@@ -112,7 +112,7 @@ Partial Public Class OptionsForm
             SecondaryButton.Enabled = False
         End If
 
-        AlwaysVisibleCheck.Checked = IsReady
+        AlwaysVisibleCheck.Checked = ViewerState.IsReady
         BuildMaskGrid()
 
         ' Clone gives this PictureBox its own image, separate from ImageHover.
@@ -139,7 +139,7 @@ Partial Public Class OptionsForm
 
         EnableHotkeyCheck.Enabled = IsCursorLoading
 
-        If IsReady Then
+        If ViewerState.IsReady Then
 
             If ClickCount = 0 And IsLogEnabled And IsPointerMoved = False And IsModifierDown = False And IsKeyDown = False Then
                 If PanX < FilterMode - 40 And PanY < FilterLevel - 40 Then
@@ -203,7 +203,7 @@ Partial Public Class OptionsForm
         _isActive = False
 
 
-        If IsReady = False Then
+        If ViewerState.IsReady = False Then
             If RectPairs.Length >= 2 Then
                 MoveWindowSmoothly()
             End If

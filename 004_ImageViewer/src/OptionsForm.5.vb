@@ -1053,18 +1053,18 @@ Partial Public Class OptionsForm
     ''' </summary>
     Private Sub SetFlagGtvTrue(ByVal sender As Object, ByVal e As System.EventArgs) Handles ChoiceComboBox01.DropDown, ChoiceComboBox02.DropDown, ChoiceComboBox03.DropDown, ChoiceComboBox04.DropDown, ChoiceComboBox05.DropDown
 
-        IsBusy = True
+        ViewerState.IsBusy = True
 
     End Sub
 
     Private Sub SetFlagGtvFalse(ByVal sender As Object, ByVal e As System.EventArgs) Handles ChoiceComboBox01.DropDownClosed, ChoiceComboBox02.DropDownClosed, ChoiceComboBox03.DropDownClosed, ChoiceComboBox04.DropDownClosed, ChoiceComboBox05.DropDownClosed
 
-        IsBusy = False
+        ViewerState.IsBusy = False
 
     End Sub
 
     Private Sub SetFlagGtvTrueOnMouse(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles ChoiceComboBox01.MouseDown, ChoiceComboBox02.MouseDown, ChoiceComboBox03.MouseDown, ChoiceComboBox04.MouseDown, ChoiceComboBox05.MouseDown
-        IsBusy = True
+        ViewerState.IsBusy = True
     End Sub
 
     ''' <summary>
@@ -1073,7 +1073,7 @@ Partial Public Class OptionsForm
     ''' </summary>
     Private Sub ApplySelectedItemOption(ByVal sender As Object, ByVal e As System.EventArgs) Handles ChoiceComboBox02.SelectedIndexChanged
         If _ignoreEvents = True Then Exit Sub
-        IsBusy = False
+        ViewerState.IsBusy = False
         Dim t As String
         t = ChoiceComboBox02.SelectedItem.ToString
         t = Mid(t, 3, 2)

@@ -60,7 +60,7 @@ Partial Public Class OptionsForm
         fillW = PreviewPictureBox.Width
         fillH = CInt(PreviewPictureBox.Height / 2)
         For x As Integer = 0 To fillW - 1
-            For y As Integer = 0 To fillH - 1
+            For y As Integer = 0 To Math.Min(fillH, _cachedBitmap.Height - fillH) - 1
                 ' Rows 0 and 1 hold the ten pattern images, and this pass copies that top half
                 ' into rows 2 and 3 as an inverted gray version using only the red channel. Red
                 ' 200 becomes gray 55, and a transparent or empty pixel (red 0) becomes white.

@@ -29,7 +29,6 @@ Partial Public Class OptionsForm
     ''' object and attaches them to the new one. Assigning Nothing leaves the control without those
     ''' handlers.
     ''' </summary>
-    Friend WithEvents _mainPanel As System.Windows.Forms.Panel
     Friend WithEvents _tabControl As System.Windows.Forms.TabControl
     Friend WithEvents _sizeShapeTab As System.Windows.Forms.TabPage
     Friend WithEvents _clockColorTab As System.Windows.Forms.TabPage
@@ -121,8 +120,6 @@ Partial Public Class OptionsForm
     Friend WithEvents _settings2Panel As System.Windows.Forms.Panel
     Friend WithEvents _circleShowButton As System.Windows.Forms.Button
     Friend WithEvents _clockPanel As System.Windows.Forms.Panel
-    Friend WithEvents _helpCheck As System.Windows.Forms.CheckBox
-    Friend WithEvents _manualCheck As System.Windows.Forms.CheckBox
     Friend WithEvents _transparencyLevelScrollBar As System.Windows.Forms.HScrollBar
     Friend WithEvents _label3 As System.Windows.Forms.Label
     Friend WithEvents _label4 As System.Windows.Forms.Label
@@ -268,5 +265,6 @@ Partial Public Class OptionsForm
     ''' </summary>
     Public Sub New()
         InitializeComponent()
+        BindControls()
     End Sub
 End Class

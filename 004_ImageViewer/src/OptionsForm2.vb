@@ -68,7 +68,6 @@ Partial Public Class OptionsForm2
     ''' A Windows Forms Timer ticks on the UI thread, so its handler can touch controls directly but
     ''' blocks the form while it runs.
     ''' </summary>
-    Friend WithEvents _refreshTimer As System.Windows.Forms.Timer
     Friend WithEvents _wallpaperOnlyCheckBox As System.Windows.Forms.CheckBox
     Friend WithEvents _thinningCheckBox As System.Windows.Forms.CheckBox
     Friend WithEvents _multiDisplayComboBox As System.Windows.Forms.ComboBox
@@ -82,6 +81,7 @@ Partial Public Class OptionsForm2
 
         'この呼び出しは Windows フォーム デザイナで必要です。
         InitializeComponent()
+        BindControls()
 
         'InitializeComponent() 呼び出しの後で初期化処理を追加します
 

@@ -84,6 +84,7 @@ Partial Public Class ViewerForm
 
     Public Sub New()
         InitializeComponent()
+        BindControls()
     End Sub
 
 
@@ -106,13 +107,13 @@ Partial Public Class ViewerForm
         ' Each field is zero-padded, then cut to a fixed width that keeps only the lowest hex
         ' digits. For example, ZoomX 800 is Hex "320", padded to "00000320" and stored as "0320".
         ' A value above FFFF loses its high digits.
-        aa &= Strings.Right("00000" & Hex(ViewerState.ZoomX), 4)
-        aa &= Strings.Right("00000" & Hex(ViewerState.ZoomY), 4)
-        aa &= Strings.Right("00000" & Hex(ViewerState.PanX), 4)
-        aa &= Strings.Right("00000" & Hex(ViewerState.PanY), 4)
-        aa &= Strings.Right("00000" & Hex(ViewerState.AlphaMax), 2)
+        aa &= Strings.Right("00000" & Conversion.Hex(ViewerState.ZoomX), 4)
+        aa &= Strings.Right("00000" & Conversion.Hex(ViewerState.ZoomY), 4)
+        aa &= Strings.Right("00000" & Conversion.Hex(ViewerState.PanX), 4)
+        aa &= Strings.Right("00000" & Conversion.Hex(ViewerState.PanY), 4)
+        aa &= Strings.Right("00000" & Conversion.Hex(ViewerState.AlphaMax), 2)
 
-        aa &= Strings.Right("00000" & Hex(ViewerState.HistoryCursor), 3)
+        aa &= Strings.Right("00000" & Conversion.Hex(ViewerState.HistoryCursor), 3)
         ' Written as decimal text but parsed back as one hex character, so only 0 to 9 round-trip.
         aa &= ViewerState.ClickCount
         ' Boolean.ToString gives "True" or "False", so this writes T or F, which the parser

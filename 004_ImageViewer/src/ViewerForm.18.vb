@@ -300,6 +300,7 @@ Partial Public Class ViewerForm
     Public Sub LoadEntries()
         ViewerState.IsTrayIconShown = True
         ViewerState.ThumbnailInstance.IsReading = True
+        ViewerState.ThumbnailInstance.EnsureEntryArrays()
         IsReady = False
         ' The current position is kept as a one-based count before loading, and EvaluateAll turns
         ' it back into the index to resume from.

@@ -6,7 +6,7 @@ Partial Public Class ViewerForm
     Inherits System.Windows.Forms.Form
 
     Public Sub LoadImage(ByVal filePath As String)
-
+        LastRequestedPath = filePath
         Dim cp As Integer
         Dim dx As FrameDimension
         Dim ep As Integer
@@ -855,7 +855,7 @@ ritn:
     Private Sub OnEmptyClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
     End Sub
 
-    Private Sub OnExitClick(ByVal sender As System.Object, ByVal e As System.EventArgs)          'フォルダー管理時に使用することあり
+    Private Sub OnExitClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExitMenuItem.Click          'フォルダー管理時に使用することあり
         _trayIcon.Dispose()
         DeleteViewerDataFile()
         NotYetText = "閉じるClick"

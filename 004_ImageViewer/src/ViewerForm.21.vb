@@ -617,7 +617,7 @@ ShowAndRestart:
             ReDim Preserve fileBytes(8)
         End If
         For i As Integer = 0 To 7
-            header = header & Strings.Right("00" & Hex(fileBytes(i)), 2)
+            header = header & Strings.Right("00" & Conversion.Hex(fileBytes(i)), 2)
         Next
         If expectedHeader = "" Then
         Else

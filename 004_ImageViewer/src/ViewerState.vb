@@ -80,8 +80,8 @@ Module ViewerState
     Public IsFirstRun As Boolean = False
     Public IsUpdatePending As Boolean = False
     Public Structure RectPair
-        Public SourceRect As Rectangle
-        Public TargetRect As Rectangle
+        Public hvi As Rectangle
+        Public hvj As Rectangle
     End Structure
 
     Public CurrentIndex As Integer
@@ -1365,8 +1365,11 @@ Module ViewerState
     Public Enum CursorState As Integer
         Normal = 0
         Wait = 1
-        Move = 2
+        Move = 1
         Hidden = 3
         Custom = 4
+        Range = 2
+        Zoom = 3
+        Crop = 4
     End Enum
 End Module

@@ -111,11 +111,11 @@ Public Class MainFormTests
         ' The decoder installed where the viewer's webp setup puts it.
         Dim webpFolder = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "/Galrero/Webp設定"
         Directory.CreateDirectory(webpFolder)
-        Process.Start("ln", "-sf /usr/bin/dwebp """ & webpFolder & "/dwebp.exe""").WaitForExit()
+        Process.Start("cp", "/usr/bin/dwebp """ & webpFolder & "/dwebp.exe""").WaitForExit()
         LoadOverlay(Dir & "/w.webp")
-        File.Delete(webpFolder & "/dwebp.exe")
         Assert.Equal(New Size(30, 20), Main.EditedImage.Size)
         Assert.Equal(Color.Red.ToArgb(), Main.EditedImage.GetPixel(15, 10).ToArgb())
+        File.Delete(webpFolder & "/dwebp.exe")
     End Sub
 
     <Fact>

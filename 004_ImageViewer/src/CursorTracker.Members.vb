@@ -1,0 +1,25 @@
+Partial Public Class CursorTracker
+
+    ''' <summary>
+    ''' Builds the two masks from a shape bitmap (ApplyEdgeEffect).
+    ''' </summary>
+    Public Sub SetMask(ByVal wbm As Bitmap, ByVal tgh As Boolean)
+        ApplyEdgeEffect(wbm, tgh)
+    End Sub
+
+    Public Sub SetFaceImage(ByVal wbm As Bitmap, ByVal tgh As Boolean)
+        ApplyEdgeEffect(wbm, tgh)
+    End Sub
+
+    ''' <summary>
+    ''' Draws the masks over the image with the two opacities (ComposeOverlay).
+    ''' </summary>
+    Public Function ApplyMask(ByVal rImg As Bitmap, ByVal fromX As Single, ByVal fromY As Single) As Bitmap
+        Return ComposeOverlay(rImg, fromX, fromY)
+    End Function
+
+    Public Function gqm(ByVal rImg As Bitmap, ByVal fromX As Single, ByVal fromY As Single) As Bitmap
+        Return ComposeOverlay(rImg, fromX, fromY)
+    End Function
+
+End Class

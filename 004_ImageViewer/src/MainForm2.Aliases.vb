@@ -1,0 +1,169 @@
+Partial Class MainForm2
+
+    ' Names under which the handlers and bodies reach the designer's controls. BindControls points
+    ' each at its designer control (matched by caption and by what the handler does).
+
+    Friend WithEvents TransparentMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SwitchItem2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SwitchItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PresetZeroMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PresetOneMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PresetTwoMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents BrightnessDownMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents BrightnessUpMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents NewCanvasMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TransformMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AltTransformMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SaveMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ExportMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents FinishEditingMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents izw As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents iwr As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents iwt As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents iwu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents iwv As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Zoom400Item As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ZoomPow3Item As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Zoom200Item As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ZoomBaseItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Zoom100Item As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ZoomInverseItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Zoom50Item As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ZoomInverse3Item As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Zoom25Item As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ScaleMode1MenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ScaleMode2MenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ScaleMode3MenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ScaleMode4MenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ScaleMode5MenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PositiveDirectionMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents NegativeDirectionMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents RefreshMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents RefreshMenuItem2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents RefreshMenuItem3 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents RefreshMenuItem4 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents FirstStyleMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SecondStyleMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SecondStyleMenuItem2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ImageLoadedMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents HomepageMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DesktopShortcutMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents IniFileMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents IniFileMenuItem2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents IniFileMenuItem3 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents OpenInAppMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ShowInExplorerMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ActivateMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CropMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CaptureMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents OpenAppFolderItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ResetSettingsItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents OpacityRestoreItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents OpacityRestoreItem2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents OpacityHoverItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents OpacityHoverItem2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents OpacityHoverItem3 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents OpacityHoverItem4 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents OpacityHoverItem5 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents OpacityHoverItem6 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents FadeToZoomItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents FloatingModeItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CreateDragDropItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DeleteDragDropItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents EndFadeToZoomItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AddImageItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AddImageItem2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents NoCorrectionItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AudioCheckItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PreviewItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents QuickMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents QuickMenuItem2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents QuickMenuItem3 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents LayerMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents HistogramBox As System.Windows.Forms.PictureBox
+    Friend WithEvents RevertItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents RevertItem2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents RevertItem3 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ixd As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents isq As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents iwa As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents izn As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ivp As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ivr As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ivs As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ivt As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ivu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ivv As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ivw As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents isc As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents iuh As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents iwc As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents izo As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents iwd As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ivl As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ivm As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents jai As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToggleButton As System.Windows.Forms.Button
+    Friend WithEvents IncreaseButton As System.Windows.Forms.Button
+    Friend WithEvents DecreaseButton As System.Windows.Forms.Button
+    Friend WithEvents ShowPanelButton As System.Windows.Forms.Button
+    Friend WithEvents FollowCursorMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents FollowCursorButton As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents FollowCursorContextItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SaveIconMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SaveIconContextItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CloseMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CloseMenuItem2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CloseMenuItem3 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CloseMenuItem4 As System.Windows.Forms.ToolStripMenuItem
+
+    Public Sub New()
+        InitializeComponent()
+        BindControls()
+        _createdTime = Now
+    End Sub
+
+    Private Sub BindControls()
+        TransparentMenuItem = ZoomFitItem
+        izw = RotateLeftItem
+        iwt = MenuItem682
+        iwu = MenuItem672
+        iwv = MenuItem023
+        Zoom400Item = MenuItem562
+        ZoomPow3Item = MenuItem572
+        Zoom200Item = MenuItem582
+        ZoomBaseItem = MenuItem592
+        Zoom100Item = MenuItem602
+        ZoomInverseItem = MenuItem612
+        Zoom50Item = MenuItem62
+        ZoomInverse3Item = MenuItem632
+        Zoom25Item = MenuItem642
+        HomepageMenuItem = MenuItem24
+        DesktopShortcutMenuItem = MenuItem363
+        IniFileMenuItem = HideLayerItem
+        IniFileMenuItem2 = ShowRulersItem
+        IniFileMenuItem3 = ShowGuidesItem
+        CropMenuItem = MenuItem622
+        CaptureMenuItem = MenuItem64
+        OpenAppFolderItem = MenuItem26
+        ResetSettingsItem = MenuItem29
+        PreviewItem = ZoomOutItem
+        ixd = MenuItem102
+        ivp = MenuItem372
+        isc = MenuItem032
+        iuh = MenuItem19
+        iwc = MenuItem502
+        izo = MenuItem643
+        iwd = MenuItem512
+        FollowCursorMenuItem = BrushSizeItem
+        FollowCursorButton = LockLayerItem
+        FollowCursorContextItem = EraserSizeItem
+        SaveIconMenuItem = MoveLayerDownItem
+        SaveIconContextItem = MoveLayerUpItem
+        CloseMenuItem = RotateRightItem
+        CloseMenuItem2 = 閉じるToolStripMenuItemEasy
+        CloseMenuItem3 = ClearSelectionItem
+        CloseMenuItem4 = T閉じるToolStripMenuItem
+    End Sub
+
+End Class

@@ -1,0 +1,69 @@
+Partial Public Class OverlayDrawForm
+
+    Public Alpha As Integer = 255
+    Public IsModified As Boolean
+    Public IsDrawing As Boolean
+    Public IsRendering As Boolean
+    Public fzw As Boolean
+
+    Public Property LastUpdated As DateTime
+        Get
+            Return LastActivity
+        End Get
+        Set(value As DateTime)
+            LastActivity = value
+        End Set
+    End Property
+
+    ' The doodle's opacity under its other names.
+    Public Property AlphaValue As Integer
+        Get
+            Return Alpha
+        End Get
+        Set(value As Integer)
+            Alpha = value
+        End Set
+    End Property
+
+    Public Property AlphaLevel As Integer
+        Get
+            Return Alpha
+        End Get
+        Set(value As Integer)
+            Alpha = value
+        End Set
+    End Property
+
+    Public ReadOnly Property fzl As Integer
+        Get
+            Return Alpha
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' The doodle layer.
+    ''' </summary>
+    Public Property WorkBitmap As Bitmap
+        Get
+            Return BannerBitmap
+        End Get
+        Set(value As Bitmap)
+            BannerBitmap = value
+        End Set
+    End Property
+
+    Friend ReadOnly Property RefreshTimer As Timer
+        Get
+            Return TickTimer
+        End Get
+    End Property
+
+    Public Sub UpdateDisplay()
+        RenderOverlay()
+    End Sub
+
+    Public Sub gao()
+        BeginSession()
+    End Sub
+
+End Class

@@ -1,0 +1,7 @@
+Partial Public Class SuspendForm
+
+    Public Sub Hibernate()
+        Suspend()
+    End Sub
+
+End Class

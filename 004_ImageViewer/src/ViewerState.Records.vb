@@ -1,0 +1,559 @@
+Partial Module ViewerState
+
+    ' The records' fields under the names their callers use. RectPair: hvi is the screen's
+    ' bounds and hvj its working area (one pair per screen, RectPairs(i) = Screen.AllScreens(i)).
+    Partial Public Structure RectPair
+        Public Property Bounds As Rectangle
+            Get
+                Return hvi
+            End Get
+            Set(value As Rectangle)
+                hvi = value
+            End Set
+        End Property
+        Public Property Origin As Rectangle
+            Get
+                Return hvi
+            End Get
+            Set(value As Rectangle)
+                hvi = value
+            End Set
+        End Property
+        Public Property OuterBounds As Rectangle
+            Get
+                Return hvi
+            End Get
+            Set(value As Rectangle)
+                hvi = value
+            End Set
+        End Property
+        Public Property rフォームBounds5 As Rectangle
+            Get
+                Return hvi
+            End Get
+            Set(value As Rectangle)
+                hvi = value
+            End Set
+        End Property
+        Public Property WindowPosition As Rectangle
+            Get
+                Return hvi
+            End Get
+            Set(value As Rectangle)
+                hvi = value
+            End Set
+        End Property
+        Public Property Offset As Rectangle
+            Get
+                Return hvi
+            End Get
+            Set(value As Rectangle)
+                hvi = value
+            End Set
+        End Property
+        Public Property WorkingArea As Rectangle
+            Get
+                Return hvj
+            End Get
+            Set(value As Rectangle)
+                hvj = value
+            End Set
+        End Property
+        Public Property Area As Rectangle
+            Get
+                Return hvj
+            End Get
+            Set(value As Rectangle)
+                hvj = value
+            End Set
+        End Property
+        Public Property InnerBounds As Rectangle
+            Get
+                Return hvj
+            End Get
+            Set(value As Rectangle)
+                hvj = value
+            End Set
+        End Property
+        Public Property rSetRect As Rectangle
+            Get
+                Return hvj
+            End Get
+            Set(value As Rectangle)
+                hvj = value
+            End Set
+        End Property
+        Public Property Location As Point
+            Get
+                Return hvi.Location
+            End Get
+            Set(value As Point)
+                hvi.Location = value
+            End Set
+        End Property
+        Public Property Size As Size
+            Get
+                Return hvj.Size
+            End Get
+            Set(value As Size)
+                hvj.Size = value
+            End Set
+        End Property
+    End Structure
+
+    ' PictureEntry: one picture of the list. FileName (htr) and FileSize (htw, width x height) are the
+    ' name and size sort keys; the dates are the text the sorts compare.
+    Partial Public Structure PictureEntry
+        Public Width As Integer
+        Public Height As Integer
+        Public ModifiedDate As String
+        Public CreatedDate As String
+        Public DisplayName As String
+        Public Property htr As String
+            Get
+                Return FileName
+            End Get
+            Set(value As String)
+                FileName = value
+            End Set
+        End Property
+        Public Property hts As Integer
+            Get
+                Return Width
+            End Get
+            Set(value As Integer)
+                Width = value
+            End Set
+        End Property
+        Public Property txt As Integer
+            Get
+                Return Width
+            End Get
+            Set(value As Integer)
+                Width = value
+            End Set
+        End Property
+        Public Property ImageWidth As Integer
+            Get
+                Return Width
+            End Get
+            Set(value As Integer)
+                Width = value
+            End Set
+        End Property
+        Public Property PixelWidth As Integer
+            Get
+                Return Width
+            End Get
+            Set(value As Integer)
+                Width = value
+            End Set
+        End Property
+        Public Property WidthText As Integer
+            Get
+                Return Width
+            End Get
+            Set(value As Integer)
+                Width = value
+            End Set
+        End Property
+        Public Property htv As Integer
+            Get
+                Return Height
+            End Get
+            Set(value As Integer)
+                Height = value
+            End Set
+        End Property
+        Public Property ImageHeight As Integer
+            Get
+                Return Height
+            End Get
+            Set(value As Integer)
+                Height = value
+            End Set
+        End Property
+        Public Property PixelHeight As Integer
+            Get
+                Return Height
+            End Get
+            Set(value As Integer)
+                Height = value
+            End Set
+        End Property
+        Public Property HeightText As Integer
+            Get
+                Return Height
+            End Get
+            Set(value As Integer)
+                Height = value
+            End Set
+        End Property
+        Public Property htw As Double
+            Get
+                Return FileSize
+            End Get
+            Set(value As Double)
+                FileSize = value
+            End Set
+        End Property
+        Public Property Area As Double
+            Get
+                Return FileSize
+            End Get
+            Set(value As Double)
+                FileSize = value
+            End Set
+        End Property
+        Public Property htt As String
+            Get
+                Return ModifiedDate
+            End Get
+            Set(value As String)
+                ModifiedDate = value
+            End Set
+        End Property
+        Public Property UpdatedAt As String
+            Get
+                Return ModifiedDate
+            End Get
+            Set(value As String)
+                ModifiedDate = value
+            End Set
+        End Property
+        Public Property ModifiedText As String
+            Get
+                Return ModifiedDate
+            End Get
+            Set(value As String)
+                ModifiedDate = value
+            End Set
+        End Property
+        Public Property FileDate As String
+            Get
+                Return ModifiedDate
+            End Get
+            Set(value As String)
+                ModifiedDate = value
+            End Set
+        End Property
+        Public Property htu As String
+            Get
+                Return CreatedDate
+            End Get
+            Set(value As String)
+                CreatedDate = value
+            End Set
+        End Property
+        Public Property CreatedAt As String
+            Get
+                Return CreatedDate
+            End Get
+            Set(value As String)
+                CreatedDate = value
+            End Set
+        End Property
+        Public Property CreatedText As String
+            Get
+                Return CreatedDate
+            End Get
+            Set(value As String)
+                CreatedDate = value
+            End Set
+        End Property
+        Public Property PostedDate As String
+            Get
+                Return CreatedDate
+            End Get
+            Set(value As String)
+                CreatedDate = value
+            End Set
+        End Property
+        Public Property TagText As String
+            Get
+                Return Title
+            End Get
+            Set(value As String)
+                Title = value
+            End Set
+        End Property
+        Public Property Tags As String
+            Get
+                Return Title
+            End Get
+            Set(value As String)
+                Title = value
+            End Set
+        End Property
+        Public Property KindText As String
+            Get
+                Return Extension
+            End Get
+            Set(value As String)
+                Extension = value
+            End Set
+        End Property
+        Public Property TypeText As String
+            Get
+                Return Extension
+            End Get
+            Set(value As String)
+                Extension = value
+            End Set
+        End Property
+        Public Property FileType As String
+            Get
+                Return Extension
+            End Get
+            Set(value As String)
+                Extension = value
+            End Set
+        End Property
+        Public Property Folder As String
+            Get
+                Return FolderName
+            End Get
+            Set(value As String)
+                FolderName = value
+            End Set
+        End Property
+        Public Property LinkedFileName As String
+            Get
+                Return Note
+            End Get
+            Set(value As String)
+                Note = value
+            End Set
+        End Property
+    End Structure
+
+    ' FrameInfo: the list's display orders, one per sort (SelectedToolIndex 0 name, 1 modified,
+    ' 2 created, 3 size, 4 random); Caption holds the sorted path.
+    Partial Public Structure FrameInfo
+        Public Property hua As Integer
+            Get
+                Return PositionX
+            End Get
+            Set(value As Integer)
+                PositionX = value
+            End Set
+        End Property
+        Public Property NameOrder As Integer
+            Get
+                Return PositionX
+            End Get
+            Set(value As Integer)
+                PositionX = value
+            End Set
+        End Property
+        Public Property FirstIndex As Integer
+            Get
+                Return PositionX
+            End Get
+            Set(value As Integer)
+                PositionX = value
+            End Set
+        End Property
+        Public Property Value0 As Integer
+            Get
+                Return PositionX
+            End Get
+            Set(value As Integer)
+                PositionX = value
+            End Set
+        End Property
+        Public Property hub As Integer
+            Get
+                Return PositionY
+            End Get
+            Set(value As Integer)
+                PositionY = value
+            End Set
+        End Property
+        Public Property DateOrder As Integer
+            Get
+                Return PositionY
+            End Get
+            Set(value As Integer)
+                PositionY = value
+            End Set
+        End Property
+        Public Property SecondIndex As Integer
+            Get
+                Return PositionY
+            End Get
+            Set(value As Integer)
+                PositionY = value
+            End Set
+        End Property
+        Public Property Value1 As Integer
+            Get
+                Return PositionY
+            End Get
+            Set(value As Integer)
+                PositionY = value
+            End Set
+        End Property
+        Public Property huc As Integer
+            Get
+                Return Width
+            End Get
+            Set(value As Integer)
+                Width = value
+            End Set
+        End Property
+        Public Property TypeOrder As Integer
+            Get
+                Return Width
+            End Get
+            Set(value As Integer)
+                Width = value
+            End Set
+        End Property
+        Public Property ModifiedOrder As Integer
+            Get
+                Return Width
+            End Get
+            Set(value As Integer)
+                Width = value
+            End Set
+        End Property
+        Public Property FolderOrder As Integer
+            Get
+                Return Width
+            End Get
+            Set(value As Integer)
+                Width = value
+            End Set
+        End Property
+        Public Property ThirdIndex As Integer
+            Get
+                Return Width
+            End Get
+            Set(value As Integer)
+                Width = value
+            End Set
+        End Property
+        Public Property Value2 As Integer
+            Get
+                Return Width
+            End Get
+            Set(value As Integer)
+                Width = value
+            End Set
+        End Property
+        Public Property hud As Integer
+            Get
+                Return Height
+            End Get
+            Set(value As Integer)
+                Height = value
+            End Set
+        End Property
+        Public Property SizeOrder As Integer
+            Get
+                Return Height
+            End Get
+            Set(value As Integer)
+                Height = value
+            End Set
+        End Property
+        Public Property AreaOrder As Integer
+            Get
+                Return Height
+            End Get
+            Set(value As Integer)
+                Height = value
+            End Set
+        End Property
+        Public Property FourthIndex As Integer
+            Get
+                Return Height
+            End Get
+            Set(value As Integer)
+                Height = value
+            End Set
+        End Property
+        Public Property Value3 As Integer
+            Get
+                Return Height
+            End Get
+            Set(value As Integer)
+                Height = value
+            End Set
+        End Property
+        Public Property hue As Integer
+            Get
+                Return Duration
+            End Get
+            Set(value As Integer)
+                Duration = value
+            End Set
+        End Property
+        Public Property ShuffledOrder As Integer
+            Get
+                Return Duration
+            End Get
+            Set(value As Integer)
+                Duration = value
+            End Set
+        End Property
+        Public Property ReverseNameOrder As Integer
+            Get
+                Return Duration
+            End Get
+            Set(value As Integer)
+                Duration = value
+            End Set
+        End Property
+        Public Property SortOrder As Integer
+            Get
+                Return Duration
+            End Get
+            Set(value As Integer)
+                Duration = value
+            End Set
+        End Property
+        Public Property SortKey As Integer
+            Get
+                Return Duration
+            End Get
+            Set(value As Integer)
+                Duration = value
+            End Set
+        End Property
+        Public Property DefaultOrder As Integer
+            Get
+                Return Duration
+            End Get
+            Set(value As Integer)
+                Duration = value
+            End Set
+        End Property
+        Public Property FifthIndex As Integer
+            Get
+                Return Duration
+            End Get
+            Set(value As Integer)
+                Duration = value
+            End Set
+        End Property
+        Public Property Value4 As Integer
+            Get
+                Return Duration
+            End Get
+            Set(value As Integer)
+                Duration = value
+            End Set
+        End Property
+        Public Property SortedPath As String
+            Get
+                Return Caption
+            End Get
+            Set(value As String)
+                Caption = value
+            End Set
+        End Property
+    End Structure
+
+End Module
