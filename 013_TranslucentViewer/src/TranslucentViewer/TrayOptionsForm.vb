@@ -74,11 +74,20 @@ Partial Public Class TrayOptionsForm
         End Try
         NotifyIcon1.Dispose()
     End Sub
+
+    ''' <summary>
+    ''' Asked when the window is closed other than by 終了: True keeps the program running, minimized.
+    ''' </summary>
+    Private Function 閉じずに最小化() As Boolean
+        Return MsgBox("終了せずに最小化しますか", MsgBoxStyle.YesNo) = MsgBoxResult.Yes
+    End Function
 #End Region
 
 #Region "LOADイベント"
 
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        ' Mono raises Load again when ShowInTaskbar recreates the window (on minimizing): the start runs once, as on Windows.
+        If Not 初期化中 Then Exit Sub
         EnsureSingleInstance()
 
         Dim f4 As System.Drawing.Font
@@ -976,7 +985,7 @@ Partial Public Class TrayOptionsForm
         Dim buf8 As String
         Dim 文字 As String = ""
 
-        文字 = f図りサブルーチン(buf4, "")
+        文字 = f図りサブルーチン(buf4, "半透明Viewer")
         If 文字 <> "" Then GoTo 入り口
         buf8 = System.IO.Path.GetFileName(buf4)
         Dim buf7 As String = System.Environment.GetFolderPath(System.Environment.SpecialFolder.ProgramFiles)
