@@ -34,4 +34,8 @@ Module AppState
     Public TrailDataPath As String = Environment.GetFolderPath(Environment.SpecialFolder.MyPictures) & "\Viewer保存\軌跡data"
     Public IsSaved As Boolean = False
     Public SavedCount As Integer = 0
+    ''' <summary>
+    ''' Reference width over the measured width of a "■", set when the numeric form loads.
+    ''' </summary>
+    Public FontScale As Single
 End Module

@@ -35,7 +35,7 @@ Partial Public Class CurveEditorForm
         gr.DrawString(text, font, Brushes.Black, x, y)
     End Sub
 
-    Private Sub ShowPreviewForm(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 表示ToolStripMenuItem.Click
+    Private Sub ShowPreviewForm(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem122.Click
         Host.Show() : Host.WindowState = FormWindowState.Normal : Host.BringToFront()
         With Host
             .PositionPictureBox.Refresh()
@@ -46,7 +46,7 @@ Partial Public Class CurveEditorForm
     End Sub
 
 
-    Public Sub StartPlayback(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 軌跡作成ToolStripMenuItem.Click
+    Public Sub StartPlayback(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem132.Click
         ActiveGroup = 0
         Path.Show() : IsLoop = True
         Call StartPlayback()
@@ -55,7 +55,7 @@ Partial Public Class CurveEditorForm
             .AwX = 0.0# : .AwY = 0.0# : .ClientSzX = AppState.FrameCounter / 100.0# : .CliensSzY = AppState.FrameLimit / 100.0#
         End With
     End Sub
-    Public Sub BrowseImage(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 背景ToolStripMenuItem.Click
+    Public Sub BrowseImage(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem142.Click
 
         FileOpenDialog.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.MyPictures)
         FileOpenDialog.Filter = "イメージ|*.png;*.jpg;*.jpeg;*.bmp;*.tif;*.tiff;*.gif;|JPEG形式|*.jpg;*.jpeg;|PNG形式|*.png;|BMP形式|*.bmp;|TIFF形式|*.tiff;*.tif;|GIF形式|*.gif"
@@ -94,7 +94,7 @@ Partial Public Class CurveEditorForm
     End Sub
 
 
-    Private Sub CopyRotationToZoomTiming(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 回転から拡大位置タイミングをコピーToolStripMenuItem.Click
+    Private Sub CopyRotationToZoomTiming(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem222.Click
         If MsgBox("拡大位置タイミング情報を回転項目からコピーしますか", MsgBoxStyle.YesNo) = MsgBoxResult.No Then
             Exit Sub
         End If
@@ -122,7 +122,7 @@ Partial Public Class CurveEditorForm
 
     End Sub
 
-    Private Sub CopyTranslucentToZoomTiming(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 半透明から拡大位置タイミングをコピーToolStripMenuItem.Click
+    Private Sub CopyTranslucentToZoomTiming(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem232.Click
 
         If MsgBox("拡大位置タイミング情報を半透明項目からコピーしますか", MsgBoxStyle.YesNo) = MsgBoxResult.No Then
             Exit Sub
@@ -145,7 +145,7 @@ Partial Public Class CurveEditorForm
         Host.ScalePictureBox.Refresh()
     End Sub
 
-    Private Sub CopyZoomToRotationTiming(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 拡大から回転位置タイミングをコピーToolStripMenuItem.Click
+    Private Sub CopyZoomToRotationTiming(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem252.Click
 
         If MsgBox("回転位置タイミング情報を拡大項目からコピーしますか", MsgBoxStyle.YesNo) = MsgBoxResult.No Then
             Exit Sub
@@ -168,7 +168,7 @@ Partial Public Class CurveEditorForm
     End Sub
 
 
-    Private Sub CopyTranslucentToRotationTiming(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 半透明から回転位置タイミングをコピーToolStripMenuItem.Click
+    Private Sub CopyTranslucentToRotationTiming(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem262.Click
         If MsgBox("回転位置タイミング情報を半透明項目からコピーしますか", MsgBoxStyle.YesNo) = MsgBoxResult.No Then
             Exit Sub
         End If
@@ -188,7 +188,7 @@ Partial Public Class CurveEditorForm
     End Sub
 
 
-    Private Sub CopyZoomToTranslucentTiming(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 拡大から半透明位置タイミングをコピーToolStripMenuItem.Click
+    Private Sub CopyZoomToTranslucentTiming(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem282.Click
 
         If MsgBox("半透明位置タイミング情報を拡大項目からコピーしますか", MsgBoxStyle.YesNo) = MsgBoxResult.No Then
             Exit Sub
@@ -211,7 +211,7 @@ Partial Public Class CurveEditorForm
 
     End Sub
 
-    Private Sub CopyRotationToTranslucentTiming(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 回転から半透明位置タイミングをコピーToolStripMenuItem.Click
+    Private Sub CopyRotationToTranslucentTiming(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem292.Click
         If MsgBox("半透明位置タイミング情報を回転項目からコピーしますか", MsgBoxStyle.YesNo) = MsgBoxResult.No Then
             Exit Sub
         End If
@@ -229,14 +229,14 @@ Partial Public Class CurveEditorForm
         CanvasBox.Refresh()
         Host.TransparencyPictureBox.Refresh()
     End Sub
-    Private Sub OpenToolForm(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles パスワードToolStripMenuItem.Click
+    Private Sub OpenToolForm(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem302.Click
 
 
         Dim dlg As New RatioForm
         dlg.Show()
     End Sub
 
-    Public Sub LaunchViewerExe(ByVal 何も使わない As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+    Public Sub LaunchViewerExe(ByVal 何も使わない As System.Object, ByVal e As System.EventArgs) Handles MenuItem312.Click
         Dim 半透明Viewer取得不可能 As Boolean = False
         Dim Org半透明Viewer As String
 
@@ -384,7 +384,7 @@ Partial Public Class CurveEditorForm
 
     End Sub
 
-    Private Sub LaunchWithTrail(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 軌跡生成ToolStripMenuItem.Click
+    Private Sub LaunchWithTrail(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem352.Click
 
 
         AppState.IsRecording = True
@@ -436,7 +436,7 @@ Partial Public Class CurveEditorForm
     End Sub
 
 
-    Private Sub OpenUsbCopyDialog(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ＵＳＢコピーToolStripMenuItem.Click
+    Private Sub OpenUsbCopyDialog(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles UsbCopyMenuItem.Click
         Dim dlg As New LoadSaveForm
         dlg.Text = "ＵＳＢコピー"
         dlg.MainTabControl.SelectedTab = dlg.UsbTab
@@ -451,7 +451,7 @@ Partial Public Class CurveEditorForm
     End Sub
 
 
-    Public Sub OpenFileOrderEditor(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ファイル順番編集ToolStripMenuItem.Click
+    Public Sub OpenFileOrderEditor(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem322.Click
         Dim dlg As New LoadSaveForm()
         If AppState.IsSaved And AppState.SavedCount = 16 Then
             dlg.OrderTextBox.Enabled = True
@@ -494,7 +494,7 @@ Partial Public Class CurveEditorForm
 
     End Sub
 
-    Public Sub OpenFileSaveDialog(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ファイル保存ToolStripMenuItem.Click
+    Public Sub OpenFileSaveDialog(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem342.Click
         Dim dlg As New LoadSaveForm()
         dlg.NoFileSelected = True
         dlg.FileEditTab.Visible = False
@@ -680,7 +680,7 @@ Found:
     ''' menu path in LaunchWithTrail sets the flag again, and it stays True until the button is next
     ''' pressed.
     ''' </summary>
-    Private Sub ClearTrailFlag(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Button1.MouseDown
+    Private Sub ClearTrailFlag(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MenuItem312.MouseDown
         AppState.IsRecording = False
     End Sub
 
@@ -695,7 +695,7 @@ Found:
     End Sub
 
 
-    Private Sub LaunchWithArguments(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ショートToolStripMenuItem.Click, 軌跡X0.Click, 軌跡Y0.Click, 軌跡XY0.Click, 軌跡P0.Click, 軌跡0.Click
+    Private Sub LaunchWithArguments(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem372.Click, MenuItem382.Click, MenuItem392.Click, MenuItem402.Click, MenuItem412.Click, MenuItem422.Click
 
         ' IsFileLoaded is True only for the duration of this one launch, so only these menu items
         ' pass the text-box arguments.
@@ -713,27 +713,27 @@ Found:
     ''' The mode and prefix are set on hover, so the following Click launches with the prefix of the
     ''' item under the pointer.
     ''' </summary>
-    Private Sub SetTrailModeX(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 軌跡X0.MouseEnter
+    Private Sub SetTrailModeX(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem382.MouseEnter
         SymmetryMode = 1
         TrajectoryFolder = "/軌跡X0"
         SearchTextBox.Text = TrajectoryFolder + ShapeFolder
 
     End Sub
 
-    Private Sub SetTrailModeY(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 軌跡Y0.MouseEnter
+    Private Sub SetTrailModeY(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem392.MouseEnter
         SymmetryMode = 2
         TrajectoryFolder = "/軌跡Y0"
         SearchTextBox.Text = TrajectoryFolder + ShapeFolder
 
     End Sub
 
-    Private Sub SetTrailModeXY(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 軌跡XY0.MouseEnter
+    Private Sub SetTrailModeXY(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem402.MouseEnter
         SymmetryMode = 3
         TrajectoryFolder = "/軌跡XY0"
         SearchTextBox.Text = TrajectoryFolder + ShapeFolder
     End Sub
 
-    Private Sub SetTrailModeP(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 軌跡P0.MouseEnter
+    Private Sub SetTrailModeP(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem412.MouseEnter
 
         SymmetryMode = 4
         TrajectoryFolder = "/軌跡P0"
@@ -741,7 +741,7 @@ Found:
 
     End Sub
 
-    Private Sub SetTrailModeNone(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 軌跡0.MouseEnter
+    Private Sub SetTrailModeNone(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem422.MouseEnter
         SymmetryMode = 0
         TrajectoryFolder = "/軌跡0"
         SearchTextBox.Text = TrajectoryFolder + ShapeFolder

@@ -5,7 +5,7 @@ Partial Public Class CurveEditorForm
     ''' Rewrites only element 0 of each key array, so each array must already hold at least one
     ''' element. Mode is set to 0 first because every index below uses it.
     ''' </summary>
-    Private Sub ResetTrackArrays(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ResetTrackMenuItem.Click
+    Private Sub ResetTrackArrays(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem43.Click
         '初期リセット
 
         ''軌跡リセット
@@ -123,19 +123,19 @@ Partial Public Class CurveEditorForm
     End Sub
 
 
-    Private Sub SetOpacity5(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Opacity5MenuItem.Click
+    Private Sub SetOpacity5(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem44.Click
         Me.ApplyOpacity(5)
     End Sub
-    Private Sub SetOpacity25(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Opacity25MenuItem.Click
+    Private Sub SetOpacity25(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem45.Click
         Me.ApplyOpacity(25)
     End Sub
-    Private Sub SetOpacity50(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Opacity50MenuItem.Click
+    Private Sub SetOpacity50(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem46.Click
         Me.ApplyOpacity(50)
     End Sub
-    Private Sub SetOpacity75(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Opacity75MenuItem.Click
+    Private Sub SetOpacity75(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem47.Click
         Me.ApplyOpacity(75)
     End Sub
-    Private Sub SetOpacity100(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Opacity100MenuItem.Click
+    Private Sub SetOpacity100(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem48.Click
         Me.ApplyOpacity(100)
     End Sub
     ''' <summary>
@@ -154,19 +154,19 @@ Partial Public Class CurveEditorForm
     End Sub
 
 
-    Private Sub SetAlpha5(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Alpha5MenuItem.Click
+    Private Sub SetAlpha5(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem49.Click
         Me.ApplyAlpha(5)
     End Sub
-    Private Sub SetAlpha25(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Alpha25MenuItem.Click
+    Private Sub SetAlpha25(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem50.Click
         Me.ApplyAlpha(25)
     End Sub
-    Private Sub SetAlpha50(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Alpha50MenuItem.Click
+    Private Sub SetAlpha50(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem51.Click
         Me.ApplyAlpha(50)
     End Sub
-    Private Sub SetAlpha75(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Alpha75MenuItem.Click
+    Private Sub SetAlpha75(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem52.Click
         Me.ApplyAlpha(75)
     End Sub
-    Private Sub SetAlpha100(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Alpha100MenuItem.Click
+    Private Sub SetAlpha100(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem53.Click
         Me.ApplyAlpha(100)
     End Sub
     ''' <summary>
@@ -185,25 +185,25 @@ Partial Public Class CurveEditorForm
     End Sub
 
 
-    Private Sub RotateBy45(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Rotate45MenuItem.Click
+    Private Sub RotateBy45(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem54.Click
         Me.ApplyRotation(45)
     End Sub
-    Private Sub RotateBy90(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Rotate90MenuItem.Click
+    Private Sub RotateBy90(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem55.Click
         Me.ApplyRotation(90)
     End Sub
-    Private Sub RotateBy180(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Rotate180MenuItem.Click
+    Private Sub RotateBy180(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem56.Click
         Me.ApplyRotation(180)
     End Sub
-    Private Sub RotateBy360(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Rotate360MenuItem.Click
+    Private Sub RotateBy360(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem57.Click
         Me.ApplyRotation(360)
     End Sub
-    Private Sub RotateBy720(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Rotate720MenuItem.Click
+    Private Sub RotateBy720(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem58.Click
         Me.ApplyRotation(720)
     End Sub
-    Private Sub RotateByMinus45(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RotateMinus45MenuItem.Click
+    Private Sub RotateByMinus45(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem59.Click
         Me.ApplyRotation(-45)
     End Sub
-    Private Sub RotateByMinus90(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RotateMinus90MenuItem.Click
+    Private Sub RotateByMinus90(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem60.Click
         Me.ApplyRotation(-90)
     End Sub
     Private Sub RotateByMinus180(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RotateMinus180MenuItem.Click
@@ -215,7 +215,7 @@ Partial Public Class CurveEditorForm
     Private Sub RotateByMinus720(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RotateMinus720MenuItem.Click
         Me.ApplyRotation(-720)
     End Sub
-    Private Sub ResetRotation(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RotateResetMenuItem.Click
+    Private Sub ResetRotation(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RotateZeroMenuItem.Click
         Me.ApplyRotation(0)
     End Sub
     ''' <summary>
@@ -241,16 +241,16 @@ Partial Public Class CurveEditorForm
     ''' Each normalise handler passes the array of a single track. The opacity one passes ScaleKeys,
     ''' the same array ApplyOpacity writes.
     ''' </summary>
-    Private Sub NormalizeRotations(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NormalizeRotationMenuItem.Click
+    Private Sub NormalizeRotations(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RotateAlwaysMenuItem.Click
         Me.DistributeSegments(MotionData.RotateKeys)
     End Sub
-    Private Sub NormalizeAlphas(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NormalizeAlphaMenuItem.Click
+    Private Sub NormalizeAlphas(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TranslucentAlwaysMenuItem.Click
         Me.DistributeSegments(MotionData.AlphaKeys)
     End Sub
-    Private Sub NormalizeOpacities(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NormalizeOpacityMenuItem.Click
+    Private Sub NormalizeOpacities(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ZoomAlwaysMenuItem.Click
         Me.DistributeSegments(MotionData.ScaleKeys)
     End Sub
-    Private Sub CommitPendingDelays(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CommitDelayMenuItem.Click
+    Private Sub CommitPendingDelays(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles StopTimeZeroMenuItem.Click
         Dim i As Integer
         For i = 0 To MotionData.PositionKeys.Length - 1
             ' Folds the pending delay in PositionY into PositionX and zeroes it. For example, 500

@@ -24,6 +24,15 @@ Partial Public Class CurveEditorForm
     Friend WithEvents PreviousButton As System.Windows.Forms.Button
     Friend WithEvents ParallelMoveMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents UsbCopyMenuItem As System.Windows.Forms.ToolStripMenuItem
+    ''' <summary>
+    ''' Tab icons that no designer creates, so their MouseUp handlers (CurveEditorForm.10.vb) stay
+    ''' idle; the numeric form's own tabs select the same pages.
+    ''' </summary>
+    Friend WithEvents PictureBox1 As System.Windows.Forms.PictureBox
+    Friend WithEvents PictureBox2 As System.Windows.Forms.PictureBox
+    Friend WithEvents PictureBox3 As System.Windows.Forms.PictureBox
+    Friend WithEvents PictureBox4 As System.Windows.Forms.PictureBox
+    Friend WithEvents PictureBox5 As System.Windows.Forms.PictureBox
 
 
     Public Sub EnsureSingleInstance()

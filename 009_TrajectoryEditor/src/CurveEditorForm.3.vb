@@ -4,6 +4,9 @@ Partial Public Class CurveEditorForm
 
     '頂点の移動
     Private Sub CanvasMouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles CanvasBox.MouseMove
+        ' Like the paint, this waits until loading has made Canvas: where the window cannot start
+        ' minimized (Mono with no window manager), the pointer already moves over it during Load.
+        If IsEnabled = True Then Exit Sub
         Dim x = e.X
         Dim y = e.Y
 

@@ -131,7 +131,7 @@ Partial Public Class CurveEditorForm
     ''' Requires at least one position key; an empty array makes ActiveIndex -1 and the lookup
     ''' throws.
     ''' </summary>
-    Private Sub ResetCursorToEnd(ByVal sender As Object, ByVal e As EventArgs) Handles bje.Click, bjm.Click, bkq.Click, boz.Click
+    Private Sub ResetCursorToEnd(ByVal sender As Object, ByVal e As EventArgs) Handles ActionButton1.Click, MenuItem4.Click, MenuItem15.Click, ItemContinuousInputMenuItem.Click
         ToolMode = 0
         ActiveIndex = MotionData.PositionKeys.Length - 1
         ' The Integer cursor fields round the Single result.
@@ -139,29 +139,29 @@ Partial Public Class CurveEditorForm
         CursorY = OffsetY + MotionData.PositionKeys(ActiveIndex).EndFrame * ScaleY
         CanvasBox.Refresh()
     End Sub
-    Private Sub SetToolMode1(ByVal sender As Object, ByVal e As EventArgs) Handles bjf.Click, bjj.Click, bkr.Click, bow.Click
+    Private Sub SetToolMode1(ByVal sender As Object, ByVal e As EventArgs) Handles ActionButton2.Click, MenuItem1.Click, MenuItem16.Click, ItemMoveMenuItem.Click
         ToolMode = 1
     End Sub
-    Private Sub SetToolMode2(ByVal sender As Object, ByVal e As EventArgs) Handles bjg.Click, bjk.Click, bks.Click, boy.Click
+    Private Sub SetToolMode2(ByVal sender As Object, ByVal e As EventArgs) Handles ActionButton3.Click, MenuItem2.Click, MenuItem17.Click, ItemInsertMenuItem.Click
         ToolMode = 2
     End Sub
-    Private Sub SetToolMode3(ByVal sender As Object, ByVal e As EventArgs) Handles bjh.Click, bjl.Click, bkt.Click, box.Click
+    Private Sub SetToolMode3(ByVal sender As Object, ByVal e As EventArgs) Handles ActionButton4.Click, MenuItem3.Click, MenuItem18.Click, ItemDeleteMenuItem.Click
         ToolMode = 3
     End Sub
-    Private Sub SetToolMode4(ByVal sender As Object, ByVal e As EventArgs) Handles bjw.Click, bla.Click, bpc.Click
+    Private Sub SetToolMode4(ByVal sender As Object, ByVal e As EventArgs) Handles ActionButton9.Click, MenuItem25.Click, ItemStopTimeMenuItem.Click
         ToolMode = 4
     End Sub
-    Private Sub SetToolMode7(ByVal sender As Object, ByVal e As EventArgs) Handles bmr.Click
+    Private Sub SetToolMode7(ByVal sender As Object, ByVal e As EventArgs) Handles MenuItem182.Click
         ToolMode = 7
     End Sub
-    Private Sub SetToolMode9(sender As Object, e As EventArgs) Handles bpi.Click
+    Private Sub SetToolMode9(sender As Object, e As EventArgs) Handles ParallelMoveMenuItem.Click
         ToolMode = 9
     End Sub
 
     ''' <summary>
     ''' Keeps both coordinates in 0..100, the range the mirror commands reflect within.
     ''' </summary>
-    Private Sub ClampPointValues(ByVal sender As Object, ByVal e As EventArgs) Handles bmq.Click
+    Private Sub ClampPointValues(ByVal sender As Object, ByVal e As EventArgs) Handles MenuItem172.Click
         Dim i As Integer
         For i = 0 To MotionData.PositionKeys.Length - 1
             If MotionData.PositionKeys(i).StartFrame < 0 Then MotionData.PositionKeys(i).StartFrame = 0
@@ -176,7 +176,7 @@ Partial Public Class CurveEditorForm
         CanvasBox.Refresh()
         Host.PositionPictureBox.Refresh()
     End Sub
-    Private Sub MirrorPointsHorizontally(ByVal sender As Object, ByVal e As EventArgs) Handles bms.Click
+    Private Sub MirrorPointsHorizontally(ByVal sender As Object, ByVal e As EventArgs) Handles MenuItem192.Click
         If MsgBox("位置をを全部左右反転しますか", MsgBoxStyle.YesNo + 0) = vbNo Then
             Exit Sub
         End If
@@ -197,7 +197,7 @@ Partial Public Class CurveEditorForm
         CursorY = OffsetY + MotionData.PositionKeys(0).EndFrame * ScaleY
         CanvasBox.Refresh()
     End Sub
-    Private Sub MirrorPointsVertically(ByVal sender As Object, ByVal e As EventArgs) Handles bmt.Click
+    Private Sub MirrorPointsVertically(ByVal sender As Object, ByVal e As EventArgs) Handles MenuItem202.Click
         If MsgBox("位置をを全部上下反転しますか", MsgBoxStyle.YesNo + 0) = vbNo Then
             Exit Sub
         End If
@@ -215,58 +215,58 @@ Partial Public Class CurveEditorForm
     End Sub
 
 
-    Private Sub SetToolMode5(ByVal sender As Object, ByVal e As EventArgs) Handles bjx.Click, bkz.Click, bpb.Click
+    Private Sub SetToolMode5(ByVal sender As Object, ByVal e As EventArgs) Handles ActionButton10.Click, MenuItem24.Click, ItemMoveTimeMenuItem.Click
         ToolMode = 5
     End Sub
-    Private Sub SetPositionMode3(ByVal sender As Object, ByVal e As EventArgs) Handles bld.Click
+    Private Sub SetPositionMode3(ByVal sender As Object, ByVal e As EventArgs) Handles MenuItem28.Click
         FirstGroupTool = 3
     End Sub
-    Private Sub SetPositionMode2(ByVal sender As Object, ByVal e As EventArgs) Handles blc.Click
+    Private Sub SetPositionMode2(ByVal sender As Object, ByVal e As EventArgs) Handles MenuItem27.Click
         FirstGroupTool = 2
     End Sub
-    Private Sub SetPositionMode1(ByVal sender As Object, ByVal e As EventArgs) Handles blb.Click
+    Private Sub SetPositionMode1(ByVal sender As Object, ByVal e As EventArgs) Handles MenuItem26.Click
         FirstGroupTool = 1
     End Sub
-    Private Sub SetPositionMode7(ByVal sender As Object, ByVal e As EventArgs) Handles blo.Click
+    Private Sub SetPositionMode7(ByVal sender As Object, ByVal e As EventArgs) Handles MenuItem37.Click
         FirstGroupTool = 7
     End Sub
-    Private Sub SetPositionMode8(ByVal sender As Object, ByVal e As EventArgs) Handles blp.Click
+    Private Sub SetPositionMode8(ByVal sender As Object, ByVal e As EventArgs) Handles MenuItem38.Click
         FirstGroupTool = 8
     End Sub
 
-    Private Sub SetRotationMode1(ByVal sender As Object, ByVal e As EventArgs) Handles blf.Click
+    Private Sub SetRotationMode1(ByVal sender As Object, ByVal e As EventArgs) Handles MenuItem30.Click
         Divisor = 1
     End Sub
-    Private Sub SetRotationMode2(ByVal sender As Object, ByVal e As EventArgs) Handles ble.Click
+    Private Sub SetRotationMode2(ByVal sender As Object, ByVal e As EventArgs) Handles MenuItem29.Click
         Divisor = 2
     End Sub
-    Private Sub SetRotationMode3(ByVal sender As Object, ByVal e As EventArgs) Handles blg.Click
+    Private Sub SetRotationMode3(ByVal sender As Object, ByVal e As EventArgs) Handles MenuItem31.Click
         Divisor = 3
     End Sub
-    Private Sub SetRotationMode7(ByVal sender As Object, ByVal e As EventArgs) Handles blq.Click
+    Private Sub SetRotationMode7(ByVal sender As Object, ByVal e As EventArgs) Handles MenuItem39.Click
         Divisor = 7
     End Sub
-    Private Sub SetRotationMode8(ByVal sender As Object, ByVal e As EventArgs) Handles blr.Click
+    Private Sub SetRotationMode8(ByVal sender As Object, ByVal e As EventArgs) Handles MenuItem40.Click
         Divisor = 8
     End Sub
 
-    Private Sub SetScaleMode1(ByVal sender As Object, ByVal e As EventArgs) Handles blh.Click
+    Private Sub SetScaleMode1(ByVal sender As Object, ByVal e As EventArgs) Handles MenuItem32.Click
         KindFourState = 1
     End Sub
-    Private Sub SetScaleMode8(ByVal sender As Object, ByVal e As EventArgs) Handles bls.Click
+    Private Sub SetScaleMode8(ByVal sender As Object, ByVal e As EventArgs) Handles MenuItem41.Click
         KindFourState = 8
     End Sub
-    Private Sub SetScaleMode2(ByVal sender As Object, ByVal e As EventArgs) Handles bli.Click
+    Private Sub SetScaleMode2(ByVal sender As Object, ByVal e As EventArgs) Handles MenuItem332.Click
         KindFourState = 2
     End Sub
-    Private Sub SetScaleMode3(ByVal sender As Object, ByVal e As EventArgs) Handles blj.Click
+    Private Sub SetScaleMode3(ByVal sender As Object, ByVal e As EventArgs) Handles MenuItem34.Click
         KindFourState = 3
     End Sub
-    Private Sub SetScaleMode7(ByVal sender As Object, ByVal e As EventArgs) Handles blt.Click
+    Private Sub SetScaleMode7(ByVal sender As Object, ByVal e As EventArgs) Handles MenuItem42.Click
         KindFourState = 7
     End Sub
 
-    Private Sub ConfirmDistributeTransparentPoints(ByVal sender As Object, ByVal e As EventArgs) Handles blu.Click
+    Private Sub ConfirmDistributeTransparentPoints(ByVal sender As Object, ByVal e As EventArgs) Handles MenuItem01.Click
         Dim message As String
         message = "透明位置をやや等間隔に配置しますか"
         If MsgBox(message, MsgBoxStyle.YesNo + 0) = vbNo Then
@@ -274,7 +274,7 @@ Partial Public Class CurveEditorForm
         End If
         NormalizeSegments(MotionData.AlphaKeys)
     End Sub
-    Private Sub ReverseRotationDirections(ByVal sender As Object, ByVal e As EventArgs) Handles bmo.Click
+    Private Sub ReverseRotationDirections(ByVal sender As Object, ByVal e As EventArgs) Handles MenuItem152.Click
         If MsgBox("回転方向を全部逆回転に反転しますか", MsgBoxStyle.YesNo + 0) = vbNo Then
             Exit Sub
         End If
@@ -291,7 +291,7 @@ Partial Public Class CurveEditorForm
         Me.Canvas = New Bitmap(CanvasBox.Width, CanvasBox.Height)
         CanvasBox.Refresh()
     End Sub
-    Private Sub ConfirmDistributeRotationPoints(ByVal sender As Object, ByVal e As EventArgs) Handles blv.Click
+    Private Sub ConfirmDistributeRotationPoints(ByVal sender As Object, ByVal e As EventArgs) Handles MenuItem02.Click
         Dim message As String
         message = "回転位置をやや等間隔に配置しますか"
         If MsgBox(message, MsgBoxStyle.YesNo + 0) = vbNo Then
@@ -299,7 +299,7 @@ Partial Public Class CurveEditorForm
         End If
         NormalizeSegments(MotionData.RotateKeys)
     End Sub
-    Private Sub ConfirmDistributeScalePoints(ByVal sender As Object, ByVal e As EventArgs) Handles blw.Click
+    Private Sub ConfirmDistributeScalePoints(ByVal sender As Object, ByVal e As EventArgs) Handles MenuItem03.Click
         Dim message As String
         message = "拡大位置をやや等間隔に配置しますか"
         If MsgBox(message, MsgBoxStyle.YesNo + 0) = vbNo Then
@@ -311,12 +311,12 @@ Partial Public Class CurveEditorForm
     Private Sub OnBlankClick(ByVal sender As Object, ByVal e As EventArgs)
 
     End Sub
-    Private Sub ExitApplication(ByVal sender As Object, ByVal e As EventArgs) Handles bkp.Click, bkw.Click
+    Private Sub ExitApplication(ByVal sender As Object, ByVal e As EventArgs) Handles MenuItem14.Click, MenuItem21.Click
         Me.Close()
         ExitApplication()
     End Sub
 
-    Private Sub SaveDataFileAs(ByVal sender As Object, ByVal e As EventArgs) Handles bjn.Click, bjt.Click, bko.Click
+    Private Sub SaveDataFileAs(ByVal sender As Object, ByVal e As EventArgs) Handles ActionButton5.Click, MenuItem6.Click, MenuItem13.Click
         SaveImageDialog.InitialDirectory = AppState.TrailDataPath '共通フォルダ
         ' This dialog offers only .dat, while the load dialog also accepts .txt.
         SaveImageDialog.Filter = "Text|*.dat;"
@@ -414,7 +414,7 @@ Partial Public Class CurveEditorForm
     End Sub
 
 
-    Private Sub LoadDataFile(ByVal sender As Object, ByVal e As EventArgs) Handles bjo.Click, bjs.Click, bkn.Click
+    Private Sub LoadDataFile(ByVal sender As Object, ByVal e As EventArgs) Handles ActionButton6.Click, MenuItem5.Click, MenuItem12.Click
         OpenImageDialog.InitialDirectory = AppState.TrailDataPath
         OpenImageDialog.Filter = "Text|*.txt;*.dat;"
         If OpenImageDialog.ShowDialog = DialogResult.Cancel Then Exit Sub
@@ -524,7 +524,7 @@ SkipToAlpha:
     ''' Rebuilds PositionX from the distance to the previous key and PositionY as a repeating phase.
     ''' Key 0 keeps both values.
     ''' </summary>
-    Private Sub RecalculateSegmentLengths(ByVal sender As Object, ByVal e As EventArgs) Handles bjp.Click, bju.Click, bky.Click
+    Private Sub RecalculateSegmentLengths(ByVal sender As Object, ByVal e As EventArgs) Handles ActionButton7.Click, MenuItem7.Click, MenuItem23.Click
         Dim i As Integer
         Dim prevX As Integer
         Dim prevY As Integer
@@ -603,30 +603,30 @@ SkipToAlpha:
         End If
     End Sub
 
-    Private Sub OnPlayClicked(ByVal sender As Object, ByVal e As EventArgs) Handles bmb.Click
+    Private Sub OnPlayClicked(ByVal sender As Object, ByVal e As EventArgs) Handles MenuItem08.Click
         StartPlayback()
     End Sub
-    Private Sub OnPlayMenuClicked(ByVal sender As Object, ByVal e As EventArgs) Handles bmc.Click
+    Private Sub OnPlayMenuClicked(ByVal sender As Object, ByVal e As EventArgs) Handles MenuItem09.Click
         StartPlayback()
     End Sub
-    Private Sub OnPlayToolClicked(ByVal sender As Object, ByVal e As EventArgs) Handles bmd.Click
+    Private Sub OnPlayToolClicked(ByVal sender As Object, ByVal e As EventArgs) Handles MenuItem102.Click
         StartPlayback()
     End Sub
     ''' <summary>
     ''' Clearing IsLoop makes StartPlayback bring this form to the front. ActiveGroup 0 keeps the
     ''' timer off its ToolMode 8 path.
     ''' </summary>
-    Public Sub ReturnToEditor(ByVal sender As Object, ByVal e As EventArgs) Handles bkx.Click
+    Public Sub ReturnToEditor(ByVal sender As Object, ByVal e As EventArgs) Handles MenuItem22.Click
         ActiveGroup = 0
         IsLoop = 0
         Me.WindowState = FormWindowState.Normal
         StartPlayback()
     End Sub
-    Private Sub OnForcedPlayClicked(ByVal sender As Object, ByVal e As EventArgs) Handles blk.Click
+    Private Sub OnForcedPlayClicked(ByVal sender As Object, ByVal e As EventArgs) Handles MenuItem35.Click
         IsBusy = True
         RequestPlayback(sender, e)
     End Sub
-    Private Sub RequestPlayback(ByVal sender As Object, ByVal e As EventArgs) Handles bjr.Click, bjv.Click
+    Private Sub RequestPlayback(ByVal sender As Object, ByVal e As EventArgs) Handles ActionButton8.Click, MenuItem8.Click
         StartPlayback()
     End Sub
     Private Sub StartPlayback()
@@ -658,7 +658,7 @@ SkipToAlpha:
         RefreshTimer.Interval = 17
         RefreshTimer.Enabled = 1
     End Sub
-    Private Sub OpenAppFolder(ByVal sender As Object, ByVal e As EventArgs) Handles bll.Click
+    Private Sub OpenAppFolder(ByVal sender As Object, ByVal e As EventArgs) Handles MenuItem36.Click
         Process.Start(Application.StartupPath)
     End Sub
 
@@ -666,7 +666,7 @@ SkipToAlpha:
     ''' Hovering over bkm restarts the animation counters from 0 with step 1, clears the canvas and
     ''' highlights MenuItem11.
     ''' </summary>
-    Private Sub BeginResetAnimation(ByVal sender As Object, ByVal e As EventArgs) Handles bkm.MouseEnter
+    Private Sub BeginResetAnimation(ByVal sender As Object, ByVal e As EventArgs) Handles MenuItem11.MouseEnter
         IsAligned = True
         SelectedIndex = 0
         AnimStart = 0
@@ -693,7 +693,7 @@ SkipToAlpha:
     ''' Leaving only clears IsAligned; the counters, ActiveGroup and menu colours stay as they were
     ''' set on entry.
     ''' </summary>
-    Private Sub EndResetAnimation(ByVal sender As Object, ByVal e As EventArgs) Handles bkm.MouseLeave
+    Private Sub EndResetAnimation(ByVal sender As Object, ByVal e As EventArgs) Handles MenuItem11.MouseLeave
         IsAligned = False
         CanvasBox.Refresh()
     End Sub

@@ -543,7 +543,7 @@ Partial Public Class CurveEditorForm
         If i0 < 0 Then i0 = 0
         If i0 > MotionData.PositionKeys.Length - 1 Then i0 = MotionData.PositionKeys.Length - 1
 
-        i2 = MotionData.PositionKeys(i0).StartFrame
+        i2 = MotionData.PositionKeys(i0).Time
 
         ''直線の始点：座標
         ad = MotionData.PositionKeys(i0).X
@@ -561,9 +561,9 @@ Partial Public Class CurveEditorForm
 
         '直線の終点：番号
         Dim az As Integer
-        ' A frame at or before StartFrame snaps to the segment start, one at or after az snaps to
+        ' A frame at or before the start key's Time snaps to the segment start, one at or after az snaps to
         ' the end, and only frames strictly between are interpolated.
-        az = MotionData.PositionKeys(or1).EndFrame
+        az = MotionData.PositionKeys(or1).Length
 
         '直線の始点：番号、終点：番号
 
@@ -597,7 +597,7 @@ Partial Public Class CurveEditorForm
             Dim d1, d2 As Single
 
             ' d1 is the share of the segment already passed and d2 the rest, so d1 + d2 = 1.
-            ' Example: StartFrame 10, EndFrame 30, Padding 15 gives d1 = 0.25 and d2 = 0.75, so x
+            ' Example: Time 10, Length 30, Padding 15 gives d1 = 0.25 and d2 = 0.75, so x
             ' = 0.75 * ad + 0.25 * ax. Integer / Integer is floating division here, and this
             ' branch is reached only with i2 < g5p < az, so the divisor is at least 2.
             d1 = (-(i2 - g5p)) / (az - i2)
@@ -636,7 +636,7 @@ Partial Public Class CurveEditorForm
         If (i0 < 0) Then i0 = 0
         If (i0 > MotionData.PositionKeys.Length - 1) Then i0 = MotionData.PositionKeys.Length - 1
 
-        i2 = MotionData.PositionKeys(i0).StartFrame
+        i2 = MotionData.PositionKeys(i0).Time
 
         ''直線の始点：座標
         ad = MotionData.PositionKeys(i0).X
@@ -653,7 +653,7 @@ Partial Public Class CurveEditorForm
         Dim az As Integer
         ' Same clamping as InterpolatePoint: only frames strictly inside the segment are
         ' interpolated.
-        az = MotionData.PositionKeys(or1).EndFrame
+        az = MotionData.PositionKeys(or1).Length
 
         '直線の始点：番号、終点：番号
 

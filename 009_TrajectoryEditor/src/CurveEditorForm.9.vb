@@ -825,7 +825,7 @@ L1:
         MenuItem112.Checked = IsVisible
 
     End Sub
-    Private Sub OnNewTrajectoryClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NewTrajectoryMenuItem.Click
+    Private Sub OnNewTrajectoryClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem07.Click
         ' AndAlso skips the prompt when IsReady is set.
         If IsReady = False AndAlso MsgBox("軌跡を新規に作成しますか", vbYesNo) = vbNo Then Exit Sub
 

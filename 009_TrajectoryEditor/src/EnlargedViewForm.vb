@@ -116,6 +116,14 @@ Partial Public Class EnlargedViewForm
         DisplaySettings.IsDirty = True
     End Sub
 
+    ''' <summary>
+    ''' The large view covers the whole screen: the positions it draws are screen pixels.
+    ''' </summary>
+    Private Sub EnlargedViewForm_Load(sender As Object, e As EventArgs)
+        Me.Bounds = My.Computer.Screen.Bounds
+        PictureBoxLarge.Size = Me.ClientSize
+    End Sub
+
     Private Sub EnlargedViewForm_Paint(sender As Object, e As PaintEventArgs)
 
     End Sub

@@ -330,7 +330,7 @@ k0:
         ' マウス座標から文字インデックス値nを取得する
         n = s.GetCharIndexFromPosition(p)
         '行番号を得る
-        L = ListTextBox.GetLineFromCharIndex(n)
+        L = 行番号(ListTextBox, n)
         AppState.CurrentPosition = L
     End Sub
 
@@ -347,7 +347,7 @@ k0:
         Dim L As Integer
         Dim p As New Point(e.X, e.Y)
         n = s.GetCharIndexFromPosition(p)
-        L = ListTextBox.GetLineFromCharIndex(n)
+        L = 行番号(ListTextBox, n)
         If L > 最大軌跡index Then
             L = 最大軌跡index
         End If
@@ -677,7 +677,7 @@ k0:
         ' マウス座標から文字インデックス値nを取得する
         n = s.GetCharIndexFromPosition(p)
         '行番号を得る
-        L = OrderTextBox.GetLineFromCharIndex(n)
+        L = 行番号(OrderTextBox, n)
         AppState.CurrentScale = L
 
     End Sub
@@ -695,7 +695,7 @@ k0:
         Dim L As Integer
         Dim p As New Point(e.X, e.Y)
         n = s.GetCharIndexFromPosition(p)
-        L = OrderTextBox.GetLineFromCharIndex(n)
+        L = 行番号(OrderTextBox, n)
         ' A click past the end of the text maps to the last character. It is moved one line down
         ' so it lands on the add-new line.
         If n = OrderTextBox.TextLength - 1 Then
@@ -1990,7 +1990,7 @@ k1:
         ' マウス座標から文字インデックス値nを取得する
         n = s.GetCharIndexFromPosition(p)
         '行番号を得る
-        L = UsbTextBox.GetLineFromCharIndex(n)
+        L = 行番号(UsbTextBox, n)
         '配列の個数　Length -１=最大index
         leng_1 = UsbTextBox.Lines.Length - 1
         ' Clamps to the existing lines, so a click below the text selects the last file.
@@ -2234,6 +2234,60 @@ k1:
                 .BackColor = Control.DefaultBackColor
             End If
         End With
+    End Sub
+
+    ''' <summary>
+    ''' Reads the .dat files of the library, sorted by name, into 全軌跡 and lists them in ListTextBox,
+    ''' one line per entry so that a line number is an index. ElapsedMs is the total time in the
+    ''' file's "AllTime" line, and DuplicateCount counts the entries with the same content.
+    ''' </summary>
+    Private Sub 軌跡一覧を読み込み()
+        Dim files() As String = Directory.GetFiles(AppState.TrailDataPath).Where(
+            Function(f) Path.GetExtension(f).ToLower = ".dat").OrderBy(Function(f) f).ToArray()
+        Dim 一覧 As String = ""
+        最大軌跡index = files.Length - 1
+        ReDim 全軌跡(最大軌跡index)
+        For i = 0 To 最大軌跡index
+            Dim 行() As String = File.ReadAllLines(files(i))
+            With 全軌跡(i)
+                .Name = Path.GetFileNameWithoutExtension(files(i))
+                .DisplayText = Strings.Left(.Name & Space(20), 20)
+                .ModifiedAt = File.GetLastWriteTime(files(i)).ToString("yyyy/MM/dd HH:mm:ss")
+                .ElapsedMs = ""
+                If 行.Length >= 2 Then .ElapsedMs = Mid(行(1), InStrRev(行(1), ",") + 1).Trim()
+                .SlotNumber = ""
+                .FileIndex = i
+                .Hash = ComputeFileHash(files(i), "", "")
+                一覧 = 一覧 & Strings.Right("   " & i, 3) & .SlotNumber & "番  " & .DisplayText & "  " & _
+                    .ElapsedMs & "ms  日時 " & .ModifiedAt & vbCrLf
+            End With
+        Next
+        For i = 0 To 最大軌跡index
+            Dim hash As String = 全軌跡(i).Hash
+            全軌跡(i).DuplicateCount = 全軌跡.Count(Function(k) k.Hash = hash)
+        Next
+        ListTextBox.Text = 一覧
+    End Sub
+
+    ''' <summary>
+    ''' The line that holds character n, counted from 0. Mono's TextBox.GetLineFromCharIndex counts
+    ''' from 1, so the line is found from the lines' first characters, counted from 0 on both runtimes.
+    ''' </summary>
+    Private Function 行番号(ByVal box As TextBox, ByVal n As Integer) As Integer
+        Return Enumerable.Range(1, Math.Max(box.Lines.Length - 1, 0)).Count(
+            Function(i) 0 <= box.GetFirstCharIndexFromLine(i) AndAlso box.GetFirstCharIndexFromLine(i) <= n)
+    End Function
+
+    ''' <summary>
+    ''' Shows the selected master entry: its line, its labels and its name at the top of the context
+    ''' menu. Overwrite by menu follows the overwrite button, which "#" files and the load-only mode
+    ''' disable.
+    ''' </summary>
+    Private Sub 一覧選択を更新()
+        軌跡indexに移動をUpdate(AppState.CurrentPosition)
+        LabelsUpdate()
+        Me.ListNameMenuItem.Text = 全軌跡(AppState.CurrentPosition).Name
+        Me.OverwriteMenuItem.Enabled = Me.OverwriteButton.Enabled
     End Sub
 
     ''' <summary>

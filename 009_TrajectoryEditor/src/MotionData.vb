@@ -24,6 +24,65 @@ Module MotionData
         Public Length As Integer
         Public PositionY As Integer
         Public Time As Integer
+
+        ''' <summary>
+        ''' The drawing and editing code reads the same fields under these names: X and Y are the
+        ''' coordinates (StartFrame, EndFrame), the move time is PositionX, the stop time PositionY
+        ''' and the total time Time.
+        ''' </summary>
+        Public Property X As Integer
+            Get
+                Return StartFrame
+            End Get
+            Set(value As Integer)
+                StartFrame = value
+            End Set
+        End Property
+        Public Property Y As Integer
+            Get
+                Return EndFrame
+            End Get
+            Set(value As Integer)
+                EndFrame = value
+            End Set
+        End Property
+        Public Property MoveTime As Integer
+            Get
+                Return PositionX
+            End Get
+            Set(value As Integer)
+                PositionX = value
+            End Set
+        End Property
+        Public Property Duration As Integer
+            Get
+                Return PositionX
+            End Get
+            Set(value As Integer)
+                PositionX = value
+            End Set
+        End Property
+        Public Property StopTime As Integer
+            Get
+                Return PositionY
+            End Get
+            Set(value As Integer)
+                PositionY = value
+            End Set
+        End Property
+        Public Property Speed As Integer
+            Get
+                Return PositionY
+            End Get
+            Set(value As Integer)
+                PositionY = value
+            End Set
+        End Property
+        Public ReadOnly Property TotalTime As Integer
+            Get
+                Return Time
+            End Get
+        End Property
     End Structure
 
     Public Structure AnimationKeyframe
@@ -48,6 +107,79 @@ Module MotionData
         Public EndValue As Single
         Public Speed As Single
         Public Weight As Single
+
+        ''' <summary>
+        ''' The same fields under the names the drawing and editing code uses: the move time is
+        ''' ValueX, the size KeyStart, the angle step KeyEnd and its running total Unit, the opacity
+        ''' Step; the key's target point is StartValue/EndValue and its departure point Speed/Weight.
+        ''' </summary>
+        Public Property Duration As Integer
+            Get
+                Return ValueX
+            End Get
+            Set(value As Integer)
+                ValueX = value
+            End Set
+        End Property
+        Public Property ScaleValue As Integer
+            Get
+                Return KeyStart
+            End Get
+            Set(value As Integer)
+                KeyStart = value
+            End Set
+        End Property
+        Public ReadOnly Property SizePercent As Integer
+            Get
+                Return KeyStart
+            End Get
+        End Property
+        Public Property Angle As Integer
+            Get
+                Return KeyEnd
+            End Get
+            Set(value As Integer)
+                KeyEnd = value
+            End Set
+        End Property
+        Public ReadOnly Property TotalAngle As Integer
+            Get
+                Return Unit
+            End Get
+        End Property
+        Public Property Alpha As Integer
+            Get
+                Return [Step]
+            End Get
+            Set(value As Integer)
+                [Step] = value
+            End Set
+        End Property
+        Public ReadOnly Property Opacity As Integer
+            Get
+                Return [Step]
+            End Get
+        End Property
+        Public ReadOnly Property EndX As Single
+            Get
+                Return StartValue
+            End Get
+        End Property
+        Public ReadOnly Property EndY As Single
+            Get
+                Return EndValue
+            End Get
+        End Property
+        Public ReadOnly Property StartX As Single
+            Get
+                Return Speed
+            End Get
+        End Property
+        Public ReadOnly Property StartY As Single
+            Get
+                Return Weight
+            End Get
+        End Property
     End Structure
 
     Public Structure SpriteState

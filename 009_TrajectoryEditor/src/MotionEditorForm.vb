@@ -95,7 +95,7 @@ Public Class MotionEditorForm
     ''' is only an upper bound on the loop. ReDim Preserve runs once per row, so each array ends
     ''' with exactly as many rows as its table.
     ''' </summary>
-    Private Sub 軌該データ設定()
+    Friend Sub 軌該データ設定()
         Dim a1 As Integer() = New Integer() {0, 0, 0, 1000, 100, 100, 2000, 50, 50, 3000, 10, 100, 4000, 70, 100, 5000, 10, 10, 0, 0, 0, 1000, 100, 100, 2000, 50, 50, 3000, 10, 100, 4000, 70, 100, 5000, 10, 10, -1, -1, -1}
         Dim a2 As Integer() = New Integer() {0, 0, 1000, 100, 2000, 50, 3000, 10, 4000, 70, 5000, 10, 0, 0, 1000, 100, 2000, 50, 3000, 10, 4000, 70, 5000, 10, -1, -1, -1}
         Dim line As String = ""

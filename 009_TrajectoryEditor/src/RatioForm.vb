@@ -45,12 +45,12 @@ Public Class RatioForm
     Private Sub Button実行_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RunButton.Click
         実行()
 
-        MainForm.Picture_位置.Refresh()
-        MainForm.フォームメイン地.Picture_拡大.Refresh()
+        My.Forms.MainForm.Host.PositionPictureBox.Refresh()
+        My.Forms.MainForm.Host.ScalePictureBox.Refresh()
 
-        MainForm.フォームメイン地.Picture_回転.Refresh()
-        MainForm.フォームメイン地.Picture_透明.Refresh()
-        MainForm.フォームメイン地.Picture_プレビュー.Refresh()
+        My.Forms.MainForm.Host.RotationPictureBox.Refresh()
+        My.Forms.MainForm.Host.TransparencyPictureBox.Refresh()
+        My.Forms.MainForm.CanvasBox.Refresh()
         Me.Close()
     End Sub
 

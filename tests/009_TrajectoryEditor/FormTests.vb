@@ -1,0 +1,132 @@
+Imports TrajectoryEditor.MotionData
+
+''' <summary>The numeric editor, the image, the large view, the time ratio and the view toggles.</summary>
+<Collection("Editor")>
+Public Class FormTests
+
+    ''' <summary>
+    ''' Types a file name into the open dialog and presses Open, once the dialog has drawn its file
+    ''' view (Mono's dialog locks up when Open is pressed while it still makes thumbnails).
+    ''' </summary>
+    Private Function Pick(file As String) As Action(Of Form)
+        Return Sub(f)
+                   Pump(1000)
+                   f.Controls.OfType(Of ComboBox).Last(Function(c) c.GetType() Is GetType(ComboBox)).Text = file
+                   f.Controls.OfType(Of Button).First(Function(b) b.Text = "Open").PerformClick()
+               End Sub
+    End Function
+
+    ''' <summary>Clicks the list row that shows key k (row 0 is the header).</summary>
+    Private Sub ClickRow(list As PictureBox, k As Integer)
+        Dim at As New Point(10, CInt((k + 1.5) / 6 * list.Height))
+        Mouse(list, "MouseDown", MouseButtons.Left, at)
+        Mouse(list, "MouseUp", MouseButtons.Left, at)
+    End Sub
+
+    <Fact>
+    Public Sub NumericEditor_ListRowsAreSelectedAndTheInputsWriteTheKeys()
+        PathOf(20, 20, 50, 50, 80, 20)
+        Dim host As MotionEditorForm = F.Host
+        ClickRow(host.PositionPictureBox, 2)
+        Assert.Equal(80D, host.PositionXInput.Value)
+        host.PositionTimeInput.Value = 700
+        Assert.Equal(700, PositionKeys(2).PositionX)
+        Assert.Equal(1700, PositionKeys(2).Length)
+        host.PositionYInput.Value = 35
+        Assert.Equal(35, PositionKeys(2).EndFrame)
+        ClickRow(host.ScalePictureBox, 1)
+        ' A size of 1 % or less is stored as 1 %.
+        host.ScalePercentInput.Value = -20
+        Assert.Equal(1D, host.ScalePercentInput.Value)
+        Assert.Equal(1, ScaleKeys(1).KeyStart)
+        ClickRow(host.RotationPictureBox, 2)
+        host.RotationPercentInput.Value = 270
+        Assert.Equal({0, 0, 270}, RotateKeys.Select(Function(k) k.Unit).ToArray())
+        ClickRow(host.TransparencyPictureBox, 1)
+        host.TransparencyPercentInput.Value = 30
+        Assert.Equal(30, AlphaKeys(1).Step)
+
+        host.MainTabControl.SelectedTab = host.ExecuteTab
+        host.TimeRatioInput.Value = 150
+        Assert.Equal(150, AppState.MaxFrames)
+        host.TimeRatioInput.Value = 100
+        Dim onEditTab As Boolean = False
+        Modal(Loaded(Sub(list)
+                         onEditTab = list.MainTabControl.SelectedTab Is list.FileEditTab
+                         list.Close()
+                     End Sub))
+        host.EditTrajectoryButton.PerformClick()
+        Assert.True(onEditTab)
+    End Sub
+
+    <Fact>
+    Public Sub Image_IsLoadedFromTheDialogAndAFileThatIsNoImageLeavesTheGlyph()
+        Dim folder As String = Environment.GetFolderPath(Environment.SpecialFolder.MyPictures)
+        Using image As New Bitmap(64, 32)
+            image.Save(Path.Combine(folder, "a.png"))
+        End Using
+        File.WriteAllText(Path.Combine(folder, "b.png"), "not an image")
+        Modal(Pick(Path.Combine(folder, "a.png")))
+        F.MenuItem142.PerformClick()
+        Assert.Equal(New Size(64, 32), AppState.StopIcon.Size)
+        Assert.Equal("64 × 32Pixel", F.Host.ImageSizeLabel.Text)
+        Modal(Pick(Path.Combine(folder, "b.png")))
+        F.MenuItem142.PerformClick()
+        Assert.Same(AppState.PositionIcon, AppState.StopIcon)
+        Assert.Equal("48 × 48Pixel", F.Host.ImageSizeLabel.Text)
+    End Sub
+
+    <Fact>
+    Public Sub PlayLarge_FillsTheScreenPlaysInScreenPixelsAndAClickStopsIt()
+        PathOf(10, 10, 90, 90)
+        AlphaKeys(1).Step = 40
+        Tracker.aqq()
+        F.MenuItem132.PerformClick()
+        Assert.Equal(Screen.PrimaryScreen.Bounds, F.Path.Bounds)
+        Pump(1500)
+        Assert.False(F.Path.Visible)
+        Assert.Equal(AppState.FrameCounter * 90 / 100, DisplaySettings.RotationAngle, 1)
+        Assert.Equal(AppState.FrameLimit * 90 / 100, DisplaySettings.PositionSpeed, 1)
+        Assert.Equal(102, DisplaySettings.LastIndex)
+
+        PositionKeys(1).PositionX = 60000
+        Tracker.aqq()
+        F.MenuItem132.PerformClick()
+        Pump(300)
+        Mouse(F.Path.PictureBoxLarge, "Click")
+        Pump(300)
+        Assert.False(F.RefreshTimer.Enabled)
+        Assert.True(AppState.IsPlaying)
+        Assert.InRange(DisplaySettings.RotationAngle, 0, AppState.FrameCounter * 0.2)
+    End Sub
+
+    <Fact>
+    Public Sub TimeRatio_MultipliesEveryTimeAndWritesTheSessionTrajectory()
+        PathOf(20, 20, 80, 20)
+        PositionKeys(1).PositionY = 100 : RotateKeys(1).ValueY = 50
+        F.MenuItem302.PerformClick()
+        Dim ratio As RatioForm = Application.OpenForms.OfType(Of RatioForm).Last()
+        ratio.RatioUpDown.Value = 2.5D
+        ratio.RunButton.PerformClick()
+        Assert.Equal(2500, PositionKeys(1).PositionX)
+        Assert.Equal(250, PositionKeys(1).PositionY)
+        Assert.Equal(125, RotateKeys(1).ValueY)
+        Dim session As String = AppState.TranslucentSessionPath & "/軌跡作成中.dat"
+        Assert.Equal("AllTime ,軌跡作成中,2750", File.ReadAllLines(session)(1))
+    End Sub
+
+    <Fact>
+    Public Sub ViewMenu_TogglesGridCirclesAndLabelsAndShowsTheNumericEditor()
+        Dim before As Boolean() = {F.MenuItem05.Checked, F.MenuItem06.Checked, F.MenuItem112.Checked}
+        F.MenuItem05.PerformClick()
+        F.MenuItem06.PerformClick()
+        F.MenuItem112.PerformClick()
+        Assert.Equal(before.Select(Function(b) Not b).ToArray(), {F.MenuItem05.Checked, F.MenuItem06.Checked, F.MenuItem112.Checked})
+        F.Host.WindowState = FormWindowState.Minimized
+        F.MenuItem122.PerformClick()
+        Assert.Equal(FormWindowState.Normal, F.Host.WindowState)
+        F.MenuItem05.PerformClick()
+        F.MenuItem06.PerformClick()
+        F.MenuItem112.PerformClick()
+    End Sub
+End Class
