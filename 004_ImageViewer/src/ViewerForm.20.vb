@@ -25,7 +25,7 @@ Partial Public Class ViewerForm
         Try
             CursorBitmap = Image.FromFile(filePath)
         Catch ex As Exception
-            CursorBitmap.Dispose()
+            CursorBitmap?.Dispose()
             IsBusy = False
             Exit Sub
         End Try

@@ -1050,6 +1050,11 @@ Module ViewerState
             IsProgramFilesFolderFound = False
             Return
         End If
+        ' A host without a C: drive (Mono on Linux) has no Program Files folders to find.
+        If System.IO.Directory.Exists("C:\") = False Then
+            IsProgramFilesFolderFound = False
+            Return
+        End If
         Dim ファイル名 As String
         Dim チェック対象のドライブPATH As String = "C:\Program Files"
         Dim Drf() As String

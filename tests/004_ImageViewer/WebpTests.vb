@@ -1,0 +1,23 @@
+''' <summary>
+''' A .webp picture, read through the decoder that 014 (WebP設定) places in the app data's
+''' Webp設定 folder: the viewer starts with the tools there and shows the decoded picture.
+''' </summary>
+Public Class WebpTests
+
+    <Fact>
+    Public Sub AWebpPictureIsShownThroughThePlacedDecoder()
+        Dim home = Folder.Make()
+        Dim tools = home & "/.config/Galrero/Webp設定"
+        Directory.CreateDirectory(tools)
+        ' cp -L copies the programs themselves (File.Copy through the links once emptied one).
+        For Each tool In {"dwebp", "cwebp"}
+            Process.Start("cp", "-L /usr/bin/" & tool & " " & Q(tools & "/" & tool & ".exe")).WaitForExit()
+        Next
+        Dim png = Folder.Picture(Folder.Make() & "/w.png", 120, 90, Color.Red, Color.Blue)
+        Dim webp = Path.ChangeExtension(png, ".webp")
+        Process.Start("cwebp", "-quiet " & Q(png) & " -o " & Q(webp)).WaitForExit()
+        Dim shown = New ViewerRun(Q(webp), "wait;report;click:ExitMenuItem", home).Report()
+        Assert.Equal("半透明Viewer w.webp", shown("title"))
+        Assert.Equal("120x90", shown("picture"))
+    End Sub
+End Class
