@@ -87,9 +87,25 @@ Partial Public Class ImageBrowserForm
     Public WidthValues(0) As Integer
     Public HeightValues(0) As Integer
     Public LoadedThumbnails(0) As Bitmap
-    Public RatingCounts(10) As Integer
-    Public StarCounts(10) As Integer
-    Public KindCounts(10) As Integer
+
+    ' The number of pictures of each rating, 0 to 5 stars (ColumnWidths), under the callers' names.
+    Public ReadOnly Property RatingCounts As Integer()
+        Get
+            Return ColumnWidths
+        End Get
+    End Property
+
+    Public ReadOnly Property StarCounts As Integer()
+        Get
+            Return ColumnWidths
+        End Get
+    End Property
+
+    Public ReadOnly Property KindCounts As Integer()
+        Get
+            Return ColumnWidths
+        End Get
+    End Property
 
     ' The list's state as the other forms read and set it.
     Public CurrentFolder As String = ""

@@ -3,7 +3,7 @@ Imports System.IO
 Partial Public Class MainForm2
     Inherits System.Windows.Forms.Form
 
-    Private Sub HandleMouseWheel(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub HandleMouseWheel(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TextBox1.MouseWheel
         If ViewerState.IsLoopingEnabled = False Then Exit Sub
         If ViewerState.IsExportOverwrite Then Exit Sub
 

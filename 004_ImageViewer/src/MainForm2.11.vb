@@ -415,7 +415,7 @@ Partial Public Class MainForm2
 
     End Sub
 
-    Private Sub OnModeNormalClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem33.Click
+    Private Sub OnModeNormalClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem33.Click, FlipVerticalItem.Click
         ResetContextMenu()
         ViewerState.HistoryCursor = 0
         Dormant = True
@@ -433,7 +433,7 @@ Partial Public Class MainForm2
 
     End Sub
 
-    Private Sub OnModeAltClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ResetViewItem.Click
+    Private Sub OnModeAltClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ResetViewItem.Click, FlipHorizontalItem.Click
         ResetContextMenu()
         ViewerState.HistoryCursor = 0
         Dormant = True

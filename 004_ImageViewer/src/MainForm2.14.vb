@@ -602,7 +602,7 @@ Partial Public Class MainForm2
 
     End Sub
 
-    Private Sub OnHideClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles izw.Click
+    Private Sub OnHideClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles izw.Click, 画面を隠すToolStripMenuItemEasy.Click
         ResetContextMenu() : HideViewer()
     End Sub
 

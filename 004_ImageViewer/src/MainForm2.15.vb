@@ -746,7 +746,7 @@ SanbaiLabel:
         Redraw()
     End Sub
 
-    Private Sub OnPinToggled(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnPinToggled(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles T一巡のみToolStripMenuItem.Click
         ViewerState.IsHistoryEnabled = HistoryMenuItem.Checked
         MenuItem483.Checked = ViewerState.IsHistoryEnabled
         If ViewerState.IsHistoryEnabled = True Then
@@ -756,14 +756,14 @@ SanbaiLabel:
         ViewerState.IsCaptureSaved = False
     End Sub
 
-    Private Sub OnStatusBarToggled(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnStatusBarToggled(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles T番号表示ToolStripMenuItem.Click
         ViewerState.IsTrackingEnabled = TrackingMenuItem.Checked
         MenuItem493.Checked = ViewerState.IsTrackingEnabled
         App.Settings.Core.Imaging2.CanvasController.RefreshWithoutConversion()
         ViewerState.IsCaptureSaved = False
     End Sub
 
-    Private Sub OnEditModeClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnEditModeClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Tスライドショー終了ToolStripMenuItem.Click
         ApplyMenuLayout()
         IsEditing = True
         ViewerState.IsCaptureSaved = False
@@ -782,7 +782,7 @@ SanbaiLabel:
 
     End Sub
 
-    Private Sub OnMenuClosed2(sender As Object, e As ToolStripDropDownClosedEventArgs)
+    Private Sub OnMenuClosed2(sender As Object, e As ToolStripDropDownClosedEventArgs) Handles cms.Closed
 
         ViewerState.IsCaptureSaved = False
 
@@ -799,7 +799,7 @@ SanbaiLabel:
         txt = txt
     End Sub
 
-    Private Sub OnContextMenuOpening(sender As Object, e As CancelEventArgs)
+    Private Sub OnContextMenuOpening(sender As Object, e As CancelEventArgs) Handles cms.Opening
         ' While IsPasteToolFound is False, the menu opens without syncing its checks.
         ' OnEditModeClick clears it, and OnSlideshowStart sets it.
         If ViewerState.IsPasteToolFound = False Then
@@ -833,7 +833,7 @@ SanbaiLabel:
 
     End Sub
 
-    Private Sub OnKeepOnTopToggled(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnKeepOnTopToggled(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles T画面全体ToolStripMenuItem.Click
         AllowTransparency = KeepOnTopMenuItem.Checked
         MenuItem522.Checked = AllowTransparency
         Me.TopMost = True
@@ -841,7 +841,7 @@ SanbaiLabel:
         App.Settings.Core.Imaging2.CanvasController.RefreshWithoutConversion()
         ViewerState.IsCaptureSaved = False
     End Sub
-    Private Sub OnAlternateViewOff(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnAlternateViewOff(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Ｔ番号を中央へToolStripMenuItem.Click
         AltDisplayMode = False
         AltViewOffMenuItem.Checked = True
         MenuItem503.Checked = True
@@ -852,7 +852,7 @@ SanbaiLabel:
 
     End Sub
 
-    Private Sub OnAlternateViewOn(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnAlternateViewOn(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Ｔ番号を右下へToolStripMenuItem.Click
         AltDisplayMode = True
         AltViewOffMenuItem.Checked = False
         MenuItem503.Checked = False
@@ -862,11 +862,14 @@ SanbaiLabel:
         ViewerState.IsCaptureSaved = False
     End Sub
 
-    Public Sub SwitchViewer()
+    Public Sub SwitchViewer() Handles MenuItem403.Click
         Dim 強制的にBMPにする As Boolean = True
         ViewerState.IsHistoryEnabled = True
         HistoryMenuItem.Checked = ViewerState.IsHistoryEnabled
         ViewFlags.ItemCount = ViewerState.ThumbnailInstance.EntryCount '2025/04/16 20:19
+        ' 全て表示: every picture of the list takes part (the slideshow settings narrow this list).
+        ReDim ViewFlags.ActiveSlots(ViewerState.ThumbnailInstance.FilePaths.Length - 1)
+        For i As Integer = 0 To ViewFlags.ActiveSlots.Length - 1 : ViewFlags.ActiveSlots(i) = True : Next
         If ViewerState.IsPasteVisible = True Or 強制的にBMPにする = True Then
             ' 強制的にBMPにする is always True here, so an AlphaMax of 178.5 or more is always capped at
             ' 178. After that, IsMostlyTransparent returns True.

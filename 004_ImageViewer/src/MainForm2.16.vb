@@ -258,7 +258,7 @@ Partial Public Class MainForm2
         End If
     End Sub
 
-    Private Sub OnFirstStyleClick(sender As Object, e As EventArgs) Handles FirstStyleMenuItem.Click
+    Private Sub OnFirstStyleClick(sender As Object, e As EventArgs) Handles FirstStyleMenuItem.Click, ヘルプToolStripMenuItemEasy.Click
         ViewerState.HistoryCursor = 0
         ViewerState.IsBorderShown = True
         ViewerState.IsBorderGlowing = False
@@ -328,7 +328,7 @@ Partial Public Class MainForm2
         IsMenuFocused = True
     End Sub
 
-    Public Sub OnOpenHomepageClick(sender As Object, e As EventArgs) Handles HomepageMenuItem.Click
+    Public Sub OnOpenHomepageClick(sender As Object, e As EventArgs) Handles HomepageMenuItem.Click, 説明書を表示ToolStripMenuItemEasy.Click
         ViewerState.HistoryCursor = 0
         ResetContextMenu()
         ViewerState.LastAccess = Now

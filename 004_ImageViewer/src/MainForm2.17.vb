@@ -683,7 +683,7 @@ Partial Public Class MainForm2
     ''' Shows OptionsForm2 modally and rebuilds the view afterwards. Busy decides whether the
     ''' viewer returns in mode 0, shown transparent, or in mode 1.
     ''' </summary>
-    Public Sub ShowCropDialog()
+    Public Sub ShowCropDialog() Handles MenuItem393.Click
         ' IsDialogOpen is True only while the dialog is open.
         Me.IsDialogOpen = True
 

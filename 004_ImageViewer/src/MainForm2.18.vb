@@ -10,7 +10,7 @@ Partial Public Class MainForm2
     ''' a history entry and refits the selection. If Clone keeps failing, it hides the viewers,
     ''' re-enables the capture button, shows an error and cancels.
     ''' </summary>
-    Private Sub CropAndSave()
+    Private Sub CropAndSave() Handles K切り抜きToolStripMenuItem.Click
         _isClipboardLocked = True
 
 
@@ -374,7 +374,7 @@ lp2:
     ''' Crops ImageDisabled, or ImageHover when IsCursorTrapped, to the selection and writes it to
     ''' the desktop and to 切り抜き under SaveFolder.
     ''' </summary>
-    Private Sub SaveCroppedImage()
+    Private Sub SaveCroppedImage() Handles K切り抜いて保存ToolStripMenuItem.Click
         Dim x As Int32 = 12
 
         Dim ox, oy, tx, ty As Int32

@@ -621,7 +621,7 @@ Jump2:
 
     End Sub
 
-    Public Sub ShowCurrentImage(ByVal as1 As Object, ByVal by As EventArgs) Handles PreviewItem.Click
+    Public Sub ShowCurrentImage(ByVal as1 As Object, ByVal by As EventArgs) Handles PreviewItem.Click, 印刷ToolStripMenuItemEasy.Click, キャプチャ後印刷4ToolStripMenuItem.Click
         '最初に他のProcessの除外を行う
         ResetContextMenu()
         RenderPreview()
@@ -802,7 +802,7 @@ Jump2:
 
     End Sub
 
-    Private Sub ShowSecondaryContextMenu(ByVal as1 As Object, ByVal by As EventArgs) Handles LayerMenuItem.Click
+    Private Sub ShowSecondaryContextMenu(ByVal as1 As Object, ByVal by As EventArgs) Handles LayerMenuItem.Click, DuplicateItem.Click
 
         ViewerState.IsEnabled = False
         IsCursorHidden = False
@@ -1291,7 +1291,7 @@ SkipBackupName:
     Private Sub OnMouseDownFlag(ByVal as1 As Object, ByVal by As MouseEventArgs) Handles HistogramBox.MouseDown
         _isHistogramVisible = True
     End Sub
-    Public Sub RevertToOriginal(ByVal as1 As Object, ByVal by As EventArgs) Handles RevertItem1.Click, RevertItem2.Click, RevertItem3.Click
+    Public Sub RevertToOriginal(ByVal as1 As Object, ByVal by As EventArgs) Handles RevertItem1.Click, RevertItem2.Click, RevertItem3.Click, K元の画像に戻すToolStripMenuItem.Click
         ResetContextMenu()
         Dim defopush As Boolean = False
 

@@ -89,14 +89,14 @@ Partial Public Class MainForm2
     End Sub
 
     'ウィンドウを閉じたときの処理
-    Private Sub OnFormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs)
+    Private Sub OnFormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
         ' Closed follows Closing, so this sets the marker only if Closing did not.
         If ViewerState.NotYetText = "" Then ViewerState.NotYetText = "LayerClose"
         formCloseProc()
     End Sub
 
     'ウィンドウが閉じるときの処理
-    Private Sub OnFormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
+    Private Sub OnFormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
 
         ' The marker is set only while it is empty, so BmpClose runs once. OnFormClosed afterwards
         ' leaves the existing marker in place.
@@ -120,7 +120,7 @@ Partial Public Class MainForm2
     End Sub
 
 
-    Private Sub OnKeyPressed(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub OnKeyPressed(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox1.KeyPress
         '２個同時にキープレスが起こる？？？
 
         If _isLoading Then Exit Sub
@@ -358,7 +358,7 @@ Partial Public Class MainForm2
     End Sub
 
     '全画面表示で全体で章示
-    Private Sub OnFormLoad(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnFormLoad(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         ' Suspended stays True until the first RedrawImage has finished.
         Suspended = True                               ' 表示直後のフラグ

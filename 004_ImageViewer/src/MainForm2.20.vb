@@ -874,12 +874,12 @@ Partial Public Class MainForm2
         iqr.Refresh()
     End Sub
 
-    Private Sub OnToolbarClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ivl.Click
+    Private Sub OnToolbarClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ivl.Click, メインディスプレイに画像表示ToolStripMenuItem.Click
         ReloadImages()
         AnimateCursorToImage()
     End Sub
 
-    Private Sub OnSizeClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ivm.Click
+    Private Sub OnSizeClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ivm.Click, サブディスプレイに画像表示ToolStripMenuItem.Click
         ' Ratios are saved before ClickCount changes, so the later restore sees a different
         ' ClickCount and rescales the view.
         SaveLayoutRatios()
@@ -889,7 +889,7 @@ Partial Public Class MainForm2
         AnimateCursorToImage()
     End Sub
 
-    Private Sub OnCaptureClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles jai.Click
+    Private Sub OnCaptureClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles jai.Click, 別ディスプレイに表示2ToolStripMenuItem.Click, SelectAllItem.Click
         SaveLayoutRatios()
         Dim menuFont As Font
         Dim pairCount As Integer = ViewerState.RectPairs.Count()

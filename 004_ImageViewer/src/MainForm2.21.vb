@@ -701,25 +701,25 @@ Inherits System.Windows.Forms.Form
 
     End Sub
 
-    Private Sub OnToggleClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToggleButton.Click
+    Private Sub OnToggleClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToggleButton.Click, MenuItem033.Click
 
         ViewerState.IsPagingEnabled = Not ViewerState.IsPagingEnabled
 
         RedrawImage()
     End Sub
 
-    Private Sub OnIncreaseClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles IncreaseButton.Click
+    Private Sub OnIncreaseClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles IncreaseButton.Click, MenuItem042.Click
 
         ' PageRatio is set to a fixed value, so repeated clicks leave it at 5 or -5.
         ViewerState.PageRatio = 5
     End Sub
 
-    Private Sub OnDecreaseClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles DecreaseButton.Click
+    Private Sub OnDecreaseClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles DecreaseButton.Click, MenuItem053.Click
 
         ViewerState.PageRatio = -5
     End Sub
 
-    Private Sub OnShowPanelClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles ShowPanelButton.Click
+    Private Sub OnShowPanelClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles ShowPanelButton.Click, MenuItem07.Click
 
         ViewerState.ColorPickerInstance.Show()
 

@@ -7,7 +7,7 @@ Partial Public Class MainForm2
     ''' Handles every press on the viewer. Most branches end the handler, so the order of the tests
     ''' decides which action a press gets.
     ''' </summary>
-    Private Sub HandleViewerMouseDown(ByVal sender As Object, ByVal e As MouseEventArgs)
+    Private Sub HandleViewerMouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles PictureBoxScreen.MouseDown
         Dim closeCode As Integer
         If _isCloseRequested Then
             closeCode = 9

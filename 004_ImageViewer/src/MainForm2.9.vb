@@ -7,7 +7,7 @@ Partial Public Class MainForm2
     Private _savedPanY As Integer
     Private _restoreDirection As String
 
-    Private Sub HandleCanvasMouseUp(sender As Object, e As System.Windows.Forms.MouseEventArgs)
+    Private Sub HandleCanvasMouseUp(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles PictureBoxScreen.MouseUp
         Dim DCP_ As Boolean = True
         If _isLoading Then Exit Sub
         _frameCounter = 0
@@ -644,7 +644,7 @@ CheckEdgeClick:
         GetSecondsBetween = Math.Abs(t2 - t1)
     End Function
 
-    Private Sub OnCloseClicked(sender As Object, e As System.EventArgs) Handles CloseMenuItem.Click, CloseMenuItem2.Click, CloseMenuItem3.Click, CloseMenuItem4.Click
+    Private Sub OnCloseClicked(sender As Object, e As System.EventArgs) Handles CloseMenuItem.Click, CloseMenuItem2.Click, CloseMenuItem3.Click, CloseMenuItem4.Click, MenuItem04.Click, MenuItem32.Click, _切り抜き閉じるToolStripMenuItem1.Click
         App.Settings.Core.Imaging2.CanvasController.SetMode(0)
         App.Settings.Core.Imaging2.CanvasController.StopAll()
         ViewerState.NotYetText = "閉じるClick"
@@ -682,7 +682,7 @@ CheckEdgeClick:
     ''' <summary>
     ''' Each view handler sets exactly one view flag. Only fit also clears IsCursorWrapped.
     ''' </summary>
-    Public Sub OnFitModeSelected(sender As Object, e As System.EventArgs)
+    Public Sub OnFitModeSelected(sender As Object, e As System.EventArgs) Handles 大きく表示ToolStripMenuItem.Click, 大きく表示ToolStripMenuItemEasy.Click
         ViewerState.IsPointerMoved = True
         ViewerState.IsMouseDown = False
         ViewerState.IsKeyDown = False
@@ -694,7 +694,7 @@ CheckEdgeClick:
         IsBusy = False
     End Sub
 
-    Public Sub OnRotateSelected(sender As Object, e As System.EventArgs)
+    Public Sub OnRotateSelected(sender As Object, e As System.EventArgs) Handles 右に表示ToolStripMenuItem.Click
         ViewerState.IsPointerMoved = False
         ViewerState.IsMouseDown = False
         ViewerState.IsKeyDown = False
@@ -705,7 +705,7 @@ CheckEdgeClick:
         UpdateCursorHover()
     End Sub
 
-    Public Sub OnFlipSelected(sender As Object, e As System.EventArgs)
+    Public Sub OnFlipSelected(sender As Object, e As System.EventArgs) Handles 左に表示ToolStripMenuItem.Click
         ViewerState.IsPointerMoved = False
         ViewerState.IsMouseDown = False
         ViewerState.IsKeyDown = True
@@ -716,7 +716,7 @@ CheckEdgeClick:
         UpdateCursorHover()
     End Sub
 
-    Public Sub OnResetSelected(sender As Object, e As System.EventArgs)
+    Public Sub OnResetSelected(sender As Object, e As System.EventArgs) Handles 中央に表示ToolStripMenuItem.Click
         ShowFullView()
     End Sub
 
@@ -731,7 +731,7 @@ CheckEdgeClick:
         UpdateCursorHover()
     End Sub
 
-    Public Sub OnAutoSizeSelected(sender As Object, e As System.EventArgs)
+    Public Sub OnAutoSizeSelected(sender As Object, e As System.EventArgs) Handles 元型サイズ表示ToolStripMenuItem.Click, 元型サイズ表示ToolStripMenuItemEasy.Click
         ' Zeroing HistoryCursor skips the bounds test in ApplyAutoSize.
         ViewerState.HistoryCursor = 0
         ApplyAutoSize()

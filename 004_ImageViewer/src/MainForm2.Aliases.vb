@@ -127,7 +127,7 @@ Partial Class MainForm2
         TransparentMenuItem = ZoomFitItem
         izw = RotateLeftItem
         iwt = MenuItem682
-        iwu = MenuItem672
+        iwu = MenuItem013
         iwv = MenuItem023
         Zoom400Item = MenuItem562
         ZoomPow3Item = MenuItem572
@@ -164,6 +164,7 @@ Partial Class MainForm2
         CloseMenuItem2 = 閉じるToolStripMenuItemEasy
         CloseMenuItem3 = ClearSelectionItem
         CloseMenuItem4 = T閉じるToolStripMenuItem
+        BindMenuItems()
     End Sub
 
 End Class

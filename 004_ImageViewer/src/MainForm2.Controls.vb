@@ -168,7 +168,7 @@ Partial Class MainForm2
 
     Friend ReadOnly Property ImageContextMenu As System.Windows.Forms.ContextMenuStrip
         Get
-            Return LayerContextMenu
+            Return cms
         End Get
     End Property
 
@@ -732,7 +732,6 @@ Partial Class MainForm2
 
     ' Controls the designer does not hold: created here, not placed on the window.
 
-    Friend ReadOnly EditModeMenuItem As New System.Windows.Forms.ToolStripMenuItem
     Friend ReadOnly AutoLoadMenuItem As New System.Windows.Forms.ToolStripMenuItem
     Friend ReadOnly FontMenuItemA As New System.Windows.Forms.ToolStripMenuItem
     Friend ReadOnly FontMenuItemB As New System.Windows.Forms.ToolStripMenuItem

@@ -422,14 +422,14 @@ Partial Public Class MainForm2
     End Function
 
 
-    Private Sub EnableLooping(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub EnableLooping(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ダイアログを画像の画面に表示ToolStripMenuItem.Click
         ViewerState.IsReady = True
         App.Settings.Core.Imaging2.CanvasController.SaveSettings()
         UpdateImageDisplay()
         UpdateActiveView()
 
     End Sub
-    Private Sub DisableLooping(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub DisableLooping(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ダイアログを画像と別画面に表示ToolStripMenuItem.Click
         ViewerState.IsReady = False
 
         App.Settings.Core.Imaging2.CanvasController.SaveSettings()

@@ -29,11 +29,20 @@ Partial Class ThumbnailBarForm
         End Set
     End Property
 
+    ''' <summary>
+    ''' The strip's images: the back and forward arrows, half a cell each, and the seven cells
+    ''' between them (blank placeholders).
+    ''' </summary>
     Private Sub BuildStripImage()
-        RenderBar()
+        Dim cell As Integer = Math.Max(2, _cellSize)
+        _backArrowImage = New Bitmap(cell \ 2, cell)
+        _forwardArrowImage = New Bitmap(cell \ 2, cell)
+        StripMiddleImage = New Bitmap(cell * 7, cell)
     End Sub
 
+    ' The picture window's pages handed to the strip (SavePageState).
     Public Sub UpdatePages()
+        BuildStripImage()
         RenderBar()
     End Sub
 

@@ -57,13 +57,18 @@ Partial Class ThumbnailForm
     End Sub
 
     Public Sub SwitchToTransparencyMode()
-        ViewerState.IsLoopingEnabled = False
-        ViewerState.ViewerWindowInstance.Hide()
-        ViewerState.SecondViewerInstance.Show()
         ApplyTransparency()
     End Sub
 
+    ''' <summary>
+    ''' 透過表示 and the picture window's other see-through jobs: the transparent viewer (the second
+    ''' picture window) takes the place of the normal one.
+    ''' </summary>
     Public Sub ApplyTransparency()
+        ViewerState.IsLoopingEnabled = False
+        ViewerState.ViewerWindowInstance.Hide()
+        ViewerState.SecondViewerInstance.Show()
+        ViewerState.SecondViewerInstance.RedrawView()
         Text = "透過 "
         UpdateIcon()
     End Sub

@@ -206,7 +206,7 @@ Partial Public Class ViewerForm
     '上下左右透過処理１
 
     '上下左右透過処理２
-    Private Sub ApplyCrop()
+    Friend Sub ApplyCrop()
         If ViewerState.ImageHover.Width <= 1 Then Exit Sub
         If IsLoadingFolders Then Exit Sub
         IsLoadingFolders = True

@@ -436,12 +436,12 @@ Partial Public Class ViewerForm
             End If
             rg.DrawImage(ViewerState.ImageHover, rctDest, 0, 0, ViewerState.ImageHover.Width, ViewerState.ImageHover.Height, System.Drawing.GraphicsUnit.Pixel, ia)
 
-            ' ImageHover takes the clone so that bnp can be disposed. After this, ImagePressed
-            ' refers to the same bitmap as ImageHover.
+            ' ImageHover takes the clone so that bnp can be disposed. ImagePressed gets its own
+            ' copy, so that a turn of both (each in place) turns each once.
             ViewerState.ImageHover = CType(bnp.Clone(), Bitmap)
             ResizeMemory = App.Settings.Core.SystemInfo.Info.AvailablePhysicalMemory
             bnp.Dispose()
-            ViewerState.ImagePressed = ViewerState.ImageHover
+            ViewerState.ImagePressed = CType(ViewerState.ImageHover.Clone(), Bitmap)
         Catch ex As Exception
             ' Any exception, not only low memory, shows the RAM message and calls ShutdownApp.
             RefreshTimer.Enabled = True
@@ -497,7 +497,7 @@ Partial Public Class ViewerForm
             ' This reading is the 透明 line and the end point of dif in ShowMemoryReport.
             ScaleMemory = App.Settings.Core.SystemInfo.Info.AvailablePhysicalMemory
             bnp.Dispose()
-            ViewerState.ImagePressed = ViewerState.ImageHover  '動作相違 '完了
+            ViewerState.ImagePressed = CType(ViewerState.ImageHover.Clone(), Bitmap)  '動作相違 '完了
         Catch ex As Exception
             RefreshTimer.Enabled = True
             ViewerState.ViewerWindowInstance.TopMost = False

@@ -14,6 +14,11 @@ Imports ImageViewer
 '''   answer:Yes    answers the next message the viewer asks (Yes, No, Ok...)
 '''   close:Type    closes the open windows of that type
 '''   sleep:N       waits N seconds
+'''   click:Layer.Name, raise:Layer.Name    the same on the shown picture window's item Name
+'''   down:Layer.Name[@x]   presses the mouse on that item (at x), as the items acting on MouseDown/Up take it
+'''   key:c         types c on the shown picture window;  wheel:N   turns the wheel N notches over it
+'''   open          right-clicks the shown picture window and opens its menu
+'''   get:Path      appends Path=value (ViewerState.X, Layer.X.Checked, Viewer.X ...) to the report
 ''' A message the viewer shows is written to the report (message=...) when it appears. A run
 ''' still there after two minutes is ended.
 ''' </summary>
@@ -45,7 +50,33 @@ Module Program
     End Property
 
     Private Function Item(ByVal name As String) As ToolStripItem
+        If name.StartsWith("Layer.") Then Return CType(Value(name), ToolStripItem)
         Return CType(GetType(ViewerForm).GetProperty(name, BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic).GetValue(Viewer), ToolStripItem)
+    End Function
+
+    ' The picture window shown (the see-through one when only it is shown).
+    Private Function Layer() As MainForm2
+        Dim first = ViewerState.ViewerWindowInstance
+        Return If(ViewerState.SecondViewerInstance.Visible AndAlso Not first.Visible, ViewerState.SecondViewerInstance, first)
+    End Function
+
+    ' ViewerState.X, Layer.X.Y, Viewer.X: fields and properties, public or not, by reflection.
+    Private Function Value(ByVal path As String) As Object
+        Dim parts = path.Split("."c)
+        Dim current As Object = Nothing
+        Dim type As Type = GetType(ViewerState)
+        If parts(0) = "Layer" Then current = Layer() : type = current.GetType()
+        If parts(0) = "Viewer" Then current = Viewer : type = current.GetType()
+        Const all = BindingFlags.Instance Or BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.FlattenHierarchy
+        For Each part In parts.Skip(1)
+            Dim p = type.GetProperty(part, all)
+            Dim f = type.GetField(part, all)
+            If p Is Nothing AndAlso f Is Nothing Then Return "(no " & part & ")"
+            current = If(p IsNot Nothing, p.GetValue(current), f.GetValue(current))
+            If current Is Nothing Then Exit For
+            type = current.GetType()
+        Next
+        Return current
     End Function
 
     Private Function IsReady() As Boolean
@@ -65,7 +96,9 @@ Module Program
         Dim s = Steps.Peek()
         Dim verb = s.Split(":"c)(0)
         Dim arg = If(s.Contains(":"), s.Substring(s.IndexOf(":"c) + 1), "")
-        If Busy AndAlso (verb = "click" OrElse verb = "raise") Then Exit Sub
+        If Busy AndAlso {"click", "raise", "key", "wheel", "down"}.Contains(verb) Then Exit Sub
+        ' The other steps wait for a click still running, but not for one that shows a modal window.
+        If Busy AndAlso Now < WaitUntil.AddSeconds(4) AndAlso verb <> "answer" Then Exit Sub
         Select Case verb
             Case "wait"
                 If Not IsReady() AndAlso (Now - Started).TotalSeconds < 60 Then Exit Sub
@@ -80,6 +113,40 @@ Module Program
             Case "sleep"
                 Steps.Dequeue()
                 WaitUntil = Now.AddSeconds(Val(arg))
+            Case "get"
+                Steps.Dequeue()
+                Dim v = Value(arg)
+                File.AppendAllText(ReportFile, arg & "=" & If(TypeOf v Is Single OrElse TypeOf v Is Double, CDbl(v).ToString("0.##", CultureInfo.InvariantCulture), Convert.ToString(v, CultureInfo.InvariantCulture)) & vbLf)
+            Case "open"
+                Steps.Dequeue()
+                Dim box = Layer().PictureBoxScreen
+                GetType(Control).GetMethod("OnMouseDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(box, New Object() {New MouseEventArgs(MouseButtons.Right, 1, 10, 10, 0)})
+                box.ContextMenuStrip.Show(box, New Point(10, 10))
+            Case "key", "wheel", "down"
+                Steps.Dequeue()
+                Dim target = If(verb = "down", Nothing, Layer().TextBox1)
+                Busy = True
+                Viewer.BeginInvoke(New Action(
+                    Sub()
+                        Try
+                            If verb = "key" Then
+                                GetType(Control).GetMethod("OnKeyPress", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(target, New Object() {New KeyPressEventArgs(arg(0))})
+                            ElseIf verb = "wheel" Then
+                                GetType(Control).GetMethod("OnMouseWheel", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(target, New Object() {New MouseEventArgs(MouseButtons.None, 0, 0, 0, CInt(Val(arg)) * 120)})
+                            Else
+                                Dim at = arg.Split("@"c)
+                                Dim press As New MouseEventArgs(MouseButtons.Left, 1, CInt(Val(at.ElementAtOrDefault(1))), 5, 0)
+                                For Each name In {"OnMouseDown", "OnMouseUp"}
+                                    GetType(ToolStripItem).GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Item(at(0)), New Object() {press})
+                                Next
+                            End If
+                        Catch ex As Exception
+                            File.AppendAllText(ReportFile, "error=" & If(ex.InnerException, ex).ToString().Replace(vbLf, " ") & vbLf)
+                        Finally
+                            Busy = False
+                        End Try
+                    End Sub))
+                WaitUntil = Now.AddSeconds(1)
             Case "close"
                 Steps.Dequeue()
                 For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.GetType().Name = arg).ToList()
@@ -99,6 +166,8 @@ Module Program
                             Else
                                 GetType(ToolStripItem).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(target, New Object() {EventArgs.Empty})
                             End If
+                        Catch ex As Exception
+                            File.AppendAllText(ReportFile, "error=" & If(ex.InnerException, ex).ToString().Replace(vbLf, " ") & vbLf)
                         Finally
                             Busy = False
                         End Try
