@@ -841,14 +841,14 @@ Partial Class MainForm2
     Private _clipboardFormat As Integer
     Private _clipboardFlags As Integer
     Private _clipboardMode As Integer
-    Private _histogramRed As Integer()
-    Private _histogramGreen As Integer()
-    Private _histogramBlue As Integer()
-    Private _histogramAlpha As Integer()
-    Private _histogramLuma As Integer()
-    Private _histogramEdge As Integer()
-    Private _histogramHue As Integer()
-    Private _histogramSaturation As Integer()
+    Private _histogramRed(0) As Integer
+    Private _histogramGreen(0) As Integer
+    Private _histogramBlue(0) As Integer
+    Private _histogramAlpha(0) As Integer
+    Private _histogramLuma(0) As Integer
+    Private _histogramEdge(0) As Integer
+    Private _histogramHue(0) As Integer
+    Private _histogramSaturation(0) As Integer
     Private PreviousZoom As Integer
     Private ViewWidth2 As Integer
     Private ViewHeight2 As Integer

@@ -9,6 +9,7 @@ Imports ImageViewer
 ''' takes them from the tray menu:
 '''   wait          until the start has finished reading (the time the menu enables its items)
 '''   report        appends what the viewer shows to VIEWER_RUN_REPORT/(pid).txt
+'''   mark:Name     the same, as the section Name (mark=Name)
 '''   click:Name    clicks the tray menu item Name of the start form
 '''   raise:Name    raises Click of the item Name also where the menu hides it
 '''   answer:Yes    answers the next message the viewer asks (Yes, No, Ok...)
@@ -104,9 +105,10 @@ Module Program
                 If Not IsReady() AndAlso (Now - Started).TotalSeconds < 60 Then Exit Sub
                 Steps.Dequeue()
                 WaitUntil = Now.AddSeconds(1)
-            Case "report"
+            Case "report", "mark"
                 Steps.Dequeue()
                 WriteReport()
+                If verb = "mark" Then File.AppendAllText(ReportFile, "mark=" & arg & vbLf)
             Case "answer"
                 Steps.Dequeue()
                 Answers.Enqueue(CType([Enum].Parse(GetType(MsgBoxResult), arg), MsgBoxResult))
@@ -120,7 +122,9 @@ Module Program
             Case "open"
                 Steps.Dequeue()
                 Dim box = Layer().PictureBoxScreen
-                GetType(Control).GetMethod("OnMouseDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(box, New Object() {New MouseEventArgs(MouseButtons.Right, 1, 10, 10, 0)})
+                For Each name In {"OnMouseDown", "OnMouseUp"}
+                    GetType(Control).GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(box, New Object() {New MouseEventArgs(MouseButtons.Right, 1, 10, 10, 0)})
+                Next
                 box.ContextMenuStrip.Show(box, New Point(10, 10))
             Case "key", "wheel", "down"
                 Steps.Dequeue()

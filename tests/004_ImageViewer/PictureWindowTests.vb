@@ -1,0 +1,738 @@
+Imports System.Globalization
+
+''' <summary>
+''' The picture window's jobs (MainForm2), taken from its right-click menus as a user takes them:
+''' each run starts 半透明Viewer2 on a picture, right-clicks the picture ("open"), clicks the items
+''' and marks what the viewer shows after each (see ViewerRun/Program.vb for the steps).
+''' </summary>
+Public MustInherit Class PictureRun
+    Public Run As ViewerRun
+    Public ReadOnly Pictures As String = Folder.Make()
+
+    Protected Function A() As String
+        Return Folder.Picture(Pictures & "/a.png", 320, 240, Color.Red, Color.Blue)
+    End Function
+
+    Protected Sub Start(ByVal arguments As String, ByVal ParamArray steps As String())
+        Run = New ViewerRun(arguments, "wait;" & String.Join(";", steps) & ";click:Layer.RotateRightItem", WithDesktop())
+    End Sub
+
+    ''' <summary>
+    ''' A home folder with a Desktop, where the viewer copies and saves.
+    ''' </summary>
+    Public Shared Function WithDesktop() As String
+        Dim home = Folder.Make()
+        Directory.CreateDirectory(home & "/Desktop")
+        Return home
+    End Function
+
+    ''' <summary>
+    ''' The section the run marked with name: what the viewer showed then, and the values read.
+    ''' </summary>
+    Public Function At(ByVal name As String) As Dictionary(Of String, String)
+        Dim found = Run.Reports().FirstOrDefault(Function(r) r.ContainsKey("mark") AndAlso r("mark") = name)
+        Assert.True(found IsNot Nothing, "the run marked no " & name)
+        Return found
+    End Function
+
+    Public Function Messages() As String()
+        Return Run.Reports().Where(Function(r) r.ContainsKey("message")).Select(Function(r) r("message")).ToArray()
+    End Function
+
+    Public Shared Function Box(ByVal text As String) As Rectangle
+        Dim n = text.Trim("{"c, "}"c).Split(","c).Select(Function(p) CInt(p.Split("="c)(1))).ToArray()
+        Return New Rectangle(n(0), n(1), n(2), n(3))
+    End Function
+
+    Public Shared Function Number(ByVal text As String) As Double
+        Return Double.Parse(text, CultureInfo.InvariantCulture)
+    End Function
+End Class
+
+#Region "Size, turn and quality"
+
+Public Class ViewRun
+    Inherits PictureRun
+
+    Public Sub New()
+        Start(Q(A()), "open", "mark:start", "get:Layer.ShownRectangle",
+            "down:Layer.MenuItem562", "mark:400", "get:ViewerState.PanX", "get:ViewerState.PanY",
+            "down:Layer.MenuItem642", "mark:25", "get:ViewerState.PanX", "get:ViewerState.PanY",
+            "open", "click:Layer.MenuItem092", "down:Layer.MenuItem642", "mark:min300", "get:ViewerState.PanX", "get:ViewerState.PanY",
+            "key:+", "mark:plus", "get:ViewerState.PanX", "key:-", "key:-", "mark:minus", "get:ViewerState.PanX",
+            "wheel:1", "mark:wheel", "get:ViewerState.PanX",
+            "open", "click:Layer.大きく表示ToolStripMenuItem", "mark:fit", "get:Layer.ShownRectangle",
+            "open", "click:Layer.右に表示ToolStripMenuItem", "mark:right", "get:Layer.ShownRectangle",
+            "open", "click:Layer.左に表示ToolStripMenuItem", "mark:left", "get:Layer.ShownRectangle",
+            "open", "click:Layer.中央に表示ToolStripMenuItem", "mark:center", "get:Layer.ShownRectangle",
+            "open", "click:Layer.元型サイズ表示ToolStripMenuItem", "mark:original", "get:Layer.ShownRectangle",
+            "open", "click:Layer.MenuItem672", "mark:right90", "get:ViewerState.ImageHover.Width", "get:ViewerState.AlarmMinutes", "get:Layer.ShownRectangle",
+            "open", "click:Layer.MenuItem013", "mark:left90", "get:ViewerState.ImageHover.Width", "get:ViewerState.AlarmMinutes",
+            "open", "click:Layer.MenuItem682", "mark:180", "get:ViewerState.AlarmMinutes",
+            "open", "click:Layer.MenuItem023", "mark:mirror", "get:ViewerState.AlarmMinutes",
+            "open", "click:Layer.MenuItem162", "click:Layer.MenuItem232", "open", "mark:quality", "get:ViewerState.ActionPriority", "get:ViewerState.IsActionEnabled", "get:Layer.MenuItem162.Checked")
+    End Sub
+End Class
+
+Public Class ViewTests
+    Implements IClassFixture(Of ViewRun)
+    Private ReadOnly R As ViewRun
+
+    Public Sub New(ByVal run As ViewRun)
+        R = run
+    End Sub
+
+    <Fact>
+    Public Sub Zoom400And25PercentWithTheMinimumSide()
+        Assert.Equal("1280", R.At("400")("ViewerState.PanX"))
+        Assert.Equal("960", R.At("400")("ViewerState.PanY"))
+        ' 25 % of 320 x 240 is 80 x 60, under the 100 px minimum: the short side is raised to 100.
+        Assert.Equal("133", R.At("25")("ViewerState.PanX"))
+        Assert.Equal("100", R.At("25")("ViewerState.PanY"))
+    End Sub
+
+    <Fact>
+    Public Sub TheMinimumOf300PixelsHoldsForSmallZooms()
+        Assert.Equal("400", R.At("min300")("ViewerState.PanX"))
+        Assert.Equal("300", R.At("min300")("ViewerState.PanY"))
+    End Sub
+
+    <Fact>
+    Public Sub TheKeysAndTheWheelZoom()
+        Dim plus = PictureRun.Number(R.At("plus")("ViewerState.PanX"))
+        Assert.True(plus > 400)
+        Assert.True(PictureRun.Number(R.At("minus")("ViewerState.PanX")) < plus)
+        Assert.True(PictureRun.Number(R.At("wheel")("ViewerState.PanX")) > PictureRun.Number(R.At("minus")("ViewerState.PanX")))
+    End Sub
+
+    <Fact>
+    Public Sub TheViewsFitTheScreenItsHalvesOrTheCentre()
+        Dim desk = Screen.PrimaryScreen.Bounds
+        Dim fit = PictureRun.Box(R.At("fit")("Layer.ShownRectangle"))
+        Dim right = PictureRun.Box(R.At("right")("Layer.ShownRectangle"))
+        Dim left = PictureRun.Box(R.At("left")("Layer.ShownRectangle"))
+        ' Fitted with a 24 px margin, the picture's 4:3 kept.
+        Assert.True(fit.Width >= desk.Width - 24 OrElse fit.Height >= desk.Height - 24)
+        Assert.Equal(fit.Width * 3 \ 4, fit.Height, 1)
+        Assert.True(right.Left >= desk.Width \ 2 AndAlso right.Right <= desk.Width)
+        Assert.True(left.Right <= desk.Width \ 2)
+        Assert.Equal(right.Size, left.Size)
+        ' 中央 and 元型サイズ show the picture in its own place and size again.
+        Assert.Equal(R.At("start")("Layer.ShownRectangle"), R.At("original")("Layer.ShownRectangle"))
+        Assert.NotEqual(R.At("fit")("Layer.ShownRectangle"), R.At("center")("Layer.ShownRectangle"))
+    End Sub
+
+    <Fact>
+    Public Sub RotateRightLeftAndHalfATurn()
+        Assert.Equal("240", R.At("right90")("ViewerState.ImageHover.Width"))
+        Assert.Equal("270", R.At("right90")("ViewerState.AlarmMinutes"))
+        Dim turned = PictureRun.Box(R.At("right90")("Layer.ShownRectangle"))
+        Assert.True(turned.Height > turned.Width)
+        Assert.Equal("320", R.At("left90")("ViewerState.ImageHover.Width"))
+        Assert.Equal("0", R.At("left90")("ViewerState.AlarmMinutes"))
+        Assert.Equal("180", R.At("180")("ViewerState.AlarmMinutes"))
+    End Sub
+
+    <Fact>
+    Public Sub MirrorMarksTheAngle()
+        Assert.Equal("185", R.At("mirror")("ViewerState.AlarmMinutes"))
+    End Sub
+
+    <Fact>
+    Public Sub DisplayQualityAndExtremeCorrection()
+        Assert.Equal("2", R.At("quality")("ViewerState.ActionPriority"))
+        Assert.Equal("True", R.At("quality")("Layer.MenuItem162.Checked"))
+        ' 極端時補正 starts on and the click turns it off.
+        Assert.Equal("False", R.At("quality")("ViewerState.IsActionEnabled"))
+    End Sub
+End Class
+
+#End Region
+
+#Region "Transparency and the window's place"
+
+Public Class SeeThroughRun
+    Inherits PictureRun
+
+    Public Sub New()
+        Start(Q(A()) & " /H50", "open", "mark:start",
+            "click:Layer.MenuItem553", "mark:lighter", "click:Layer.MenuItem563", "mark:darker",
+            "open", "click:Layer.MenuItem603", "mark:black", "get:ViewerState.BorderWidth", "get:ViewerState.IsSettingsLocked",
+            "open", "click:Layer.MenuItem573", "mark:transparent", "get:ViewerState.IsSettingsLocked",
+            "open", "get:Layer.MenuItem382.Width", "down:Layer.MenuItem382@0", "mark:maskmin", "get:ViewerState.ActionCount", "get:Layer.MenuItem382.Text",
+            "open", "click:Layer.MenuItem55", "mark:top", "get:Layer.TopMost", "get:ViewerState.IsFrontMost",
+            "open", "click:Layer.MenuItem54", "mark:overflow", "get:ViewerState.IsFadeEnabled",
+            "open", "click:Layer.MenuItem59", "mark:nooverflow", "get:ViewerState.IsFadeEnabled", "get:Layer.PictureBoxScreen.ContextMenuStrip.Name",
+            "open", "click:Layer.MenuItem163", "mark:corners", "get:ViewerState.IsScreenEnabled",
+            "open", "click:Layer.MergeLayerItem", "mark:monitor", "get:ViewerState.IsSorted",
+            "open", "click:Layer.ZoomFitItem", "mark:seethrough", "get:Layer.ShownRectangle",
+            "open", "click:Layer.MenuItem623", "mark:fitted", "get:Layer.ShownRectangle")
+    End Sub
+End Class
+
+Public Class SeeThroughTests
+    Implements IClassFixture(Of SeeThroughRun)
+    Private ReadOnly R As SeeThroughRun
+
+    Public Sub New(ByVal run As SeeThroughRun)
+        R = run
+    End Sub
+
+    <Fact>
+    Public Sub LighterAndDarkerStepTheOpacity()
+        Assert.Equal("255", R.At("start")("alpha"))
+        Assert.Equal("191", R.At("lighter")("alpha"))
+        Assert.Equal("0.75", R.At("lighter")("opacity"))
+        Assert.Equal("255", R.At("darker")("alpha"))
+    End Sub
+
+    <Fact>
+    Public Sub TransparentPartsMadeOpaqueBlack()
+        Assert.Equal("1", R.At("black")("ViewerState.BorderWidth"))
+        Assert.Equal("True", R.At("black")("ViewerState.IsSettingsLocked"))
+        ' The check item turns it off again.
+        Assert.Equal("False", R.At("transparent")("ViewerState.IsSettingsLocked"))
+    End Sub
+
+    <Fact>
+    Public Sub TheMaskMinimumOpacityFollowsThePress()
+        ' A press at the bar's left end gives the lowest level.
+        Assert.Equal("0", R.At("maskmin")("ViewerState.ActionCount"))
+        Assert.Contains("型の切り抜き最低透明度 0%", R.At("maskmin")("Layer.MenuItem382.Text"))
+    End Sub
+
+    <Fact>
+    Public Sub TopmostIsKept()
+        Assert.Equal("True", R.At("top")("Layer.TopMost"))
+        Assert.Equal("True", R.At("top")("ViewerState.IsFrontMost"))
+    End Sub
+
+    <Fact>
+    Public Sub OverflowAllowedAndTakenBack()
+        Assert.Equal("True", R.At("overflow")("ViewerState.IsFadeEnabled"))
+        Assert.Equal("False", R.At("nooverflow")("ViewerState.IsFadeEnabled"))
+        ' Taking it back keeps the full menu (no crop starts).
+        Assert.Equal("ContextMenuStrip1", R.At("nooverflow")("Layer.PictureBoxScreen.ContextMenuStrip.Name"))
+    End Sub
+
+    <Fact>
+    Public Sub CornerButtonsAndMonitorLookAreSettings()
+        Assert.Equal("False", R.At("corners")("ViewerState.IsScreenEnabled"))
+        Assert.Equal("True", R.At("monitor")("ViewerState.IsSorted"))
+    End Sub
+
+    <Fact>
+    Public Sub TheTransparentViewIsTheSecondWindow()
+        Assert.Equal("True,False", R.At("monitor")("viewers"))
+        Assert.Equal("False,True", R.At("seethrough")("viewers"))
+        ' The see-through view is held at 150 at most.
+        Assert.Equal("150", R.At("seethrough")("alpha"))
+    End Sub
+
+    <Fact>
+    Public Sub FitMaximisedTransparentFillsTheScreen()
+        Dim desk = Screen.PrimaryScreen.Bounds
+        Dim fitted = PictureRun.Box(R.At("fitted")("Layer.ShownRectangle"))
+        Assert.True(fitted.Width = desk.Width OrElse fitted.Height = desk.Height)
+        Assert.Equal("False,True", R.At("fitted")("viewers"))
+        ' At the opacity the start gave (/H50).
+        Assert.Equal("128", R.At("fitted")("alpha"))
+    End Sub
+End Class
+
+#End Region
+
+#Region "Clock"
+
+Public Class ClockRun
+    Inherits PictureRun
+
+    Private Const Parts As String = "get:ViewerState.IsPrecise;get:ViewerState.IsAnchored;get:ViewerState.IsPinned;get:ViewerState.IsCentered;get:ViewerState.IsStretched"
+
+    Public Sub New()
+        Start(Q(A()), "open", "click:Layer.MenuItem293", "open", "mark:clock", "get:ViewerState.IsLegacyMode", "get:Layer.MenuItem313.Enabled", Parts,
+            "click:Layer.MenuItem313", "click:Layer.MenuItem323", "click:Layer.MenuItem333", "click:Layer.MenuItem343", "click:Layer.MenuItem353", "mark:parts", Parts,
+            "open", "click:Layer.MenuItem303", "mark:recommended", "get:Layer.ShownRectangle", "get:ViewerState.IsLegacyMode",
+            "open", "click:Layer.MenuItem363", "sleep:6", "answer:Ok", "sleep:2", "mark:shortcut")
+    End Sub
+End Class
+
+Public Class ClockTests
+    Implements IClassFixture(Of ClockRun)
+    Private ReadOnly R As ClockRun
+
+    Public Sub New(ByVal run As ClockRun)
+        R = run
+    End Sub
+
+    <Fact>
+    Public Sub ShowTheClockAndItsParts()
+        Assert.Equal("True", R.At("clock")("ViewerState.IsLegacyMode"))
+        Assert.Equal("True", R.At("clock")("Layer.MenuItem313.Enabled"))
+        ' 目盛り, デジタル, 秒針, 日付 and 粗く速く each turn their part over.
+        For Each part In {"IsPrecise", "IsAnchored", "IsPinned", "IsCentered", "IsStretched"}
+            Assert.NotEqual(R.At("clock")("ViewerState." & part), R.At("parts")("ViewerState." & part))
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub TheRecommendedClockIs200PixelsOnItsShortSide()
+        Dim clock = PictureRun.Box(R.At("recommended")("Layer.ShownRectangle"))
+        Assert.Equal(200, clock.Height)
+        Assert.Equal(267, clock.Width)
+        Assert.Equal("True", R.At("recommended")("ViewerState.IsLegacyMode"))
+    End Sub
+
+    <Fact>
+    Public Sub TheClockShortcutNeedsTheIconThatTheKeyCheckRefuses()
+        ' The shortcut takes the picture's icon from IconBuilder, whose key check refuses: the code
+        ' says a file it needs is missing, and no shortcut or icon is written.
+        Assert.Contains("実行に必要なファイルがありません", R.Messages())
+        Assert.Empty(Directory.GetFiles(R.Run.Home & "/Desktop"))
+        Assert.Empty(Directory.GetFiles(R.Run.Home & "/Pictures", "*.ico", SearchOption.AllDirectories))
+    End Sub
+End Class
+
+#End Region
+
+#Region "Slideshow"
+
+Public Class SlideRun
+    Inherits PictureRun
+
+    Public Const Options As String = "get:ViewerState.IsHistoryEnabled;get:ViewerState.IsTrackingEnabled;get:Layer.AltDisplayMode;get:Layer.AllowTransparency;get:ViewerState.IsScreenSaverOn"
+
+    Public Sub New()
+        A()
+        Folder.Picture(Pictures & "/b.png", 200, 300, Color.Green, Color.Yellow)
+        Folder.Picture(Pictures & "/c.png", 100, 100, Color.White, Color.Black)
+        Start(Q(Pictures & "/a.png"), "sleep:3", "open",
+            "click:Layer.MenuItem42", "mark:size", "get:ViewerState.SelectedToolIndex",
+            "open", "click:Layer.MenuItem45", "mark:random", "get:ViewerState.SelectedToolIndex",
+            "open", "mark:before", Options, "click:Layer.MenuItem483", "click:Layer.MenuItem493", "click:Layer.MenuItem522", "click:Layer.MenuItem153",
+            "open", "click:Layer.MenuItem513", "mark:options", Options,
+            "open", "click:Layer.MenuItem473", "mark:backward", "get:ViewerState.PasteLevel",
+            "open", "click:Layer.MenuItem463", "mark:forward", "get:ViewerState.PasteLevel",
+            "open", "mark:menu", "get:Layer.MenuItem403.Text", "get:Layer.MenuItem413.Enabled",
+            "click:Layer.MenuItem403", "mark:running", "get:ViewerState.IsPasteToolFound", "get:Layer.PictureBoxScreen.ContextMenuStrip.Name",
+            "open", "click:Layer.T番号表示ToolStripMenuItem", "mark:twin", "get:ViewerState.IsTrackingEnabled",
+            "open", "click:Layer.Tスライドショー終了ToolStripMenuItem", "mark:stopped", "get:ViewerState.IsPasteToolFound", "get:Layer.PictureBoxScreen.ContextMenuStrip.Name")
+    End Sub
+End Class
+
+Public Class SlideTests
+    Implements IClassFixture(Of SlideRun)
+    Private ReadOnly R As SlideRun
+
+    Public Sub New(ByVal run As SlideRun)
+        R = run
+    End Sub
+
+    <Fact>
+    Public Sub TheOrderIsChosen()
+        Assert.Equal("3", R.At("size")("ViewerState.SelectedToolIndex"))
+        Assert.Equal("4", R.At("random")("ViewerState.SelectedToolIndex"))
+    End Sub
+
+    <Fact>
+    Public Sub OnceOnlyNumberingItsPlaceFullScreenAndThinning()
+        ' Each item turns its setting over; 番号を右下へ moves the number (AltDisplayMode on).
+        For Each name In {"ViewerState.IsHistoryEnabled", "ViewerState.IsTrackingEnabled", "Layer.AllowTransparency", "ViewerState.IsScreenSaverOn"}
+            Assert.NotEqual(R.At("before")(name), R.At("options")(name))
+        Next
+        Assert.Equal("True", R.At("options")("Layer.AltDisplayMode"))
+    End Sub
+
+    <Fact>
+    Public Sub BackwardAndForward()
+        Assert.True(PictureRun.Number(R.At("backward")("ViewerState.PasteLevel")) < 0)
+        Assert.True(PictureRun.Number(R.At("forward")("ViewerState.PasteLevel")) > 0)
+    End Sub
+
+    <Fact>
+    Public Sub AllPicturesStartButNoStarredOnes()
+        Assert.Equal("全て表示で開始(3枚)", R.At("menu")("Layer.MenuItem403.Text"))
+        ' No picture has a star, so the ★1 start is not offered.
+        Assert.Equal("False", R.At("menu")("Layer.MenuItem413.Enabled"))
+    End Sub
+
+    <Fact>
+    Public Sub StartAndStop()
+        Assert.Equal("True", R.At("running")("ViewerState.IsPasteToolFound"))
+        Assert.Equal("ContextMenuStripスライド", R.At("running")("Layer.PictureBoxScreen.ContextMenuStrip.Name"))
+        ' The slideshow's own menu turns numbering over again.
+        Assert.Equal(R.At("before")("ViewerState.IsTrackingEnabled"), R.At("twin")("ViewerState.IsTrackingEnabled"))
+        Assert.Equal("False", R.At("stopped")("ViewerState.IsPasteToolFound"))
+        Assert.NotEqual("ContextMenuStripスライド", R.At("stopped")("Layer.PictureBoxScreen.ContextMenuStrip.Name"))
+    End Sub
+End Class
+
+#End Region
+
+#Region "Circle list and the other settings"
+
+Public Class CircleRun
+    Inherits PictureRun
+
+    Public Const Toggles As String = "get:ViewerState.IsSettingsAutoLoad;get:ViewerState.IsAutoSave;get:ViewerState.IsWebpAllowed;get:ViewerState.IsLabelVisible"
+
+    Public Sub New()
+        Start(Q(A()), "open", "mark:start", "get:Layer.LayerContextMenu.Font.Size",
+            "click:Layer.MenuItem33", "mark:circle", "get:ViewerState.IsExportConfirmed", "get:Layer.ImagesChanged",
+            "open", "click:Layer.ResetViewItem", "mark:36", "get:ViewerState.IsExportConfirmed",
+            "open", "click:Layer.FlipVerticalItem", "mark:back", "get:ViewerState.IsExportConfirmed",
+            "open", "mark:before", Toggles, "click:Layer.MenuItem36", "click:Layer.MenuItem49", "mark:circleset", "get:ViewerState.LabelSize",
+            "open", "click:Layer.MenuItem183", "open", "click:Layer.MenuItem133", "open", "click:Layer.MenuItem56", "mark:after", Toggles,
+            "open", "click:Layer.MenuItem53", "mark:bigmenu", "get:ViewerState.IsLabelItalic", "get:Layer.LayerContextMenu.Font.Size")
+    End Sub
+End Class
+
+Public Class CircleTests
+    Implements IClassFixture(Of CircleRun)
+    Private ReadOnly R As CircleRun
+
+    Public Sub New(ByVal run As CircleRun)
+        R = run
+    End Sub
+
+    <Fact>
+    Public Sub TheCircleListIsAskedForInEitherLayout()
+        Assert.Equal("False", R.At("circle")("ViewerState.IsExportConfirmed"))
+        Assert.Equal("True", R.At("circle")("Layer.ImagesChanged"))
+        Assert.Equal("True", R.At("36")("ViewerState.IsExportConfirmed"))
+        Assert.Equal("False", R.At("back")("ViewerState.IsExportConfirmed"))
+    End Sub
+
+    <Fact>
+    Public Sub CircleSettings()
+        Assert.NotEqual(R.At("before")("ViewerState.IsSettingsAutoLoad"), R.At("after")("ViewerState.IsSettingsAutoLoad"))
+        Assert.Equal("6", R.At("circleset")("ViewerState.LabelSize"))
+    End Sub
+
+    <Fact>
+    Public Sub MangaModeLandscapePortraitFitAndConfirmationSound()
+        For Each name In {"ViewerState.IsAutoSave", "ViewerState.IsWebpAllowed", "ViewerState.IsLabelVisible"}
+            Assert.NotEqual(R.At("before")(name), R.At("after")(name))
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub LargeMenuText()
+        Assert.Equal("True", R.At("bigmenu")("ViewerState.IsLabelItalic"))
+        Assert.NotEqual(R.At("start")("Layer.LayerContextMenu.Font.Size"), R.At("bigmenu")("Layer.LayerContextMenu.Font.Size"))
+    End Sub
+End Class
+
+#End Region
+
+#Region "Mask cut-out and shapes"
+
+Public Class MaskRun
+    Inherits PictureRun
+
+    Public Sub New()
+        Start(Q(A()), "open",
+            "down:Layer.MenuItem362@1", "mark:bar", "get:ViewerState.ActionIndex", "get:ViewerState.IsActionUndoable",
+            "open", "down:Layer.ivp@1", "mark:reversed", "get:ViewerState.ActionIndex", "get:ViewerState.IsActionUndoable",
+            "open", "click:Layer.MenuItem292", "mark:ellipse", "get:ViewerState.SelectedStarIndex",
+            "open", "click:Layer.MenuItem302", "mark:edge", "get:ViewerState.SelectedStarIndex",
+            "open", "click:Layer.MenuItem312", "mark:radial", "get:ViewerState.SelectedStarIndex",
+            "open", "click:Layer.MenuItem282", "mark:rectangle", "get:ViewerState.SelectedStarIndex", "get:ViewerState.ImageHover.Width",
+            "answer:No", "open", "click:Layer.MenuItem422", "sleep:1",
+            "answer:Yes", "open", "click:Layer.MenuItem422", "sleep:2", "answer:Ok", "sleep:1",
+            "open", "click:Layer.MenuItem392", "sleep:2", "mark:edit", "close:MaskDialog")
+    End Sub
+End Class
+
+Public Class MaskTests
+    Implements IClassFixture(Of MaskRun)
+    Private ReadOnly R As MaskRun
+
+    Public Sub New(ByVal run As MaskRun)
+        R = run
+    End Sub
+
+    <Fact>
+    Public Sub TheBarCutsWithTheShapeUnderThePress()
+        Assert.Equal("0", R.At("bar")("ViewerState.ActionIndex"))
+        Assert.Equal("False", R.At("bar")("ViewerState.IsActionUndoable"))
+        ' The reversed bar holds the shapes the other way round, and cuts them reversed.
+        Assert.Equal("9", R.At("reversed")("ViewerState.ActionIndex"))
+        Assert.Equal("True", R.At("reversed")("ViewerState.IsActionUndoable"))
+    End Sub
+
+    <Fact>
+    Public Sub TheShapesAndBackToTheRectangle()
+        Assert.Equal("3", R.At("ellipse")("ViewerState.SelectedStarIndex"))
+        Assert.Equal("2", R.At("edge")("ViewerState.SelectedStarIndex"))
+        Assert.Equal("1", R.At("radial")("ViewerState.SelectedStarIndex"))
+        Assert.Equal("0", R.At("rectangle")("ViewerState.SelectedStarIndex"))
+        Assert.Equal("320", R.At("rectangle")("ViewerState.ImageHover.Width"))
+    End Sub
+
+    <Fact>
+    Public Sub ResettingTheMasksAsksFirst()
+        Dim asked = R.Messages().Count(Function(m) m = "現在の型マスクを削除して球技状マスクに戻しますか")
+        Assert.Equal(2, asked)
+        ' Only the second, answered Yes, resets them.
+        Assert.Equal(1, R.Messages().Count(Function(m) m = "型マスクを初期化しました"))
+        Assert.True(File.Exists(R.Run.DataFolder & "/MaskAllPos.png"))
+    End Sub
+
+    <Fact>
+    Public Sub TheMaskSheetOpensForEditing()
+        Assert.Contains("MaskDialog", R.At("edit")("forms").Split(","c))
+    End Sub
+End Class
+
+#End Region
+
+#Region "Crop, save and capture"
+
+Public Class CropRun
+    Inherits PictureRun
+    Public ReadOnly Small As ViewerRun
+    Public ReadOnly Capture As ViewerRun
+
+    Public Sub New()
+        Start(Q(A()), "open", "click:Layer.MenuItem012", "sleep:1",
+            "open", "click:Layer.MenuItem622", "sleep:2", "mark:crop", "get:Layer.PictureBoxScreen.ContextMenuStrip.Name",
+            "click:Layer.K切り抜いて保存ToolStripMenuItem", "sleep:1",
+            "click:Layer.K切り抜きToolStripMenuItem", "sleep:2", "mark:cut", "get:ViewerState.ImageHover.Width",
+            "click:Layer.K切り抜きをやめるToolStripMenuItem", "mark:done", "get:Layer.PictureBoxScreen.ContextMenuStrip.Name")
+        Dim tiny = Folder.Picture(Pictures & "/tiny.png", 80, 60, Color.Red, Color.Blue)
+        Small = New ViewerRun(Q(tiny), "wait;open;mark:small;get:Layer.MenuItem622.Enabled;get:Layer.MenuItem622.Text;click:Layer.RotateRightItem")
+        Capture = New ViewerRun(Q(A()), "wait;open;click:Layer.MenuItem64;sleep:2;mark:capture;get:ViewerState.FilePath;get:Layer.PictureBoxScreen.ContextMenuStrip.Name;" &
+            "click:Layer.K切り抜きをやめるToolStripMenuItem;open;click:Layer.MenuItem67;sleep:2;mark:interval;get:Layer.ActiveOperations;get:ViewerState.FilePath;click:Layer.RotateRightItem")
+    End Sub
+
+    Public Function Saved(ByVal folder As String) As String()
+        Dim path = Run.Home & "/Pictures/Viewer保存/" & folder
+        Return If(Directory.Exists(path), Directory.GetFiles(path).Select(Function(f) IO.Path.GetFileName(f)).ToArray(), {})
+    End Function
+End Class
+
+Public Class CropTests
+    Implements IClassFixture(Of CropRun)
+    Private ReadOnly R As CropRun
+
+    Public Sub New(ByVal run As CropRun)
+        R = run
+    End Sub
+
+    <Fact>
+    Public Sub SaveNowWritesThePictureAsShown()
+        ' この形状と大きさで即保存: to Viewer保存\変更 and the Desktop under one free name.
+        Dim saved = R.Saved("変更").Where(Function(n) n.StartsWith("a")).ToArray()
+        Assert.Single(saved)
+        Assert.True(File.Exists(R.Run.Home & "/Desktop/" & saved(0)))
+    End Sub
+
+    <Fact>
+    Public Sub CropSavesTheFrameAndCutsToIt()
+        Assert.Equal("ContextMenuStrip切り抜き", R.At("crop")("Layer.PictureBoxScreen.ContextMenuStrip.Name"))
+        Assert.Equal({"a_切抜.png"}, R.Saved("切り抜き"))
+        Assert.True(File.Exists(R.Run.Home & "/Desktop/a_切抜.png"))
+        Assert.True(CInt(R.At("cut")("ViewerState.ImageHover.Width")) < 320)
+        Assert.Equal("ContextMenuStrip1", R.At("done")("Layer.PictureBoxScreen.ContextMenuStrip.Name"))
+    End Sub
+
+    <Fact>
+    Public Sub APictureUnder100PixelsCannotBeCropped()
+        Dim small = R.Small.Reports().First(Function(r) r.ContainsKey("mark"))
+        Assert.Equal("False", small("Layer.MenuItem622.Enabled"))
+        Assert.Equal("小さすぎて切り抜けず", small("Layer.MenuItem622.Text"))
+    End Sub
+
+    <Fact>
+    Public Sub DesktopCaptureOnceAndAtAnInterval()
+        Dim stamp = Now.ToString("yyMMdd")
+        Dim once = R.Capture.Reports().First(Function(r) r.ContainsKey("mark") AndAlso r("mark") = "capture")
+        Dim interval = R.Capture.Reports().First(Function(r) r.ContainsKey("mark") AndAlso r("mark") = "interval")
+        Assert.EndsWith(stamp & "画面キャプチャ00.png", once("ViewerState.FilePath"))
+        ' The capture is shown to be cropped.
+        Assert.Equal("ContextMenuStrip切り抜き", once("Layer.PictureBoxScreen.ContextMenuStrip.Name"))
+        Assert.Equal("2", interval("Layer.ActiveOperations"))
+        Assert.EndsWith(stamp & "画面キャプチャ01.png", interval("ViewerState.FilePath"))
+        Assert.True(File.Exists(R.Capture.Home & "/Pictures/Viewer保存/変更/" & stamp & "画面キャプチャ01.png"))
+    End Sub
+End Class
+
+#End Region
+
+#Region "Scribble and files"
+
+Public Class FilesRun
+    Inherits PictureRun
+    Public ReadOnly Trash As ViewerRun
+    Public ReadOnly TrashPictures As String = Folder.Make()
+
+    Public Sub New()
+        Start(Q(A()), "open", "click:Layer.MenuItem502", "sleep:2", "mark:scribbles", "close:DialogForm", "sleep:1",
+            "open", "click:Layer.ZoomInItem", "sleep:1", "open", "click:Layer.ZoomInItem", "sleep:1",
+            "open", "mark:menu", "get:Layer.MenuItem18.Available", "get:Layer.ExportItem.Available", "get:Layer.MenuItem193.Enabled",
+            "click:Layer.MenuItem19", "sleep:2", "mark:rename", "close:RenameDialog", "sleep:1",
+            "open", "click:Layer.MoveLayerDownItem", "sleep:6", "mark:icon",
+            "open", "click:Layer.HideLayerItem", "sleep:6", "answer:Ok", "sleep:2", "mark:ini",
+            "answer:Ok", "open", "click:Layer.MenuItem512", "sleep:3", "mark:draw", "close:OverlayDrawForm", "sleep:2", "mark:drawn", "get:ViewerState.ExportFolder")
+        Folder.Picture(TrashPictures & "/a.png", 320, 240, Color.Red, Color.Blue)
+        Folder.Picture(TrashPictures & "/b.png", 320, 240, Color.Green, Color.Blue)
+        Trash = New ViewerRun(Q(TrashPictures & "/a.png"), "wait;answer:No;open;click:Layer.ZoomActualItem;sleep:2;mark:kept;answer:Yes;open;click:Layer.ZoomActualItem;sleep:2;mark:sent;click:Layer.RotateRightItem", WithDesktop())
+    End Sub
+End Class
+
+Public Class FilesTests
+    Implements IClassFixture(Of FilesRun)
+    Private ReadOnly R As FilesRun
+
+    Public Sub New(ByVal run As FilesRun)
+        R = run
+    End Sub
+
+    <Fact>
+    Public Sub ScribblesAreReadFromTheirFolder()
+        Assert.Contains("DialogForm", R.At("scribbles")("forms").Split(","c))
+        Assert.True(Directory.Exists(R.Run.Home & "/Pictures/Viewer保存/落書き"))
+    End Sub
+
+    <Fact>
+    Public Sub ANewScribbleOpensTheDrawingWindow()
+        Assert.Contains("OverlayDrawForm", R.At("draw")("forms").Split(","c))
+        Assert.EndsWith("Viewer保存\落書き\無題", R.At("drawn")("ViewerState.ExportFolder"))
+    End Sub
+
+    <Fact>
+    Public Sub TheOriginalIsCopiedToTheDesktopOnce()
+        ' The second copy finds the same file there and is skipped.
+        Assert.Equal({"a.png"}, Directory.GetFiles(R.Run.Home & "/Desktop", "a*.png").Select(Function(f) Path.GetFileName(f)))
+    End Sub
+
+    <Fact>
+    Public Sub ToolsThatAreMissingAreNotOffered()
+        ' ファイル詳細情報表示.exe, 半透明貼付3.exe and Viewer用トレイ表示.exe are not beside the viewer.
+        Assert.Equal("False", R.At("menu")("Layer.MenuItem18.Available"))
+        Assert.Equal("False", R.At("menu")("Layer.ExportItem.Available"))
+        Assert.Equal("False", R.At("menu")("Layer.MenuItem193.Enabled"))
+    End Sub
+
+    <Fact>
+    Public Sub RenameOpensItsDialog()
+        Assert.Contains("RenameDialog", R.At("rename")("forms").Split(","c))
+    End Sub
+
+    <Fact>
+    Public Sub TheIconAndThePositionShortcutAreRefusedByTheKeyCheck()
+        ' IconBuilder refuses the key the code gives it: no .ico anywhere; the shortcut with the
+        ' saved position (/INI) needs that icon, so the code reports the missing file.
+        Assert.True(Directory.Exists(R.Run.Home & "/Pictures/Viewer保存/使用Icon"))
+        Assert.Empty(Directory.GetFiles(R.Run.Home, "*.ico", SearchOption.AllDirectories))
+        Assert.Contains("実行に必要なファイルがありません", R.Messages())
+        Assert.Empty(Directory.GetFiles(R.Run.Home & "/Desktop", "*.lnk"))
+    End Sub
+
+    <Fact>
+    Public Sub DeleteSendsThePictureToTheTrashAfterAsking()
+        Dim asked = R.Trash.Reports().Where(Function(r) r.ContainsKey("message")).Select(Function(r) r("message"))
+        Assert.Equal(2, asked.Count(Function(m) m = "この画像をフォルダから削除してゴミ箱へ送りますか"))
+        Assert.False(File.Exists(R.TrashPictures & "/a.png"))
+        Assert.True(File.Exists(R.Trash.Home & "/.local/share/Trash/files/a.png"))
+        Assert.True(File.Exists(R.TrashPictures & "/b.png"))
+    End Sub
+End Class
+
+#End Region
+
+#Region "Help, the other windows, modes, hide and close"
+
+Public Class MiscRun
+    Inherits PictureRun
+
+    Public Sub New()
+        Start(Q(A()), "open", "mark:help", "get:Layer.MenuItem24.Text", "get:Layer.MenuItem23.Enabled", "get:Layer.MenuItem12.Text", "get:Layer.MenuItem13.Text", "get:Layer.MenuItem16.Text",
+            "click:Layer.MenuItem102", "sleep:1", "mark:gif", "close:AnimationSettingsForm",
+            "answer:Ok", "answer:Ok", "open", "click:Layer.ZoomOutItem", "sleep:3", "mark:print", "close:PrintForm",
+            "open", "click:Layer.MenuItem06", "sleep:2", "mark:settings", "close:OptionsForm", "sleep:1",
+            "open", "click:Layer.MenuItem07", "sleep:1", "mark:buttons", "close:ControlPanelForm",
+            "open", "click:Layer.何かするToolStripMenuItem", "sleep:1", "mark:something", "close:OptionsDialog",
+            "open", "click:Layer.MenuItem61", "sleep:1", "mark:compose", "close:CompositionForm",
+            "open", "click:Layer.MenuItem243", "open", "mark:grey", "get:Layer.MenuItem243.Checked", "get:Layer.MenuItem233.Checked",
+            "open", "click:Layer.MenuItem05", "mark:simple", "get:Layer.PictureBoxScreen.ContextMenuStrip.Name",
+            "click:Layer.全機能シメニューToolStripMenuItemEasy", "mark:full", "get:Layer.PictureBoxScreen.ContextMenuStrip.Name",
+            "click:Layer.CopyItem", "mark:viewonly", "get:Layer.PictureBoxScreen.ContextMenuStrip.Name",
+            "click:Layer.DuplicateItem", "mark:fullagain", "get:Layer.PictureBoxScreen.ContextMenuStrip.Name",
+            "open", "click:Layer.MenuItem163", "answer:No", "open", "click:Layer.MenuItem29", "sleep:1", "mark:notreset", "get:ViewerState.IsScreenEnabled",
+            "answer:Yes", "open", "click:Layer.MenuItem29", "sleep:1", "mark:reset", "get:ViewerState.IsScreenEnabled",
+            "open", "click:Layer.RotateLeftItem", "mark:hidden", "get:ViewerState.CanvasInstance.Text",
+            "answer:Ok", "raise:Layer.BrushSizeItem", "sleep:2", "mark:follow", "get:ViewerState.IsBorderDashed")
+    End Sub
+End Class
+
+Public Class MiscTests
+    Implements IClassFixture(Of MiscRun)
+    Private ReadOnly R As MiscRun
+
+    Public Sub New(ByVal run As MiscRun)
+        R = run
+    End Sub
+
+    <Fact>
+    Public Sub HelpSaysTheManualIsMissingAndTheVersionMenuIsFilled()
+        Assert.Equal("説明書テキストがみつからないのでテキスト開けず", R.At("help")("Layer.MenuItem24.Text"))
+        Assert.Equal("False", R.At("help")("Layer.MenuItem23.Enabled"))
+        Assert.Contains("Version", R.At("help")("Layer.MenuItem12.Text"))
+        Assert.Contains("令和", R.At("help")("Layer.MenuItem13.Text"))
+        Assert.Contains("a.png", R.At("help")("Layer.MenuItem16.Text"))
+    End Sub
+
+    <Fact>
+    Public Sub GifAnimationSettingsPrintSettingsButtonsAndPaletteOpen()
+        Assert.Contains("AnimationSettingsForm", R.At("gif")("forms").Split(","c))
+        ' Print: PrintForm finds no paper sizes or trays (the host has no printer) and says so.
+        Assert.Contains("用紙サイズの設定が異常です", R.Messages())
+        Assert.Contains("OptionsForm", R.At("settings")("forms").Split(","c))
+        Assert.Contains("ControlPanelForm", R.At("buttons")("forms").Split(","c))
+        Assert.Contains("OptionsDialog", R.At("something")("forms").Split(","c))
+        Assert.Contains("CompositionForm", R.At("compose")("forms").Split(","c))
+    End Sub
+
+    <Fact>
+    Public Sub BlackAndWhiteColour()
+        Assert.Equal("True", R.At("grey")("Layer.MenuItem243.Checked"))
+        Assert.Equal("False", R.At("grey")("Layer.MenuItem233.Checked"))
+    End Sub
+
+    <Fact>
+    Public Sub TheMenuModes()
+        Assert.Equal("ContextMenuStripEasy", R.At("simple")("Layer.PictureBoxScreen.ContextMenuStrip.Name"))
+        Assert.Equal("ContextMenuStrip1", R.At("full")("Layer.PictureBoxScreen.ContextMenuStrip.Name"))
+        Assert.Equal("ContextMenuStripシンプルモード", R.At("viewonly")("Layer.PictureBoxScreen.ContextMenuStrip.Name"))
+        Assert.Equal("ContextMenuStrip1", R.At("fullagain")("Layer.PictureBoxScreen.ContextMenuStrip.Name"))
+    End Sub
+
+    <Fact>
+    Public Sub ResetDisplaySettingsAsksFirst()
+        Assert.Equal(2, R.Messages().Count(Function(m) m = "Viewerの表示設定を初期化しますか"))
+        Assert.Equal("False", R.At("notreset")("ViewerState.IsScreenEnabled"))
+        Assert.Equal("True", R.At("reset")("ViewerState.IsScreenEnabled"))
+    End Sub
+
+    <Fact>
+    Public Sub HideHidesBothPictureWindows()
+        Assert.Equal("False,False", R.At("hidden")("viewers"))
+        Assert.Equal("非表示", R.At("hidden")("ViewerState.CanvasInstance.Text"))
+    End Sub
+
+    <Fact>
+    Public Sub FollowTheCursorTellsHowFirst()
+        Assert.Contains(R.Messages(), Function(m) m.StartsWith("カーソル追いかけ状態に以降します"))
+        Assert.Equal("True", R.At("follow")("ViewerState.IsBorderDashed"))
+    End Sub
+
+    <Fact>
+    Public Sub CloseEndsTheViewerAndKeepsItsSettings()
+        Assert.True(R.Run.ExitedByItself)
+        Assert.True(File.Exists(R.Run.DataFolder & "/半透明Viewer設定_.dat"))
+    End Sub
+End Class
+
+#End Region
