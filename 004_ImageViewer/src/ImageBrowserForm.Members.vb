@@ -71,8 +71,16 @@ Partial Public Class ImageBrowserForm
         End Get
     End Property
 
-    ' Values kept per entry of the list.
-    Public Ratings(0) As Integer
+    ' Values kept per entry of the list. Ratings are the star ratings that the slideshow reads
+    ' under the form's own name Indices.
+    Public Property Ratings As Integer()
+        Get
+            Return Indices
+        End Get
+        Set(value As Integer())
+            Indices = value
+        End Set
+    End Property
     Public Notes(0) As String
     Public Comments(0) As String
     Public Tags(0) As String

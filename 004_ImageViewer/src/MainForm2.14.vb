@@ -612,6 +612,8 @@ Partial Public Class MainForm2
         ' IsLayoutWrapped is True only while hidden; both show modes clear it.
         ViewerState.CanvasInstance.Text = "非表示" : ViewerState.MainFormInstance.hnt(c.IconResources.kah, ViewerState.CanvasInstance) : ViewerState.IsLayoutWrapped = True
         ViewerState.WatcherInstance.Hide() : ViewerState.ViewerWindowInstance.Hide()
+        ' The see-through view is hidden too, as the other two modes pair the windows.
+        ViewerState.SecondViewerInstance.Hide()
         OverlayState.IsSuspended = False
         ViewerState.HistoryInstance.Hide()
 

@@ -54,6 +54,9 @@ Partial Class MainForm2
         ivl = MenuItem332
         ivm = MenuItem342
         jai = _別ディスプレイToolStripMenuItem7
+        iwr = MenuItem662
+        CreateDragDropItem = MenuItem27
+        DeleteDragDropItem = MenuItem28
     End Sub
 
     ''' <summary>

@@ -36,7 +36,8 @@ Public MustInherit Class PictureRun
     End Function
 
     Public Function Messages() As String()
-        Return Run.Reports().Where(Function(r) r.ContainsKey("message")).Select(Function(r) r("message")).ToArray()
+        ' Read line by line: one section may hold several messages.
+        Return Directory.GetFiles(Run.ReportFolder, "*.txt").SelectMany(Function(f) File.ReadAllLines(f)).Where(Function(l) l.StartsWith("message=")).Select(Function(l) l.Substring(8)).ToArray()
     End Function
 
     Public Shared Function Box(ByVal text As String) As Rectangle
@@ -300,7 +301,7 @@ End Class
 Public Class SlideRun
     Inherits PictureRun
 
-    Public Const Options As String = "get:ViewerState.IsHistoryEnabled;get:ViewerState.IsTrackingEnabled;get:Layer.AltDisplayMode;get:Layer.AllowTransparency;get:ViewerState.IsScreenSaverOn"
+    Public Const Options As String = "get:ViewerState.IsHistoryEnabled;get:ViewerState.IsTrackingEnabled;get:Layer.AltDisplayMode;get:Layer.MenuItem522.Checked;get:ViewerState.IsScreenSaverOn"
 
     Public Sub New()
         A()
@@ -337,7 +338,7 @@ Public Class SlideTests
     <Fact>
     Public Sub OnceOnlyNumberingItsPlaceFullScreenAndThinning()
         ' Each item turns its setting over; 番号を右下へ moves the number (AltDisplayMode on).
-        For Each name In {"ViewerState.IsHistoryEnabled", "ViewerState.IsTrackingEnabled", "Layer.AllowTransparency", "ViewerState.IsScreenSaverOn"}
+        For Each name In {"ViewerState.IsHistoryEnabled", "ViewerState.IsTrackingEnabled", "Layer.MenuItem522.Checked", "ViewerState.IsScreenSaverOn"}
             Assert.NotEqual(R.At("before")(name), R.At("options")(name))
         Next
         Assert.Equal("True", R.At("options")("Layer.AltDisplayMode"))
@@ -377,7 +378,7 @@ Public Class CircleRun
     Public Const Toggles As String = "get:ViewerState.IsSettingsAutoLoad;get:ViewerState.IsAutoSave;get:ViewerState.IsWebpAllowed;get:ViewerState.IsLabelVisible"
 
     Public Sub New()
-        Start(Q(A()), "open", "mark:start", "get:Layer.LayerContextMenu.Font.Size",
+        Start(Q(A()), "open", "mark:start", "get:Layer.LayerContextMenu.Font.Size", "get:ViewerState.IsLabelItalic",
             "click:Layer.MenuItem33", "mark:circle", "get:ViewerState.IsExportConfirmed", "get:Layer.ImagesChanged",
             "open", "click:Layer.ResetViewItem", "mark:36", "get:ViewerState.IsExportConfirmed",
             "open", "click:Layer.FlipVerticalItem", "mark:back", "get:ViewerState.IsExportConfirmed",
@@ -418,7 +419,8 @@ Public Class CircleTests
 
     <Fact>
     Public Sub LargeMenuText()
-        Assert.Equal("True", R.At("bigmenu")("ViewerState.IsLabelItalic"))
+        ' A first start shows the large text; the click turns it over.
+        Assert.NotEqual(R.At("start")("ViewerState.IsLabelItalic"), R.At("bigmenu")("ViewerState.IsLabelItalic"))
         Assert.NotEqual(R.At("start")("Layer.LayerContextMenu.Font.Size"), R.At("bigmenu")("Layer.LayerContextMenu.Font.Size"))
     End Sub
 End Class
@@ -568,8 +570,9 @@ Public Class FilesRun
     Public ReadOnly TrashPictures As String = Folder.Make()
 
     Public Sub New()
-        Start(Q(A()), "open", "click:Layer.MenuItem502", "sleep:2", "mark:scribbles", "close:DialogForm", "sleep:1",
-            "open", "click:Layer.ZoomInItem", "sleep:1", "open", "click:Layer.ZoomInItem", "sleep:1",
+        ' The copy comes first: reading scribbles turns the picture window to scribbling, which offers no copy.
+        Start(Q(A()), "open", "click:Layer.ZoomInItem", "sleep:1", "open", "click:Layer.ZoomInItem", "sleep:1",
+            "open", "click:Layer.MenuItem502", "sleep:2", "mark:scribbles", "close:DialogForm", "sleep:1",
             "open", "mark:menu", "get:Layer.MenuItem18.Available", "get:Layer.ExportItem.Available", "get:Layer.MenuItem193.Enabled",
             "click:Layer.MenuItem19", "sleep:2", "mark:rename", "close:RenameDialog", "sleep:1",
             "open", "click:Layer.MoveLayerDownItem", "sleep:6", "mark:icon",
@@ -646,8 +649,21 @@ End Class
 
 Public Class MiscRun
     Inherits PictureRun
+    Public ReadOnly LogHome As String = WithDesktop()
+    Public LogMenu As Dictionary(Of String, String)
+    Public LogWritten, LogLeft As Boolean
 
     Public Sub New()
+        ' ErrorLOG作成開始/削除 show once the start path has been recorded; they write and delete
+        ' the end log flag 半透明ViewerEndLog.dat.
+        Dim data = LogHome & "/.config/Galrero/半透明Viewer_"
+        Directory.CreateDirectory(data)
+        File.WriteAllText(data & "/ViewerApplicationStartupPath.txt", "")
+        Dim log = New ViewerRun(Q(A()), "wait;open;mark:log;get:Layer.MenuItem27.Visible;click:Layer.MenuItem27;sleep:1;click:Layer.RotateRightItem", LogHome)
+        LogMenu = log.Reports().First(Function(r) r.ContainsKey("mark"))
+        LogWritten = File.Exists(data & "/半透明ViewerEndLog.dat")
+        Dim unlog = New ViewerRun(Q(A()), "wait;open;click:Layer.MenuItem28;sleep:1;click:Layer.RotateRightItem", LogHome)
+        LogLeft = File.Exists(data & "/半透明ViewerEndLog.dat")
         Start(Q(A()), "open", "mark:help", "get:Layer.MenuItem24.Text", "get:Layer.MenuItem23.Enabled", "get:Layer.MenuItem12.Text", "get:Layer.MenuItem13.Text", "get:Layer.MenuItem16.Text",
             "click:Layer.MenuItem102", "sleep:1", "mark:gif", "close:AnimationSettingsForm",
             "answer:Ok", "answer:Ok", "open", "click:Layer.ZoomOutItem", "sleep:3", "mark:print", "close:PrintForm",
@@ -726,6 +742,13 @@ Public Class MiscTests
     Public Sub FollowTheCursorTellsHowFirst()
         Assert.Contains(R.Messages(), Function(m) m.StartsWith("カーソル追いかけ状態に以降します"))
         Assert.Equal("True", R.At("follow")("ViewerState.IsBorderDashed"))
+    End Sub
+
+    <Fact>
+    Public Sub TheEndLogFlagIsSetAndDeleted()
+        Assert.Equal("True", R.LogMenu("Layer.MenuItem27.Visible"))
+        Assert.True(R.LogWritten)
+        Assert.False(R.LogLeft)
     End Sub
 
     <Fact>
