@@ -36,8 +36,12 @@ Public MustInherit Class PictureRun
     End Function
 
     Public Function Messages() As String()
+        Return MessagesOf(Run)
+    End Function
+
+    Public Shared Function MessagesOf(ByVal run As ViewerRun) As String()
         ' Read line by line: one section may hold several messages.
-        Return Directory.GetFiles(Run.ReportFolder, "*.txt").SelectMany(Function(f) File.ReadAllLines(f)).Where(Function(l) l.StartsWith("message=")).Select(Function(l) l.Substring(8)).ToArray()
+        Return Directory.GetFiles(run.ReportFolder, "*.txt").SelectMany(Function(f) File.ReadAllLines(f)).Where(Function(l) l.StartsWith("message=")).Select(Function(l) l.Substring(8)).ToArray()
     End Function
 
     Public Shared Function Box(ByVal text As String) As Rectangle
@@ -495,8 +499,11 @@ Public Class CropRun
     Inherits PictureRun
     Public ReadOnly Small As ViewerRun
     Public ReadOnly Capture As ViewerRun
+    Public ReadOnly Named As ViewerRun
 
     Public Sub New()
+        Named = New ViewerRun(Q(A()), "wait;open;click:Layer.MenuItem022;sleep:1;press:SettingsDialog.NameBox=a:b;answer:Ok;press:SettingsDialog.SaveButton;sleep:2;" &
+            "press:SettingsDialog.NameBox=saved;press:SettingsDialog.ExtensionBox=.jpg;press:SettingsDialog.SaveButton;sleep:2;click:Layer.RotateRightItem", WithDesktop())
         Start(Q(A()), "open", "click:Layer.MenuItem012", "sleep:1",
             "open", "click:Layer.MenuItem622", "sleep:2", "mark:crop", "get:Layer.PictureBoxScreen.ContextMenuStrip.Name",
             "click:Layer.K切り抜いて保存ToolStripMenuItem", "sleep:1",
@@ -528,6 +535,15 @@ Public Class CropTests
         Dim saved = R.Saved("変更").Where(Function(n) n.StartsWith("a")).ToArray()
         Assert.Single(saved)
         Assert.True(File.Exists(R.Run.Home & "/Desktop/" & saved(0)))
+    End Sub
+
+    <Fact>
+    Public Sub SaveUnderANameAndExtension()
+        ' A name with ":" is refused; the next is saved as JPEG to Viewer保存\変更 and the Desktop.
+        Assert.Contains("ファイル名に使えない文字があります", PictureRun.MessagesOf(R.Named))
+        For Each saved In {R.Named.Home & "/Pictures/Viewer保存/変更/saved.jpg", R.Named.Home & "/Desktop/saved.jpg"}
+            Assert.Equal({&HFFUS, &HD8US}, File.ReadAllBytes(saved).Take(2).Select(Function(b) CUShort(b)))
+        Next
     End Sub
 
     <Fact>

@@ -19,6 +19,7 @@ Imports ImageViewer
 '''   down:Layer.Name[@x]   presses the mouse on that item (at x), as the items acting on MouseDown/Up take it
 '''   key:c         types c on the shown picture window;  wheel:N   turns the wheel N notches over it
 '''   open          right-clicks the shown picture window and opens its menu
+'''   press:Type.Name[=text]    clicks the button Name (WithEvents) of the open window Type, or sets its text
 '''   get:Path      appends Path=value (ViewerState.X, Layer.X.Checked, Viewer.X ...) to the report
 ''' A message the viewer shows is written to the report (message=...) when it appears. A run
 ''' still there after two minutes is ended.
@@ -150,6 +151,14 @@ Module Program
                             Busy = False
                         End Try
                     End Sub))
+                WaitUntil = Now.AddSeconds(1)
+            Case "press"
+                Steps.Dequeue()
+                Dim parts = arg.Split({"."c, "="c}, 3)
+                Dim form = Application.OpenForms.Cast(Of Form)().First(Function(x) x.GetType().Name = parts(0))
+                Dim control = CType(form.GetType().GetProperty(parts(1), BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(form), Control)
+                ' Posted: the button may ask something that the next steps answer.
+                Viewer.BeginInvoke(New Action(Sub() If parts.Length = 3 Then control.Text = parts(2) Else CType(control, Button).PerformClick()))
                 WaitUntil = Now.AddSeconds(1)
             Case "close"
                 Steps.Dequeue()
