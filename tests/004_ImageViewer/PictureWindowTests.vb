@@ -675,7 +675,7 @@ Public Class MiscRun
         Dim data = LogHome & "/.config/Galrero/半透明Viewer_"
         Directory.CreateDirectory(data)
         File.WriteAllText(data & "/ViewerApplicationStartupPath.txt", "")
-        Dim log = New ViewerRun(Q(A()), "wait;open;mark:log;get:Layer.MenuItem27.Visible;click:Layer.MenuItem27;sleep:1;click:Layer.RotateRightItem", LogHome)
+        Dim log = New ViewerRun(Q(A()), "wait;open;mark:log;get:Layer.MenuItem27.Available;click:Layer.MenuItem27;sleep:1;click:Layer.RotateRightItem", LogHome)
         LogMenu = log.Reports().First(Function(r) r.ContainsKey("mark"))
         LogWritten = File.Exists(data & "/半透明ViewerEndLog.dat")
         Dim unlog = New ViewerRun(Q(A()), "wait;open;click:Layer.MenuItem28;sleep:1;click:Layer.RotateRightItem", LogHome)
@@ -762,7 +762,7 @@ Public Class MiscTests
 
     <Fact>
     Public Sub TheEndLogFlagIsSetAndDeleted()
-        Assert.Equal("True", R.LogMenu("Layer.MenuItem27.Visible"))
+        Assert.Equal("True", R.LogMenu("Layer.MenuItem27.Available"))
         Assert.True(R.LogWritten)
         Assert.False(R.LogLeft)
     End Sub
