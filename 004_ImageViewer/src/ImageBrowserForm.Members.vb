@@ -71,8 +71,16 @@ Partial Public Class ImageBrowserForm
         End Get
     End Property
 
-    ' Values kept per entry of the list.
-    Public Ratings(0) As Integer
+    ' Values kept per entry of the list. Ratings are the star ratings that the slideshow reads
+    ' under the form's own name Indices.
+    Public Property Ratings As Integer()
+        Get
+            Return Indices
+        End Get
+        Set(value As Integer())
+            Indices = value
+        End Set
+    End Property
     Public Notes(0) As String
     Public Comments(0) As String
     Public Tags(0) As String
@@ -87,9 +95,25 @@ Partial Public Class ImageBrowserForm
     Public WidthValues(0) As Integer
     Public HeightValues(0) As Integer
     Public LoadedThumbnails(0) As Bitmap
-    Public RatingCounts(10) As Integer
-    Public StarCounts(10) As Integer
-    Public KindCounts(10) As Integer
+
+    ' The number of pictures of each rating, 0 to 5 stars (ColumnWidths), under the callers' names.
+    Public ReadOnly Property RatingCounts As Integer()
+        Get
+            Return ColumnWidths
+        End Get
+    End Property
+
+    Public ReadOnly Property StarCounts As Integer()
+        Get
+            Return ColumnWidths
+        End Get
+    End Property
+
+    Public ReadOnly Property KindCounts As Integer()
+        Get
+            Return ColumnWidths
+        End Get
+    End Property
 
     ' The list's state as the other forms read and set it.
     Public CurrentFolder As String = ""
