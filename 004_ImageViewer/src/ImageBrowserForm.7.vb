@@ -149,6 +149,7 @@ Partial Public Class ImageBrowserForm
             ReDim Preserve ViewerState.ThumbnailInstance.ContentWidth(loadedCount - 1)
             ReDim Preserve ViewerState.ThumbnailInstance.AlphaValues(loadedCount - 1)
         End If
+        LoadThumbnailImages()
 表示用初期化スキップ:
         ViewerState.IsExportAnimated = False
         _clickCount = 0

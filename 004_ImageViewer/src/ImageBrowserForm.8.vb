@@ -600,7 +600,7 @@ b1:
             End If
         End If
     End Sub
-    Private Sub OnPauseClicked(ByVal sender As Object, ByVal e As EventArgs) Handles MenuItemFourteen.Click, MenuItemThirtyTwo.Click
+    Private Sub OnPauseClicked(ByVal sender As Object, ByVal e As EventArgs) Handles MenuItemFourteen.Click, MenuItemThirtySix.Click
         '水面表示枠内を再描画 
         App.Settings.Core.Imaging2.CanvasController.px()
     End Sub

@@ -37,8 +37,8 @@ Partial Class ImageBrowserForm
         BlackModeMenuItem = MenuItemTwentyNine
         WhiteModeMenuItem = MenuItemTwentyEight
         GrayModeMenuItem = MenuItemThirty
-        OpenImageMenuItem = MenuItemThirtyFour
-        ShowListMenuItem = MenuItemThirtyOne
+        OpenImageMenuItem = MenuItemThirtyOne
+        ShowListMenuItem = MenuItemThirtyFour
         OpenFolderMenuItem = MenuItemThirtyTwo
         OpenWithMenuItem = MenuItemThirtyThree
         OpenFileMenuItem = OpenMenuItem
@@ -49,6 +49,7 @@ Partial Class ImageBrowserForm
         TileContextMenu = ToolbarContextMenu
         ResetButton = ForceQuitButton2
         AnimationTimer = RefreshTimer
+        PreviewImage = PlaceholderImage
     End Sub
 
 End Class

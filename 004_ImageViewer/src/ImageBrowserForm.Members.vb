@@ -92,9 +92,6 @@ Partial Public Class ImageBrowserForm
     Public KindCounts(10) As Integer
 
     ' The list's state as the other forms read and set it.
-    Public CurrentFolder As String = ""
-    Public FolderPath As String = ""
-    Public FolderName As String = ""
     Public CurrentNumber As Integer
     Public ScrollIndex As Integer
     Public ScrollOffset As Integer
@@ -283,7 +280,7 @@ Partial Public Class ImageBrowserForm
     End Sub
 
     Public Sub RefreshThumbnails()
-        Refresh()
+        LoadFolderPages()
     End Sub
 
     Public Sub ClearThumbnails()
@@ -311,7 +308,7 @@ Partial Public Class ImageBrowserForm
     End Sub
 
     Private Sub ProcessPointerMove(ByVal x As Integer, ByVal y As Integer, ByVal button As MouseButtons)
-        OnMouseMove(MainPictureBox, New MouseEventArgs(button, 0, x, y, 0))
+        UpdateHoverState(x, y, button)
     End Sub
 
     ''' <summary>

@@ -13,10 +13,6 @@ Partial Public Class PrintForm
         End Get
     End Property
 
-    Private Sub 位置変更()
-        CenterOnMainForm()
-    End Sub
-
     Public Sub UpdatePosition()
         CenterOnMainForm()
     End Sub

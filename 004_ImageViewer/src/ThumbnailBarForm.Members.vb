@@ -29,11 +29,8 @@ Partial Class ThumbnailBarForm
         End Set
     End Property
 
-    Private Sub BuildStripImage()
-        RenderBar()
-    End Sub
-
     Public Sub UpdatePages()
+        BuildStripImage()
         RenderBar()
     End Sub
 

@@ -63,6 +63,7 @@ Partial Public Class ViewerForm
         ViewerState.IsCommandRunning = (extension = ViewerState.PicListExtension.ToLower Or extension = ViewerState.GifListExtension.ToLower)
         LastFilePath = target
         ViewerState.FilePath = target
+        ViewerState.ExportPrefix = target
         ' Opening a file resets the display time (/J) and the clock (/C...) as a file chosen in
         ' the dialog does; what the command line asked for stays.
         Dim displaySeconds As Integer = ViewerState.PasteIndex

@@ -14,6 +14,7 @@ Imports ImageViewer
 '''   answer:Yes    answers the next message the viewer asks (Yes, No, Ok...)
 '''   close:Type    closes the open windows of that type
 '''   sleep:N       waits N seconds
+'''   do:/set:/get: steps on the other windows (FormSteps.vb)
 ''' A message the viewer shows is written to the report (message=...) when it appears. A run
 ''' still there after two minutes is ended.
 ''' </summary>
@@ -80,6 +81,10 @@ Module Program
             Case "sleep"
                 Steps.Dequeue()
                 WaitUntil = Now.AddSeconds(Val(arg))
+            Case "do", "set", "get"
+                Steps.Dequeue()
+                FormSteps.Take(verb, arg, ReportFile)
+                WaitUntil = Now.AddSeconds(1)
             Case "close"
                 Steps.Dequeue()
                 For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.GetType().Name = arg).ToList()
