@@ -4,7 +4,7 @@ Partial Public Class MainForm2
     ''' Opens the circle list (一覧円陣; the 36 grid when IsExportConfirmed is set) over the picture:
     ''' the yellow list button of the picture (HandleMouseClick), and the requests that set
     ''' ImagesChanged (the list menu items, the pad's 〇, a double click on the list bar), which
-    ''' OpenRequestedList takes up on the next tick.
+    ''' TakeRequests takes up on the next tick.
     ''' </summary>
     Public Sub ShowCircleList()
         Dim thumbIndex As Integer
@@ -79,7 +79,16 @@ Partial Public Class MainForm2
         Global.App.Settings.Core.Imaging2.CanvasController.SetMode(0)
     End Sub
 
-    Private Sub OpenRequestedList(ByVal sender As Object, ByVal e As EventArgs) Handles Timer2.Tick
+    ''' <summary>
+    ''' Takes up what the other windows ask of the picture: the list (ImagesChanged) and a redraw
+    ''' with the colours that 色合い設定 changed (ColorTables.IsGrayscale).
+    ''' </summary>
+    Private Sub TakeRequests(ByVal sender As Object, ByVal e As EventArgs) Handles Timer2.Tick
+        If ColorTables.IsGrayscale Then
+            ColorTables.IsGrayscale = False
+            ViewerState.ViewerWindowInstance.RedrawImage()
+            ViewerState.SecondViewerInstance.RedrawImage()
+        End If
         If Not ImagesChanged Then Exit Sub
         ImagesChanged = False
         ShowCircleList()

@@ -1,6 +1,5 @@
 Partial Public Class OverlayDrawForm
 
-    Public Alpha As Integer = 255
     Public IsModified As Boolean
     Public IsDrawing As Boolean
     Public IsRendering As Boolean
@@ -15,7 +14,16 @@ Partial Public Class OverlayDrawForm
         End Set
     End Property
 
-    ' The doodle's opacity under its other names.
+    ' The doodle's opacity (Opacity, 0-255, as RenderOverlay uses it) under its other names.
+    Public Property Alpha As Integer
+        Get
+            Return Opacity
+        End Get
+        Set(value As Integer)
+            Opacity = value
+        End Set
+    End Property
+
     Public Property AlphaValue As Integer
         Get
             Return Alpha
