@@ -814,7 +814,7 @@ Partial Public Class MainForm2
     End Function
     Private Sub OnIdleClick(ByVal sender As Object, ByVal e As System.EventArgs)
     End Sub
-    Private Sub OnPenMouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub OnPenMouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBoxBarT矢印含む.MouseDown
         ' _isPreviewDone, and _isPreviewError where set, are True only for the duration of the
         ' TimerInstance call.
         ViewerState.TimerInstance.foz = True
@@ -826,7 +826,7 @@ Partial Public Class MainForm2
         ViewerState.IsActionSkipped = False
         BringViewToFront()
     End Sub
-    Private Sub OnPenClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnPenClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles PictureBoxBarT矢印含む.MouseEnter
         _isPreviewDone = True
         ViewerState.TimerInstance.frj()
         _dragMode = True
@@ -835,7 +835,7 @@ Partial Public Class MainForm2
         ViewerState.IsActionSkipped = False
         BringViewToFront()
     End Sub
-    Private Sub OnPenRelease(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnPenRelease(ByVal sender As Object, ByVal e As System.EventArgs) Handles PictureBoxBarT矢印含む.MouseLeave
         _isPreviewDone = True
         ViewerState.TimerInstance.frm()
         _dragMode = False
@@ -843,7 +843,7 @@ Partial Public Class MainForm2
         _isPreviewDone = False
         BringViewToFront()
     End Sub
-    Private Sub OnPenMouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub OnPenMouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBoxBarT矢印含む.MouseMove
         ' foz reflects whether any button is held during the move.
         If e.Button <> Windows.Forms.MouseButtons.None Then
             ViewerState.TimerInstance.foz = True
@@ -856,7 +856,7 @@ Partial Public Class MainForm2
         _isPreviewDone = False
         BringViewToFront()
     End Sub
-    Private Sub OnPenMouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub OnPenMouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBoxBarT矢印含む.MouseUp
         _isPreviewDone = True
         _isPreviewError = True
         ViewerState.TimerInstance.frp(e.X)

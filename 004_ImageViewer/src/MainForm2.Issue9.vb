@@ -94,4 +94,12 @@ Partial Public Class MainForm2
         ShowCircleList()
     End Sub
 
+    ''' <summary>
+    ''' The 7-picture strip shown inside the picture window (ImagePanel, where the strip and the
+    ''' picture share a screen): the strip image that ThumbnailBarForm.RenderBar composed.
+    ''' </summary>
+    Private Sub PaintStrip(ByVal sender As Object, ByVal e As PaintEventArgs) Handles PictureBoxBarT矢印含む.Paint
+        e.Graphics.DrawImage(ViewerState.TimerInstance.PreviewImage, 0, 0)
+    End Sub
+
 End Class

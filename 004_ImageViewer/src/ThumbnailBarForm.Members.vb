@@ -51,6 +51,7 @@ Partial Class ThumbnailBarForm
     End Sub
 
     Public Sub fqc()
+        LayoutWindow()
         ShowWindow()
     End Sub
 

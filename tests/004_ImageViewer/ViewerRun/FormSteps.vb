@@ -27,7 +27,7 @@ Friend Module FormSteps
     Private Sub TakeStep(ByVal verb As String, ByVal arg As String, ByVal reportFile As String)
         Select Case verb
             Case "get"
-                File.AppendAllText(reportFile, arg & "=" & Text(Resolve(arg)) & vbLf)
+                File.AppendAllText(reportFile, arg & "=" & Shown(Resolve(arg)) & vbLf)
             Case "set"
                 Dim target = arg.Substring(0, arg.IndexOf("="c))
                 Assign(target, arg.Substring(arg.IndexOf("="c) + 1))
@@ -39,10 +39,14 @@ Friend Module FormSteps
         End Select
     End Sub
 
-    Private Function Text(ByVal value As Object) As String
+    Private Function Shown(ByVal value As Object) As String
         If value Is Nothing Then Return ""
-        If TypeOf value Is IFormattable Then Return CType(value, IFormattable).ToString(Nothing, CultureInfo.InvariantCulture)
-        If TypeOf value Is String() Then Return String.Join("|", CType(value, String()))
+        If TypeOf value Is IFormattable AndAlso Not TypeOf value Is Array Then Return CType(value, IFormattable).ToString(Nothing, CultureInfo.InvariantCulture)
+        If TypeOf value Is Array Then Return String.Join("|", CType(value, Array).Cast(Of Object)().Select(Function(x) Shown(x)))
+        If TypeOf value Is Bitmap Then
+            Dim b = CType(value, Bitmap)
+            Return b.Width & "x" & b.Height & " " & b.GetPixel(b.Width \ 2, b.Height \ 2).ToArgb().ToString("X8")
+        End If
         If TypeOf value Is Control Then Return CType(value, Control).Text
         Return value.ToString()
     End Function
