@@ -37,4 +37,17 @@ Partial Class ThumbnailForm
         End If
     End Sub
 
+    ''' <summary>
+    ''' The time signal (/時報, IsPasteFlipped): once the start has finished, its window (TimeSignalForm,
+    ''' nearly invisible) runs the five-minute fade of the picture.
+    ''' </summary>
+    Private Sub StartTimeSignal(sender As Object, e As EventArgs) Handles SlideTimer.Tick
+        If Not ViewerState.IsPasteFlipped OrElse ViewerState.IsStartupShown Then Return
+        Static signal As TimeSignalForm = Nothing
+        If signal Is Nothing Then
+            signal = New TimeSignalForm
+            signal.Show()
+        End If
+    End Sub
+
 End Class

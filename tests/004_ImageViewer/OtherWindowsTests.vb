@@ -1,0 +1,251 @@
+﻿''' <summary>
+''' The viewer's other windows, each opened from the running viewer by the control, menu or
+''' argument that names it (issue 9): circle list, thumbnail strip, View button, button pad,
+''' colours, GIF settings, print, doodle, command receiver, trajectory and the small forms.
+''' </summary>
+Public Class OtherWindowsTests
+
+    Private ReadOnly Pictures As String = Folder.Make()
+
+    ''' <summary>
+    ''' Four pictures a, b, c, d of different sizes; returns a.
+    ''' </summary>
+    Private Function FourPictures() As String
+        Folder.Picture(Pictures & "/b.png", 200, 300, Color.Green, Color.Yellow)
+        Folder.Picture(Pictures & "/c.png", 300, 300, Color.Orange, Color.Purple)
+        Folder.Picture(Pictures & "/d.png", 240, 200, Color.White, Color.Black)
+        Return Folder.Picture(Pictures & "/a.png", 320, 240, Color.Red, Color.Blue)
+    End Function
+
+    ''' <summary>
+    ''' The values a run's get steps wrote for a key, in order.
+    ''' </summary>
+    Private Shared Function Values(ByVal run As ViewerRun, ByVal key As String) As List(Of String)
+        Dim result As New List(Of String)
+        For Each file In Directory.GetFiles(run.ReportFolder, "*.txt")
+            For Each line In IO.File.ReadAllLines(file)
+                If line.StartsWith(key & "=") Then result.Add(line.Substring(key.Length + 1))
+            Next
+        Next
+        Return result
+    End Function
+
+    Private Shared Function Value(ByVal run As ViewerRun, ByVal key As String, Optional ByVal index As Integer = 0) As String
+        Dim all = Values(run, key)
+        Assert.True(all.Count > index, key & " was reported " & all.Count & " time(s); errors: " & String.Join(" ", Values(run, "error")))
+        Return all(index)
+    End Function
+
+    Private Const Quit As String = ";raise:ExitMenuItem"
+
+    <Fact>
+    Public Sub TheCircleListShowsTheFolderAndTheChosenPictureGoesToTheViewer()
+        ' 一覧円陣表示, then a click on the third circle (c.png, left of the wheel), then 一覧円陣を閉じる.
+        Dim run As New ViewerRun(Q(FourPictures()), "wait;do:ViewerWindowInstance.MenuItem33;sleep:4;get:ThumbnailInstance.Visible;get:ThumbnailInstance.Thumbnails;" &
+            "do:ThumbnailInstance.HandleMouseDown x,None 71 362;do:ThumbnailInstance.HandleMouseUp x,Left 71 362;sleep:2;get:FilePath;get:ImageHover;" &
+            "do:ThumbnailInstance.MenuItemThirteen;sleep:2;get:ThumbnailInstance.Visible;get:IsExportOverwrite" & Quit)
+        Assert.Equal("True", Value(run, "ThumbnailInstance.Visible"))
+        ' Each picture got its thumbnail; the ring's other slots stay empty.
+        Assert.Equal(4, Value(run, "ThumbnailInstance.Thumbnails").Split("|"c).Count(Function(t) t.StartsWith("160x160")))
+        Assert.Equal("c.png", Path.GetFileName(Value(run, "FilePath")))
+        Assert.StartsWith("300x300", Value(run, "ImageHover"))
+        Assert.Equal("False", Value(run, "ThumbnailInstance.Visible", 1))
+        Assert.Equal("False", Value(run, "IsExportOverwrite"))
+    End Sub
+
+    <Fact>
+    Public Sub TheListSortsSwitchesToTheGridAndCopiesToTheDesktop()
+        Dim home = Folder.Make()
+        Directory.CreateDirectory(home & "/Desktop")
+        Dim run As New ViewerRun(Q(FourPictures()), "wait;do:ViewerWindowInstance.MenuItem33;sleep:4;do:ThumbnailInstance.MenuItemFive;sleep:1;get:SelectedToolIndex;" &
+            "do:ThumbnailInstance.MenuItemThirtyOne;sleep:2;get:IsExportConfirmed;get:ThumbnailInstance.SecondPictureBox.Visible;do:ThumbnailInstance.MenuItemForty;sleep:1;" &
+            "do:ThumbnailInstance.MenuItemThirtyFour;sleep:1;get:IsExportConfirmed" & Quit, home)
+        Assert.Equal("3", Value(run, "SelectedToolIndex"))
+        Assert.Equal("True", Value(run, "IsExportConfirmed"))
+        Assert.Equal("True", Value(run, "ThumbnailInstance.SecondPictureBox.Visible"))
+        Assert.Equal("False", Value(run, "IsExportConfirmed", 1))
+        ' The grid's first cell (the first picture by size: b.png 200x300 has the least area).
+        Dim copies = Directory.GetFiles(run.Home & "/Desktop")
+        Assert.Single(copies)
+        Assert.Equal(File.ReadAllBytes(Pictures & "/" & Path.GetFileName(copies(0))), File.ReadAllBytes(copies(0)))
+    End Sub
+
+    <Fact>
+    Public Sub DeletingFromTheListAsksAndSendsThePictureToTheTrash()
+        Dim a = FourPictures()
+        ' A "No" keeps the picture; the second delete is answered "Yes".
+        Dim run As New ViewerRun(Q(a), "wait;do:ViewerWindowInstance.MenuItem33;sleep:4;do:ThumbnailInstance.DeleteMenuItem2;sleep:2;answer:No;sleep:2;get:ThumbnailInstance.Visible;" &
+            "do:ThumbnailInstance.DeleteMenuItem2;sleep:2;answer:Yes;sleep:3;do:ThumbnailInstance.MenuItemFourteen")
+        Assert.True(run.ExitedByItself)
+        Assert.Equal("この画像をフォルダから削除してゴミ箱へ送りますか", Values(run, "message").First())
+        Assert.False(File.Exists(a))
+        Assert.True(File.Exists(run.Home & "/.local/share/Trash/files/a.png"))
+        Assert.True(File.Exists(Pictures & "/b.png"))
+    End Sub
+
+    <Fact>
+    Public Sub TheStripAfterAGridPickJumpsToTheCellClickedAndShiftsWithItsArrows()
+        Dim run As New ViewerRun(Q(FourPictures()), "wait;do:ViewerWindowInstance.MenuItem33;sleep:4;do:ThumbnailInstance.MenuItemThirtyOne;sleep:2;do:ThumbnailInstance.OnTileSelected x,x;sleep:3;" &
+            "get:ViewerWindowInstance.ImagePanel.Visible;get:TimerInstance.PageFiles;do:TimerInstance.frp 200;sleep:2;get:FilePath;do:TimerInstance.frp 10;sleep:2;get:TimerInstance.PageFiles" & Quit)
+        Assert.Equal("True", Value(run, "ViewerWindowInstance.ImagePanel.Visible"))
+        ' The centre cell (3) is the shown picture, its neighbours by name around it.
+        Dim cells = Value(run, "TimerInstance.PageFiles").Split("|"c).Select(AddressOf Path.GetFileName).ToList()
+        Assert.Equal("a.png", cells(3))
+        Dim left = cells(2)
+        Assert.Equal(left, Path.GetFileName(Value(run, "FilePath")))
+        ' ◀ moves the strip one picture: the one clicked is now in the centre.
+        Assert.Equal(left, Path.GetFileName(Value(run, "TimerInstance.PageFiles", 1).Split("|"c)(3)))
+    End Sub
+
+    <Fact>
+    Public Sub TheViewButtonCyclesTheViewersAndItsCornerMarkSendsThePictureBack()
+        Dim run As New ViewerRun(Q(FourPictures()), "wait;set:CanvasInstance.WindowState=Normal;sleep:3;get:CanvasInstance.Text;get:ToolbarInstance.Visible;" &
+            "set:ViewerWindowInstance.TopMost=True;do:ToolbarInstance.Formバツ_MouseDown x,Left 1 1;get:ViewerWindowInstance.TopMost;" &
+            "set:CanvasInstance.WindowState=Normal;sleep:3;get:CanvasInstance.Text;report;set:CanvasInstance.WindowState=Normal;sleep:3;get:CanvasInstance.Text" & Quit)
+        Assert.Equal("透過", Value(run, "CanvasInstance.Text").Trim())
+        Assert.Equal("True", Value(run, "ToolbarInstance.Visible"))
+        ' Both pictures lose topmost (the shown one takes it back on the next second, as its tick does).
+        Assert.Equal("False", Value(run, "ViewerWindowInstance.TopMost"))
+        Assert.Equal("非表示", Value(run, "CanvasInstance.Text", 1).Trim())
+        Assert.Equal("False,False", run.Report(1)("viewers"))
+        Assert.Equal("View", Value(run, "CanvasInstance.Text", 2).Trim())
+    End Sub
+
+    <Fact>
+    Public Sub AShowTimeEndsTheViewerByItself()
+        Dim run As New ViewerRun(Q(FourPictures()) & " /J3", "")
+        Assert.True(run.ExitedByItself)
+        Assert.True(File.Exists(run.DataFolder & "/半透明Viewer設定_.dat"))
+    End Sub
+
+    <Fact>
+    Public Sub TheButtonPadMovesOnGrowsAndOpensTheList()
+        Dim run As New ViewerRun(Q(FourPictures()), "wait;click:OpenSimpleButtonMenuItem;sleep:2;get:ColorPickerInstance.Visible;get:ColorPickerInstance.ClientSize.Width;" &
+            "do:ColorPickerInstance.Button大;get:ColorPickerInstance.ClientSize.Width;do:ColorPickerInstance.Button進む_MouseUp x,Left 1 1;sleep:2;get:FilePath;" &
+            "do:ColorPickerInstance.Button円;sleep:4;get:ThumbnailInstance.Visible;get:ColorPickerInstance.Visible" & Quit)
+        Assert.Equal("True", Value(run, "ColorPickerInstance.Visible"))
+        Assert.True(CInt(Value(run, "ColorPickerInstance.ClientSize.Width", 1)) > CInt(Value(run, "ColorPickerInstance.ClientSize.Width")))
+        Assert.Equal("b.png", Path.GetFileName(Value(run, "FilePath")))
+        Assert.Equal("True", Value(run, "ThumbnailInstance.Visible"))
+        Assert.Equal("False", Value(run, "ColorPickerInstance.Visible", 1))
+    End Sub
+
+    <Fact>
+    Public Sub SepiaFromTheColourWindowRedrawsThePictureAndIsKept()
+        Dim run As New ViewerRun(Q(FourPictures()), "wait;get:ViewerWindowInstance.PictureBoxScreen.Image;do:ViewerWindowInstance.MenuItem223;sleep:2;get:WatcherInstance.Visible;" &
+            "do:WatcherInstance.SepiaButton;sleep:2;get:ViewerWindowInstance.PictureBoxScreen.Image;get:ColumnWidth" & Quit)
+        Assert.Equal("True", Value(run, "WatcherInstance.Visible"))
+        Assert.Equal("3", Value(run, "ColumnWidth"))
+        Dim before = Color.FromArgb(Convert.ToInt32(Value(run, "ViewerWindowInstance.PictureBoxScreen.Image").Split(" "c)(1), 16))
+        Dim after = Color.FromArgb(Convert.ToInt32(Value(run, "ViewerWindowInstance.PictureBoxScreen.Image", 1).Split(" "c)(1), 16))
+        Assert.NotEqual(before, after)
+        ' Sepia: red over green over blue.
+        Assert.True(after.R > after.G AndAlso after.G > after.B, after.ToString())
+        Assert.True(File.Exists(run.DataFolder & "/半透明Viewer色情報.dat"))
+    End Sub
+
+    <Fact>
+    Public Sub TheGifWindowSetsSpeedAndFrameSkipAndOnlyHidesOnClose()
+        Dim run As New ViewerRun(Q(FourPictures()), "wait;do:ViewerWindowInstance.MenuItem102;sleep:2;get:LoaderInstance.Visible;do:LoaderInstance.Speed2xRadio;do:LoaderInstance.FrameSkipCheckBox;" &
+            "get:CursorScale;get:IsCursorVisibleFlag;close:AnimationSettingsForm;sleep:1;get:LoaderInstance.Visible;get:LoaderInstance.IsDisposed" & Quit)
+        Assert.Equal("True", Value(run, "LoaderInstance.Visible"))
+        Assert.Equal("0.5", Value(run, "CursorScale"))
+        Assert.Equal("True", Value(run, "IsCursorVisibleFlag"))
+        Assert.Equal("False", Value(run, "LoaderInstance.Visible", 1))
+        Assert.Equal("False", Value(run, "LoaderInstance.IsDisposed"))
+    End Sub
+
+    ''' <summary>
+    ''' Needs a printer: CI runs cupsd with printer-driver-cups-pdf's queue (Out /tmp/cups-pdf).
+    ''' </summary>
+    <Fact>
+    Public Sub SimplePrintSendsThePictureToThePrinter()
+        Dim printed = "/tmp/cups-pdf"
+        ' cups-pdf names the file after the job's title, so a new print may replace an older file.
+        Dim started = Date.Now.AddSeconds(-1)
+        Dim printedSince = Function() Directory.Exists(printed) AndAlso Directory.GetFiles(printed, "*.pdf", SearchOption.AllDirectories).Any(Function(f) File.GetLastWriteTime(f) > started)
+        Dim run As New ViewerRun(Q(FourPictures()), "wait;do:ViewerWindowInstance.ZoomOutItem;sleep:3;get:HistoryInstance.Visible;get:HistoryInstance.PrinterLink.Text;" &
+            "do:HistoryInstance.PrintButton;sleep:5;answer:Yes;sleep:2;get:HistoryInstance.Visible" & Quit)
+        Assert.Equal("True", Value(run, "HistoryInstance.Visible"))
+        Assert.NotEqual("", Value(run, "HistoryInstance.PrinterLink.Text"))
+        Assert.Equal("プリンタに画像を送りました 印刷画面を閉じますか？", Values(run, "message").Last())
+        Assert.Equal("False", Value(run, "HistoryInstance.Visible", 1))
+        Dim deadline = Now.AddSeconds(30)
+        Do While Not printedSince() AndAlso Now < deadline
+            Threading.Thread.Sleep(500)
+        Loop
+        Assert.True(printedSince())
+    End Sub
+
+    <Fact>
+    Public Sub ADoodleIsDrawnSavedAndBecomesThePicture()
+        Dim run As New ViewerRun(Q(FourPictures()), "wait;do:ViewerWindowInstance.MenuItem512;sleep:2;answer:Ok;sleep:2;get:DrawingResources.Canvas.Visible;" &
+            "do:DrawingResources.Canvas.Canvas_MouseDown x,Left 200 200;do:DrawingResources.Canvas.Canvas_MouseMove x,Left 400 300;" &
+            "do:DrawingResources.Canvas.Canvas_MouseDown x,Right 300 300;sleep:2;get:DrawingResources.Canvas.paintSettings.Visible;" &
+            "do:DrawingResources.Canvas.paintSettings.ConfirmButton;sleep:3;get:ImageHover;get:AlphaMax" & Quit)
+        Assert.Equal("True", Value(run, "DrawingResources.Canvas.Visible"))
+        Assert.Equal("True", Value(run, "DrawingResources.Canvas.paintSettings.Visible"))
+        Dim saved = run.Home & "/Pictures/Viewer保存/落書き/落書き0.png"
+        Assert.True(File.Exists(saved))
+        Using doodle As New Bitmap(saved)
+            ' The pen's sky blue where the stroke ran.
+            Assert.Equal(Color.SkyBlue.ToArgb(), doodle.GetPixel(300, 250).ToArgb())
+            Assert.StartsWith(doodle.Width & "x" & doodle.Height, Value(run, "ImageHover"))
+        End Using
+        Assert.Equal("200", Value(run, "AlphaMax"))
+    End Sub
+
+    <Fact>
+    Public Sub TheViewerTakesTheCommandFileOfTheExternalControl()
+        Dim run As New ViewerRun(Q(FourPictures()), "wait;get:PanX;sleep:8;get:PanX;get:PanY;get:ZoomX;get:AlphaMax" & Quit, wait:=False)
+        Dim deadline = Now.AddSeconds(60)
+        Do While Values(run, "PanX").Count = 0 AndAlso Now < deadline
+            Threading.Thread.Sleep(200)
+        Loop
+        Dim commands = run.Home & "/.config/Galrero/DragDrop"
+        Directory.CreateDirectory(commands)
+        ' One for another viewer's picture first (not taken here), then one for all viewers.
+        File.WriteAllText(commands & "/Viewer外部操作.outope", "file=other.png" & vbCrLf & "CGsize=200" & vbCrLf & "END" & vbCrLf)
+        Threading.Thread.Sleep(2500)
+        File.WriteAllText(commands & "/Viewer外部操作.outope", "file=AllFile" & vbCrLf & "X=0" & vbCrLf & "CGsize=50" & vbCrLf & "Opacity=50" & vbCrLf & "END" & vbCrLf)
+        run.WaitForEnd()
+        Assert.Equal("320", Value(run, "PanX"))
+        Assert.Equal("160", Value(run, "PanX", 1))
+        Assert.Equal("120", Value(run, "PanY"))
+        Assert.Equal("0", Value(run, "ZoomX"))
+        Assert.Equal("128", Value(run, "AlphaMax"))
+    End Sub
+
+    <Fact>
+    Public Sub ATrajectoryOfTheEditorMovesThePicture()
+        Dim home = Folder.Make()
+        Dim tracks = home & "/.config/Galrero/Viewer軌跡"
+        Directory.CreateDirectory(tracks)
+        File.Copy(Path.Combine(ViewerRun.Beside, "軌跡Data", "#2左右.dat"), tracks & "/軌跡1.dat")
+        Dim run As New ViewerRun(Q(FourPictures()) & " /軌跡1", "wait;get:PasteDepth;get:ZoomX;sleep:1;get:ZoomX;sleep:1;get:ZoomX" & Quit, home)
+        Assert.Equal("1", Value(run, "PasteDepth"))
+        ' Left and right across the screen: the picture stands somewhere else each second.
+        Assert.Equal(3, Values(run, "ZoomX").Distinct().Count())
+    End Sub
+
+    <Fact>
+    Public Sub AMissingTrajectoryIsReportedAndTheViewerEnds()
+        Dim run As New ViewerRun(Q(FourPictures()) & " /軌跡7", "")
+        Assert.True(run.ExitedByItself)
+        Assert.Equal("軌跡Dataファイル 「軌跡7.dat」 が見つかりません", Value(run, "message"))
+    End Sub
+
+    <Fact>
+    Public Sub TheSmallWindowsDoTheirPart()
+        ' The focus helpers stand at the start; an alert sound is played; a monitor label names its display.
+        Dim run As New ViewerRun(Q(FourPictures()), "wait;get:CommandPanelInstance.Visible;get:HostHolder.Workspace.SoundATimef;" &
+            "do:Imaging2.CanvasController.PlaySoundAlert 1;sleep:3;get:HostHolder.Workspace.SoundATimef;do:Imaging2.CanvasController._leftSetting.ShowMonitor 0;get:Imaging2.CanvasController._leftSetting.DisplayNumberLabel.Text" & Quit)
+        Assert.Equal("True", Value(run, "CommandPanelInstance.Visible"))
+        Assert.NotEqual(Value(run, "HostHolder.Workspace.SoundATimef"), Value(run, "HostHolder.Workspace.SoundATimef", 1))
+        Assert.Equal("メインディスプレイ ＃１", Value(run, "Imaging2.CanvasController._leftSetting.DisplayNumberLabel.Text"))
+        ' The time signal (/時報) starts its window, which waits for its minute.
+        Dim signal As New ViewerRun(Q(Pictures & "/a.png") & " /時報", "wait;report" & Quit)
+        Assert.Contains("TimeSignalForm", signal.Report()("forms"))
+    End Sub
+
+End Class
