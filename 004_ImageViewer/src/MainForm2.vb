@@ -743,10 +743,10 @@ Partial Class MainForm2
     Public _isTableCopy As Boolean
     Public _isTableCut As Boolean
     ''' <summary>
-    ''' Both buffers are Nothing until allocated, so check for Nothing before reading Length.
+    ''' Seven entries each, for the pages three back to three ahead of the shown one.
     ''' </summary>
-    Public PageIndexBuffer As Integer()
-    Public PageNameBuffer As String()
+    Public PageIndexBuffer(6) As Integer
+    Public PageNameBuffer(6) As String
     Public ResultIndex As Integer
     Public ResultName As String
     Private SavedOffset As Integer

@@ -54,6 +54,20 @@ Public Class OtherWindowsTests
     End Sub
 
     <Fact>
+    Public Sub TheWheelSpinsTwentyPicturesOnAndTheViewerFollows()
+        ' From 30 pictures the list offers 20枚進む/戻る.
+        For i = 1 To 29
+            Folder.Picture(Pictures & "/p" & i.ToString("00") & ".png", 40, 30, Color.FromArgb(i * 8, 0, 0), Color.Blue)
+        Next
+        Dim run As New ViewerRun(Q(Folder.Picture(Pictures & "/p00.png", 40, 30, Color.Black, Color.Blue)), "wait;do:ViewerWindowInstance.MenuItem33;sleep:6;get:ThumbnailInstance.MenuItemEighteen.Text;get:ThumbnailInstance.CurrentIndex;" &
+            "do:ThumbnailInstance.MenuItemEighteen;sleep:3;get:ThumbnailInstance.CurrentIndex;get:FilePath;get:ThumbnailInstance.Visible" & Quit)
+        Assert.Equal("20枚進む", Value(run, "ThumbnailInstance.MenuItemEighteen.Text"))
+        Assert.NotEqual(Value(run, "ThumbnailInstance.CurrentIndex"), Value(run, "ThumbnailInstance.CurrentIndex", 1))
+        Assert.NotEqual("p00.png", Path.GetFileName(Value(run, "FilePath")))
+        Assert.Equal("True", Value(run, "ThumbnailInstance.Visible"))
+    End Sub
+
+    <Fact>
     Public Sub TheListSortsSwitchesToTheGridAndCopiesToTheDesktop()
         Dim home = Folder.Make()
         Directory.CreateDirectory(home & "/Desktop")
