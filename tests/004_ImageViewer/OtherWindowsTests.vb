@@ -136,10 +136,13 @@ Public Class OtherWindowsTests
     Public Sub TheButtonPadMovesOnGrowsAndOpensTheList()
         Dim run As New ViewerRun(Q(FourPictures()), "wait;click:OpenSimpleButtonMenuItem;sleep:2;get:ColorPickerInstance.Visible;get:ColorPickerInstance.ClientSize.Width;" &
             "do:ColorPickerInstance.Button大;get:ColorPickerInstance.ClientSize.Width;do:ColorPickerInstance.Button進む_MouseUp x,Left 1 1;sleep:2;get:FilePath;" &
+            "do:ColorPickerInstance.Label濃く薄く_MouseDown x,Left 10 10;do:ColorPickerInstance.Label濃く薄く_MouseMove x,Left 10 60;get:AlphaMax;" &
             "do:ColorPickerInstance.Button円;sleep:4;get:ThumbnailInstance.Visible;get:ColorPickerInstance.Visible" & Quit)
         Assert.Equal("True", Value(run, "ColorPickerInstance.Visible"))
         Assert.True(CInt(Value(run, "ColorPickerInstance.ClientSize.Width", 1)) > CInt(Value(run, "ColorPickerInstance.ClientSize.Width")))
         Assert.Equal("b.png", Path.GetFileName(Value(run, "FilePath")))
+        ' 濃く薄く dragged down: the picture grows lighter.
+        Assert.True(CInt(Value(run, "AlphaMax")) < 255)
         Assert.Equal("True", Value(run, "ThumbnailInstance.Visible"))
         Assert.Equal("False", Value(run, "ColorPickerInstance.Visible", 1))
     End Sub
@@ -147,7 +150,9 @@ Public Class OtherWindowsTests
     <Fact>
     Public Sub SepiaFromTheColourWindowRedrawsThePictureAndIsKept()
         Dim run As New ViewerRun(Q(FourPictures()), "wait;get:ViewerWindowInstance.PictureBoxScreen.Image;do:ViewerWindowInstance.MenuItem223;sleep:2;get:WatcherInstance.Visible;" &
-            "do:WatcherInstance.SepiaButton;sleep:2;get:ViewerWindowInstance.PictureBoxScreen.Image;get:ColumnWidth" & Quit)
+            "do:WatcherInstance.SepiaButton;sleep:2;get:ViewerWindowInstance.PictureBoxScreen.Image;get:ColumnWidth;" &
+            "do:WatcherInstance.LoadColorsCheckBox;do:WatcherInstance.Preview1PictureBox_Click x,x;sleep:2;answer:Yes;sleep:2;do:WatcherInstance.LoadColorsCheckBox;" &
+            "do:WatcherInstance.OriginalColorsButton;sleep:2;get:ViewerWindowInstance.PictureBoxScreen.Image;do:WatcherInstance.Preview1PictureBox_Click x,x;sleep:2;get:ViewerWindowInstance.PictureBoxScreen.Image" & Quit)
         Assert.Equal("True", Value(run, "WatcherInstance.Visible"))
         Assert.Equal("3", Value(run, "ColumnWidth"))
         Dim before = Color.FromArgb(Convert.ToInt32(Value(run, "ViewerWindowInstance.PictureBoxScreen.Image").Split(" "c)(1), 16))
@@ -156,6 +161,10 @@ Public Class OtherWindowsTests
         ' Sepia: red over green over blue.
         Assert.True(after.R > after.G AndAlso after.G > after.B, after.ToString())
         Assert.True(File.Exists(run.DataFolder & "/半透明Viewer色情報.dat"))
+        ' Kept as preset 1 (色保存), back to the original, and preset 1 read again (色読込).
+        Assert.Equal("1番に現在の色情報を保存しますか", Values(run, "message").First())
+        Assert.Equal(Value(run, "ViewerWindowInstance.PictureBoxScreen.Image"), Value(run, "ViewerWindowInstance.PictureBoxScreen.Image", 2))
+        Assert.Equal(Value(run, "ViewerWindowInstance.PictureBoxScreen.Image", 1), Value(run, "ViewerWindowInstance.PictureBoxScreen.Image", 3))
     End Sub
 
     <Fact>

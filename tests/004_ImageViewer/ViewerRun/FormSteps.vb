@@ -1,4 +1,4 @@
-Imports System.Globalization
+﻿Imports System.Globalization
 Imports System.Reflection
 Imports ImageViewer
 
@@ -8,6 +8,7 @@ Imports ImageViewer
 '''                   radio box), or calls the method at Path; "do:Path 1,abc" gives it arguments
 '''   set:Path=value  sets the field or property at Path
 '''   get:Path        appends "Path=value" to the report
+'''   accept:name     accepts the open file dialog (with that file name, if given)
 ''' Path starts at a shared member of the viewer's modules (ThumbnailInstance, ViewerWindowInstance,
 ''' or Module.Member such as DrawingResources.Canvas) and walks fields, properties and array indexes
 ''' ("FilePaths(1)", "FilePaths.Length").
@@ -36,6 +37,12 @@ Friend Module FormSteps
                 Global.ImageViewer.My.MyProject.Forms.ViewerForm.BeginInvoke(New Action(Sub() Take("run", arg, reportFile)))
             Case "run"
                 Run(arg)
+            Case "accept"
+                ' The open file dialog takes the name given (or the one it offers) and is accepted.
+                For Each dialog In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().Name = "DialogForm").ToList()
+                    If arg <> "" Then dialog.Controls.OfType(Of ComboBox)().First(Function(c) c.Text.EndsWith(Path.GetExtension(arg)) AndAlso Not c.Text.Contains("*")).Text = arg
+                    CType(dialog.AcceptButton, Button).PerformClick()
+                Next
         End Select
     End Sub
 

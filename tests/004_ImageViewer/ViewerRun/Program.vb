@@ -1,4 +1,4 @@
-Imports System.Globalization
+﻿Imports System.Globalization
 Imports System.Reflection
 Imports ImageViewer
 
@@ -14,7 +14,7 @@ Imports ImageViewer
 '''   answer:Yes    answers the next message the viewer asks (Yes, No, Ok...)
 '''   close:Type    closes the open windows of that type
 '''   sleep:N       waits N seconds
-'''   do:/set:/get: steps on the other windows (FormSteps.vb)
+'''   do:/set:/get:/accept: steps on the other windows (FormSteps.vb)
 ''' A message the viewer shows is written to the report (message=...) when it appears. A run
 ''' still there after two minutes is ended.
 ''' </summary>
@@ -81,7 +81,7 @@ Module Program
             Case "sleep"
                 Steps.Dequeue()
                 WaitUntil = Now.AddSeconds(Val(arg))
-            Case "do", "set", "get"
+            Case "do", "set", "get", "accept"
                 Steps.Dequeue()
                 FormSteps.Take(verb, arg, ReportFile)
                 WaitUntil = Now.AddSeconds(1)
