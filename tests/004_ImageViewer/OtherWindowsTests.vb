@@ -202,19 +202,25 @@ Public Class OtherWindowsTests
 
     <Fact>
     Public Sub ADoodleIsDrawnSavedAndBecomesThePicture()
+        ' A stroke, the eraser across its middle, 保存 (the dialog's offered name), then 決.
         Dim run As New ViewerRun(Q(FourPictures()), "wait;do:ViewerWindowInstance.MenuItem512;sleep:2;answer:Ok;sleep:2;get:DrawingResources.Canvas.Visible;" &
             "do:DrawingResources.Canvas.Canvas_MouseDown x,Left 200 200;do:DrawingResources.Canvas.Canvas_MouseMove x,Left 400 300;" &
             "do:DrawingResources.Canvas.Canvas_MouseDown x,Right 300 300;sleep:2;get:DrawingResources.Canvas.paintSettings.Visible;" &
+            "do:DrawingResources.Canvas.paintSettings.EraserRadioButton;do:DrawingResources.Canvas.paintSettings.CloseButton;sleep:2;" &
+            "do:DrawingResources.Canvas.Canvas_MouseDown x,Left 290 240;do:DrawingResources.Canvas.Canvas_MouseMove x,Left 310 260;do:DrawingResources.Canvas.Canvas_MouseDown x,Right 300 300;sleep:2;" &
+            "do:DrawingResources.Canvas.paintSettings.SaveButton;sleep:3;accept:;sleep:2;answer:Ok;sleep:2;do:DrawingResources.Canvas.Canvas_MouseDown x,Right 300 300;sleep:2;" &
             "do:DrawingResources.Canvas.paintSettings.ConfirmButton;sleep:3;get:ImageHover;get:AlphaMax" & Quit)
         Assert.Equal("True", Value(run, "DrawingResources.Canvas.Visible"))
         Assert.Equal("True", Value(run, "DrawingResources.Canvas.paintSettings.Visible"))
-        Dim saved = run.Home & "/Pictures/Viewer保存/落書き/落書き0.png"
+        Dim saved = run.Home & "/Pictures/Viewer保存/落書き/落書き1.png"
         Assert.True(File.Exists(saved))
         Using doodle As New Bitmap(saved)
-            ' The pen's sky blue where the stroke ran.
-            Assert.Equal(Color.SkyBlue.ToArgb(), doodle.GetPixel(300, 250).ToArgb())
+            ' The pen's sky blue at the stroke's start; its middle erased.
+            Assert.Equal(Color.SkyBlue.ToArgb(), doodle.GetPixel(205, 202).ToArgb())
+            Assert.True(doodle.GetPixel(300, 250).A < 10)
             Assert.StartsWith(doodle.Width & "x" & doodle.Height, Value(run, "ImageHover"))
         End Using
+        Assert.True(File.Exists(run.Home & "/Pictures/Viewer保存/落書き/落書き0.png"))
         Assert.Equal("200", Value(run, "AlphaMax"))
     End Sub
 
