@@ -188,11 +188,15 @@ Public Class OtherWindowsTests
         Dim started = Date.Now.AddSeconds(-1)
         Dim printedSince = Function() Directory.Exists(printed) AndAlso Directory.GetFiles(printed, "*.pdf", SearchOption.AllDirectories).Any(Function(f) File.GetLastWriteTime(f) > started)
         Dim run As New ViewerRun(Q(FourPictures()), "wait;do:ViewerWindowInstance.ZoomOutItem;sleep:3;get:HistoryInstance.Visible;get:HistoryInstance.PrinterLink.Text;" &
-            "do:HistoryInstance.PrintButton;sleep:5;answer:Yes;sleep:2;get:HistoryInstance.Visible" & Quit)
+            "set:HistoryInstance.PaperSizeBox.SelectedIndex=1;set:HistoryInstance.CopiesSpin.Value=2;do:HistoryInstance.ShowFileNameBox;get:HistoryInstance.PaperSizeBox.SelectedItem;" &
+            "do:HistoryInstance.PrintButton;sleep:5;answer:Yes;sleep:2;get:HistoryInstance.Visible;get:HistoryInstance.PrintDoc.PrinterSettings.Copies;get:HistoryInstance.PrintDoc.DefaultPageSettings.PaperSize" & Quit)
         Assert.Equal("True", Value(run, "HistoryInstance.Visible"))
         Assert.NotEqual("", Value(run, "HistoryInstance.PrinterLink.Text"))
         Assert.Equal("プリンタに画像を送りました 印刷画面を閉じますか？", Values(run, "message").Last())
         Assert.Equal("False", Value(run, "HistoryInstance.Visible", 1))
+        ' The second paper of the list and two copies went with the job.
+        Assert.Equal("2", Value(run, "HistoryInstance.PrintDoc.PrinterSettings.Copies"))
+        Assert.Equal(Value(run, "HistoryInstance.PaperSizeBox.SelectedItem"), Value(run, "HistoryInstance.PrintDoc.DefaultPageSettings.PaperSize"))
         Dim deadline = Now.AddSeconds(30)
         Do While Not printedSince() AndAlso Now < deadline
             Threading.Thread.Sleep(500)
@@ -226,7 +230,7 @@ Public Class OtherWindowsTests
 
     <Fact>
     Public Sub TheViewerTakesTheCommandFileOfTheExternalControl()
-        Dim run As New ViewerRun(Q(FourPictures()), "wait;get:PanX;sleep:8;get:PanX;get:PanY;get:ZoomX;get:AlphaMax" & Quit, wait:=False)
+        Dim run As New ViewerRun(Q(FourPictures()), "wait;get:PanX;sleep:8;get:PanX;get:PanY;get:ZoomX;get:AlphaMax;get:ColumnWidth;sleep:60", wait:=False)
         Dim deadline = Now.AddSeconds(60)
         Do While Values(run, "PanX").Count = 0 AndAlso Now < deadline
             Threading.Thread.Sleep(200)
@@ -236,8 +240,16 @@ Public Class OtherWindowsTests
         ' One for another viewer's picture first (not taken here), then one for all viewers.
         File.WriteAllText(commands & "/Viewer外部操作.outope", "file=other.png" & vbCrLf & "CGsize=200" & vbCrLf & "END" & vbCrLf)
         Threading.Thread.Sleep(2500)
-        File.WriteAllText(commands & "/Viewer外部操作.outope", "file=AllFile" & vbCrLf & "X=0" & vbCrLf & "CGsize=50" & vbCrLf & "Opacity=50" & vbCrLf & "END" & vbCrLf)
+        File.WriteAllText(commands & "/Viewer外部操作.outope", "file=AllFile" & vbCrLf & "X=0" & vbCrLf & "CGsize=50" & vbCrLf & "Opacity=50" & vbCrLf & "color=sepia" & vbCrLf & "END" & vbCrLf)
+        Do While Values(run, "ColumnWidth").Count = 0 AndAlso Now < deadline
+            Threading.Thread.Sleep(200)
+        Loop
+        ' Then one that closes the viewer.
+        File.WriteAllText(commands & "/Viewer外部操作.outope", "file=AllFile" & vbCrLf & "close" & vbCrLf & "END" & vbCrLf)
         run.WaitForEnd()
+        Assert.True(run.ExitedByItself)
+        Assert.Equal(0, run.Running.ExitCode)
+        Assert.Equal("3", Value(run, "ColumnWidth"))
         Assert.Equal("320", Value(run, "PanX"))
         Assert.Equal("160", Value(run, "PanX", 1))
         Assert.Equal("120", Value(run, "PanY"))
