@@ -116,9 +116,6 @@ Partial Public Class ImageBrowserForm
     End Property
 
     ' The list's state as the other forms read and set it.
-    Public CurrentFolder As String = ""
-    Public FolderPath As String = ""
-    Public FolderName As String = ""
     Public CurrentNumber As Integer
     Public ScrollIndex As Integer
     Public ScrollOffset As Integer
@@ -307,7 +304,7 @@ Partial Public Class ImageBrowserForm
     End Sub
 
     Public Sub RefreshThumbnails()
-        Refresh()
+        LoadFolderPages()
     End Sub
 
     Public Sub ClearThumbnails()
@@ -335,7 +332,7 @@ Partial Public Class ImageBrowserForm
     End Sub
 
     Private Sub ProcessPointerMove(ByVal x As Integer, ByVal y As Integer, ByVal button As MouseButtons)
-        OnMouseMove(MainPictureBox, New MouseEventArgs(button, 0, x, y, 0))
+        UpdateHoverState(x, y, button)
     End Sub
 
     ''' <summary>

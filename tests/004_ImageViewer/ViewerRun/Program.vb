@@ -1,4 +1,4 @@
-Imports System.Globalization
+﻿Imports System.Globalization
 Imports System.Reflection
 Imports ImageViewer
 
@@ -21,6 +21,7 @@ Imports ImageViewer
 '''   open          right-clicks the shown picture window and opens its menu
 '''   press:Type.Name[=text]    clicks the button Name (WithEvents) of the open window Type, or sets its text
 '''   get:Path      appends Path=value (ViewerState.X, Layer.X.Checked, Viewer.X ...) to the report
+'''   do:/put:/read:/accept: steps on the other windows (FormSteps.vb)
 ''' A message the viewer shows is written to the report (message=...) when it appears. A run
 ''' still there after two minutes is ended.
 ''' </summary>
@@ -159,6 +160,9 @@ Module Program
                 Dim control = CType(form.GetType().GetProperty(parts(1), BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(form), Control)
                 ' Posted: the button may ask something that the next steps answer.
                 Viewer.BeginInvoke(New Action(Sub() If parts.Length = 3 Then control.Text = parts(2) Else CType(control, Button).PerformClick()))
+            Case "do", "put", "read", "accept"
+                Steps.Dequeue()
+                FormSteps.Take(verb, arg, ReportFile)
                 WaitUntil = Now.AddSeconds(1)
             Case "close"
                 Steps.Dequeue()
