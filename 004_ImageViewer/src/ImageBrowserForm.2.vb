@@ -77,7 +77,6 @@ Partial Public Class ImageBrowserForm
     Public FolderNames(0) As String
     Public ExtensionList(0) As String
 
-    Public FrameWidth As Int32 = 0
     Public FrameHeight As Int32 = -1 '表示中のスコアのインデックス
 
     Public DrawFrame As Boolean = False

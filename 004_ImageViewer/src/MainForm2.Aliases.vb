@@ -164,6 +164,9 @@ Partial Class MainForm2
         CloseMenuItem2 = 閉じるToolStripMenuItemEasy
         CloseMenuItem3 = ClearSelectionItem
         CloseMenuItem4 = T閉じるToolStripMenuItem
+        EndFadeToZoomItem = MenuItem06
+        ivw = MenuItem442
+        ActivateMenuItem = MenuItem393
     End Sub
 
 End Class

@@ -810,7 +810,7 @@ Partial Class MainForm2
     Public IsRotationPending As Boolean
     Private _lastFilePath As String
     Public Zoom As Single
-    Private _baseZoom As Single
+    Private _baseZoom As Single = CSng(Math.Sqrt(2))
     Public _isSelectionLocked As Boolean
     Public _isSelectionVisible As Boolean
     Public _selectionCount As Integer

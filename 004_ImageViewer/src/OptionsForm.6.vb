@@ -398,6 +398,7 @@ Partial Public Class OptionsForm
                 suffix = "(" & number.ToString() & ")"
             End If
         Loop
+        Directory.CreateDirectory(ViewerState.SaveFolder & "\変更")
         App.Settings.Core.Imaging2.CanvasController.SaveImageWithRetry(ViewerState.ImageHover, savePath)
         App.Settings.Core.Imaging2.CanvasController.SaveImageWithRetry(ViewerState.ImageHover, desktopPath)
         ViewerState.GridValue = savePath

@@ -51,8 +51,8 @@ Partial Class OptionsForm
         HomeButton = ApplyButton
         HomepageCheck = OptionCheckBox22
         OpenViewerButton = ActionButton
-        DeclineButton = ApplyButton2
-        ConfirmButton = ResetButton
+        DeclineButton = ResetButton
+        ConfirmButton = ApplyButton2
         CropCheck = OptionCheck32
         FinishEditCheck = OptionCheck33
         StartCheck = OptionCheck34
@@ -71,6 +71,20 @@ Partial Class OptionsForm
         HomeCheck = StartupCheck
         OpenDocumentCheck = HelpCheck
         CloseActionCheck = ShowTrayIconCheck
+        ActivateButton = SecondaryButton
+        ContextMenuCheck = ManualCheck
+        ChoiceComboBox03 = LayoutCombo
+        ChoiceComboBox04 = DisplayModeCombo
+        ChoiceComboBox05 = PrimaryImageCombo
+        ResetMaskButton = CancelButton
+        UndoButton = HelpButton
+        SaveImageButton = ResetButton2
+        ContentPanel1 = Tab03
+        ContentPanel2 = Tab01
+        ContentPanel3 = Tab02
+        ContentPanel4 = Tab04
+        ContentPanel5 = AdvancedTab
+        BlankPanel = MainPanel
     End Sub
 
 End Class

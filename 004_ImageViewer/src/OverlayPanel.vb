@@ -1,6 +1,9 @@
 ''' <summary>
-''' Opener of the 何かする palette (OptionsDialog). It is shown at start as a 1x1 window at 1%
-''' opacity, like the focus helpers; ShowFlash and ShowFullScreen open the palette.
+''' Opener of the 何かする palette (OptionsDialog, ShowFlash) and of the settings screen まとめ設定
+''' (ShowFullScreen). It is shown at start as a 1x1 window at 1% opacity, like the focus helpers,
+''' and takes the requests the palette, the tray menu and the settings screen leave on the picture
+''' window: _isHistogramClip opens the settings screen, MainForm2.IsActivated the slideshow
+''' settings (スライドショー設定).
 ''' </summary>
 Public Class OverlayPanel
     Inherits Form
@@ -19,11 +22,35 @@ Public Class OverlayPanel
     End Sub
 
     ''' <summary>
-    ''' Opens the palette after the view has switched to the full-screen menu; edited is True when
-    ''' the picture was changed (cut, composed, shaped) and has to be reverted first.
+    ''' Opens the settings screen; edited is True when the picture was changed (cut, composed,
+    ''' shaped), which enables its 加工前 (back to the original).
     ''' </summary>
     Public Sub ShowFullScreen(ByVal edited As Boolean)
-        ShowFlash()
+        App.Settings.Core.Imaging2.CanvasController.ShowOptionsDialog(edited)
+    End Sub
+
+    Private WithEvents RequestTimer As New Timer With {.Interval = 300}
+    Private _taking As Boolean
+
+    Private Sub StartTakingRequests(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
+        RequestTimer.Start()
+    End Sub
+
+    Private Sub TakeRequest(ByVal sender As Object, ByVal e As EventArgs) Handles RequestTimer.Tick
+        If _taking Then Exit Sub
+        Dim viewer As MainForm2 = ViewerState.ViewerWindowInstance
+        _taking = True
+        Try
+            If viewer._isHistogramClip Then
+                viewer._isHistogramClip = False
+                viewer.CloseFloatingPanels()
+            ElseIf MainForm2.IsActivated Then
+                MainForm2.IsActivated = False
+                viewer.ShowCropDialog()
+            End If
+        Finally
+            _taking = False
+        End Try
     End Sub
 
 End Class

@@ -29,12 +29,8 @@ Partial Class ThumbnailBarForm
         End Set
     End Property
 
-    Private Sub BuildStripImage()
-        RenderBar()
-    End Sub
-
     Public Sub UpdatePages()
-        RenderBar()
+        BuildStripImage()
     End Sub
 
     Public Sub UpdatePageLabel()

@@ -359,6 +359,7 @@ Partial Public Class ViewerForm
                 ViewerState.PictureEntries(L4).HeightText = CStr(ViewerState.ZoomInstance.ImageHeight)
                 ViewerState.PictureEntries(L4).Folder = ViewerState.ZoomInstance.FolderName
                 ViewerState.PictureEntries(L4).DateText = ViewerState.ZoomInstance.DateText
+                ViewerState.PictureEntries(L4).CreatedDate = ViewerState.ZoomInstance.DateCreated
                 ViewerState.PictureEntries(L4).Area = CDbl(ViewerState.ZoomInstance.ImageWidth * ViewerState.ZoomInstance.ImageHeight) + CDbl(ViewerState.ZoomInstance.ImageWidth / 100000)
                 ViewerState.PictureEntries(L4).TagText = ViewerState.ZoomInstance.TagText
                 ViewerState.PictureEntries(L4).KindText = ViewerState.ZoomInstance.KindText
@@ -392,6 +393,7 @@ Partial Public Class ViewerForm
                 ViewerState.PictureEntries(任意の).HeightText = CStr(ViewerState.ZoomInstance.ImageHeight)
                 ViewerState.PictureEntries(任意の).Folder = ViewerState.ZoomInstance.FolderName
                 ViewerState.PictureEntries(任意の).DateText = ViewerState.ZoomInstance.DateText
+                ViewerState.PictureEntries(任意の).CreatedDate = ViewerState.ZoomInstance.DateCreated
                 ViewerState.PictureEntries(任意の).Area = CDbl(ViewerState.ZoomInstance.ImageWidth * ViewerState.ZoomInstance.ImageHeight) + CDbl(ViewerState.ZoomInstance.ImageWidth / 100000)
                 ViewerState.PictureEntries(任意の).TagText = ViewerState.ZoomInstance.TagText
                 ViewerState.PictureEntries(任意の).KindText = ViewerState.ZoomInstance.KindText
@@ -418,6 +420,7 @@ Partial Public Class ViewerForm
             ViewerState.PictureEntries(ky).HeightText = CStr(ViewerState.ZoomInstance.ImageHeight)
             ViewerState.PictureEntries(ky).Folder = ViewerState.ZoomInstance.FolderName
             ViewerState.PictureEntries(ky).DateText = ViewerState.ZoomInstance.DateText
+            ViewerState.PictureEntries(ky).CreatedDate = ViewerState.ZoomInstance.DateCreated
             ViewerState.PictureEntries(ky).Area = CDbl(ViewerState.ZoomInstance.ImageWidth * ViewerState.ZoomInstance.ImageHeight) + CDbl(ViewerState.ZoomInstance.ImageWidth / 100000)
             ViewerState.PictureEntries(ky).TagText = ViewerState.ZoomInstance.TagText
             ViewerState.PictureEntries(ky).KindText = ViewerState.ZoomInstance.KindText

@@ -106,25 +106,29 @@ Partial Module ViewerState
     Partial Public Structure PictureEntry
         Public Width As Integer
         Public Height As Integer
-        Public ModifiedDate As String
         Public CreatedDate As String
+        Public Property ModifiedDate As String
+            Get
+                Return DateText
+            End Get
+            Set(value As String)
+                DateText = value
+            End Set
+        End Property
         Public DisplayName As String
         Public Property htr As String
             Get
+                ' The file reader fills FullPath; the name sort fills FileName.
+                If FileName = "" Then Return IO.Path.GetFileName(FullPath)
                 Return FileName
             End Get
             Set(value As String)
                 FileName = value
             End Set
         End Property
-        Public Property hts As Integer
-            Get
-                Return Width
-            End Get
-            Set(value As Integer)
-                Width = value
-            End Set
-        End Property
+        ' hts: the text the slideshow settings' list shows instead of the file name when it is set
+        ' (the size sort writes the width there).
+        Public hts As String
         Public Property txt As Integer
             Get
                 Return Width
@@ -229,7 +233,7 @@ Partial Module ViewerState
                 ModifiedDate = value
             End Set
         End Property
-        Public Property FileDate As String
+        Public Property PostedDate As String
             Get
                 Return ModifiedDate
             End Get
@@ -261,7 +265,7 @@ Partial Module ViewerState
                 CreatedDate = value
             End Set
         End Property
-        Public Property PostedDate As String
+        Public Property FileDate As String
             Get
                 Return CreatedDate
             End Get

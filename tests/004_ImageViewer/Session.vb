@@ -17,6 +17,7 @@ Public Class ViewerRun
     Public Sub New(ByVal arguments As String, ByVal steps As String, Optional ByVal home As String = Nothing, Optional ByVal wait As Boolean = True)
         If home IsNot Nothing Then Me.Home = home
         Directory.CreateDirectory(Me.Home & "/Pictures")
+        Directory.CreateDirectory(Me.Home & "/Desktop")
         ' A throwaway HOME has no sound card: ALSA gets a null device.
         File.WriteAllText(Me.Home & "/.asoundrc", "pcm.!default { type null }" & vbLf)
         Dim start As New ProcessStartInfo("mono", """" & Beside & "/ViewerRun.exe"" " & arguments) With {.UseShellExecute = False}

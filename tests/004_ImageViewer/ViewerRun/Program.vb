@@ -14,12 +14,22 @@ Imports ImageViewer
 '''   answer:Yes    answers the next message the viewer asks (Yes, No, Ok...)
 '''   close:Type    closes the open windows of that type
 '''   sleep:N       waits N seconds
+'''   press:Path    presses a control of an open window: Path is the form's type name and its
+'''                 member (OptionsForm.OptionCheck15); a button or menu item is clicked, a check
+'''                 box turned over, a radio button chosen, another control clicked (press:P=x,y:
+'''                 the mouse moves to x,y and is released there)
+'''   set:Path=V    sets a check box, a list's index or a scroll bar's value (scrolled there)
+'''   value:Path    appends Path=(its value) to the report (value:Label=Path: Label=(its value)); a
+'''                 path may also start at ViewerState or MainForm2 (the picture window)
+'''   choose:File   answers the next file dialog with File
+''' A copy of this exe under another name (a tool the viewer starts) only writes started=name args.
 ''' A message the viewer shows is written to the report (message=...) when it appears. A run
 ''' still there after two minutes is ended.
 ''' </summary>
 Module Program
     Private ReadOnly Steps As New Queue(Of String)
     Private ReadOnly Answers As New Queue(Of MsgBoxResult)
+    Private ReadOnly Choices As New Queue(Of String)
     Private ReportFile As String
     Private WithEvents Clock As New Timer With {.Interval = 200}
     Private Busy As Boolean
@@ -30,6 +40,16 @@ Module Program
     <STAThread>
     Sub Main(ByVal args As String())
         ReportFile = Path.Combine(Environment.GetEnvironmentVariable("VIEWER_RUN_REPORT"), Process.GetCurrentProcess().Id & ".txt")
+        ' A copy under another program's name (a tool the viewer starts) only notes its start.
+        Dim name = Path.GetFileName(Assembly.GetEntryAssembly().Location)
+        If name <> "ViewerRun.exe" Then
+            File.AppendAllText(ReportFile, "started=" & name & " " & String.Join(" ", args) & vbLf)
+            Exit Sub
+        End If
+        RunViewer(args)
+    End Sub
+
+    Private Sub RunViewer(ByVal args As String())
         For Each s In (Environment.GetEnvironmentVariable("VIEWER_RUN") & "").Split(";"c)
             If s <> "" Then Steps.Enqueue(s)
         Next
@@ -61,6 +81,7 @@ Module Program
         ' A run a test left behind (its steps failed) does not stay: it ends after two minutes.
         If (Now - Started).TotalSeconds > 120 Then Environment.Exit(2)
         CheckMessage()
+        CheckFileDialog()
         If Now < WaitUntil OrElse Steps.Count = 0 Then Exit Sub
         Dim s = Steps.Peek()
         Dim verb = s.Split(":"c)(0)
@@ -85,6 +106,28 @@ Module Program
                 For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.GetType().Name = arg).ToList()
                     f.Close()
                 Next
+            Case "press", "set"
+                Steps.Dequeue()
+                Viewer.BeginInvoke(New Action(Sub() Act(verb, arg)))
+                WaitUntil = Now.AddSeconds(1)
+            Case "value"
+                Steps.Dequeue()
+                Dim v As Object = Nothing
+                Dim label = arg
+                If arg.Contains("=") Then
+                    label = arg.Substring(0, arg.IndexOf("="c))
+                    arg = arg.Substring(arg.IndexOf("="c) + 1)
+                End If
+                Try
+                    v = Find(arg)
+                    If TypeOf v Is IEnumerable AndAlso Not TypeOf v Is String Then v = String.Join("|", CType(v, IEnumerable).Cast(Of Object)())
+                Catch ex As Exception
+                    v = ex.GetType().Name
+                End Try
+                File.AppendAllText(ReportFile, label & "=" & Convert.ToString(v, CultureInfo.InvariantCulture) & vbLf)
+            Case "choose"
+                Steps.Dequeue()
+                Choices.Enqueue(arg)
             Case "click", "raise"
                 Steps.Dequeue()
                 Dim target = Item(arg)
@@ -105,6 +148,110 @@ Module Program
                     End Sub))
                 WaitUntil = Now.AddSeconds(1)
         End Select
+    End Sub
+
+    ''' <summary>
+    ''' The object a path names: an open window of that type (or ViewerState, or MainForm2 for
+    ''' the picture window), then its members in turn.
+    ''' </summary>
+    Private Function Find(ByVal path As String) As Object
+        Dim parts = path.Split("."c)
+        Dim current As Object = Nothing
+        Dim type As Type
+        If parts(0) = "ViewerState" Then
+            type = GetType(ViewerState)
+        ElseIf parts(0) = "MainForm2" Then
+            current = ViewerState.ViewerWindowInstance
+            type = current.GetType()
+        Else
+            current = Application.OpenForms.Cast(Of Form)().Last(Function(f) f.GetType().Name = parts(0))
+            type = current.GetType()
+        End If
+        Const all = BindingFlags.Instance Or BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.IgnoreCase
+        For Each name In parts.Skip(1)
+            Dim t = type
+            Dim p As PropertyInfo = Nothing
+            Dim f As FieldInfo = Nothing
+            Do While t IsNot Nothing AndAlso p Is Nothing AndAlso f Is Nothing
+                p = t.GetProperty(name, all Or BindingFlags.DeclaredOnly)
+                If p Is Nothing Then f = t.GetField(name, all Or BindingFlags.DeclaredOnly)
+                t = t.BaseType
+            Loop
+            current = If(p IsNot Nothing, p.GetValue(current), f.GetValue(current))
+            If current Is Nothing Then Return Nothing
+            type = current.GetType()
+        Next
+        Return current
+    End Function
+
+    Private Sub Act(ByVal verb As String, ByVal arg As String)
+        Dim path = arg.Split("="c)(0)
+        Dim value = If(arg.Contains("="), arg.Substring(arg.IndexOf("="c) + 1), "")
+        Try
+            Dim target = Find(path)
+            ' As a user does, the tab holding the control is chosen first.
+            Dim page = TryCast(target, Control)
+            Do While page IsNot Nothing
+                If TypeOf page Is TabPage Then CType(page.Parent, TabControl).SelectedTab = CType(page, TabPage)
+                page = page.Parent
+            Loop
+            If verb = "set" Then
+                If TypeOf target Is CheckBox Then
+                    CType(target, CheckBox).Checked = CBool(value)
+                ElseIf TypeOf target Is ListControl Then
+                    CType(target, ListControl).SelectedIndex = CInt(value)
+                ElseIf TypeOf target Is ScrollBar Then
+                    Dim bar = CType(target, ScrollBar)
+                    bar.Value = CInt(value)
+                    Raise(bar, "OnScroll", New ScrollEventArgs(ScrollEventType.ThumbPosition, bar.Value))
+                Else
+                    CType(target, Control).Text = value
+                End If
+            ElseIf TypeOf target Is ToolStripItem Then
+                CType(target, ToolStripItem).PerformClick()
+            ElseIf TypeOf target Is CheckBox Then
+                CType(target, CheckBox).Checked = Not CType(target, CheckBox).Checked
+            ElseIf TypeOf target Is RadioButton Then
+                CType(target, RadioButton).Checked = True
+            ElseIf TypeOf target Is Button AndAlso value = "" Then
+                CType(target, Button).PerformClick()
+            ElseIf value <> "" Then
+                Dim xy = value.Split(","c)
+                Dim mouse As New MouseEventArgs(MouseButtons.Left, 1, CInt(xy(0)), CInt(xy(1)), 0)
+                For Each e In {"OnMouseMove", "OnMouseDown", "OnMouseUp", "OnMouseClick"}
+                    Raise(target, e, mouse)
+                Next
+            Else
+                Raise(target, "OnClick", EventArgs.Empty)
+            End If
+        Catch ex As Exception
+            File.AppendAllText(ReportFile, "error=" & path & " " & ex.GetBaseException().GetType().Name & " " & ex.GetBaseException().Message.Replace(vbLf, " ") & vbLf)
+        End Try
+    End Sub
+
+    Private Sub Raise(ByVal target As Object, ByVal method As String, ByVal e As EventArgs)
+        target.GetType().GetMethod(method, BindingFlags.Instance Or BindingFlags.NonPublic, Nothing, {e.GetType()}, Nothing).Invoke(target, New Object() {e})
+    End Sub
+
+    ''' <summary>
+    ''' A file dialog (Mono's DialogForm) that is open takes the next file a choose step gave.
+    ''' </summary>
+    Private Sub CheckFileDialog()
+        If Choices.Count = 0 Then Exit Sub
+        Dim dialog = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "DialogForm" AndAlso f.Visible)
+        If dialog Is Nothing Then Exit Sub
+        Dim boxes As New List(Of ComboBox)
+        Dim walk As Action(Of Control) = Sub(c)
+                                             If TypeOf c Is ComboBox Then boxes.Add(CType(c, ComboBox))
+                                             For Each child As Control In c.Controls
+                                                 walk(child)
+                                             Next
+                                         End Sub
+        walk(dialog)
+        ' The file name box is the one that can be typed into.
+        Dim box = boxes.First(Function(b) b.DropDownStyle = ComboBoxStyle.DropDown)
+        box.Text = Choices.Dequeue()
+        dialog.BeginInvoke(New Action(Sub() CType(dialog.AcceptButton, Button).PerformClick()))
     End Sub
 
     Private Sub CheckMessage()

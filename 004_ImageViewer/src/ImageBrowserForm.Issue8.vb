@@ -1,0 +1,16 @@
+Partial Public Class ImageBrowserForm
+
+    ''' <summary>
+    ''' How many entries the list holds: LoadFolderPages sets it when the circle list loads, the
+    ''' slideshow settings read it (it paces their count display) also when the list came from the
+    ''' viewer's own start.
+    ''' </summary>
+    Public Property FrameWidth As Int32
+        Get
+            Return EntryCount
+        End Get
+        Set(value As Int32)
+        End Set
+    End Property
+
+End Class

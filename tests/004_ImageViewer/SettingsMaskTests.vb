@@ -1,0 +1,84 @@
+''' <summary>
+''' まとめ設定's 型抜き (mask cut-out), 一覧キー (key list) and バージョン情報 tabs.
+''' </summary>
+Public Class MaskRun
+    Public ReadOnly Run As ViewerRun
+    Public ReadOnly Shown As Dictionary(Of String, String)
+
+    Public Sub New()
+        Run = New ViewerRun(Pictures(), String.Join(";", "wait", OpenSettings,
+            "answer:No", "press:OptionsForm.OkButton", "sleep:1", "value:Declined=ViewerState.IsActionRecorded",
+            "answer:Yes", "press:OptionsForm.OkButton", "sleep:3",
+            "press:OptionsForm.PreviewPictureBox=10,10", "value:Mask=ViewerState.ActionIndex", "value:Cut=ViewerState.IsActionRecorded",
+            "set:OptionsForm.MinOpacityScroll=100", "value:MinOpacity=ViewerState.ActionCount",
+            "set:OptionsForm.OverallOpacityScroll=120", "value:Overall=ViewerState.AlphaMax",
+            "set:OptionsForm.SecondaryImageCombo=1", "value:Quality=ViewerState.ActionPriority",
+            "press:OptionsForm.ResetButton2", "sleep:1",
+            "press:OptionsForm.HelpButton", "value:Undone=ViewerState.ActionIndex",
+            "press:OptionsForm.CancelButton", "sleep:2", "value:LoadMask=MaskDialog.Visible", "close:MaskDialog", "sleep:2",
+            "press:OptionsForm.TitleTextBox", "sleep:1",
+            "value:Version=OptionsForm.HintLabel01.Text", "value:Name=OptionsForm.HintLabel10.Text",
+            "close:OptionsForm", "click:ExitMenuItem"))
+        Shown = Values(Run)
+    End Sub
+End Class
+
+Public Class SettingsMaskTests
+    Implements IClassFixture(Of MaskRun)
+
+    Private ReadOnly Runs As MaskRun
+    Private ReadOnly Shown As Dictionary(Of String, String)
+
+    Public Sub New(ByVal runs As MaskRun)
+        Me.Runs = runs
+        Shown = runs.Shown
+    End Sub
+
+    <Fact>
+    Public Sub ResetMaskAsksAndMakesTheMaskSheet()
+        Assert.Contains("現在の型マスクを削除して初期マスクに戻しますか", Shown("message"))
+        ' Declined, nothing was cut; accepted, the ten masks are there.
+        Assert.Equal("False", Shown("Declined"))
+        For i = 0 To 9
+            Assert.True(File.Exists(Runs.Run.DataFolder & "/cg00" & i & ".png"), "cg00" & i)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub PickingAMaskCutsThePictureAndUndoTakesItBack()
+        Assert.Equal("0", Shown("Mask"))
+        Assert.Equal("True", Shown("Cut"))
+        Assert.Equal("-1", Shown("Undone"))
+    End Sub
+
+    <Fact>
+    Public Sub OpacityBarsAndQualityApply()
+        Assert.Equal("100", Shown("MinOpacity"))
+        Assert.Equal("120", Shown("Overall"))
+        Assert.Equal("1", Shown("Quality"))
+    End Sub
+
+    <Fact>
+    Public Sub SaveWritesTheCutPictureToTheDesktopAndTheChangeFolder()
+        Assert.True(File.Exists(Runs.Run.Home & "/Desktop/p1_変更.png"))
+        Assert.True(File.Exists(Runs.Run.Home & "/Pictures/Viewer保存/変更/p1_変更.png"))
+    End Sub
+
+    <Fact>
+    Public Sub NewMaskOpensTheMaskLoader()
+        Assert.Equal("True", Shown("LoadMask"))
+    End Sub
+
+    <Fact>
+    Public Sub KeyListIsWrittenToTheDesktop()
+        Dim list = File.ReadAllText(Runs.Run.Home & "/Desktop/Viewerショートカットキー一覧.txt")
+        Assert.StartsWith("タスクバーをクリックして非透過にすると実行可能", list)
+    End Sub
+
+    <Fact>
+    Public Sub VersionTabShowsTheVersionAndPicture()
+        Assert.Contains("Version 1.0.0.0", Shown("Version"))
+        Assert.Contains("p1.png", Shown("Name"))
+    End Sub
+
+End Class
