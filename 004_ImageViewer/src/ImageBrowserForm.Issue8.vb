@@ -13,4 +13,17 @@ Partial Public Class ImageBrowserForm
         End Set
     End Property
 
+    ''' <summary>
+    ''' The rating (★ count) of each entry: the list's Indices, under the name the start's reader
+    ''' and the slideshow settings use.
+    ''' </summary>
+    Public Property Ratings As Int32()
+        Get
+            Return Indices
+        End Get
+        Set(value As Int32())
+            Indices = value
+        End Set
+    End Property
+
 End Class

@@ -72,7 +72,6 @@ Partial Public Class ImageBrowserForm
     End Property
 
     ' Values kept per entry of the list.
-    Public Ratings(0) As Integer
     Public Notes(0) As String
     Public Comments(0) As String
     Public Tags(0) As String

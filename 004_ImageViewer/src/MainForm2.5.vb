@@ -385,6 +385,8 @@ Partial Public Class MainForm2
         ' makes the search step on again.
         If CropText <> "" Then
             If s1 <> CropText Then
+                ' With offset 0 the search would stay on the same picture: it steps on by one.
+                If offset = 0 Then ThumbnailInstance.FrameIndex += 1 : ThumbnailInstance.CurrentStep += 1
                 GoTo 2223
             End If
         End If

@@ -67,7 +67,7 @@ Partial Public Class OptionsDialog
     ''' </summary>
     Private Sub OptionsDialog_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
-        If ViewerState.IsActionDone Then Me.Close()
+        If ViewerState.IsActionDone Then Me.Close() : Exit Sub
 
         ViewerState.IsActionDone = True
 

@@ -17,8 +17,10 @@ Imports ImageViewer
 '''   press:Path    presses a control of an open window: Path is the form's type name and its
 '''                 member (OptionsForm.OptionCheck15); a button or menu item is clicked, a check
 '''                 box turned over, a radio button chosen, another control clicked (press:P=x,y:
-'''                 the mouse moves to x,y and is released there)
-'''   set:Path=V    sets a check box, a list's index or a scroll bar's value (scrolled there)
+'''                 the mouse moves to x,y and is released there; #N instead of x,y: at character N
+'''                 of a text box; press:P=2: a double click)
+'''   set:Path=V    sets a check box, a list's index, a scroll bar's value (scrolled there) or another
+'''                 property; on a checked list V is the line whose check a click turns over
 '''   value:Path    appends Path=(its value) to the report (value:Label=Path: Label=(its value)); a
 '''                 path may also start at ViewerState or MainForm2 (the picture window)
 '''   choose:File   answers the next file dialog with File
@@ -196,7 +198,17 @@ Module Program
                 page = page.Parent
             Loop
             If verb = "set" Then
-                If TypeOf target Is CheckBox Then
+                If TypeOf target Is CheckedListBox Then
+                    ' A click on line N turns its check over.
+                    Dim list = CType(target, CheckedListBox)
+                    Dim line = CInt(value)
+                    list.SetItemChecked(line, Not list.GetItemChecked(line))
+                    Raise(list, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 5, line * list.ItemHeight + 2, 0))
+                ElseIf Not TypeOf target Is Control Then
+                    Dim owner = Find(path.Substring(0, path.LastIndexOf("."c)))
+                    Dim member = owner.GetType().GetProperty(path.Substring(path.LastIndexOf("."c) + 1))
+                    member.SetValue(owner, Convert.ChangeType(value, member.PropertyType, CultureInfo.InvariantCulture))
+                ElseIf TypeOf target Is CheckBox Then
                     CType(target, CheckBox).Checked = CBool(value)
                 ElseIf TypeOf target Is ListControl Then
                     CType(target, ListControl).SelectedIndex = CInt(value)
@@ -209,18 +221,25 @@ Module Program
                 End If
             ElseIf TypeOf target Is ToolStripItem Then
                 CType(target, ToolStripItem).PerformClick()
-            ElseIf TypeOf target Is CheckBox Then
-                CType(target, CheckBox).Checked = Not CType(target, CheckBox).Checked
-            ElseIf TypeOf target Is RadioButton Then
-                CType(target, RadioButton).Checked = True
+            ElseIf TypeOf target Is CheckBox OrElse TypeOf target Is RadioButton Then
+                ' A click turns a check box over (a radio button on) and raises Click.
+                Raise(target, "OnClick", EventArgs.Empty)
             ElseIf TypeOf target Is Button AndAlso value = "" Then
                 CType(target, Button).PerformClick()
+            ElseIf value = "2" Then
+                Raise(target, "OnDoubleClick", EventArgs.Empty)
             ElseIf value <> "" Then
+                ' #N: at character N of a text box.
                 Dim xy = value.Split(","c)
+                If value.StartsWith("#") Then
+                    Dim at = CType(target, TextBoxBase).GetPositionFromCharIndex(CInt(xy(0).Substring(1)))
+                    xy = {CStr(at.X + 2), CStr(at.Y + 2)}
+                End If
                 Dim mouse As New MouseEventArgs(MouseButtons.Left, 1, CInt(xy(0)), CInt(xy(1)), 0)
                 For Each e In {"OnMouseMove", "OnMouseDown", "OnMouseUp", "OnMouseClick"}
                     Raise(target, e, mouse)
                 Next
+
             Else
                 Raise(target, "OnClick", EventArgs.Empty)
             End If
