@@ -82,3 +82,34 @@ Public Class SettingsMaskTests
     End Sub
 
 End Class
+
+''' <summary>
+''' 型抜き's target screen on a host of two screens (an Xvfb of its own with Xinerama): the mouse
+''' on the list shows the screens' labels, choosing the sub screen moves the picture there.
+''' </summary>
+Public Class TargetScreenTests
+
+    <Fact>
+    Public Sub TheSubScreenIsLabelledAndTakesThePicture()
+        Dim screens As New ProcessStartInfo("Xvfb", "-displayfd 1 +xinerama -screen 0 1024x768x24 -screen 1 800x600x24") With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}
+        Dim server = Process.Start(screens)
+        Dim display = Environment.GetEnvironmentVariable("DISPLAY")
+        Try
+            Environment.SetEnvironmentVariable("DISPLAY", ":" & server.StandardOutput.ReadLine().Trim())
+            Dim run As New ViewerRun(Pictures(), String.Join(";", "wait", OpenSettings,
+                "value:Items=OptionsForm.PrimaryImageCombo.Items",
+                "press:OptionsForm.PrimaryImageCombo=enter", "sleep:1", "value:Label=MonitorInfoForm.Text",
+                "set:OptionsForm.PrimaryImageCombo=1", "sleep:2", "value:Screen=ViewerState.ClickCount", "value:Bounds=MainForm2.Bounds",
+                "click:ExitMenuItem"))
+            Dim shown = Values(run)
+            Assert.Equal("メイン ディスプレイに画像表示|サブ　ディスプレイに画像表示", shown("Items"))
+            Assert.Equal("SubDisp ＃2", shown("Label"))
+            Assert.Equal("1", shown("Screen"))
+            Assert.Contains("Width=800,Height=600", shown("Bounds"))
+        Finally
+            Environment.SetEnvironmentVariable("DISPLAY", display)
+            server.Kill()
+        End Try
+    End Sub
+
+End Class
