@@ -26,4 +26,17 @@ Partial Public Class ImageBrowserForm
         End Set
     End Property
 
+    ''' <summary>
+    ''' 各円陣の下にﾌｧｲﾙ名を表示 as the picture window's menu (MenuItem35) sets it: the setting
+    ''' IsAutoRefresh that the start sets and ShowCaptions reads.
+    ''' </summary>
+    Public Property IsSmoothing As Boolean
+        Get
+            Return IsAutoRefresh
+        End Get
+        Set(value As Boolean)
+            IsAutoRefresh = value
+        End Set
+    End Property
+
 End Class

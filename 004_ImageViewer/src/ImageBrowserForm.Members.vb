@@ -113,7 +113,6 @@ Partial Public Class ImageBrowserForm
     Public FrameCount As Integer
     Public LastFrameIndex As Integer
     Public NeedsRefresh As Boolean
-    Public IsSmoothing As Boolean
     Public IsAutoRefresh As Boolean
     Public IsDragging As Boolean
     Public IsResizing As Boolean

@@ -60,6 +60,7 @@ Public Class SettingsRun
         Run = New ViewerRun(Pictures(), String.Join(";",
             "wait", OpenSettings,
             "press:OptionsForm.OptionCheckBox11", "value:Zoom200=ViewerState.PanX",
+            "press:OptionsForm.OptionCheckBox28", "sleep:1", "value:QuickSave=ViewerState.GridValue",
             "press:OptionsForm.OptionCheckBox07", "value:Zoom140=ViewerState.PanX",
             "press:OptionsForm.OptionCheckBox03", "value:Right=ViewerState.IsModifierDown",
             "press:OptionsForm.OptionCheck36", "value:Original=ViewerState.PanX",
@@ -71,7 +72,7 @@ Public Class SettingsRun
             "press:OptionsForm.OptionCheck12", "value:Mono=MainForm2.MenuItem243.Checked",
             "press:OptionsForm.OptionCheck22", "value:Top=MainForm2.MenuItem55.Checked",
             "press:OptionsForm.OptionRadio08", "value:Order=ViewerState.SelectedToolIndex",
-            "value:NamesBefore=ViewerState.ThumbnailInstance.IsSmoothing", "press:OptionsForm.OptionCheck28", "value:Names=ViewerState.ThumbnailInstance.IsSmoothing",
+            "value:NamesBefore=OptionsForm.OptionCheck28.Checked", "press:OptionsForm.OptionCheck28", "value:Names=ViewerState.ThumbnailInstance.IsSmoothing",
             "set:OptionsForm.ValueScrollBar=128", "value:Alpha=ViewerState.AlphaMax",
             "press:OptionsForm.OptionCheck27", "value:Opaque=ViewerState.IsSettingsLocked",
             "press:OptionsForm.OptionCheck19", "value:Tip=ViewerState.IsCompact",
@@ -102,6 +103,13 @@ Public Class SettingsPanelTests
         Assert.Equal("640", Shown("Zoom200"))
         ' 約140% is the square root of two.
         Assert.Equal("453", Shown("Zoom140"))
+    End Sub
+
+    <Fact>
+    Public Sub QuickSaveWritesThePictureAtItsShownSize()
+        Using saved As New Bitmap(Shown("QuickSave").Replace("\", "/"))
+            Assert.Equal(640, saved.Width)
+        End Using
     End Sub
 
     <Fact>
