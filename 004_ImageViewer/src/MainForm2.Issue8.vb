@@ -24,4 +24,13 @@ Partial Class MainForm2
         ViewerState.OverlayInstance.ShowFlash()
     End Sub
 
+    ''' <summary>
+    ''' 元画像をﾃﾞｽｸﾄｯﾌﾟへｺﾋﾟｰ can be done (UpdateDesktopCopyState found a free name on the desktop).
+    ''' </summary>
+    Public ReadOnly Property ayl As Boolean
+        Get
+            Return _copyEnabled
+        End Get
+    End Property
+
 End Class
