@@ -77,8 +77,14 @@ Public Class SettingsRun
             "press:OptionsForm.OptionCheck27", "value:Opaque=ViewerState.IsSettingsLocked",
             "press:OptionsForm.OptionCheck19", "value:Tip=ViewerState.IsCompact",
             "set:OptionsForm.OptionCheck01=False", "value:KeepOne=OptionsForm.OptionCheck01.Checked",
+            "value:FitBefore=ViewerState.IsWebpAllowed", "press:OptionsForm.OptionCheck16", "value:Fit=ViewerState.IsWebpAllowed",
+            "value:CornerBefore=ViewerState.IsScreenEnabled", "press:OptionsForm.OptionCheck17", "value:Corner=ViewerState.IsScreenEnabled",
+            "value:SoundBefore=ViewerState.IsLabelVisible", "press:OptionsForm.OptionCheck24", "value:Sound=ViewerState.IsLabelVisible",
+            "press:OptionsForm.ClickThroughCheck", "value:Manga=ViewerState.IsAutoSave", "value:Overflow=OptionsForm.OptionCheck23.Checked",
+            "press:OptionsForm.OptionCheck13", "value:Sepia=MainForm2.MenuItem253.Checked",
             "answer:No", "press:OptionsForm.OptionCheckBox23", "sleep:1", "value:Thinning=MainForm2.MenuItem153.Checked",
             "press:OptionsForm.OptionCheck15", "sleep:1", "value:Grid=ViewerState.IsBlinking", "value:Panel=OptionsForm.Visible",
+            OpenSettings, "press:OptionsForm.OptionCheckBox21", "sleep:1", "value:Help=ViewerState.IsBorderShown", "value:HelpClosed=OptionsForm.Visible",
             "click:ExitMenuItem"))
         Shown = Values(Run)
         Dim second As New ViewerRun(Pictures(), String.Join(";", "wait", OpenSettings,
@@ -143,6 +149,20 @@ Public Class SettingsPanelTests
         ' 方眼紙表示 turns the grid paper on and closes the panel.
         Assert.Equal("True", Shown("Grid"))
         Assert.Equal("InvalidOperationException", Shown("Panel"))
+    End Sub
+
+    <Fact>
+    Public Sub MoreScreenOptionsApply()
+        Assert.NotEqual(Shown("FitBefore"), Shown("Fit"))
+        Assert.NotEqual(Shown("CornerBefore"), Shown("Corner"))
+        Assert.NotEqual(Shown("SoundBefore"), Shown("Sound"))
+        ' 縦読ﾏﾝｶﾞﾓｰﾄﾞ also allows the picture past the desktop.
+        Assert.Equal("True", Shown("Manga"))
+        Assert.Equal("True", Shown("Overflow"))
+        Assert.Equal("True", Shown("Sepia"))
+        ' ﾍﾙﾌﾟ易/標準 shows the help and closes the panel.
+        Assert.Equal("True", Shown("Help"))
+        Assert.Equal("InvalidOperationException", Shown("HelpClosed"))
     End Sub
 
     <Fact>
