@@ -36,6 +36,7 @@ Public Class LauncherRun
             OpenSettings, "answer:No", "answer:No", "press:OptionsForm.ShowBorderCheck", "sleep:1", "value:Doodle=OptionsForm.ShowBorderCheck.Checked",
             "press:OptionsForm.OptionRadio01", "answer:Yes", "press:OptionsForm.OptionCheck20", "sleep:1", "value:Reset=ViewerState.BlinkRate",
             "press:OptionsForm.ManualCheck", "value:DisplayOnly=MainForm2.ViewPanel.ContextMenuStrip.Name",
+            OpenSettings, "press:OptionsForm.OptionCheck32", "sleep:1", "value:Crop=MainForm2.IsCropStarted",
             "click:ExitMenuItem"))
         Two = Values(Second)
     End Sub
@@ -130,6 +131,11 @@ Public Class SettingsLauncherTests
     Public Sub ResetViewSettingsAsksAndRestoresTheMinimumSize()
         Assert.Contains("Viewerの表示設定を初期化しますか", Two("message"))
         Assert.NotEqual("300", Two("Reset"))
+    End Sub
+
+    <Fact>
+    Public Sub CropStartsTheCut()
+        Assert.Equal("True", Two("Crop"))
     End Sub
 
     <Fact>
