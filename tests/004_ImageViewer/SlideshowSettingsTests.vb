@@ -23,6 +23,8 @@ Public Class SlideshowRun
             "value:OnceBefore=ViewerState.IsHistoryEnabled", "press:OptionsForm2.ThirdOptionCheck", "value:Once=ViewerState.IsHistoryEnabled",
             "value:WholeBefore=MainForm2.AllowTransparency", "press:OptionsForm2.FourthOptionCheck", "value:Whole=MainForm2.AllowTransparency",
             "press:OptionsForm2.SecondOptionRadio", "value:Corner=MainForm2.AltDisplayMode",
+            "value:NumberBefore=ViewerState.IsTrackingEnabled", "press:OptionsForm2.FifthOptionCheck", "value:Number=ViewerState.IsTrackingEnabled",
+            "set:OptionsForm2.SecondHorizontalScrollBar=100", "press:OptionsForm2.SecondHorizontalScrollBar=leave", "value:Alpha=ViewerState.AlphaMax",
             "press:OptionsForm2.ThirteenthOptionCheck", "value:Sepia=ViewerState.ColumnWidth",
             "set:OptionsForm2.HorizontalScrollBar=5", "press:OptionsForm2.SixthOptionCheck", "value:Reverse=ViewerState.PasteLevel",
             "press:OptionsForm2.SixteenthOptionCheck", "value:Thinning=ViewerState.IsScreenSaverOn",
@@ -91,6 +93,9 @@ Public Class SlideshowSettingsTests
         Assert.NotEqual(Shown("OnceBefore"), Shown("Once"))
         Assert.NotEqual(Shown("WholeBefore"), Shown("Whole"))
         Assert.Equal("True", Shown("Corner"))
+        Assert.NotEqual(Shown("NumberBefore"), Shown("Number"))
+        ' The transparency bar is taken when the mouse leaves it.
+        Assert.Equal("100", Shown("Alpha"))
         Assert.Equal("3", Shown("Sepia"))
         Assert.Equal("-5", Shown("Reverse"))
         Assert.Equal("True", Shown("Thinning"))

@@ -18,7 +18,7 @@ Imports ImageViewer
 '''                 member (OptionsForm.OptionCheck15); a button or menu item is clicked, a check
 '''                 box turned over, a radio button chosen, another control clicked (press:P=x,y:
 '''                 the mouse moves to x,y and is released there; #N instead of x,y: at character N
-'''                 of a text box; press:P=2: a double click; press:P=enter: the mouse enters it)
+'''                 of a text box; press:P=2: a double click; press:P=enter/leave: the mouse enters/leaves it)
 '''   set:Path=V    sets a check box, a list's index, a scroll bar's value (scrolled there) or another
 '''                 property; on a checked list V is the line whose check a click turns over
 '''   value:Path    appends Path=(its value) to the report (value:Label=Path: Label=(its value)); a
@@ -228,8 +228,8 @@ Module Program
                 CType(target, Button).PerformClick()
             ElseIf value = "2" Then
                 Raise(target, "OnDoubleClick", EventArgs.Empty)
-            ElseIf value = "enter" Then
-                Raise(target, "OnMouseEnter", EventArgs.Empty)
+            ElseIf value = "enter" OrElse value = "leave" Then
+                Raise(target, If(value = "enter", "OnMouseEnter", "OnMouseLeave"), EventArgs.Empty)
             ElseIf value <> "" Then
                 ' #N: at character N of a text box.
                 Dim xy = value.Split(","c)
