@@ -71,16 +71,7 @@ Partial Public Class ImageBrowserForm
         End Get
     End Property
 
-    ' Values kept per entry of the list. Ratings are the star ratings that the slideshow reads
-    ' under the form's own name Indices.
-    Public Property Ratings As Integer()
-        Get
-            Return Indices
-        End Get
-        Set(value As Integer())
-            Indices = value
-        End Set
-    End Property
+    ' Values kept per entry of the list.
     Public Notes(0) As String
     Public Comments(0) As String
     Public Tags(0) As String
@@ -135,7 +126,6 @@ Partial Public Class ImageBrowserForm
     Public FrameCount As Integer
     Public LastFrameIndex As Integer
     Public NeedsRefresh As Boolean
-    Public IsSmoothing As Boolean
     Public IsAutoRefresh As Boolean
     Public IsDragging As Boolean
     Public IsResizing As Boolean

@@ -165,6 +165,8 @@ Partial Class MainForm2
         CloseMenuItem3 = ClearSelectionItem
         CloseMenuItem4 = T閉じるToolStripMenuItem
         BindMenuItems()
+        EndFadeToZoomItem = MenuItem06
+        ActivateMenuItem = MenuItem393
     End Sub
 
 End Class

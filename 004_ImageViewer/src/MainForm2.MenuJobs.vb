@@ -34,7 +34,6 @@ Partial Class MainForm2
         OpenInAppMenuItem = MenuItem16
         ShowInExplorerMenuItem = MenuItem17
         FloatingModeItem = MenuItem123
-        EndFadeToZoomItem = 何かするToolStripMenuItem
         AddImageItem = MenuItem022
         AddImageItem2 = MenuItem113
         QuickMenuItem1 = MenuItem05
@@ -94,13 +93,6 @@ Partial Class MainForm2
     Private Sub OnIntervalCaptureClick(ByVal sender As Object, ByVal e As EventArgs) Handles MenuItem66.Click, MenuItem67.Click, MenuItem68.Click
         ActiveOperations = CInt(Val(CType(sender, ToolStripItem).Text))
         OnIntervalSelected(sender, e)
-    End Sub
-
-    ''' <summary>
-    ''' 設定画面を開く: the settings screen, as the tray menu's item opens it.
-    ''' </summary>
-    Private Sub OnOpenSettingsClick(ByVal sender As Object, ByVal e As EventArgs) Handles MenuItem06.Click, 設定画面を開くToolStripMenuItemEasy.Click
-        App.Settings.Core.Imaging2.CanvasController.OpenSettingsMenuItem.PerformClick()
     End Sub
 
     ''' <summary>

@@ -502,8 +502,8 @@ Public Class CropRun
     Public ReadOnly Named As ViewerRun
 
     Public Sub New()
-        Named = New ViewerRun(Q(A()), "wait;open;click:Layer.MenuItem022;sleep:1;press:SettingsDialog.NameBox=a:b;answer:Ok;press:SettingsDialog.SaveButton;sleep:2;" &
-            "press:SettingsDialog.NameBox=saved;press:SettingsDialog.ExtensionBox=.jpg;press:SettingsDialog.SaveButton;sleep:2;click:Layer.RotateRightItem", WithDesktop())
+        Named = New ViewerRun(Q(A()), "wait;open;click:Layer.MenuItem022;sleep:1;push:SettingsDialog.NameBox=a:b;answer:Ok;push:SettingsDialog.SaveButton;sleep:2;" &
+            "push:SettingsDialog.NameBox=saved;push:SettingsDialog.ExtensionBox=.jpg;push:SettingsDialog.SaveButton;sleep:2;click:Layer.RotateRightItem", WithDesktop())
         Start(Q(A()), "open", "click:Layer.MenuItem012", "sleep:1",
             "open", "click:Layer.MenuItem622", "sleep:2", "mark:crop", "get:Layer.PictureBoxScreen.ContextMenuStrip.Name",
             "click:Layer.K切り抜いて保存ToolStripMenuItem", "sleep:1",
@@ -682,7 +682,7 @@ Public Class MiscRun
         LogLeft = File.Exists(data & "/半透明ViewerEndLog.dat")
         Start(Q(A()), "open", "mark:help", "get:Layer.MenuItem24.Text", "get:Layer.MenuItem23.Enabled", "get:Layer.MenuItem12.Text", "get:Layer.MenuItem13.Text", "get:Layer.MenuItem16.Text",
             "click:Layer.MenuItem102", "sleep:1", "mark:gif", "close:AnimationSettingsForm",
-            "answer:Ok", "answer:Ok", "open", "click:Layer.ZoomOutItem", "sleep:3", "mark:print", "close:PrintForm",
+            "open", "click:Layer.ZoomOutItem", "sleep:3", "mark:print", "close:PrintForm",
             "open", "click:Layer.MenuItem06", "sleep:2", "mark:settings", "close:OptionsForm", "sleep:1",
             "open", "click:Layer.MenuItem07", "sleep:1", "mark:buttons", "close:ControlPanelForm",
             "open", "click:Layer.何かするToolStripMenuItem", "sleep:1", "mark:something", "close:OptionsDialog",
@@ -719,8 +719,8 @@ Public Class MiscTests
     <Fact>
     Public Sub GifAnimationSettingsPrintSettingsButtonsAndPaletteOpen()
         Assert.Contains("AnimationSettingsForm", R.At("gif")("forms").Split(","c))
-        ' Print: PrintForm finds no paper sizes or trays (the host has no printer) and says so.
-        Assert.Contains("用紙サイズの設定が異常です", R.Messages())
+        ' Print: PrintForm opens with the printer's paper sizes and trays (cups-pdf's printer, see .ci/run).
+        Assert.Contains("PrintForm", R.At("print")("forms").Split(","c))
         Assert.Contains("OptionsForm", R.At("settings")("forms").Split(","c))
         Assert.Contains("ControlPanelForm", R.At("buttons")("forms").Split(","c))
         Assert.Contains("OptionsDialog", R.At("something")("forms").Split(","c))

@@ -19,15 +19,27 @@ Imports ImageViewer
 '''   down:Layer.Name[@x]   presses the mouse on that item (at x), as the items acting on MouseDown/Up take it
 '''   key:c         types c on the shown picture window;  wheel:N   turns the wheel N notches over it
 '''   open          right-clicks the shown picture window and opens its menu
-'''   press:Type.Name[=text]    clicks the button Name (WithEvents) of the open window Type, or sets its text
+'''   push:Type.Name[=text]     clicks the button Name (WithEvents) of the open window Type, or sets its text
 '''   get:Path      appends Path=value (ViewerState.X, Layer.X.Checked, Viewer.X ...) to the report
 '''   do:/put:/read:/accept: steps on the other windows (FormSteps.vb)
+'''   press:Path    presses a control of an open window: Path is the form's type name and its
+'''                 member (OptionsForm.OptionCheck15); a button or menu item is clicked, a check
+'''                 box turned over, a radio button chosen, another control clicked (press:P=x,y:
+'''                 the mouse moves to x,y and is released there; #N instead of x,y: at character N
+'''                 of a text box; press:P=2: a double click; press:P=enter/leave: the mouse enters/leaves it)
+'''   set:Path=V    sets a check box, a list's index, a scroll bar's value (scrolled there) or another
+'''                 property; on a checked list V is the line whose check a click turns over
+'''   value:Path    appends Path=(its value) to the report (value:Label=Path: Label=(its value)); a
+'''                 path may also start at ViewerState or MainForm2 (the picture window)
+'''   choose:File   answers the next file dialog with File
+''' A copy of this exe under another name (a tool the viewer starts) only writes started=name args.
 ''' A message the viewer shows is written to the report (message=...) when it appears. A run
 ''' still there after two minutes is ended.
 ''' </summary>
 Module Program
     Private ReadOnly Steps As New Queue(Of String)
     Private ReadOnly Answers As New Queue(Of MsgBoxResult)
+    Private ReadOnly Choices As New Queue(Of String)
     Private ReportFile As String
     Private WithEvents Clock As New Timer With {.Interval = 200}
     Private Busy As Boolean
@@ -38,6 +50,16 @@ Module Program
     <STAThread>
     Sub Main(ByVal args As String())
         ReportFile = Path.Combine(Environment.GetEnvironmentVariable("VIEWER_RUN_REPORT"), Process.GetCurrentProcess().Id & ".txt")
+        ' A copy under another program's name (a tool the viewer starts) only notes its start.
+        Dim name = Path.GetFileName(Assembly.GetEntryAssembly().Location)
+        If name <> "ViewerRun.exe" Then
+            File.AppendAllText(ReportFile, "started=" & name & " " & String.Join(" ", args) & vbLf)
+            Exit Sub
+        End If
+        RunViewer(args)
+    End Sub
+
+    Private Sub RunViewer(ByVal args As String())
         For Each s In (Environment.GetEnvironmentVariable("VIEWER_RUN") & "").Split(";"c)
             If s <> "" Then Steps.Enqueue(s)
         Next
@@ -95,6 +117,7 @@ Module Program
         ' A run a test left behind (its steps failed) does not stay: it ends after two minutes.
         If (Now - Started).TotalSeconds > 120 Then Environment.Exit(2)
         CheckMessage()
+        CheckFileDialog()
         If Now < WaitUntil OrElse Steps.Count = 0 Then Exit Sub
         Dim s = Steps.Peek()
         Dim verb = s.Split(":"c)(0)
@@ -153,7 +176,7 @@ Module Program
                         End Try
                     End Sub))
                 WaitUntil = Now.AddSeconds(1)
-            Case "press"
+            Case "push"
                 Steps.Dequeue()
                 Dim parts = arg.Split({"."c, "="c}, 3)
                 Dim form = Application.OpenForms.Cast(Of Form)().First(Function(x) x.GetType().Name = parts(0))
@@ -169,6 +192,28 @@ Module Program
                 For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.GetType().Name = arg).ToList()
                     f.Close()
                 Next
+            Case "press", "set"
+                Steps.Dequeue()
+                Viewer.BeginInvoke(New Action(Sub() Act(verb, arg)))
+                WaitUntil = Now.AddSeconds(1)
+            Case "value"
+                Steps.Dequeue()
+                Dim v As Object = Nothing
+                Dim label = arg
+                If arg.Contains("=") Then
+                    label = arg.Substring(0, arg.IndexOf("="c))
+                    arg = arg.Substring(arg.IndexOf("="c) + 1)
+                End If
+                Try
+                    v = Find(arg)
+                    If TypeOf v Is IEnumerable AndAlso Not TypeOf v Is String Then v = String.Join("|", CType(v, IEnumerable).Cast(Of Object)())
+                Catch ex As Exception
+                    v = ex.GetType().Name
+                End Try
+                File.AppendAllText(ReportFile, label & "=" & Convert.ToString(v, CultureInfo.InvariantCulture) & vbLf)
+            Case "choose"
+                Steps.Dequeue()
+                Choices.Enqueue(arg)
             Case "click", "raise"
                 Steps.Dequeue()
                 Dim target = Item(arg)
@@ -191,6 +236,129 @@ Module Program
                     End Sub))
                 WaitUntil = Now.AddSeconds(1)
         End Select
+    End Sub
+
+    ''' <summary>
+    ''' The object a path names: an open window of that type (or ViewerState, or MainForm2 for
+    ''' the picture window), then its members in turn.
+    ''' </summary>
+    Private Function Find(ByVal path As String) As Object
+        Dim parts = path.Split("."c)
+        Dim current As Object = Nothing
+        Dim type As Type
+        If parts(0) = "ViewerState" Then
+            type = GetType(ViewerState)
+        ElseIf parts(0) = "MainForm2" Then
+            current = ViewerState.ViewerWindowInstance
+            type = current.GetType()
+        Else
+            current = Application.OpenForms.Cast(Of Form)().Last(Function(f) f.GetType().Name = parts(0))
+            type = current.GetType()
+        End If
+        Const all = BindingFlags.Instance Or BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.IgnoreCase
+        For Each name In parts.Skip(1)
+            Dim t = type
+            Dim p As PropertyInfo = Nothing
+            Dim f As FieldInfo = Nothing
+            Do While t IsNot Nothing AndAlso p Is Nothing AndAlso f Is Nothing
+                p = t.GetProperty(name, all Or BindingFlags.DeclaredOnly)
+                If p Is Nothing Then f = t.GetField(name, all Or BindingFlags.DeclaredOnly)
+                t = t.BaseType
+            Loop
+            current = If(p IsNot Nothing, p.GetValue(current), f.GetValue(current))
+            If current Is Nothing Then Return Nothing
+            type = current.GetType()
+        Next
+        Return current
+    End Function
+
+    Private Sub Act(ByVal verb As String, ByVal arg As String)
+        Dim path = arg.Split("="c)(0)
+        Dim value = If(arg.Contains("="), arg.Substring(arg.IndexOf("="c) + 1), "")
+        Try
+            Dim target = Find(path)
+            ' As a user does, the tab holding the control is chosen first.
+            Dim page = TryCast(target, Control)
+            Do While page IsNot Nothing
+                If TypeOf page Is TabPage Then CType(page.Parent, TabControl).SelectedTab = CType(page, TabPage)
+                page = page.Parent
+            Loop
+            If verb = "set" Then
+                If TypeOf target Is CheckedListBox Then
+                    ' A click on line N turns its check over.
+                    Dim list = CType(target, CheckedListBox)
+                    Dim line = CInt(value)
+                    list.SetItemChecked(line, Not list.GetItemChecked(line))
+                    Raise(list, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 5, line * list.ItemHeight + 2, 0))
+                ElseIf Not TypeOf target Is Control Then
+                    Dim owner = Find(path.Substring(0, path.LastIndexOf("."c)))
+                    Dim member = owner.GetType().GetProperty(path.Substring(path.LastIndexOf("."c) + 1))
+                    member.SetValue(owner, Convert.ChangeType(value, member.PropertyType, CultureInfo.InvariantCulture))
+                ElseIf TypeOf target Is CheckBox Then
+                    CType(target, CheckBox).Checked = CBool(value)
+                ElseIf TypeOf target Is ListControl Then
+                    CType(target, ListControl).SelectedIndex = CInt(value)
+                ElseIf TypeOf target Is ScrollBar Then
+                    Dim bar = CType(target, ScrollBar)
+                    bar.Value = CInt(value)
+                    Raise(bar, "OnScroll", New ScrollEventArgs(ScrollEventType.ThumbPosition, bar.Value))
+                Else
+                    CType(target, Control).Text = value
+                End If
+            ElseIf TypeOf target Is ToolStripItem Then
+                CType(target, ToolStripItem).PerformClick()
+            ElseIf TypeOf target Is CheckBox OrElse TypeOf target Is RadioButton Then
+                ' A click turns a check box over (a radio button on) and raises Click.
+                Raise(target, "OnClick", EventArgs.Empty)
+            ElseIf TypeOf target Is Button AndAlso value = "" Then
+                CType(target, Button).PerformClick()
+            ElseIf value = "2" Then
+                Raise(target, "OnDoubleClick", EventArgs.Empty)
+            ElseIf value = "enter" OrElse value = "leave" Then
+                Raise(target, If(value = "enter", "OnMouseEnter", "OnMouseLeave"), EventArgs.Empty)
+            ElseIf value <> "" Then
+                ' #N: at character N of a text box.
+                Dim xy = value.Split(","c)
+                If value.StartsWith("#") Then
+                    Dim at = CType(target, TextBoxBase).GetPositionFromCharIndex(CInt(xy(0).Substring(1)))
+                    xy = {CStr(at.X + 2), CStr(at.Y + 2)}
+                End If
+                Dim mouse As New MouseEventArgs(MouseButtons.Left, 1, CInt(xy(0)), CInt(xy(1)), 0)
+                For Each e In {"OnMouseMove", "OnMouseDown", "OnMouseUp", "OnMouseClick"}
+                    Raise(target, e, mouse)
+                Next
+
+            Else
+                Raise(target, "OnClick", EventArgs.Empty)
+            End If
+        Catch ex As Exception
+            File.AppendAllText(ReportFile, "error=" & path & " " & ex.GetBaseException().GetType().Name & " " & ex.GetBaseException().Message.Replace(vbLf, " ") & vbLf)
+        End Try
+    End Sub
+
+    Private Sub Raise(ByVal target As Object, ByVal method As String, ByVal e As EventArgs)
+        target.GetType().GetMethod(method, BindingFlags.Instance Or BindingFlags.NonPublic, Nothing, {e.GetType()}, Nothing).Invoke(target, New Object() {e})
+    End Sub
+
+    ''' <summary>
+    ''' A file dialog (Mono's DialogForm) that is open takes the next file a choose step gave.
+    ''' </summary>
+    Private Sub CheckFileDialog()
+        If Choices.Count = 0 Then Exit Sub
+        Dim dialog = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "DialogForm" AndAlso f.Visible)
+        If dialog Is Nothing Then Exit Sub
+        Dim boxes As New List(Of ComboBox)
+        Dim walk As Action(Of Control) = Sub(c)
+                                             If TypeOf c Is ComboBox Then boxes.Add(CType(c, ComboBox))
+                                             For Each child As Control In c.Controls
+                                                 walk(child)
+                                             Next
+                                         End Sub
+        walk(dialog)
+        ' The file name box is the one that can be typed into.
+        Dim box = boxes.First(Function(b) b.DropDownStyle = ComboBoxStyle.DropDown)
+        box.Text = Choices.Dequeue()
+        dialog.BeginInvoke(New Action(Sub() CType(dialog.AcceptButton, Button).PerformClick()))
     End Sub
 
     Private Sub CheckMessage()
