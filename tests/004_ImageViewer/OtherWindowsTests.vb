@@ -149,7 +149,7 @@ Public Class OtherWindowsTests
 
     <Fact>
     Public Sub SepiaFromTheColourWindowRedrawsThePictureAndIsKept()
-        Dim run As New ViewerRun(Q(FourPictures()), "wait;sleep:2;read:ViewerWindowInstance.PictureBoxScreen.Image;do:ViewerWindowInstance.MenuItem223;sleep:2;read:WatcherInstance.Visible;" &
+        Dim run As New ViewerRun(Q(FourPictures()), "wait;do:ViewerWindowInstance.MenuItem223;sleep:2;read:WatcherInstance.Visible;do:WatcherInstance.OriginalColorsButton;sleep:2;read:ViewerWindowInstance.PictureBoxScreen.Image;" &
             "do:WatcherInstance.SepiaButton;sleep:2;read:ViewerWindowInstance.PictureBoxScreen.Image;read:ColumnWidth;" &
             "do:WatcherInstance.LoadColorsCheckBox;do:WatcherInstance.Preview1PictureBox_Click x,x;sleep:2;answer:Yes;sleep:2;do:WatcherInstance.LoadColorsCheckBox;" &
             "do:WatcherInstance.OriginalColorsButton;sleep:2;read:ViewerWindowInstance.PictureBoxScreen.Image;do:WatcherInstance.Preview1PictureBox_Click x,x;sleep:2;read:ViewerWindowInstance.PictureBoxScreen.Image" & Quit)

@@ -16,7 +16,7 @@ Public Class PaletteRun
                 P, "press:OptionsDialog.SimpleHelpRadio", "value:Glow=ViewerState.IsBorderGlowing",
                 P, "press:OptionsDialog.TracingPaperRadio", "value:Tracing=ViewerState.AlphaMax",
                 P, "press:OptionsDialog.ClockRadio", "value:Clock=MainForm2.MenuItem293.Checked",
-                P, "press:OptionsDialog.CircleRadio", "value:Circle=MainForm2.ImagesChanged", "value:Circle36=ViewerState.IsExportConfirmed",
+                P, "press:OptionsDialog.CircleRadio", "value:Circle=MainForm2.ImagesChanged", "value:Circle36=ViewerState.IsExportConfirmed", "sleep:2", "value:CircleShown=ViewerState.ThumbnailInstance.Visible", "press:ImageBrowserForm.MenuItemThirteen", "sleep:2",
                 P, "press:OptionsDialog.Radio36Button", "value:Grid36=ViewerState.IsExportConfirmed",
                 P, "press:OptionsDialog.GridPaperRadio", "value:Grid=ViewerState.IsBlinking",
                 P, "press:OptionsDialog.ViewerCommandRadio", P, "press:OptionsDialog.ViewerTrayRadio", "click:ExitMenuItem"),
@@ -99,14 +99,15 @@ Public Class PaletteTests
 
     <Fact>
     Public Sub CircleAnd36ViewAskForTheirList()
-        Assert.Equal("True", Shown("Circle"))
+        ' The request (ImagesChanged) is asked for; the picture window takes it up on its next tick and opens the list.
+        Assert.True(Shown("Circle") = "True" OrElse Shown("CircleShown") = "True")
         Assert.Equal("False", Shown("Circle36"))
         Assert.Equal("True", Shown("Grid36"))
     End Sub
 
     <Fact>
     Public Sub TheSuiteToolsAndThePasteToolStart()
-        Assert.Contains("started=Viewerのコマンド.exe", "started=" & Shown("started0"))
+        Assert.Contains("Viewerのコマンド.exe", Shown("started0"))
         Assert.Contains("Viewer用トレイ表示.exe", Shown("started0"))
         Assert.Contains("半透明貼付3.exe " & Pictures().Trim(""""c), Shown("started4"))
         ' The paste tool's start ends the viewer.

@@ -383,7 +383,7 @@ Public Class CircleRun
 
     Public Sub New()
         Start(Q(A()), "open", "mark:start", "get:Layer.LayerContextMenu.Font.Size", "get:ViewerState.IsLabelItalic",
-            "click:Layer.MenuItem33", "mark:circle", "get:ViewerState.IsExportConfirmed", "get:Layer.ImagesChanged",
+            "click:Layer.MenuItem33", "sleep:3", "mark:circle", "get:ViewerState.IsExportConfirmed", "get:ViewerState.ThumbnailInstance.Visible",
             "open", "click:Layer.ResetViewItem", "mark:36", "get:ViewerState.IsExportConfirmed",
             "open", "click:Layer.FlipVerticalItem", "mark:back", "get:ViewerState.IsExportConfirmed",
             "open", "mark:before", Toggles, "click:Layer.MenuItem36", "click:Layer.MenuItem49", "mark:circleset", "get:ViewerState.LabelSize",
@@ -403,7 +403,8 @@ Public Class CircleTests
     <Fact>
     Public Sub TheCircleListIsAskedForInEitherLayout()
         Assert.Equal("False", R.At("circle")("ViewerState.IsExportConfirmed"))
-        Assert.Equal("True", R.At("circle")("Layer.ImagesChanged"))
+        ' The request (ImagesChanged) is taken at once: the circle list opens.
+        Assert.Equal("True", R.At("circle")("ViewerState.ThumbnailInstance.Visible"))
         Assert.Equal("True", R.At("36")("ViewerState.IsExportConfirmed"))
         Assert.Equal("False", R.At("back")("ViewerState.IsExportConfirmed"))
     End Sub
@@ -586,6 +587,9 @@ Public Class FilesRun
     Public ReadOnly TrashPictures As String = Folder.Make()
 
     Public Sub New()
+        ' The tools that the settings tests put beside the viewer stand aside for this run.
+        Dim aside = {"ファイル詳細情報表示.exe", "半透明貼付3.exe", "Viewer用トレイ表示.exe"}.Select(Function(t) Path.Combine(ViewerRun.Beside, t)).Where(AddressOf File.Exists).ToList()
+        aside.ForEach(Sub(t) File.Move(t, t & ".aside"))
         ' The copy comes first: reading scribbles turns the picture window to scribbling, which offers no copy.
         Start(Q(A()), "open", "click:Layer.ZoomInItem", "sleep:1", "open", "click:Layer.ZoomInItem", "sleep:1",
             "open", "click:Layer.MenuItem502", "sleep:2", "mark:scribbles", "close:DialogForm", "sleep:1",
@@ -594,6 +598,7 @@ Public Class FilesRun
             "open", "click:Layer.MoveLayerDownItem", "sleep:6", "mark:icon",
             "open", "click:Layer.HideLayerItem", "sleep:6", "answer:Ok", "sleep:2", "mark:ini",
             "answer:Ok", "open", "click:Layer.MenuItem512", "sleep:3", "mark:draw", "close:OverlayDrawForm", "sleep:2", "mark:drawn", "get:ViewerState.ExportFolder")
+        aside.ForEach(Sub(t) File.Move(t & ".aside", t))
         Folder.Picture(TrashPictures & "/a.png", 320, 240, Color.Red, Color.Blue)
         Folder.Picture(TrashPictures & "/b.png", 320, 240, Color.Green, Color.Blue)
         Trash = New ViewerRun(Q(TrashPictures & "/a.png"), "wait;answer:No;open;click:Layer.ZoomActualItem;sleep:2;mark:kept;answer:Yes;open;click:Layer.ZoomActualItem;sleep:2;mark:sent;click:Layer.RotateRightItem", WithDesktop())
