@@ -1,6 +1,6 @@
 ﻿''' <summary>
 ''' The viewer's other windows, each opened from the running viewer by the control, menu or
-''' argument that names it (issue 9): circle list, thumbnail strip, View button, button pad,
+''' argument that names it: circle list, thumbnail strip, View button, button pad,
 ''' colours, GIF settings, print, doodle, command receiver, trajectory and the small forms.
 ''' </summary>
 Public Class OtherWindowsTests

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Steps and pictures the issue-8 runs share: the settings screen まとめ設定 opened from the tray
+''' Steps and pictures the settings-screen runs share: the settings screen まとめ設定 opened from the tray
 ''' menu (設定画面開く), the palette 何かする from the button pad's 何, and the tools the viewer
 ''' starts, stood in for by copies of ViewerRun.exe that note their start (started=...).
 ''' </summary>

@@ -3,7 +3,7 @@ Imports System.Reflection
 Imports ImageViewer
 
 ''' <summary>
-''' Steps on the viewer's other windows, as a user takes them there (issue 9):
+''' Steps on the viewer's other windows, as a user takes them there:
 '''   do:Path         clicks the control or menu item at Path (Button, ToolStripItem, check or
 '''                   radio box), or calls the method at Path; "do:Path 1,abc" gives it arguments
 '''   put:Path=value  sets the field or property at Path
