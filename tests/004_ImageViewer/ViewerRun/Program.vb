@@ -8,6 +8,8 @@ Imports ImageViewer
 ''' End ends. Then it takes the steps listed in VIEWER_RUN (";" between them), one a tick, as a user
 ''' takes them from the tray menu:
 '''   wait          until the start has finished reading (the time the menu enables its items)
+'''   wait:Path=V   until the value at Path (as value: reads it) is V, 20 s at most: for a state
+'''                 that a timer sets
 '''   report        appends what the viewer shows to VIEWER_RUN_REPORT/(pid).txt
 '''   mark:Name     the same, as the section Name (mark=Name)
 '''   click:Name    clicks the tray menu item Name of the start form
@@ -46,6 +48,7 @@ Module Program
     Private WaitUntil As Date
     Private Started As Date
     Private LastMessage As String = ""
+    Private WaitingSince As Date
 
     <STAThread>
     Sub Main(ByVal args As String())
@@ -127,6 +130,13 @@ Module Program
         If Busy AndAlso Now < WaitUntil.AddSeconds(4) AndAlso verb <> "answer" Then Exit Sub
         Select Case verb
             Case "wait"
+                If arg <> "" Then
+                    If WaitingSince = Nothing Then WaitingSince = Now
+                    If Read(arg.Substring(0, arg.IndexOf("="c))) <> arg.Substring(arg.IndexOf("="c) + 1) AndAlso (Now - WaitingSince).TotalSeconds < 20 Then Exit Sub
+                    WaitingSince = Nothing
+                    Steps.Dequeue()
+                    Exit Sub
+                End If
                 If Not IsReady() AndAlso (Now - Started).TotalSeconds < 60 Then Exit Sub
                 Steps.Dequeue()
                 WaitUntil = Now.AddSeconds(1)
@@ -198,19 +208,12 @@ Module Program
                 WaitUntil = Now.AddSeconds(1)
             Case "value"
                 Steps.Dequeue()
-                Dim v As Object = Nothing
                 Dim label = arg
                 If arg.Contains("=") Then
                     label = arg.Substring(0, arg.IndexOf("="c))
                     arg = arg.Substring(arg.IndexOf("="c) + 1)
                 End If
-                Try
-                    v = Find(arg)
-                    If TypeOf v Is IEnumerable AndAlso Not TypeOf v Is String Then v = String.Join("|", CType(v, IEnumerable).Cast(Of Object)())
-                Catch ex As Exception
-                    v = ex.GetType().Name
-                End Try
-                File.AppendAllText(ReportFile, label & "=" & Convert.ToString(v, CultureInfo.InvariantCulture) & vbLf)
+                File.AppendAllText(ReportFile, label & "=" & Read(arg) & vbLf)
             Case "choose"
                 Steps.Dequeue()
                 Choices.Enqueue(arg)
@@ -270,6 +273,21 @@ Module Program
             type = current.GetType()
         Next
         Return current
+    End Function
+
+    ''' <summary>
+    ''' The value at a path as the value step writes it (a list joined by "|", a failure as the
+    ''' exception's name).
+    ''' </summary>
+    Private Function Read(ByVal path As String) As String
+        Dim v As Object
+        Try
+            v = Find(path)
+            If TypeOf v Is IEnumerable AndAlso Not TypeOf v Is String Then v = String.Join("|", CType(v, IEnumerable).Cast(Of Object)())
+        Catch ex As Exception
+            v = ex.GetType().Name
+        End Try
+        Return Convert.ToString(v, CultureInfo.InvariantCulture)
     End Function
 
     Private Sub Act(ByVal verb As String, ByVal arg As String)
