@@ -2,7 +2,10 @@
    MONO_IOMAP maps "\" to "/" for managed file calls only; libgdiplus opens image files
    natively (fopen; libtiff and giflib, for TIFF and GIF, with open), so Image.FromFile /
    New Bitmap(path) / Bitmap.Save(path) with a backslash path fail. Preloaded
-   (LD_PRELOAD=bin/libwinpath.so), this turns "\" into "/" in the path that fopen or open is given. */
+   (LD_PRELOAD=bin/libwinpath.so), this turns "\" into "/" in the path that fopen or open is given.
+   Mono starts a managed exe (Process.Start, Shell) by running itself as "<mono> <exe path> <args>",
+   and the started program takes its folder from the exe path's last "/": in that exe path, too,
+   "\" becomes "/" (the preload is inherited by the started program). */
 #define _GNU_SOURCE
 #include <dlfcn.h>
 #include <fcntl.h>
@@ -10,6 +13,7 @@
 #include <stdio.h>
 #include <stdlib.h>
 #include <string.h>
+#include <unistd.h>
 
 /* A copy of path with "/" for "\", or NULL when path has no "\". */
 static char *unix_path(const char *path)
@@ -51,4 +55,27 @@ int open(const char *path, int flags, ...)
     int fd = real(copy ? copy : path, flags, mode);
     free(copy);
     return fd;
+}
+
+/* Mono running itself (its own binary) to start the managed exe argv[1]: argv[1] with "/" for "\".
+   Runs between fork and exec, so it copies on the stack only. */
+int execve(const char *path, char *const argv[], char *const envp[])
+{
+    int (*real)(const char *, char *const[], char *const[]) = (int (*)(const char *, char *const[], char *const[]))dlsym(RTLD_NEXT, "execve");
+    char self[4096], target[4096];
+    ssize_t n = readlink("/proc/self/exe", self, sizeof self - 1);
+    if (n <= 0 || argv[0] == NULL || argv[1] == NULL || strchr(argv[1], '\\') == NULL
+        || realpath(path, target) == NULL || (self[n] = 0, strcmp(self, target) != 0))
+        return real(path, argv, envp);
+    int count = 0;
+    while (argv[count] != NULL)
+        count++;
+    char *args[count + 1], exe[strlen(argv[1]) + 1];
+    memcpy(args, argv, (count + 1) * sizeof *args);
+    strcpy(exe, argv[1]);
+    for (char *p = exe; *p; p++)
+        if (*p == '\\')
+            *p = '/';
+    args[1] = exe;
+    return real(path, args, envp);
 }

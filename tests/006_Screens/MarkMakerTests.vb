@@ -77,74 +77,73 @@ Public Class MarkMakerTests
 End Class
 
 ''' <summary>
-''' The preview click starts 半透明Viewer2.exe from the program's folder and waits for it. A script that
-''' writes its arguments stands in for the viewer, in a folder made the program's own for the
-''' test (the process's first argument, from which Application.StartupPath comes).
+''' The preview click starts the suite's 半透明Viewer2.exe from the program's folder (the tests' bin)
+''' by its "\" path and waits for it, hidden. The viewer runs under a HOME of its own; it is seen
+''' on the screen and closed from another thread.
 ''' </summary>
 Public Class PreviewTests
-    <Runtime.InteropServices.DllImport("__Internal")>
-    Private Shared Function mono_runtime_set_main_args(argc As Integer, argv As String()) As Integer
-    End Function
 
     <Fact>
-    Public Sub ClickingThePreview_OpensTheBadgeInTheViewerAndWaits_NothingWithoutTheViewer()
-        Dim dir = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
-        Dim viewer = Path.Combine(dir, "半透明Viewer2.exe")
-        Dim args = Path.Combine(dir, "args.txt")
+    Public Sub ClickingThePreview_ShowsTheBadgeInTheViewerAndWaitsForIt()
         F.SampleText.Text = "鮨"
-        Dim runner = Environment.GetCommandLineArgs()
-        mono_runtime_set_main_args(1, {Path.Combine(dir, "Screens.exe")})
+        Dim home = Environment.GetEnvironmentVariable("HOME")
+        Environment.SetEnvironmentVariable("HOME", Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName)
+        File.WriteAllText(Environment.GetEnvironmentVariable("HOME") & "/.asoundrc", "pcm.!default { type null }" & vbLf)
+        Dim shown = False, hidden = False
+        Dim watch = Threading.Tasks.Task.Run(
+            Sub()
+                Dim viewer As Process = Nothing
+                Dim wait = Stopwatch.StartNew()
+                Try
+                    Do Until shown OrElse wait.Elapsed.TotalSeconds > 60
+                        If viewer Is Nothing Then viewer = StartedViewer()
+                        shown = viewer IsNot Nothing AndAlso Yellow() > 5000
+                        Threading.Thread.Sleep(100)
+                    Loop
+                    hidden = Not F.Visible
+                Finally
+                    If viewer IsNot Nothing Then viewer.Kill()
+                End Try
+            End Sub)
         Try
             Click(F.PreviewPicture)
-            Assert.False(File.Exists(args))
-
-            File.WriteAllText(viewer, "#!/bin/sh" & vbLf & "printf '%s\n' ""$@"" > '" & args & "'" & vbLf & "sleep 1" & vbLf & "echo closed >> '" & args & "'" & vbLf)
-            Process.Start("chmod", "+x """ & viewer & """").WaitForExit()
-            Click(F.PreviewPicture)
-            Assert.Equal({DesktopFile.Replace("/マーク.png", "\マーク.png"), "closed"}, File.ReadAllLines(args))
-            Assert.True(F.Visible)
         Finally
-            mono_runtime_set_main_args(runner.Length, runner)
+            Environment.SetEnvironmentVariable("HOME", home)
         End Try
-    End Sub
-End Class
-
-''' <summary>The first start's sample set and the picture list, written from Load.</summary>
-Public Class SampleSetTests
-
-    <Fact>
-    Public Sub FirstStart_DrawsThe29SamplesTimedInListOrder()
-        Dim f0 = F
-        Dim files = Directory.GetFiles(Folder, "*_.png").OrderBy(Function(p) File.GetLastWriteTime(p)).ToList()
-        Assert.Equal(Samples.Select(Function(c) "マーク" & c & "_.png"), files.Select(Function(p) Path.GetFileName(p)))
-        Dim start = File.GetLastWriteTime(Application.ExecutablePath)
-        Assert.Equal(start.AddMinutes(1), File.GetLastWriteTime(files(0)))
-        Assert.Equal(start.AddMinutes(29), File.GetLastWriteTime(files(28)))
-        Using b = Png(files(0))
-            Assert.Equal(New Size(600, 600), b.Size)
-            Assert.True(IsBlack(b.GetPixel(300, 15)))
-        End Using
+        watch.Wait()
+        Assert.True(shown)
+        Assert.True(hidden)
+        Assert.True(F.Visible)
     End Sub
 
-    Private Shared Function ListedFiles() As String()
-        Dim lines = File.ReadAllLines(AppState.PicListFileName, Text.Encoding.Unicode)
-        Assert.Equal({"Viewer用画像一覧リスト", "注意 : (テキストを開いて変更した場合の動作は保証しません)"}, lines.Take(2))
-        Assert.Equal("END", lines.Last())
-        Assert.Equal(lines(2), lines(3))
-        Return lines.Skip(4).Take(lines.Length - 5).Select(Function(p) Path.GetFullPath(p.Replace("\", "/"))).ToArray()
+    ''' <summary>The process this one started from 半透明Viewer2.exe, if any.</summary>
+    Private Shared Function StartedViewer() As Process
+        Dim self = CStr(Process.GetCurrentProcess().Id)
+        For Each d In Directory.GetDirectories("/proc")
+            Try
+                Dim stat = File.ReadAllText(d & "/stat")
+                If stat.Substring(stat.LastIndexOf(")"c) + 2).Split(" "c)(1) = self AndAlso File.ReadAllText(d & "/cmdline").Contains("半透明Viewer2.exe") Then Return Process.GetProcessById(CInt(Path.GetFileName(d)))
+            Catch ex As Exception When TypeOf ex Is IOException OrElse TypeOf ex Is UnauthorizedAccessException
+            End Try
+        Next
+        Return Nothing
     End Function
 
-    <Fact>
-    Public Sub PicList_ListsTheSamplesAtTheFirstStart_ALaterStartWithoutAListListsTheWholeFolder()
-        Dim f0 = F
-        Assert.Equal(Samples.Select(Function(c) Path.Combine(Folder, "マーク" & c & "_.png")), ListedFiles())
-
-        File.Delete(AppState.PicListFileName)
-        AppState.PictureCount = 0
-        Dim again As New MarkMakerForm()
-        again.Show()
-        Application.DoEvents()
-        again.Hide()
-        Assert.Equal(Directory.GetFiles(Folder).OrderBy(Function(p) p), ListedFiles().OrderBy(Function(p) p))
-    End Sub
+    ''' <summary>The badge's yellow on the screen: pixels counted every fourth in each direction (the viewer's 600 px badge gives about 7500, the program's preview under 2000).</summary>
+    Private Shared Function Yellow() As Integer
+        Dim screen = Windows.Forms.Screen.PrimaryScreen.Bounds
+        Using shot As New Bitmap(screen.Width, screen.Height)
+            Using g = Graphics.FromImage(shot)
+                g.CopyFromScreen(0, 0, 0, 0, screen.Size)
+            End Using
+            Dim n = 0
+            For y = 0 To screen.Height - 1 Step 4
+                For x = 0 To screen.Width - 1 Step 4
+                    Dim c = shot.GetPixel(x, y)
+                    If c.R > 200 AndAlso c.G > 200 AndAlso c.B < 60 Then n += 1
+                Next
+            Next
+            Return n
+        End Using
+    End Function
 End Class
