@@ -78,14 +78,19 @@ End Class
 
 ''' <summary>
 ''' The preview click starts the suite's 半透明Viewer2.exe from the program's folder (the tests' bin)
-''' by its "\" path and waits for it, hidden. The viewer runs under a HOME of its own; it is seen
-''' on the screen and closed from another thread.
+''' by its "\" path and waits for it, hidden. The badge's disc is made yellow; the viewer runs under a
+''' HOME of its own, is seen on the screen and is closed from another thread.
 ''' </summary>
 Public Class PreviewTests
 
     <Fact>
     Public Sub ClickingThePreview_ShowsTheBadgeInTheViewerAndWaitsForIt()
         F.SampleText.Text = "鮨"
+        Answer(Sub(d)
+                   F.ColorPicker.Color = Color.Yellow
+                   Button(d, "OK").PerformClick()
+               End Sub)
+        F.CircleInnerColorButton.PerformClick()
         Dim home = Environment.GetEnvironmentVariable("HOME")
         Environment.SetEnvironmentVariable("HOME", Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName)
         File.WriteAllText(Environment.GetEnvironmentVariable("HOME") & "/.asoundrc", "pcm.!default { type null }" & vbLf)

@@ -41,9 +41,8 @@ Public Class CopySortTests
         File.Copy(Path.Combine(Folder, "a.jpg"), Path.Combine(target, "a.jpg"))
         File.WriteAllText(Path.Combine(target, "b.jpg"), "other content")
         Answer(DialogResult.Yes, DialogResult.OK)
-        ' Explorer, which then shows the copies, is not on this host.
-        Dim shown = Record.Exception(Sub() Main.CopySelectedToDesktopMenuItem.PerformClick())
-        Assert.True(shown Is Nothing OrElse TypeOf shown Is ComponentModel.Win32Exception)
+        ' Explorer then shows the copies, and the click returns: the program goes on.
+        Main.CopySelectedToDesktopMenuItem.PerformClick()
         Assert.Equal("3個の該当ファイルの内、" & vbCrLf & "2個のファイルをコピーしました", Done()(1))
         Assert.Equal({"a.jpg", "b(2).jpg", "b.jpg", "c.jpg"}, Directory.GetFiles(target).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f))
     End Sub
