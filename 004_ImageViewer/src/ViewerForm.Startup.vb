@@ -17,7 +17,11 @@ Partial Public Class ViewerForm
         Dim paths As New List(Of String)
         Dim options As New System.Text.StringBuilder
         For Each token As String In SplitArguments(commandText)
-            If token.StartsWith("/") AndAlso Not IsPathArgument(token) Then
+            Dim optionStart As Integer = OptionsAfterFile(token)
+            If optionStart > 0 Then
+                paths.Add(token.Substring(0, optionStart))
+                options.Append(" ").Append(token.Substring(optionStart))
+            ElseIf token.StartsWith("/") AndAlso Not IsPathArgument(token) Then
                 options.Append(" ").Append(token)
             Else
                 paths.Add(token)
@@ -90,6 +94,19 @@ Partial Public Class ViewerForm
             Return False
         End Try
         Return folder <> "" AndAlso folder <> "/" AndAlso folder <> "\" AndAlso IO.Directory.Exists(folder)
+    End Function
+
+    ''' <summary>
+    ''' Where a token begins with an existing file's path and goes on with slash options, as 012
+    ''' sends them ("picture.png/J5/H50"), the place where the options begin; otherwise 0.
+    ''' </summary>
+    Private Shared Function OptionsAfterFile(ByVal token As String) As Integer
+        Dim slash As Integer = token.IndexOf("/"c, 1)
+        Do While slash > 0
+            If IO.File.Exists(token.Substring(0, slash)) Then Return slash
+            slash = token.IndexOf("/"c, slash + 1)
+        Loop
+        Return 0
     End Function
 
     ''' <summary>

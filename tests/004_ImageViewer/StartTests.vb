@@ -40,6 +40,16 @@ Public Class StartTests
     End Sub
 
     <Fact>
+    Public Sub OptionsJoinedToThePathAs012SendsThemApplyToThatPicture()
+        Dim picture = A()
+        Dim shown = New ViewerRun(Q(picture & "/K50/H70/T"), ShowAndQuit).Report()
+        Assert.Equal(picture, shown("file"))
+        Assert.Equal("160x120", shown("size"))
+        Assert.Equal("0.70", shown("opacity"))
+        Assert.Equal("False,True", shown("viewers"))
+    End Sub
+
+    <Fact>
     Public Sub AFolderShowsItsFirstPictureWithTheOthersInTheList()
         A()
         B()
