@@ -73,18 +73,20 @@ Public Class PlaybackEngine
     End Sub
 
     ''' <summary>
-    ''' Rebuilds the running times of all four tracks and where each key lies on the path.
+    ''' Rebuilds the running times of all four tracks and where each key lies on the path, and
+    ''' redraws the four key lists of the numeric form: the editor's steps that change the keys
+    ''' (even timing, no stops, the mirrors) show their new values there at once.
     ''' </summary>
     Public Sub aqq()
-        My.Forms.MainForm.Host.RecalculatePositionTiming()
+        FormViewer軌跡リスト再表示()
     End Sub
 
     ''' <summary>
     ''' Recomputes the timings and redraws the four key lists of the numeric form.
     ''' </summary>
     Public Sub FormViewer軌跡リスト再表示()
-        aqq()
         With My.Forms.MainForm.Host
+            .RecalculatePositionTiming()
             .PositionPictureBox.Refresh()
             .ScalePictureBox.Refresh()
             .RotationPictureBox.Refresh()

@@ -187,6 +187,32 @@ Friend Module Ed
         F.CanvasBox.Refresh()
     End Sub
 
+    ''' <summary>
+    ''' True when the list shows on screen what it shows once it is drawn again: a list that was not
+    ''' redrawn still shows its old values there.
+    ''' </summary>
+    Public Function OnScreen(list As PictureBox) As Boolean
+        Dim shot = Function()
+                       Pump(300)
+                       Dim b As New Bitmap(list.Width, list.Height)
+                       Using g = Graphics.FromImage(b)
+                           g.CopyFromScreen(list.PointToScreen(Point.Empty), Point.Empty, list.Size)
+                       End Using
+                       Return b
+                   End Function
+        Using shown = shot()
+            list.Refresh()
+            Using drawn = shot()
+                For x = 0 To list.Width - 1
+                    For y = 0 To list.Height - 1
+                        If drawn.GetPixel(x, y) <> shown.GetPixel(x, y) Then Return False
+                    Next
+                Next
+            End Using
+        End Using
+        Return True
+    End Function
+
     Public Function Pos() As String
         Return String.Join(" ", PositionKeys.Select(Function(k) k.StartFrame & "," & k.EndFrame))
     End Function

@@ -86,20 +86,26 @@ Public Class PathTests
     <Fact>
     Public Sub EvenTiming_FollowsTheDistancesAndClearingStopsFoldsThemIntoTheMoves()
         PathOf(0, 0, 30, 40, 30, 40)
+        ' The numeric editor's position list shows the new times at once.
+        F.Host.MainTabControl.SelectedTab = F.Host.PositionTab
         F.MenuItem23.PerformClick()
         Assert.Equal({0, 1414, 0}, PositionKeys.Select(Function(k) k.PositionX).ToArray())
         Assert.Equal({0, 100, 200}, PositionKeys.Select(Function(k) k.PositionY).ToArray())
+        Assert.True(OnScreen(F.Host.PositionPictureBox))
         F.StopTimeZeroMenuItem.PerformClick()
         Assert.Equal({0, 1514, 200}, PositionKeys.Select(Function(k) k.PositionX).ToArray())
         Assert.Equal({0, 1514, 1714}, PositionKeys.Select(Function(k) k.Time).ToArray())
+        Assert.True(OnScreen(F.Host.PositionPictureBox))
     End Sub
 
     <Fact>
     Public Sub Transform_MirrorsClampsMovesAndDeformsThePath()
         PathOf(20, 10, 50, 100)
+        F.Host.MainTabControl.SelectedTab = F.Host.PositionTab
         Modal(Yes)
         F.MenuItem192.PerformClick()
         Assert.Equal("80,10 50,100", Pos())
+        Assert.True(OnScreen(F.Host.PositionPictureBox))
         Modal(No)
         F.MenuItem202.PerformClick()
         Assert.Equal("80,10 50,100", Pos())
