@@ -111,7 +111,7 @@ Partial Public Class MainForm
         dialog.Dispose()
         EditedImage = CType(_cachedImage.Clone, Bitmap)
         _baseImage = CType(EditedImage.Clone, Bitmap)
-        UpdateHalfExtents()
+        KeepOverlaySize()
         J_Length_Temp()
         PreviewPictureBox.Refresh()
         If MenuSelection = 5 AndAlso BlurLevel = 2 Then
@@ -123,9 +123,21 @@ Partial Public Class MainForm
         End If
     End Sub
 
+    ''' <summary>
+    ''' After a crop the overlay keeps its place and its size: the new image is fitted from the
+    ''' overlay's corner, as a scaling drag fits it, since after a move the last press point is the
+    ''' centre itself.
+    ''' </summary>
+    Private Sub KeepOverlaySize()
+        Dim reach As Single = If(_fitToWindow, 1, ScaleFactor)
+        _quarterWidth = _centerX + _halfWidth * reach
+        _quarterHeight = _centerY + _halfHeight * reach
+        UpdateHalfExtents()
+    End Sub
+
     Private Sub OnSquareClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ActionButton23.Click
         CropToSquare()
-        UpdateHalfExtents()
+        KeepOverlaySize()
         J_Length_Temp()
         PreviewPictureBox.Refresh()
         If MenuSelection = 6 AndAlso EditStep = 4 Then

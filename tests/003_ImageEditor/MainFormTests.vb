@@ -285,19 +285,61 @@ Public Class MainFormTests
         Raise(form.ScrollBarSeven, "OnScroll", New ScrollEventArgs(ScrollEventType.EndScroll, 0))
     End Sub
 
+    ' The overlay as the box shows it: the bounds of its red pixels (its scaled edges, half red).
+    Private Function Shown() As Rectangle
+        Dim box = Main.PreviewPictureBox
+        Dim found As Rectangle = Nothing
+        Using shot As New Bitmap(box.Width, box.Height)
+            box.DrawToBitmap(shot, New Rectangle(Point.Empty, shot.Size))
+            For x = 0 To shot.Width - 1
+                For y = 0 To shot.Height - 1
+                    If shot.GetPixel(x, y).G < 128 AndAlso shot.GetPixel(x, y).R > 200 Then
+                        found = If(found.IsEmpty, New Rectangle(x, y, 1, 1), Rectangle.Union(found, New Rectangle(x, y, 1, 1)))
+                    End If
+                Next
+            Next
+        End Using
+        Return found
+    End Function
+
+    ' The crops fit the new image from the overlay's corner, where it stands.
+    Private Sub AssertFitted(ByVal before As Rectangle, ByVal width As Integer, ByVal height As Integer)
+        Dim after = Shown()
+        Assert.InRange(after.Width, width - 2, width + 2)
+        Assert.InRange(after.Height, height - 2, height + 2)
+        Assert.InRange(after.X + after.Width / 2, before.X + before.Width / 2 - 2, before.X + before.Width / 2 + 2)
+        Assert.InRange(after.Y + after.Height / 2, before.Y + before.Height / 2 - 2, before.Y + before.Height / 2 + 2)
+    End Sub
+
     <Fact>
-    Public Sub SquareCropsTheMiddleAndRecropCutsTheLoadedImageAgain()
+    Public Sub RecropAndSquareCutTheOverlayAgainAtItsSizeAndPlace()
         Dim form = LoadBackground(Color.White)
         LoadOverlay(SolidImage(Dir & "/q.png", 60, 30, Color.Red))
-        Click(form.ActionButton23)
-        Assert.Equal(New Size(30, 30), form.EditedImage.Size)
-        Answer(Sub(f)
-                   CType(f, CropDialog).SelectAllButton.PerformClick()
-                   CType(f, CropDialog).CropButton.PerformClick()
-               End Sub)
+        Dim whole As Action(Of Form) = Sub(f)
+                                           CType(f, CropDialog).SelectAllButton.PerformClick()
+                                           CType(f, CropDialog).CropButton.PerformClick()
+                                       End Sub
+        Click(form.ActionButton16)
+        Drag(MouseButtons.Left, BoxPoint(200, 150), BoxPoint(170, 140))
+        Dim moved = Shown()
+        Answer(whole)
         Click(form.ActionButton20)
         Assert.Equal(New Size(60, 30), form.EditedImage.Size)
         Assert.Equal(59, form.RightLimitX)
+        AssertFitted(moved, moved.Width, moved.Height)
+        ' 真四角 cuts the middle square; it keeps the overlay's width.
+        Click(form.ActionButton16)
+        Drag(MouseButtons.Left, BoxPoint(170, 140), BoxPoint(200, 150))
+        moved = Shown()
+        Click(form.ActionButton23)
+        Assert.Equal(New Size(30, 30), form.EditedImage.Size)
+        AssertFitted(moved, moved.Width, moved.Width)
+        Click(form.ActionButton16)
+        Drag(MouseButtons.Right, BoxPoint(200, 150), BoxPoint(230, 180))
+        Dim scaled = Shown()
+        Answer(whole)
+        Click(form.ActionButton20)
+        AssertFitted(scaled, scaled.Height * 2, scaled.Height)
     End Sub
 
     <Fact>
