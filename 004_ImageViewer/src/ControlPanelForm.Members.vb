@@ -1,6 +1,14 @@
 Partial Class ControlPanelForm
 
-    Public ffm As Boolean
+    ' Set while the pad is open from the tray (the tray's pad and settings items wait for it).
+    Public Property ffm As Boolean
+        Get
+            Return _isShown
+        End Get
+        Set(ByVal value As Boolean)
+            _isShown = value
+        End Set
+    End Property
 
     ' The pad's buttons under the names the other forms use.
     Friend ReadOnly Property ToolButton1 As Button
@@ -57,9 +65,10 @@ Partial Class ControlPanelForm
         End Get
     End Property
 
-    Friend ReadOnly Property jos As Button
+    ' The manga-scroll arrows, shown over the pad only while IsCursorWrapped.
+    Friend ReadOnly Property jos As Panel
         Get
-            Return Button元型
+            Return Panel1
         End Get
     End Property
 

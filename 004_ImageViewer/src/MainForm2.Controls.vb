@@ -156,7 +156,7 @@ Partial Class MainForm2
 
     Friend ReadOnly Property FullScreenContextMenu As System.Windows.Forms.ContextMenuStrip
         Get
-            Return cms
+            Return LayerContextMenu
         End Get
     End Property
 
@@ -774,6 +774,6 @@ Partial Class MainForm2
     Friend ReadOnly PlaybackTimer As New System.Windows.Forms.Timer
     Friend ReadOnly AnimationTimer As New System.Windows.Forms.Timer
     Friend ReadOnly PreviewTimer As New System.Windows.Forms.Timer
-    Friend ReadOnly ipa As New System.Windows.Forms.Timer
+    Friend WithEvents ipa As New System.Windows.Forms.Timer With {.Enabled = True}
 
 End Class

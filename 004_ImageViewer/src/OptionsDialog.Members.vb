@@ -1,6 +1,14 @@
 Partial Public Class OptionsDialog
 
     ''' <summary>
+    ''' The palette closes once the click that chose its radio has ended: Mono still sets the
+    ''' mouse capture on the radio after its CheckedChanged, which a close inside it has disposed.
+    ''' </summary>
+    Public Shadows Sub Close()
+        If IsHandleCreated Then BeginInvoke(New MethodInvoker(AddressOf MyBase.Close)) Else MyBase.Close()
+    End Sub
+
+    ''' <summary>
     ''' Before another program of the suite starts, the picture windows leave the top.
     ''' </summary>
     Private Sub PrepareForExternalTool()

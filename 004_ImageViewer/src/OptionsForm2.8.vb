@@ -21,7 +21,7 @@ Partial Public Class OptionsForm2
         '「（ファイル名）」っぽい部分があるか検査
         '　括弧の開閉が１つだけであることを前提として検査している
         Dim lr As Integer = InputTextBox.GetFirstCharIndexOfCurrentLine
-        Dim lp As Integer = InputTextBox.GetLineFromCharIndex(lr)
+        Dim lp As Integer = 行番号(InputTextBox, lr)
         Dim ls As String = InputTextBox.Lines(lp)
 
         If Mid(ls, 1, 1) <> "(" Then Exit Sub

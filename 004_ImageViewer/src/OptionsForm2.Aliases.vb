@@ -16,4 +16,16 @@ Partial Class OptionsForm2
     ''' </summary>
     Private _progressStage As Integer
 
+    ''' <summary>
+    ''' The line that holds character n, counted from 0 as on Windows (Mono's
+    ''' GetLineFromCharIndex counts from 1): the lines after the first that start at or before n.
+    ''' </summary>
+    Private Function 行番号(ByVal box As TextBox, ByVal n As Integer) As Integer
+        Dim line As Integer = 0
+        Do While line + 1 < box.Lines.Length AndAlso box.GetFirstCharIndexFromLine(line + 1) <= n
+            line += 1
+        Loop
+        Return line
+    End Function
+
 End Class

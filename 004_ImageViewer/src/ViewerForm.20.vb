@@ -312,6 +312,8 @@ org:
             ' hundredths of a second; only the two low bytes are used. Bytes 10, 0 give 10 × 10 =
             ' 100 ms.
             x = CInt(CursorHeight * 4)
+            ' Mono's libgdiplus holds only the active frame's delay, where Windows holds every frame's.
+            If props(0).Value.Length = 4 Then x = 0
 
             con1 = props(0).Value(x)                    '遅延時間256通りの一の位
             con2 = props(0).Value(x + 1)                '遅延時間256通りの十の位
