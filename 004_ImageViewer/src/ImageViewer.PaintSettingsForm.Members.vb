@@ -7,4 +7,11 @@ Partial Public Class PaintSettingsForm
         DrawingResources.Canvas.RenderOverlay()
     End Sub
 
+    ''' <summary>
+    ''' The panel is shown modally and ends by hiding itself (see ViewerState.ShowModal).
+    ''' </summary>
+    Public Shadows Function ShowDialog() As DialogResult
+        Return ViewerState.ShowModal(Me)
+    End Function
+
 End Class

@@ -70,6 +70,13 @@ Partial Class MainForm2
         End Get
     End Property
 
+    ' The strip inside the picture window, raised over the picture after the strip's pen events.
+    Friend ReadOnly Property iqr As System.Windows.Forms.PictureBox
+        Get
+            Return PictureBoxBarT矢印含む
+        End Get
+    End Property
+
     Friend ReadOnly Property FocusHolder As System.Windows.Forms.TextBox
         Get
             Return TextBox1
@@ -766,7 +773,6 @@ Partial Class MainForm2
     Friend ReadOnly ToolButton4 As New System.Windows.Forms.Button
     Friend ReadOnly ToolButton5 As New System.Windows.Forms.Button
     Friend ReadOnly ToolWindow As New System.Windows.Forms.Form
-    Friend ReadOnly iqr As New System.Windows.Forms.Form
     Friend ReadOnly FadeZoomContextMenu As New System.Windows.Forms.ContextMenuStrip
     Friend ReadOnly PasteContextMenu As New System.Windows.Forms.ContextMenuStrip
     Friend ReadOnly HoverTimer As New System.Windows.Forms.Timer

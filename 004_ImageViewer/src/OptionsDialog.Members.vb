@@ -5,7 +5,13 @@ Partial Public Class OptionsDialog
     ''' mouse capture on the radio after its CheckedChanged, which a close inside it has disposed.
     ''' </summary>
     Public Shadows Sub Close()
-        If IsHandleCreated Then BeginInvoke(New MethodInvoker(AddressOf MyBase.Close)) Else MyBase.Close()
+        If IsHandleCreated Then BeginInvoke(New MethodInvoker(AddressOf CloseNow)) Else MyBase.Close()
+    End Sub
+
+    ' Mono ignores the close of a disabled window (one the radio's job opened a dialog over).
+    Private Sub CloseNow()
+        Enabled = True
+        MyBase.Close()
     End Sub
 
     ''' <summary>

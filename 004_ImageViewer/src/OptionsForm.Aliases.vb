@@ -87,4 +87,11 @@ Partial Class OptionsForm
         BlankPanel = MainPanel
     End Sub
 
+    ''' <summary>
+    ''' The settings are shown modally and often end by hiding themselves (see ViewerState.ShowModal).
+    ''' </summary>
+    Public Shadows Function ShowDialog() As DialogResult
+        Return ViewerState.ShowModal(Me)
+    End Function
+
 End Class

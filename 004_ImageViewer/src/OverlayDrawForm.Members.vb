@@ -1,6 +1,14 @@
 Partial Public Class OverlayDrawForm
 
-    Public IsModified As Boolean
+    ' The session's activity (IsActive): 決 clears it, which ends the 30-second idle check.
+    Public Property IsModified As Boolean
+        Get
+            Return IsActive
+        End Get
+        Set(ByVal value As Boolean)
+            IsActive = value
+        End Set
+    End Property
     Public IsDrawing As Boolean
     Public IsRendering As Boolean
     Public fzw As Boolean
@@ -60,9 +68,13 @@ Partial Public Class OverlayDrawForm
         End Set
     End Property
 
-    Friend ReadOnly Property RefreshTimer As Timer
+    ''' <summary>
+    ''' The canvas, which a right-click disables while the settings panel is open; the panel's
+    ''' close and save enable it again.
+    ''' </summary>
+    Friend ReadOnly Property RefreshTimer As PictureBox
         Get
-            Return TickTimer
+            Return Canvas
         End Get
     End Property
 
@@ -73,5 +85,12 @@ Partial Public Class OverlayDrawForm
     Public Sub gao()
         BeginSession()
     End Sub
+
+    ''' <summary>
+    ''' The doodle window is shown modally and ends by hiding itself (see ViewerState.ShowModal).
+    ''' </summary>
+    Public Shadows Function ShowDialog() As DialogResult
+        Return ViewerState.ShowModal(Me)
+    End Function
 
 End Class

@@ -83,6 +83,7 @@ Partial Class ThumbnailBarForm
     ''' Draws the strip's parts that RenderBar puts side by side: the ◀ and ▶ arrows (half a cell
     ''' wide each) and StripMiddleImage, the seven cells with the pictures of PageFiles (the list's
     ''' thumbnail where the circle list made one, else the file itself); an empty cell stays dark.
+    ''' The strip shown (PreviewImage) is composed again from them.
     ''' </summary>
     Private Sub BuildStripImage()
         If _cellSize <= 1 Then UpdateCellSize()
@@ -116,6 +117,7 @@ Partial Class ThumbnailBarForm
             Next
         End Using
         StripMiddleImage = strip
+        RenderBar()
     End Sub
 
     Private Function DrawArrow(ByVal arrow As String, ByVal cell As Integer) As Bitmap

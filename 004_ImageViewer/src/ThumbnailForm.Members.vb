@@ -111,8 +111,9 @@ Partial Class ThumbnailForm
         RenderThumbnail()
     End Sub
 
+    ' A doodle made or read shows on the see-through picture window, as 透過 does.
     Public Sub cxs()
-        RenderThumbnail()
+        ApplyTransparency()
     End Sub
 
     Public Sub FinishCanvas()

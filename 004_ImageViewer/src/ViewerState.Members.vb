@@ -1,5 +1,18 @@
 Partial Module ViewerState
 
+    ''' <summary>
+    ''' Shows a window modally. A window that ends ShowDialog by hiding itself leaves, under Mono
+    ''' (unlike Windows), the windows disabled for it disabled: they take no clicks any more. Those
+    ''' that were enabled before are enabled again when it returns.
+    ''' </summary>
+    Public Function ShowModal(ByVal dialog As Form) As DialogResult
+        Dim others = Application.OpenForms.Cast(Of Form)().Where(Function(f) f IsNot dialog AndAlso f.Enabled).ToList()
+        ShowModal = dialog.ShowDialog()
+        For Each f In others
+            If Not f.IsDisposed Then f.Enabled = True
+        Next
+    End Function
+
     ' The message boxes under the names their callers use: notices and questions go through
     ' ShowMessage, confirmations through ShowConfirmMessage, errors and warnings through ShowAlertMessage.
     Public Function hnh(message As String, Optional style As MsgBoxStyle = MsgBoxStyle.OkOnly) As MsgBoxResult
