@@ -97,11 +97,29 @@ Public Class OtherWindowsTests
         Assert.True(File.Exists(Pictures & "/b.png"))
     End Sub
 
+    ''' <summary>
+    ''' The colours of the strip's seven cells on the screen shot (the strip is drawn in the picture
+    ''' window at the place of ImagePanel, whose bounds are given); an empty cell stays dark.
+    ''' </summary>
+    Private Shared Function StripCells(ByVal run As ViewerRun, ByVal shot As String, ByVal bounds As String) As Color()
+        Dim n = Text.RegularExpressions.Regex.Matches(bounds, "-?\d+").Cast(Of Text.RegularExpressions.Match)().Select(Function(m) CInt(m.Value)).ToArray()
+        Dim cell = n(3)
+        Using screen As New Bitmap(run.ReportFolder & "/" & shot & ".png")
+            Return Enumerable.Range(0, 7).Select(Function(i) screen.GetPixel(n(0) + cell \ 2 + i * cell + cell \ 2, n(1) + cell \ 2)).ToArray()
+        End Using
+    End Function
+
     <Fact>
     Public Sub TheStripAfterAGridPickJumpsToTheCellClickedAndShiftsWithItsArrows()
+        ' The cell left of the centre clicked as the picture window takes the pen on the strip.
         Dim run As New ViewerRun(Q(FourPictures()), "wait;do:ViewerWindowInstance.MenuItem33;sleep:4;do:ThumbnailInstance.MenuItemThirtyOne;sleep:2;do:ThumbnailInstance.OnTileSelected x,x;sleep:3;" &
-            "read:ViewerWindowInstance.ImagePanel.Visible;read:TimerInstance.PageFiles;do:TimerInstance.frp 200;sleep:2;read:FilePath;do:TimerInstance.frp 10;sleep:2;read:TimerInstance.PageFiles" & Quit)
+            "read:ViewerWindowInstance.ImagePanel.Visible;read:ViewerWindowInstance.ImagePanel.Bounds;shot:Strip;read:TimerInstance.PageFiles;" &
+            "do:ViewerWindowInstance.OnPenMouseUp x,Left 200 10;sleep:2;read:FilePath;report;do:TimerInstance.frp 10;sleep:2;read:TimerInstance.PageFiles" & Quit)
         Assert.Equal("True", Value(run, "ViewerWindowInstance.ImagePanel.Visible"))
+        ' On its first show the four pictures fill four cells.
+        Assert.Equal(4, StripCells(run, "Strip", Value(run, "ViewerWindowInstance.ImagePanel.Bounds")).Count(Function(c) CInt(c.R) + c.G + c.B > 100))
+        ' The click leaves no other window open.
+        Assert.DoesNotContain("Form", run.Reports().Last(Function(r) r.ContainsKey("forms"))("forms").Split(","c))
         ' The centre cell (3) is the shown picture, its neighbours by name around it.
         Dim cells = Value(run, "TimerInstance.PageFiles").Split("|"c).Select(AddressOf Path.GetFileName).ToList()
         Assert.Equal("a.png", cells(3))
@@ -109,6 +127,19 @@ Public Class OtherWindowsTests
         Assert.Equal(left, Path.GetFileName(Value(run, "FilePath")))
         ' ◀ moves the strip one picture: the one clicked is now in the centre.
         Assert.Equal(left, Path.GetFileName(Value(run, "TimerInstance.PageFiles", 1).Split("|"c)(3)))
+    End Sub
+
+    <Fact>
+    Public Sub TheStripsArrowShowsTheNextPictures()
+        ' Ten pictures of ten colours: ▶ at the strip's right end as the picture window takes it.
+        For i = 0 To 9
+            Folder.Picture(Pictures & "/s" & i & ".png", 40, 30, Color.FromArgb(i * 25, 250 - i * 25, 128), Color.FromArgb(i * 25, 250 - i * 25, 128))
+        Next
+        Dim run As New ViewerRun(Q(Pictures & "/s0.png"), "wait;do:ViewerWindowInstance.MenuItem33;sleep:4;do:ThumbnailInstance.MenuItemThirtyOne;sleep:2;do:ThumbnailInstance.OnTileSelected x,x;sleep:3;" &
+            "read:ViewerWindowInstance.ImagePanel.Bounds;shot:Before;read:TimerInstance.PageFiles;do:ViewerWindowInstance.OnPenMouseUp x,Left 5000 10;sleep:4;shot:After;read:TimerInstance.PageFiles" & Quit)
+        Assert.NotEqual(Value(run, "TimerInstance.PageFiles"), Value(run, "TimerInstance.PageFiles", 1))
+        Dim bounds = Value(run, "ViewerWindowInstance.ImagePanel.Bounds")
+        Assert.NotEqual(StripCells(run, "Before", bounds)(3), StripCells(run, "After", bounds)(3))
     End Sub
 
     <Fact>
@@ -167,13 +198,47 @@ Public Class OtherWindowsTests
         Assert.Equal(Value(run, "ViewerWindowInstance.PictureBoxScreen.Image", 1), Value(run, "ViewerWindowInstance.PictureBoxScreen.Image", 3))
     End Sub
 
+    ''' <summary>
+    ''' Once the run has reached mark, the colour in the middle of the screen for three seconds: the
+    ''' colours seen and the mean time (ms) each stayed.
+    ''' </summary>
+    Private Shared Function Frames(ByVal run As ViewerRun, ByVal mark As String) As Tuple(Of Integer, Double)
+        Dim deadline = Now.AddSeconds(60)
+        Do Until Values(run, "mark").Contains(mark) OrElse Now > deadline
+            Threading.Thread.Sleep(100)
+        Loop
+        Dim seen As New List(Of Color)
+        Dim screen = Windows.Forms.Screen.PrimaryScreen.Bounds
+        Dim watch = Stopwatch.StartNew()
+        Using pixel As New Bitmap(1, 1), g = Graphics.FromImage(pixel)
+            Do While watch.ElapsedMilliseconds < 3000
+                g.CopyFromScreen(screen.Width \ 2, screen.Height \ 2, 0, 0, New Size(1, 1))
+                seen.Add(pixel.GetPixel(0, 0))
+                Threading.Thread.Sleep(20)
+            Loop
+        End Using
+        Dim changes = Enumerable.Range(1, seen.Count - 1).Count(Function(i) seen(i) <> seen(i - 1))
+        Return Tuple.Create(seen.Distinct().Count(), 3000 / Math.Max(1, changes))
+    End Function
+
     <Fact>
-    Public Sub TheGifWindowSetsSpeedAndFrameSkipAndOnlyHidesOnClose()
-        Dim run As New ViewerRun(Q(FourPictures()), "wait;do:ViewerWindowInstance.MenuItem102;sleep:2;read:LoaderInstance.Visible;do:LoaderInstance.Speed2xRadio;do:LoaderInstance.FrameSkipCheckBox;" &
-            "read:CursorScale;read:IsCursorVisibleFlag;close:AnimationSettingsForm;sleep:1;read:LoaderInstance.Visible;read:LoaderInstance.IsDisposed" & Quit)
+    Public Sub AGifPlaysAtItsDelayAndTheGifWindowDoublesItSkipsFramesAndOnlyHidesOnClose()
+        ' Four frames (red, green, blue, yellow) of 0.5 s each.
+        Dim gif = Pictures & "/four.gif"
+        File.WriteAllBytes(gif, Convert.FromBase64String("R0lGODlhKAAeAPAAAP8AAAAAACH5BAAyAAAAIf8LTkVUU0NBUEUyLjADAQAAACwAAAAAKAAeAAACIYSPqcvtD6OctNqLs968+w+G4kiW5omm6sq27gvH8kxzBQAh+QQAMgAAACwAAAAAKAAeAIAA/wAAAAACIYSPqcvtD6OctNqLs968+w+G4kiW5omm6sq27gvH8kxzBQAh+QQAMgAAACwAAAAAKAAeAIAAAP8AAAACIYSPqcvtD6OctNqLs968+w+G4kiW5omm6sq27gvH8kxzBQAh+QQAMgAAACwAAAAAKAAeAID//wAAAAACIYSPqcvtD6OctNqLs968+w+G4kiW5omm6sq27gvH8kxzBQA7"))
+        Dim run As New ViewerRun(Q(gif), "wait;mark:Normal;sleep:5;do:ViewerWindowInstance.MenuItem102;sleep:2;read:LoaderInstance.Visible;do:LoaderInstance.Speed2xRadio;sleep:1;mark:Fast;sleep:5;" &
+            "read:LoaderInstance.jcd.Text;do:LoaderInstance.FrameSkipCheckBox;sleep:1;read:LoaderInstance.jcd.Text;close:AnimationSettingsForm;sleep:1;read:LoaderInstance.Visible;read:LoaderInstance.IsDisposed" & Quit, wait:=False)
+        Dim normal = Frames(run, "Normal")
+        Dim fast = Frames(run, "Fast")
+        run.WaitForEnd()
+        ' The four frames in turn, each for its half second; at double speed for half of that.
+        Assert.Equal(4, normal.Item1)
+        Assert.InRange(normal.Item2, 350, 700)
+        Assert.InRange(fast.Item2, 150, normal.Item2 * 0.75)
         Assert.Equal("True", Value(run, "LoaderInstance.Visible"))
-        Assert.Equal("0.5", Value(run, "CursorScale"))
-        Assert.Equal("True", Value(run, "IsCursorVisibleFlag"))
+        ' The window counts the frame shown, and the frames skipped once フレーム間引き is on.
+        Assert.Matches("^[1-4]/4$", Value(run, "LoaderInstance.jcd.Text"))
+        Assert.Matches("^\(\d+\)[1-4]/4$", Value(run, "LoaderInstance.jcd.Text", 1))
         Assert.Equal("False", Value(run, "LoaderInstance.Visible", 1))
         Assert.Equal("False", Value(run, "LoaderInstance.IsDisposed"))
     End Sub
@@ -206,16 +271,17 @@ Public Class OtherWindowsTests
 
     <Fact>
     Public Sub ADoodleIsDrawnSavedAndBecomesThePicture()
-        ' A stroke, the eraser across its middle, 保存 (the dialog's offered name), then 決.
+        ' A stroke, the settings by a right-click, the eraser across its middle, 保存 (the dialog's
+        ' offered name), a right-click again, then 決; the viewer still there half a minute later.
+        Const RightClick As String = "mouse:OverlayDrawForm.Canvas=300,300,right;sleep:2;read:DrawingResources.Canvas.paintSettings.Visible;"
         Dim run As New ViewerRun(Q(FourPictures()), "wait;do:ViewerWindowInstance.MenuItem512;sleep:2;answer:Ok;sleep:2;read:DrawingResources.Canvas.Visible;" &
-            "do:DrawingResources.Canvas.Canvas_MouseDown x,Left 200 200;do:DrawingResources.Canvas.Canvas_MouseMove x,Left 400 300;" &
-            "do:DrawingResources.Canvas.Canvas_MouseDown x,Right 300 300;sleep:2;read:DrawingResources.Canvas.paintSettings.Visible;" &
+            "do:DrawingResources.Canvas.Canvas_MouseDown x,Left 200 200;do:DrawingResources.Canvas.Canvas_MouseMove x,Left 400 300;" & RightClick &
             "do:DrawingResources.Canvas.paintSettings.EraserRadioButton;do:DrawingResources.Canvas.paintSettings.CloseButton;sleep:2;" &
-            "do:DrawingResources.Canvas.Canvas_MouseDown x,Left 290 240;do:DrawingResources.Canvas.Canvas_MouseMove x,Left 310 260;do:DrawingResources.Canvas.Canvas_MouseDown x,Right 300 300;sleep:2;" &
-            "do:DrawingResources.Canvas.paintSettings.SaveButton;sleep:3;accept:;sleep:2;answer:Ok;sleep:2;do:DrawingResources.Canvas.Canvas_MouseDown x,Right 300 300;sleep:2;" &
-            "do:DrawingResources.Canvas.paintSettings.ConfirmButton;sleep:3;read:ImageHover;read:AlphaMax" & Quit)
+            "do:DrawingResources.Canvas.Canvas_MouseDown x,Left 290 240;do:DrawingResources.Canvas.Canvas_MouseMove x,Left 310 260;" & RightClick &
+            "do:DrawingResources.Canvas.paintSettings.SaveButton;sleep:3;accept:;sleep:2;answer:Ok;sleep:2;" & RightClick &
+            "do:DrawingResources.Canvas.paintSettings.ConfirmButton;sleep:3;read:ImageHover;read:AlphaMax;shot:Doodle;report;sleep:32;report" & Quit)
         Assert.Equal("True", Value(run, "DrawingResources.Canvas.Visible"))
-        Assert.Equal("True", Value(run, "DrawingResources.Canvas.paintSettings.Visible"))
+        Assert.Equal({"True", "True", "True"}, Values(run, "DrawingResources.Canvas.paintSettings.Visible"))
         Dim saved = run.Home & "/Pictures/Viewer保存/落書き/落書き1.png"
         Assert.True(File.Exists(saved))
         Using doodle As New Bitmap(saved)
@@ -226,6 +292,14 @@ Public Class OtherWindowsTests
         End Using
         Assert.True(File.Exists(run.Home & "/Pictures/Viewer保存/落書き/落書き0.png"))
         Assert.Equal("200", Value(run, "AlphaMax"))
+        ' 決 shows the doodle on the see-through picture window, and the viewer stays.
+        Dim reports = run.Reports().Where(Function(r) r.ContainsKey("viewers")).ToList()
+        Assert.Equal("False,True", reports(0)("viewers"))
+        Using screen As New Bitmap(run.ReportFolder & "/Doodle.png")
+            Dim pen = screen.GetPixel(190, 200)
+            Assert.True(Math.Abs(CInt(pen.R) - Color.SkyBlue.R) + Math.Abs(CInt(pen.G) - Color.SkyBlue.G) + Math.Abs(CInt(pen.B) - Color.SkyBlue.B) < 30, pen.ToString())
+        End Using
+        Assert.Equal(2, reports.Count)
     End Sub
 
     <Fact>

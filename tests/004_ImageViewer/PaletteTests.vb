@@ -1,6 +1,7 @@
 ''' <summary>
 ''' The palette 何かする (OptionsDialog), opened from the button pad's 何 before each step: its
-''' radios, combos, buttons and countdown. Five runs, two at a time.
+''' radios, combos, buttons and countdown. Five runs, two at a time; the last, alone, takes the
+''' screen shot.
 ''' </summary>
 Public Class PaletteRun
     Public ReadOnly Runs As New List(Of ViewerRun)
@@ -14,18 +15,17 @@ Public Class PaletteRun
             String.Join(";", "wait", P, P, "value:Title=OptionsDialog.Text", "press:OptionsDialog.CloseRadio", "value:Closed=OptionsDialog.Visible",
                 P, "press:OptionsDialog.HelpRadio", "value:Help=ViewerState.IsBorderShown",
                 P, "press:OptionsDialog.SimpleHelpRadio", "value:Glow=ViewerState.IsBorderGlowing",
-                P, "press:OptionsDialog.TracingPaperRadio", "value:Tracing=ViewerState.AlphaMax",
-                P, "press:OptionsDialog.ClockRadio", "value:Clock=MainForm2.MenuItem293.Checked",
+                P, "mouse:OptionsDialog.TracingPaperRadio", "value:Tracing=ViewerState.AlphaMax", "value:TracingShown=ViewerState.SecondViewerInstance.Visible",
+                P, "mouse:OptionsDialog.ClockRadio", "value:Clock=MainForm2.MenuItem293.Checked",
                 P, "press:OptionsDialog.CircleRadio", "value:Circle=MainForm2.ImagesChanged", "value:Circle36=ViewerState.IsExportConfirmed", "sleep:2", "value:CircleShown=ViewerState.ThumbnailInstance.Visible", "press:ImageBrowserForm.MenuItemThirteen", "sleep:2",
                 P, "press:OptionsDialog.Radio36Button", "value:Grid36=ViewerState.IsExportConfirmed",
-                P, "press:OptionsDialog.GridPaperRadio", "value:Grid=ViewerState.IsBlinking",
                 P, "press:OptionsDialog.ViewerCommandRadio", P, "press:OptionsDialog.ViewerTrayRadio", "click:ExitMenuItem"),
             String.Join(";", "wait", P, "press:OptionsDialog.TransparentRadio", "value:SeeThrough=ViewerState.AlphaMax",
                 P, "value:FrozenBefore=ViewerState.IsCursorFrozen", "press:OptionsDialog.ExactTransparentRadio", "value:Frozen=ViewerState.IsCursorFrozen",
                 P, "press:OptionsDialog.SettingsScreenRadio", "sleep:2", "value:Settings=OptionsForm.Visible", "close:OptionsForm",
                 P, "press:OptionsDialog.CutOutRadio", "sleep:2", "value:CutTab=OptionsForm.MainTabs.SelectedTab.Name", "close:OptionsForm",
                 P, "press:OptionsDialog.VersionInfoRadio", "sleep:2", "value:VersionTab=OptionsForm.MainTabs.SelectedTab.Name", "close:OptionsForm",
-                P, "press:OptionsDialog.ListKeyRadio", "sleep:2", "value:KeyTab=OptionsForm.MainTabs.SelectedTab.Name", "close:OptionsForm",
+                P, "press:OptionsDialog.ListKeyRadio", "sleep:2", "value:KeyTab=OptionsForm.MainTabs.SelectedTab.Name", "press:OptionsForm.TitleTextBox", "sleep:1", "close:OptionsForm",
                 P, "press:OptionsDialog.CropRadio", "value:Crop=MainForm2.IsCropStarted", "click:ExitMenuItem"),
             String.Join(";", "wait", P, "press:OptionsDialog.SlideShowRadio", "sleep:4", "value:Slideshow=OptionsForm2.Visible", "close:OptionsForm2",
                 P, "press:OptionsDialog.ColorChangeRadio", "value:Colour=ColorSettingsForm.Visible",
@@ -49,7 +49,8 @@ Public Class PaletteRun
                 "set:OptionsDialog.ModeComboBox=1", "value:Menu=MainForm2.ViewPanel.ContextMenuStrip.Name",
                 P, "sleep:34", "value:Counted=OptionsDialog.Visible",
                 P, "answer:Ok", "press:OptionsDialog.DoodleRadio", "sleep:2", "value:Doodle=OverlayDrawForm.Visible", "click:ExitMenuItem"),
-            String.Join(";", "wait", P, "answer:Ok", "press:OptionsDialog.FollowCursorRadio", "sleep:1",
+            String.Join(";", "wait", P, "mouse:OptionsDialog.GridPaperRadio", "sleep:3", "shot:Grid", "value:Grid=ViewerState.IsBlinking", P, "press:OptionsDialog.GridPaperRadio",
+                P, "answer:Ok", "press:OptionsDialog.FollowCursorRadio", "sleep:1",
                 P, "press:OptionsDialog.PrintScreenRadio", "sleep:2", "value:Print=PrintForm.Visible", "close:PrintForm", "sleep:1",
                 P, "press:OptionsDialog.SemiTransparentPasteRadio", "sleep:5", "value:Alive=OptionsDialog.Text", "click:ExitMenuItem")}
         For i = 0 To steps.Length - 1 Step 2
@@ -85,16 +86,28 @@ Public Class PaletteTests
     <Fact>
     Public Sub ASecondPaletteClosesItselfAndCloseClosesTheFirst()
         Assert.StartsWith("何かする", Shown("Title"))
-        Assert.Equal("False", Shown("Closed"))
+        ' Closed, as the countdown closes it: no palette is open any more.
+        Assert.Equal("InvalidOperationException", Shown("Closed"))
     End Sub
 
     <Fact>
     Public Sub HelpTracingPaperClockAndGridPaperApply()
         Assert.Equal("True", Shown("Help"))
         Assert.Equal("True", Shown("Glow"))
+        ' Clicked with the mouse: the palette closes after the click and the viewer stays.
+        Assert.DoesNotContain("error", Shown.Keys)
         Assert.Equal("70", Shown("Tracing"))
+        Assert.Equal("True", Shown("TracingShown"))
         Assert.Equal("True", Shown("Clock"))
         Assert.Equal("True", Shown("Grid"))
+        ' The grid paper: a line every 20 pixels over the picture (a gradient from top to bottom, so
+        ' one colour along a row without it).
+        Using screen As New Bitmap(Path.Combine(Run.Runs(4).ReportFolder, "Grid.png"))
+            Dim x = (screen.Width \ 40) * 20
+            Dim y = (screen.Height \ 40) * 20 + 10
+            Assert.NotEqual(screen.GetPixel(x, y), screen.GetPixel(x + 5, y))
+            Assert.Equal(screen.GetPixel(x + 5, y), screen.GetPixel(x + 10, y))
+        End Using
     End Sub
 
     <Fact>
@@ -127,6 +140,12 @@ Public Class PaletteTests
         Assert.Equal("TabPage5型抜き", Shown("CutTab"))
         Assert.Equal("TabPage6バージョン情報", Shown("VersionTab"))
         Assert.Equal("TabPage7キー一覧", Shown("KeyTab"))
+        ' A click on the key list writes it to the Desktop: its two header lines, then one line a
+        ' key that the picture window and the lists take.
+        Dim list = File.ReadAllLines(Run.Runs(1).Home & "/Desktop/Viewerショートカットキー一覧.txt")
+        Assert.Contains("+ 拡大", list)
+        Assert.Contains("- 縮小", list)
+        Assert.Contains("Space 一覧円陣：次の画像", list)
     End Sub
 
     <Fact>

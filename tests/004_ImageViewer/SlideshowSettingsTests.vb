@@ -33,7 +33,7 @@ Public Class SlideshowRun
         Preview = New ViewerRun(Pictures(), String.Join(";", "wait", "sleep:3", OpenSettings,
             "press:OptionsForm.SecondaryButton", "sleep:5",
             "press:OptionsForm2.TwelfthOptionCheck", "sleep:1", "value:Lines=OptionsForm2.InputTextBox.Lines",
-            "press:OptionsForm2.InputTextBox=#150", "sleep:1", "value:Preview=OptionsForm2.Picture.Visible", "value:Picked=ViewerState.CropText",
+            "press:OptionsForm2.InputTextBox=#150", "sleep:1", "value:Preview=OptionsForm2.Picture.Visible", "value:Picked=ViewerState.CropText", "value:PreviewImage=OptionsForm2.Picture.Image",
             "press:OptionsForm2.InputTextBox=2", "sleep:2", "value:Shown=ViewerState.FilePath",
             "click:ExitMenuItem"))
         Shown = Values(Run)
@@ -83,8 +83,21 @@ Public Class SlideshowSettingsTests
     Public Sub TheSelectedListPreviewsALineAndDoubleClickShowsIt()
         Assert.Contains("( 320, 240)  ", Shown("Lines"))
         Assert.Equal("True", Shown("Preview"))
+        ' The line clicked (at character 150) is the one previewed, in the preview's picture too.
+        Dim lines = Shown("Lines").Split("|"c)
+        Dim line = 0
+        Dim start = 0
+        Do While start + lines(line).Length + 2 <= 150
+            start += lines(line).Length + 2
+            line += 1
+        Loop
+        Assert.EndsWith(lines(line).Split(" "c).Last(), Shown("Picked"))
+        Dim preview = Color.FromArgb(Convert.ToInt32(Shown("PreviewImage").Split(" "c)(1), 16))
+        Using picture As New Bitmap(Shown("Picked"))
+            Dim middle = picture.GetPixel(picture.Width \ 2, picture.Height \ 2)
+            Assert.True(Math.Abs(CInt(middle.R) - preview.R) + Math.Abs(CInt(middle.G) - preview.G) + Math.Abs(CInt(middle.B) - preview.B) < 60, middle.ToString() & " " & preview.ToString())
+        End Using
         Assert.Equal(Shown("Picked"), Shown("Shown"))
-        Assert.EndsWith(".jpg", Shown("Shown"))
     End Sub
 
     <Fact>

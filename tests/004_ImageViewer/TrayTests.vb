@@ -11,7 +11,10 @@ Public Class TrayRun
         Run = New ViewerRun(Q(Picture), String.Join(";",
             "wait", "report",
             "click:OpenSimpleButtonMenuItem", "report",
-            "click:OpenSettingsMenuItem", "sleep:2", "report", "close:OptionsForm",
+            "value:Arrows=ControlPanelForm.Panel1.Visible", "value:Original=ControlPanelForm.Button元型.Visible", "close:ControlPanelForm",
+            "do:Imaging2.CanvasController.IconContextMenu.Show", "sleep:1", "get:Viewer.OpenSimpleButtonMenuItem.Enabled",
+            "get:Viewer.OpenSettingsMenuItem.Enabled", "do:Imaging2.CanvasController.IconContextMenu.Close",
+            "click:OpenSettingsMenuItem", "sleep:2", "report", "close:OptionsForm", "sleep:1", "value:Menu=MainForm2.PictureBoxScreen.ContextMenuStrip.Items",
             "answer:No", "click:HibernateMenuItem", "report",
             "answer:Yes", "click:HibernateMenuItem", "report",
             "raise:NormalDisplayMenuItem", "report",
@@ -36,11 +39,21 @@ Public Class TrayTests
     Public Sub SimpleButtonsOpenTheButtonPad()
         Assert.DoesNotContain("ControlPanelForm", Tray.Report(0)("forms").Split(","c))
         Assert.Contains("ControlPanelForm", Tray.Report(1)("forms").Split(","c))
+        ' On its own buttons with 元型: the manga-scroll arrows cover them only in manga mode.
+        Dim shown = Values(Tray.Run)
+        Assert.Equal("False", shown("Arrows"))
+        Assert.Equal("True", shown("Original"))
+        ' Once the pad is closed, the tray menu offers it and the settings again.
+        Assert.Equal("True", shown("Viewer.OpenSimpleButtonMenuItem.Enabled"))
+        Assert.Equal("True", shown("Viewer.OpenSettingsMenuItem.Enabled"))
     End Sub
 
     <Fact>
     Public Sub OpenTheSettingsShowsTheSettingsScreen()
         Assert.Contains("OptionsForm", Tray.Report(2)("forms").Split(","c))
+        ' Closed, they leave the picture its full menu, not the slideshow's.
+        Assert.Contains("設定画面を開く", Values(Tray.Run)("Menu").Split("|"c))
+        Assert.DoesNotContain("スライドショー終了", Values(Tray.Run)("Menu").Split("|"c))
     End Sub
 
     <Fact>

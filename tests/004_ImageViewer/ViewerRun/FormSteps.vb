@@ -46,7 +46,7 @@ Friend Module FormSteps
         End Select
     End Sub
 
-    Private Function Shown(ByVal value As Object) As String
+    Friend Function Shown(ByVal value As Object) As String
         If value Is Nothing Then Return ""
         If TypeOf value Is IFormattable AndAlso Not TypeOf value Is Array Then Return CType(value, IFormattable).ToString(Nothing, CultureInfo.InvariantCulture)
         If TypeOf value Is Array Then Return String.Join("|", CType(value, Array).Cast(Of Object)().Select(Function(x) Shown(x)))

@@ -32,6 +32,10 @@ Imports ImageViewer
 '''   value:Path    appends Path=(its value) to the report (value:Label=Path: Label=(its value)); a
 '''                 path may also start at ViewerState or MainForm2 (the picture window)
 '''   choose:File   answers the next file dialog with File
+'''   mouse:Path[=x,y[,right]]  clicks the control at Path as the X server's click reaches it: the
+'''                 button's down and up messages through its window procedure (at x,y, else its
+'''                 middle); a disabled control, like a real one, takes nothing
+'''   shot:Name     saves the screen as Name.png beside the report
 ''' A copy of this exe under another name (a tool the viewer starts) only writes started=name args.
 ''' A message the viewer shows is written to the report (message=...) when it appears. A run
 ''' still there after two minutes is ended.
@@ -206,6 +210,7 @@ Module Program
                 End If
                 Try
                     v = Find(arg)
+                    If TypeOf v Is Image Then v = FormSteps.Shown(v)
                     If TypeOf v Is IEnumerable AndAlso Not TypeOf v Is String Then v = String.Join("|", CType(v, IEnumerable).Cast(Of Object)())
                 Catch ex As Exception
                     v = ex.GetType().Name
@@ -214,6 +219,17 @@ Module Program
             Case "choose"
                 Steps.Dequeue()
                 Choices.Enqueue(arg)
+            Case "mouse"
+                Steps.Dequeue()
+                Viewer.BeginInvoke(New Action(Sub() Mouse(arg)))
+                WaitUntil = Now.AddSeconds(1)
+            Case "shot"
+                Steps.Dequeue()
+                Dim screen = System.Windows.Forms.Screen.PrimaryScreen.Bounds
+                Using b As New Bitmap(screen.Width, screen.Height), g = Graphics.FromImage(b)
+                    g.CopyFromScreen(0, 0, 0, 0, screen.Size)
+                    b.Save(Path.Combine(Path.GetDirectoryName(ReportFile), arg & ".png"), Imaging.ImageFormat.Png)
+                End Using
             Case "click", "raise"
                 Steps.Dequeue()
                 Dim target = Item(arg)
@@ -331,6 +347,23 @@ Module Program
             Else
                 Raise(target, "OnClick", EventArgs.Empty)
             End If
+        Catch ex As Exception
+            File.AppendAllText(ReportFile, "error=" & path & " " & ex.GetBaseException().GetType().Name & " " & ex.GetBaseException().Message.Replace(vbLf, " ") & vbLf)
+        End Try
+    End Sub
+
+    Private Sub Mouse(ByVal arg As String)
+        Dim path = arg.Split("="c)(0)
+        Try
+            Dim target = CType(Find(path), Control)
+            Dim at = If(arg.Contains("="), arg.Substring(arg.IndexOf("="c) + 1), "").Split(","c)
+            Dim x = If(at(0) = "", target.Width \ 2, CInt(at(0)))
+            Dim y = If(at.Length > 1, CInt(at(1)), target.Height \ 2)
+            Dim down = If(at.Length > 2, &H204, &H201)
+            If Not target.Enabled Then Exit Sub
+            Dim wndProc = GetType(Control).GetMethod("WndProc", BindingFlags.Instance Or BindingFlags.NonPublic)
+            wndProc.Invoke(target, New Object() {Message.Create(target.Handle, down, New IntPtr(If(down = &H201, 1, 2)), New IntPtr(y << 16 Or x))})
+            If Not target.IsDisposed Then wndProc.Invoke(target, New Object() {Message.Create(target.Handle, down + 1, IntPtr.Zero, New IntPtr(y << 16 Or x))})
         Catch ex As Exception
             File.AppendAllText(ReportFile, "error=" & path & " " & ex.GetBaseException().GetType().Name & " " & ex.GetBaseException().Message.Replace(vbLf, " ") & vbLf)
         End Try
