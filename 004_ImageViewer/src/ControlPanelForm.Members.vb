@@ -1,6 +1,7 @@
 Partial Class ControlPanelForm
 
-    ' Set while the pad is open from the tray (the tray's pad and settings items wait for it).
+    ' The pad's open state (_isShown, cleared as it closes): while set, the tray's pad and settings
+    ' items stay disabled.
     Public Property ffm As Boolean
         Get
             Return _isShown
