@@ -70,6 +70,13 @@ Partial Class MainForm2
         End Get
     End Property
 
+    ' The strip inside the picture window, raised over the picture after the strip's pen events.
+    Friend ReadOnly Property iqr As System.Windows.Forms.PictureBox
+        Get
+            Return PictureBoxBarT矢印含む
+        End Get
+    End Property
+
     Friend ReadOnly Property FocusHolder As System.Windows.Forms.TextBox
         Get
             Return TextBox1
@@ -156,7 +163,7 @@ Partial Class MainForm2
 
     Friend ReadOnly Property FullScreenContextMenu As System.Windows.Forms.ContextMenuStrip
         Get
-            Return cms
+            Return LayerContextMenu
         End Get
     End Property
 
@@ -766,7 +773,6 @@ Partial Class MainForm2
     Friend ReadOnly ToolButton4 As New System.Windows.Forms.Button
     Friend ReadOnly ToolButton5 As New System.Windows.Forms.Button
     Friend ReadOnly ToolWindow As New System.Windows.Forms.Form
-    Friend ReadOnly iqr As New System.Windows.Forms.Form
     Friend ReadOnly FadeZoomContextMenu As New System.Windows.Forms.ContextMenuStrip
     Friend ReadOnly PasteContextMenu As New System.Windows.Forms.ContextMenuStrip
     Friend ReadOnly HoverTimer As New System.Windows.Forms.Timer
@@ -774,6 +780,6 @@ Partial Class MainForm2
     Friend ReadOnly PlaybackTimer As New System.Windows.Forms.Timer
     Friend ReadOnly AnimationTimer As New System.Windows.Forms.Timer
     Friend ReadOnly PreviewTimer As New System.Windows.Forms.Timer
-    Friend ReadOnly ipa As New System.Windows.Forms.Timer
+    Friend WithEvents ipa As New System.Windows.Forms.Timer With {.Enabled = True}
 
 End Class
