@@ -78,7 +78,6 @@ Partial Public Class ImageBrowserForm
     Public Comments(0) As String
     Public Tags(0) As String
     Public ShortcutPaths(0) As String
-    Public FileKinds(0) As Integer
     Public ColumnIndexes(0) As Integer
     Public PageNumbers(0) As Integer
     Public RowIndexes(0) As Integer
@@ -378,7 +377,6 @@ Partial Public Class ImageBrowserForm
         If Comments.Length < n Then ReDim Preserve Comments(n - 1)
         If Tags.Length < n Then ReDim Preserve Tags(n - 1)
         If ShortcutPaths.Length < n Then ReDim Preserve ShortcutPaths(n - 1)
-        If FileKinds.Length < n Then ReDim Preserve FileKinds(n - 1)
         If ColumnIndexes.Length < n Then ReDim Preserve ColumnIndexes(n - 1)
         If PageNumbers.Length < n Then ReDim Preserve PageNumbers(n - 1)
         If RowIndexes.Length < n Then ReDim Preserve RowIndexes(n - 1)
@@ -419,6 +417,13 @@ Partial Public Class ImageBrowserForm
         Set(value As Int32())
             Indices = value
         End Set
+    End Property
+
+    ' The reading of the list (EvaluateAll) keeps each rating under this name.
+    Public ReadOnly Property FileKinds As Int32()
+        Get
+            Return Indices
+        End Get
     End Property
 
     ''' <summary>

@@ -141,6 +141,7 @@ Partial Public Class MainForm2
         End If
         IsLoading = False
         DirectionSign = Math.Sign(ViewerState.PasteLevel)
+        LastAutoAdvanceTime = Now
         LastState = 0
         ViewerState.IsLabelBold = False
         If Not ViewerState.IsLayerLocked Then

@@ -23,6 +23,9 @@ Partial Public Class MainForm2
         Dim filedate3, filedate1, filedate2 As DateTime
         Dim dtR As Integer
         ResetContextMenu() '他のウィンドウキャンセル(消す)
+        ' A window whose menu was not refreshed (a see-through start) finds the name here.
+        UpdateDesktopCopyState()
+        If Not _copyEnabled Then Exit Sub
 
         '****************************
         Dim DesktopFolder As String = System.Environment.GetFolderPath( _

@@ -316,10 +316,12 @@ Partial Public Class MainForm2
                 If BlockThreshold > 0 Then
                     If ThumbnailInstance.Indices(kk3) < BlockThreshold Then
                         ' A jump to 2223 adds offset again. With offset 0 that would land on the
-                        ' same picture, so FrameIndex is moved by one instead.
+                        ' same picture, so FrameIndex is moved by one instead. Lists of 11 or fewer
+                        ' step from CurrentStep, which moves on past the skipped picture.
                         If offset = 0 Then
                             ThumbnailInstance.FrameIndex = ThumbnailInstance.FrameIndex + 1
                         End If
+                        ThumbnailInstance.CurrentStep = k1 + If(offset = 0, 1, 0)
                         GoTo 2223
 
                     End If

@@ -120,6 +120,8 @@ Partial Class MainForm2
     Public Sub New()
         InitializeComponent()
         BindControls()
+        ' The mask bars (型抜き) are built at their first paint, as after a reset (EnsureMaskImages).
+        MaskBitmap = New Bitmap(1, 1)
         _createdTime = Now
     End Sub
 

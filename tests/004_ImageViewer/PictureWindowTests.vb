@@ -52,6 +52,54 @@ Public MustInherit Class PictureRun
     Public Shared Function Number(ByVal text As String) As Double
         Return Double.Parse(text, CultureInfo.InvariantCulture)
     End Function
+
+    ''' <summary>
+    ''' A 320 x 240 picture in four quarters of the colours given (Color.Transparent leaves one see-through).
+    ''' </summary>
+    Protected Function Quarters(ByVal name As String, ByVal topLeft As Color, ByVal topRight As Color, ByVal bottomLeft As Color, ByVal bottomRight As Color) As String
+        Dim file = Pictures & "/" & name
+        Using b As New Bitmap(320, 240), g = Graphics.FromImage(b)
+            g.Clear(Color.Transparent)
+            For Each part In {Tuple.Create(0, 0, topLeft), Tuple.Create(160, 0, topRight), Tuple.Create(0, 120, bottomLeft), Tuple.Create(160, 120, bottomRight)}
+                Using brush As New SolidBrush(part.Item3)
+                    g.FillRectangle(brush, part.Item1, part.Item2, 160, 120)
+                End Using
+            Next
+            b.Save(file, Imaging.ImageFormat.Png)
+        End Using
+        Return file
+    End Function
+
+    ''' <summary>
+    ''' What the screen showed at the step shot:name of the run (or of another run of the fixture).
+    ''' </summary>
+    Public Function Shot(ByVal name As String, Optional ByVal other As ViewerRun = Nothing) As Bitmap
+        Return New Bitmap(If(other, Run).ReportFolder & "/" & name & ".png")
+    End Function
+
+    ''' <summary>
+    ''' The number of pixels in the area of a shot that fit.
+    ''' </summary>
+    Public Shared Function Count(ByVal shot As Bitmap, ByVal area As Rectangle, ByVal fits As Func(Of Color, Boolean)) As Integer
+        Dim n = 0
+        For x = area.Left To area.Right - 1
+            For y = area.Top To area.Bottom - 1
+                If fits(shot.GetPixel(x, y)) Then n += 1
+            Next
+        Next
+        Return n
+    End Function
+
+    ''' <summary>
+    ''' The colour at the middle of a quarter of the area (0 top left, 1 top right, 2 bottom left, 3 bottom right).
+    ''' </summary>
+    Public Shared Function QuarterColour(ByVal shot As Bitmap, ByVal area As Rectangle, ByVal quarter As Integer) As Color
+        Return shot.GetPixel(area.Left + area.Width * (1 + 2 * (quarter Mod 2)) \ 4, area.Top + area.Height * (1 + 2 * (quarter \ 2)) \ 4)
+    End Function
+
+    Public Shared Function Near(ByVal a As Color, ByVal b As Color) As Boolean
+        Return Math.Abs(CInt(a.R) - b.R) < 40 AndAlso Math.Abs(CInt(a.G) - b.G) < 40 AndAlso Math.Abs(CInt(a.B) - b.B) < 40
+    End Function
 End Class
 
 #Region "Size, turn and quality"
@@ -60,7 +108,7 @@ Public Class ViewRun
     Inherits PictureRun
 
     Public Sub New()
-        Start(Q(A()), "open", "mark:start", "get:Layer.ShownRectangle",
+        Start(Q(Quarters("q.png", Color.Red, Color.Lime, Color.Blue, Color.Yellow)), "open", "mark:start", "get:Layer.ShownRectangle",
             "down:Layer.MenuItem562", "mark:400", "get:ViewerState.PanX", "get:ViewerState.PanY",
             "down:Layer.MenuItem642", "mark:25", "get:ViewerState.PanX", "get:ViewerState.PanY",
             "open", "click:Layer.MenuItem092", "down:Layer.MenuItem642", "mark:min300", "get:ViewerState.PanX", "get:ViewerState.PanY",
@@ -74,7 +122,8 @@ Public Class ViewRun
             "open", "click:Layer.MenuItem672", "mark:right90", "get:ViewerState.ImageHover.Width", "get:ViewerState.AlarmMinutes", "get:Layer.ShownRectangle",
             "open", "click:Layer.MenuItem013", "mark:left90", "get:ViewerState.ImageHover.Width", "get:ViewerState.AlarmMinutes",
             "open", "click:Layer.MenuItem682", "mark:180", "get:ViewerState.AlarmMinutes",
-            "open", "click:Layer.MenuItem023", "mark:mirror", "get:ViewerState.AlarmMinutes",
+            "open", "click:Layer.MenuItem023", "mark:mirror", "get:ViewerState.AlarmMinutes", "get:Layer.ShownRectangle", "sleep:1", "shot:mirror",
+            "open", "click:Layer.MenuItem012", "sleep:2",
             "open", "click:Layer.MenuItem162", "click:Layer.MenuItem232", "open", "mark:quality", "get:ViewerState.ActionPriority", "get:ViewerState.IsActionEnabled", "get:Layer.MenuItem162.Checked")
     End Sub
 End Class
@@ -139,8 +188,18 @@ Public Class ViewTests
     End Sub
 
     <Fact>
-    Public Sub MirrorMarksTheAngle()
+    Public Sub MirrorTurnsThePictureOverOnScreenAndInTheSave()
         Assert.Equal("185", R.At("mirror")("ViewerState.AlarmMinutes"))
+        ' Red, lime / blue, yellow turned half round and mirrored: blue, yellow / red, lime, as shown
+        ' and as この形状と大きさで即保存 writes it to the Desktop.
+        Dim expected = {Color.Blue, Color.Yellow, Color.Red, Color.Lime}
+        Dim shown = PictureRun.Box(R.At("mirror")("Layer.ShownRectangle"))
+        Using shot = R.Shot("mirror"), saved As New Bitmap(Directory.GetFiles(R.Run.Home & "/Desktop", "q*.png").Single())
+            For quarter = 0 To 3
+                Assert.True(PictureRun.Near(expected(quarter), PictureRun.QuarterColour(shot, shown, quarter)), "shown quarter " & quarter)
+                Assert.True(PictureRun.Near(expected(quarter), PictureRun.QuarterColour(saved, New Rectangle(Point.Empty, saved.Size), quarter)), "saved quarter " & quarter)
+            Next
+        End Using
     End Sub
 
     <Fact>
@@ -160,6 +219,9 @@ Public Class SeeThroughRun
     Inherits PictureRun
 
     Public Sub New()
+        ' The right half of this picture is transparent: filled white, black, then see-through again.
+        Fill = New ViewerRun(Q(Quarters("h.png", Color.Lime, Color.Transparent, Color.Lime, Color.Transparent)), "wait;open;click:Layer.MenuItem593;sleep:1;shot:white;" &
+            "open;click:Layer.MenuItem603;sleep:1;mark:fill;get:Layer.ShownRectangle;shot:black;open;click:Layer.MenuItem573;sleep:1;shot:clear;click:Layer.RotateRightItem", WithDesktop())
         Start(Q(A()) & " /H50", "open", "mark:start",
             "click:Layer.MenuItem553", "mark:lighter", "click:Layer.MenuItem563", "mark:darker",
             "open", "click:Layer.MenuItem603", "mark:black", "get:ViewerState.BorderWidth", "get:ViewerState.IsSettingsLocked",
@@ -173,6 +235,8 @@ Public Class SeeThroughRun
             "open", "click:Layer.ZoomFitItem", "mark:seethrough", "get:Layer.ShownRectangle",
             "open", "click:Layer.MenuItem623", "mark:fitted", "get:Layer.ShownRectangle")
     End Sub
+
+    Public ReadOnly Fill As ViewerRun
 End Class
 
 Public Class SeeThroughTests
@@ -192,11 +256,20 @@ Public Class SeeThroughTests
     End Sub
 
     <Fact>
-    Public Sub TransparentPartsMadeOpaqueBlack()
+    Public Sub TransparentPartsMadeOpaqueWhiteOrBlack()
         Assert.Equal("1", R.At("black")("ViewerState.BorderWidth"))
         Assert.Equal("True", R.At("black")("ViewerState.IsSettingsLocked"))
         ' The check item turns it off again.
         Assert.Equal("False", R.At("transparent")("ViewerState.IsSettingsLocked"))
+        ' The right half of the picture is transparent: 不透明白 shows it white, 不透明黒 black, and
+        ' taken back it is the window's see-through colour again (black here is 1,2,3).
+        Dim shown = PictureRun.Box(R.Fill.Reports().First(Function(r) r.ContainsKey("mark"))("Layer.ShownRectangle"))
+        Using white = R.Shot("white", R.Fill), black = R.Shot("black", R.Fill), clear = R.Shot("clear", R.Fill)
+            Assert.Equal(Color.White.ToArgb(), PictureRun.QuarterColour(white, shown, 1).ToArgb())
+            Assert.Equal(Color.Black.ToArgb(), PictureRun.QuarterColour(black, shown, 3).ToArgb())
+            Assert.Equal(Color.FromArgb(1, 2, 3).ToArgb(), PictureRun.QuarterColour(clear, shown, 1).ToArgb())
+            Assert.True(PictureRun.Near(Color.Lime, PictureRun.QuarterColour(white, shown, 0)))
+        End Using
     End Sub
 
     <Fact>
@@ -255,8 +328,10 @@ Public Class ClockRun
     Private Const Parts As String = "get:ViewerState.IsPrecise;get:ViewerState.IsAnchored;get:ViewerState.IsPinned;get:ViewerState.IsCentered;get:ViewerState.IsStretched"
 
     Public Sub New()
-        Start(Q(A()), "open", "click:Layer.MenuItem293", "open", "mark:clock", "get:ViewerState.IsLegacyMode", "get:Layer.MenuItem313.Enabled", Parts,
-            "click:Layer.MenuItem313", "click:Layer.MenuItem323", "click:Layer.MenuItem333", "click:Layer.MenuItem343", "click:Layer.MenuItem353", "mark:parts", Parts,
+        Start(Q(Folder.Picture(Pictures & "/g.png", 320, 240, Color.Lime, Color.Blue)), "open", "click:Layer.MenuItem293", "sleep:2", "shot:clock", "sleep:2", "shot:running",
+            "open", "mark:clock", "get:ViewerState.IsLegacyMode", "get:Layer.MenuItem313.Enabled", Parts, "get:Layer.ShownRectangle",
+            "click:Layer.MenuItem313", "sleep:2", "shot:ticks", "click:Layer.MenuItem323", "sleep:2", "shot:digital",
+            "click:Layer.MenuItem333", "sleep:2", "shot:second", "click:Layer.MenuItem343", "sleep:2", "shot:date", "click:Layer.MenuItem353", "mark:parts", Parts,
             "open", "click:Layer.MenuItem303", "mark:recommended", "get:Layer.ShownRectangle", "get:ViewerState.IsLegacyMode",
             "open", "click:Layer.MenuItem363", "sleep:6", "answer:Ok", "sleep:2", "mark:shortcut")
     End Sub
@@ -278,6 +353,33 @@ Public Class ClockTests
         For Each part In {"IsPrecise", "IsAnchored", "IsPinned", "IsCentered", "IsStretched"}
             Assert.NotEqual(R.At("clock")("ViewerState." & part), R.At("parts")("ViewerState." & part))
         Next
+    End Sub
+
+    <Fact>
+    Public Sub TheClockIsDrawnRunningWithThePartsAsChecked()
+        Dim face = PictureRun.Box(R.At("clock")("Layer.ShownRectangle"))
+        Dim black As Func(Of Color, Boolean) = Function(c) Math.Max(c.R, Math.Max(c.G, c.B)) < 60
+        Dim white As Func(Of Color, Boolean) = Function(c) Math.Min(c.R, Math.Min(c.G, c.B)) > 230
+        Dim red As Func(Of Color, Boolean) = Function(c) c.R > 180 AndAlso c.G < 90 AndAlso c.B < 90
+        Using clock = R.Shot("clock"), running = R.Shot("running"), ticks = R.Shot("ticks"), digital = R.Shot("digital"), second = R.Shot("second"), dated = R.Shot("date")
+            ' Black hands and the red second hand over the green-blue picture, which has neither.
+            Assert.True(PictureRun.Count(clock, face, black) > 100)
+            Assert.True(PictureRun.Count(clock, face, red) > 10)
+            ' Two seconds later the second hand stands elsewhere.
+            Dim moved = 0
+            For x = face.Left To face.Right - 1
+                For y = face.Top To face.Bottom - 1
+                    If red(clock.GetPixel(x, y)) AndAlso Not red(running.GetPixel(x, y)) Then moved += 1
+                Next
+            Next
+            Assert.True(moved > 10, "moved " & moved)
+            ' 目盛り off takes the white ticks away, デジタル off the black time, 秒針 off the red hand;
+            ' 日付 on adds the black date.
+            Assert.True(PictureRun.Count(running, face, white) - PictureRun.Count(ticks, face, white) > 50)
+            Assert.True(PictureRun.Count(ticks, face, black) - PictureRun.Count(digital, face, black) > 1000)
+            Assert.Equal(0, PictureRun.Count(second, face, red))
+            Assert.True(PictureRun.Count(dated, face, black) - PictureRun.Count(second, face, black) > 1000)
+        End Using
     End Sub
 
     <Fact>
@@ -372,6 +474,77 @@ Public Class SlideTests
     End Sub
 End Class
 
+Public Class SlideStepRun
+    Inherits PictureRun
+
+    Public Sub New()
+        ' a and c have no stars, b three and d four (the Exif rating, as Explorer writes it).
+        For Each p In {Tuple.Create("a", Color.Red, 0), Tuple.Create("b", Color.Lime, 3), Tuple.Create("c", Color.Blue, 0), Tuple.Create("d", Color.Yellow, 4)}
+            Using b As New Bitmap(320, 240), g = Graphics.FromImage(b)
+                g.Clear(p.Item2)
+                b.Save(Pictures & "/" & p.Item1 & ".jpg", Imaging.ImageFormat.Jpeg)
+            End Using
+            Dim jpeg = File.ReadAllBytes(Pictures & "/" & p.Item1 & ".jpg")
+            Dim exif As Byte() = {&HFF, &HE1, 0, 34, &H45, &H78, &H69, &H66, 0, 0, &H49, &H49, &H2A, 0, 8, 0, 0, 0, 1, 0, &H46, &H47, 3, 0, 1, 0, 0, 0, CByte(p.Item3), 0, 0, 0, 0, 0, 0, 0}
+            File.WriteAllBytes(Pictures & "/" & p.Item1 & ".jpg", jpeg.Take(2).Concat(exif).Concat(jpeg.Skip(2)).ToArray())
+        Next
+        ' Speed 9 of the slideshow settings: a picture every two seconds.
+        Start(Q(Pictures & "/a.jpg"), "put:PasteLevel=9", "open", "click:Layer.MenuItem403", Shots("all"),
+            "click:Layer.Tスライドショー終了ToolStripMenuItem", "sleep:1", "open", "click:Layer.MenuItem473", "open", "click:Layer.MenuItem403", Shots("back"))
+        Stars = New ViewerRun(Q(Pictures & "/a.jpg"), "wait;put:PasteLevel=9;open;click:Layer.MenuItem433;" & Shots("stars") & ";click:Layer.RotateRightItem", WithDesktop())
+    End Sub
+
+    Public ReadOnly Stars As ViewerRun
+
+    Private Shared Function Shots(ByVal name As String) As String
+        Return String.Join(";", Enumerable.Range(0, 7).Select(Function(i) "sleep:1;shot:" & name & i))
+    End Function
+
+    ''' <summary>
+    ''' The pictures (a to d by their colours) that the shots name0 to name6 show beside the middle
+    ''' of the screen, once for each change.
+    ''' </summary>
+    Public Function Shown(ByVal run As ViewerRun, ByVal name As String) As String
+        Dim seen = ""
+        For i = 0 To 6
+            Using shot = Me.Shot(name & i, run)
+                Dim c = shot.GetPixel(shot.Width \ 2 + 100, shot.Height \ 2 + 80)
+                Dim index = Array.FindIndex({Color.Red, Color.Lime, Color.Blue, Color.Yellow}, Function(k) Near(k, c))
+                Dim letter = If(index < 0, "?", "abcd"(index).ToString())
+                If Not seen.EndsWith(letter) Then seen &= letter
+            End Using
+        Next
+        Return seen
+    End Function
+End Class
+
+Public Class SlideStepTests
+    Implements IClassFixture(Of SlideStepRun)
+    Private ReadOnly R As SlideStepRun
+
+    Public Sub New(ByVal run As SlideStepRun)
+        R = run
+    End Sub
+
+    <Fact>
+    Public Sub TheSlideshowStepsOnInItsOrder()
+        ' Every two seconds the next picture by name; 逆順番 goes the other way round.
+        Dim all = R.Shown(R.Run, "all")
+        Dim back = R.Shown(R.Run, "back")
+        Assert.True(all.Length >= 3 AndAlso back.Length >= 3, all & " / " & back)
+        Assert.Contains(all, "abcdabcd")
+        Assert.Contains(back, "dcbadcba")
+    End Sub
+
+    <Fact>
+    Public Sub TheStarredStartShowsOnlyTheRatedPictures()
+        ' ★3つ以上: b and d, one after the other.
+        Dim stars = R.Shown(R.Stars, "stars")
+        Assert.True(stars.Length >= 2, stars)
+        Assert.Matches("^[bd]+$", stars)
+    End Sub
+End Class
+
 #End Region
 
 #Region "Circle list and the other settings"
@@ -438,7 +611,8 @@ Public Class MaskRun
     Inherits PictureRun
 
     Public Sub New()
-        Start(Q(A()), "open",
+        Start(Q(A()), "open", "do:ViewerWindowInstance.MenuItem242.ShowDropDown", "do:ViewerWindowInstance.MenuItem352.ShowDropDown", "sleep:1", "shot:bars",
+            "mark:bars", "get:Layer.MenuItem362.Owner.Bounds", "get:Layer.MenuItem362.Bounds", "do:ViewerWindowInstance.LayerContextMenu.Close", "open",
             "down:Layer.MenuItem362@1", "mark:bar", "get:ViewerState.ActionIndex", "get:ViewerState.IsActionUndoable",
             "open", "down:Layer.ivp@1", "mark:reversed", "get:ViewerState.ActionIndex", "get:ViewerState.IsActionUndoable",
             "open", "click:Layer.MenuItem292", "mark:ellipse", "get:ViewerState.SelectedStarIndex",
@@ -457,6 +631,19 @@ Public Class MaskTests
 
     Public Sub New(ByVal run As MaskRun)
         R = run
+    End Sub
+
+    <Fact>
+    Public Sub OpeningTheBarsShowsTheMaskShapes()
+        ' 形状 → 型抜き: the bar paints the ten black and white mask cells (and the viewer goes on).
+        Dim menu = PictureRun.Box(R.At("bars")("Layer.MenuItem362.Owner.Bounds"))
+        Dim item = PictureRun.Box(R.At("bars")("Layer.MenuItem362.Bounds"))
+        Dim bar As New Rectangle(menu.X + item.X, menu.Y + item.Y, item.Height * 10, item.Height)
+        Using shot = R.Shot("bars")
+            Dim black = PictureRun.Count(shot, bar, Function(c) Math.Max(c.R, Math.Max(c.G, c.B)) < 40)
+            Dim white = PictureRun.Count(shot, bar, Function(c) Math.Min(c.R, Math.Min(c.G, c.B)) > 240)
+            Assert.True(black > bar.Width * bar.Height \ 10 AndAlso white > bar.Width * bar.Height \ 10, black & " black, " & white & " white in " & bar.ToString())
+        End Using
     End Sub
 
     <Fact>
@@ -513,7 +700,8 @@ Public Class CropRun
         Dim tiny = Folder.Picture(Pictures & "/tiny.png", 80, 60, Color.Red, Color.Blue)
         Small = New ViewerRun(Q(tiny), "wait;open;mark:small;get:Layer.MenuItem622.Enabled;get:Layer.MenuItem622.Text;click:Layer.RotateRightItem")
         Capture = New ViewerRun(Q(A()), "wait;open;click:Layer.MenuItem64;sleep:2;mark:capture;get:ViewerState.FilePath;get:Layer.PictureBoxScreen.ContextMenuStrip.Name;" &
-            "click:Layer.K切り抜きをやめるToolStripMenuItem;open;click:Layer.MenuItem67;sleep:2;mark:interval;get:Layer.ActiveOperations;get:ViewerState.FilePath;click:Layer.RotateRightItem")
+            "click:Layer.K切り抜きをやめるToolStripMenuItem;open;click:Layer.MenuItem67;sleep:7;mark:interval;get:Layer.ActiveOperations;" &
+            "click:Layer.K切り抜きをやめるToolStripMenuItem;sleep:1;mark:stopped;get:ViewerState.FilePath;sleep:5;click:Layer.RotateRightItem")
     End Sub
 
     Public Function Saved(ByVal folder As String) As String()
@@ -568,12 +756,16 @@ Public Class CropTests
         Dim stamp = Now.ToString("yyMMdd")
         Dim once = R.Capture.Reports().First(Function(r) r.ContainsKey("mark") AndAlso r("mark") = "capture")
         Dim interval = R.Capture.Reports().First(Function(r) r.ContainsKey("mark") AndAlso r("mark") = "interval")
+        Dim stopped = R.Capture.Reports().First(Function(r) r.ContainsKey("mark") AndAlso r("mark") = "stopped")
         Assert.EndsWith(stamp & "画面キャプチャ00.png", once("ViewerState.FilePath"))
         ' The capture is shown to be cropped.
         Assert.Equal("ContextMenuStrip切り抜き", once("Layer.PictureBoxScreen.ContextMenuStrip.Name"))
         Assert.Equal("2", interval("Layer.ActiveOperations"))
-        Assert.EndsWith(stamp & "画面キャプチャ01.png", interval("ViewerState.FilePath"))
-        Assert.True(File.Exists(R.Capture.Home & "/Pictures/Viewer保存/変更/" & stamp & "画面キャプチャ01.png"))
+        ' 2秒毎 takes the screen again every two seconds (three times or more in seven) until
+        ' 切り抜きをやめる: the last capture is the one shown then.
+        Dim taken = Directory.GetFiles(R.Capture.Home & "/Pictures/Viewer保存/変更", stamp & "画面キャプチャ*.png").Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f).ToArray()
+        Assert.True(taken.Length >= 4, String.Join(",", taken))
+        Assert.EndsWith(taken.Last(), stopped("ViewerState.FilePath"))
     End Sub
 End Class
 
@@ -585,13 +777,15 @@ Public Class FilesRun
     Inherits PictureRun
     Public ReadOnly Trash As ViewerRun
     Public ReadOnly TrashPictures As String = Folder.Make()
+    Public ReadOnly SeeThrough As ViewerRun
 
     Public Sub New()
         ' The tools that the settings tests put beside the viewer stand aside for this run.
         Dim aside = {"ファイル詳細情報表示.exe", "半透明貼付3.exe", "Viewer用トレイ表示.exe"}.Select(Function(t) Path.Combine(ViewerRun.Beside, t)).Where(AddressOf File.Exists).ToList()
         aside.ForEach(Sub(t) File.Move(t, t & ".aside"))
-        ' The copy comes first: reading scribbles turns the picture window to scribbling, which offers no copy.
-        Start(Q(A()), "open", "click:Layer.ZoomInItem", "sleep:1", "open", "click:Layer.ZoomInItem", "sleep:1",
+        ' The copy comes first, after a menu closed untouched: reading scribbles turns the picture
+        ' window to scribbling, which offers no copy.
+        Start(Q(A()), "open", "do:ViewerWindowInstance.LayerContextMenu.Close", "open", "click:Layer.ZoomInItem", "sleep:1", "open", "click:Layer.ZoomInItem", "sleep:1",
             "open", "click:Layer.MenuItem502", "sleep:2", "mark:scribbles", "close:DialogForm", "sleep:1",
             "open", "mark:menu", "get:Layer.MenuItem18.Available", "get:Layer.ExportItem.Available", "get:Layer.MenuItem193.Enabled",
             "click:Layer.MenuItem19", "sleep:2", "mark:rename", "close:RenameDialog", "sleep:1",
@@ -601,6 +795,7 @@ Public Class FilesRun
         aside.ForEach(Sub(t) File.Move(t & ".aside", t))
         Folder.Picture(TrashPictures & "/a.png", 320, 240, Color.Red, Color.Blue)
         Folder.Picture(TrashPictures & "/b.png", 320, 240, Color.Green, Color.Blue)
+        SeeThrough = New ViewerRun(Q(A()) & " /T", "wait;open;click:Layer.ZoomInItem;sleep:2;mark:copied;click:Layer.RotateRightItem", WithDesktop())
         Trash = New ViewerRun(Q(TrashPictures & "/a.png"), "wait;answer:No;open;click:Layer.ZoomActualItem;sleep:2;mark:kept;answer:Yes;open;click:Layer.ZoomActualItem;sleep:2;mark:sent;click:Layer.RotateRightItem", WithDesktop())
     End Sub
 End Class
@@ -629,6 +824,9 @@ Public Class FilesTests
     Public Sub TheOriginalIsCopiedToTheDesktopOnce()
         ' The second copy finds the same file there and is skipped.
         Assert.Equal({"a.png"}, Directory.GetFiles(R.Run.Home & "/Desktop", "a*.png").Select(Function(f) Path.GetFileName(f)))
+        ' A see-through start (/T) copies it too, and the viewer goes on.
+        Assert.Equal(File.ReadAllBytes(R.Pictures & "/a.png"), File.ReadAllBytes(R.SeeThrough.Home & "/Desktop/a.png"))
+        Assert.Contains(R.SeeThrough.Reports(), Function(r) r.ContainsKey("mark"))
     End Sub
 
     <Fact>

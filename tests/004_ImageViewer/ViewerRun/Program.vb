@@ -32,6 +32,7 @@ Imports ImageViewer
 '''   value:Path    appends Path=(its value) to the report (value:Label=Path: Label=(its value)); a
 '''                 path may also start at ViewerState or MainForm2 (the picture window)
 '''   choose:File   answers the next file dialog with File
+'''   shot:Name     saves what the screen shows as VIEWER_RUN_REPORT/Name.png
 ''' A copy of this exe under another name (a tool the viewer starts) only writes started=name args.
 ''' A message the viewer shows is written to the report (message=...) when it appears. A run
 ''' still there after two minutes is ended.
@@ -214,6 +215,13 @@ Module Program
             Case "choose"
                 Steps.Dequeue()
                 Choices.Enqueue(arg)
+            Case "shot"
+                Steps.Dequeue()
+                Dim screen = Windows.Forms.Screen.PrimaryScreen.Bounds
+                Using shot As New Bitmap(screen.Width, screen.Height), g = Graphics.FromImage(shot)
+                    g.CopyFromScreen(0, 0, 0, 0, screen.Size)
+                    shot.Save(Path.Combine(Path.GetDirectoryName(ReportFile), arg & ".png"), Imaging.ImageFormat.Png)
+                End Using
             Case "click", "raise"
                 Steps.Dequeue()
                 Dim target = Item(arg)
