@@ -144,7 +144,8 @@ Public Class PaletteTests
     <Fact>
     Public Sub CaptureOnceAndContinuousSaveScreenCaptures()
         Assert.Contains("画面キャプチャ00.png", Shown("Capture"))
-        Assert.Contains("画面キャプチャ01.png", Shown("Captures"))
+        ' The continuous capture takes the screen again and again: a later number than the single one.
+        Assert.Matches("画面キャプチャ0[1-9]\.png$", Shown("Captures"))
         Assert.Equal("2", Shown("Every"))
     End Sub
 

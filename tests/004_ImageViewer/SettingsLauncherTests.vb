@@ -31,6 +31,7 @@ Public Class LauncherRun
             OpenSettings, "press:OptionsForm.SecondaryButton", "sleep:4", "value:Slideshow=OptionsForm2.Visible", "close:OptionsForm2", "sleep:1",
             OpenSettings, "press:OptionsForm.OptionCheck34", "sleep:2", "value:Capture=ViewerState.FilePath",
             OpenSettings, "press:OptionsForm.OptionCheckBox32", "sleep:2", "value:Captures=ViewerState.FilePath", "value:Every=MainForm2.ActiveOperations",
+            "click:Layer.K切り抜きをやめるToolStripMenuItem",
             OpenSettings, "press:OptionsForm.OptionCheck31", "sleep:1", "value:Named=SettingsDialog.Visible", "close:SettingsDialog", "sleep:1",
             OpenSettings, "press:OptionsForm.OptionCheckBox30", "sleep:2", "value:Print=PrintForm.Visible", "close:PrintForm", "sleep:1",
             OpenSettings, "answer:No", "answer:No", "press:OptionsForm.ShowBorderCheck", "sleep:1", "value:Doodle=OptionsForm.ShowBorderCheck.Checked",
@@ -111,7 +112,8 @@ Public Class SettingsLauncherTests
     <Fact>
     Public Sub CaptureOnceAndContinuousSaveScreenCaptures()
         Assert.Contains("画面キャプチャ00.png", Two("Capture"))
-        Assert.Contains("画面キャプチャ01.png", Two("Captures"))
+        ' The continuous capture takes the screen again and again (until 切り抜きをやめる).
+        Assert.Matches("画面キャプチャ0[1-9]\.png$", Two("Captures"))
         Assert.Equal("1", Two("Every"))
     End Sub
 
