@@ -611,7 +611,10 @@ Public Class MaskRun
     Inherits PictureRun
 
     Public Sub New()
-        Start(Q(A()), "open", "do:ViewerWindowInstance.MenuItem242.ShowDropDown", "do:ViewerWindowInstance.MenuItem352.ShowDropDown", "sleep:1", "shot:bars",
+        ' The list's first check brings the picture window to the front some seconds after the start
+        ' (over any menu, with no window manager): the bars are opened after it, and raised.
+        Start(Q(A()), "sleep:6", "open", "do:ViewerWindowInstance.MenuItem242.ShowDropDown", "do:ViewerWindowInstance.MenuItem352.ShowDropDown", "sleep:1",
+            "do:ViewerWindowInstance.MenuItem352.DropDown.BringToFront", "sleep:1", "shot:bars",
             "mark:bars", "get:Layer.MenuItem362.Owner.Bounds", "get:Layer.MenuItem362.Bounds", "do:ViewerWindowInstance.LayerContextMenu.Close", "open",
             "down:Layer.MenuItem362@1", "mark:bar", "get:ViewerState.ActionIndex", "get:ViewerState.IsActionUndoable",
             "open", "down:Layer.ivp@1", "mark:reversed", "get:ViewerState.ActionIndex", "get:ViewerState.IsActionUndoable",
