@@ -152,3 +152,43 @@ Public Class PreviewTests
         End Using
     End Function
 End Class
+
+''' <summary>The first start's sample set and the picture list, written from Load.</summary>
+Public Class SampleSetTests
+
+    <Fact>
+    Public Sub FirstStart_DrawsThe29SamplesTimedInListOrder()
+        Dim f0 = F
+        Dim files = Directory.GetFiles(Folder, "*_.png").OrderBy(Function(p) File.GetLastWriteTime(p)).ToList()
+        Assert.Equal(Samples.Select(Function(c) "マーク" & c & "_.png"), files.Select(Function(p) Path.GetFileName(p)))
+        Dim start = File.GetLastWriteTime(Application.ExecutablePath)
+        Assert.Equal(start.AddMinutes(1), File.GetLastWriteTime(files(0)))
+        Assert.Equal(start.AddMinutes(29), File.GetLastWriteTime(files(28)))
+        Using b = Png(files(0))
+            Assert.Equal(New Size(600, 600), b.Size)
+            Assert.True(IsBlack(b.GetPixel(300, 15)))
+        End Using
+    End Sub
+
+    Private Shared Function ListedFiles() As String()
+        Dim lines = File.ReadAllLines(AppState.PicListFileName, Text.Encoding.Unicode)
+        Assert.Equal({"Viewer用画像一覧リスト", "注意 : (テキストを開いて変更した場合の動作は保証しません)"}, lines.Take(2))
+        Assert.Equal("END", lines.Last())
+        Assert.Equal(lines(2), lines(3))
+        Return lines.Skip(4).Take(lines.Length - 5).Select(Function(p) Path.GetFullPath(p.Replace("\", "/"))).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub PicList_ListsTheSamplesAtTheFirstStart_ALaterStartWithoutAListListsTheWholeFolder()
+        Dim f0 = F
+        Assert.Equal(Samples.Select(Function(c) Path.Combine(Folder, "マーク" & c & "_.png")), ListedFiles())
+
+        File.Delete(AppState.PicListFileName)
+        AppState.PictureCount = 0
+        Dim again As New MarkMakerForm()
+        again.Show()
+        Application.DoEvents()
+        again.Hide()
+        Assert.Equal(Directory.GetFiles(Folder).OrderBy(Function(p) p), ListedFiles().OrderBy(Function(p) p))
+    End Sub
+End Class
