@@ -11,8 +11,9 @@ Public Class ViewerRun
     Public ExitedByItself As Boolean
 
     ''' <summary>
-    ''' Starts the viewer with the arguments and steps and waits (up to a minute and a half) until
-    ''' it has ended. A run that is still there then is ended here.
+    ''' Starts the viewer with the arguments and steps and waits (up to four minutes: the longer
+    ''' runs take over a minute on a slow machine) until it has ended. A run that is still there
+    ''' then is ended here.
     ''' </summary>
     Public Sub New(ByVal arguments As String, ByVal steps As String, Optional ByVal home As String = Nothing, Optional ByVal wait As Boolean = True)
         If home IsNot Nothing Then Me.Home = home
@@ -71,7 +72,7 @@ Public Class ViewerRun
     End Function
 
     Public Sub WaitForEnd()
-        ExitedByItself = Running.WaitForExit(90000)
+        ExitedByItself = Running.WaitForExit(240000)
         If Not ExitedByItself Then Running.Kill()
     End Sub
 

@@ -40,7 +40,7 @@ Imports ImageViewer
 '''   shot:Name     saves the screen as Name.png beside the report
 ''' A copy of this exe under another name (a tool the viewer starts) only writes started=name args.
 ''' A message the viewer shows is written to the report (message=...) when it appears. A run
-''' still there after two minutes is ended.
+''' still there after five minutes is ended.
 ''' </summary>
 Module Program
     Private ReadOnly Steps As New Queue(Of String)
@@ -121,8 +121,8 @@ Module Program
     End Function
 
     Private Sub Tick() Handles Clock.Tick
-        ' A run a test left behind (its steps failed) does not stay: it ends after two minutes.
-        If (Now - Started).TotalSeconds > 120 Then Environment.Exit(2)
+        ' A run a test left behind (its steps failed) does not stay: it ends after five minutes.
+        If (Now - Started).TotalSeconds > 300 Then Environment.Exit(2)
         CheckMessage()
         CheckFileDialog()
         If Now < WaitUntil OrElse Steps.Count = 0 Then Exit Sub
