@@ -293,7 +293,8 @@ Public Class MainFormTests
             box.DrawToBitmap(shot, New Rectangle(Point.Empty, shot.Size))
             For x = 0 To shot.Width - 1
                 For y = 0 To shot.Height - 1
-                    If shot.GetPixel(x, y).G < 128 AndAlso shot.GetPixel(x, y).R > 200 Then
+                    Dim c = shot.GetPixel(x, y)
+                    If c.G < 128 AndAlso c.R > 200 Then
                         found = If(found.IsEmpty, New Rectangle(x, y, 1, 1), Rectangle.Union(found, New Rectangle(x, y, 1, 1)))
                     End If
                 Next
