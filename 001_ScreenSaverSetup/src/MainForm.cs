@@ -1012,9 +1012,9 @@ namespace ScreenSaverSetup
 			{
 				ProjectData.EndApp();
 			}
-			// The target runs only when the program exists and the file is empty or exists.
-			// Otherwise the whole app ends here.
-			bool flag2 = Operators.CompareString(this.fileName, "", false).Equals(0) | File.Exists(this.fileName);
+			// The target runs only when the program exists and the file entry is empty or names
+			// an existing file or folder. Otherwise the whole app ends here.
+			bool flag2 = Operators.CompareString(this.fileName, "", false).Equals(0) | File.Exists(this.fileName) | Directory.Exists(this.fileName);
 			if (!flag2)
 			{
 				ProjectData.EndApp();
