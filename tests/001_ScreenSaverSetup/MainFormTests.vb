@@ -188,6 +188,22 @@ Public Class MainFormTests
                 Threading.Thread.Sleep(100)
             Next
             Assert.Equal("x", File.ReadAllText(target))
+            ' A folder in the file box, which 保存 accepts, is run too: cp -r "folder" target.
+            Dim folder = Path.Combine(Work, "folder")
+            Directory.CreateDirectory(folder)
+            File.WriteAllText(Path.Combine(folder, "b.txt"), "y")
+            Dim folderTarget = Path.Combine(Work, "copied")
+            form.OptionBeforeTextBox.Text = "-r"
+            Raise(form.OptionBeforeTextBox, "OnMouseLeave", EventArgs.Empty)
+            form.FileNameTextBox.Text = folder
+            form.OptionAfterTextBox.Text = folderTarget
+            Raise(form.OptionAfterTextBox, "OnMouseLeave", EventArgs.Empty)
+            form.RunButton.PerformClick()
+            For i = 1 To 50
+                If File.Exists(Path.Combine(folderTarget, "b.txt")) Then Exit For
+                Threading.Thread.Sleep(100)
+            Next
+            Assert.Equal("y", File.ReadAllText(Path.Combine(folderTarget, "b.txt")))
         End Using
     End Sub
 
