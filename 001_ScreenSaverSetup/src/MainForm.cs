@@ -267,8 +267,7 @@ namespace ScreenSaverSetup
 				DragEventHandler value3 = this.TextBox_DragDrop;
 				DragEventHandler value4 = this.TextBox_DragEnter;
 				EventHandler value5 = new EventHandler(this.ExeTextBox_TextChanged);
-				bool flag = this._ExeTextBox != null;
-				if (flag)
+				if (this._ExeTextBox != null)
 				{
 					this._ExeTextBox.MouseLeave -= value2;
 					this._ExeTextBox.DragDrop -= value3;
@@ -276,8 +275,7 @@ namespace ScreenSaverSetup
 					this._ExeTextBox.TextChanged -= value5;
 				}
 				this._ExeTextBox = value;
-				bool flag2 = this._ExeTextBox != null;
-				if (flag2)
+				if (this._ExeTextBox != null)
 				{
 					this._ExeTextBox.MouseLeave += value2;
 					this._ExeTextBox.DragDrop += value3;
@@ -299,16 +297,14 @@ namespace ScreenSaverSetup
 				DragEventHandler value2 = this.TextBox_DragDrop;
 				DragEventHandler value3 = this.TextBox_DragEnter;
 				EventHandler value4 = new EventHandler(this.OptionBeforeTextBox_MouseLeave);
-				bool flag = this._OptionBeforeTextBox != null;
-				if (flag)
+				if (this._OptionBeforeTextBox != null)
 				{
 					this._OptionBeforeTextBox.DragDrop -= value2;
 					this._OptionBeforeTextBox.DragEnter -= value3;
 					this._OptionBeforeTextBox.MouseLeave -= value4;
 				}
 				this._OptionBeforeTextBox = value;
-				bool flag2 = this._OptionBeforeTextBox != null;
-				if (flag2)
+				if (this._OptionBeforeTextBox != null)
 				{
 					this._OptionBeforeTextBox.DragDrop += value2;
 					this._OptionBeforeTextBox.DragEnter += value3;
@@ -330,8 +326,7 @@ namespace ScreenSaverSetup
 				DragEventHandler value3 = this.TextBox_DragEnter;
 				EventHandler value4 = new EventHandler(this.FileNameTextBox_TextChanged);
 				EventHandler value5 = new EventHandler(this.FileNameTextBox_MouseLeave);
-				bool flag = this._FileNameTextBox != null;
-				if (flag)
+				if (this._FileNameTextBox != null)
 				{
 					this._FileNameTextBox.DragDrop -= value2;
 					this._FileNameTextBox.DragEnter -= value3;
@@ -339,8 +334,7 @@ namespace ScreenSaverSetup
 					this._FileNameTextBox.MouseLeave -= value5;
 				}
 				this._FileNameTextBox = value;
-				bool flag2 = this._FileNameTextBox != null;
-				if (flag2)
+				if (this._FileNameTextBox != null)
 				{
 					this._FileNameTextBox.DragDrop += value2;
 					this._FileNameTextBox.DragEnter += value3;
@@ -362,16 +356,14 @@ namespace ScreenSaverSetup
 				DragEventHandler value2 = this.TextBox_DragDrop;
 				DragEventHandler value3 = this.TextBox_DragEnter;
 				EventHandler value4 = new EventHandler(this.OptionAfterTextBox_MouseLeave);
-				bool flag = this._OptionAfterTextBox != null;
-				if (flag)
+				if (this._OptionAfterTextBox != null)
 				{
 					this._OptionAfterTextBox.DragDrop -= value2;
 					this._OptionAfterTextBox.DragEnter -= value3;
 					this._OptionAfterTextBox.MouseLeave -= value4;
 				}
 				this._OptionAfterTextBox = value;
-				bool flag2 = this._OptionAfterTextBox != null;
-				if (flag2)
+				if (this._OptionAfterTextBox != null)
 				{
 					this._OptionAfterTextBox.DragDrop += value2;
 					this._OptionAfterTextBox.DragEnter += value3;
@@ -390,14 +382,12 @@ namespace ScreenSaverSetup
 			set
 			{
 				EventHandler value2 = new EventHandler(this.ShortcutLoadButton_Click);
-				bool flag = this._ShortcutLoadButton != null;
-				if (flag)
+				if (this._ShortcutLoadButton != null)
 				{
 					this._ShortcutLoadButton.Click -= value2;
 				}
 				this._ShortcutLoadButton = value;
-				bool flag2 = this._ShortcutLoadButton != null;
-				if (flag2)
+				if (this._ShortcutLoadButton != null)
 				{
 					this._ShortcutLoadButton.Click += value2;
 				}
@@ -440,14 +430,12 @@ namespace ScreenSaverSetup
 			set
 			{
 				EventHandler value2 = new EventHandler(this.SaveButton_Click);
-				bool flag = this._SaveButton != null;
-				if (flag)
+				if (this._SaveButton != null)
 				{
 					this._SaveButton.Click -= value2;
 				}
 				this._SaveButton = value;
-				bool flag2 = this._SaveButton != null;
-				if (flag2)
+				if (this._SaveButton != null)
 				{
 					this._SaveButton.Click += value2;
 				}
@@ -464,14 +452,12 @@ namespace ScreenSaverSetup
 			set
 			{
 				EventHandler value2 = new EventHandler(this.LoadButton_Click);
-				bool flag = this._LoadButton != null;
-				if (flag)
+				if (this._LoadButton != null)
 				{
 					this._LoadButton.Click -= value2;
 				}
 				this._LoadButton = value;
-				bool flag2 = this._LoadButton != null;
-				if (flag2)
+				if (this._LoadButton != null)
 				{
 					this._LoadButton.Click += value2;
 				}
@@ -488,14 +474,12 @@ namespace ScreenSaverSetup
 			set
 			{
 				EventHandler value2 = new EventHandler(this.RunButton_Click);
-				bool flag = this._RunButton != null;
-				if (flag)
+				if (this._RunButton != null)
 				{
 					this._RunButton.Click -= value2;
 				}
 				this._RunButton = value;
-				bool flag2 = this._RunButton != null;
-				if (flag2)
+				if (this._RunButton != null)
 				{
 					this._RunButton.Click += value2;
 				}
@@ -538,14 +522,12 @@ namespace ScreenSaverSetup
 			set
 			{
 				EventHandler value2 = new EventHandler(this.ScreenTimer_Tick);
-				bool flag = this._ScreenTimer != null;
-				if (flag)
+				if (this._ScreenTimer != null)
 				{
 					this._ScreenTimer.Tick -= value2;
 				}
 				this._ScreenTimer = value;
-				bool flag2 = this._ScreenTimer != null;
-				if (flag2)
+				if (this._ScreenTimer != null)
 				{
 					this._ScreenTimer.Tick += value2;
 				}
@@ -557,11 +539,9 @@ namespace ScreenSaverSetup
 			// HasValidSettings runs first and refreshes isSaved as a side effect, so the isSaved
 			// test that follows sees current values. The prompt appears only when the settings are
 			// valid and differ from the last saved or loaded ones.
-			bool flag = !this.HasValidSettings() || this.isSaved;
-			if (!flag)
+			if (this.HasValidSettings() && !this.isSaved)
 			{
-				bool flag2 = Interaction.MsgBox("この設定を保存しますか", MsgBoxStyle.YesNo, null) == MsgBoxResult.Yes;
-				if (flag2)
+				if (Interaction.MsgBox("この設定を保存しますか", MsgBoxStyle.YesNo, null) == MsgBoxResult.Yes)
 				{
 					this.SaveSettings();
 				}
@@ -575,15 +555,13 @@ namespace ScreenSaverSetup
 			// the last two lines of this method. Exits above happen before that point.
 			new StartupDialog().ShowDialog();
 			base.WindowState = FormWindowState.Minimized;
-			bool flag = !Directory.Exists(this.settingsFolder);
-			if (flag)
+			if (!Directory.Exists(this.settingsFolder))
 			{
 				Directory.CreateDirectory(this.settingsFolder);
 			}
 			this.Icon = Icon.ExtractAssociatedIcon(Application.ExecutablePath);
 			this.commandLine = "";
-			bool flag2 = !Operators.CompareString(this.commandLine, "", false).Equals(0);
-			if (flag2)
+			if (!Operators.CompareString(this.commandLine, "", false).Equals(0))
 			{
 				this.RemoveQuotes(ref this.commandLine);
 				this.shortcutPath = this.commandLine;
@@ -594,8 +572,7 @@ namespace ScreenSaverSetup
 			// Started from the system folder with no settings file: the timer is enabled before
 			// the message box. The box is modal, but the message loop keeps running, so the timer
 			// still ticks and ends the app after 5000 ms even if the box is never answered.
-			bool flag3 = Operators.CompareString(text, text2, false).Equals(0) && !File.Exists(this.settingsFile);
-			if (flag3)
+			if (Operators.CompareString(text, text2, false).Equals(0) && !File.Exists(this.settingsFile))
 			{
 				this.ScreenTimer.Enabled = true;
 				Interaction.MsgBox("実行に必要な設定がありません", MsgBoxStyle.OkOnly, null);
@@ -603,8 +580,7 @@ namespace ScreenSaverSetup
 			}
 			// In the system folder, the tool only loads the settings, launches the target and
 			// ends. The form is never made visible.
-			bool flag4 = Operators.CompareString(text, text2, false).Equals(0);
-			if (flag4)
+			if (Operators.CompareString(text, text2, false).Equals(0))
 			{
 				this.LoadSettings();
 				this.RunTarget();
@@ -612,17 +588,15 @@ namespace ScreenSaverSetup
 			}
 			// A yellow button marks the suggested next step: Load when settings exist, otherwise
 			// Shortcut Load when one of the two desktop shortcut folders exists.
-			bool flag5 = File.Exists(this.settingsFile);
 			string text3;
-			if (flag5)
+			if (File.Exists(this.settingsFile))
 			{
 				this.LoadButton.BackColor = Color.Yellow;
 			}
 			else
 			{
 				text3 = Environment.GetFolderPath(Environment.SpecialFolder.Desktop) + "\\半透明ViewerIcons\\短切色々\\球状";
-				bool flag6 = Directory.Exists(text3);
-				if (flag6)
+				if (Directory.Exists(text3))
 				{
 					this.ShortcutLoadButton.BackColor = Color.Yellow;
 					this.shortcutFolder = text3;
@@ -630,8 +604,7 @@ namespace ScreenSaverSetup
 				else
 				{
 					text3 = Environment.GetFolderPath(Environment.SpecialFolder.Desktop) + "\\短切色々\\球状";
-					bool flag7 = Directory.Exists(text3);
-					if (flag7)
+					if (Directory.Exists(text3))
 					{
 						this.ShortcutLoadButton.BackColor = Color.Yellow;
 						this.shortcutFolder = text3;
@@ -655,8 +628,7 @@ namespace ScreenSaverSetup
 		/// </summary>
 		private void ShortcutLoadButton_Click(object sender, EventArgs e)
 		{
-			bool flag = Operators.CompareString(this.shortcutFolder, "", false).Equals(0);
-			if (flag)
+			if (Operators.CompareString(this.shortcutFolder, "", false).Equals(0))
 			{
 				this.ShortcutDialog.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.Desktop);
 			}
@@ -665,8 +637,7 @@ namespace ScreenSaverSetup
 				this.ShortcutDialog.InitialDirectory = this.shortcutFolder;
 			}
 			this.ShortcutDialog.Filter = "*.lnk|*.lnk";
-			bool flag2 = DialogResult.Cancel.Equals(this.ShortcutDialog.ShowDialog());
-			if (!flag2)
+			if (!DialogResult.Cancel.Equals(this.ShortcutDialog.ShowDialog()))
 			{
 				this.shortcutPath = this.ShortcutDialog.FileName;
 				this.isReloadingShortcut = true;
@@ -696,8 +667,7 @@ namespace ScreenSaverSetup
 				// Late-bound call into the WScript.Shell COM object. The copy-back flag lets a
 				// changed argument flow back into fileName.
 				object obj5 = NewLateBinding.LateGet(obj3, null, "createshortcut", array2, null, null, array3);
-				bool flag = array3[0];
-				if (flag)
+				if (array3[0])
 				{
 					fileName = (string)Conversions.ChangeType(RuntimeHelpers.GetObjectValue(obj4[0]), typeof(string));
 				}
@@ -783,15 +753,13 @@ namespace ScreenSaverSetup
 			}
 			// blnInstalled is true when the target exists as either a file or a folder.
 			blnInstalled = false;
-			bool flag2 = File.Exists(TargetFile);
-			if (flag2)
+			if (File.Exists(TargetFile))
 			{
 				blnInstalled = true;
 			}
 			else
 			{
-				bool flag3 = Directory.Exists(TargetFile);
-				if (flag3)
+				if (Directory.Exists(TargetFile))
 				{
 					blnInstalled = true;
 				}
@@ -809,8 +777,7 @@ namespace ScreenSaverSetup
 			// num stays the full length and the string is unchanged.
 			while (length >= 1)
 			{
-				bool flag4 = Operators.CompareString(Strings.Mid(text3, length, 1), ",", false).Equals(0);
-				if (flag4)
+				if (Operators.CompareString(Strings.Mid(text3, length, 1), ",", false).Equals(0))
 				{
 					num = length - 1;
 					// Setting length to 1 makes the decrement below end the loop at the first
@@ -829,12 +796,10 @@ namespace ScreenSaverSetup
 		/// </summary>
 		private void TrimSpaces(ref string sa)
 		{
-			bool flag = !Operators.CompareString(sa, "", false).Equals(0);
-			if (flag)
+			if (!Operators.CompareString(sa, "", false).Equals(0))
 			{
 				string a = Strings.Mid(sa, 1, 1);
-				bool flag2 = Operators.CompareString(a, " ", false).Equals(0);
-				if (flag2)
+				if (Operators.CompareString(a, " ", false).Equals(0))
 				{
 					int num = 1;
 					int length = Strings.Len(sa);
@@ -842,8 +807,7 @@ namespace ScreenSaverSetup
 					while (num2 <= length)
 					{
 						a = Strings.Mid(sa, num2, 1);
-						bool flag3 = !Operators.CompareString(a, " ", false).Equals(0);
-						if (flag3)
+						if (!Operators.CompareString(a, " ", false).Equals(0))
 						{
 							sa = Strings.Right(sa, Strings.Len(sa) - num2 + 1);
 							// 10000 pushes the index past the length so the loop stops after the
@@ -854,14 +818,12 @@ namespace ScreenSaverSetup
 					}
 				}
 				a = Strings.Mid(sa, Strings.Len(sa), 1);
-				bool flag4 = Operators.CompareString(a, " ", false).Equals(0);
-				if (flag4)
+				if (Operators.CompareString(a, " ", false).Equals(0))
 				{
 					for (int i = Strings.Len(sa); i >= 1; i += -1)
 					{
 						string a2 = Strings.Mid(sa, i, 1);
-						bool flag5 = !Operators.CompareString(a2, " ", false).Equals(0);
-						if (flag5)
+						if (!Operators.CompareString(a2, " ", false).Equals(0))
 						{
 							sa = Strings.Left(sa, i);
 							// Setting i to 0 ends the backward loop after the first non-space
@@ -879,13 +841,11 @@ namespace ScreenSaverSetup
 		/// </summary>
 		private void RemoveQuotes(ref string sa)
 		{
-			bool flag = !Operators.CompareString(sa, "", false).Equals(0);
-			if (flag)
+			if (!Operators.CompareString(sa, "", false).Equals(0))
 			{
 				string a = Strings.Mid(sa, 1, 1);
 				string b = Strings.Mid(sa, Strings.Len(sa), 1);
-				bool flag2 = Operators.CompareString(a, b, false).Equals(0) & Operators.CompareString(a, "\"", false).Equals(0);
-				if (flag2)
+				if (Operators.CompareString(a, b, false).Equals(0) & Operators.CompareString(a, "\"", false).Equals(0))
 				{
 					sa = Strings.Mid(sa, 2, Strings.Len(sa) - 2);
 				}
@@ -894,8 +854,7 @@ namespace ScreenSaverSetup
 
 		private void SaveButton_Click(object sender, EventArgs e)
 		{
-			bool flag = !this.HasValidSettings();
-			if (flag)
+			if (!this.HasValidSettings())
 			{
 				Interaction.MsgBox("実行に必要なファイルが揃っていないので保存できません", MsgBoxStyle.OkOnly, null);
 			}
@@ -906,15 +865,13 @@ namespace ScreenSaverSetup
 				// the system folder lacks it, or when this copy's FileVersion sorts higher as a
 				// string, not as a number.
 				string text = Application.StartupPath + this.scrFileName;
-				bool flag2 = !File.Exists(text);
-				if (!flag2)
+				if (File.Exists(text))
 				{
 					string str = Environment.GetFolderPath(Environment.SpecialFolder.System);
 					string text2 = str + this.scrFileName;
 					bool flag3 = false;
 					bool flag4 = false;
-					bool flag5 = !File.Exists(text2);
-					if (flag5)
+					if (!File.Exists(text2))
 					{
 						flag3 = true;
 					}
@@ -922,23 +879,20 @@ namespace ScreenSaverSetup
 					{
 						string fileVersion = FileVersionInfo.GetVersionInfo(text).FileVersion;
 						string fileVersion2 = FileVersionInfo.GetVersionInfo(text2).FileVersion;
-						bool flag6 = Operators.CompareString(fileVersion, fileVersion2, false) > 0;
-						if (flag6)
+						if (Operators.CompareString(fileVersion, fileVersion2, false) > 0)
 						{
 							flag3 = true;
 							flag4 = true;
 						}
 					}
-					bool flag7 = flag3;
-					if (flag7)
+					if (flag3)
 					{
 						try
 						{
 							// flag4 is set only on a newer version, so an existing older system
 							// copy is overwritten. When the file is absent, the second test covers
 							// the copy.
-							bool flag8 = flag4 || (File.Exists(text) && !File.Exists(text2));
-							if (flag8)
+							if (flag4 || (File.Exists(text) && !File.Exists(text2)))
 							{
 								FileSystemProxy.FileSystem.CopyFile(text, text2, UIOption.OnlyErrorDialogs);
 							}
@@ -983,8 +937,7 @@ namespace ScreenSaverSetup
 
 		private void LoadButton_Click(object sender, EventArgs e)
 		{
-			bool flag = !File.Exists(this.settingsFile);
-			if (!flag)
+			if (File.Exists(this.settingsFile))
 			{
 				this.LoadSettings();
 				this.LoadButton.BackColor = Control.DefaultBackColor;
@@ -993,8 +946,7 @@ namespace ScreenSaverSetup
 
 		private void RunButton_Click(object sender, EventArgs e)
 		{
-			bool flag = !File.Exists(this.exePath);
-			if (flag)
+			if (!File.Exists(this.exePath))
 			{
 				Interaction.MsgBox("EXEファイルがないので実行できません", MsgBoxStyle.OkOnly, null);
 			}
@@ -1007,15 +959,13 @@ namespace ScreenSaverSetup
 		[MethodImpl(MethodImplOptions.NoInlining | MethodImplOptions.NoOptimization)]
 		private void RunTarget()
 		{
-			bool flag = !File.Exists(this.exePath);
-			if (flag)
+			if (!File.Exists(this.exePath))
 			{
 				ProjectData.EndApp();
 			}
 			// The target runs only when the program exists and the file entry is empty or names
 			// an existing file or folder. Otherwise the whole app ends here.
-			bool flag2 = Operators.CompareString(this.fileName, "", false).Equals(0) | File.Exists(this.fileName) | Directory.Exists(this.fileName);
-			if (!flag2)
+			if (!(Operators.CompareString(this.fileName, "", false).Equals(0) | File.Exists(this.fileName) | Directory.Exists(this.fileName)))
 			{
 				ProjectData.EndApp();
 			}
@@ -1044,13 +994,11 @@ namespace ScreenSaverSetup
 			this.fileName = streamReader.ReadLine();
 			this.optionAfter = streamReader.ReadLine();
 			streamReader.Close();
-			bool flag = File.Exists(this.exePath);
-			if (flag)
+			if (File.Exists(this.exePath))
 			{
 				this.hasExeIcon = false;
 			}
-			bool flag2 = File.Exists(this.fileName);
-			if (flag2)
+			if (File.Exists(this.fileName))
 			{
 				this.hasFileIcon = false;
 			}
@@ -1088,30 +1036,24 @@ namespace ScreenSaverSetup
 			this.ReadShortcut(this.shortcutPath, ref this.exePath, ref text, ref flag);
 			// An empty target means ReadShortcut failed, and it has already cleared the shortcut
 			// fields, so nothing is placed.
-			bool flag2 = Operators.CompareString(this.exePath, "", false).Equals(0);
-			if (!flag2)
+			if (!Operators.CompareString(this.exePath, "", false).Equals(0))
 			{
-				bool flag3 = Operators.CompareString(this.ShortcutArguments, "", false).Equals(0);
-				if (flag3)
+				if (Operators.CompareString(this.ShortcutArguments, "", false).Equals(0))
 				{
-					bool flag4 = Directory.Exists(this.exePath);
-					if (flag4)
+					if (Directory.Exists(this.exePath))
 					{
 						this.hasFileIcon = false;
 						this.FileNameTextBox.Text = this.exePath;
 						return;
 					}
-					bool flag5 = File.Exists(this.exePath);
-					if (flag5)
+					if (File.Exists(this.exePath))
 					{
 						string extension = Path.GetExtension(this.exePath);
-						bool flag6 = Operators.CompareString(extension, "", false).Equals(0);
-						if (flag6)
+						if (Operators.CompareString(extension, "", false).Equals(0))
 						{
 							return;
 						}
-						bool flag7 = Operators.CompareString(extension.ToLower(), ".exe", false).Equals(0);
-						if (flag7)
+						if (Operators.CompareString(extension.ToLower(), ".exe", false).Equals(0))
 						{
 							this.hasExeIcon = false;
 							this.ExeTextBox.Text = this.exePath;
@@ -1124,16 +1066,14 @@ namespace ScreenSaverSetup
 				}
 				else
 				{
-					bool flag8 = File.Exists(this.ShortcutArguments);
-					if (flag8)
+					if (File.Exists(this.ShortcutArguments))
 					{
 						this.hasFileIcon = false;
 						this.FileNameTextBox.Text = this.exePath;
 					}
 					else
 					{
-						bool flag9 = Directory.Exists(this.ShortcutArguments);
-						if (flag9)
+						if (Directory.Exists(this.ShortcutArguments))
 						{
 							this.hasFileIcon = false;
 							this.FileNameTextBox.Text = this.exePath;
@@ -1174,12 +1114,10 @@ namespace ScreenSaverSetup
 		private void UpdateExeIcon()
 		{
 			this.exePath = this.ExeTextBox.Text;
-			bool flag = !File.Exists(this.exePath) & !Operators.CompareString(this.exePath, "", false).Equals(0);
-			if (flag)
+			if (!File.Exists(this.exePath) & !Operators.CompareString(this.exePath, "", false).Equals(0))
 			{
 				this.ExeTextBox.ForeColor = Color.Red;
-				bool flag2 = this.hasExeIcon;
-				if (flag2)
+				if (this.hasExeIcon)
 				{
 					// A blank 32x32 bitmap replaces the old icon, clearing the picture.
 					Bitmap bitmap = new Bitmap(32, 32);
@@ -1189,11 +1127,9 @@ namespace ScreenSaverSetup
 			}
 			else
 			{
-				bool flag3 = Operators.CompareString(this.exePath, "", false).Equals(0);
-				if (flag3)
+				if (Operators.CompareString(this.exePath, "", false).Equals(0))
 				{
-					bool flag4 = this.hasExeIcon;
-					if (flag4)
+					if (this.hasExeIcon)
 					{
 						Bitmap bitmap2 = new Bitmap(32, 32);
 						this.ExePictureBox.Image = (Bitmap)bitmap2.Clone();
@@ -1203,8 +1139,7 @@ namespace ScreenSaverSetup
 				else
 				{
 					this.ExeTextBox.ForeColor = Color.Black;
-					bool flag5 = !this.hasExeIcon;
-					if (flag5)
+					if (!this.hasExeIcon)
 					{
 						Icon icon = Icon.ExtractAssociatedIcon(this.exePath);
 						this.ExePictureBox.Image = (Bitmap)icon.ToBitmap().Clone();
@@ -1236,11 +1171,9 @@ namespace ScreenSaverSetup
 		private void UpdateFileIcon()
 		{
 			this.fileName = this.FileNameTextBox.Text;
-			bool flag = Operators.CompareString(this.fileName, "", false).Equals(0);
-			if (flag)
+			if (Operators.CompareString(this.fileName, "", false).Equals(0))
 			{
-				bool flag2 = this.hasFileIcon;
-				if (flag2)
+				if (this.hasFileIcon)
 				{
 					Bitmap bitmap = new Bitmap(32, 32);
 					this.FilePictureBox.Image = (Bitmap)bitmap.Clone();
@@ -1249,15 +1182,12 @@ namespace ScreenSaverSetup
 			}
 			else
 			{
-				bool flag3 = Directory.Exists(this.fileName) & !Operators.CompareString(this.fileName, "", false).Equals(0);
-				if (flag3)
+				if (Directory.Exists(this.fileName) & !Operators.CompareString(this.fileName, "", false).Equals(0))
 				{
-					bool flag4 = !this.hasFileIcon;
-					if (flag4)
+					if (!this.hasFileIcon)
 					{
 						string a = this.fileName;
-						bool flag5 = Strings.Len(a) > 4 && Operators.CompareString(Strings.Mid(a, Strings.Len(a), 1), "\\", false).Equals(0);
-						if (flag5)
+						if (Strings.Len(a) > 4 && Operators.CompareString(Strings.Mid(a, Strings.Len(a), 1), "\\", false).Equals(0))
 						{
 							a = Strings.Mid(a, 1, Strings.Len(a) - 1);
 						}
@@ -1277,11 +1207,9 @@ namespace ScreenSaverSetup
 				}
 				else
 				{
-					bool flag6 = !File.Exists(this.fileName) & !Operators.CompareString(this.fileName, "", false).Equals(0);
-					if (flag6)
+					if (!File.Exists(this.fileName) & !Operators.CompareString(this.fileName, "", false).Equals(0))
 					{
-						bool flag7 = this.hasFileIcon;
-						if (flag7)
+						if (this.hasFileIcon)
 						{
 							Bitmap bitmap2 = new Bitmap(32, 32);
 							this.FilePictureBox.Image = (Bitmap)bitmap2.Clone();
@@ -1291,20 +1219,17 @@ namespace ScreenSaverSetup
 					}
 					else
 					{
-						bool flag8 = File.Exists(this.fileName) & !Operators.CompareString(this.fileName, "", false).Equals(0);
-						if (flag8)
+						if (File.Exists(this.fileName) & !Operators.CompareString(this.fileName, "", false).Equals(0))
 						{
 							// isReloadingShortcut forces a redraw after loading a shortcut, even
 							// if an icon is already shown.
-							bool flag9 = !this.hasFileIcon | this.isReloadingShortcut;
-							if (flag9)
+							if (!this.hasFileIcon | this.isReloadingShortcut)
 							{
 								string extension = Path.GetExtension(this.fileName);
 								// IsImageFile also sets isPicList and isGifList, which the
 								// branches below read. Those two extensions return false, so they
 								// fall through to the stock list icons.
-								bool flag10 = this.IsImageFile(this.fileName);
-								if (flag10)
+								if (this.IsImageFile(this.fileName))
 								{
 									Bitmap bitmap3;
 									try
@@ -1330,15 +1255,13 @@ namespace ScreenSaverSetup
 								}
 								else
 								{
-									bool flag11 = this.isPicList;
-									if (flag11)
+									if (this.isPicList)
 									{
 										this.FilePictureBox.Image = (Bitmap)Resources.PNG.ToBitmap().Clone();
 									}
 									else
 									{
-										bool flag12 = this.isGifList;
-										if (flag12)
+										if (this.isGifList)
 										{
 											this.FilePictureBox.Image = (Bitmap)Resources.GIF.ToBitmap().Clone();
 										}
@@ -1375,17 +1298,15 @@ namespace ScreenSaverSetup
 		{
 			this.isPicList = false;
 			this.isGifList = false;
-			bool flag = Operators.ConditionalCompareObjectEqual(dif, "", false);
 			bool result;
-			if (flag)
+			if (Operators.ConditionalCompareObjectEqual(dif, "", false))
 			{
 				result = false;
 			}
 			else
 			{
 				string extension = Path.GetExtension(Conversions.ToString(dif));
-				bool flag2 = Operators.CompareString(extension, "", false).Equals(0);
-				if (flag2)
+				if (Operators.CompareString(extension, "", false).Equals(0))
 				{
 					result = false;
 				}
@@ -1394,85 +1315,73 @@ namespace ScreenSaverSetup
 					extension = extension.ToLower();
 					bool flag3 = false;
 					string text = extension;
-					bool flag4 = Operators.CompareString(text, ".png", false).Equals(0);
-					if (flag4)
+					if (Operators.CompareString(text, ".png", false).Equals(0))
 					{
 						flag3 = true;
 					}
 					else
 					{
-						bool flag5 = Operators.CompareString(text, ".jpg", false).Equals(0);
-						if (flag5)
+						if (Operators.CompareString(text, ".jpg", false).Equals(0))
 						{
 							flag3 = true;
 						}
 						else
 						{
-							bool flag6 = Operators.CompareString(text, ".bmp", false).Equals(0);
-							if (flag6)
+							if (Operators.CompareString(text, ".bmp", false).Equals(0))
 							{
 								flag3 = true;
 							}
 							else
 							{
-								bool flag7 = Operators.CompareString(text, ".gif", false).Equals(0);
-								if (flag7)
+								if (Operators.CompareString(text, ".gif", false).Equals(0))
 								{
 									flag3 = true;
 								}
 								else
 								{
-									bool flag8 = Operators.CompareString(text, ".tiff", false).Equals(0);
-									if (flag8)
+									if (Operators.CompareString(text, ".tiff", false).Equals(0))
 									{
 										flag3 = true;
 									}
 									else
 									{
-										bool flag9 = Operators.CompareString(text, ".tif", false).Equals(0);
-										if (flag9)
+										if (Operators.CompareString(text, ".tif", false).Equals(0))
 										{
 											flag3 = true;
 										}
 										else
 										{
-											bool flag10 = Operators.CompareString(text, ".piclist", false).Equals(0);
-											if (flag10)
+											if (Operators.CompareString(text, ".piclist", false).Equals(0))
 											{
 												this.isPicList = true;
 											}
 											else
 											{
-												bool flag11 = Operators.CompareString(text, ".giflist", false).Equals(0);
-												if (flag11)
+												if (Operators.CompareString(text, ".giflist", false).Equals(0))
 												{
 													this.isGifList = true;
 												}
 												else
 												{
-													bool flag12 = Operators.CompareString(text, ".jpeg", false).Equals(0);
-													if (flag12)
+													if (Operators.CompareString(text, ".jpeg", false).Equals(0))
 													{
 														flag3 = true;
 													}
 													else
 													{
-														bool flag13 = Operators.CompareString(text, ".jpe", false).Equals(0);
-														if (flag13)
+														if (Operators.CompareString(text, ".jpe", false).Equals(0))
 														{
 															flag3 = true;
 														}
 														else
 														{
-															bool flag14 = Operators.CompareString(text, ".jfif", false).Equals(0);
-															if (flag14)
+															if (Operators.CompareString(text, ".jfif", false).Equals(0))
 															{
 																flag3 = true;
 															}
 															else
 															{
-																bool flag15 = Operators.CompareString(text, ".dib", false).Equals(0);
-																if (flag15)
+																if (Operators.CompareString(text, ".dib", false).Equals(0))
 																{
 																	flag3 = true;
 																}
@@ -1518,26 +1427,22 @@ namespace ScreenSaverSetup
 		private void TextBox_DragDrop(object sender, DragEventArgs e)
 		{
 			string text = this.GetDroppedPath(RuntimeHelpers.GetObjectValue(sender), e);
-			bool flag = Operators.CompareString(text, "", false).Equals(0);
-			if (!flag)
+			if (!Operators.CompareString(text, "", false).Equals(0))
 			{
 				// Clearing both flags makes the resulting TextChanged redraw the icons even if the
 				// same path was shown before.
 				this.hasExeIcon = false;
 				this.hasFileIcon = false;
 				string extension = Path.GetExtension(text);
-				bool flag2 = !Operators.CompareString(extension, "", false).Equals(0);
-				if (flag2)
+				if (!Operators.CompareString(extension, "", false).Equals(0))
 				{
-					bool flag3 = Operators.CompareString(extension.ToLower(), ".exe", false).Equals(0);
-					if (flag3)
+					if (Operators.CompareString(extension.ToLower(), ".exe", false).Equals(0))
 					{
 						this.ExeTextBox.Text = text;
 					}
 					else
 					{
-						bool flag4 = Operators.CompareString(extension.ToLower(), ".lnk", false).Equals(0);
-						if (flag4)
+						if (Operators.CompareString(extension.ToLower(), ".lnk", false).Equals(0))
 						{
 							this.RemoveQuotes(ref text);
 							this.shortcutPath = text;
@@ -1545,8 +1450,7 @@ namespace ScreenSaverSetup
 						}
 						else
 						{
-							bool flag5 = File.Exists(text);
-							if (flag5)
+							if (File.Exists(text))
 							{
 								this.RemoveQuotes(ref text);
 								this.FileNameTextBox.Text = text;
@@ -1556,8 +1460,7 @@ namespace ScreenSaverSetup
 				}
 				else
 				{
-					bool flag6 = Directory.Exists(text);
-					if (flag6)
+					if (Directory.Exists(text))
 					{
 						this.RemoveQuotes(ref text);
 						this.FileNameTextBox.Text = text;
@@ -1595,23 +1498,20 @@ namespace ScreenSaverSetup
 		{
 			// Invalid when both program and file are empty, or when the program is missing. A file
 			// entry may be empty, or name an existing file or folder.
-			bool flag = Operators.CompareString(this.exePath, "", false).Equals(0) & Operators.CompareString(this.fileName, "", false).Equals(0);
 			bool result;
-			if (flag)
+			if (Operators.CompareString(this.exePath, "", false).Equals(0) & Operators.CompareString(this.fileName, "", false).Equals(0))
 			{
 				result = false;
 			}
 			else
 			{
-				bool flag2 = !File.Exists(this.exePath);
-				if (flag2)
+				if (!File.Exists(this.exePath))
 				{
 					result = false;
 				}
 				else
 				{
-					bool flag3 = Operators.CompareString(this.fileName, "", false).Equals(0) | File.Exists(this.fileName) | Directory.Exists(this.fileName);
-					if (!flag3)
+					if (!(Operators.CompareString(this.fileName, "", false).Equals(0) | File.Exists(this.fileName) | Directory.Exists(this.fileName)))
 					{
 						result = false;
 					}
@@ -1620,8 +1520,7 @@ namespace ScreenSaverSetup
 						// All four values matching the last save or load marks the settings as
 						// saved. The result is true either way, since validity does not depend on
 						// it.
-						bool flag4 = Operators.CompareString(this.savedExePath, this.exePath, false).Equals(0) & Operators.CompareString(this.savedFileName, this.fileName, false).Equals(0) & Operators.CompareString(this.savedOptionBefore, this.optionBefore, false).Equals(0) & Operators.CompareString(this.savedOptionAfter, this.optionAfter, false).Equals(0);
-						if (flag4)
+						if (Operators.CompareString(this.savedExePath, this.exePath, false).Equals(0) & Operators.CompareString(this.savedFileName, this.fileName, false).Equals(0) & Operators.CompareString(this.savedOptionBefore, this.optionBefore, false).Equals(0) & Operators.CompareString(this.savedOptionAfter, this.optionAfter, false).Equals(0))
 						{
 							this.isSaved = true;
 							result = true;
@@ -1641,13 +1540,11 @@ namespace ScreenSaverSetup
 		{
 			bool flag = false;
 			string text = Application.StartupPath + this.scrFileName;
-			bool flag2 = !File.Exists(text);
-			if (!flag2)
+			if (File.Exists(text))
 			{
 				string str = Environment.GetFolderPath(Environment.SpecialFolder.System);
 				string text2 = str + this.scrFileName;
-				bool flag4 = !File.Exists(text2);
-				if (flag4)
+				if (!File.Exists(text2))
 				{
 					flag = true;
 				}
@@ -1655,21 +1552,18 @@ namespace ScreenSaverSetup
 				{
 					string fileVersion = FileVersionInfo.GetVersionInfo(text).FileVersion;
 					string fileVersion2 = FileVersionInfo.GetVersionInfo(text2).FileVersion;
-					bool flag5 = Operators.CompareString(fileVersion, fileVersion2, false) > 0;
-					if (flag5)
+					if (Operators.CompareString(fileVersion, fileVersion2, false) > 0)
 					{
 						flag = true;
 					}
 				}
-				bool flag6 = flag;
-				if (flag6)
+				if (flag)
 				{
 					try
 					{
 						// Here the copy runs only when the system file is absent, so a newer
 						// version sets flag but does not replace the existing file.
-						bool flag7 = File.Exists(text) && !File.Exists(text2);
-						if (flag7)
+						if (File.Exists(text) && !File.Exists(text2))
 						{
 							FileSystemProxy.FileSystem.CopyFile(text, text2, UIOption.OnlyErrorDialogs, UICancelOption.ThrowException);
 						}
