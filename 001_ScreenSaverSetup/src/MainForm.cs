@@ -263,24 +263,24 @@ namespace ScreenSaverSetup
 			[MethodImpl(MethodImplOptions.Synchronized)]
 			set
 			{
-				EventHandler value2 = this.ExeTextBox_MouseLeave;
-				DragEventHandler value3 = this.TextBox_DragDrop;
-				DragEventHandler value4 = this.TextBox_DragEnter;
-				EventHandler value5 = new EventHandler(this.ExeTextBox_TextChanged);
+				EventHandler mouseLeaveHandler = this.ExeTextBox_MouseLeave;
+				DragEventHandler dragDropHandler = this.TextBox_DragDrop;
+				DragEventHandler dragEnterHandler = this.TextBox_DragEnter;
+				EventHandler textChangedHandler = new EventHandler(this.ExeTextBox_TextChanged);
 				if (this._ExeTextBox != null)
 				{
-					this._ExeTextBox.MouseLeave -= value2;
-					this._ExeTextBox.DragDrop -= value3;
-					this._ExeTextBox.DragEnter -= value4;
-					this._ExeTextBox.TextChanged -= value5;
+					this._ExeTextBox.MouseLeave -= mouseLeaveHandler;
+					this._ExeTextBox.DragDrop -= dragDropHandler;
+					this._ExeTextBox.DragEnter -= dragEnterHandler;
+					this._ExeTextBox.TextChanged -= textChangedHandler;
 				}
 				this._ExeTextBox = value;
 				if (this._ExeTextBox != null)
 				{
-					this._ExeTextBox.MouseLeave += value2;
-					this._ExeTextBox.DragDrop += value3;
-					this._ExeTextBox.DragEnter += value4;
-					this._ExeTextBox.TextChanged += value5;
+					this._ExeTextBox.MouseLeave += mouseLeaveHandler;
+					this._ExeTextBox.DragDrop += dragDropHandler;
+					this._ExeTextBox.DragEnter += dragEnterHandler;
+					this._ExeTextBox.TextChanged += textChangedHandler;
 				}
 			}
 		}
@@ -294,21 +294,21 @@ namespace ScreenSaverSetup
 			[MethodImpl(MethodImplOptions.Synchronized)]
 			set
 			{
-				DragEventHandler value2 = this.TextBox_DragDrop;
-				DragEventHandler value3 = this.TextBox_DragEnter;
-				EventHandler value4 = new EventHandler(this.OptionBeforeTextBox_MouseLeave);
+				DragEventHandler dragDropHandler = this.TextBox_DragDrop;
+				DragEventHandler dragEnterHandler = this.TextBox_DragEnter;
+				EventHandler mouseLeaveHandler = new EventHandler(this.OptionBeforeTextBox_MouseLeave);
 				if (this._OptionBeforeTextBox != null)
 				{
-					this._OptionBeforeTextBox.DragDrop -= value2;
-					this._OptionBeforeTextBox.DragEnter -= value3;
-					this._OptionBeforeTextBox.MouseLeave -= value4;
+					this._OptionBeforeTextBox.DragDrop -= dragDropHandler;
+					this._OptionBeforeTextBox.DragEnter -= dragEnterHandler;
+					this._OptionBeforeTextBox.MouseLeave -= mouseLeaveHandler;
 				}
 				this._OptionBeforeTextBox = value;
 				if (this._OptionBeforeTextBox != null)
 				{
-					this._OptionBeforeTextBox.DragDrop += value2;
-					this._OptionBeforeTextBox.DragEnter += value3;
-					this._OptionBeforeTextBox.MouseLeave += value4;
+					this._OptionBeforeTextBox.DragDrop += dragDropHandler;
+					this._OptionBeforeTextBox.DragEnter += dragEnterHandler;
+					this._OptionBeforeTextBox.MouseLeave += mouseLeaveHandler;
 				}
 			}
 		}
@@ -322,24 +322,24 @@ namespace ScreenSaverSetup
 			[MethodImpl(MethodImplOptions.Synchronized)]
 			set
 			{
-				DragEventHandler value2 = this.TextBox_DragDrop;
-				DragEventHandler value3 = this.TextBox_DragEnter;
-				EventHandler value4 = new EventHandler(this.FileNameTextBox_TextChanged);
-				EventHandler value5 = new EventHandler(this.FileNameTextBox_MouseLeave);
+				DragEventHandler dragDropHandler = this.TextBox_DragDrop;
+				DragEventHandler dragEnterHandler = this.TextBox_DragEnter;
+				EventHandler textChangedHandler = new EventHandler(this.FileNameTextBox_TextChanged);
+				EventHandler mouseLeaveHandler = new EventHandler(this.FileNameTextBox_MouseLeave);
 				if (this._FileNameTextBox != null)
 				{
-					this._FileNameTextBox.DragDrop -= value2;
-					this._FileNameTextBox.DragEnter -= value3;
-					this._FileNameTextBox.TextChanged -= value4;
-					this._FileNameTextBox.MouseLeave -= value5;
+					this._FileNameTextBox.DragDrop -= dragDropHandler;
+					this._FileNameTextBox.DragEnter -= dragEnterHandler;
+					this._FileNameTextBox.TextChanged -= textChangedHandler;
+					this._FileNameTextBox.MouseLeave -= mouseLeaveHandler;
 				}
 				this._FileNameTextBox = value;
 				if (this._FileNameTextBox != null)
 				{
-					this._FileNameTextBox.DragDrop += value2;
-					this._FileNameTextBox.DragEnter += value3;
-					this._FileNameTextBox.TextChanged += value4;
-					this._FileNameTextBox.MouseLeave += value5;
+					this._FileNameTextBox.DragDrop += dragDropHandler;
+					this._FileNameTextBox.DragEnter += dragEnterHandler;
+					this._FileNameTextBox.TextChanged += textChangedHandler;
+					this._FileNameTextBox.MouseLeave += mouseLeaveHandler;
 				}
 			}
 		}
@@ -353,21 +353,21 @@ namespace ScreenSaverSetup
 			[MethodImpl(MethodImplOptions.Synchronized)]
 			set
 			{
-				DragEventHandler value2 = this.TextBox_DragDrop;
-				DragEventHandler value3 = this.TextBox_DragEnter;
-				EventHandler value4 = new EventHandler(this.OptionAfterTextBox_MouseLeave);
+				DragEventHandler dragDropHandler = this.TextBox_DragDrop;
+				DragEventHandler dragEnterHandler = this.TextBox_DragEnter;
+				EventHandler mouseLeaveHandler = new EventHandler(this.OptionAfterTextBox_MouseLeave);
 				if (this._OptionAfterTextBox != null)
 				{
-					this._OptionAfterTextBox.DragDrop -= value2;
-					this._OptionAfterTextBox.DragEnter -= value3;
-					this._OptionAfterTextBox.MouseLeave -= value4;
+					this._OptionAfterTextBox.DragDrop -= dragDropHandler;
+					this._OptionAfterTextBox.DragEnter -= dragEnterHandler;
+					this._OptionAfterTextBox.MouseLeave -= mouseLeaveHandler;
 				}
 				this._OptionAfterTextBox = value;
 				if (this._OptionAfterTextBox != null)
 				{
-					this._OptionAfterTextBox.DragDrop += value2;
-					this._OptionAfterTextBox.DragEnter += value3;
-					this._OptionAfterTextBox.MouseLeave += value4;
+					this._OptionAfterTextBox.DragDrop += dragDropHandler;
+					this._OptionAfterTextBox.DragEnter += dragEnterHandler;
+					this._OptionAfterTextBox.MouseLeave += mouseLeaveHandler;
 				}
 			}
 		}
@@ -381,15 +381,15 @@ namespace ScreenSaverSetup
 			[MethodImpl(MethodImplOptions.Synchronized)]
 			set
 			{
-				EventHandler value2 = new EventHandler(this.ShortcutLoadButton_Click);
+				EventHandler clickHandler = new EventHandler(this.ShortcutLoadButton_Click);
 				if (this._ShortcutLoadButton != null)
 				{
-					this._ShortcutLoadButton.Click -= value2;
+					this._ShortcutLoadButton.Click -= clickHandler;
 				}
 				this._ShortcutLoadButton = value;
 				if (this._ShortcutLoadButton != null)
 				{
-					this._ShortcutLoadButton.Click += value2;
+					this._ShortcutLoadButton.Click += clickHandler;
 				}
 			}
 		}
@@ -429,15 +429,15 @@ namespace ScreenSaverSetup
 			[MethodImpl(MethodImplOptions.Synchronized)]
 			set
 			{
-				EventHandler value2 = new EventHandler(this.SaveButton_Click);
+				EventHandler clickHandler = new EventHandler(this.SaveButton_Click);
 				if (this._SaveButton != null)
 				{
-					this._SaveButton.Click -= value2;
+					this._SaveButton.Click -= clickHandler;
 				}
 				this._SaveButton = value;
 				if (this._SaveButton != null)
 				{
-					this._SaveButton.Click += value2;
+					this._SaveButton.Click += clickHandler;
 				}
 			}
 		}
@@ -451,15 +451,15 @@ namespace ScreenSaverSetup
 			[MethodImpl(MethodImplOptions.Synchronized)]
 			set
 			{
-				EventHandler value2 = new EventHandler(this.LoadButton_Click);
+				EventHandler clickHandler = new EventHandler(this.LoadButton_Click);
 				if (this._LoadButton != null)
 				{
-					this._LoadButton.Click -= value2;
+					this._LoadButton.Click -= clickHandler;
 				}
 				this._LoadButton = value;
 				if (this._LoadButton != null)
 				{
-					this._LoadButton.Click += value2;
+					this._LoadButton.Click += clickHandler;
 				}
 			}
 		}
@@ -473,15 +473,15 @@ namespace ScreenSaverSetup
 			[MethodImpl(MethodImplOptions.Synchronized)]
 			set
 			{
-				EventHandler value2 = new EventHandler(this.RunButton_Click);
+				EventHandler clickHandler = new EventHandler(this.RunButton_Click);
 				if (this._RunButton != null)
 				{
-					this._RunButton.Click -= value2;
+					this._RunButton.Click -= clickHandler;
 				}
 				this._RunButton = value;
 				if (this._RunButton != null)
 				{
-					this._RunButton.Click += value2;
+					this._RunButton.Click += clickHandler;
 				}
 			}
 		}
@@ -521,15 +521,15 @@ namespace ScreenSaverSetup
 			[MethodImpl(MethodImplOptions.Synchronized)]
 			set
 			{
-				EventHandler value2 = new EventHandler(this.ScreenTimer_Tick);
+				EventHandler tickHandler = new EventHandler(this.ScreenTimer_Tick);
 				if (this._ScreenTimer != null)
 				{
-					this._ScreenTimer.Tick -= value2;
+					this._ScreenTimer.Tick -= tickHandler;
 				}
 				this._ScreenTimer = value;
 				if (this._ScreenTimer != null)
 				{
-					this._ScreenTimer.Tick += value2;
+					this._ScreenTimer.Tick += tickHandler;
 				}
 			}
 		}
