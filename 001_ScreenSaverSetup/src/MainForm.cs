@@ -567,12 +567,12 @@ namespace ScreenSaverSetup
 				this.shortcutPath = this.commandLine;
 				this.ApplyShortcut();
 			}
-			string text = Application.StartupPath.ToLower();
-			string text2 = Environment.GetFolderPath(Environment.SpecialFolder.System).ToLower();
+			string startupFolder = Application.StartupPath.ToLower();
+			string systemFolder = Environment.GetFolderPath(Environment.SpecialFolder.System).ToLower();
 			// Started from the system folder with no settings file: the timer is enabled before
 			// the message box. The box is modal, but the message loop keeps running, so the timer
 			// still ticks and ends the app after 5000 ms even if the box is never answered.
-			if (Operators.CompareString(text, text2, false).Equals(0) && !File.Exists(this.settingsFile))
+			if (Operators.CompareString(startupFolder, systemFolder, false).Equals(0) && !File.Exists(this.settingsFile))
 			{
 				this.ScreenTimer.Enabled = true;
 				Interaction.MsgBox("実行に必要な設定がありません", MsgBoxStyle.OkOnly, null);
@@ -580,7 +580,7 @@ namespace ScreenSaverSetup
 			}
 			// In the system folder, the tool only loads the settings, launches the target and
 			// ends. The form is never made visible.
-			if (Operators.CompareString(text, text2, false).Equals(0))
+			if (Operators.CompareString(startupFolder, systemFolder, false).Equals(0))
 			{
 				this.LoadSettings();
 				this.RunTarget();
@@ -588,26 +588,26 @@ namespace ScreenSaverSetup
 			}
 			// A yellow button marks the suggested next step: Load when settings exist, otherwise
 			// Shortcut Load when one of the two desktop shortcut folders exists.
-			string text3;
+			string candidateFolder;
 			if (File.Exists(this.settingsFile))
 			{
 				this.LoadButton.BackColor = Color.Yellow;
 			}
 			else
 			{
-				text3 = Environment.GetFolderPath(Environment.SpecialFolder.Desktop) + "\\半透明ViewerIcons\\短切色々\\球状";
-				if (Directory.Exists(text3))
+				candidateFolder = Environment.GetFolderPath(Environment.SpecialFolder.Desktop) + "\\半透明ViewerIcons\\短切色々\\球状";
+				if (Directory.Exists(candidateFolder))
 				{
 					this.ShortcutLoadButton.BackColor = Color.Yellow;
-					this.shortcutFolder = text3;
+					this.shortcutFolder = candidateFolder;
 				}
 				else
 				{
-					text3 = Environment.GetFolderPath(Environment.SpecialFolder.Desktop) + "\\短切色々\\球状";
-					if (Directory.Exists(text3))
+					candidateFolder = Environment.GetFolderPath(Environment.SpecialFolder.Desktop) + "\\短切色々\\球状";
+					if (Directory.Exists(candidateFolder))
 					{
 						this.ShortcutLoadButton.BackColor = Color.Yellow;
-						this.shortcutFolder = text3;
+						this.shortcutFolder = candidateFolder;
 					}
 				}
 			}
@@ -649,29 +649,26 @@ namespace ScreenSaverSetup
 
 		public void ReadShortcut(string fileName, ref string TargetFile, ref string IconFile, ref bool blnInstalled)
 		{
-			object obj = RuntimeHelpers.GetObjectValue(Interaction.CreateObject("WScript.Shell", ""));
-			object obj2 = null;
+			object shell = RuntimeHelpers.GetObjectValue(Interaction.CreateObject("WScript.Shell", ""));
+			object shortcut = null;
 			try
 			{
-				object obj3 = obj;
-				object[] array = new object[]
+				object[] arguments = new object[]
 				{
 					fileName
 				};
-				object[] array2 = array;
-				object[] obj4 = array;
-				bool[] array3 = new bool[]
+				bool[] copyBack = new bool[]
 				{
 					true
 				};
 				// Late-bound call into the WScript.Shell COM object. The copy-back flag lets a
 				// changed argument flow back into fileName.
-				object obj5 = NewLateBinding.LateGet(obj3, null, "createshortcut", array2, null, null, array3);
-				if (array3[0])
+				object created = NewLateBinding.LateGet(shell, null, "createshortcut", arguments, null, null, copyBack);
+				if (copyBack[0])
 				{
-					fileName = (string)Conversions.ChangeType(RuntimeHelpers.GetObjectValue(obj4[0]), typeof(string));
+					fileName = (string)Conversions.ChangeType(RuntimeHelpers.GetObjectValue(arguments[0]), typeof(string));
 				}
-				obj2 = RuntimeHelpers.GetObjectValue(obj5);
+				shortcut = RuntimeHelpers.GetObjectValue(created);
 			}
 			catch (Exception ex)
 			{
@@ -683,8 +680,7 @@ namespace ScreenSaverSetup
 			// the method returns before any other property is read.
 			try
 			{
-				string text = Conversions.ToString(NewLateBinding.LateGet(obj2, null, "targetpath", new object[0], null, null, null));
-				TargetFile = text;
+				TargetFile = Conversions.ToString(NewLateBinding.LateGet(shortcut, null, "targetpath", new object[0], null, null, null));
 			}
 			catch (Exception ex2)
 			{
@@ -702,7 +698,7 @@ namespace ScreenSaverSetup
 			}
 			try
 			{
-				this.ShortcutArguments = Conversions.ToString(NewLateBinding.LateGet(obj2, null, "arguments", new object[0], null, null, null));
+				this.ShortcutArguments = Conversions.ToString(NewLateBinding.LateGet(shortcut, null, "arguments", new object[0], null, null, null));
 			}
 			catch (Exception ex3)
 			{
@@ -712,7 +708,7 @@ namespace ScreenSaverSetup
 			}
 			try
 			{
-				this.ShortcutDescription = Conversions.ToString(NewLateBinding.LateGet(obj2, null, "Description", new object[0], null, null, null));
+				this.ShortcutDescription = Conversions.ToString(NewLateBinding.LateGet(shortcut, null, "Description", new object[0], null, null, null));
 			}
 			catch (Exception ex4)
 			{
@@ -722,7 +718,7 @@ namespace ScreenSaverSetup
 			}
 			try
 			{
-				this.ShortcutHotkey = Conversions.ToString(NewLateBinding.LateGet(obj2, null, "Hotkey", new object[0], null, null, null));
+				this.ShortcutHotkey = Conversions.ToString(NewLateBinding.LateGet(shortcut, null, "Hotkey", new object[0], null, null, null));
 			}
 			catch (Exception ex5)
 			{
@@ -732,7 +728,7 @@ namespace ScreenSaverSetup
 			}
 			try
 			{
-				this.ShortcutWindowStyle = Conversions.ToInteger(NewLateBinding.LateGet(obj2, null, "windowstyle", new object[0], null, null, null));
+				this.ShortcutWindowStyle = Conversions.ToInteger(NewLateBinding.LateGet(shortcut, null, "windowstyle", new object[0], null, null, null));
 			}
 			catch (Exception ex6)
 			{
@@ -742,7 +738,7 @@ namespace ScreenSaverSetup
 			}
 			try
 			{
-				this.ShortcutWorkingDirectory = Conversions.ToString(NewLateBinding.LateGet(obj2, null, "WorkingDirectory", new object[0], null, null, null));
+				this.ShortcutWorkingDirectory = Conversions.ToString(NewLateBinding.LateGet(shortcut, null, "WorkingDirectory", new object[0], null, null, null));
 			}
 			catch (Exception ex7)
 			{
@@ -764,30 +760,30 @@ namespace ScreenSaverSetup
 					blnInstalled = true;
 				}
 			}
-			// This line runs only after targetpath succeeded, so obj2 is a shortcut object here. A
-			// failed createshortcut leaves obj2 null, which makes targetpath throw and return
+			// This line runs only after targetpath succeeded, so shortcut is set here. A
+			// failed createshortcut leaves shortcut null, which makes targetpath throw and return
 			// early above.
-			this.ShortcutIconLocation = NewLateBinding.LateGet(obj2, null, "Iconlocation", new object[0], null, null, null).ToString();
-			IconFile = NewLateBinding.LateGet(obj2, null, "Iconlocation", new object[0], null, null, null).ToString();
-			string text3 = IconFile;
-			int num = Strings.Len(text3);
-			int length = Strings.Len(text3);
+			this.ShortcutIconLocation = NewLateBinding.LateGet(shortcut, null, "Iconlocation", new object[0], null, null, null).ToString();
+			IconFile = NewLateBinding.LateGet(shortcut, null, "Iconlocation", new object[0], null, null, null).ToString();
+			string iconPath = IconFile;
+			int keptLength = Strings.Len(iconPath);
+			int length = Strings.Len(iconPath);
 			// Scans backwards for the last comma and cuts there, dropping the icon index. For
-			// example, "C:\x\app.exe,2" gives num = 12 and yields "C:\x\app.exe". With no comma,
-			// num stays the full length and the string is unchanged.
+			// example, "C:\x\app.exe,2" gives keptLength = 12 and yields "C:\x\app.exe". With no comma,
+			// keptLength stays the full length and the string is unchanged.
 			while (length >= 1)
 			{
-				if (Operators.CompareString(Strings.Mid(text3, length, 1), ",", false).Equals(0))
+				if (Operators.CompareString(Strings.Mid(iconPath, length, 1), ",", false).Equals(0))
 				{
-					num = length - 1;
+					keptLength = length - 1;
 					// Setting length to 1 makes the decrement below end the loop at the first
 					// comma found from the right.
 					length = 1;
 				}
 				length--;
 			}
-			text3 = Strings.Mid(text3, 1, num);
-			IconFile = text3;
+			iconPath = Strings.Mid(iconPath, 1, keptLength);
+			IconFile = iconPath;
 		}
 
 		/// <summary>
@@ -801,20 +797,19 @@ namespace ScreenSaverSetup
 				string a = Strings.Mid(sa, 1, 1);
 				if (Operators.CompareString(a, " ", false).Equals(0))
 				{
-					int num = 1;
 					int length = Strings.Len(sa);
-					int num2 = num;
-					while (num2 <= length)
+					int index = 1;
+					while (index <= length)
 					{
-						a = Strings.Mid(sa, num2, 1);
+						a = Strings.Mid(sa, index, 1);
 						if (!Operators.CompareString(a, " ", false).Equals(0))
 						{
-							sa = Strings.Right(sa, Strings.Len(sa) - num2 + 1);
+							sa = Strings.Right(sa, Strings.Len(sa) - index + 1);
 							// 10000 pushes the index past the length so the loop stops after the
 							// first cut.
-							num2 = 10000;
+							index = 10000;
 						}
-						num2++;
+						index++;
 					}
 				}
 				a = Strings.Mid(sa, Strings.Len(sa), 1);
@@ -864,37 +859,37 @@ namespace ScreenSaverSetup
 				// The .scr is copied only when it sits beside this program. The copy happens when
 				// the system folder lacks it, or when this copy's FileVersion sorts higher as a
 				// string, not as a number.
-				string text = Application.StartupPath + this.scrFileName;
-				if (File.Exists(text))
+				string sourceScrPath = Application.StartupPath + this.scrFileName;
+				if (File.Exists(sourceScrPath))
 				{
-					string str = Environment.GetFolderPath(Environment.SpecialFolder.System);
-					string text2 = str + this.scrFileName;
-					bool flag3 = false;
-					bool flag4 = false;
-					if (!File.Exists(text2))
+					string systemFolder = Environment.GetFolderPath(Environment.SpecialFolder.System);
+					string systemScrPath = systemFolder + this.scrFileName;
+					bool shouldCopy = false;
+					bool isNewer = false;
+					if (!File.Exists(systemScrPath))
 					{
-						flag3 = true;
+						shouldCopy = true;
 					}
 					else
 					{
-						string fileVersion = FileVersionInfo.GetVersionInfo(text).FileVersion;
-						string fileVersion2 = FileVersionInfo.GetVersionInfo(text2).FileVersion;
-						if (Operators.CompareString(fileVersion, fileVersion2, false) > 0)
+						string sourceVersion = FileVersionInfo.GetVersionInfo(sourceScrPath).FileVersion;
+						string systemVersion = FileVersionInfo.GetVersionInfo(systemScrPath).FileVersion;
+						if (Operators.CompareString(sourceVersion, systemVersion, false) > 0)
 						{
-							flag3 = true;
-							flag4 = true;
+							shouldCopy = true;
+							isNewer = true;
 						}
 					}
-					if (flag3)
+					if (shouldCopy)
 					{
 						try
 						{
-							// flag4 is set only on a newer version, so an existing older system
+							// isNewer is set only on a newer version, so an existing older system
 							// copy is overwritten. When the file is absent, the second test covers
 							// the copy.
-							if (flag4 || (File.Exists(text) && !File.Exists(text2)))
+							if (isNewer || (File.Exists(sourceScrPath) && !File.Exists(systemScrPath)))
 							{
-								FileSystemProxy.FileSystem.CopyFile(text, text2, UIOption.OnlyErrorDialogs);
+								FileSystemProxy.FileSystem.CopyFile(sourceScrPath, systemScrPath, UIOption.OnlyErrorDialogs);
 							}
 						}
 						catch (Exception ex)
@@ -969,13 +964,13 @@ namespace ScreenSaverSetup
 			{
 				ProjectData.EndApp();
 			}
-			string text = "\"";
+			string quote = "\"";
 			try
 			{
 				// Arguments are built as options-before, space, quoted file, space, options-after.
 				// For example, "-a", "C:\p.png" and "-b" give -a "C:\p.png" -b. An empty file
 				// still passes an empty quoted argument.
-				Process.Start(this.exePath, this.optionBefore + " " + text + this.fileName + text + " " + this.optionAfter);
+				Process.Start(this.exePath, this.optionBefore + " " + quote + this.fileName + quote + " " + this.optionAfter);
 			}
 			catch (Exception ex)
 			{
@@ -1026,14 +1021,14 @@ namespace ScreenSaverSetup
 		private void ApplyShortcut()
 		{
 			this.LinkLabel.Text = this.shortcutPath;
-			bool flag = false;
-			string text = "";
+			bool isInstalled = false;
+			string iconFile = "";
 			this.fileName = "";
 			this.optionBefore = "";
 			this.optionAfter = "";
 			// exePath receives the target path here, so every branch below tests it as the target
 			// rather than as a confirmed program.
-			this.ReadShortcut(this.shortcutPath, ref this.exePath, ref text, ref flag);
+			this.ReadShortcut(this.shortcutPath, ref this.exePath, ref iconFile, ref isInstalled);
 			// An empty target means ReadShortcut failed, and it has already cleared the shortcut
 			// fields, so nothing is placed.
 			if (!Operators.CompareString(this.exePath, "", false).Equals(0))
@@ -1120,8 +1115,8 @@ namespace ScreenSaverSetup
 				if (this.hasExeIcon)
 				{
 					// A blank 32x32 bitmap replaces the old icon, clearing the picture.
-					Bitmap bitmap = new Bitmap(32, 32);
-					this.ExePictureBox.Image = (Bitmap)bitmap.Clone();
+					Bitmap blank = new Bitmap(32, 32);
+					this.ExePictureBox.Image = (Bitmap)blank.Clone();
 					this.hasExeIcon = false;
 				}
 			}
@@ -1131,8 +1126,8 @@ namespace ScreenSaverSetup
 				{
 					if (this.hasExeIcon)
 					{
-						Bitmap bitmap2 = new Bitmap(32, 32);
-						this.ExePictureBox.Image = (Bitmap)bitmap2.Clone();
+						Bitmap blank = new Bitmap(32, 32);
+						this.ExePictureBox.Image = (Bitmap)blank.Clone();
 						this.hasExeIcon = false;
 					}
 				}
@@ -1175,8 +1170,8 @@ namespace ScreenSaverSetup
 			{
 				if (this.hasFileIcon)
 				{
-					Bitmap bitmap = new Bitmap(32, 32);
-					this.FilePictureBox.Image = (Bitmap)bitmap.Clone();
+					Bitmap blank = new Bitmap(32, 32);
+					this.FilePictureBox.Image = (Bitmap)blank.Clone();
 					this.hasFileIcon = false;
 				}
 			}
@@ -1211,8 +1206,8 @@ namespace ScreenSaverSetup
 					{
 						if (this.hasFileIcon)
 						{
-							Bitmap bitmap2 = new Bitmap(32, 32);
-							this.FilePictureBox.Image = (Bitmap)bitmap2.Clone();
+							Bitmap blank = new Bitmap(32, 32);
+							this.FilePictureBox.Image = (Bitmap)blank.Clone();
 							this.hasFileIcon = false;
 						}
 						this.FileNameTextBox.ForeColor = Color.Red;
@@ -1231,27 +1226,27 @@ namespace ScreenSaverSetup
 								// fall through to the stock list icons.
 								if (this.IsImageFile(this.fileName))
 								{
-									Bitmap bitmap3;
+									Bitmap picture;
 									try
 									{
-										bitmap3 = (Bitmap)Image.FromFile(this.fileName);
+										picture = (Bitmap)Image.FromFile(this.fileName);
 									}
 									catch (Exception ex2)
 									{
 										ProjectData.SetProjectError(ex2);
 										// An unreadable image falls back to a blank 48x48 picture.
-										bitmap3 = new Bitmap(48, 48);
+										picture = new Bitmap(48, 48);
 										ProjectData.ClearProjectError();
 									}
 									// The picture is copied into a fresh bitmap so the source can
 									// be disposed. Image.FromFile otherwise keeps the file locked
 									// while the image lives.
-									Bitmap bitmap4 = new Bitmap(bitmap3.Width, bitmap3.Height);
-									Graphics graphics = Graphics.FromImage(bitmap4);
-									graphics.DrawImage(bitmap3, 0, 0, bitmap3.Width, bitmap3.Height);
-									this.FilePictureBox.Image = (Bitmap)bitmap4.Clone();
-									bitmap4.Dispose();
-									bitmap3.Dispose();
+									Bitmap copy = new Bitmap(picture.Width, picture.Height);
+									Graphics graphics = Graphics.FromImage(copy);
+									graphics.DrawImage(picture, 0, 0, picture.Width, picture.Height);
+									this.FilePictureBox.Image = (Bitmap)copy.Clone();
+									copy.Dispose();
+									picture.Dispose();
 								}
 								else
 								{
@@ -1269,8 +1264,8 @@ namespace ScreenSaverSetup
 										{
 											try
 											{
-												Icon val = Icon.ExtractAssociatedIcon(this.fileName);
-												this.FilePictureBox.Image = (Bitmap)val.ToBitmap().Clone();
+												Icon icon = Icon.ExtractAssociatedIcon(this.fileName);
+												this.FilePictureBox.Image = (Bitmap)icon.ToBitmap().Clone();
 											}
 											catch (Exception ex3)
 											{
@@ -1313,77 +1308,76 @@ namespace ScreenSaverSetup
 				else
 				{
 					extension = extension.ToLower();
-					bool flag3 = false;
-					string text = extension;
-					if (Operators.CompareString(text, ".png", false).Equals(0))
+					bool isImage = false;
+					if (Operators.CompareString(extension, ".png", false).Equals(0))
 					{
-						flag3 = true;
+						isImage = true;
 					}
 					else
 					{
-						if (Operators.CompareString(text, ".jpg", false).Equals(0))
+						if (Operators.CompareString(extension, ".jpg", false).Equals(0))
 						{
-							flag3 = true;
+							isImage = true;
 						}
 						else
 						{
-							if (Operators.CompareString(text, ".bmp", false).Equals(0))
+							if (Operators.CompareString(extension, ".bmp", false).Equals(0))
 							{
-								flag3 = true;
+								isImage = true;
 							}
 							else
 							{
-								if (Operators.CompareString(text, ".gif", false).Equals(0))
+								if (Operators.CompareString(extension, ".gif", false).Equals(0))
 								{
-									flag3 = true;
+									isImage = true;
 								}
 								else
 								{
-									if (Operators.CompareString(text, ".tiff", false).Equals(0))
+									if (Operators.CompareString(extension, ".tiff", false).Equals(0))
 									{
-										flag3 = true;
+										isImage = true;
 									}
 									else
 									{
-										if (Operators.CompareString(text, ".tif", false).Equals(0))
+										if (Operators.CompareString(extension, ".tif", false).Equals(0))
 										{
-											flag3 = true;
+											isImage = true;
 										}
 										else
 										{
-											if (Operators.CompareString(text, ".piclist", false).Equals(0))
+											if (Operators.CompareString(extension, ".piclist", false).Equals(0))
 											{
 												this.isPicList = true;
 											}
 											else
 											{
-												if (Operators.CompareString(text, ".giflist", false).Equals(0))
+												if (Operators.CompareString(extension, ".giflist", false).Equals(0))
 												{
 													this.isGifList = true;
 												}
 												else
 												{
-													if (Operators.CompareString(text, ".jpeg", false).Equals(0))
+													if (Operators.CompareString(extension, ".jpeg", false).Equals(0))
 													{
-														flag3 = true;
+														isImage = true;
 													}
 													else
 													{
-														if (Operators.CompareString(text, ".jpe", false).Equals(0))
+														if (Operators.CompareString(extension, ".jpe", false).Equals(0))
 														{
-															flag3 = true;
+															isImage = true;
 														}
 														else
 														{
-															if (Operators.CompareString(text, ".jfif", false).Equals(0))
+															if (Operators.CompareString(extension, ".jfif", false).Equals(0))
 															{
-																flag3 = true;
+																isImage = true;
 															}
 															else
 															{
-																if (Operators.CompareString(text, ".dib", false).Equals(0))
+																if (Operators.CompareString(extension, ".dib", false).Equals(0))
 																{
-																	flag3 = true;
+																	isImage = true;
 																}
 															}
 														}
@@ -1396,7 +1390,7 @@ namespace ScreenSaverSetup
 							}
 						}
 					}
-					result = flag3;
+					result = isImage;
 				}
 			}
 			return result;
@@ -1426,44 +1420,44 @@ namespace ScreenSaverSetup
 		[MethodImpl(MethodImplOptions.NoInlining | MethodImplOptions.NoOptimization)]
 		private void TextBox_DragDrop(object sender, DragEventArgs e)
 		{
-			string text = this.GetDroppedPath(RuntimeHelpers.GetObjectValue(sender), e);
-			if (!Operators.CompareString(text, "", false).Equals(0))
+			string droppedPath = this.GetDroppedPath(RuntimeHelpers.GetObjectValue(sender), e);
+			if (!Operators.CompareString(droppedPath, "", false).Equals(0))
 			{
 				// Clearing both flags makes the resulting TextChanged redraw the icons even if the
 				// same path was shown before.
 				this.hasExeIcon = false;
 				this.hasFileIcon = false;
-				string extension = Path.GetExtension(text);
+				string extension = Path.GetExtension(droppedPath);
 				if (!Operators.CompareString(extension, "", false).Equals(0))
 				{
 					if (Operators.CompareString(extension.ToLower(), ".exe", false).Equals(0))
 					{
-						this.ExeTextBox.Text = text;
+						this.ExeTextBox.Text = droppedPath;
 					}
 					else
 					{
 						if (Operators.CompareString(extension.ToLower(), ".lnk", false).Equals(0))
 						{
-							this.RemoveQuotes(ref text);
-							this.shortcutPath = text;
+							this.RemoveQuotes(ref droppedPath);
+							this.shortcutPath = droppedPath;
 							this.ApplyShortcut();
 						}
 						else
 						{
-							if (File.Exists(text))
+							if (File.Exists(droppedPath))
 							{
-								this.RemoveQuotes(ref text);
-								this.FileNameTextBox.Text = text;
+								this.RemoveQuotes(ref droppedPath);
+								this.FileNameTextBox.Text = droppedPath;
 							}
 						}
 					}
 				}
 				else
 				{
-					if (Directory.Exists(text))
+					if (Directory.Exists(droppedPath))
 					{
-						this.RemoveQuotes(ref text);
-						this.FileNameTextBox.Text = text;
+						this.RemoveQuotes(ref droppedPath);
+						this.FileNameTextBox.Text = droppedPath;
 					}
 				}
 			}
@@ -1481,8 +1475,8 @@ namespace ScreenSaverSetup
 				return "";
 			}
 			// Appending CRLF and then cutting the last two characters returns files[0] unchanged.
-			string text = files[0] + "\r\n";
-			return Strings.Mid(text, 1, Strings.Len(text) - 2);
+			string firstFile = files[0] + "\r\n";
+			return Strings.Mid(firstFile, 1, Strings.Len(firstFile) - 2);
 		}
 
 		/// <summary>
@@ -1538,34 +1532,34 @@ namespace ScreenSaverSetup
 
 		private void InstallScreenSaver()
 		{
-			bool flag = false;
-			string text = Application.StartupPath + this.scrFileName;
-			if (File.Exists(text))
+			bool shouldCopy = false;
+			string sourceScrPath = Application.StartupPath + this.scrFileName;
+			if (File.Exists(sourceScrPath))
 			{
-				string str = Environment.GetFolderPath(Environment.SpecialFolder.System);
-				string text2 = str + this.scrFileName;
-				if (!File.Exists(text2))
+				string systemFolder = Environment.GetFolderPath(Environment.SpecialFolder.System);
+				string systemScrPath = systemFolder + this.scrFileName;
+				if (!File.Exists(systemScrPath))
 				{
-					flag = true;
+					shouldCopy = true;
 				}
 				else
 				{
-					string fileVersion = FileVersionInfo.GetVersionInfo(text).FileVersion;
-					string fileVersion2 = FileVersionInfo.GetVersionInfo(text2).FileVersion;
-					if (Operators.CompareString(fileVersion, fileVersion2, false) > 0)
+					string sourceVersion = FileVersionInfo.GetVersionInfo(sourceScrPath).FileVersion;
+					string systemVersion = FileVersionInfo.GetVersionInfo(systemScrPath).FileVersion;
+					if (Operators.CompareString(sourceVersion, systemVersion, false) > 0)
 					{
-						flag = true;
+						shouldCopy = true;
 					}
 				}
-				if (flag)
+				if (shouldCopy)
 				{
 					try
 					{
 						// Here the copy runs only when the system file is absent, so a newer
-						// version sets flag but does not replace the existing file.
-						if (File.Exists(text) && !File.Exists(text2))
+						// version sets shouldCopy but does not replace the existing file.
+						if (File.Exists(sourceScrPath) && !File.Exists(systemScrPath))
 						{
-							FileSystemProxy.FileSystem.CopyFile(text, text2, UIOption.OnlyErrorDialogs, UICancelOption.ThrowException);
+							FileSystemProxy.FileSystem.CopyFile(sourceScrPath, systemScrPath, UIOption.OnlyErrorDialogs, UICancelOption.ThrowException);
 						}
 					}
 					catch (Exception ex)
