@@ -1188,7 +1188,7 @@ namespace ScreenSaverSetup
 						}
 						try
 						{
-							this.FilePictureBox.Image = (Bitmap)((Bitmap)Resources.folder.Clone());
+							this.FilePictureBox.Image = (Bitmap)Resources.folder.Clone();
 							this.hasFileIcon = true;
 						}
 						catch (Exception ex)
