@@ -1,6 +1,6 @@
 Public Class DriveSelectForm
 
-    Private Sub Formドライブ選択_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub Formドライブ選択_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
 
         Dim FormWait As New StartupForm
@@ -146,7 +146,7 @@ Public Class DriveSelectForm
 
         ' This takes the first three characters of the startup path, e.g. "E:\" from "E:\Tools",
         ' and compares them with the drive roots.
-        Dim AppIcon As String = Mid(Application.StartupPath, 1, 3)
+        Dim AppDrive As String = Mid(Application.StartupPath, 1, 3)
 
         For ii As Integer = 0 To SharedState.Names.Length - 1
 
@@ -172,7 +172,7 @@ Public Class DriveSelectForm
 
             ' The program's own drive gets False even when it is removable. Fixed drives keep the
             ' default.
-            If ドライブ文字列 = AppIcon Then
+            If ドライブ文字列 = AppDrive Then
                 SharedState.LinkEntries(ii).起動済みのドライブ = False
 
             ElseIf ドライブタイプ.ToString = "Removable" Then
