@@ -698,18 +698,18 @@ Public Class ResetSettingsForm
 
         IconText = SC.Iconlocation.ToString()
 
-        Dim LacoIcon As Integer = Len(IconText)
+        Dim keptLength As Integer = Len(IconText)
         Dim i As Integer
         ' IconLocation is "path,index". Only the text before the last comma is kept, so
         ' "C:\A\b.exe,0" gives "C:\A\b.exe". With no comma the whole string is kept. Setting i to
         ' 1 ends the loop after this pass.
         For i = Len(IconText) To 1 Step -1
             If Mid(IconText, i, 1) = "," Then
-                LacoIcon = i - 1
+                keptLength = i - 1
                 i = 1
             End If
         Next i
-        IconText = Mid(IconText, 1, LacoIcon)
+        IconText = Mid(IconText, 1, keptLength)
         GetIconName = IconText
     End Sub
 
@@ -726,7 +726,7 @@ Public Class ResetSettingsForm
         Dim FGet As Boolean
         Dim GetApp As String = Nothing
         Dim GetIconEXE As String = Nothing
-        Dim LacoFace As Integer
+        Dim suffixIndex As Integer
 
         For Each filename In entries
             If System.IO.Path.GetExtension(filename).ToLower <> ".lnk" Then
@@ -749,9 +749,9 @@ Public Class ResetSettingsForm
                 ' ShortCutNum; the empty suffix gives the bare name. The target must equal one
                 ' candidate exactly, ignoring case. The suffixes are distinct, so a link is
                 ' deleted at most once.
-                For LacoFace = 0 To UBound(ShortCutNum)
+                For suffixIndex = 0 To UBound(ShortCutNum)
                     Dim gatagata As String
-                    gatagata = "半透明Viewer" & ShortCutNum(LacoFace) & ".exe"
+                    gatagata = "半透明Viewer" & ShortCutNum(suffixIndex) & ".exe"
 
                     If strFile.ToLower <> gatagata.ToLower Then
                         Continue For
@@ -759,7 +759,7 @@ Public Class ResetSettingsForm
 
                     '見つけて削除
                     System.IO.File.Delete(filename)
-                Next LacoFace
+                Next suffixIndex
             End If
         Next filename
 
@@ -1203,50 +1203,50 @@ Loading:
     Private Sub CheckBox_All_Check()
 
         If IfFlag = True Then Exit Sub
-        Dim chfk As Boolean = True
+        Dim allChecked As Boolean = True
         If SemiTransparentShortcutCheck.Checked = False Then
-            chfk = False
+            allChecked = False
         End If
         If SampleShortcutCheck.Checked = False Then
-            chfk = False
+            allChecked = False
         End If
         If OptionRemoveCheck.Checked = False Then
-            chfk = False
+            allChecked = False
         End If
         If SampleShortcut4Check.Checked = False Then
-            chfk = False
+            allChecked = False
         End If
         If SphericalShortcutCheck.Checked = False Then
-            chfk = False
+            allChecked = False
         End If
         If TrailFolderCheck.Checked = False Then
-            chfk = False
+            allChecked = False
         End If
         If MaskFolderCheck.Checked = False Then
-            chfk = False
+            allChecked = False
         End If
 
         If StartUpFolderCheck.Checked = False Then
-            chfk = False
+            allChecked = False
         End If
         If SendToFolderCheck.Checked = False Then
-            chfk = False
+            allChecked = False
         End If
         If ScreenSaverCheck.Checked = False Then
-            chfk = False
+            allChecked = False
         End If
 
         If VerifyInfoCheck.Checked = False Then
-            chfk = False
+            allChecked = False
         End If
         If SettingsFileCheck.Checked = False Then
-            chfk = False
+            allChecked = False
         End If
         If SettingsFolderCheck.Checked = False Then
-            chfk = False
+            allChecked = False
         End If
 
-        If chfk = False Then
+        If allChecked = False Then
             DeleteAllCheck.Checked = False
         End If
     End Sub
