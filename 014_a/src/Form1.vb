@@ -532,7 +532,7 @@ EndOfProgram:
     Private Sub PictureBox1_Paint(sender As Object, e As PaintEventArgs) Handles PictureBox1.Paint
 
         Dim f1 As Font = Control.DefaultFont
-        Dim f1Font As SizeF
+        Dim f1Size As SizeF
         Dim f1message As String
 
         Dim y_Yoko As Integer = 1
@@ -579,12 +579,12 @@ EndOfProgram:
                 brushFontColor = Brushes.Blue
         End Select
 
-        f1Font = e.Graphics.MeasureString(f1message, f1)
+        f1Size = e.Graphics.MeasureString(f1message, f1)
 
         ' This centres the text, and the Double result is rounded to Integer. For example, (160 /
         ' 2) - (101 / 2) = 29.5 becomes 30.
-        y_Yoko = (PictureBox1.Width / 2) - (f1Font.Width / 2)
-        y_Tate = (PictureBox1.Height / 2) - (f1Font.Height / 2)
+        y_Yoko = (PictureBox1.Width / 2) - (f1Size.Width / 2)
+        y_Tate = (PictureBox1.Height / 2) - (f1Size.Height / 2)
 
         ' The text is drawn in brushColor at offsets up to 4 pixels, then once in brushFontColor
         ' at the centre, which gives it an outline.
