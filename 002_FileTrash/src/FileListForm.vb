@@ -118,7 +118,7 @@ Public Class FileListForm
         rect = My.Computer.Screen.Bounds
         ' The preset question is asked only on landscape screens. Yes turns on details and
         ' two-line display and sets size 11, which is 55 scaled by screen height / 800. On a
-        ' 1080-pixel screen that gives RowHeight CInt(55 * 1080 / 800) = 74 and PageSize CInt(20 *
+        ' 1080-pixel screen that gives RowHeight CInt(55 * 1080 / 800) = 74 and FontSize CInt(20 *
         ' 74 / 25) = 59.
         If rect.Width < rect.Height Then
         Else
@@ -132,8 +132,8 @@ Public Class FileListForm
                 DisplayState.RowHeight = CInt(マウスホイール値 * My.Computer.Screen.Bounds.Height / 800)
                 DisplayState.IconSize = DisplayState.RowHeight
 
-                DisplayState.DragIndex = 0 * DisplayState.IconSize
-                DisplayState.PageSize = CInt(20 * DisplayState.IconSize / 25)
+                DisplayState.ScrollPosition = 0 * DisplayState.IconSize
+                DisplayState.FontSize = CInt(20 * DisplayState.IconSize / 25)
 
                 FilePictureBox.Refresh()
 
@@ -147,14 +147,14 @@ Public Class FileListForm
 #End Region
 
     ''' <summary>
-    ''' HoverIndex acts as the scroll speed in pixels that the timer adds to DragIndex twice per
+    ''' ScrollSpeed is the speed in pixels that the timer adds to ScrollPosition twice per
     ''' tick. One wheel notch (Delta 120) gives -4 upward or +4 downward.
     ''' </summary>
     Private Sub フォーム_MouseWheel(sender As Object, e As MouseEventArgs) Handles Me.MouseWheel
 
         Dim x As Double
         x = -e.Delta / 30
-        DisplayState.HoverIndex = CInt(x)
+        DisplayState.ScrollSpeed = CInt(x)
 
     End Sub
 
@@ -199,28 +199,28 @@ Public Class FileListForm
                 ダブルクリック()
             End If
 
-            If Math.Abs(DisplayState.HoverIndex) > 10 Then
-                DisplayState.HoverIndex = 10
+            If Math.Abs(DisplayState.ScrollSpeed) > 10 Then
+                DisplayState.ScrollSpeed = 10
             End If
         End If
 
         If e.Button = MouseButtons.Right Then
-            If DisplayState.HoverIndex <> 0 Then
-                ' A right-click stops any motion and floors DragIndex to the start of the top row.
+            If DisplayState.ScrollSpeed <> 0 Then
+                ' A right-click stops any motion and floors ScrollPosition to the start of the top row.
                 ' For example, 130 with IconSize 50 becomes 100.
-                DisplayState.DragIndex = CInt(Int(CDbl(DisplayState.DragIndex) / CDbl(DisplayState.IconSize)) * DisplayState.IconSize)
-                DisplayState.HoverIndex = 0
+                DisplayState.ScrollPosition = CInt(Int(CDbl(DisplayState.ScrollPosition) / CDbl(DisplayState.IconSize)) * DisplayState.IconSize)
+                DisplayState.ScrollSpeed = 0
             End If
 
-            If DisplayState.HoverIndex = 0 Then
-                ' The row under the pointer is (DragIndex + Y) / IconSize, clamped to the list.
-                ' ScrollOffset keeps the display row, and SelectedIndex keeps the Items index that
+            If DisplayState.ScrollSpeed = 0 Then
+                ' The row under the pointer is (ScrollPosition + Y) / IconSize, clamped to the list.
+                ' SelectedRow keeps the display row, and SelectedIndex keeps the Items index that
                 ' row shows in the current order.
-                n2 = CInt(Int(CDbl(DisplayState.DragIndex + マウス押下Y) / CDbl(DisplayState.IconSize)))
+                n2 = CInt(Int(CDbl(DisplayState.ScrollPosition + マウス押下Y) / CDbl(DisplayState.IconSize)))
                 If n2 < 0 Then n2 = 0
                 If n2 > DisplayState.Items.Length - 1 Then n2 = DisplayState.Items.Length - 1
 
-                DisplayState.ScrollOffset = n2
+                DisplayState.SelectedRow = n2
                 DisplayState.SelectedIndex = CInt(GetSortValue(n2))
                 name = DisplayState.Items(n2).フルパス
 
@@ -231,12 +231,12 @@ Public Class FileListForm
     End Sub
 
     Private Sub FilePictureBox_MouseEnter(sender As Object, e As EventArgs) Handles FilePictureBox.MouseEnter
-        DisplayState.AutoSave = True
+        DisplayState.IsMouseOver = True
         FilePictureBox.Focus()
     End Sub
 
     Private Sub FilePictureBox_MouseLeave(sender As Object, e As EventArgs) Handles FilePictureBox.MouseLeave
-        DisplayState.AutoSave = False
+        DisplayState.IsMouseOver = False
     End Sub
 
     Private Sub FilePictureBox_MouseMove(sender As Object, e As MouseEventArgs) Handles FilePictureBox.MouseMove
@@ -256,7 +256,7 @@ Public Class FileListForm
                     If pos > (DisplayState.Items.Length - 3) * DisplayState.IconSize Then
                         pos = (DisplayState.Items.Length - 3) * DisplayState.IconSize
                     End If
-                    ScrollToOffset(DisplayState.DragIndex, pos)
+                    ScrollToOffset(DisplayState.ScrollPosition, pos)
                 End If
             ElseIf マウス押下Y - y <> 0 Then
                 ' Dragging in the list sets a speed of one eighth of the distance from the press
@@ -264,12 +264,12 @@ Public Class FileListForm
                 ' Dragging 40 px down gives -5, and 300 px down gives -1200 before the clamp.
                 Dim rate As Integer = 1
                 If Math.Abs(マウス押下Y - y) > 250 Then rate = 32
-                DisplayState.HoverIndex = CInt(-(y - マウス押下Y) / 2 / 4 * rate)
-                If DisplayState.HoverIndex > DisplayState.CanvasWidth Then
-                    DisplayState.HoverIndex = DisplayState.CanvasWidth
+                DisplayState.ScrollSpeed = CInt(-(y - マウス押下Y) / 2 / 4 * rate)
+                If DisplayState.ScrollSpeed > DisplayState.MaxScrollSpeed Then
+                    DisplayState.ScrollSpeed = DisplayState.MaxScrollSpeed
                 End If
-                If DisplayState.HoverIndex < -DisplayState.CanvasWidth Then
-                    DisplayState.HoverIndex = -DisplayState.CanvasWidth
+                If DisplayState.ScrollSpeed < -DisplayState.MaxScrollSpeed Then
+                    DisplayState.ScrollSpeed = -DisplayState.MaxScrollSpeed
                 End If
             End If
         End If
@@ -279,16 +279,16 @@ Public Class FileListForm
         ドラッグ中 = False
 
         ' A click that did not move, made while the list is coasting, only stops it. It waits for
-        ' a timer step to finish, then rounds DragIndex to the nearest row, so 130 with IconSize
+        ' a timer step to finish, then rounds ScrollPosition to the nearest row, so 130 with IconSize
         ' 50 becomes 150. 位置合わせ中 keeps the timer still meanwhile and blocks re-entry.
-        If (マウス押下X = e.X And マウス押下Y = e.Y) AndAlso Math.Abs(DisplayState.HoverIndex) >= 1 Then
+        If (マウス押下X = e.X And マウス押下Y = e.Y) AndAlso Math.Abs(DisplayState.ScrollSpeed) >= 1 Then
             If 位置合わせ中 Then Exit Sub
             Do While 自動移動中
                 Thread.Sleep(10)
             Loop
             位置合わせ中 = True
-            DisplayState.DragIndex = CInt(Fix((DisplayState.DragIndex + DisplayState.IconSize / 2) / DisplayState.IconSize) * DisplayState.IconSize)
-            DisplayState.HoverIndex = 0
+            DisplayState.ScrollPosition = CInt(Fix((DisplayState.ScrollPosition + DisplayState.IconSize / 2) / DisplayState.IconSize) * DisplayState.IconSize)
+            DisplayState.ScrollSpeed = 0
             FilePictureBox.Refresh()
             位置合わせ中 = False
             Exit Sub
@@ -304,19 +304,19 @@ Public Class FileListForm
                 If pos > (DisplayState.Items.Length - 3) * DisplayState.IconSize Then
                     pos = (DisplayState.Items.Length - 3) * DisplayState.IconSize
                 End If
-                ScrollToOffset(DisplayState.DragIndex, pos)
-                DisplayState.HoverIndex = 0
+                ScrollToOffset(DisplayState.ScrollPosition, pos)
+                DisplayState.ScrollSpeed = 0
                 Exit Sub
             End If
         ElseIf マウス押下X = e.X And マウス押下Y = e.Y Then
-            If DisplayState.HoverIndex = 0 Then
+            If DisplayState.ScrollSpeed = 0 Then
                 Dim 前の選択 As Integer = DisplayState.SelectedIndex
                 Dim name As String
-                Dim n2 As Integer = CInt(Int(CDbl(DisplayState.DragIndex + マウス押下Y) / CDbl(DisplayState.IconSize)))
+                Dim n2 As Integer = CInt(Int(CDbl(DisplayState.ScrollPosition + マウス押下Y) / CDbl(DisplayState.IconSize)))
                 If n2 < 0 Then n2 = 0
                 If n2 > DisplayState.Items.Length - 1 Then n2 = DisplayState.Items.Length - 1
 
-                DisplayState.ScrollOffset = n2
+                DisplayState.SelectedRow = n2
                 DisplayState.SelectedIndex = CInt(GetSortValue(n2))
                 name = DisplayState.Items(n2).フルパス
 
@@ -345,19 +345,19 @@ Public Class FileListForm
                 End If
                 FilePictureBox.Refresh()
             End If
-            If DisplayState.HoverIndex <> 0 Then
-                DisplayState.HoverIndex = Math.Sign(DisplayState.HoverIndex)
+            If DisplayState.ScrollSpeed <> 0 Then
+                DisplayState.ScrollSpeed = Math.Sign(DisplayState.ScrollSpeed)
                 Exit Sub
             End If
-        ElseIf DisplayState.HoverIndex <> 0 Then
+        ElseIf DisplayState.ScrollSpeed <> 0 Then
             DisplayState.IsBusy = True
         End If
     End Sub
 
     ''' <summary>
-    ''' Draws only the rows in view. DragIndex is the scroll offset of the list in pixels. 先頭行 is
+    ''' Draws only the rows in view. ScrollPosition is the scroll offset of the list in pixels. 先頭行 is
     ''' the first row it reaches and ずれ is how many pixels of that row lie above the top edge. For
-    ''' example, DragIndex 130 with rows of 50 starts at row 2, drawn from y = -30.
+    ''' example, ScrollPosition 130 with rows of 50 starts at row 2, drawn from y = -30.
     ''' </summary>
     Private Sub FilePictureBox_Paint(sender As Object, e As PaintEventArgs) Handles FilePictureBox.Paint
         If frmLoading Then Exit Sub
@@ -369,10 +369,10 @@ Public Class FileListForm
         Dim 括弧幅 As Integer = CInt(40 * 倍率)
         Dim 番号幅 As Integer = 30
         Dim 名前幅 As Integer = CInt(120 * 倍率)
-        ' PageIndex is the start position for Mid below. Padding with PageIndex + 1 spaces keeps
+        ' TextScrollColumn is the start position for Mid below. Padding with TextScrollColumn + 1 spaces keeps
         ' the length argument of those Mid calls from going negative, which would throw. The
         ' scrollbar minimum of 1 keeps the start position valid.
-        Dim 空白 As String = StrDup(DisplayState.PageIndex + 1, " ")
+        Dim 空白 As String = StrDup(DisplayState.TextScrollColumn + 1, " ")
         Dim 二行 As String = "■" & vbCrLf & "■"
         Dim 三行 As String = "■" & vbCrLf & "■" & vbCrLf & "■"
         Dim 二行可 As Boolean = False
@@ -402,25 +402,25 @@ Public Class FileListForm
         End If
 
         Dim 行高 As Integer = DisplayState.IconSize
-        Dim 先頭行 As Integer = CInt(Int(DisplayState.DragIndex / 行高))
-        Dim ずれ As Integer = DisplayState.DragIndex - 先頭行 * 行高
-        Dim 基準フォント As New Font(" ", DisplayState.PageSize)
+        Dim 先頭行 As Integer = CInt(Int(DisplayState.ScrollPosition / 行高))
+        Dim ずれ As Integer = DisplayState.ScrollPosition - 先頭行 * 行高
+        Dim 基準フォント As New Font(" ", DisplayState.FontSize)
         Dim 基準サイズ As SizeF = e.Graphics.MeasureString("#", 基準フォント)
-        Dim 文字率 As Single = 基準サイズ.Height / DisplayState.PageSize
+        Dim 文字率 As Single = 基準サイズ.Height / DisplayState.FontSize
 
         ' One extra row above and below covers rows that are only partly visible.
         For td As Integer = -1 To 0 + 行数 + 1
-            Dim 字サイズ括弧 As Integer = DisplayState.PageSize + 1
-            Dim 字サイズ名前 As Integer = DisplayState.PageSize + 1
+            Dim 字サイズ括弧 As Integer = DisplayState.FontSize + 1
+            Dim 字サイズ名前 As Integer = DisplayState.FontSize + 1
             Dim fNo As Integer = td + 先頭行
             Dim 行No As Integer = fNo
 
             If fNo <= DisplayState.Items.Length - 1 And fNo >= 0 Then
-                ' Total picks which Cells table maps a display row to an Items index. Total 3
+                ' SortOrder picks which Cells table maps a display row to an Items index. SortOrder 3
                 ' reads the last-modified table and 4 the creation table, matching GetSortValue
                 ' and OrderComboBox_SelectedIndexChanged. A new key must be added in all three
                 ' places.
-                Select Case DisplayState.Total
+                Select Case DisplayState.SortOrder
                     Case 0
                         fNo = DisplayState.Cells(fNo).No一フォルダ順
                     Case 1
@@ -440,7 +440,7 @@ Public Class FileListForm
                 End Select
 
                 Dim 日時 As String = "作成 " + DisplayState.Items(fNo).createファイル作成日時
-                If DisplayState.Total = 3 Then
+                If DisplayState.SortOrder = 3 Then
                     日時 = "更新 " + DisplayState.Items(fNo).last更新日時
                 End If
                 Dim 名前 As String = DisplayState.Items(fNo).ファイル名NoExt
@@ -487,13 +487,13 @@ Public Class FileListForm
                     括弧 = "( - )"
                 End If
 
-                If DisplayState.Total = 6 Then
+                If DisplayState.SortOrder = 6 Then
                     Dim 回数 As String = DisplayState.Items(fNo).重複回数.ToString
                     括弧 = "(" + 回数 + "回)"
-                ElseIf DisplayState.Total = 5 Then
+                ElseIf DisplayState.SortOrder = 5 Then
                     Dim 深さ As String = DisplayState.Items(fNo).階層の深さ.ToString
                     括弧 = "(" + 深さ + "\)"
-                ElseIf DisplayState.Total = 9 Then
+                ElseIf DisplayState.SortOrder = 9 Then
                     Dim 大きさ As String = DisplayState.Items(fNo).ファイルサイズstr
                     括弧 = "(" + 大きさ + ")"
                 End If
@@ -533,7 +533,7 @@ Public Class FileListForm
 
                 Dim 括弧フォント As Font
                 Dim 括弧寸法 As SizeF
-                ' Shrinks from PageSize by one point until the text is narrower than 括弧幅 and lower
+                ' Shrinks from FontSize by one point until the text is narrower than 括弧幅 and lower
                 ' than the row. The loop runs at least once.
                 Do
                     字サイズ括弧 -= 1
@@ -557,7 +557,7 @@ Public Class FileListForm
                 ' Columns from the left are the row number (30 px plus 15), the check box, the
                 ' bracket text, the name, and then the path from 名前幅 onward. チェックX is kept for the
                 ' box, which is drawn last.
-                e.Graphics.DrawString(" " + CStr(行No + DisplayState.Layer), 番号フォント, brush, x, y + 番号上 + 1)
+                e.Graphics.DrawString(" " + CStr(行No + DisplayState.RowNumberBase), 番号フォント, brush, x, y + 番号上 + 1)
                 x += 番号幅
                 x += 15
                 Dim チェックX As Integer = x
@@ -591,7 +591,7 @@ Public Class FileListForm
 
                 Dim 一行 As Boolean = True
                 ' Two-line mode puts the path on the first line and the details below it, both
-                ' shifted by PageIndex. This applies only when two lines fit within IconSize - 3;
+                ' shifted by TextScrollColumn. This applies only when two lines fit within IconSize - 3;
                 ' otherwise it falls back to one line.
                 If 二行表示 Then
                     一行 = False
@@ -601,8 +601,8 @@ Public Class FileListForm
                         If パス寸法.Height > DisplayState.IconSize - 3 Then
                             一行 = True
                         Else
-                            詳細 = Mid(詳細 + 空白, DisplayState.PageIndex, Len(詳細) + Len(空白) - DisplayState.PageIndex + 1)
-                            パス = Mid(パス + 空白, DisplayState.PageIndex, Len(パス) + Len(空白) - DisplayState.PageIndex + 1)
+                            詳細 = Mid(詳細 + 空白, DisplayState.TextScrollColumn, Len(詳細) + Len(空白) - DisplayState.TextScrollColumn + 1)
+                            パス = Mid(パス + 空白, DisplayState.TextScrollColumn, Len(パス) + Len(空白) - DisplayState.TextScrollColumn + 1)
                             パス = パス + vbCrLf + 詳細
                         End If
                     End If
@@ -614,11 +614,11 @@ Public Class FileListForm
                     End If
                 End If
                 ' In one-line mode the details come before the path, and both are shifted by
-                ' PageIndex characters.
+                ' TextScrollColumn characters.
                 If 一行 Then
                     パス = 詳細 + パス
                     パス += 空白
-                    パス = Mid(パス, DisplayState.PageIndex, Len(パス) - DisplayState.PageIndex + 1)
+                    パス = Mid(パス, DisplayState.TextScrollColumn, Len(パス) - DisplayState.TextScrollColumn + 1)
                     x += 名前幅
                     e.Graphics.DrawString(パス, パスフォント, brush, x, y + パス上)
                 End If
@@ -674,7 +674,7 @@ Public Class FileListForm
                     e.Graphics.DrawString(記号, New Font(" ", 記号サイズ), Brushes.Blue, cx, cy)
                 End If
 
-                If fNo = DisplayState.ScrollOffset Then
+                If fNo = DisplayState.SelectedRow Then
                     フォーカスファイル名 = ファイル名
                 End If
             End If
@@ -684,13 +684,13 @@ Public Class FileListForm
         ' rows. For example, row 10 of 100 in a 300 px box runs from 30 to 39. It turns red while
         ' the list moves.
         Dim 濃色 As Color = Color.FromArgb(100, 0, 0, 0)
-        Dim 上端 As Integer = CInt(DisplayState.DragIndex / 行高 / DisplayState.Items.Length * FilePictureBox.Height)
-        Dim 下端 As Integer = CInt((DisplayState.DragIndex / 行高 + 3) / DisplayState.Items.Length * FilePictureBox.Height)
+        Dim 上端 As Integer = CInt(DisplayState.ScrollPosition / 行高 / DisplayState.Items.Length * FilePictureBox.Height)
+        Dim 下端 As Integer = CInt((DisplayState.ScrollPosition / 行高 + 3) / DisplayState.Items.Length * FilePictureBox.Height)
         Dim レールX As Integer = FilePictureBox.Width - xレール終
         Dim 薄色 As Color = Color.FromArgb(50, 0, 0, 0)
         e.Graphics.FillRectangle(New SolidBrush(薄色), レールX, 0, xレール終, FilePictureBox.Height)
         e.Graphics.FillRectangle(New SolidBrush(濃色), レールX, 上端 - 1 - 1, xレール終, 下端 - 上端 + 2 + 2)
-        If Not (DisplayState.HoverIndex = 0) Or DisplayState.IsDragging Then
+        If Not (DisplayState.ScrollSpeed = 0) Or DisplayState.IsDragging Then
             薄色 = Color.FromArgb(255, 255, 0, 0)
             e.Graphics.FillRectangle(New SolidBrush(薄色), レールX, 上端 - 1 - 1, xレール終, 下端 - 上端 + 2 + 2)
         End If
@@ -717,7 +717,7 @@ Public Class FileListForm
     End Sub
 
     ''' <summary>
-    ''' Animates DragIndex from n1 to n2 and repaints each step. The step is a quarter of the
+    ''' Animates ScrollPosition from n1 to n2 and repaints each step. The step is a quarter of the
     ''' remaining distance raised to the power 0.9, at least 1 and at most 250 pixels. From 0 to
     ''' 1000 the second step is about 125. When IsLoading is set the jump is immediate, and the
     ''' routine always ends exactly at n2.
@@ -729,14 +729,14 @@ Public Class FileListForm
                 カゲン = -1
             End If
             Dim sign As Integer = CInt(カゲン)
-            DisplayState.DragIndex = n1
+            DisplayState.ScrollPosition = n1
 
             ' IsDragging paints the rail thumb red while the animation runs.
             DisplayState.IsDragging = True
             If DisplayState.IsLoading = False Then
                 Do
-                    DisplayState.DragIndex = CInt(DisplayState.DragIndex + カゲン)
-                    Dim 差 As Integer = Math.Abs(DisplayState.DragIndex - n2)
+                    DisplayState.ScrollPosition = CInt(DisplayState.ScrollPosition + カゲン)
+                    Dim 差 As Integer = Math.Abs(DisplayState.ScrollPosition - n2)
                     カゲン = CSng(Math.Sign(カゲン) * Math.Pow(差, 0.9) / 4)
                     If 0 < カゲン And カゲン < 1 Then カゲン = 1
                     If 0 > カゲン And カゲン > -1 Then カゲン = -1
@@ -752,7 +752,7 @@ Public Class FileListForm
         End If
 
         DisplayState.IsDragging = False
-        DisplayState.DragIndex = n2
+        DisplayState.ScrollPosition = n2
         FilePictureBox.Refresh()
     End Sub
 
@@ -841,43 +841,43 @@ Public Class FileListForm
         ' Moves the list by the speed twice per tick, clamped to 0 through IconSize * (Count - 3).
         ' Reaching either bound sets the speed to 0. The speed drops by one each time the top row
         ' changes, and at 0 the offset snaps to the nearest row.
-        If DisplayState.HoverIndex <> 0 Then
+        If DisplayState.ScrollSpeed <> 0 Then
             For i As Integer = 1 To 2
 
                 Dim n As Integer
-                n = CInt(Int(DisplayState.DragIndex / DisplayState.IconSize))
+                n = CInt(Int(DisplayState.ScrollPosition / DisplayState.IconSize))
 
-                If DisplayState.HoverIndex > 0 Then
-                    DisplayState.DragIndex += DisplayState.HoverIndex
-                    If DisplayState.DragIndex > DisplayState.IconSize * (DisplayState.Items.Length - 3) Then
-                        DisplayState.DragIndex = DisplayState.IconSize * (DisplayState.Items.Length - 3)
+                If DisplayState.ScrollSpeed > 0 Then
+                    DisplayState.ScrollPosition += DisplayState.ScrollSpeed
+                    If DisplayState.ScrollPosition > DisplayState.IconSize * (DisplayState.Items.Length - 3) Then
+                        DisplayState.ScrollPosition = DisplayState.IconSize * (DisplayState.Items.Length - 3)
 
-                        DisplayState.HoverIndex = 0
+                        DisplayState.ScrollSpeed = 0
                     End If
                 Else
-                    DisplayState.DragIndex += DisplayState.HoverIndex
-                    If DisplayState.DragIndex < 0 Then
-                        DisplayState.DragIndex = 0
+                    DisplayState.ScrollPosition += DisplayState.ScrollSpeed
+                    If DisplayState.ScrollPosition < 0 Then
+                        DisplayState.ScrollPosition = 0
 
-                        DisplayState.HoverIndex = 0
+                        DisplayState.ScrollSpeed = 0
                     End If
                 End If
 
                 Dim n2 As Integer
-                n2 = CInt(Int(DisplayState.DragIndex / DisplayState.IconSize))
-                If DisplayState.HoverIndex <> 0 Then
+                n2 = CInt(Int(DisplayState.ScrollPosition / DisplayState.IconSize))
+                If DisplayState.ScrollSpeed <> 0 Then
                     If n <> n2 Then
-                        DisplayState.HoverIndex = Math.Sign(DisplayState.HoverIndex) * (Math.Abs(DisplayState.HoverIndex) - 1)
+                        DisplayState.ScrollSpeed = Math.Sign(DisplayState.ScrollSpeed) * (Math.Abs(DisplayState.ScrollSpeed) - 1)
                     End If
                 End If
 
-                If DisplayState.HoverIndex = 0 Then
+                If DisplayState.ScrollSpeed = 0 Then
                     Dim amari As Integer
-                    amari = CInt(DisplayState.DragIndex - Int(DisplayState.DragIndex / DisplayState.IconSize) * DisplayState.IconSize)
+                    amari = CInt(DisplayState.ScrollPosition - Int(DisplayState.ScrollPosition / DisplayState.IconSize) * DisplayState.IconSize)
                     If amari < DisplayState.IconSize / 2 Then
-                        DisplayState.DragIndex = CInt(Int(DisplayState.DragIndex / DisplayState.IconSize) * DisplayState.IconSize)
+                        DisplayState.ScrollPosition = CInt(Int(DisplayState.ScrollPosition / DisplayState.IconSize) * DisplayState.IconSize)
                     Else
-                        DisplayState.DragIndex = CInt(Int(DisplayState.DragIndex / DisplayState.IconSize) * DisplayState.IconSize + DisplayState.IconSize)
+                        DisplayState.ScrollPosition = CInt(Int(DisplayState.ScrollPosition / DisplayState.IconSize) * DisplayState.IconSize + DisplayState.IconSize)
                     End If
                 End If
             Next i
@@ -887,9 +887,9 @@ Public Class FileListForm
         ' After a drag release, the speed shrinks by one per tick and IsBusy is cleared once it is
         ' 3 or less. For example, speed 10 reaches 2 after eight ticks.
         If DisplayState.IsBusy = True Then
-            Dim a As Integer = Math.Abs(DisplayState.HoverIndex)
+            Dim a As Integer = Math.Abs(DisplayState.ScrollSpeed)
             If a >= 3 Then
-                DisplayState.HoverIndex = (a - 1) * Math.Sign(DisplayState.HoverIndex)
+                DisplayState.ScrollSpeed = (a - 1) * Math.Sign(DisplayState.ScrollSpeed)
             End If
             If a <= 3 Then
                 DisplayState.IsBusy = False
@@ -900,12 +900,12 @@ Public Class FileListForm
     End Sub
 
     ''' <summary>
-    ''' Returns the Items index shown at display row うぃんどうレールNo in the current order. A Total with
+    ''' Returns the Items index shown at display row うぃんどうレールNo in the current order. A SortOrder with
     ''' no table returns 0.
     ''' </summary>
     Public Function GetSortValue(ByVal うぃんどうレールNo As Integer) As Object
         Dim rNo As Integer
-        Select Case DisplayState.Total
+        Select Case DisplayState.SortOrder
             Case 1
                 rNo = DisplayState.Cells(うぃんどうレールNo).No二ファイル順
             Case 0
@@ -1445,7 +1445,7 @@ Public Class FileListForm
         Next i
 
         ' This sort is descending (it swaps when the next count is larger), unlike the other keys.
-        ' The result goes to No七チェック済の数順, which Total 6 and "重複順" read.
+        ' The result goes to No七チェック済の数順, which SortOrder 6 and "重複順" read.
         For i As Integer = 0 To ns２s.Length - 1
             For k As Integer = 0 To ns２s.Length - 1 - 1
                 Dim 率１ As Integer = DisplayState.Items(cs(k)).重複回数
@@ -1535,15 +1535,15 @@ Public Class FileListForm
     ''' </summary>
     Private Sub TrackSize_Scroll(sender As Object, e As EventArgs) Handles TrackSize.Scroll
 
-        Dim n As Integer = CInt(Int(DisplayState.DragIndex / DisplayState.IconSize))
+        Dim n As Integer = CInt(Int(DisplayState.ScrollPosition / DisplayState.IconSize))
 
         マウスホイール値 = TrackSize.Value * 5
         Dim 画面高さ As Integer = My.Computer.Screen.Bounds.Height
         DisplayState.RowHeight = CInt(マウスホイール値 * 画面高さ / 800)
         DisplayState.IconSize = DisplayState.RowHeight
 
-        DisplayState.DragIndex = n * DisplayState.IconSize
-        DisplayState.PageSize = CInt(20 * DisplayState.IconSize / 25)
+        DisplayState.ScrollPosition = n * DisplayState.IconSize
+        DisplayState.FontSize = CInt(20 * DisplayState.IconSize / 25)
 
         FilePictureBox.Refresh()
     End Sub
@@ -1680,33 +1680,33 @@ Public Class FileListForm
     End Sub
 
     ''' <summary>
-    ''' Keeps the same entry focused across a change of order. The Items index under ScrollOffset is
-    ''' read before Total changes, its row in the new table is searched (i = 1000000 ends the loop),
+    ''' Keeps the same entry focused across a change of order. The Items index under SelectedRow is
+    ''' read before SortOrder changes, its row in the new table is searched (i = 1000000 ends the loop),
     ''' and the list animates from the old offset to that row.
     ''' </summary>
     Private Sub OrderComboBox_SelectedIndexChanged(sender As Object, e As EventArgs) Handles OrderComboBox.SelectedIndexChanged
 
-        Dim cs As Integer = CInt(GetSortValue(DisplayState.ScrollOffset))
+        Dim cs As Integer = CInt(GetSortValue(DisplayState.SelectedRow))
         Dim ind As String
 
         ind = OrderComboBox.SelectedItem.ToString
         Select Case ind
             Case "フルパス順"
-                DisplayState.Total = 0
+                DisplayState.SortOrder = 0
             Case "ファイル順"
-                DisplayState.Total = 1
+                DisplayState.SortOrder = 1
             Case "拡張子順"
-                DisplayState.Total = 2
+                DisplayState.SortOrder = 2
             Case "更新日時順"
-                DisplayState.Total = 3
+                DisplayState.SortOrder = 3
             Case "作成日時順"
-                DisplayState.Total = 4
+                DisplayState.SortOrder = 4
             Case "階層順"
-                DisplayState.Total = 5
+                DisplayState.SortOrder = 5
             Case "重複順"
-                DisplayState.Total = 6
+                DisplayState.SortOrder = 6
             Case "ファイルサイズ順"
-                DisplayState.Total = 9
+                DisplayState.SortOrder = 9
         End Select
 
         Dim u As Integer
@@ -1730,18 +1730,18 @@ Public Class FileListForm
                     u = DisplayState.Cells(i).No九ファイルサイズ順
             End Select
             If cs = u Then
-                DisplayState.ScrollOffset = i
+                DisplayState.SelectedRow = i
                 i = 1000000
             End If
         Next
 
         Dim 帳尻 As Integer
-        帳尻 = DisplayState.DragIndex
+        帳尻 = DisplayState.ScrollPosition
 
-        DisplayState.DragIndex = DisplayState.ScrollOffset * DisplayState.IconSize
+        DisplayState.ScrollPosition = DisplayState.SelectedRow * DisplayState.IconSize
 
         Dim a As Integer
-        a = DisplayState.DragIndex
+        a = DisplayState.ScrollPosition
 
         ScrollToOffset(帳尻, a)
     End Sub
@@ -1863,11 +1863,11 @@ Public Class FileListForm
     End Sub
 
     ''' <summary>
-    ''' PageIndex is the character position where the path text starts. The scrollbar minimum of 1
+    ''' TextScrollColumn is the character position where the path text starts. The scrollbar minimum of 1
     ''' matches Mid, which counts from 1.
     ''' </summary>
     Private Sub FileScrollBar_Scroll(sender As Object, e As ScrollEventArgs) Handles FileScrollBar.Scroll
-        DisplayState.PageIndex = FileScrollBar.Value
+        DisplayState.TextScrollColumn = FileScrollBar.Value
 
         FilePictureBox.Refresh()
     End Sub

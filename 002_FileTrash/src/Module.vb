@@ -43,29 +43,29 @@ Module SharedState
 End Module
 
 Module DisplayState
-    Public Total As Integer
+    Public SortOrder As Integer
     Public IsBusy As Boolean
     Public SelectedIndex As Integer
-    Public HoverIndex As Integer
-    Public DragIndex As Integer
+    Public ScrollSpeed As Integer
+    Public ScrollPosition As Integer
     Public IsDragging As Boolean
-    Public ScrollOffset As Integer
+    Public SelectedRow As Integer
     Public TrashIcon As Bitmap
     Public ItemsLoaded As Integer = 0
     Public Items(0) As FileEntry
     Public Cells(0) As SortIndex
     Public Columns As Integer = 1
     Public ShowHidden As Boolean = True
-    Public AutoSave As Boolean = False
+    Public IsMouseOver As Boolean = False
     Public IconSize As Integer = 25
     Public IsPaused As Boolean = False
     Public IsLoading As Boolean = False
-    Public PageIndex As Integer = 1
-    Public PageSize As Integer = 15
+    Public TextScrollColumn As Integer = 1
+    Public FontSize As Integer = 15
     Public ScaleX As Single = 1.0F
     Public ScaleY As Single = 1.0F
-    Public Layer As Integer = 1
-    Public CanvasWidth As Integer = 640
+    Public RowNumberBase As Integer = 1
+    Public MaxScrollSpeed As Integer = 640
     Public RowHeight As Integer = 25
     Public IsEnabled As Boolean = False
 

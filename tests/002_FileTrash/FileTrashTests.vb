@@ -54,9 +54,9 @@ Public Class FileTrashTests
     Private Function OpenList() As FileListForm
         ReDim DisplayState.Items(0)
         DisplayState.ScaleY = 1
-        DisplayState.Total = 0
-        DisplayState.ScrollOffset = 0
-        DisplayState.DragIndex = 0
+        DisplayState.SortOrder = 0
+        DisplayState.SelectedRow = 0
+        DisplayState.ScrollPosition = 0
         SharedState.Session = New FileListForm
         Dim chooser As New DriveSelectForm
         chooser.DriveCombo.Items.Add(Drive)
@@ -73,7 +73,7 @@ Public Class FileTrashTests
     ''' <summary>Presses and releases the left button on the check box of a file's row.</summary>
     Private Sub ClickCheckBox(list As FileListForm, file As String)
         Dim row As Integer = Enumerable.Range(0, DisplayState.Items.Length).First(Function(r) CInt(list.GetSortValue(r)) = IndexOf(file))
-        Dim e As New MouseEventArgs(MouseButtons.Left, 1, 48, row * DisplayState.IconSize - DisplayState.DragIndex + DisplayState.IconSize \ 2, 0)
+        Dim e As New MouseEventArgs(MouseButtons.Left, 1, 48, row * DisplayState.IconSize - DisplayState.ScrollPosition + DisplayState.IconSize \ 2, 0)
         For Each handler In {"FilePictureBox_MouseDown", "FilePictureBox_MouseUp"}
             GetType(FileListForm).GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(list, {list.FilePictureBox, e})
         Next
