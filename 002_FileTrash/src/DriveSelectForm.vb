@@ -141,7 +141,7 @@ Public Class DriveSelectForm
         End If
 
         '配列を変更
-        ReDim SharedState.LinkEntries(SharedState.Names.Length - 1)
+        ReDim SharedState.DriveEntries(SharedState.Names.Length - 1)
 
 
         ' This takes the first three characters of the startup path, e.g. "E:\" from "E:\Tools",
@@ -155,7 +155,7 @@ Public Class DriveSelectForm
 
             Dim ドライブ文字列 As String = SharedState.Names(ii)
 
-            SharedState.LinkEntries(ii).ドライブレター = ドライブ文字列
+            SharedState.DriveEntries(ii).ドライブレター = ドライブ文字列
 
             ' Empty entries still keep their slot, so indexes stay aligned with Names.
             If ドライブ文字列 = "" Then Continue For
@@ -173,22 +173,22 @@ Public Class DriveSelectForm
             ' The program's own drive gets False even when it is removable. Fixed drives keep the
             ' default.
             If ドライブ文字列 = AppDrive Then
-                SharedState.LinkEntries(ii).起動済みのドライブ = False
+                SharedState.DriveEntries(ii).起動済みのドライブ = False
 
             ElseIf ドライブタイプ.ToString = "Removable" Then
-                SharedState.LinkEntries(ii).起動済みのドライブ = True
+                SharedState.DriveEntries(ii).起動済みのドライブ = True
 
             ElseIf ドライブタイプ.ToString = "CDRom" Then
-                SharedState.LinkEntries(ii).起動済みのドライブ = True
+                SharedState.DriveEntries(ii).起動済みのドライブ = True
 
             End If
 
 
         Next
 
-        For i As Integer = 0 To SharedState.LinkEntries.Length - 1 '--------------------------------
+        For i As Integer = 0 To SharedState.DriveEntries.Length - 1 '--------------------------------
 
-            Dim ドライブレター As String = SharedState.LinkEntries(i).ドライブレター
+            Dim ドライブレター As String = SharedState.DriveEntries(i).ドライブレター
 
             Me.DriveList.Items.Add(ドライブレター)
             Me.DriveCombo.Items.Add(ドライブレター)

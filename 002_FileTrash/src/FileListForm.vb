@@ -1021,8 +1021,8 @@ Public Class FileListForm
                 End Try
 
                 SharedState.SearchText = f
-                SharedState.LastPath = "+" + CStr(SharedState.Counter)
-                SharedState.LastPath = SharedState.LastPath + " (" + CStr(a) + "/" + CStr(filelistlast.Length) + ")"
+                SharedState.ProgressCount = "+" + CStr(SharedState.Counter)
+                SharedState.ProgressCount = SharedState.ProgressCount + " (" + CStr(a) + "/" + CStr(filelistlast.Length) + ")"
                 SharedState.ProgressForm.UpdateDisplay()
                 Application.DoEvents()
             End If
@@ -1122,7 +1122,7 @@ Public Class FileListForm
         SharedState.LinkTrackingTitle = "ファイル順番設定中"
         SharedState.SearchText = ""
         SharedState.FilterText = ""
-        SharedState.LastPath = ""
+        SharedState.ProgressCount = ""
 
         Dim ISOファイル数 As Integer
         ' One "*" is appended to the progress text every ISOファイル数 outer passes, about 16 per sort.
@@ -1147,7 +1147,7 @@ Public Class FileListForm
             '①フルパス順
             Thread.Sleep(100)
             kt += 1
-            SharedState.LastPath = CStr(kt) + "/" + CStr(go)
+            SharedState.ProgressCount = CStr(kt) + "/" + CStr(go)
             SharedState.SearchText = "フォルダ順並び替え"
             SharedState.ProgressForm.UpdateDisplay()
             Application.DoEvents()
@@ -1171,7 +1171,7 @@ Public Class FileListForm
 
             '②ファイル順
             kt += 1
-            SharedState.LastPath = CStr(kt) + "/" + CStr(go)
+            SharedState.ProgressCount = CStr(kt) + "/" + CStr(go)
             SharedState.SearchText = "ファイル順並び替え"
             SharedState.ProgressForm.UpdateDisplay()
             Application.DoEvents()
@@ -1204,7 +1204,7 @@ Public Class FileListForm
 
             'ファイルサイズ順
             kt += 1
-            SharedState.LastPath = CStr(kt) + "/" + CStr(go)
+            SharedState.ProgressCount = CStr(kt) + "/" + CStr(go)
             SharedState.SearchText = "ファイルサイズ順並び替え"
             SharedState.ProgressForm.UpdateDisplay()
             Application.DoEvents()
@@ -1244,7 +1244,7 @@ Public Class FileListForm
 
             '拡張子順
             kt += 1
-            SharedState.LastPath = CStr(kt) + "/" + CStr(go)
+            SharedState.ProgressCount = CStr(kt) + "/" + CStr(go)
             SharedState.SearchText = "拡張子順並び替え"
             SharedState.ProgressForm.UpdateDisplay()
             Application.DoEvents()
@@ -1297,7 +1297,7 @@ Public Class FileListForm
 
         Thread.Sleep(100)
         kt += 1
-        SharedState.LastPath = CStr(kt) + "/" + CStr(go)
+        SharedState.ProgressCount = CStr(kt) + "/" + CStr(go)
         SharedState.SearchText = "作成順並び替え"
         SharedState.ProgressForm.UpdateDisplay()
         Application.DoEvents()
@@ -1349,7 +1349,7 @@ Public Class FileListForm
 
         Thread.Sleep(100)
         kt += 1
-        SharedState.LastPath = CStr(kt) + "/" + CStr(go)
+        SharedState.ProgressCount = CStr(kt) + "/" + CStr(go)
         SharedState.SearchText = "更新順並び替え"
         SharedState.ProgressForm.UpdateDisplay()
         Application.DoEvents()
@@ -1399,7 +1399,7 @@ Public Class FileListForm
 
         Thread.Sleep(100)
         kt += 1
-        SharedState.LastPath = CStr(kt) + "/" + CStr(go)
+        SharedState.ProgressCount = CStr(kt) + "/" + CStr(go)
         SharedState.SearchText = "階層順並び替え"
         SharedState.ProgressForm.UpdateDisplay()
         Application.DoEvents()
@@ -1435,7 +1435,7 @@ Public Class FileListForm
 
         Thread.Sleep(100)
         kt += 1
-        SharedState.LastPath = CStr(kt) + "/" + CStr(go)
+        SharedState.ProgressCount = CStr(kt) + "/" + CStr(go)
         SharedState.SearchText = "重複回数順並び替え"
         SharedState.ProgressForm.UpdateDisplay()
         Application.DoEvents()
@@ -2042,8 +2042,8 @@ Public Class FileListForm
                     End Try
                 End If
 
-                SharedState.LastPath = "+" + すうダメ.ToString
-                SharedState.LastPath += "/" + CStr(DisplayState.Items.Length)
+                SharedState.ProgressCount = "+" + すうダメ.ToString
+                SharedState.ProgressCount += "/" + CStr(DisplayState.Items.Length)
                 SharedState.SearchText = ファイルパス
                 SharedState.FilterText = ""
                 SharedState.ProgressForm.UpdateDisplay()
@@ -2126,8 +2126,8 @@ Public Class FileListForm
                 End Try
             End If
 
-            SharedState.LastPath = "+" + すうダメ.ToString
-            SharedState.LastPath += "/" + CStr(DisplayState.Items.Length)
+            SharedState.ProgressCount = "+" + すうダメ.ToString
+            SharedState.ProgressCount += "/" + CStr(DisplayState.Items.Length)
             SharedState.SearchText = ファイルパス
             SharedState.FilterText = ""
             SharedState.ProgressForm.UpdateDisplay()
@@ -2241,8 +2241,8 @@ Public Class FileListForm
 
                 End If
 
-                SharedState.LastPath = "+" + data.ToString
-                SharedState.LastPath += "/" + CStr(DisplayState.Items.Length)
+                SharedState.ProgressCount = "+" + data.ToString
+                SharedState.ProgressCount += "/" + CStr(DisplayState.Items.Length)
                 SharedState.SearchText = 変換後ファイル
                 SharedState.FilterText = ""
 

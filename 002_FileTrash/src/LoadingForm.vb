@@ -14,7 +14,7 @@ Public Class LoadingForm
     End Sub
 
     Sub RefreshStatus()
-        Me.Text = SharedState.LinkTrackingTitle & " " & SharedState.LastPath & " " & SharedState.PendingPath
+        Me.Text = SharedState.LinkTrackingTitle & " " & SharedState.ProgressCount & " " & SharedState.PendingPath
         MessageLabel.Text = SharedState.SearchText & vbCrLf & SharedState.FilterText
     End Sub
 

@@ -3,12 +3,12 @@ Module SharedState
     ''' In VB, (0) is the upper bound, so each such array starts with one element, not zero.
     ''' </summary>
     Public Names(0) As String
-    Public LinkEntries(0) As DriveEntry
+    Public DriveEntries(0) As DriveEntry
     Public LinkTrackingTitle As String = "リンク追跡"
     Public SearchText As String = ""
     Public FilterText As String = ""
     Public CurrentPath As String = ""
-    Public LastPath As String = ""
+    Public ProgressCount As String = ""
     Public PendingPath As String = ""
     Public Counter As Integer = 0
     ''' <summary>
