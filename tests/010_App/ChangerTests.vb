@@ -110,8 +110,8 @@ Public Class ChangerTests
         ' What a new process starts with: Load appends to the folder and reads the settings once.
         AppGlobals._appDataFolder = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData)
         AppGlobals.Settings = New SettingsStore
-        AppGlobals._spareFlagF = True
-        AppGlobals._spareFlagE = True
+        AppGlobals._loadingControls = True
+        AppGlobals._overlayShown = True
         AppGlobals._startTime = Now
         Dim form As New MainForm
         Started.Add(form)
@@ -221,15 +221,15 @@ Public Class ChangerTests
         WriteSettings(Folder("rgb", Color.Red, Color.Lime, Color.Blue))
         Dim form = Start()
         Dim files = FileList(form, "myFiles0")
-        Assert.Equal(1, AppGlobals._marginX)
-        AppGlobals._spareNumberC = 0
+        Assert.Equal(1, AppGlobals._imageIndex)
+        AppGlobals._nextChangeTime = 0
         form.NextButton.PerformClick()
-        Assert.Equal(2, AppGlobals._marginX)
+        Assert.Equal(2, AppGlobals._imageIndex)
         Assert.EndsWith(" " & Path.GetFileName(CStr(files(2))), form.StatusLabel.Text)
         Using shown As New Bitmap(CStr(files(2)))
             Assert.Equal(shown.GetPixel(0, 0).ToArgb(), Center(form.ImageView.Image))
         End Using
-        Assert.Equal(AppGlobals._spareNumberB + 5, AppGlobals._spareNumberC)
+        Assert.Equal(AppGlobals._intervalStart + 5, AppGlobals._nextChangeTime)
     End Sub
 
     <Fact>
@@ -241,14 +241,14 @@ Public Class ChangerTests
         form.IntervalComboBox.SelectedItem = "１秒"
         Threading.Thread.Sleep(1100)
         Raise(form.SlideTimer, "OnTick", EventArgs.Empty)
-        Assert.Equal(2, AppGlobals._marginX)
+        Assert.Equal(2, AppGlobals._imageIndex)
         Assert.Matches("あと-?\d+秒$", form.InfoLabel.Text)
 
         form.TimedChangeCheckBox.Checked = False
         Assert.False(form.IntervalComboBox.Enabled)
         Threading.Thread.Sleep(1100)
         Raise(form.SlideTimer, "OnTick", EventArgs.Empty)
-        Assert.Equal(2, AppGlobals._marginX)
+        Assert.Equal(2, AppGlobals._imageIndex)
     End Sub
 
     <Fact>
@@ -277,12 +277,12 @@ Public Class ChangerTests
         form.RefreshOnStartCheckBox.Checked = True
         Assert.False(form.TimedChangeCheckBox.Checked)
         form.Close()
-        Assert.Equal(1, AppGlobals._marginX)
+        Assert.Equal(1, AppGlobals._imageIndex)
 
         Dim again = Start()
         Assert.True(again.RefreshOnStartCheckBox.Checked)
         Assert.False(again.TimedChangeCheckBox.Checked)
-        Assert.Equal(3, AppGlobals._marginX)
+        Assert.Equal(3, AppGlobals._imageIndex)
     End Sub
 
     <Fact>
@@ -296,10 +296,10 @@ Public Class ChangerTests
         Dim w = AppGlobals._overlayImage.Width, h = AppGlobals._overlayImage.Height
         Dim alpha = Function(x As Integer, y As Integer) CInt(AppGlobals._overlayImage.GetPixel(x, y).A)
         form.FitWidthRadio.Checked = True
-        Assert.Equal(1, AppGlobals._delaySeconds)
+        Assert.Equal(1, AppGlobals._fitMode)
         Assert.Equal({0, 255}, {alpha(w \ 2, 20), alpha(20, h \ 2)})
         form.FitHeightRadio.Checked = True
-        Assert.Equal(2, AppGlobals._delaySeconds)
+        Assert.Equal(2, AppGlobals._fitMode)
         Assert.Equal({255, 255}, {alpha(w \ 2, 20), alpha(20, h \ 2)})
         form.CenterRadio.Checked = True
         Assert.Equal({0, 255}, {alpha(20, h \ 2), alpha(w \ 2, h \ 2)})
@@ -309,7 +309,7 @@ Public Class ChangerTests
         Assert.Equal({255, 255}, {alpha(20, 20), alpha(w - 20, h - 20)})
         form.FullFillRadio.Checked = True
         Assert.Equal({0, 255}, {alpha(w \ 2, 20), alpha(20, h \ 2)})
-        Assert.Equal(6, AppGlobals._delaySeconds)
+        Assert.Equal(6, AppGlobals._fitMode)
     End Sub
 
     <Fact>
@@ -318,7 +318,7 @@ Public Class ChangerTests
         Dim form = Start()
         form.OpacityScrollBar.Value = 30
         Raise(form.OpacityScrollBar, "OnScroll", New ScrollEventArgs(ScrollEventType.ThumbPosition, 30))
-        Assert.Equal(30, AppGlobals._fadeStep)
+        Assert.Equal(30, AppGlobals._opacityBarValue)
         Assert.Equal(76, AppGlobals._overlayOpacity)
         form.OpacityScrollBar.Value = 80
         Raise(form.OpacityScrollBar, "OnScroll", New ScrollEventArgs(ScrollEventType.ThumbPosition, 80))
@@ -433,7 +433,7 @@ Public Class ChangerTests
         Dim again = Start()
         Assert.True(again.CenterRadio.Checked)
         Assert.Equal(rgb, again.FolderPathLabel.Text)
-        Assert.Equal(2, AppGlobals._marginX)
+        Assert.Equal(2, AppGlobals._imageIndex)
     End Sub
 
     <Fact>
@@ -450,7 +450,7 @@ Public Class ChangerTests
         WriteSettings(Folder("red", Color.Red, Color.Red, Color.Red))
         Dim form = Start()
         Dim old = AppGlobals._overlayImage
-        AppGlobals._offsetX = 100
+        AppGlobals._overlayWidth = 100
         Raise(form.SlideTimer, "OnTick", EventArgs.Empty)
         Assert.NotSame(old, AppGlobals._overlayImage)
         Assert.Equal(Screen.PrimaryScreen.WorkingArea.Width, AppGlobals._overlayImage.Width)
@@ -491,8 +491,8 @@ Public Class ChangerTests
         Dim form = Start()
         For Each pair In {Tuple.Create("３０秒", 30), Tuple.Create("３分", 180), Tuple.Create("１２時間", 43200)}
             form.IntervalComboBox.SelectedItem = pair.Item1
-            Assert.Equal(pair.Item2, AppGlobals._spareCount)
+            Assert.Equal(pair.Item2, AppGlobals._intervalSeconds)
         Next
-        Assert.Equal("１２時間", AppGlobals._delayText)
+        Assert.Equal("１２時間", AppGlobals._intervalText)
     End Sub
 End Class

@@ -1,7 +1,7 @@
 Namespace Core
 Module AppGlobals
-    Public _offsetX As Integer
-    Public _offsetY As Integer
+    Public _overlayWidth As Integer
+    Public _overlayHeight As Integer
     ''' <summary>
     ''' Screen coordinates of the overlay's top-left corner.
     ''' </summary>
@@ -11,12 +11,12 @@ Module AppGlobals
     ''' Must be set before ViewerForm loads or is redrawn.
     ''' </summary>
     Public _overlayImage As Bitmap
-    Public _spareImage As Bitmap
-    Public _delaySeconds As Integer
-    Public _spareId As Integer
-    Public _spareText As String
+    Public _currentPicture As Bitmap
+    Public _fitMode As Integer
+    Public _maxAlpha As Integer
+    Public _windowsVersion As String
     Public _dataFolder As String
-    Public _delayText As String
+    Public _intervalText As String
     Public ViewerForm As New TransparentForm
 
     ''' <summary>
@@ -24,30 +24,30 @@ Module AppGlobals
     ''' about half strength.
     ''' </summary>
     Public _overlayOpacity As Integer = 128 '透明度
-    Public _spareCount As Integer = 30
-    Public _spareFlagE As Boolean = True
-    Public _spareFlagF As Boolean = True
+    Public _intervalSeconds As Integer = 30
+    Public _overlayShown As Boolean = True
+    Public _loadingControls As Boolean = True
     Public _spareNumberA As Integer = 0
-    Public _spareNumberB As Integer = 0
-    Public _spareNumberC As Integer = 0
-    Public _spareNumberD As Integer = 0
-    Public _spareNumberE As Integer = 100
+    Public _intervalStart As Integer = 0
+    Public _nextChangeTime As Integer = 0
+    Public _nowSeconds As Integer = 0
+    Public _maxOpacity As Integer = 100
     Public _startTime As DateTime = Now
-    Public _spareFlagG As Boolean = False
+    Public _choosingFolder As Boolean = False
     Public _viewerSettingsPath As String = Application.StartupPath & "\Viewer初期設定.dat"
-    Public _spareFlagA As Boolean = False
+    Public _startupShortcut As Boolean = False
     ''' <summary>
     ''' SettingsStore.Load appends the program's subfolder to this.
     ''' </summary>
     Public _appDataFolder As String = System.Environment.GetFolderPath(System.Environment.SpecialFolder.ApplicationData)
-    Public _spareFlagB As Boolean = False
-    Public _marginX As Integer = 0
-    Public _marginY As Integer = 0
-    Public _fadeStep As Integer = 50
-    Public _showStartupCheck As Boolean = True
+    Public _savedFolderMissing As Boolean = False
+    Public _imageIndex As Integer = 0
+    Public _shuffleSeed As Integer = 0
+    Public _opacityBarValue As Integer = 50
+    Public _timedChange As Boolean = True
     Public _playSound As Boolean = False
-    Public _showMessages As Boolean = True
-    Public _closeAfterLoad As Boolean = False
+    Public _randomOrder As Boolean = True
+    Public _refreshOnStart As Boolean = False
     Public Settings As New SettingsStore
 
     Public Enum Phase As Integer

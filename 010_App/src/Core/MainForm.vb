@@ -122,13 +122,13 @@ Namespace Core
 
             'DDDに渡す変数に数字を設定
             MyWorkingAreaForm = My.Computer.Screen.WorkingArea
-            AppGlobals._offsetX = MyWorkingAreaForm.Width
-            AppGlobals._offsetY = MyWorkingAreaForm.Height
+            AppGlobals._overlayWidth = MyWorkingAreaForm.Width
+            AppGlobals._overlayHeight = MyWorkingAreaForm.Height
             AppGlobals._startX = MyWorkingAreaForm.Left
             AppGlobals._startY = MyWorkingAreaForm.Top
             '-----------------------------------------------------------------------
 
-            AppGlobals._overlayImage = New Bitmap(AppGlobals._offsetX, AppGlobals._offsetY)
+            AppGlobals._overlayImage = New Bitmap(AppGlobals._overlayWidth, AppGlobals._overlayHeight)
 
             ' When SaveCG.png exists it is loaded here and sets MySavedImageShown, which turns the
             ' ChangeImage below into a no-op. The flag is cleared right after, so later changes
@@ -148,27 +148,27 @@ Namespace Core
             Call JudgeColor()
             Call AdjustImagePosition()
 
-            ' Setting Value in code does not raise Scroll, so _fadeStep is not written back here.
+            ' Setting Value in code does not raise Scroll, so _opacityBarValue is not written back here.
             ' With Maximum 109 and the default LargeChange of 10, dragging reaches at most 100.
-            OpacityScrollBar.Value = AppGlobals._fadeStep
-            ShowCheckBox.Checked = AppGlobals._spareFlagE
-            RandomOrderCheckBox.Checked = AppGlobals._showMessages
+            OpacityScrollBar.Value = AppGlobals._opacityBarValue
+            ShowCheckBox.Checked = AppGlobals._overlayShown
+            RandomOrderCheckBox.Checked = AppGlobals._randomOrder
             ' Toggling through True and False makes CheckedChanged fire at least once whatever the
             ' saved value is, so the Enabled state of the interval controls is always synced.
             TimedChangeCheckBox.Checked = True
             TimedChangeCheckBox.Checked = False
-            TimedChangeCheckBox.Checked = AppGlobals._showStartupCheck
-            RefreshOnStartCheckBox.Checked = AppGlobals._closeAfterLoad
+            TimedChangeCheckBox.Checked = AppGlobals._timedChange
+            RefreshOnStartCheckBox.Checked = AppGlobals._refreshOnStart
             ' The handlers run by the assignments above skip sounds and setting writes while
-            ' _spareFlagF is True. It is cleared only after those controls have been loaded.
-            AppGlobals._spareFlagF = False
+            ' _loadingControls is True. It is cleared only after those controls have been loaded.
+            AppGlobals._loadingControls = False
 
             AppGlobals.ViewerForm.Show()
             AppGlobals.ViewerForm.ReplaceImage(AppGlobals._overlayImage)
 
-            ' _delaySeconds holds the fit mode 1 to 6. Checking a radio button fires its handler,
+            ' _fitMode holds 1 to 6. Checking a radio button fires its handler,
             ' which writes the mode back and redraws.
-            Select Case AppGlobals._delaySeconds
+            Select Case AppGlobals._fitMode
                 Case 6
                     FullFillRadio.Checked = True
                 Case 1
@@ -186,28 +186,28 @@ Namespace Core
             ' PictureBox does not offer AllowDrop in the designer, so it is set here.
             ImageView.AllowDrop = True
 
-            ' Timing works in whole seconds counted from MyStartTime. _spareNumberB is when the
-            ' current interval began and _spareNumberC is when the next change is due. With B =
-            ' 5000 and a 300 s interval, C = 5300.
-            AppGlobals._spareNumberB = DateDiff(DateInterval.Second, MyStartTime, Now)
-            AppGlobals._spareNumberC = AppGlobals._spareNumberB + AppGlobals._spareCount
-            IntervalComboBox.SelectedItem = AppGlobals._delayText
+            ' Timing works in whole seconds counted from MyStartTime. _intervalStart is when the
+            ' current interval began and _nextChangeTime is when the next change is due. With a
+            ' start of 5000 and a 300 s interval, the next change is due at 5300.
+            AppGlobals._intervalStart = DateDiff(DateInterval.Second, MyStartTime, Now)
+            AppGlobals._nextChangeTime = AppGlobals._intervalStart + AppGlobals._intervalSeconds
+            IntervalComboBox.SelectedItem = AppGlobals._intervalText
             SlideTimer.Enabled = True
 
             SoundCheckBox.Checked = AppGlobals._playSound
 
             ' The startup option follows whether the shortcut really exists, not a saved value.
             If GetSro() = True Then
-                AppGlobals._spareFlagA = True
+                AppGlobals._startupShortcut = True
             Else
-                AppGlobals._spareFlagA = False
+                AppGlobals._startupShortcut = False
             End If
 
-            StartupCheckBox.Checked = AppGlobals._spareFlagA
+            StartupCheckBox.Checked = AppGlobals._startupShortcut
 
             ' Sleep blocks the UI thread, so the first image stays for 2 s with this form not
             ' repainting before the next image is shown.
-            If AppGlobals._closeAfterLoad = True AndAlso MyRestoreFastRun = False Then
+            If AppGlobals._refreshOnStart = True AndAlso MyRestoreFastRun = False Then
                 System.Threading.Thread.Sleep(2000)
                 Call Button次_Click(sender, e)
             End If
@@ -308,22 +308,22 @@ Namespace Core
         End Sub
 
         ''' <summary>
-        ''' The placeholder is fully opaque, so _spareId is 255. MyNoImageFolder makes ChangeImage
+        ''' The placeholder is fully opaque, so _maxAlpha is 255. MyNoImageFolder makes ChangeImage
         ''' stop before it indexes the file list.
         ''' </summary>
         Private Sub FolderWorking()
             MyNoImageFolder = True
             '中央にマーク描く
-            AppGlobals._spareImage = New Bitmap(800, 600)
-            Dim GraphicsC As Graphics = Graphics.FromImage(AppGlobals._spareImage)
+            AppGlobals._currentPicture = New Bitmap(800, 600)
+            Dim GraphicsC As Graphics = Graphics.FromImage(AppGlobals._currentPicture)
             GraphicsC.FillRectangle(Brushes.White, 0, 0, 800, 600)
 
             Dim DiaB As Integer = 180
             GraphicsC.FillEllipse(Brushes.Red, 400 - DiaB, 300 - DiaB, DiaB + DiaB, DiaB + DiaB)
 
-            AppGlobals._spareId = 255
+            AppGlobals._maxAlpha = 255
 
-            ImageView.Image = CType(AppGlobals._spareImage.Clone(), Image)
+            ImageView.Image = CType(AppGlobals._currentPicture.Clone(), Image)
         End Sub
 
         ''' <summary>
@@ -341,21 +341,21 @@ Namespace Core
             ChangeDDDSize()
 
             '定時変更機能　毎秒チェック
-            If AppGlobals._spareFlagE = False Or AppGlobals._showStartupCheck = False Then
-                AppGlobals._spareNumberC = AppGlobals._spareNumberC + 1
+            If AppGlobals._overlayShown = False Or AppGlobals._timedChange = False Then
+                AppGlobals._nextChangeTime = AppGlobals._nextChangeTime + 1
             End If
-            AppGlobals._spareNumberD = DateDiff(DateInterval.Second, MyStartTime, Now)
+            AppGlobals._nowSeconds = DateDiff(DateInterval.Second, MyStartTime, Now)
 
-            InfoLabel.Text = AppGlobals._spareNumberB & vbCrLf & AppGlobals._spareNumberC & vbCrLf & AppGlobals._spareNumberD
+            InfoLabel.Text = AppGlobals._intervalStart & vbCrLf & AppGlobals._nextChangeTime & vbCrLf & AppGlobals._nowSeconds
 
-            Dim Countdown As Integer = AppGlobals._spareNumberC - AppGlobals._spareNumberD
+            Dim Countdown As Integer = AppGlobals._nextChangeTime - AppGlobals._nowSeconds
             InfoLabel.Text = InfoLabel.Text & vbCrLf & "あと" & Countdown & "秒"
 
             If Countdown <= 0 Then
                 ' The next due time is set before the on/off check, so an expired countdown never
                 ' stays at zero or below.
-                AppGlobals._spareNumberC = AppGlobals._spareNumberC + AppGlobals._spareCount
-                If AppGlobals._spareFlagE = False Or AppGlobals._showStartupCheck = False Then Exit Sub
+                AppGlobals._nextChangeTime = AppGlobals._nextChangeTime + AppGlobals._intervalSeconds
+                If AppGlobals._overlayShown = False Or AppGlobals._timedChange = False Then Exit Sub
 
                 ChangeImage()
                 JudgeColor()
@@ -368,13 +368,13 @@ Namespace Core
 
         Private Sub AdjustImagePosition()
             Call AdjustImage()
-            ImageView.Image = CType(AppGlobals._spareImage.Clone(), Image)
+            ImageView.Image = CType(AppGlobals._currentPicture.Clone(), Image)
 
             ' Opacity is the picture's own top alpha scaled by the bar, then capped at 255 and at
-            ' _spareNumberE. Example: an alpha of 255 with the bar at 80 gives 204.
-            AppGlobals._overlayOpacity = AppGlobals._spareId * OpacityScrollBar.Value / 100
+            ' _maxOpacity. Example: an alpha of 255 with the bar at 80 gives 204.
+            AppGlobals._overlayOpacity = AppGlobals._maxAlpha * OpacityScrollBar.Value / 100
             If AppGlobals._overlayOpacity > 255 Then AppGlobals._overlayOpacity = 255
-            If AppGlobals._overlayOpacity > AppGlobals._spareNumberE Then AppGlobals._overlayOpacity = AppGlobals._spareNumberE
+            If AppGlobals._overlayOpacity > AppGlobals._maxOpacity Then AppGlobals._overlayOpacity = AppGlobals._maxOpacity
             AppGlobals.ViewerForm.ReplaceImage(AppGlobals._overlayImage)
         End Sub
 
@@ -418,13 +418,13 @@ Namespace Core
 
                 CurrentTime = Now
                 DelayTime = DateDiff(DateInterval.Second, AppGlobals._startTime, CurrentTime)
-                ' _spareFlagG keeps the idle clock at zero while a folder is being chosen.
-                If AppGlobals._spareFlagG = True Then
+                ' _choosingFolder keeps the idle clock at zero while a folder is being chosen.
+                If AppGlobals._choosingFolder = True Then
                     AppGlobals._startTime = Now
                     Exit Sub
                 End If
 
-                If DelayTime > 60 AndAlso AppGlobals._spareFlagE = True Then
+                If DelayTime > 60 AndAlso AppGlobals._overlayShown = True Then
                     Me.WindowState = FormWindowState.Minimized
                 End If
 
@@ -453,28 +453,28 @@ Namespace Core
             If NextSearchFolder = True Then
                 NextSearchFolder = False
             Else
-                AppGlobals._marginX = AppGlobals._marginX + 1
+                AppGlobals._imageIndex = AppGlobals._imageIndex + 1
             End If
 
             ' A full pass through the list is done, so the index restarts at 0, the seed is taken
             ' from the clock and the order is reshuffled. The yellow button marks the wrap until
             ' the next tick resets it.
-            If AppGlobals._marginX >= myFiles0.Length Then
-                AppGlobals._marginX = 0
-                AppGlobals._marginY = Now.Second + Now.Minute + Now.Hour
+            If AppGlobals._imageIndex >= myFiles0.Length Then
+                AppGlobals._imageIndex = 0
+                AppGlobals._shuffleSeed = Now.Second + Now.Minute + Now.Hour
                 ShuffleOrder()
                 ChangeFolderButton.BackColor = System.Drawing.Color.Yellow
             End If
-            ' _showMessages holds the random-order option, and myFilesRandom maps a position to a
+            ' _randomOrder holds the random-order option, and myFilesRandom maps a position to a
             ' file index.
-            If AppGlobals._showMessages = True Then
-                CountS = myFilesRandom(AppGlobals._marginX)
+            If AppGlobals._randomOrder = True Then
+                CountS = myFilesRandom(AppGlobals._imageIndex)
             Else
-                CountS = AppGlobals._marginX
+                CountS = AppGlobals._imageIndex
             End If
 
-            AppGlobals._spareImage = _imageLoader.LoadThumbnail(myFiles0(CountS))
-            StatusLabel.Text = "Random番号 =" & AppGlobals._marginY & "  count =" & AppGlobals._marginX & "  c1=" & CountS & " " & Path.GetFileName(myFiles0(CountS))
+            AppGlobals._currentPicture = _imageLoader.LoadThumbnail(myFiles0(CountS))
+            StatusLabel.Text = "Random番号 =" & AppGlobals._shuffleSeed & "  count =" & AppGlobals._imageIndex & "  c1=" & CountS & " " & Path.GetFileName(myFiles0(CountS))
         End Sub
 
         Private Sub GetDefaultImagePostion()
@@ -483,12 +483,12 @@ Namespace Core
 
             MySavedImageShown = True
 
-            AppGlobals._spareImage = _imageLoader.LoadThumbnail(myFileName)
+            AppGlobals._currentPicture = _imageLoader.LoadThumbnail(myFileName)
         End Sub
 
         ''' <summary>
-        ''' Clears the overlay to transparent and draws _spareImage into it using the mode in
-        ''' _delaySeconds (1 to 6). Opacity and the preview are left to AdjustImagePosition.
+        ''' Clears the overlay to transparent and draws _currentPicture into it using the mode in
+        ''' _fitMode (1 to 6). Opacity and the preview are left to AdjustImagePosition.
         ''' </summary>
         Private Sub AdjustImage()
             Call MemoryClear(AppGlobals._overlayImage)
@@ -497,8 +497,8 @@ Namespace Core
 
             Dim myWidth As Integer
             Dim myHeight As Integer
-            Dim MyW As Integer = AppGlobals._spareImage.Width
-            Dim myH As Integer = AppGlobals._spareImage.Height
+            Dim MyW As Integer = AppGlobals._currentPicture.Width
+            Dim myH As Integer = AppGlobals._currentPicture.Height
 
             myWidth = AppGlobals._overlayImage.Width
             myHeight = AppGlobals._overlayImage.Height
@@ -512,7 +512,7 @@ Namespace Core
             Dim MyX_Start_Top As Integer
             Dim MyY_Start As Integer
 
-            Select Case AppGlobals._delaySeconds
+            Select Case AppGlobals._fitMode
                 Case 1
                     ' Mode 1 scales the picture to the overlay width and centres it vertically; a
                     ' negative start crops the top and bottom. Example: a 1920x1040 area and an
@@ -521,7 +521,7 @@ Namespace Core
                     MyImageHeight = myWidth / MyW * myH
                     MyY_Start_Top = (myHeight - MyImageHeight) / 2
                     MyX_Start = 0
-                    graphicsX.DrawImage(AppGlobals._spareImage, MyX_Start, MyY_Start_Top, MyImageWidth, MyImageHeight)
+                    graphicsX.DrawImage(AppGlobals._currentPicture, MyX_Start, MyY_Start_Top, MyImageWidth, MyImageHeight)
 
                 Case 2
                     ' Mode 2 scales the picture to the overlay height and centres it horizontally.
@@ -531,16 +531,16 @@ Namespace Core
                     MyImageHeight = myHeight / myH * myH
                     MyX_Start = (myWidth - MyImageWidth) / 2
                     MyY_Start_Top = 0
-                    graphicsX.DrawImage(AppGlobals._spareImage, MyX_Start, MyY_Start_Top, MyImageWidth, MyImageHeight)
+                    graphicsX.DrawImage(AppGlobals._currentPicture, MyX_Start, MyY_Start_Top, MyImageWidth, MyImageHeight)
 
                 Case 3
 
-                    graphicsX.DrawImage(AppGlobals._spareImage, 0, 0, AppGlobals._overlayImage.Width, AppGlobals._overlayImage.Height)
+                    graphicsX.DrawImage(AppGlobals._currentPicture, 0, 0, AppGlobals._overlayImage.Width, AppGlobals._overlayImage.Height)
 
                 Case 5
                     MyX_Start = (myWidth - MyW) / 2
                     MyY_Start_Top = (myHeight - myH) / 2
-                    graphicsX.DrawImage(AppGlobals._spareImage, MyX_Start, MyY_Start_Top, MyW, myH)
+                    graphicsX.DrawImage(AppGlobals._currentPicture, MyX_Start, MyY_Start_Top, MyW, myH)
 
                 Case 4
 
@@ -566,7 +566,7 @@ Namespace Core
 
                     For MyX_locate = MyX_Start_Top To myWidth Step MyW
                         For MyY_locate = MyY_Start To myHeight Step myH
-                            graphicsX.DrawImage(AppGlobals._spareImage, MyX_locate, MyY_locate, MyW, myH)
+                            graphicsX.DrawImage(AppGlobals._currentPicture, MyX_locate, MyY_locate, MyW, myH)
                         Next
                     Next
 
@@ -578,7 +578,7 @@ Namespace Core
                     Dim WaraX As Single
 
                     WaraY = AppGlobals._overlayImage.Width / AppGlobals._overlayImage.Height
-                    WaraX = AppGlobals._spareImage.Width / AppGlobals._spareImage.Height
+                    WaraX = AppGlobals._currentPicture.Width / AppGlobals._currentPicture.Height
 
                     ' Mode 6 maps the top-left and bottom-right corners of the picture into
                     ' overlay space. These variables then hold x, y, right and bottom, so width
@@ -588,7 +588,7 @@ Namespace Core
 
                     Call ComputeInnerFit(MyW, myH, MyX_Start, MyY_Start_Top, myWidth, myHeight, MyW, myH)
 
-                    graphicsX.DrawImage(AppGlobals._spareImage, MyImageWidth, MyImageHeight, MyX_Start - MyImageWidth, MyY_Start_Top - MyImageHeight)
+                    graphicsX.DrawImage(AppGlobals._currentPicture, MyImageWidth, MyImageHeight, MyX_Start - MyImageWidth, MyY_Start_Top - MyImageHeight)
             End Select
 
         End Sub
@@ -648,8 +648,8 @@ Namespace Core
             ChangeBmpLeft = MyWorkingAreaForm.Left
             ChangeBmpTop = MyWorkingAreaForm.Top
             MyMySizeChange = False
-            If ChangeBmpWidth <> AppGlobals._offsetX Then MyMySizeChange = True
-            If ChangeBmpHeight <> AppGlobals._offsetY Then MyMySizeChange = True
+            If ChangeBmpWidth <> AppGlobals._overlayWidth Then MyMySizeChange = True
+            If ChangeBmpHeight <> AppGlobals._overlayHeight Then MyMySizeChange = True
             If ChangeBmpLeft <> AppGlobals._startX Then MyMySizeChange = True
             If ChangeBmpTop <> AppGlobals._startY Then MyMySizeChange = True
 
@@ -657,18 +657,18 @@ Namespace Core
                 If AppGlobals._playSound = True Then
                     My.Computer.Audio.PlaySystemSound(System.Media.SystemSounds.Asterisk)
                 End If
-                AppGlobals._offsetX = ChangeBmpWidth
-                AppGlobals._offsetY = ChangeBmpHeight
+                AppGlobals._overlayWidth = ChangeBmpWidth
+                AppGlobals._overlayHeight = ChangeBmpHeight
                 AppGlobals._startX = ChangeBmpLeft
                 AppGlobals._startY = ChangeBmpTop
-                AppGlobals._overlayImage = New Bitmap(AppGlobals._offsetX, AppGlobals._offsetY)
+                AppGlobals._overlayImage = New Bitmap(AppGlobals._overlayWidth, AppGlobals._overlayHeight)
 
                 '-----------------------------------------------------------------------
                 'DDDに画像を更新させる
                 Call AdjustImage()
 
-                AppGlobals.ViewerForm.Width = AppGlobals._offsetX
-                AppGlobals.ViewerForm.Height = AppGlobals._offsetY
+                AppGlobals.ViewerForm.Width = AppGlobals._overlayWidth
+                AppGlobals.ViewerForm.Height = AppGlobals._overlayHeight
                 AppGlobals.ViewerForm.Left = AppGlobals._startX
                 AppGlobals.ViewerForm.Top = AppGlobals._startY
                 AppGlobals.ViewerForm.ReplaceImage(AppGlobals._overlayImage)
@@ -676,37 +676,37 @@ Namespace Core
         End Sub
 
         Private Sub RadioButton横幅に合わせる_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FitWidthRadio.CheckedChanged
-            AppGlobals._delaySeconds = 1
+            AppGlobals._fitMode = 1
             AdjustImagePosition()
             OnOffSet()
         End Sub
 
         Private Sub RadioButton縦幅に合わせる_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FitHeightRadio.CheckedChanged
-            AppGlobals._delaySeconds = 2
+            AppGlobals._fitMode = 2
             AdjustImagePosition()
             OnOffSet()
         End Sub
 
         Private Sub RadioButton画面に合わせて伸縮_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles StretchFitRadio.CheckedChanged
-            AppGlobals._delaySeconds = 3
+            AppGlobals._fitMode = 3
             AdjustImagePosition()
             OnOffSet()
         End Sub
 
         Private Sub RadioButton並べて表示_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TileRadio.CheckedChanged
-            AppGlobals._delaySeconds = 4
+            AppGlobals._fitMode = 4
             AdjustImagePosition()
             OnOffSet()
         End Sub
 
         Private Sub RadioButton中央に表示_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CenterRadio.CheckedChanged
-            AppGlobals._delaySeconds = 5
+            AppGlobals._fitMode = 5
             AdjustImagePosition()
             OnOffSet()
         End Sub
 
         Private Sub RadioButtonすっぽり最大_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FullFillRadio.CheckedChanged
-            AppGlobals._delaySeconds = 6
+            AppGlobals._fitMode = 6
             AdjustImagePosition()
             OnOffSet()
         End Sub
@@ -720,7 +720,7 @@ Namespace Core
         ''' <summary>
         ''' Reads the number from every character except the last, accepting full-width and ASCII
         ''' digits, and takes the unit from the last character: 秒 for seconds, 分 for minutes, 間 for
-        ''' hours. Example: "１２時間" gives 12 * 3600 = 43200. An unknown unit leaves _spareCount as it
+        ''' hours. Example: "１２時間" gives 12 * 3600 = 43200. An unknown unit leaves _intervalSeconds as it
         ''' was, and the countdown restarts either way.
         ''' </summary>
         Private Sub ComboBox1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles IntervalComboBox.SelectedIndexChanged
@@ -741,34 +741,34 @@ Namespace Core
             Next
 
             If MySo = "秒" Then
-                AppGlobals._spareCount = MyNum
+                AppGlobals._intervalSeconds = MyNum
             ElseIf MySo = "分" Then
-                AppGlobals._spareCount = MyNum * 60
+                AppGlobals._intervalSeconds = MyNum * 60
             ElseIf MySo = "間" Then
-                AppGlobals._spareCount = MyNum * 3600
+                AppGlobals._intervalSeconds = MyNum * 3600
             End If
 
-            AppGlobals._spareNumberB = DateDiff(DateInterval.Second, MyStartTime, Now)
-            AppGlobals._spareNumberC = AppGlobals._spareNumberB + AppGlobals._spareCount
+            AppGlobals._intervalStart = DateDiff(DateInterval.Second, MyStartTime, Now)
+            AppGlobals._nextChangeTime = AppGlobals._intervalStart + AppGlobals._intervalSeconds
             If AppGlobals._playSound = True Then
                 My.Computer.Audio.PlaySystemSound(System.Media.SystemSounds.Asterisk)
             End If
-            AppGlobals._delayText = mys
+            AppGlobals._intervalText = mys
         End Sub
 
         Private Sub CheckBox表示する_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ShowCheckBox.CheckedChanged
             'チェックボックス.チェック状態を設定
-            AppGlobals._spareFlagE = ShowCheckBox.Checked
+            AppGlobals._overlayShown = ShowCheckBox.Checked
 
-            ' _spareFlagE is the overlay-visible option. Showing the overlay also brings this form
+            ' _overlayShown is the overlay-visible option. Showing the overlay also brings this form
             ' to the front and enables the mode choices.
-            If AppGlobals._spareFlagE = True Then
+            If AppGlobals._overlayShown = True Then
                 'チェックを入れた時の処理。DDD表示。
                 AppGlobals.ViewerForm.Show()
                 Me.Show()
                 Me.TopMost = True
                 DisplayModePanel.Enabled = True
-                If AppGlobals._spareFlagF = True Then Exit Sub
+                If AppGlobals._loadingControls = True Then Exit Sub
                 If AppGlobals._playSound = True Then
                     My.Computer.Audio.PlaySystemSound(System.Media.SystemSounds.Asterisk)
                 End If
@@ -786,17 +786,17 @@ Namespace Core
         ''' </summary>
         Private Sub CheckBox定時で自動変更_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TimedChangeCheckBox.CheckedChanged
 
-            ' Enabled is synced from the stored value before the _spareFlagF check, so it stays
+            ' Enabled is synced from the stored value before the _loadingControls check, so it stays
             ' right even when the change itself is skipped.
-            IntervalComboBox.Enabled = AppGlobals._showStartupCheck
-            IntervalLabel.Enabled = AppGlobals._showStartupCheck
-            If AppGlobals._spareFlagF = True Then Exit Sub
+            IntervalComboBox.Enabled = AppGlobals._timedChange
+            IntervalLabel.Enabled = AppGlobals._timedChange
+            If AppGlobals._loadingControls = True Then Exit Sub
 
-            AppGlobals._showStartupCheck = TimedChangeCheckBox.Checked
-            IntervalComboBox.Enabled = AppGlobals._showStartupCheck
-            IntervalLabel.Enabled = AppGlobals._showStartupCheck
+            AppGlobals._timedChange = TimedChangeCheckBox.Checked
+            IntervalComboBox.Enabled = AppGlobals._timedChange
+            IntervalLabel.Enabled = AppGlobals._timedChange
 
-            If AppGlobals._showStartupCheck = True Then
+            If AppGlobals._timedChange = True Then
                 RefreshOnStartCheckBox.Checked = False
                 If AppGlobals._playSound = True Then
                     My.Computer.Audio.PlaySystemSound(System.Media.SystemSounds.Asterisk)
@@ -805,8 +805,8 @@ Namespace Core
         End Sub
 
         Private Sub CheckBox起動の度に画像更新_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RefreshOnStartCheckBox.CheckedChanged
-            AppGlobals._closeAfterLoad = RefreshOnStartCheckBox.Checked
-            If AppGlobals._closeAfterLoad = True Then
+            AppGlobals._refreshOnStart = RefreshOnStartCheckBox.Checked
+            If AppGlobals._refreshOnStart = True Then
                 TimedChangeCheckBox.Checked = False
                 If AppGlobals._playSound = True Then
                     My.Computer.Audio.PlaySystemSound(System.Media.SystemSounds.Asterisk)
@@ -815,7 +815,7 @@ Namespace Core
         End Sub
 
         ''' <summary>
-        ''' Finds the highest alpha in the picture and stores it in _spareId as the base for overlay
+        ''' Finds the highest alpha in the picture and stores it in _maxAlpha as the base for overlay
         ''' opacity. An opaque top-left pixel ends the search at 255. A black, partly transparent
         ''' top-left pixel limits the search to the first 31 pixels of row 0, so such pictures must
         ''' be at least 31 pixels wide. Otherwise one pixel per column is read along the diagonal,
@@ -825,9 +825,9 @@ Namespace Core
             '白黒優先で黒を選ぶ
 
             Dim MyColor As Integer
-            Dim DefaultColor As Color = AppGlobals._spareImage.GetPixel(0, 0)
+            Dim DefaultColor As Color = AppGlobals._currentPicture.GetPixel(0, 0)
             If DefaultColor.A = 255 Then
-                AppGlobals._spareId = 255
+                AppGlobals._maxAlpha = 255
                 Exit Sub
             End If
             MyColor = 0
@@ -842,17 +842,17 @@ Namespace Core
                 DefaultColor.B = 0 And Not DefaultColor.A = 0 Then
                 MyColor = 0
                 For i = 0 To 30
-                    DefaultColor = AppGlobals._spareImage.GetPixel(i, 0)
+                    DefaultColor = AppGlobals._currentPicture.GetPixel(i, 0)
                     If DefaultColor.A > MyColor Then
                         MyColor = DefaultColor.A
                     End If
                 Next
-                AppGlobals._spareId = MyColor
+                AppGlobals._maxAlpha = MyColor
                 Exit Sub
             End If
 
-            MyHist = AppGlobals._spareImage.Width
-            myHeight = AppGlobals._spareImage.Height
+            MyHist = AppGlobals._currentPicture.Width
+            myHeight = AppGlobals._currentPicture.Height
 
             For i = 0 To MyHist - 1
                 MyTranparent = i
@@ -863,26 +863,26 @@ Namespace Core
                 If MyY >= myHeight Then
                     MyY = myHeight - 1
                 End If
-                DefaultColor = AppGlobals._spareImage.GetPixel(MyTranparent, MyY)
+                DefaultColor = AppGlobals._currentPicture.GetPixel(MyTranparent, MyY)
                 If DefaultColor.A > MyColor Then
                     MyColor = DefaultColor.A
                 End If
             Next
-            AppGlobals._spareId = MyColor
+            AppGlobals._maxAlpha = MyColor
 
         End Sub
 
         Private Sub JudgeColor1()
-            Dim Graphicsc As Graphics = Graphics.FromImage(AppGlobals._spareImage)
+            Dim Graphicsc As Graphics = Graphics.FromImage(AppGlobals._currentPicture)
             Graphicsc.FillRectangle(Brushes.Black, 0, 0, 300, 300)
-            Graphicsc.DrawString(AppGlobals._spareId, New Font("", 100), Brushes.Yellow, 0, 0)
+            Graphicsc.DrawString(AppGlobals._maxAlpha, New Font("", 100), Brushes.Yellow, 0, 0)
             Graphicsc.DrawString(AppGlobals._overlayOpacity, New Font("", 100), Brushes.Yellow, 0, 100)
 
         End Sub
 
         Private Sub HScrollBar透明度_Scroll(ByVal sender As Object, ByVal e As System.Windows.Forms.ScrollEventArgs) Handles OpacityScrollBar.Scroll
-            If AppGlobals._spareFlagF = True Then Exit Sub
-            AppGlobals._fadeStep = OpacityScrollBar.Value
+            If AppGlobals._loadingControls = True Then Exit Sub
+            AppGlobals._opacityBarValue = OpacityScrollBar.Value
             AdjustImagePosition()
         End Sub
 
@@ -903,16 +903,16 @@ Namespace Core
             Dim fl As String
 
             If mySender = "DragDrop" Then
-                AppGlobals._spareFlagG = True
+                AppGlobals._choosingFolder = True
                 fl = MyDroped
                 GoTo CheckFolder
             End If
 SearchLoop:
-            ' _spareFlagG stays True while the dialog is open, so the idle check cannot minimize
+            ' _choosingFolder stays True while the dialog is open, so the idle check cannot minimize
             ' the form underneath it. Every exit path clears it.
-            AppGlobals._spareFlagG = True
+            AppGlobals._choosingFolder = True
             If FolderDialog.ShowDialog() = DialogResult.Cancel Then
-                AppGlobals._spareFlagG = False
+                AppGlobals._choosingFolder = False
                 Exit Sub
             End If
             fl = FolderDialog.SelectedPath
@@ -940,24 +940,24 @@ CheckFolder:
                 ' A chosen folder without images reopens the dialog until one is found or the
                 ' dialog is cancelled. A dropped folder only shows the message.
                 If Not mySender = "DragDrop" Then GoTo SearchLoop
-                AppGlobals._spareFlagG = False
+                AppGlobals._choosingFolder = False
                 Exit Sub
             End If
 
             MyNoImageFolder = False
-            AppGlobals._spareFlagG = False
+            AppGlobals._choosingFolder = False
             AppGlobals._dataFolder = fl
             Call ReadFolder()
             ' Setting the index to the last slot makes ChangeImage step past the end, wrap to 0
             ' and reshuffle. A new folder therefore starts with its first file and a fresh order.
             ' Example: with 7 files the index is set to 6, advanced to 7 and wrapped to 0.
-            AppGlobals._marginX = myFiles0.Length - 1
+            AppGlobals._imageIndex = myFiles0.Length - 1
             Call ChangeImage()
             Call JudgeColor()
             Call AdjustImagePosition()
 
-            AppGlobals._spareNumberB = DateDiff(DateInterval.Second, MyStartTime, Now)
-            AppGlobals._spareNumberC = AppGlobals._spareNumberB + AppGlobals._spareCount
+            AppGlobals._intervalStart = DateDiff(DateInterval.Second, MyStartTime, Now)
+            AppGlobals._nextChangeTime = AppGlobals._intervalStart + AppGlobals._intervalSeconds
             If AppGlobals._playSound = True Then
                 My.Computer.Audio.PlaySystemSound(System.Media.SystemSounds.Asterisk)
             End If
@@ -965,7 +965,7 @@ CheckFolder:
 
         Public Function LoadSavedFolder() As String
             If Not File.Exists(AppGlobals._viewerSettingsPath) Then
-                AppGlobals._spareFlagB = True
+                AppGlobals._savedFolderMissing = True
                 Return ""
             End If
 
@@ -1014,7 +1014,7 @@ CheckFolder:
             myFilePath = MyPath & "\" & myDrive
 
             If Not Directory.Exists(myFilePath) Then
-                AppGlobals._spareFlagB = True
+                AppGlobals._savedFolderMissing = True
                 Return ""
             End If
             Return myFilePath
@@ -1023,7 +1023,7 @@ CheckFolder:
         ''' <summary>
         ''' Builds myFilesRandom as a permutation of file indexes, so random order still shows each
         ''' file once per round. It starts in order and is mixed by 1000 swaps taken from RanSeed,
-        ''' so the same _marginY and table always give the same order.
+        ''' so the same _shuffleSeed and table always give the same order.
         ''' </summary>
         Public Sub ShuffleOrder()
             Dim i1 As Integer
@@ -1045,13 +1045,13 @@ CheckFolder:
             Next
             If myFiles0.Length <= 2 Then Exit Sub
 
-            ' The seed index must stay between 0 and 9 so that _marginY + 1 is at most 10 and both
-            ' lookups stay inside RanSeed. ChangeImage sets _marginY to second + minute + hour,
+            ' The seed index must stay between 0 and 9 so that _shuffleSeed + 1 is at most 10 and both
+            ' lookups stay inside RanSeed. ChangeImage sets _shuffleSeed to second + minute + hour,
             ' which can reach 141.
-            AppGlobals._marginY = AppGlobals._marginY Mod 10
+            AppGlobals._shuffleSeed = AppGlobals._shuffleSeed Mod 10
 
-            r2 = RanSeed(AppGlobals._marginY)
-            r4 = RanSeed(AppGlobals._marginY + 1)
+            r2 = RanSeed(AppGlobals._shuffleSeed)
+            r4 = RanSeed(AppGlobals._shuffleSeed + 1)
 
             ijs = myFiles0.Length - 1
             For i2 = 1 To 1000
@@ -1197,7 +1197,7 @@ CheckFolder:
 
         Private Sub CheckBox音_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SoundCheckBox.CheckedChanged
             AppGlobals._playSound = SoundCheckBox.Checked
-            If AppGlobals._spareFlagF = True Then Exit Sub
+            If AppGlobals._loadingControls = True Then Exit Sub
             If AppGlobals._playSound = True Then
                 If AppGlobals._playSound = True Then
                     My.Computer.Audio.PlaySystemSound(System.Media.SystemSounds.Asterisk)
@@ -1209,10 +1209,10 @@ CheckFolder:
             ' スタートアップへショートカットを作る、あるいは削除する
             Dim MyStartUp As String
 
-            If AppGlobals._spareFlagF = True Then Exit Sub
+            If AppGlobals._loadingControls = True Then Exit Sub
 
-            AppGlobals._spareFlagA = StartupCheckBox.Checked
-            If AppGlobals._spareFlagA = True Then
+            AppGlobals._startupShortcut = StartupCheckBox.Checked
+            If AppGlobals._startupShortcut = True Then
                 Call Touroku()
                 If AppGlobals._playSound = True Then
                     My.Computer.Audio.PlaySystemSound(System.Media.SystemSounds.Asterisk)
@@ -1352,8 +1352,8 @@ CheckFolder:
 
             Call AdjustImagePosition()
 
-            AppGlobals._spareNumberB = DateDiff(DateInterval.Second, MyStartTime, Now)
-            AppGlobals._spareNumberC = AppGlobals._spareNumberB + AppGlobals._spareCount
+            AppGlobals._intervalStart = DateDiff(DateInterval.Second, MyStartTime, Now)
+            AppGlobals._nextChangeTime = AppGlobals._intervalStart + AppGlobals._intervalSeconds
 
             If AppGlobals._playSound = True Then
                 My.Computer.Audio.PlaySystemSound(System.Media.SystemSounds.Asterisk)
@@ -1409,7 +1409,7 @@ CheckFolder:
                         myExtension = ".bmp" Or myExtension = ".tif" Or _
                         myExtension = ".tiff" Or myExtension = ".gif" Then
 
-                AppGlobals._spareImage = _imageLoader.LoadThumbnail(myIniPath)
+                AppGlobals._currentPicture = _imageLoader.LoadThumbnail(myIniPath)
 
                 AdjustImagePosition()
             End If
@@ -1421,9 +1421,9 @@ CheckFolder:
         End Sub
 
         Private Sub CheckBox表示順番ランダム_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RandomOrderCheckBox.CheckedChanged
-            AppGlobals._showMessages = RandomOrderCheckBox.Checked
-            If AppGlobals._spareFlagF = True Then Exit Sub
-            If AppGlobals._showMessages = True Then
+            AppGlobals._randomOrder = RandomOrderCheckBox.Checked
+            If AppGlobals._loadingControls = True Then Exit Sub
+            If AppGlobals._randomOrder = True Then
                 If AppGlobals._playSound = True Then
                     My.Computer.Audio.PlaySystemSound(System.Media.SystemSounds.Asterisk)
                 End If
@@ -1516,12 +1516,12 @@ CheckFolder:
                 ' Stops Load from advancing past this image when refresh-on-start is on.
                 MyRestoreFastRun = True
                 MyLoadPath = MyCommand
-                AppGlobals._spareImage = _imageLoader.LoadThumbnail(MyLoadPath)
+                AppGlobals._currentPicture = _imageLoader.LoadThumbnail(MyLoadPath)
                 MySourcePath = MyCommand
                 MySavePath = AppGlobals._appDataFolder & "\SaveCG.png"
-                AppGlobals._spareImage.Save(MySavePath, System.Drawing.Imaging.ImageFormat.Png)
+                AppGlobals._currentPicture.Save(MySavePath, System.Drawing.Imaging.ImageFormat.Png)
                 My.Computer.Audio.PlaySystemSound(System.Media.SystemSounds.Exclamation)
-                If AppGlobals._spareText = "XP" Then
+                If AppGlobals._windowsVersion = "XP" Then
                     MsgBox("このソフトはXPには対応していません")
                     End
                 End If
@@ -1579,9 +1579,9 @@ CheckFolder:
             If I1 = 6 And I2 = 1 Then MyV0 = "Windows7"
             If I1 = 6 And I2 = 2 Then MyV0 = "Windows8"
 
-            AppGlobals._spareText = MyV0
+            AppGlobals._windowsVersion = MyV0
 
-            If AppGlobals._spareText = "XP" Then
+            If AppGlobals._windowsVersion = "XP" Then
                 ExitTimer.Enabled = True
                 MsgBox("このソフトはXPには対応していません")
                 End
@@ -1708,7 +1708,7 @@ CheckFolder:
                 If SaveOut = 0 Then
                     AdjustImagePosition()
                     AppGlobals.ViewerForm.Show()
-                    If AppGlobals._spareFlagE = False Then AppGlobals.ViewerForm.Hide()
+                    If AppGlobals._overlayShown = False Then AppGlobals.ViewerForm.Hide()
                 End If
             End If
         End Sub

@@ -19,9 +19,9 @@ Partial Public Class SettingsStore
     ''' back, and sets SettingデータSum2 to N.
     ''' </summary>
     Private Sub settingSetaveDataGet()
-        Dim Items() As Object = {AppGlobals._dataFolder, AppGlobals._delayText, AppGlobals._delaySeconds,
-            AppGlobals._marginX, AppGlobals._marginY, AppGlobals._fadeStep, AppGlobals._showStartupCheck,
-            AppGlobals._playSound, AppGlobals._showMessages, AppGlobals._closeAfterLoad}
+        Dim Items() As Object = {AppGlobals._dataFolder, AppGlobals._intervalText, AppGlobals._fitMode,
+            AppGlobals._imageIndex, AppGlobals._shuffleSeed, AppGlobals._opacityBarValue, AppGlobals._timedChange,
+            AppGlobals._playSound, AppGlobals._randomOrder, AppGlobals._refreshOnStart}
         SettingデータSum2 = Items.Length
         ReDim settingデータArray(SettingデータSum2)
         For i As Integer = 1 To SettingデータSum2

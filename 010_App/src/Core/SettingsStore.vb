@@ -59,15 +59,15 @@ Partial Public Class SettingsStore
 
     Public Sub ApplyDefaults()
         AppGlobals._dataFolder = My.Forms.Form2.Detail_Folder()
-        AppGlobals._delayText = "５秒"
-        AppGlobals._delaySeconds = 6
-        AppGlobals._fadeStep = 100
-        AppGlobals._marginY = 0
-        AppGlobals._marginX = 0
+        AppGlobals._intervalText = "５秒"
+        AppGlobals._fitMode = 6
+        AppGlobals._opacityBarValue = 100
+        AppGlobals._shuffleSeed = 0
+        AppGlobals._imageIndex = 0
 
-        AppGlobals._showStartupCheck = True
+        AppGlobals._timedChange = True
         AppGlobals._playSound = True
-        AppGlobals._showMessages = True
+        AppGlobals._randomOrder = True
     End Sub
     ''' <summary>
     ''' The file's item count, or -1 or -2 for a missing header or END line, is compared with
@@ -93,7 +93,7 @@ Partial Public Class SettingsStore
         Call SettingDataGet()
         Call settingSettingSet()
 
-        ' ApplyDefaults leaves _closeAfterLoad alone, so a value read from a rejected file stays.
+        ' ApplyDefaults leaves _refreshOnStart alone, so a value read from a rejected file stays.
         If _loadStatus <> SaveStatus.Ok Then 'ファイルの中身が異常かどうか
             Call ApplyDefaults() '異常の時には初期値設定
             Call WriteFile()
@@ -133,29 +133,29 @@ Partial Public Class SettingsStore
         End If
         J = J + 1
         If J <= SettingデータSum2 Then
-            TmpStr = settingデータArray(J) : AppGlobals._delayText = TmpStr
+            TmpStr = settingデータArray(J) : AppGlobals._intervalText = TmpStr
         End If
         J = J + 1
         If J <= SettingデータSum2 Then
             ' Plain CInt throws on text that is not a number.
-            TmpStr = settingデータArray(J) : AppGlobals._delaySeconds = CInt(TmpStr)
+            TmpStr = settingデータArray(J) : AppGlobals._fitMode = CInt(TmpStr)
         End If
         J = J + 1
         If J <= SettingデータSum2 Then
             ' ParseDouble never throws; CInt then rounds half to even, so "2.5" gives 2.
-            TmpStr = settingデータArray(J) : AppGlobals._marginX = CInt(ParseDouble(TmpStr))
+            TmpStr = settingデータArray(J) : AppGlobals._imageIndex = CInt(ParseDouble(TmpStr))
         End If
         J = J + 1
         If J <= SettingデータSum2 Then
-            TmpStr = settingデータArray(J) : AppGlobals._marginY = CInt(ParseDouble(TmpStr))
+            TmpStr = settingデータArray(J) : AppGlobals._shuffleSeed = CInt(ParseDouble(TmpStr))
         End If
         J = J + 1
         If J <= SettingデータSum2 Then
-            TmpStr = settingデータArray(J) : AppGlobals._fadeStep = CInt(ParseDouble(TmpStr))
+            TmpStr = settingデータArray(J) : AppGlobals._opacityBarValue = CInt(ParseDouble(TmpStr))
         End If
         J = J + 1
         If J <= SettingデータSum2 Then
-            TmpStr = settingデータArray(J) : AppGlobals._showStartupCheck = ParseBool(TmpStr)
+            TmpStr = settingデータArray(J) : AppGlobals._timedChange = ParseBool(TmpStr)
         End If
         J = J + 1
         If J <= SettingデータSum2 Then
@@ -163,11 +163,11 @@ Partial Public Class SettingsStore
         End If
         J = J + 1
         If J <= SettingデータSum2 Then
-            TmpStr = settingデータArray(J) : AppGlobals._showMessages = ParseBool(TmpStr)
+            TmpStr = settingデータArray(J) : AppGlobals._randomOrder = ParseBool(TmpStr)
         End If
         J = J + 1
         If J <= SettingデータSum2 Then
-            TmpStr = settingデータArray(J) : AppGlobals._closeAfterLoad = ParseBool(TmpStr)
+            TmpStr = settingデータArray(J) : AppGlobals._refreshOnStart = ParseBool(TmpStr)
         End If
     End Sub
 
@@ -295,9 +295,9 @@ Partial Public Class SettingsStore
     Public Sub EnsureDefaults()
 
         If System.IO.Directory.Exists(AppGlobals._dataFolder) = False Then AppGlobals._dataFolder = My.Forms.Form2.Detail_Folder()
-        If AppGlobals._delayText = "" Then AppGlobals._delayText = "５秒"
-        If AppGlobals._delaySeconds = 0 Then
-            AppGlobals._delaySeconds = 6
+        If AppGlobals._intervalText = "" Then AppGlobals._intervalText = "５秒"
+        If AppGlobals._fitMode = 0 Then
+            AppGlobals._fitMode = 6
         End If
 
     End Sub
