@@ -4,36 +4,36 @@ Imports System.Drawing.Imaging
 Namespace Screens
 Public Class MarkMakerForm
 
-    Private bp As New Bitmap(600, 600)
-    Private bq As New Bitmap(600, 600)
-    Private br As New Bitmap(600, 600)
-    Private bs As String = "初"
+    Private _badge As New Bitmap(600, 600)
+    Private _glyph As New Bitmap(600, 600)
+    Private _guide As New Bitmap(600, 600)
+    Private _character As String = "初"
 
-    Private bt As String = Control.DefaultFont.Name
-    Private bu, bv, bw As Integer
-    Private bx As Boolean = True
+    Private _fontName As String = Control.DefaultFont.Name
+    Private _margin, _offsetX, _offsetY As Integer
+    Private _showGuides As Boolean = True
     ''' <summary>
     ''' Overwritten on every redraw outside the sample batch.
     ''' </summary>
-    Private bz As String = System.Environment.GetFolderPath(System.Environment.SpecialFolder.Desktop) + "\マーク.png"
-    Private ca As Color = Color.Black
-    Private cb As Color = System.Drawing.Color.FromArgb(0, 0, 0, 0)
-    Private cc As Color = Color.Black
-    Private cd As Color = Color.Yellow
-    Private ce As Boolean = True
-    Private cf As Boolean = False
-    Private cg As String = "_"
-    Private ch As New Bitmap(16, 16)
-    Private ci As String
-    Private cj As Boolean = False
-    Private ck As Boolean = True
-    Private cl As New WaitForm()
-    Private cm As Integer = 1
+    Private _desktopFile As String = System.Environment.GetFolderPath(System.Environment.SpecialFolder.Desktop) + "\マーク.png"
+    Private _charColor As Color = Color.Black
+    Private _outlineColor As Color = System.Drawing.Color.FromArgb(0, 0, 0, 0)
+    Private _circleColor As Color = Color.Black
+    Private _innerColor As Color = Color.Yellow
+    Private _loading As Boolean = True
+    Private _buildingSamples As Boolean = False
+    Private _fileSuffix As String = "_"
+    Private _lastBadge As New Bitmap(16, 16)
+    Private _markFolder As String
+    Private _openFolderWithoutAsking As Boolean = False
+    Private _blockRedraw As Boolean = True
+    Private _waitForm As New WaitForm()
+    Private _swatchRadius As Integer = 1
     ''' <summary>
     ''' Each entry is five characters: the glyph, then the glyph, circle, inner and outline colour
-    ''' codes, decoded by hccolor.
+    ''' codes, decoded by ColorFromCode.
     ''' </summary>
-    Private cn() As Object = {"壱黒黒白白", "弐水青赤白", "参白水青白", "四黒黒緑白", "伍桃桃紫白", "鮨青黒白白", "鯛橙桃白白", "鯵黒黒白白", "鮭黒黒橙白", "鮪黒黒桃白", "肉黒黒橙白", "飯黒黒桃白", "例白黒黄青", "茶茶茶橙白", "鏡灰灰黄白", "陸水水白青", "海青黒水白", "試赤橙黄白", "俺黒黒黄白", "僕青緑橙白", "私赤桃黄白", "我白白黒赤", "誰白白水赤", "寿黒青水白", "亀黒黒緑白", "鶴白白赤黒", "金橙黒白白", "銀灰黒白白", "銅茶黒白白"}
+    Private _samples() As Object = {"壱黒黒白白", "弐水青赤白", "参白水青白", "四黒黒緑白", "伍桃桃紫白", "鮨青黒白白", "鯛橙桃白白", "鯵黒黒白白", "鮭黒黒橙白", "鮪黒黒桃白", "肉黒黒橙白", "飯黒黒桃白", "例白黒黄青", "茶茶茶橙白", "鏡灰灰黄白", "陸水水白青", "海青黒水白", "試赤橙黄白", "俺黒黒黄白", "僕青緑橙白", "私赤桃黄白", "我白白黒赤", "誰白白水赤", "寿黒青水白", "亀黒黒緑白", "鶴白白赤黒", "金橙黒白白", "銀灰黒白白", "銅茶黒白白"}
     Private co() As Color = {Color.White, Color.Red, Color.Black}
     Private cp() As Object = {
                  "HG行書体",
@@ -55,11 +55,11 @@ Public Class MarkMakerForm
 
     Private Sub Form1_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Try
-            ' ch starts as 16×16, so nothing is saved unless a badge has been drawn. Save errors
+            ' _lastBadge starts as 16×16, so nothing is saved unless a badge has been drawn. Save errors
             ' are ignored.
-            If ch.Width > 32 Then
-                Dim filename As String = ci & "\マーク" & cg & ".png"
-                ch.Save(filename)
+            If _lastBadge.Width > 32 Then
+                Dim filename As String = _markFolder & "\マーク" & _fileSuffix & ".png"
+                _lastBadge.Save(filename)
             End If
         Catch ex As Exception
         End Try
@@ -67,7 +67,7 @@ Public Class MarkMakerForm
         Dim msg As String
         msg = "フォルダを開きますか"
         Dim tmpflg As Boolean = False
-        If cj = False Then
+        If _openFolderWithoutAsking = False Then
             If MsgBox(msg, MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                 tmpflg = True
             End If
@@ -75,7 +75,7 @@ Public Class MarkMakerForm
             tmpflg = True
         End If
         If tmpflg = True Then
-            Process.Start(ci)
+            Process.Start(_markFolder)
         End If
         End
     End Sub
@@ -88,77 +88,77 @@ Public Class MarkMakerForm
         WindowState = FormWindowState.Minimized
         ChDir(Application.StartupPath)
         ' DoEvents lets the wait form paint before the long font listing.
-        cl.Show()
+        _waitForm.Show()
         Application.DoEvents()
 
-        Call hkfontlistis()
-        ck = False
+        Call FillFontLists()
+        _blockRedraw = False
 
-        ci = System.Environment.GetFolderPath(System.Environment.SpecialFolder.MyPictures)
-        ci = ci & "\Viewer保存\マーク"
-        If Not System.IO.Directory.Exists(ci) Then
-            System.IO.Directory.CreateDirectory(ci)
+        _markFolder = System.Environment.GetFolderPath(System.Environment.SpecialFolder.MyPictures)
+        _markFolder = _markFolder & "\Viewer保存\マーク"
+        If Not System.IO.Directory.Exists(_markFolder) Then
+            System.IO.Directory.CreateDirectory(_markFolder)
         End If
 
-        Dim fs As String() = Directory.GetFiles(ci)
-        ' The set is rebuilt when the folder holds fewer files than there are samples. cj then
+        Dim fs As String() = Directory.GetFiles(_markFolder)
+        ' The set is rebuilt when the folder holds fewer files than there are samples. _openFolderWithoutAsking then
         ' makes closing open the folder without asking.
-        If fs.Length < cn.Length Then
+        If fs.Length < _samples.Length Then
             Call kureita_fukusyu()
-            cj = True
+            _openFolderWithoutAsking = True
         End If
 
         Call autokakutyou()
 
         ' Colours are reset because building the sample set overwrote them.
-        ca = Color.Black
-        cb = System.Drawing.Color.White
-        cc = Color.Black
-        cd = Color.Yellow
+        _charColor = Color.Black
+        _outlineColor = System.Drawing.Color.White
+        _circleColor = Color.Black
+        _innerColor = Color.Yellow
         SampleText.Text = "例"
 
         ' Swatch radius from button height. Example: 48 px gives CInt(48/2/2 - 1) = 11, a 22 px
         ' circle whose top is at 24 - 11 = 13.
-        cm = CInt(CharColorButton.Height / 2 / 2 - 1)
-        hkamakomaka()
+        _swatchRadius = CInt(CharColorButton.Height / 2 / 2 - 1)
+        DrawBadge()
 
-        ce = False
-        cl.Hide()
+        _loading = False
+        _waitForm.Hide()
         WindowState = FormWindowState.Normal
     End Sub
-    Private Sub hkamakomaka()
+    Private Sub DrawBadge()
 
-        ' ck blocks redraws until the font list is filled during load.
-        If ck = True Then
+        ' _blockRedraw blocks redraws until the font list is filled during load.
+        If _blockRedraw = True Then
             Exit Sub
         End If
-        bp = New Bitmap(600, 600)
-        Dim gra As Graphics = Graphics.FromImage(bp)
+        _badge = New Bitmap(600, 600)
+        Dim gra As Graphics = Graphics.FromImage(_badge)
         '楕円描画
 
         Dim offs As Integer = 15
         Dim hokan As Single = 0.5
-        Dim col2 As Color = cc
-        Dim ss As New SolidBrush(cd)
-        gra.FillEllipse(ss, 0 + offs, 0 + offs, bp.Width - offs - offs, bp.Height - offs - offs)
+        Dim col2 As Color = _circleColor
+        Dim ss As New SolidBrush(_innerColor)
+        gra.FillEllipse(ss, 0 + offs, 0 + offs, _badge.Width - offs - offs, _badge.Height - offs - offs)
         ' The ring is drawn twice on the same path: a 30 px pen in the outline colour, then a 26
         ' px pen in the circle colour. This leaves a 2 px outline rim on each side.
-        gra.DrawEllipse(New Pen(cb, offs * 2 + 0), 0 + offs - hokan - 0, 0 + offs - hokan - 0, bp.Width - offs - offs + 0, bp.Height - offs - offs + 0)
-        gra.DrawEllipse(New Pen(col2, offs * 2 - 4), 0 + offs - hokan - 0, 0 + offs - hokan - 0, bp.Width - offs - offs + 0, bp.Height - offs - offs + 0)
+        gra.DrawEllipse(New Pen(_outlineColor, offs * 2 + 0), 0 + offs - hokan - 0, 0 + offs - hokan - 0, _badge.Width - offs - offs + 0, _badge.Height - offs - offs + 0)
+        gra.DrawEllipse(New Pen(col2, offs * 2 - 4), 0 + offs - hokan - 0, 0 + offs - hokan - 0, _badge.Width - offs - offs + 0, _badge.Height - offs - offs + 0)
 
-        Dim tmpmozi As String = bs
+        Dim tmpmozi As String = _character
 
-        msalts()
+        DrawGlyph()
 
-        Dim ixs As Integer = bp.Width
-        Dim iys As Integer = bp.Height
+        Dim ixs As Integer = _badge.Width
+        Dim iys As Integer = _badge.Height
 
         Try
             ' The glyph square sits inside the 30 px ring plus the margin. Example: margin 50
             ' gives offs = 80, so a 440×440 square is placed at (80 + X, 80 + Y). The maximum
             ' margin of 200 leaves 140 px.
-            offs = offs * 2 + bu
-            gra.DrawImage(bq, offs + bv, offs + bw, ixs - offs - offs, iys - offs - offs)
+            offs = offs * 2 + _margin
+            gra.DrawImage(_glyph, offs + _offsetX, offs + _offsetY, ixs - offs - offs, iys - offs - offs)
 
         Catch ex As Exception
             Dim kj As Integer = 0
@@ -172,28 +172,28 @@ Public Class MarkMakerForm
         OutlineColorButton.Refresh()
 
 
-        ' While the sample set is being built, the desktop file, ch and the preview are left
+        ' While the sample set is being built, the desktop file, _lastBadge and the preview are left
         ' alone; the batch loop saves each file itself.
-        If cf = True Then
+        If _buildingSamples = True Then
             Exit Sub
         End If
 
-        ch = bp.Clone
+        _lastBadge = _badge.Clone
         Try
             ' The file is saved before the guides are drawn, so the PNG never contains them.
-            bp.Save(bz)
+            _badge.Save(_desktopFile)
         Catch ex As Exception
         End Try
 
         '補助線描画
-        If bx = True Then
-            gra.DrawImage(br, offs + bv, offs + bw, ixs - offs - offs, iys - offs - offs)
+        If _showGuides = True Then
+            gra.DrawImage(_guide, offs + _offsetX, offs + _offsetY, ixs - offs - offs, iys - offs - offs)
             Dim col As Color = Color.FromArgb(100, 100, 100, 100)
             Dim p As New Pen(col, 8)
-            gra.DrawRectangle(p, offs + bv, 0, ixs - offs - offs, iys)
-            gra.DrawRectangle(p, 0, offs + bw, ixs, iys - offs - offs)
+            gra.DrawRectangle(p, offs + _offsetX, 0, ixs - offs - offs, iys)
+            gra.DrawRectangle(p, 0, offs + _offsetY, ixs, iys - offs - offs)
         End If
-        PreviewPicture.Image = bp.Clone
+        PreviewPicture.Image = _badge.Clone
     End Sub
 
     Private Sub TextBox1_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles SampleText.TextChanged
@@ -209,44 +209,44 @@ Public Class MarkMakerForm
         If mst = " " Then Exit Sub
         If mst = "　" Then Exit Sub
 
-        Dim mozibu As String = bs
-        bs = SampleText.Text
+        Dim mozibu As String = _character
+        _character = SampleText.Text
 
-        bs = Mid(bs, 1, 1)
+        _character = Mid(_character, 1, 1)
 
 
-        ' If drawing throws, the previous character is restored and cg, used in the saved file
+        ' If drawing throws, the previous character is restored and _fileSuffix, used in the saved file
         ' name, is not changed.
         Try
-            hkamakomaka()
-            cg = bs
+            DrawBadge()
+            _fileSuffix = _character
         Catch ex As Exception
-            bs = mozibu
+            _character = mozibu
         End Try
     End Sub
 
     Private Sub ListBox1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FontList.SelectedIndexChanged
-        bt = CStr(FontList.SelectedItem)
-        hkamakomaka()
-        hkkakazu(bt)
-        UsedFontList.SelectedItem = bt
+        _fontName = CStr(FontList.SelectedItem)
+        DrawBadge()
+        AddUsedFont(_fontName)
+        UsedFontList.SelectedItem = _fontName
     End Sub
-    Private Sub msalts()
-        Dim g As Graphics = Graphics.FromImage(bq)
-        Dim col As Color = ca '黒
-        Dim col2 As Color = cb '白
-        Dim font1 As New Font(bt, 330)
+    Private Sub DrawGlyph()
+        Dim g As Graphics = Graphics.FromImage(_glyph)
+        Dim col As Color = _charColor '黒
+        Dim col2 As Color = _outlineColor '白
+        Dim font1 As New Font(_fontName, 330)
         '文字列の大きさを測定する
         Dim size As SizeF
-        size = g.MeasureString(bs, font1)
+        size = g.MeasureString(_character, font1)
         Dim sx1 As Integer = CInt(size.Width)
         Dim sy1 As Integer = CInt(size.Height)
 
         ' The measuring Graphics belongs to the old bitmap; the new bitmap is sized to the
         ' measured text.
-        bq = New Bitmap(sx1, sy1)
+        _glyph = New Bitmap(sx1, sy1)
         '次の行が無いと意味ありません
-        g = Graphics.FromImage(bq)
+        g = Graphics.FromImage(_glyph)
 
         sx1 = 0
         sy1 = 0
@@ -259,18 +259,18 @@ Public Class MarkMakerForm
                 ' before the glyph goes on top.
                 For ai As Integer = -2 To 2 Step 4
                     '（X,Y)座標にはSampleを書いて、軸に合わせて微妙にずらします
-                    g.DrawString(bs, font1, New SolidBrush(col2), sx1 - ai, sy1 - 0)
-                    g.DrawString(bs, font1, New SolidBrush(col2), sx1 - 0, sy1 - ai)
+                    g.DrawString(_character, font1, New SolidBrush(col2), sx1 - ai, sy1 - 0)
+                    g.DrawString(_character, font1, New SolidBrush(col2), sx1 - 0, sy1 - ai)
                 Next
                 For ai As Integer = -1 To 1
                     For ai2 As Integer = -1 To 1
                         '（X,Y)座標にはSampleを書いて、軸に合わせて微妙にずらします
-                        g.DrawString(bs, font1, New SolidBrush(col2), sx1 - ai, sy1 - ai2)
+                        g.DrawString(_character, font1, New SolidBrush(col2), sx1 - ai, sy1 - ai2)
                     Next
                 Next
             End If
             '（X,Y)座標にはSampleを書く
-            g.DrawString(bs, font1, New SolidBrush(col), sx1, sy1)
+            g.DrawString(_character, font1, New SolidBrush(col), sx1, sy1)
         Catch ex As Exception
             Dim hghf As Integer = 0
         End Try
@@ -287,9 +287,9 @@ Public Class MarkMakerForm
         ' Bounding box of fully opaque pixels only (A = 255); anti-aliased edge pixels are left
         ' outside the crop. Setting x or y past its loop limit ends both loops at the first hit.
         ' If nothing is opaque, all four bounds stay 0 and the crop is 1×1 at the corner.
-        For y = bq.Height - 1 To 0 Step -1
-            For x = 0 To bq.Width - 1
-                a = bq.GetPixel(x, y)
+        For y = _glyph.Height - 1 To 0 Step -1
+            For x = 0 To _glyph.Width - 1
+                a = _glyph.GetPixel(x, y)
                 '透明で無い場合
                 If a.A = 255 Then
                     y2 = y
@@ -298,9 +298,9 @@ Public Class MarkMakerForm
                 End If
             Next
         Next
-        For y = 0 To bq.Height - 1
-            For x = 0 To bq.Width - 1
-                a = bq.GetPixel(x, y)
+        For y = 0 To _glyph.Height - 1
+            For x = 0 To _glyph.Width - 1
+                a = _glyph.GetPixel(x, y)
                 '透明で無い場合
                 If a.A = 255 Then
                     y1 = y
@@ -309,9 +309,9 @@ Public Class MarkMakerForm
                 End If
             Next
         Next
-        For x = 0 To bq.Width - 1
-            For y = 0 To bq.Height - 1
-                a = bq.GetPixel(x, y)
+        For x = 0 To _glyph.Width - 1
+            For y = 0 To _glyph.Height - 1
+                a = _glyph.GetPixel(x, y)
                 '透明で無い場合
                 If a.A = 255 Then
                     x1 = x
@@ -320,9 +320,9 @@ Public Class MarkMakerForm
                 End If
             Next
         Next
-        For x = bq.Width - 1 To 0 Step -1
-            For y = 0 To bq.Height - 1
-                a = bq.GetPixel(x, y)
+        For x = _glyph.Width - 1 To 0 Step -1
+            For y = 0 To _glyph.Height - 1
+                a = _glyph.GetPixel(x, y)
                 '透明で無い場合
                 If a.A = 255 Then
                     x2 = x
@@ -335,7 +335,7 @@ Public Class MarkMakerForm
         '切り出す範囲を指定する
         Dim tr As New Rectangle(x1, y1, x2 - x1 + 1, y2 - y1 + 1)
         '画像から一部を切り出す
-        Dim bmp2 As Bitmap = bq.Clone(tr, System.Drawing.Imaging.PixelFormat.Format32bppArgb)
+        Dim bmp2 As Bitmap = _glyph.Clone(tr, System.Drawing.Imaging.PixelFormat.Format32bppArgb)
 
         Dim in2, in1 As Integer
         in2 = x2 - x1
@@ -360,14 +360,14 @@ Public Class MarkMakerForm
             y1 = y1 - hh / 2 * 0
         End If
 
-        bq = New Bitmap(sa, sa)
-        g = Graphics.FromImage(bq)
+        _glyph = New Bitmap(sa, sa)
+        g = Graphics.FromImage(_glyph)
         g.DrawImage(bmp2, x1, y1)
 
-        ' br is a guide overlay of the same square size as the glyph. It is drawn into the same
+        ' _guide is a guide overlay of the same square size as the glyph. It is drawn into the same
         ' rectangle, so its diagonals cross at the glyph centre.
-        br = New Bitmap(sa, sa)
-        g = Graphics.FromImage(br)
+        _guide = New Bitmap(sa, sa)
+        g = Graphics.FromImage(_guide)
         Dim col9 As Color = System.Drawing.Color.FromArgb(100, 100, 100, 100)
 
         g.DrawRectangle(New Pen(col9, 8), 0, 0, sa, sa)
@@ -376,37 +376,37 @@ Public Class MarkMakerForm
     End Sub
 
     Private Sub NumericUpDownSize_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SizeInput.ValueChanged
-        bu = Convert.ToInt32(SizeInput.Value)
-        hkamakomaka()
+        _margin = Convert.ToInt32(SizeInput.Value)
+        DrawBadge()
     End Sub
 
     Private Sub NumericUpDownX_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OffsetXInput.ValueChanged
-        bv = Convert.ToInt32(OffsetXInput.Value)
-        hkamakomaka()
-        PreviewPicture.Image = bp.Clone
+        _offsetX = Convert.ToInt32(OffsetXInput.Value)
+        DrawBadge()
+        PreviewPicture.Image = _badge.Clone
     End Sub
 
     Private Sub NumericUpDownY_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OffsetYInput.ValueChanged
-        bw = Convert.ToInt32(OffsetYInput.Value)
-        hkamakomaka()
+        _offsetY = Convert.ToInt32(OffsetYInput.Value)
+        DrawBadge()
 
     End Sub
 
     Private Sub CheckBox補助線_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GuideCheck.CheckedChanged
-        ' ce ignores the checkbox while the form is loading.
-        If ce = True Then Exit Sub
-        bx = GuideCheck.Checked
-        hkamakomaka()
+        ' _loading ignores the checkbox while the form is loading.
+        If _loading = True Then Exit Sub
+        _showGuides = GuideCheck.Checked
+        DrawBadge()
     End Sub
 
 
-    Private Sub hkkakazu(ByVal lamojifont As String)
+    Private Sub AddUsedFont(ByVal lamojifont As String)
 
         Dim tmpari As Boolean = False
         Dim t As Object
 
         For Each t In UsedFontList.Items
-            If CType(t, Object) = bt Then
+            If CType(t, Object) = _fontName Then
                 tmpari = True
             End If
 
@@ -419,32 +419,32 @@ Public Class MarkMakerForm
     End Sub
 
     Private Sub Button文字色_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CharColorButton.Click
-        ColorPicker.Color = ca
+        ColorPicker.Color = _charColor
         If ColorPicker.ShowDialog() = DialogResult.Cancel Then
             Exit Sub
         End If
-        ca = ColorPicker.Color
-        hkamakomaka()
+        _charColor = ColorPicker.Color
+        DrawBadge()
     End Sub
 
     Private Sub Button円色_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CircleColorButton.Click
-        ColorPicker.Color = cc
+        ColorPicker.Color = _circleColor
         If ColorPicker.ShowDialog() = DialogResult.Cancel Then
             Exit Sub
         End If
-        cc = ColorPicker.Color
-        hkamakomaka()
+        _circleColor = ColorPicker.Color
+        DrawBadge()
     End Sub
 
     Private Sub Button円内色_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CircleInnerColorButton.Click
-        ColorPicker.Color = cd
+        ColorPicker.Color = _innerColor
         If ColorPicker.ShowDialog() = DialogResult.Cancel Then
             ' Cancelling sets a nearly transparent black instead of keeping the old colour.
-            cd = System.Drawing.Color.FromArgb(1, 0, 0, 0)
+            _innerColor = System.Drawing.Color.FromArgb(1, 0, 0, 0)
         Else
-            cd = ColorPicker.Color
+            _innerColor = ColorPicker.Color
         End If
-        hkamakomaka()
+        DrawBadge()
     End Sub
 
     Private Sub Button文字枠色_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OutlineColorButton.Click
@@ -453,36 +453,36 @@ Public Class MarkMakerForm
         Static jtmouflg As Boolean = False
         If jtmouflg = False Then
             jtmouflg = True
-            cb = Color.White
+            _outlineColor = Color.White
         End If
 
-        ColorPicker.Color = cb
+        ColorPicker.Color = _outlineColor
         If ColorPicker.ShowDialog() = DialogResult.Cancel Then
-            cb = System.Drawing.Color.FromArgb(1, 0, 0, 0)
+            _outlineColor = System.Drawing.Color.FromArgb(1, 0, 0, 0)
         Else
-            cb = ColorPicker.Color
+            _outlineColor = ColorPicker.Color
         End If
-        hkamakomaka()
+        DrawBadge()
     End Sub
 
     Private Sub Button文字色_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles CharColorButton.Paint
         Dim width As Integer = CharColorButton.Width
         Dim height As Integer = CInt(CharColorButton.Height / 2)
-        e.Graphics.FillEllipse(New SolidBrush(ca), 4, height - cm, cm + cm, cm + cm)
+        e.Graphics.FillEllipse(New SolidBrush(_charColor), 4, height - _swatchRadius, _swatchRadius + _swatchRadius, _swatchRadius + _swatchRadius)
     End Sub
 
     Private Sub Button円色_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles CircleColorButton.Paint
         Dim width As Integer = CircleColorButton.Width
         Dim height As Integer = CInt(CircleColorButton.Height / 2)
-        e.Graphics.FillEllipse(New SolidBrush(cc), 4, height - cm, cm + cm, cm + cm)
+        e.Graphics.FillEllipse(New SolidBrush(_circleColor), 4, height - _swatchRadius, _swatchRadius + _swatchRadius, _swatchRadius + _swatchRadius)
     End Sub
 
     Private Sub Button円内色_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles CircleInnerColorButton.Paint
 
         Dim width As Integer = CircleInnerColorButton.Width
         Dim height As Integer = CInt(CircleInnerColorButton.Height / 2)
-        e.Graphics.FillEllipse(New SolidBrush(cd), 4, height - cm, cm + cm, cm + cm)
-        e.Graphics.DrawEllipse(System.Drawing.Pens.Gray, 4, height - cm, cm + cm, cm + cm)
+        e.Graphics.FillEllipse(New SolidBrush(_innerColor), 4, height - _swatchRadius, _swatchRadius + _swatchRadius, _swatchRadius + _swatchRadius)
+        e.Graphics.DrawEllipse(System.Drawing.Pens.Gray, 4, height - _swatchRadius, _swatchRadius + _swatchRadius, _swatchRadius + _swatchRadius)
     End Sub
 
     Private Sub Button文字枠色_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles OutlineColorButton.Paint
@@ -490,15 +490,15 @@ Public Class MarkMakerForm
         Dim width As Integer = OutlineColorButton.Width
         Dim height As Integer = CInt(OutlineColorButton.Height / 2)
 
-        e.Graphics.FillEllipse(New SolidBrush(cb), 4, height - cm, cm + cm, cm + cm)
+        e.Graphics.FillEllipse(New SolidBrush(_outlineColor), 4, height - _swatchRadius, _swatchRadius + _swatchRadius, _swatchRadius + _swatchRadius)
     End Sub
 
     Private Sub ListBox使った_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles UsedFontList.SelectedIndexChanged
 
-        bt = CStr(UsedFontList.SelectedItem)
+        _fontName = CStr(UsedFontList.SelectedItem)
 
-        FontList.SelectedItem = bt
-        hkamakomaka()
+        FontList.SelectedItem = _fontName
+        DrawBadge()
     End Sub
 
     Private Sub PictureBox1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PreviewPicture.Click
@@ -512,11 +512,11 @@ Public Class MarkMakerForm
             Exit Sub
         End If
 
-        If File.Exists(bz) = False Then
+        If File.Exists(_desktopFile) = False Then
             Exit Sub
         End If
         str = m1 & str & m1
-        Dim sbaito As String = m1 & bz & m1
+        Dim sbaito As String = m1 & _desktopFile & m1
         Me.Hide()
         Try
             Shell(str & " " & sbaito, AppWinStyle.NormalFocus, True)
@@ -530,7 +530,7 @@ Public Class MarkMakerForm
         ' Each sample file gets the executable's write time plus one minute per entry, set as its
         ' write, creation and access time, so time order follows the list order.
         Dim bproject As DateTime = System.IO.File.GetLastWriteTime(Application.ExecutablePath)
-        cf = True
+        _buildingSamples = True
 
         Dim mfolder As String
         mfolder = Environment.GetFolderPath(System.Environment.SpecialFolder.MyPictures)
@@ -543,33 +543,33 @@ Public Class MarkMakerForm
         Dim tmpfnt2 As String = "AR P勘亭流H"
         Dim tmpfnt3 As String = "AR P行楷書体H"
         Dim tmpfnt4 As String = "江戸勘亭流"
-        bt = ""
+        _fontName = ""
 
         ' The first AR P勘亭流H or 江戸勘亭流 in the used list wins. Otherwise the last non-default font
         ' is used, and the default font only if nothing else is listed.
         For ai As Integer = 0 To UsedFontList.Items.Count - 1
             Dim tmpf As String = UsedFontList.Items.Item(ai)
             If tmpf = tmpfnt4 Then
-                bt = tmpf
+                _fontName = tmpf
                 ai = 10000
             ElseIf tmpf = tmpfnt2 Then
-                bt = tmpf
+                _fontName = tmpf
                 ai = 10000
             ElseIf tmpf = System.Windows.Forms.Control.DefaultFont.Name Then
             Else
-                bt = tmpf
+                _fontName = tmpf
             End If
         Next
-        If bt = "" Then
-            bt = System.Windows.Forms.Control.DefaultFont.Name
+        If _fontName = "" Then
+            _fontName = System.Windows.Forms.Control.DefaultFont.Name
         End If
 
-        For new_i As Integer = 0 To cn.Length - 1
+        For new_i As Integer = 0 To _samples.Length - 1
 
-            cl.CountLabel.Text = new_i & "/" & cn.Length - 1
-            cl.CountLabel.Refresh()
+            _waitForm.CountLabel.Text = new_i & "/" & _samples.Length - 1
+            _waitForm.CountLabel.Refresh()
 
-            Dim moziretu As String = cn(new_i)
+            Dim moziretu As String = _samples(new_i)
             Dim mozi As String
             Dim mozicol As String
             Dim sakicol As String
@@ -580,22 +580,22 @@ Public Class MarkMakerForm
             sakicol = Mid(moziretu, 3, 1)
             mozicol = Mid(moziretu, 4, 1)
             waku = Mid(moziretu, 5, 1)
-            bs = mozi
-            ca = hccolor(nakamozicol)
-            cc = hccolor(sakicol)
-            cd = hccolor(mozicol)
-            cb = hccolor(waku)
+            _character = mozi
+            _charColor = ColorFromCode(nakamozicol)
+            _circleColor = ColorFromCode(sakicol)
+            _innerColor = ColorFromCode(mozicol)
+            _outlineColor = ColorFromCode(waku)
             bproject = DateAdd(DateInterval.Minute, 1, bproject)
 
             Dim mproject As String = mfolder & "\マーク" & mozi & "_.png"
             ' Existing sample files are not redrawn, but their paths are still recorded. Entries
             ' start at index 1 and PictureCount equals the highest index.
             If System.IO.File.Exists(mproject) = False Then
-                hkamakomaka()
-                PreviewPicture.Image = bp.Clone
+                DrawBadge()
+                PreviewPicture.Image = _badge.Clone
                 PreviewPicture.Refresh()
                 Try
-                    bp.Save(mproject)
+                    _badge.Save(mproject)
                 Catch ex As Exception
                 End Try
                 System.IO.File.SetLastWriteTime(mproject, bproject) ' 更新時刻
@@ -609,7 +609,7 @@ Public Class MarkMakerForm
             AppState.PictureCount = new_i + 1
         Next
 
-        cf = False
+        _buildingSamples = False
     End Sub
 
     Private Sub 全フォント_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
@@ -620,11 +620,11 @@ Public Class MarkMakerForm
     ''' Lists the installed font families that can draw the badge character, puts those named in
     ''' cp, cq and cr into the used list as well, and lists the families that fail in ErrorList.
     ''' </summary>
-    Private Sub hkfontlistis()
+    Private Sub FillFontLists()
         Dim g As Graphics = Graphics.FromImage(New Bitmap(10, 10))
         For Each ff As FontFamily In New System.Drawing.Text.InstalledFontCollection().Families
             Try
-                g.DrawString(bs, New Font(ff.Name, 20), Brushes.Black, 0, 0)
+                g.DrawString(_character, New Font(ff.Name, 20), Brushes.Black, 0, 0)
                 FontList.Items.Add(ff.Name)
                 If cp.Contains(ff.Name) OrElse cq.Contains(ff.Name) OrElse cr.Contains(ff.Name) Then
                     UsedFontList.Items.Add(ff.Name)
@@ -638,11 +638,11 @@ Public Class MarkMakerForm
     Private Sub autokakutyou()
         Dim tmppicbase As String
         AppState.PicListFileName = AppState.PicListFolder + "\円マーク.PicList"
-        If System.IO.Directory.Exists(ci) = False Then Exit Sub
+        If System.IO.Directory.Exists(_markFolder) = False Then Exit Sub
         ' Runs only when no list file exists yet and the mark folder has files.
         If System.IO.File.Exists(AppState.PicListFileName) = True Then Exit Sub
 
-        Dim files As String() = Directory.GetFiles(ci)
+        Dim files As String() = Directory.GetFiles(_markFolder)
         If files.Length <= 0 Then Exit Sub
 
         If System.IO.Directory.Exists(AppState.PicListFolder) = False Then
@@ -661,16 +661,16 @@ Public Class MarkMakerForm
         tmppicbase = Mid(AppState.PicListFileName, 1, 1)
         Dim tmpflg As Boolean = False
         AppState.MainForm.Show()
-        AppState.MainForm.fq = tmpflg
-        AppState.MainForm.ga = AppState.PicListFileName
-        AppState.MainForm.gp()
+        AppState.MainForm._useDisplayPrefix = tmpflg
+        AppState.MainForm._listFilePath = AppState.PicListFileName
+        AppState.MainForm.SaveListFile()
         AppState.MainForm.Hide()
     End Sub
 
     ''' <summary>
     ''' Unknown codes give white. "空" or S gives a fully transparent colour.
     ''' </summary>
-    Private Function hccolor(ByVal csakiresult As String) As Color
+    Private Function ColorFromCode(ByVal csakiresult As String) As Color
         Dim mret As Color = Color.White
         Select Case csakiresult
             Case "白", "0"

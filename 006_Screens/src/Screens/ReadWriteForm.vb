@@ -18,27 +18,6 @@ Public Class ReadWriteForm
     Public _quitRequested As Boolean = False
     Private 読込中 As Boolean = False
 
-    ' The names MarkMakerForm uses: the prefix switch, the list file and its save.
-    Public Property fq As Boolean
-        Get
-            Return _useDisplayPrefix
-        End Get
-        Set(value As Boolean)
-            _useDisplayPrefix = value
-        End Set
-    End Property
-    Public Property ga As String
-        Get
-            Return _listFilePath
-        End Get
-        Set(value As String)
-            _listFilePath = value
-        End Set
-    End Property
-    Public Sub gp()
-        SaveListFile()
-    End Sub
-
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Me.Show()
 
