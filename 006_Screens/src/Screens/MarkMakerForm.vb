@@ -161,8 +161,6 @@ Public Class MarkMakerForm
             gra.DrawImage(_glyph, offs + _offsetX, offs + _offsetY, ixs - offs - offs, iys - offs - offs)
 
         Catch ex As Exception
-            Dim kj As Integer = 0
-
 
         End Try
 
@@ -272,7 +270,6 @@ Public Class MarkMakerForm
             '（X,Y)座標にはSampleを書く
             g.DrawString(_character, font1, New SolidBrush(col), sx1, sy1)
         Catch ex As Exception
-            Dim hghf As Integer = 0
         End Try
 
         Dim sa As Integer
@@ -406,7 +403,7 @@ Public Class MarkMakerForm
         Dim t As Object
 
         For Each t In UsedFontList.Items
-            If CType(t, Object) = _fontName Then
+            If t = _fontName Then
                 tmpari = True
             End If
 
@@ -466,20 +463,17 @@ Public Class MarkMakerForm
     End Sub
 
     Private Sub Button文字色_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles CharColorButton.Paint
-        Dim width As Integer = CharColorButton.Width
         Dim height As Integer = CInt(CharColorButton.Height / 2)
         e.Graphics.FillEllipse(New SolidBrush(_charColor), 4, height - _swatchRadius, _swatchRadius + _swatchRadius, _swatchRadius + _swatchRadius)
     End Sub
 
     Private Sub Button円色_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles CircleColorButton.Paint
-        Dim width As Integer = CircleColorButton.Width
         Dim height As Integer = CInt(CircleColorButton.Height / 2)
         e.Graphics.FillEllipse(New SolidBrush(_circleColor), 4, height - _swatchRadius, _swatchRadius + _swatchRadius, _swatchRadius + _swatchRadius)
     End Sub
 
     Private Sub Button円内色_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles CircleInnerColorButton.Paint
 
-        Dim width As Integer = CircleInnerColorButton.Width
         Dim height As Integer = CInt(CircleInnerColorButton.Height / 2)
         e.Graphics.FillEllipse(New SolidBrush(_innerColor), 4, height - _swatchRadius, _swatchRadius + _swatchRadius, _swatchRadius + _swatchRadius)
         e.Graphics.DrawEllipse(System.Drawing.Pens.Gray, 4, height - _swatchRadius, _swatchRadius + _swatchRadius, _swatchRadius + _swatchRadius)
@@ -487,7 +481,6 @@ Public Class MarkMakerForm
 
     Private Sub Button文字枠色_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles OutlineColorButton.Paint
 
-        Dim width As Integer = OutlineColorButton.Width
         Dim height As Integer = CInt(OutlineColorButton.Height / 2)
 
         e.Graphics.FillEllipse(New SolidBrush(_outlineColor), 4, height - _swatchRadius, _swatchRadius + _swatchRadius, _swatchRadius + _swatchRadius)
@@ -636,7 +629,6 @@ Public Class MarkMakerForm
     End Sub
 
     Private Sub autokakutyou()
-        Dim tmppicbase As String
         AppState.PicListFileName = AppState.PicListFolder + "\円マーク.PicList"
         If System.IO.Directory.Exists(_markFolder) = False Then Exit Sub
         ' Runs only when no list file exists yet and the mark folder has files.
@@ -658,10 +650,8 @@ Public Class MarkMakerForm
             Next
         End If
 
-        tmppicbase = Mid(AppState.PicListFileName, 1, 1)
-        Dim tmpflg As Boolean = False
         AppState.MainForm.Show()
-        AppState.MainForm._useDisplayPrefix = tmpflg
+        AppState.MainForm._useDisplayPrefix = False
         AppState.MainForm._listFilePath = AppState.PicListFileName
         AppState.MainForm.SaveListFile()
         AppState.MainForm.Hide()
