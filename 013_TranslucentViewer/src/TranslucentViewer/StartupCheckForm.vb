@@ -30,7 +30,7 @@ Public Class StartupCheckForm
         Me.Show()
         ' Paints the window before the blocking sleep.
         Application.DoEvents()
-        App.Environment.ScreenHelper.Audio.PlaySystemSound(System.Media.SystemSounds.Asterisk)
+        My.Computer.Audio.PlaySystemSound(System.Media.SystemSounds.Asterisk)
 
         ' A flag reading "速い" waits 0.1 s, anything else 3 s.
         If 速い応答 Then
@@ -41,7 +41,7 @@ Public Class StartupCheckForm
         ' The reply replaces the flag contents with this executable's file name, telling the
         ' tester which program answered.
         System.IO.File.WriteAllText(応答ファイル, ファイル名ExeNET)
-        App.Environment.ScreenHelper.Audio.PlaySystemSound(System.Media.SystemSounds.Asterisk)
+        My.Computer.Audio.PlaySystemSound(System.Media.SystemSounds.Asterisk)
 
         ' End stops the whole process after answering.
         Me.Close()

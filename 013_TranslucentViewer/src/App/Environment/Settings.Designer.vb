@@ -16,7 +16,7 @@ Namespace App.Environment
 
         <Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)> _
         Private Shared Sub AutoSaveSettings(ByVal sender As Global.System.Object, ByVal e As Global.System.EventArgs)
-            If ApplicationHost.SaveMySettingsOnExit Then
+            If My.Application.SaveMySettingsOnExit Then
                 SettingsAccess.Settings.Save()
             End If
         End Sub
@@ -30,7 +30,7 @@ Namespace App.Environment
                    If Not addedHandler Then
                         SyncLock addedHandlerLockObject
                             If Not addedHandler Then
-                                AddHandler ApplicationHost.Shutdown, AddressOf AutoSaveSettings
+                                AddHandler My.Application.Shutdown, AddressOf AutoSaveSettings
                                 addedHandler = True
                             End If
                         End SyncLock
