@@ -101,11 +101,11 @@ Partial Public Class TrayOptionsForm
         CheckBox9離時確定.Checked = True
         CheckBox選択時即確定.Checked = True
         If スタートアップ設定中() Then
-            ViewerOptions.OptionToggleOne = True
+            ViewerOptions.AutoStart = True
         Else
-            ViewerOptions.OptionToggleOne = False '未設定
+            ViewerOptions.AutoStart = False '未設定
         End If
-        CheckBox自動起動.Checked = ViewerOptions.OptionToggleOne
+        CheckBox自動起動.Checked = ViewerOptions.AutoStart
         For i As Integer = 1 To 8
             Dim x%, y%
             x = ((i - 1) Mod 4) * 130 + 16 : y = Int((i - 1) / 4) * 130 + 16
@@ -285,10 +285,10 @@ Partial Public Class TrayOptionsForm
         元表示対象パス = mojitugaso
         kakutyousi = System.IO.Path.GetExtension(元表示対象パス).ToLower()
         If kakutyousi = ".lnk" Then
-            Dim Linkファイル名 As String
+            Dim Linkアイコン場所 As String
             Dim 既ファイル判定 As Boolean
-            Dim Linkアイコン As String
-            ResolveShortcut(元表示対象パス, Linkアイコン, Linkファイル名, 既ファイル判定)
+            Dim Link参照先 As String
+            ResolveShortcut(元表示対象パス, Link参照先, Linkアイコン場所, 既ファイル判定)
             Dim fM As String
             fM = 先行するオプションを抽出(元表示対象パス)
             If fM <> "" Then
@@ -298,7 +298,7 @@ Partial Public Class TrayOptionsForm
                 TextBoxオプション.Text = 先行オプション
             End If
             f確認抑止 = True
-            If ViewerOptions.OptionToggleTwo Then
+            If ViewerOptions.ConfirmOnLeave Then
                 If 先行オプション <> "" Then
                     If 先行コマンドオプション一覧にあるか(先行オプション) = False Then
                         If MsgBox("Linkからオプションを抽出しました" & vbCrLf & "追加しますか", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
@@ -324,7 +324,7 @@ Partial Public Class TrayOptionsForm
 #End Region
 
 #Region "ショートカットの情報を取得処理"
-    Public Sub ResolveShortcut(ByVal Fパス As String, ByRef Fsアイコン As String, ByRef Fs名前 As String, ByRef F既ファイル判定 As Boolean)
+    Public Sub ResolveShortcut(ByVal Fパス As String, ByRef Fs参照先 As String, ByRef Fsアイコン場所 As String, ByRef F既ファイル判定 As Boolean)
         Dim buf As String
         Dim le As Integer
         Dim oShell As Object = CreateObject("WScript.Shell")
@@ -337,16 +337,16 @@ Partial Public Class TrayOptionsForm
 
         引数 = oShortcut.arguments ' 引数
 
-        Fsアイコン = targ
+        Fs参照先 = targ
         F既ファイル判定 = False
-        If System.IO.File.Exists(Fsアイコン) Then
+        If System.IO.File.Exists(Fs参照先) Then
             F既ファイル判定 = True
         Else
-            If Directory.Exists(Fsアイコン) Then
+            If Directory.Exists(Fs参照先) Then
                 F既ファイル判定 = True
             End If
         End If
-        Fs名前 = oShortcut.Iconlocation.ToString()
+        Fsアイコン場所 = oShortcut.Iconlocation.ToString()
 
         buf = oShortcut.Iconlocation.ToString()
         le = Len(buf)
@@ -357,7 +357,7 @@ Partial Public Class TrayOptionsForm
             End If
         Next
         buf = Mid(buf, 1, le)
-        Fs名前 = buf
+        Fsアイコン場所 = buf
         If 引数 <> "" Then
             オプション文字列を取り出し()
         Else
@@ -472,7 +472,7 @@ Partial Public Class TrayOptionsForm
     Private Sub TextBoxオプション_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxオプション.MouseLeave
         If 初期化中 Then Exit Sub
         If f確認抑止 Then Exit Sub
-        If Not ViewerOptions.OptionToggleTwo Then Exit Sub
+        If Not ViewerOptions.ConfirmOnLeave Then Exit Sub
         If TextBoxオプション.Text = "" Then Exit Sub
         Static 処理中 As Boolean = False
         If 処理中 = True Then Exit Sub
@@ -869,7 +869,7 @@ Partial Public Class TrayOptionsForm
                     TextBoxName.Text = "トレイ_" & カレント番号
                     各トレイ(カレント番号)._viewerCaption = "トレイ_" & カレント番号
                 End If
-                If ViewerOptions.OptionToggleThree = True Then
+                If ViewerOptions.ConfirmOnSelect = True Then
                     設定()
                 End If
 
@@ -920,7 +920,7 @@ Partial Public Class TrayOptionsForm
 
         If s = "" Then Exit Sub
 
-        If ViewerOptions.OptionToggleThree = False Then
+        If ViewerOptions.ConfirmOnSelect = False Then
 
             For i = 1 To 8
                 Dim ss = 各トレイ(i)._commandOptions
@@ -1058,8 +1058,8 @@ Partial Public Class TrayOptionsForm
 
     Private Sub CheckBox自動起動_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles CheckBox自動起動.CheckedChanged
         If 初期化中 Then Exit Sub
-        ViewerOptions.OptionToggleOne = CheckBox自動起動.Checked
-        If ViewerOptions.OptionToggleOne Then
+        ViewerOptions.AutoStart = CheckBox自動起動.Checked
+        If ViewerOptions.AutoStart Then
             CreateStartupShortcut()
         Else
             スタートアップ解除()
@@ -1411,11 +1411,11 @@ Partial Public Class TrayOptionsForm
 #End Region
 
     Private Sub 五離時確定チェック(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBox9離時確定.CheckedChanged
-        ViewerOptions.OptionToggleTwo = CheckBox9離時確定.Checked
+        ViewerOptions.ConfirmOnLeave = CheckBox9離時確定.Checked
     End Sub
 
     Private Sub 五選択等即確定チェック(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBox選択時即確定.CheckedChanged
-        ViewerOptions.OptionToggleThree = CheckBox選択時即確定.Checked
+        ViewerOptions.ConfirmOnSelect = CheckBox選択時即確定.Checked
     End Sub
 
     Private Sub TextBoxオプション_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TextBoxオプション.MouseDown

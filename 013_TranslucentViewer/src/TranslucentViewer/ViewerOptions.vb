@@ -7,9 +7,9 @@ Friend Module ViewerOptions
 
     Public OptionsDataFileName As String = "オプションData.dat"
     Public OptionsListFileName As String = "オプションData一覧.dat"
-    Public OptionToggleOne As Boolean = False
-    Public OptionToggleTwo As Boolean = False
-    Public OptionToggleThree As Boolean = False
+    Public AutoStart As Boolean = False
+    Public ConfirmOnLeave As Boolean = False
+    Public ConfirmOnSelect As Boolean = False
 
     Public ExecutablePath As String = Application.ExecutablePath
     Public AppDataFolder As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData)
