@@ -147,10 +147,10 @@ CloseProc:
         'フォームのサイズ調整記述 ここまで
 
 
-        _lastText = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData) & "\半透明仮保存"
+        _tempFolder = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData) & "\半透明仮保存"
 
         _initialFolder = Environment.GetFolderPath(Environment.SpecialFolder.MyPictures)
-        _clipboardText = "defaultcg"
+        _defaultFileName = "defaultcg"
 
         ' This stays True through all the setup calls below and is cleared only after the refresh
         ' timer is started.
@@ -160,7 +160,7 @@ CloseProc:
         LoadDefaults()
         Form_Load_Default(sender, e)
 
-        If _isBoldStyle <> True Then
+        If _isAutoLoad <> True Then
             Dim halfpostfm As New NavigationDialog
             halfpostfm.ShowDialog()
             halfpostfm.Dispose()
@@ -168,13 +168,13 @@ CloseProc:
 
         CreateShortcuts()
 
-        _isBoldStyle = False
+        _isAutoLoad = False
 
         Initial_Add_Color()
 
-        OnFlashTick(sender, e)
-        OnBlinkTick(sender, e)
-        OnBlinkTick(sender, e)
+        OnGridClick(sender, e)
+        OnFrameClick(sender, e)
+        OnFrameClick(sender, e)
         OnToggleTwoClick(sender, e)
         max_ValueChanged(sender, e)
         max_ValueChanged(sender, e)
@@ -310,13 +310,13 @@ CloseProc:
         _blendEnd = 0
 
         OpenImageDialog.InitialDirectory = _initialFolder
-        OpenImageDialog.FileName = _clipboardText
+        OpenImageDialog.FileName = _defaultFileName
 
         SaveImageDialog.InitialDirectory = _initialFolder
-        SaveImageDialog.FileName = _clipboardText
+        SaveImageDialog.FileName = _defaultFileName
 
         ' TEMP ディレクトリが存在しないときは、作成する
-        System.IO.Directory.CreateDirectory(_lastText)
+        System.IO.Directory.CreateDirectory(_tempFolder)
 
         ' This is taken last so the undo snapshot holds the fully initialised state.
         SaveUndoSnapshot()

@@ -40,7 +40,7 @@ Partial Public Class MainForm
             e.Graphics.FillRectangle(sb, w_XX1, 0, w_XX1, w_Y51)
         End If
 
-        If _isFlashOn Then
+        If _isGridOn Then
             Dim w_X As Integer
             Dim w_Y4 As Integer
             Dim w_X1 As Integer
@@ -117,7 +117,7 @@ Partial Public Class MainForm
         Dim B_Ws12_1 As System.Drawing.Point = New System.Drawing.Point((p_XXY2 + v_WW), (p_YYX2 + v_HH))
         Dim ptArray3 As System.Drawing.Point() = {p1, p3, B_Ws12_1}
 
-        If _isBorderBlinkOn = True Then
+        If _isFrameOn = True Then
             Dim w_dbWi As Integer = 4
             Dim w_Re_X As Single
             If _fitWidth Then
@@ -183,7 +183,7 @@ Partial Public Class MainForm
             Dim w_Ws11 As Integer = amari_sou * 1.5
 
 
-            If _isFlashOn Then
+            If _isGridOn Then
                 e.Graphics.ResetTransform()
                 Dim w_gX As Integer
                 Dim w_gY As Integer
@@ -451,7 +451,7 @@ Partial Public Class MainForm
             g.TranslateTransform(w_w0, w_h0)
             g.RotateTransform(_rotationAngle)
 
-            If _isBorderBlinkOn = True Then
+            If _isFrameOn = True Then
 
 
                 ' The frame margin is 5% of the mean half extent, and never less than 1. Example:
@@ -573,7 +573,7 @@ Partial Public Class MainForm
             w_s6 = (w_s6 - (EditedImage.Width / 2))
             w_s7 = (w_s7 - (EditedImage.Height / 2))
 
-            If _isBorderBlinkOn = True Then
+            If _isFrameOn = True Then
 
                 ' Example: an overlay of 300x100 gives a margin of (150 + 50) * 0.05 / 2 = 5.
                 Dim d1 As Single = (Math.Abs(EditedImage.Width) / 2 + Math.Abs(EditedImage.Height) / 2) * 0.05 / 2

@@ -20,8 +20,8 @@ Partial Public Class MainForm
         Static _cachedText5 As String = "DefaultCG.jpg"
 
         '画像読込
-        If _isBoldStyle = True Then
-            filePath = _currentFolder
+        If _isAutoLoad = True Then
+            filePath = _autoLoadPath
         Else
             '起動時パスなどが初期設定されている場合それを利用する
             OpenImageDialog.Title = "書込画像を開く"
@@ -81,7 +81,7 @@ Partial Public Class MainForm
 
         '--------------------------------------------------
         '- 初期状態
-        If _isBoldStyle = False Then
+        If _isAutoLoad = False Then
             _isReady = True
             PreviewPictureBox.Image = EditedImage
 
@@ -211,8 +211,8 @@ Partial Public Class MainForm
         '-
 
         '画像読込
-        If _isBoldStyle = True Then
-            filePath = _currentFolder
+        If _isAutoLoad = True Then
+            filePath = _autoLoadPath
         Else
             '起動時パスなどが初期設定されている場合それを利用する
 
@@ -275,9 +275,9 @@ Partial Public Class MainForm
         'この画像を読込して始めからやり直す
         PreviewPictureBox.Image = _previewBitmap
 
-        ' The question is skipped only when both _confirmLoad and _isBoldStyle are True. _isLocked
+        ' The question is skipped only when both _skipLoadQuestion and _isAutoLoad are True. _isLocked
         ' stays True while it is shown.
-        If _confirmLoad = True AndAlso _isBoldStyle = True Then 'スレッドでは、自動的に読込
+        If _skipLoadQuestion = True AndAlso _isAutoLoad = True Then 'スレッドでは、自動的に読込
         Else
             If MsgBox("この画像を読み込みますか？", MsgBoxStyle.YesNo) = MsgBoxResult.No Then
                 _isLocked = False

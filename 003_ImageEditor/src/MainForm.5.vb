@@ -119,10 +119,10 @@ a111:
 	End Sub
 
 
-	Private Sub OnBlinkTick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ActionButton9.Click
-		_isBorderBlinkOn = Not _isBorderBlinkOn
+	Private Sub OnFrameClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ActionButton9.Click
+		_isFrameOn = Not _isFrameOn
 
-		If _isBorderBlinkOn = True Then
+		If _isFrameOn = True Then
 			ActionButton9.BackColor = Color.Yellow
 		Else
 			ActionButton9.BackColor = Control.DefaultBackColor
@@ -151,10 +151,10 @@ a111:
 
 	End Sub
 
-	Private Sub OnFlashTick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ActionButton11.Click
+	Private Sub OnGridClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ActionButton11.Click
 
-		_isFlashOn = Not _isFlashOn
-		If _isFlashOn = True Then
+		_isGridOn = Not _isGridOn
+		If _isGridOn = True Then
 			ActionButton11.BackColor = Color.Yellow
 			' The sound plays only on the yellow phase and never while pasting.
 			If _isPasting = False Then

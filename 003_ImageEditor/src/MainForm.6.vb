@@ -143,8 +143,8 @@ Partial Public Class MainForm
                         ContrastLevel = 1
                     Case 1
                         ContrastLevel = 2
-                        ' This skips step 2 when _isBorderBlinkOn is set.
-                        If _isBorderBlinkOn Then
+                        ' This skips step 2 when _isFrameOn is set.
+                        If _isFrameOn Then
                             ContrastLevel = 3
                         End If
                     Case 2

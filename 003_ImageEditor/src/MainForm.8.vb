@@ -250,9 +250,9 @@ Partial Public Class MainForm
 
     '多重起動用
     Private Sub CleanupTempFolder()
-        If Directory.Exists(_lastText) = False Then
+        If Directory.Exists(_tempFolder) = False Then
             ' アプリケーション用テンポラリフォルダがない場合新規作成
-            Directory.CreateDirectory(_lastText)
+            Directory.CreateDirectory(_tempFolder)
             ' Kill raises an error when nothing matches the pattern. When the folder was just
             ' created, the snapshot saved here gives it at least one match.
             Call SaveUndoSnapshot()
@@ -260,11 +260,11 @@ Partial Public Class MainForm
         End If
         '二重起動防止
         '多重起動すると、仮ファイルが消えるので止める。
-        Dim tempPattern As String = _lastText & "\仮*.*"
+        Dim tempPattern As String = _tempFolder & "\仮*.*"
         ' Directory.Delete removes only an empty folder, so every 仮 file must be gone first. Any
         ' other file left inside makes the delete fail.
         Kill(tempPattern)
-        Directory.Delete(_lastText)
+        Directory.Delete(_tempFolder)
     End Sub
 
 #End Region
@@ -279,7 +279,7 @@ Partial Public Class MainForm
     ''' </summary>
     Private Sub SaveUndoSnapshot()
         _historyIndex = _historyIndex + 1
-        Dim tempFile As String = _lastText & "\仮" & Format(_historyIndex, "0000") & ".png"
+        Dim tempFile As String = _tempFolder & "\仮" & Format(_historyIndex, "0000") & ".png"
         '仮ファイルに今の画像をアンドゥ用の仮ファイルとしてコピー
         _previewBitmap.Save(tempFile, Imaging.ImageFormat.Png)
         _historyLimit = _historyIndex
@@ -310,7 +310,7 @@ Partial Public Class MainForm
         ' _isFlipped is True for the whole load, including while DoEvents processes queued
         ' messages.
         _isFlipped = True
-        Dim tempFile As String = _lastText & "\仮" & Format(_historyLimit, "0000") & ".png"
+        Dim tempFile As String = _tempFolder & "\仮" & Format(_historyLimit, "0000") & ".png"
         Dim loaded As Bitmap
         Dim gr As System.Drawing.Graphics
         'アンドゥ

@@ -587,7 +587,7 @@ Partial Public Class MainForm
         LabelFourteen.Visible = False
         LabelFifteen.Visible = False
         LabelSixteen.Visible = False
-        If _isBoldStyle = False Then
+        If _isAutoLoad = False Then
             Dim form2 As New NavigationDialog
             form2.EndButton.Enabled = False
             form2.ShowDialog()

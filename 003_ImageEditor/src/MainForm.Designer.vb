@@ -167,11 +167,11 @@ Partial Class MainForm
     Private _fitToWindow As Boolean
     Private _isLoaded As Boolean
     Private _lastSizeIndex As Integer
-    Private _isBorderBlinkOn As Boolean
-    Private _isFlashOn As Boolean
+    Private _isFrameOn As Boolean
+    Private _isGridOn As Boolean
     Private _initialFolder As String
-    Private _clipboardText As String
-    Private _currentFolder As String
+    Private _defaultFileName As String
+    Private _autoLoadPath As String
     Private _isFullClearAllowed As Boolean
     Public _cachedImage As Bitmap
     Private _alphaValue As Integer = 255
@@ -182,7 +182,7 @@ Partial Class MainForm
     Private _isPasting As Boolean
     Private _isPreviewing As Boolean
     Private _pasteText As String
-    Private _isBoldStyle As Boolean
+    Private _isAutoLoad As Boolean
     Private _isItalic As Boolean
     Private _isLocked As Boolean
     Private _fillTransparent As Boolean
@@ -198,10 +198,10 @@ Partial Class MainForm
     Private _defaultText As String = "初期状態"
     Private _currentSource As String = _defaultText
     Private _currentTitle As String = _defaultText
-    Private _lastText As String
+    Private _tempFolder As String
     Private _historyIndex As Integer = 0
     Private _historyLimit As Integer = 0
-    Private _confirmLoad As Boolean = False
+    Private _skipLoadQuestion As Boolean = False
     Public _colorMatrix As System.Drawing.Imaging.ColorMatrix
     Public _applyingChanges As Boolean = False
     Public _filteredImage As Bitmap = New Bitmap(1, 1)

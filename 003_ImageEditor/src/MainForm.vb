@@ -21,9 +21,9 @@ Partial Public Class MainForm
         Dim ext As String = System.IO.Path.GetExtension(filePath).ToLower
         If ImageFilterPattern.ToLower.Split(";"c).Contains("*" & ext) = False Then Exit Sub
         If System.IO.File.Exists(filePath) = False Then Exit Sub
-        _currentFolder = filePath
-        _isBoldStyle = True
-        _confirmLoad = True
+        _autoLoadPath = filePath
+        _isAutoLoad = True
+        _skipLoadQuestion = True
         OpenFullImage(sender, e)
         OpenImage(sender, e)
     End Sub
