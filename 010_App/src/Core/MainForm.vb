@@ -139,7 +139,7 @@ Namespace Core
             MySavedImageShown = False
 
             Try
-                Call LeadRegistryCommand(sender, e)
+                Call ReadCommandLine(sender, e)
             Catch ex As Exception
                 MsgBox("実行時のオプションに無効な文字が含まれていて実行できません")
                 End
@@ -1437,7 +1437,7 @@ CheckFolder:
         ''' shown picture and its folder the current folder. The image is saved as SaveCG.png so the
         ''' next start shows it first. Load catches any exception and ends the program.
         ''' </summary>
-        Private Sub LeadRegistryCommand(ByVal sender As Object, ByVal e As System.EventArgs)
+        Private Sub ReadCommandLine(ByVal sender As Object, ByVal e As System.EventArgs)
             Dim MyImageFlag As Boolean
             Dim MyIconIndex As Boolean
             Dim MyCount As Integer
