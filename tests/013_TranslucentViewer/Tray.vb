@@ -14,9 +14,9 @@ Public Class TrayFixture
     Private ReadOnly Placed As Boolean
 
     Public Sub New()
-        Directory.CreateDirectory(ViewerOptions.ViewerDataPrefix)
+        Directory.CreateDirectory(ViewerOptions.ViewerDataFolder)
         For Each name In {"オプションData.dat", "オプションData一覧.dat", "Viewerコマンド今のOption.dat"}
-            File.Delete(Path.Combine(ViewerOptions.ViewerDataPrefix, name))
+            File.Delete(Path.Combine(ViewerOptions.ViewerDataFolder, name))
         Next
         ' Another part's self-test flag would make the start answer it and End.
         File.Delete(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "TestFile.Flag"))

@@ -244,7 +244,7 @@ Public Class TrayTests
 
     <Fact>
     Public Sub ANewViewerCommandOptionGoesToTileOneWhenAcceptedAndTheFileIsTaken()
-        Dim cmd = ViewerOptions.ViewerDataPrefixDirect & "\Viewerコマンド今のOption.dat"
+        Dim cmd = ViewerOptions.ViewerDataFolderDirect & "\Viewerコマンド今のOption.dat"
         Dim tick = Sub()
                        GetType(TrayOptionsForm).GetField("timer5秒開始時", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(F, Now)
                        Raise(F.Timer5秒, "Tick")
@@ -308,7 +308,7 @@ Public Class TrayTests
         Assert.Contains("/S=33/H20", File.ReadAllLines(ViewerOptions.OptionsListFileName))
 
         ' The next start takes, without asking, a command option that a read-back tile holds.
-        Dim cmd = ViewerOptions.ViewerDataPrefixDirect & "\Viewerコマンド今のOption.dat"
+        Dim cmd = ViewerOptions.ViewerDataFolderDirect & "\Viewerコマンド今のOption.dat"
         File.WriteAllText(cmd, "/S=33/H20" & vbCrLf)
         Using p = Process.Start(New ProcessStartInfo("mono", """" & Path.Combine(Application.StartupPath, "Viewer用トレイ表示.exe") & """") With {.UseShellExecute = False})
             Try

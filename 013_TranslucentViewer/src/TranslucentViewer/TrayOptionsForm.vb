@@ -587,8 +587,8 @@ Partial Public Class TrayOptionsForm
     End Sub
 
     Private Sub トレイ設定保存()
-        If IO.Directory.Exists(ViewerOptions.ViewerDataPrefix) = False Then
-            IO.Directory.CreateDirectory(ViewerOptions.ViewerDataPrefix)
+        If IO.Directory.Exists(ViewerOptions.ViewerDataFolder) = False Then
+            IO.Directory.CreateDirectory(ViewerOptions.ViewerDataFolder)
         End If
         Dim P3 As String = CStr(FreeFile())
 
@@ -613,8 +613,8 @@ Partial Public Class TrayOptionsForm
     End Sub
 
     Private Sub オプション一覧保存()
-        If IO.Directory.Exists(ViewerOptions.ViewerDataPrefix) = False Then
-            IO.Directory.CreateDirectory(ViewerOptions.ViewerDataPrefix)
+        If IO.Directory.Exists(ViewerOptions.ViewerDataFolder) = False Then
+            IO.Directory.CreateDirectory(ViewerOptions.ViewerDataFolder)
         End If
         Dim P3 As String = CStr(FreeFile())
         FileOpen(P3, ViewerOptions.OptionsListFileName, OpenMode.Output)
@@ -1144,12 +1144,12 @@ Partial Public Class TrayOptionsForm
 #Region "フォルダ－"
 
     Private Sub フォルダ準備()
-        If IO.Directory.Exists(ViewerOptions.ViewerDataPrefix) = False Then
-            IO.Directory.CreateDirectory(ViewerOptions.ViewerDataPrefix)
+        If IO.Directory.Exists(ViewerOptions.ViewerDataFolder) = False Then
+            IO.Directory.CreateDirectory(ViewerOptions.ViewerDataFolder)
         End If
 
-        ViewerOptions.OptionsDataFileName = ViewerOptions.ViewerDataPrefix & "\" & ViewerOptions.OptionsDataFileName
-        ViewerOptions.OptionsListFileName = ViewerOptions.ViewerDataPrefix & "\" & ViewerOptions.OptionsListFileName
+        ViewerOptions.OptionsDataFileName = ViewerOptions.ViewerDataFolder & "\" & ViewerOptions.OptionsDataFileName
+        ViewerOptions.OptionsListFileName = ViewerOptions.ViewerDataFolder & "\" & ViewerOptions.OptionsListFileName
     End Sub
 #End Region
 #Region "前回値設定居の使用"
@@ -1233,7 +1233,7 @@ Partial Public Class TrayOptionsForm
 #End Region
 #Region "timer5秒の中身"
     Private Sub app_timerコマンドオプション検索()
-        Dim tempコマンドオプションファイル As String = ViewerOptions.ViewerDataPrefixDirect & "\Viewerコマンド今のOption.dat"
+        Dim tempコマンドオプションファイル As String = ViewerOptions.ViewerDataFolderDirect & "\Viewerコマンド今のOption.dat"
         If IO.File.Exists(tempコマンドオプションファイル) Then
             Dim f一覧 As Boolean
             Dim buf As String

@@ -14,14 +14,14 @@ Friend Module ViewerOptions
     Public ExecutablePath As String = Application.ExecutablePath
     Public AppDataFolder As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData)
     ''' <summary>
-    ''' A prefix, not a folder: names are appended right after the underscore inside Galrero under
-    ''' application data.
+    ''' The viewer's data folder 半透明Viewer_ inside Galrero under application data; the data files
+    ''' are made in it.
     ''' </summary>
-    Public ViewerDataPrefix As String = AppDataFolder & "\Galrero\半透明Viewer_"
+    Public ViewerDataFolder As String = AppDataFolder & "\Galrero\半透明Viewer_"
     ''' <summary>
-    ''' Same value as ViewerDataPrefix, built without AppDataFolder.
+    ''' Same value as ViewerDataFolder, built without AppDataFolder.
     ''' </summary>
-    Public ViewerDataPrefixDirect As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Galrero\半透明Viewer_"
+    Public ViewerDataFolderDirect As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Galrero\半透明Viewer_"
 
 End Module
 End Namespace
