@@ -20,7 +20,7 @@ Public Class AdjustmentDialog
     End Function
 
     Private Sub AdjustmentDialog_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        MainForm.ApplyColorAdjustment()
+        MainForm.UpdateColorLabels()
     End Sub
 
     ''' <summary>
@@ -36,7 +36,7 @@ Public Class AdjustmentDialog
         Dim i As Integer = Array.IndexOf(Bars(), sender)
         MainForm._colorMatrix(MatrixRows(i), i Mod 3) = e.NewValue / 100
         MainBars()(i).Value = e.NewValue
-        MainForm.ApplyColorAdjustment()
+        MainForm.UpdateColorLabels()
         MainForm.PreviewPictureBox.Refresh()
     End Sub
 

@@ -337,19 +337,19 @@ Partial Public Class MainForm
         ' multiplication, so 0.5 raises red by half of full intensity, about 128 of 255.
         _colorMatrix.Matrix40 = ValueScrollBar4.Value / 100
         PreviewPictureBox.Refresh()
-        ApplyColorAdjustment()
+        UpdateColorLabels()
     End Sub
 
     Private Sub OnOffsetGreenScroll(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ScrollEventArgs) Handles ValueScrollBar3.Scroll
         _colorMatrix.Matrix41 = ValueScrollBar3.Value / 100
         PreviewPictureBox.Refresh()
-        ApplyColorAdjustment()
+        UpdateColorLabels()
     End Sub
 
     Private Sub OnOffsetBlueScroll(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ScrollEventArgs) Handles ValueScrollBar2.Scroll
         _colorMatrix.Matrix42 = ValueScrollBar2.Value / 100
         PreviewPictureBox.Refresh()
-        ApplyColorAdjustment()
+        UpdateColorLabels()
     End Sub
 
     Private Sub OnRedFromRedScroll(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ScrollEventArgs) Handles ScrollBarThree.Scroll
@@ -357,55 +357,55 @@ Partial Public Class MainForm
         ' Matrix01 is therefore the share of input red put into output green.
         _colorMatrix.Matrix00 = ScrollBarThree.Value / 100
         PreviewPictureBox.Refresh()
-        ApplyColorAdjustment()
+        UpdateColorLabels()
     End Sub
 
     Private Sub OnRedFromGreenScroll(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ScrollEventArgs) Handles ScrollBarTwo.Scroll
         _colorMatrix.Matrix01 = ScrollBarTwo.Value / 100
         PreviewPictureBox.Refresh()
-        ApplyColorAdjustment()
+        UpdateColorLabels()
     End Sub
 
     Private Sub OnRedFromBlueScroll(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ScrollEventArgs) Handles ScrollBarOne.Scroll
         _colorMatrix.Matrix02 = ScrollBarOne.Value / 100
         PreviewPictureBox.Refresh()
-        ApplyColorAdjustment()
+        UpdateColorLabels()
     End Sub
 
     Private Sub OnGreenFromRedScroll(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ScrollEventArgs) Handles ValueScrollBar7.Scroll
         _colorMatrix.Matrix10 = ValueScrollBar7.Value / 100
         PreviewPictureBox.Refresh()
-        ApplyColorAdjustment()
+        UpdateColorLabels()
     End Sub
 
     Private Sub OnGreenFromGreenScroll(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ScrollEventArgs) Handles ValueScrollBar6.Scroll
         _colorMatrix.Matrix11 = ValueScrollBar6.Value / 100
         PreviewPictureBox.Refresh()
-        ApplyColorAdjustment()
+        UpdateColorLabels()
     End Sub
 
     Private Sub OnGreenFromBlueScroll(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ScrollEventArgs) Handles ValueScrollBar5.Scroll
         _colorMatrix.Matrix12 = ValueScrollBar5.Value / 100
         PreviewPictureBox.Refresh()
-        ApplyColorAdjustment()
+        UpdateColorLabels()
     End Sub
 
     Private Sub OnBlueFromRedScroll(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ScrollEventArgs) Handles ScrollBarSix.Scroll
         _colorMatrix.Matrix20 = ScrollBarSix.Value / 100
         PreviewPictureBox.Refresh()
-        ApplyColorAdjustment()
+        UpdateColorLabels()
     End Sub
 
     Private Sub OnBlueFromGreenScroll(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ScrollEventArgs) Handles ScrollBarFive.Scroll
         _colorMatrix.Matrix21 = ScrollBarFive.Value / 100
         PreviewPictureBox.Refresh()
-        ApplyColorAdjustment()
+        UpdateColorLabels()
     End Sub
 
     Private Sub OnBlueFromBlueScroll(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ScrollEventArgs) Handles ScrollBarFour.Scroll
         _colorMatrix.Matrix22 = ScrollBarFour.Value / 100
         PreviewPictureBox.Refresh()
-        ApplyColorAdjustment()
+        UpdateColorLabels()
     End Sub
 
     Public Sub ResetColorMatrix()
@@ -447,7 +447,7 @@ Partial Public Class MainForm
         ScrollBarSix.Value = _colorMatrix.Matrix20 * 100
         ScrollBarFive.Value = _colorMatrix.Matrix21 * 100
         ScrollBarFour.Value = _colorMatrix.Matrix22 * 100
-        ApplyColorAdjustment()
+        UpdateColorLabels()
     End Sub
 
     '平均化
@@ -487,7 +487,7 @@ Partial Public Class MainForm
         ScrollBarSix.Value = _colorMatrix.Matrix20 * 100
         ScrollBarFive.Value = _colorMatrix.Matrix21 * 100
         ScrollBarFour.Value = _colorMatrix.Matrix22 * 100
-        ApplyColorAdjustment()
+        UpdateColorLabels()
     End Sub
 
     'セピア化
@@ -529,7 +529,7 @@ Partial Public Class MainForm
         ScrollBarSix.Value = _colorMatrix.Matrix20 * 100
         ScrollBarFive.Value = _colorMatrix.Matrix21 * 100
         ScrollBarFour.Value = _colorMatrix.Matrix22 * 100
-        ApplyColorAdjustment()
+        UpdateColorLabels()
     End Sub
 
     '標準に戻す
@@ -555,7 +555,7 @@ Partial Public Class MainForm
         ValueScrollBar2.Value = _colorMatrix.Matrix42 * 100
 
         PreviewPictureBox.Refresh()
-        ApplyColorAdjustment()
+        UpdateColorLabels()
 
     End Sub
 
@@ -571,7 +571,7 @@ Partial Public Class MainForm
         ScrollBarOne.Value = _colorMatrix.Matrix02 * 100
 
         PreviewPictureBox.Refresh()
-        ApplyColorAdjustment()
+        UpdateColorLabels()
     End Sub
 
     '緑Off
@@ -586,7 +586,7 @@ Partial Public Class MainForm
         ValueScrollBar5.Value = _colorMatrix.Matrix12 * 100
 
         PreviewPictureBox.Refresh()
-        ApplyColorAdjustment()
+        UpdateColorLabels()
     End Sub
 
     '青Off
@@ -601,7 +601,7 @@ Partial Public Class MainForm
         ScrollBarFour.Value = _colorMatrix.Matrix22 * 100
 
         PreviewPictureBox.Refresh()
-        ApplyColorAdjustment()
+        UpdateColorLabels()
     End Sub
 
 #End Region

@@ -30,10 +30,6 @@ Partial Public Class MainForm
 
     Private Sub Initial_Add_Color()
         ' The 加算 swatch and the three colour-row swatches show the start matrix.
-        ApplyColorAdjustment()
-    End Sub
-
-    Public Sub ApplyColorAdjustment()
         UpdateColorLabels()
     End Sub
 
