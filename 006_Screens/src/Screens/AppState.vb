@@ -36,7 +36,7 @@ Module AppState
     ''' <summary>
     ''' The form is created when the module is first used, not when it is shown.
     ''' </summary>
-    Public MainForm As New ReadWriteForm
+    Public ListForm As New ReadWriteForm
     Public AppDirectory As String = System.Windows.Forms.Application.StartupPath
 
     Public _pendingCount As Integer = 0

@@ -650,11 +650,11 @@ Public Class MarkMakerForm
             Next
         End If
 
-        AppState.MainForm.Show()
-        AppState.MainForm._useDisplayPrefix = False
-        AppState.MainForm._listFilePath = AppState.PicListFileName
-        AppState.MainForm.SaveListFile()
-        AppState.MainForm.Hide()
+        AppState.ListForm.Show()
+        AppState.ListForm._useDisplayPrefix = False
+        AppState.ListForm._listFilePath = AppState.PicListFileName
+        AppState.ListForm.SaveListFile()
+        AppState.ListForm.Hide()
     End Sub
 
     ''' <summary>
