@@ -41,8 +41,8 @@ Partial Public Class MainForm
     Friend NotifyIcon1 As NotifyIcon
 
     ' Names used by the code files
-    Friend ScreenComboBox, arb, cmb_画面, ComboBoxWindowTypeCG As ComboBox
-    Friend ScreenCheckBox, ViewerCheckBox, MarkCheckBox, anl, anm, api, apt, aqd, aql, Chk_最大化 As CheckBox
+    Friend ScreenComboBox, cmb_画面, ComboBoxWindowTypeCG As ComboBox
+    Friend ScreenCheckBox, ViewerCheckBox, MarkCheckBox, Chk_最大化 As CheckBox
     Friend Chk_原寸表示, Chk_鍵時刻, Chk_時刻, Chk_日付絞込, Chk_範囲A, Chk_範囲A最小, Chk_範囲A最大, Chk_範囲B, Chk_範囲B最小 As CheckBox
     Friend Chk_範囲B最大, Chk_部屋絞込, Chk_部屋0, Chk_部屋1, Chk_部屋2, Chk_部屋3, Chk_部屋4, Chk_部屋5, Chk_連番 As CheckBox
     Friend ViewToggleButton, CompactViewItem, ShowSelectionItem, CurrentCheckBox, ActionButton As CheckBox
@@ -62,13 +62,13 @@ Partial Public Class MainForm
     Friend UpdatedToPicker, CreatedToPicker, UpdatedFromPicker, CreatedFromPicker, Dtp_鍵時刻From As DateTimePicker
     Friend Dtp_鍵時刻To, Dtp_時刻From, Dtp_時刻To, DateFromPicker1, DateToPicker1, DateFromPicker2, DateToPicker2 As DateTimePicker
     Friend tb_履歴p_history, nud_履歴Interval, tb_履歴p_backcolor, nud_履歴center As DateTimePicker
-    Friend SlidePanel, ano, Pnl_絞込, SettingsPanel, p_履歴 As Panel
+    Friend SlidePanel, Pnl_絞込, SettingsPanel, p_履歴 As Panel
     Friend SlideBasePanel, NameLabel, FolderNameLabel, ModifiedLabel, MatchLabel1, MatchLabel2 As Label
     Friend MatchLabel3, MatchLabel4, MatchLabel5, MatchLabel6, MatchLabel7, SelectionCountLabel As Label
-    Friend StatusLabel, ani, anj, ank, aor, aos, aps, Lbl_選択数, Lbl_絞込開閉, Lbl_鍵時刻該当, Lbl_鍵時刻区切 As Label
+    Friend StatusLabel, Lbl_選択数, Lbl_絞込開閉, Lbl_鍵時刻該当, Lbl_鍵時刻区切 As Label
     Friend Lbl_時刻区切, Lbl_時刻該当, Lbl_範囲A区切, Lbl_範囲A該当, Lbl_範囲B区切, Lbl_範囲B該当, Lbl_部屋該当, Lbl_連番該当 As Label
     Friend Lbl_絞込結果, SizeInfoLabel, TextBox11, TextBox12, TextBox13, Label8, Label7, Label35 As Label
-    Friend anp, DetailLabel, InfoLabel1, InfoLabel2, InfoLabel3, InfoLabel4, InfoLabel5, InfoLabel6 As Label
+    Friend DetailLabel, InfoLabel1, InfoLabel2, InfoLabel3, InfoLabel4, InfoLabel5, InfoLabel6 As Label
     Friend DateSeparatorLabel1, DateSeparatorLabel2, CornerLabel, RangeSeparatorLabel1, RangeSeparatorLabel2 As Label
     Friend Button10, Button11, Button15, Button7, Button45, Button51, PixivButton, l_履歴キーR, l_履歴p_p_l As Label
     Friend l_履歴p_p_r, tb_履歴p_fit, tb_履歴p_top, tb_履歴p_back, tb_履歴p_right, tbr_履歴p_Top, nud_履歴small As Label
@@ -76,18 +76,18 @@ Partial Public Class MainForm
     Friend subFvIkaCreate, subFvHyokaLab As Label
     Friend ImageOpenDialog, ListOpenDialog, OpenFileDialog1 As OpenFileDialog
     Friend ListSaveDialog As SaveFileDialog
-    Friend AddButton, AddFileButton, AddFolderButton, LoadButton, doviewb, apj, ModeButton1, ModeButton2 As Button
+    Friend AddButton, AddFileButton, AddFolderButton, LoadButton, doviewb, ModeButton1, ModeButton2 As Button
     Friend ModeButton3, MainButton, ComboBox3, FavoriteButton, CommentButton, ClearCacheButton As Button
     Friend ClearIEHistoryButton, EnableNicoView, tb_履歴キーl, nud_履歴Top, nud_履歴left, nud_履歴Height As Button
     Friend l_履歴設定, TabPageEx1, TabPageEx2 As Button
     Friend ListContextMenu, TopMenu, GridContextMenu, amlist, UrlTextBox, ThreadTextBox, tb_キー As ContextMenuStrip
     Friend FormListView, PictureBox54 As ContextMenuStrip
-    Friend DropPanel, PreviewPictureBox, ListPictureBox, ang, anh, apg, Pic_スクロール, Pic_一覧, ThumbnailGrid As PictureBox
+    Friend DropPanel, PreviewPictureBox, ListPictureBox, Pic_スクロール, Pic_一覧, ThumbnailGrid As PictureBox
     Friend anivews, ThumbnailView, PictureBox1, ScrollPanel, ThumbnailPanel, WebBrowser1, Button5 As PictureBox
     Friend ToomaButton, p_上部, BaseFormPanel, subFvIkaPicture, dttFvPanel As PictureBox
-    Friend StartupTimer, Clk_Move, SlideTimer, aoq, StatusTimer As System.Windows.Forms.Timer
+    Friend StartupTimer, Clk_Move, SlideTimer, StatusTimer As System.Windows.Forms.Timer
     Friend FolderDialog, FolderBrowserDialog1 As FolderBrowserDialog
-    Friend aqe, aqi, aqr, aqs, 削除ToolStripMenuItem, BlogTextBox, ImageCommentBox, SearchIncludeTextBox As ToolStripMenuItem
+    Friend 削除ToolStripMenuItem, BlogTextBox, ImageCommentBox, SearchIncludeTextBox As ToolStripMenuItem
     Friend SearchExcludeTextBox, DownloadSearchUpperBox, DownloadSearchLowerBox, DownloadSearchWordBox As ToolStripMenuItem
     Friend FoundTextBox, SearchTextBox1, SearchTextBox2, MobileSearchIncludeTextBox, MapaCommentBox As ToolStripMenuItem
     Friend EpixExcludeTextBox, EpixIncludeTextBox, Fc2CommentBox, AsuparaIncludeTextBox, AsuparaExcludeTextBox As ToolStripMenuItem
@@ -222,7 +222,7 @@ Partial Public Class MainForm
         CollectImagesMenuItem = 画像集めToolStripMenuItem
         ExitMenuItem = 終了ToolStripMenuItem
         CreatedLabel = Label作成日時
-        ScreenComboBox = MultiDisplayComboBox : arb = MultiDisplayComboBox : cmb_画面 = MultiDisplayComboBox
+        ScreenComboBox = MultiDisplayComboBox : cmb_画面 = MultiDisplayComboBox
         ComboBoxWindowTypeCG = MultiDisplayComboBox
         ScreenCheckBox = MultiDisplayCheckBox : Chk_最大化 = MultiDisplayCheckBox : CheckBox1 = MultiDisplayCheckBox
         cb_全画面 = MultiDisplayCheckBox
@@ -238,9 +238,9 @@ Partial Public Class MainForm
         tb_履歴p_history = UpdatedBeforePicker
         CreatedFromPicker = CreatedBeforePicker : Dtp_鍵時刻From = CreatedBeforePicker : DateFromPicker1 = CreatedBeforePicker
         tb_履歴p_backcolor = CreatedBeforePicker
-        SlidePanel = ContentPanel : ano = ContentPanel : Pnl_絞込 = ContentPanel : SettingsPanel = ContentPanel
+        SlidePanel = ContentPanel : Pnl_絞込 = ContentPanel : SettingsPanel = ContentPanel
         p_履歴 = ContentPanel
-        SlideBasePanel = VerticalLabel : Lbl_絞込開閉 = VerticalLabel : anp = VerticalLabel : CornerLabel = VerticalLabel
+        SlideBasePanel = VerticalLabel : Lbl_絞込開閉 = VerticalLabel : CornerLabel = VerticalLabel
         l_履歴キーR = VerticalLabel
         ImageOpenDialog = OpenFileDialog : OpenFileDialog1 = OpenFileDialog
         ListOpenDialog = OpenListDialog
@@ -248,22 +248,22 @@ Partial Public Class MainForm
         AddButton = LoadListButton : FavoriteButton = LoadListButton : TabPageEx1 = LoadListButton
         ListContextMenu = MainContextMenu : GridContextMenu = MainContextMenu : amlist = MainContextMenu
         ThreadTextBox = MainContextMenu : tb_キー = MainContextMenu : FormListView = MainContextMenu : PictureBox54 = MainContextMenu
-        DropPanel = AllPictureBox : ListPictureBox = AllPictureBox : ang = AllPictureBox : Pic_一覧 = AllPictureBox
+        DropPanel = AllPictureBox : ListPictureBox = AllPictureBox : Pic_一覧 = AllPictureBox
         ThumbnailGrid = AllPictureBox : anivews = AllPictureBox : ThumbnailPanel = AllPictureBox : WebBrowser1 = AllPictureBox
         p_上部 = AllPictureBox : BaseFormPanel = AllPictureBox : dttFvPanel = AllPictureBox
         AddFileButton = LoadFileButton : ClearIEHistoryButton = LoadFileButton
         AddFolderButton = LoadFolderButton : LoadButton = LoadFolderButton : ClearCacheButton = LoadFolderButton
-        PreviewPictureBox = VerticalBarPictureBox : apg = VerticalBarPictureBox : Pic_スクロール = VerticalBarPictureBox
+        PreviewPictureBox = VerticalBarPictureBox : Pic_スクロール = VerticalBarPictureBox
         ThumbnailView = VerticalBarPictureBox : ScrollPanel = VerticalBarPictureBox : ToomaButton = VerticalBarPictureBox
         TopMenu = DummyContextMenu : UrlTextBox = DummyContextMenu
-        ViewerCheckBox = LaunchViewerCheckBox : aql = LaunchViewerCheckBox : ShowSelectionItem = LaunchViewerCheckBox
+        ViewerCheckBox = LaunchViewerCheckBox : ShowSelectionItem = LaunchViewerCheckBox
         LinkLabel36 = LaunchViewerCheckBox : CheckBox2 = LaunchViewerCheckBox : 元型サイズ表示Menu_BigCG = LaunchViewerCheckBox
         StartupTimer = SecondTimer : SlideTimer = SecondTimer : StatusTimer = SecondTimer
-        NameLabel = FileNameLabel : anj = FileNameLabel : TextBox12 = FileNameLabel : Button11 = FileNameLabel
+        NameLabel = FileNameLabel : TextBox12 = FileNameLabel : Button11 = FileNameLabel
         subFvIkaFileNameLab = FileNameLabel
-        FolderNameLabel = FolderLabel : ani = FolderLabel : TextBox11 = FolderLabel : Button10 = FolderLabel
+        FolderNameLabel = FolderLabel : TextBox11 = FolderLabel : Button10 = FolderLabel
         subFvIkaImageLab = FolderLabel
-        ModifiedLabel = UpdatedTimeLabel : aos = UpdatedTimeLabel : Label8 = UpdatedTimeLabel : Button51 = UpdatedTimeLabel
+        ModifiedLabel = UpdatedTimeLabel : Label8 = UpdatedTimeLabel : Button51 = UpdatedTimeLabel
         subFvIkaLastWrite = UpdatedTimeLabel
         MatchLabel1 = MatchCreatedLabel : Lbl_鍵時刻該当 = MatchCreatedLabel : InfoLabel2 = MatchCreatedLabel
         tb_履歴p_right = MatchCreatedLabel
@@ -277,22 +277,22 @@ Partial Public Class MainForm
         MatchLabel7 = PlannedSelectionLabel : StatusLabel = PlannedSelectionLabel : Lbl_絞込結果 = PlannedSelectionLabel
         nud_履歴small = PlannedSelectionLabel
         SelectionCountLabel = SelectedCountLabel : Lbl_選択数 = SelectedCountLabel : Button7 = SelectedCountLabel
-        MarkCheckBox = ShowDummySelectedCheckBox : apt = ShowDummySelectedCheckBox : CurrentCheckBox = ShowDummySelectedCheckBox
+        MarkCheckBox = ShowDummySelectedCheckBox : CurrentCheckBox = ShowDummySelectedCheckBox
         CheckBox11 = ShowDummySelectedCheckBox : Button58 = ShowDummySelectedCheckBox : subFvHyokaLabo = ShowDummySelectedCheckBox
         FolderDialog = FolderBrowser : FolderBrowserDialog1 = FolderBrowser
-        anh = CgPictureBox : PictureBox1 = CgPictureBox : Button5 = CgPictureBox : subFvIkaPicture = CgPictureBox
-        ank = SizeLabel : SizeInfoLabel = SizeLabel : TextBox13 = SizeLabel : DetailLabel = SizeLabel
+        PictureBox1 = CgPictureBox : Button5 = CgPictureBox : subFvIkaPicture = CgPictureBox
+        SizeInfoLabel = SizeLabel : TextBox13 = SizeLabel : DetailLabel = SizeLabel
         Button15 = SizeLabel : subFvIkaBigLab = SizeLabel
-        anl = SelectAllCheckBox : LinkLabel45 = SelectAllCheckBox : Button2 = SelectAllCheckBox
-        anm = DeselectAllCheckBox : Button4 = DeselectAllCheckBox
-        api = InvertAllCheckBox : ActionButton = InvertAllCheckBox
-        aor = CreatedTimeLabel : Label7 = CreatedTimeLabel : Button45 = CreatedTimeLabel : subFvIkaCreate = CreatedTimeLabel
-        aps = RatingLabel : Label35 = RatingLabel : PixivButton = RatingLabel : subFvHyokaLab = RatingLabel
-        aqd = DeleteLockCheckBox : LinkLabel27 = DeleteLockCheckBox : SubButton11 = DeleteLockCheckBox
-        aqe = ViewInViewerMenuItem : SearchExcludeTextBox = ViewInViewerMenuItem : lb_柱3 = ViewInViewerMenuItem
-        aqi = ShowFileNameMenuItem : SearchIncludeTextBox = ShowFileNameMenuItem : lb_柱2 = ShowFileNameMenuItem
-        aqr = CopyImageToDesktopMenuItem : MapaCommentBox = CopyImageToDesktopMenuItem : tb_履歴名l = CopyImageToDesktopMenuItem
-        aqs = FolderNameMenuItem : ImageCommentBox = FolderNameMenuItem : lb_柱1 = FolderNameMenuItem
+        LinkLabel45 = SelectAllCheckBox : Button2 = SelectAllCheckBox
+        Button4 = DeselectAllCheckBox
+        ActionButton = InvertAllCheckBox
+        Label7 = CreatedTimeLabel : Button45 = CreatedTimeLabel : subFvIkaCreate = CreatedTimeLabel
+        Label35 = RatingLabel : PixivButton = RatingLabel : subFvHyokaLab = RatingLabel
+        LinkLabel27 = DeleteLockCheckBox : SubButton11 = DeleteLockCheckBox
+        SearchExcludeTextBox = ViewInViewerMenuItem : lb_柱3 = ViewInViewerMenuItem
+        SearchIncludeTextBox = ShowFileNameMenuItem : lb_柱2 = ShowFileNameMenuItem
+        MapaCommentBox = CopyImageToDesktopMenuItem : tb_履歴名l = CopyImageToDesktopMenuItem
+        ImageCommentBox = FolderNameMenuItem : lb_柱1 = FolderNameMenuItem
         Chk_原寸表示 = ShowOriginalSizeCheckBox : PixivOperatorComboBox4 = ShowOriginalSizeCheckBox : 元型サイズ表示ToolStripMenuItem = ShowOriginalSizeCheckBox
         Pnl_スクロール枠 = VerticalScrollBar : OptionButton = VerticalScrollBar
         Chk_鍵時刻 = CreatedTimeCheckBox : DateFilterCheckBox1 = CreatedTimeCheckBox : l_履歴p_left = CreatedTimeCheckBox
@@ -316,13 +316,13 @@ Partial Public Class MainForm
         Chk_部屋4 = Rating4CheckBox : TypeCheckBox5 = Rating4CheckBox : tb_履歴p_l3 = Rating4CheckBox
         Chk_部屋5 = Rating5CheckBox : TypeCheckBox6 = Rating5CheckBox : tb_履歴p_r = Rating5CheckBox
         Chk_連番 = GifAnimationCheckBox : OptionCheckBox3 = GifAnimationCheckBox : l_履歴p_l = GifAnimationCheckBox
-        Clk_Move = RefreshTimer : aoq = RefreshTimer
+        Clk_Move = RefreshTimer
         ViewToggleButton = EnlargeCheckBox : CompactViewItem = EnlargeCheckBox : OptionCheckBox2 = EnlargeCheckBox
         tb_履歴p_p = EnlargeCheckBox
         doviewb = SaveListButton : CommentButton = SaveListButton : TabPageEx2 = SaveListButton
         削除ToolStripMenuItem = SendImageToTrashMenuItem : EpixIncludeTextBox = SendImageToTrashMenuItem
         l_履歴名r = SendImageToTrashMenuItem
-        apj = DeleteButton : EnableNicoView = DeleteButton
+        EnableNicoView = DeleteButton
         ModeButton1 = SelectOnlyButton : nud_履歴Top = SelectOnlyButton
         ModeButton2 = AddOnlyButton : nud_履歴Height = AddOnlyButton
         ModeButton3 = ExcludeButton : nud_履歴left = ExcludeButton

@@ -54,8 +54,8 @@ Partial Public Class MainForm
                         _scrollOffset = offset
                         ScrollPosition = offset
 
-                        ang.Refresh()
-                        apg.Refresh()
+                        AllPictureBox.Refresh()
+                        VerticalBarPictureBox.Refresh()
                     End If
 
 
@@ -134,20 +134,20 @@ Partial Public Class MainForm
             If index <= AppState.CurrentPage AndAlso index <> _currentIndex Then
 
                 _currentIndex = index
-                ang.Refresh()
-                apg.Refresh()
+                AllPictureBox.Refresh()
+                VerticalBarPictureBox.Refresh()
 
-                ani.Text = Path.GetDirectoryName(AppState.Entries(_currentIndex).akz)
-                anj.Text = AppState.Entries(_currentIndex).ala
-                ank.Text = AppState.Entries(_currentIndex).Source
+                FolderLabel.Text = Path.GetDirectoryName(AppState.Entries(_currentIndex).akz)
+                FileNameLabel.Text = AppState.Entries(_currentIndex).ala
+                SizeLabel.Text = AppState.Entries(_currentIndex).Source
 
-                aos.Text = "更新日時 " & AppState.Entries(_currentIndex).ali
-                aor.Text = "作成日時 " & AppState.Entries(_currentIndex).alh
+                UpdatedTimeLabel.Text = "更新日時 " & AppState.Entries(_currentIndex).ali
+                CreatedTimeLabel.Text = "作成日時 " & AppState.Entries(_currentIndex).alh
 
-                aps.Text = "評価 " & AppState.RatingLabels(AppState.Entries(_currentIndex).alm)
-                apt.Checked = AppState.Entries(_currentIndex).ald
+                RatingLabel.Text = "評価 " & AppState.RatingLabels(AppState.Entries(_currentIndex).alm)
+                ShowDummySelectedCheckBox.Checked = AppState.Entries(_currentIndex).ald
 
-                anh.Image = AppState.Entries(_currentIndex).alc
+                CgPictureBox.Image = AppState.Entries(_currentIndex).alc
 
 
                 Dim color As Color
@@ -156,10 +156,10 @@ Partial Public Class MainForm
                 If AppState.Entries(_currentIndex).alm = 0 Then
                     color = Control.DefaultForeColor
                 End If
-                aps.ForeColor = color
+                RatingLabel.ForeColor = color
 
 
-                ' IsBusy mirrors aql.Checked, so the preview follows the hovered item only while
+                ' IsBusy mirrors LaunchViewerCheckBox.Checked, so the preview follows the hovered item only while
                 ' that option is on.
                 If IsBusy Then
                     RequestImageRefresh()
@@ -167,7 +167,7 @@ Partial Public Class MainForm
 
             End If
 
-            ang.Focus()
+            AllPictureBox.Focus()
         End If
 
         StaticReady = False
@@ -190,7 +190,7 @@ Partial Public Class MainForm
 
         Dim isClick As Boolean
         ' IsResized flags a press above or below the grid's client area.
-        If e.Y < 0 Or e.Y > ang.Height Then IsResized = True
+        If e.Y < 0 Or e.Y > AllPictureBox.Height Then IsResized = True
 
         Dim cellSize As Integer = 120
         Dim x As Integer = e.X
@@ -240,8 +240,8 @@ Partial Public Class MainForm
                 End If
 
                 _currentIndex = index
-                ang.Refresh()
-                apg.Refresh()
+                AllPictureBox.Refresh()
+                VerticalBarPictureBox.Refresh()
 
                 Call ShowSelectedDetails()
 
@@ -265,20 +265,20 @@ Partial Public Class MainForm
         If AppState.CurrentPage <= 0 Then Exit Sub
 
 
-        ani.Text = Path.GetDirectoryName(AppState.Entries(_currentIndex).akz)
-        anj.Text = AppState.Entries(_currentIndex).ala
-        ank.Text = AppState.Entries(_currentIndex).Source
+        FolderLabel.Text = Path.GetDirectoryName(AppState.Entries(_currentIndex).akz)
+        FileNameLabel.Text = AppState.Entries(_currentIndex).ala
+        SizeLabel.Text = AppState.Entries(_currentIndex).Source
 
-        aos.Text = "更新日時 " & AppState.Entries(_currentIndex).ali
-        aor.Text = "作成日時 " & AppState.Entries(_currentIndex).alh
+        UpdatedTimeLabel.Text = "更新日時 " & AppState.Entries(_currentIndex).ali
+        CreatedTimeLabel.Text = "作成日時 " & AppState.Entries(_currentIndex).alh
 
-        aps.Text = "評価 " & AppState.RatingLabels(AppState.Entries(_currentIndex).alm)
-        apt.Checked = AppState.Entries(_currentIndex).ald
+        RatingLabel.Text = "評価 " & AppState.RatingLabels(AppState.Entries(_currentIndex).alm)
+        ShowDummySelectedCheckBox.Checked = AppState.Entries(_currentIndex).ald
 
-        anh.Image = AppState.Entries(_currentIndex).alc
+        CgPictureBox.Image = AppState.Entries(_currentIndex).alc
 
 
-        aqi.Text = (AppState.Entries(_currentIndex).ala)
+        ShowFileNameMenuItem.Text = (AppState.Entries(_currentIndex).ala)
         Dim fileName As String = AppState.Entries(_currentIndex).ala
         ' Names of 24 or more characters become the first 20 characters of the base name, then
         ' "～", then the extension. Example: a 26-letter base name with ".jpg" becomes 20 letters +
@@ -288,19 +288,19 @@ Partial Public Class MainForm
             Dim extension As String = System.IO.Path.GetExtension(fileName)
             fileName = System.IO.Path.GetFileNameWithoutExtension(AppState.Entries(_currentIndex).akz)
             fileName = Mid(fileName, 1, 20) & "～" & extension
-            aqi.Text = fileName
+            ShowFileNameMenuItem.Text = fileName
         End If
 
 
         Dim color As Color
         color = Color.Orange
         If AppState.Entries(_currentIndex).alm >= 1 Then
-            aqi.Text &= "(" & AppState.RatingLabels(AppState.Entries(_currentIndex).alm) & ")"
+            ShowFileNameMenuItem.Text &= "(" & AppState.RatingLabels(AppState.Entries(_currentIndex).alm) & ")"
         Else
             color = Control.DefaultForeColor
         End If
 
-        aps.ForeColor = color
+        RatingLabel.ForeColor = color
 
         If True Then
 
@@ -314,11 +314,11 @@ Partial Public Class MainForm
             folder = Path.GetDirectoryName(folderLower)
 
             folderLower = folder.ToLower
-            ' Case-insensitive comparison. A file lying directly on the Desktop disables aqr.
+            ' Case-insensitive comparison. A file lying directly on the Desktop disables CopyImageToDesktopMenuItem.
             If folderLower = desktop Then
-                aqr.Enabled = False
+                CopyImageToDesktopMenuItem.Enabled = False
             Else
-                aqr.Enabled = True
+                CopyImageToDesktopMenuItem.Enabled = True
             End If
 
             Dim folderLabel As String = folder
@@ -343,24 +343,24 @@ Partial Public Class MainForm
             folder = System.IO.Path.GetFileName(folder)
             Dim label As String
             label = folderLabel & " (フォルダ)"
-            aqs.Text = label
+            FolderNameMenuItem.Text = label
 
 
             If Directory.Exists(folderLower) Then
-                aqs.Text &= " を開く"
-                aqs.Enabled = True
+                FolderNameMenuItem.Text &= " を開く"
+                FolderNameMenuItem.Enabled = True
             Else
-                aqs.Enabled = False
+                FolderNameMenuItem.Enabled = False
             End If
 
             Dim filePath As String = AppState.Entries(_currentIndex).akz
-            ' This runs after the Desktop check, so a missing file disables aqr whatever that
+            ' This runs after the Desktop check, so a missing file disables CopyImageToDesktopMenuItem whatever that
             ' check decided.
             If File.Exists(filePath) = False Then
-                aqe.Enabled = False
-                aqr.Enabled = False
+                ViewInViewerMenuItem.Enabled = False
+                CopyImageToDesktopMenuItem.Enabled = False
             Else
-                aqe.Enabled = True
+                ViewInViewerMenuItem.Enabled = True
             End If
 
         End If
@@ -389,11 +389,11 @@ Partial Public Class MainForm
 
         ' One extra row, plus the inclusive loop bound, covers rows cut off at the top and bottom
         ' by rowOffset.
-        Dim rowCount As Integer = Int(ang.Height / (120)) + 1
+        Dim rowCount As Integer = Int(AllPictureBox.Height / (120)) + 1
 
 
         Dim band As New SolidBrush(Color.FromArgb(100, 255, 255, 255))
-        e.Graphics.FillRectangle(band, AppState.MaxRecent * cellSize + 10 - 5 - 5, 0, cellSize, ang.Height)
+        e.Graphics.FillRectangle(band, AppState.MaxRecent * cellSize + 10 - 5 - 5, 0, cellSize, AllPictureBox.Height)
 
         Dim label As String
 
@@ -630,19 +630,19 @@ Partial Public Class MainForm
 
     Private Sub OnGridScroll(ByVal sender As Object, ByVal e As ScrollEventArgs) Handles VerticalScrollBar.Scroll
         ScrollPosition = _scrollOffset
-        ang.Refresh()
+        AllPictureBox.Refresh()
 
         CurrentItemIndex = ItemCount
     End Sub
 
     ''' <summary>
-    ''' Acts as a one-shot button: it runs only while anl is checked and clears it at the end. The
+    ''' Acts as a one-shot button: it runs only while SelectAllCheckBox is checked and clears it at the end. The
     ''' 500 ms pause after Refresh blocks the UI thread so the pressed state stays visible.
     ''' </summary>
     Private Sub CheckAllItems(ByVal sender As Object, ByVal e As EventArgs) Handles SelectAllCheckBox.CheckedChanged
 
-        If anl.Checked = False Then Exit Sub
-        anl.Refresh()
+        If SelectAllCheckBox.Checked = False Then Exit Sub
+        SelectAllCheckBox.Refresh()
         System.Threading.Thread.Sleep(500)
 
         ' Starts at index 0, although the grid uses 1-based indexes, so Entries needs CurrentPage
@@ -650,10 +650,10 @@ Partial Public Class MainForm
         For i As Integer = 0 To AppState.CurrentPage
             AppState.Entries(i).ald = True
         Next
-        ang.Refresh()
+        AllPictureBox.Refresh()
         Call UpdateSelectionCount()
 
-        anl.Checked = False
+        SelectAllCheckBox.Checked = False
 
     End Sub
 
@@ -661,65 +661,65 @@ Partial Public Class MainForm
     Private Sub UncheckAllItems(ByVal sender As Object, ByVal e As EventArgs) Handles DeselectAllCheckBox.CheckedChanged
 
 
-        If anm.Checked = False Then Exit Sub
-        anm.Refresh()
+        If DeselectAllCheckBox.Checked = False Then Exit Sub
+        DeselectAllCheckBox.Refresh()
         System.Threading.Thread.Sleep(500)
 
         For i As Integer = 0 To AppState.CurrentPage
             AppState.Entries(i).ald = False
         Next
-        ang.Refresh()
+        AllPictureBox.Refresh()
         Call UpdateSelectionCount()
 
-        anm.Checked = False
+        DeselectAllCheckBox.Checked = False
     End Sub
 
     Private Sub ToggleAllItems(ByVal sender As Object, ByVal e As EventArgs) Handles InvertAllCheckBox.CheckedChanged
 
-        If api.Checked = False Then Exit Sub
-        api.Refresh()
+        If InvertAllCheckBox.Checked = False Then Exit Sub
+        InvertAllCheckBox.Refresh()
         System.Threading.Thread.Sleep(500)
 
         For i As Integer = 0 To AppState.CurrentPage
             AppState.Entries(i).ald = Not AppState.Entries(i).ald
         Next
-        ang.Refresh()
+        AllPictureBox.Refresh()
         Call UpdateSelectionCount()
 
-        api.Checked = False
+        InvertAllCheckBox.Checked = False
     End Sub
 
     Private Sub MarkInvertPending(ByVal sender As Object, ByVal e As EventArgs) Handles InvertSelectionMenuItem.Click
 
 
-        ' Setting api.Checked is what ToggleAllItems requires before it does any work.
-        api.Checked = True
+        ' Setting InvertAllCheckBox.Checked is what ToggleAllItems requires before it does any work.
+        InvertAllCheckBox.Checked = True
     End Sub
 
     Private Sub ResetDetailColor(ByVal sender As Object, ByVal e As EventArgs) Handles DeleteLockCheckBox.CheckedChanged
-        aqd.ForeColor = Control.DefaultForeColor
+        DeleteLockCheckBox.ForeColor = Control.DefaultForeColor
     End Sub
 
 
     Private Sub OnFullscreenToggled(ByVal sender As Object, ByVal e As EventArgs) Handles LaunchViewerCheckBox.CheckedChanged
 
-        IsBusy = aql.Checked
-        ' Makes the one-time layout below run once per period in which aql stays checked.
+        IsBusy = LaunchViewerCheckBox.Checked
+        ' Makes the one-time layout below run once per period in which LaunchViewerCheckBox stays checked.
         ' Unchecking resets it.
         Static StaticEnabled As Boolean = False
 
 
         If IsBusy = False Then StaticEnabled = False
 
-        If aql.Checked = True AndAlso ano.Top >= -16 Then Call AnimatePanelSlide(sender, e)
+        If LaunchViewerCheckBox.Checked = True AndAlso ContentPanel.Top >= -16 Then Call AnimatePanelSlide(sender, e)
 
         ' Needs at least one item and a selected index of 1 or more.
         If True AndAlso AppState.CurrentPage >= 1 AndAlso IsBusy = True AndAlso _currentIndex >= 1 Then
             Dim previousSize As Size = AppState.JobQueue.Size
             If AppState.IsLoading Then
                 AppState.JobQueue.WindowState = FormWindowState.Normal
-                arb.SelectedIndex = 1
-                Dim targetScreen As Screen = arb.Items(AppState.SelectedIndex)
+                MultiDisplayComboBox.SelectedIndex = 1
+                Dim targetScreen As Screen = MultiDisplayComboBox.Items(AppState.SelectedIndex)
 
 
                 ' The window is made Normal and placed on the target screen before it is
@@ -739,10 +739,10 @@ Partial Public Class MainForm
                     For pass As Integer = 1 To 2
                         AppState.JobQueue.WindowState = FormWindowState.Normal
 
-                        arb.SelectedIndex = 0
+                        MultiDisplayComboBox.SelectedIndex = 0
 
 
-                        Dim targetScreen As Screen = arb.Items(0)
+                        Dim targetScreen As Screen = MultiDisplayComboBox.Items(0)
 
 
                         AppState.JobQueue.StartPosition = FormStartPosition.WindowsDefaultLocation
@@ -796,7 +796,7 @@ Partial Public Class MainForm
                         Left = 0
 
                         Top = workArea.Height - MinimumSize.Height
-                        Height = MinimumSize.Height - ang.Top
+                        Height = MinimumSize.Height - AllPictureBox.Top
 
 
                         AppState.JobQueue.Shown = True
@@ -804,7 +804,7 @@ Partial Public Class MainForm
                         AppState.JobQueue.Left = 0
                         AppState.JobQueue.Width = workArea.Width
                         AppState.JobQueue.Top = 0
-                        AppState.JobQueue.Height = workArea.Height - Me.ClientSize.Height + ang.Top - (Height - ClientSize.Height)
+                        AppState.JobQueue.Height = workArea.Height - Me.ClientSize.Height + AllPictureBox.Top - (Height - ClientSize.Height)
                     End If
 
                     RequestImageRefresh()

@@ -132,7 +132,7 @@ Partial Public Class MainForm
         SearchText = s1
         ' Windows XP ends the program here: a message is shown and the application exits.
         If s1 = "XP" Then '' XPは消しました 5.5.7からXPは消します
-            apj.Enabled = True
+            DeleteButton.Enabled = True
             AppState.StatusText = "このソフトはＸＰでは動きません"
             MsgBox(AppState.StatusText)
             ExitApplication()
@@ -184,8 +184,8 @@ Partial Public Class MainForm
 
     Private Sub LoadCurrentImage()
         ' Index 0 means no entry is selected.
-        If ano.Top > -20 Then Exit Sub
-        If anp.Enabled = False Then Exit Sub
+        If ContentPanel.Top > -20 Then Exit Sub
+        If VerticalLabel.Enabled = False Then Exit Sub
         If _currentIndex = 0 Then Exit Sub
         If AppState.CurrentPage <= 0 Then Exit Sub
         Dim sFileName As String
@@ -336,7 +336,7 @@ skp:
         Else
             ' In the busy path the image is not assigned here. Instead the timer interval and
             ' frame delay are reset.
-            aoq.Interval = 30
+            RefreshTimer.Interval = 30
             FrameDelay = 1
         End If
         ' Keeps the two previous file names, newest in StaticNameB.
@@ -476,9 +476,9 @@ skp:
     End Sub
 
     Private Sub OpenInViewer(ByVal sender As Object, ByVal e As System.EventArgs) Handles ViewInViewerMenuItem.Click
-        ' ang stays disabled during the launch and the 4-second pause, so repeated clicks cannot
+        ' AllPictureBox stays disabled during the launch and the 4-second pause, so repeated clicks cannot
         ' start more viewers.
-        ang.Enabled = False
+        AllPictureBox.Enabled = False
         Dim s, 実行ファイル As String
         s = AppState.Entries(_currentIndex).akz
         ' Search order for the viewer: the startup folder, then Program Files, then several x86
@@ -510,7 +510,7 @@ skp:
             End If
             System.Threading.Thread.Sleep(4000)
         End If
-        ang.Enabled = True
+        AllPictureBox.Enabled = True
     End Sub
 
 
