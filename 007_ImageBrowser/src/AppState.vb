@@ -36,33 +36,6 @@ Module AppState
             End Set
         End Property
 
-        Public Property akz As String
-            Get
-                Return FileName
-            End Get
-            Set(value As String)
-                FileName = value
-            End Set
-        End Property
-
-        Public Property ala As String
-            Get
-                Return FolderName
-            End Get
-            Set(value As String)
-                FolderName = value
-            End Set
-        End Property
-
-        Public Property alc As Bitmap
-            Get
-                Return Thumbnail
-            End Get
-            Set(value As Bitmap)
-                Thumbnail = value
-            End Set
-        End Property
-
         Public Property IsChecked As Boolean
             Get
                 Return IsLoaded
@@ -81,66 +54,12 @@ Module AppState
             End Set
         End Property
 
-        Public Property ald As Boolean
-            Get
-                Return IsLoaded
-            End Get
-            Set(value As Boolean)
-                IsLoaded = value
-            End Set
-        End Property
-
-        Public Property alo As Boolean
-            Get
-                Return IsBusy
-            End Get
-            Set(value As Boolean)
-                IsBusy = value
-            End Set
-        End Property
-
-        Public Property ali As Date
-            Get
-                Return ModifiedAt
-            End Get
-            Set(value As Date)
-                ModifiedAt = value
-            End Set
-        End Property
-
-        Public Property alh As Date
-            Get
-                Return CreatedAt
-            End Get
-            Set(value As Date)
-                CreatedAt = value
-            End Set
-        End Property
-
-        Public Property alm As Integer
-            Get
-                Return Rating
-            End Get
-            Set(value As Integer)
-                Rating = value
-            End Set
-        End Property
-
         Public Property Priority As Integer
             Get
                 Return Rating
             End Get
             Set(value As Integer)
                 Rating = value
-            End Set
-        End Property
-
-        Public Property aln As String
-            Get
-                Return FileSizeText
-            End Get
-            Set(value As String)
-                FileSizeText = value
             End Set
         End Property
     End Structure

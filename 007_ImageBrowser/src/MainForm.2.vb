@@ -137,23 +137,23 @@ Partial Public Class MainForm
                 AllPictureBox.Refresh()
                 VerticalBarPictureBox.Refresh()
 
-                FolderLabel.Text = Path.GetDirectoryName(AppState.Entries(_currentIndex).akz)
-                FileNameLabel.Text = AppState.Entries(_currentIndex).ala
+                FolderLabel.Text = Path.GetDirectoryName(AppState.Entries(_currentIndex).FileName)
+                FileNameLabel.Text = AppState.Entries(_currentIndex).FolderName
                 SizeLabel.Text = AppState.Entries(_currentIndex).Source
 
-                UpdatedTimeLabel.Text = "更新日時 " & AppState.Entries(_currentIndex).ali
-                CreatedTimeLabel.Text = "作成日時 " & AppState.Entries(_currentIndex).alh
+                UpdatedTimeLabel.Text = "更新日時 " & AppState.Entries(_currentIndex).ModifiedAt
+                CreatedTimeLabel.Text = "作成日時 " & AppState.Entries(_currentIndex).CreatedAt
 
-                RatingLabel.Text = "評価 " & AppState.RatingLabels(AppState.Entries(_currentIndex).alm)
-                ShowDummySelectedCheckBox.Checked = AppState.Entries(_currentIndex).ald
+                RatingLabel.Text = "評価 " & AppState.RatingLabels(AppState.Entries(_currentIndex).Rating)
+                ShowDummySelectedCheckBox.Checked = AppState.Entries(_currentIndex).IsLoaded
 
-                CgPictureBox.Image = AppState.Entries(_currentIndex).alc
+                CgPictureBox.Image = AppState.Entries(_currentIndex).Thumbnail
 
 
                 Dim color As Color
                 color = Color.Orange
                 ' Rating 0 keeps the default color; any other rating shows in orange.
-                If AppState.Entries(_currentIndex).alm = 0 Then
+                If AppState.Entries(_currentIndex).Rating = 0 Then
                     color = Control.DefaultForeColor
                 End If
                 RatingLabel.ForeColor = color
@@ -235,7 +235,7 @@ Partial Public Class MainForm
 
                     _currentIndex = index
                     If IsHidden = False Then
-                        AppState.Entries(_currentIndex).ald = Not AppState.Entries(_currentIndex).ald
+                        AppState.Entries(_currentIndex).IsLoaded = Not AppState.Entries(_currentIndex).IsLoaded
                     End If
                 End If
 
@@ -265,28 +265,28 @@ Partial Public Class MainForm
         If AppState.CurrentPage <= 0 Then Exit Sub
 
 
-        FolderLabel.Text = Path.GetDirectoryName(AppState.Entries(_currentIndex).akz)
-        FileNameLabel.Text = AppState.Entries(_currentIndex).ala
+        FolderLabel.Text = Path.GetDirectoryName(AppState.Entries(_currentIndex).FileName)
+        FileNameLabel.Text = AppState.Entries(_currentIndex).FolderName
         SizeLabel.Text = AppState.Entries(_currentIndex).Source
 
-        UpdatedTimeLabel.Text = "更新日時 " & AppState.Entries(_currentIndex).ali
-        CreatedTimeLabel.Text = "作成日時 " & AppState.Entries(_currentIndex).alh
+        UpdatedTimeLabel.Text = "更新日時 " & AppState.Entries(_currentIndex).ModifiedAt
+        CreatedTimeLabel.Text = "作成日時 " & AppState.Entries(_currentIndex).CreatedAt
 
-        RatingLabel.Text = "評価 " & AppState.RatingLabels(AppState.Entries(_currentIndex).alm)
-        ShowDummySelectedCheckBox.Checked = AppState.Entries(_currentIndex).ald
+        RatingLabel.Text = "評価 " & AppState.RatingLabels(AppState.Entries(_currentIndex).Rating)
+        ShowDummySelectedCheckBox.Checked = AppState.Entries(_currentIndex).IsLoaded
 
-        CgPictureBox.Image = AppState.Entries(_currentIndex).alc
+        CgPictureBox.Image = AppState.Entries(_currentIndex).Thumbnail
 
 
-        ShowFileNameMenuItem.Text = (AppState.Entries(_currentIndex).ala)
-        Dim fileName As String = AppState.Entries(_currentIndex).ala
+        ShowFileNameMenuItem.Text = (AppState.Entries(_currentIndex).FolderName)
+        Dim fileName As String = AppState.Entries(_currentIndex).FolderName
         ' Names of 24 or more characters become the first 20 characters of the base name, then
         ' "～", then the extension. Example: a 26-letter base name with ".jpg" becomes 20 letters +
         ' "～.jpg".
         If Len(fileName) >= 24 Then
-            fileName = AppState.Entries(_currentIndex).akz
+            fileName = AppState.Entries(_currentIndex).FileName
             Dim extension As String = System.IO.Path.GetExtension(fileName)
-            fileName = System.IO.Path.GetFileNameWithoutExtension(AppState.Entries(_currentIndex).akz)
+            fileName = System.IO.Path.GetFileNameWithoutExtension(AppState.Entries(_currentIndex).FileName)
             fileName = Mid(fileName, 1, 20) & "～" & extension
             ShowFileNameMenuItem.Text = fileName
         End If
@@ -294,8 +294,8 @@ Partial Public Class MainForm
 
         Dim color As Color
         color = Color.Orange
-        If AppState.Entries(_currentIndex).alm >= 1 Then
-            ShowFileNameMenuItem.Text &= "(" & AppState.RatingLabels(AppState.Entries(_currentIndex).alm) & ")"
+        If AppState.Entries(_currentIndex).Rating >= 1 Then
+            ShowFileNameMenuItem.Text &= "(" & AppState.RatingLabels(AppState.Entries(_currentIndex).Rating) & ")"
         Else
             color = Control.DefaultForeColor
         End If
@@ -309,7 +309,7 @@ Partial Public Class MainForm
             desktop = System.Environment.GetFolderPath(Environment.SpecialFolder.Desktop).ToLower
 
 
-            folderLower = AppState.Entries(_currentIndex).akz
+            folderLower = AppState.Entries(_currentIndex).FileName
             Dim folder As String
             folder = Path.GetDirectoryName(folderLower)
 
@@ -353,7 +353,7 @@ Partial Public Class MainForm
                 FolderNameMenuItem.Enabled = False
             End If
 
-            Dim filePath As String = AppState.Entries(_currentIndex).akz
+            Dim filePath As String = AppState.Entries(_currentIndex).FileName
             ' This runs after the Desktop check, so a missing file disables CopyImageToDesktopMenuItem whatever that
             ' check decided.
             If File.Exists(filePath) = False Then
@@ -404,13 +404,13 @@ Partial Public Class MainForm
                 If 1 <= index And index <= AppState.CurrentPage Then
 
 
-                    ' The size label is filled in once from alg and cached in aln. Later paints
+                    ' The size label is filled in once from Rotation and cached in FileSizeText. Later paints
                     ' reuse it.
-                    If AppState.Entries(index).aln = "" Then
-                        AppState.Entries(index).aln = AppState.NotificationHub.FormatFileSize(AppState.Entries(index).Rotation)
+                    If AppState.Entries(index).FileSizeText = "" Then
+                        AppState.Entries(index).FileSizeText = AppState.NotificationHub.FormatFileSize(AppState.Entries(index).Rotation)
                     End If
 
-                    Dim marked As Boolean = AppState.Entries(index).ald
+                    Dim marked As Boolean = AppState.Entries(index).IsLoaded
                     Dim x, y As Integer
                     x = col * cellSize + 10
                     ' Subtracting rowOffset makes partially scrolled rows slide smoothly instead
@@ -427,7 +427,7 @@ Partial Public Class MainForm
                     End If
 
 
-                    e.Graphics.DrawImage(AppState.Entries(index).alc, x, y)
+                    e.Graphics.DrawImage(AppState.Entries(index).Thumbnail, x, y)
                     ' Unchecked thumbnails are dimmed with a translucent gray layer.
                     If marked = False Then
                         Dim shade As New SolidBrush(Color.FromArgb(150, 155, 155, 155))
@@ -452,7 +452,7 @@ Partial Public Class MainForm
                         Dim textSize As SizeF
 
 
-                        label = AppState.Entries(index).aln
+                        label = AppState.Entries(index).FileSizeText
 
 
                         textSize = e.Graphics.MeasureString(label, AppState.DisplayFont)
@@ -463,7 +463,7 @@ Partial Public Class MainForm
 
 
                         ' The unit letter is taken as the third character from the end. Any other
-                        ' character gives the cyan background. aln needs at least 3 characters,
+                        ' character gives the cyan background. FileSizeText needs at least 3 characters,
                         ' because Mid throws for a start below 1.
                         Dim unit As String = Mid(label, Len(label) - 2, 1)  'K/M
 
@@ -526,7 +526,7 @@ Partial Public Class MainForm
 
 
                     If IsCompleted Then
-                        Dim rating As Integer = AppState.Entries(index).alm
+                        Dim rating As Integer = AppState.Entries(index).Rating
                         If rating >= 1 Then
                             Dim shift As Integer = 0
                             ' With the resolution line also shown, the rating moves up one text
@@ -648,7 +648,7 @@ Partial Public Class MainForm
         ' Starts at index 0, although the grid uses 1-based indexes, so Entries needs CurrentPage
         ' + 1 slots.
         For i As Integer = 0 To AppState.CurrentPage
-            AppState.Entries(i).ald = True
+            AppState.Entries(i).IsLoaded = True
         Next
         AllPictureBox.Refresh()
         Call UpdateSelectionCount()
@@ -666,7 +666,7 @@ Partial Public Class MainForm
         System.Threading.Thread.Sleep(500)
 
         For i As Integer = 0 To AppState.CurrentPage
-            AppState.Entries(i).ald = False
+            AppState.Entries(i).IsLoaded = False
         Next
         AllPictureBox.Refresh()
         Call UpdateSelectionCount()
@@ -681,7 +681,7 @@ Partial Public Class MainForm
         System.Threading.Thread.Sleep(500)
 
         For i As Integer = 0 To AppState.CurrentPage
-            AppState.Entries(i).ald = Not AppState.Entries(i).ald
+            AppState.Entries(i).IsLoaded = Not AppState.Entries(i).IsLoaded
         Next
         AllPictureBox.Refresh()
         Call UpdateSelectionCount()

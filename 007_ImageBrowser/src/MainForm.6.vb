@@ -189,13 +189,13 @@ Partial Public Class MainForm
         If _currentIndex = 0 Then Exit Sub
         If AppState.CurrentPage <= 0 Then Exit Sub
         Dim sFileName As String
-        sFileName = AppState.Entries(_currentIndex).akz
+        sFileName = AppState.Entries(_currentIndex).FileName
         Dim ss As String
         ss = IO.Path.GetExtension(sFileName)
         ss = ss.ToLower
         Dim b As Boolean
-        b = AppState.Entries(_currentIndex).alo
-        ' For alo entries the file is loaded straight from its own path. All other entries are
+        b = AppState.Entries(_currentIndex).IsBusy
+        ' For IsBusy entries the file is loaded straight from its own path. All other entries are
         ' loaded from a fixed working copy under ApplicationData.
         If b = True Then
             DetectOsName()
@@ -212,7 +212,7 @@ Partial Public Class MainForm
             IO.Directory.CreateDirectory(ファイルのある場所)
         End If
         ファイル名と場所 = ファイルのある場所 + "\Read画像123.gif"
-        If AppState.Entries(_currentIndex).alo = False Then
+        If AppState.Entries(_currentIndex).IsBusy = False Then
             AppState.JobQueue.BigTimer.Enabled = False
             ' The previous working copy is released before it is deleted and overwritten. The
             ' picture box gets a clone of CurrentBitmap, so it no longer holds the old image.
@@ -255,9 +255,9 @@ Partial Public Class MainForm
             End If
             AppState.PlaceholderBitmap.Dispose()
         End If
-        If AppState.Entries(_currentIndex).alo = True Then
+        If AppState.Entries(_currentIndex).IsBusy = True Then
             IsExcluded = False
-            LoadImage(AppState.Entries(_currentIndex).akz)
+            LoadImage(AppState.Entries(_currentIndex).FileName)
         Else
             AppState.IsBusy = False
             ' .webp files go through AppState.LoadImage instead of Bitmap.FromFile.
@@ -269,7 +269,7 @@ Partial Public Class MainForm
             End If
             LoadBitmapFile(ファイル名と場所)
         End If
-        If AppState.Entries(_currentIndex).alo = True Then
+        If AppState.Entries(_currentIndex).IsBusy = True Then
         Else
             Dim bx, by As Integer
             Dim 角度 As Integer
@@ -343,17 +343,17 @@ skp:
         StaticNameA = StaticNameB
         StaticNameB = sFileName
         AppState.JobQueue.Icon = System.Drawing.Icon.ExtractAssociatedIcon(Application.ExecutablePath)
-        CType(AppState.JobQueue, Form).Text = "画像" + CStr(_currentIndex) + "番 : " + AppState.Entries(_currentIndex).ala
-        AppState.JobQueue.BaseText = "画像" + CStr(_currentIndex) + "番 : " + AppState.Entries(_currentIndex).ala
+        CType(AppState.JobQueue, Form).Text = "画像" + CStr(_currentIndex) + "番 : " + AppState.Entries(_currentIndex).FolderName
+        AppState.JobQueue.BaseText = "画像" + CStr(_currentIndex) + "番 : " + AppState.Entries(_currentIndex).FolderName
         AppState.JobQueue.OriginalWidth = AppState.PlaceholderBitmap.Width
         AppState.JobQueue.OriginalHeight = AppState.PlaceholderBitmap.Height
-        AppState.JobQueue.CreatedAt = CStr(AppState.Entries(_currentIndex).alh)
-        AppState.JobQueue.ModifiedAt = CStr(AppState.Entries(_currentIndex).ali)
-        AppState.JobQueue.Rating = CStr(AppState.RatingLabels(AppState.Entries(_currentIndex).alm))
+        AppState.JobQueue.CreatedAt = CStr(AppState.Entries(_currentIndex).CreatedAt)
+        AppState.JobQueue.ModifiedAt = CStr(AppState.Entries(_currentIndex).ModifiedAt)
+        AppState.JobQueue.Rating = CStr(AppState.RatingLabels(AppState.Entries(_currentIndex).Rating))
         AppState.JobQueue.FileSize = AppState.Entries(_currentIndex).Rotation
-        AppState.JobQueue.FileSizeLabel = AppState.Entries(_currentIndex).aln
-        AppState.JobQueue.FolderName = IO.Path.GetDirectoryName(AppState.Entries(_currentIndex).akz)
-        If AppState.IsBusy = True Then sr(AppState.Entries(_currentIndex).akz)
+        AppState.JobQueue.FileSizeLabel = AppState.Entries(_currentIndex).FileSizeText
+        AppState.JobQueue.FolderName = IO.Path.GetDirectoryName(AppState.Entries(_currentIndex).FileName)
+        If AppState.IsBusy = True Then sr(AppState.Entries(_currentIndex).FileName)
         If IsEnabled = False Then '縮小再拡大で描画が乱れる場合があるので
             If AppState.IsLoading = True Then
                 If IsCompactLayout = True Then
@@ -480,7 +480,7 @@ skp:
         ' start more viewers.
         AllPictureBox.Enabled = False
         Dim s, 実行ファイル As String
-        s = AppState.Entries(_currentIndex).akz
+        s = AppState.Entries(_currentIndex).FileName
         ' Search order for the viewer: the startup folder, then Program Files, then several x86
         ' folder spellings. If none is found, the file is opened with its shell association.
         If IO.File.Exists(s) = True Then
@@ -522,7 +522,7 @@ skp:
         Dim i As Integer
         Dim sKey As String = Nothing
         Dim sWork As String = Nothing
-        s = AppState.Entries(_currentIndex).akz
+        s = AppState.Entries(_currentIndex).FileName
         kc = IO.Path.GetFileNameWithoutExtension(s)
         sOjad = System.IO.Path.GetExtension(s)
         sDesktop = System.Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
