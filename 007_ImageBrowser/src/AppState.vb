@@ -10,15 +10,15 @@ Module AppState
     ''' </summary>
     Public Structure ImageEntry
         Public FileName As String       ' full path
-        Public FolderName As String     ' file name without the folder
+        Public Name As String           ' file name without the folder
         Public Thumbnail As Bitmap
-        Public IsLoaded As Boolean      ' checked
-        Public IsBusy As Boolean        ' animated (two or more frames, not TIFF)
-        Public Source As String         ' "W × H Pixel  N Bytes"
-        Public Key As String            ' file name fitted to the 96-pixel cell
+        Public IsChecked As Boolean
+        Public IsAnimated As Boolean    ' two or more frames, not TIFF
+        Public SizeText As String       ' "W × H Pixel  N Bytes"
+        Public DisplayName As String    ' file name fitted to the 96-pixel cell
         Public Width As Integer
         Public Height As Integer
-        Public Rotation As Integer      ' file size in bytes
+        Public FileSize As Integer      ' in bytes
         Public ModifiedAt As Date
         Public CreatedAt As Date
         Public Rating As Integer        ' 0 (none) to 5 stars
@@ -33,33 +33,6 @@ Module AppState
             End Get
             Set(value As String)
                 FileName = value
-            End Set
-        End Property
-
-        Public Property IsChecked As Boolean
-            Get
-                Return IsLoaded
-            End Get
-            Set(value As Boolean)
-                IsLoaded = value
-            End Set
-        End Property
-
-        Public Property IsSelected As Boolean
-            Get
-                Return IsLoaded
-            End Get
-            Set(value As Boolean)
-                IsLoaded = value
-            End Set
-        End Property
-
-        Public Property Priority As Integer
-            Get
-                Return Rating
-            End Get
-            Set(value As Integer)
-                Rating = value
             End Set
         End Property
     End Structure
@@ -112,7 +85,7 @@ Module AppState
     ''' <summary>The list of shell column names that PhotoMetadata reads.</summary>
     Public ItemListFileName As String = "plopaty項目一覧.dat"
 
-    Public IsBusy As Boolean            ' the picture just read is animated
+    Public IsAnimated As Boolean        ' the picture just read is animated
     Public IsLoading As Boolean         ' viewer maximized on the chosen monitor
     Public IsDirty As Boolean           ' a folder with subfolders is being read
     Public ShowGrid As Boolean          ' grid painting is held back

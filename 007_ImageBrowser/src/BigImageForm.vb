@@ -242,7 +242,7 @@ Public Class BigImageForm
 
 
             ' The hot zone is the 140x140 square at the top-right corner. Repainting happens only
-            ' when entering or leaving it and AppState.IsBusy is false, not on every move.
+            ' when entering or leaving it and AppState.IsAnimated is false, not on every move.
             If マウス座標X > BigPictureBox.Width - 140 And マウス座標Y < 140 Then
 
                 AppMonocYtoR = True
@@ -252,7 +252,7 @@ Public Class BigImageForm
             End If
 
 
-            If AppState.IsBusy = False Then
+            If AppState.IsAnimated = False Then
                 If AppMonazG <> AppMonocYtoR Then
                     AppMonazG = AppMonocYtoR
                     RefreshPreview()

@@ -67,9 +67,9 @@ Public Class ImageCacheForm
         Dim intx, inty As Integer
         '画像の読み込み
         Try
-            ' IsBusy is reset here and in the Catch. Only CreateThumbnail sets it, for a
-            ' multi-frame non-TIFF image, and its value is then copied into IsSelected.
-            AppState.IsBusy = False
+            ' IsAnimated is reset here and in the Catch. Only CreateThumbnail sets it, for a
+            ' multi-frame non-TIFF image, and its value is then copied into the entry's IsAnimated.
+            AppState.IsAnimated = False
             '画像の読み込み
             Dim bmprC As Bitmap
             If strExt = ".webp" Then
@@ -93,7 +93,7 @@ Public Class ImageCacheForm
             End If
             bmprC.Dispose()
         Catch e As Exception
-            AppState.IsBusy = False
+            AppState.IsAnimated = False
             ' When the image cannot be read, the current bitmap stands in as the thumbnail and the
             ' size is recorded as 0 × 0.
             bmprFv = AppState.CurrentBitmap.Clone
@@ -145,13 +145,13 @@ Public Class ImageCacheForm
             ReDim Preserve AppState.Entries(AppState.CurrentPage)
 
             AppState.Entries(1).FileName = strFilePath
-            AppState.Entries(1).FolderName = strNameHitu
+            AppState.Entries(1).Name = strNameHitu
             AppState.Entries(1).Thumbnail = bmprFv.Clone
-            AppState.Entries(1).IsBusy = AppState.IsBusy
-            AppState.Entries(1).Key = strNameFull
+            AppState.Entries(1).IsAnimated = AppState.IsAnimated
+            AppState.Entries(1).DisplayName = strNameFull
 
-            AppState.Entries(1).Source = initx
-            AppState.Entries(1).IsLoaded = True
+            AppState.Entries(1).SizeText = initx
+            AppState.Entries(1).IsChecked = True
 
             AppState.PageStep = 1
 
@@ -162,11 +162,11 @@ Public Class ImageCacheForm
             Dim tttd As String
             Dim iintp As Integer
             Dim iinto As Integer
-            ' The order is case-insensitive and based on FolderName, which holds the file name
+            ' The order is case-insensitive and based on Name, which holds the file name
             ' without the folder.
             strNaKs = strNameHitu.ToLower
             For s = 1 To AppState.CurrentPage
-                strmaJ = AppState.Entries(s).FolderName.ToLower
+                strmaJ = AppState.Entries(s).Name.ToLower
 
                 If strmaJ > strNaKs Then
                     '辞書順で後の場合
@@ -182,10 +182,10 @@ Public Class ImageCacheForm
 
                     For iinto = s To AppState.CurrentPage
 
-                        tttd = AppState.Entries(iinto).FolderName.ToLower
+                        tttd = AppState.Entries(iinto).Name.ToLower
                         If tttd = strmaJ Then
                             '同じファイル名のファイルのサイズ
-                            iintp = AppState.Entries(iinto).Rotation
+                            iintp = AppState.Entries(iinto).FileSize
 
                             If iintp <= ichos Then
                                 jjj = iinto + 1
@@ -225,12 +225,12 @@ Public Class ImageCacheForm
 
             If mae = 0 Then
                 AppState.Entries(AppState.CurrentPage).FileName = strFilePath
-                AppState.Entries(AppState.CurrentPage).FolderName = strNameHitu
+                AppState.Entries(AppState.CurrentPage).Name = strNameHitu
                 AppState.Entries(AppState.CurrentPage).Thumbnail = bmprFv.Clone
-                AppState.Entries(AppState.CurrentPage).Key = strNameFull
-                AppState.Entries(AppState.CurrentPage).Source = initx
-                AppState.Entries(AppState.CurrentPage).IsLoaded = True '.5.1.6
-                AppState.Entries(AppState.CurrentPage).IsBusy = AppState.IsBusy
+                AppState.Entries(AppState.CurrentPage).DisplayName = strNameFull
+                AppState.Entries(AppState.CurrentPage).SizeText = initx
+                AppState.Entries(AppState.CurrentPage).IsChecked = True '.5.1.6
+                AppState.Entries(AppState.CurrentPage).IsAnimated = AppState.IsAnimated
 
                 AppState.PageStep = AppState.CurrentPage
 
@@ -243,12 +243,12 @@ Public Class ImageCacheForm
                 Next
 
                 AppState.Entries(mae).FileName = strFilePath
-                AppState.Entries(mae).FolderName = strNameHitu
+                AppState.Entries(mae).Name = strNameHitu
                 AppState.Entries(mae).Thumbnail = bmprFv.Clone
-                AppState.Entries(mae).Key = strNameFull
-                AppState.Entries(mae).Source = initx
-                AppState.Entries(mae).IsLoaded = True '.5.1.6
-                AppState.Entries(mae).IsBusy = AppState.IsBusy
+                AppState.Entries(mae).DisplayName = strNameFull
+                AppState.Entries(mae).SizeText = initx
+                AppState.Entries(mae).IsChecked = True '.5.1.6
+                AppState.Entries(mae).IsAnimated = AppState.IsAnimated
 
                 AppState.PageStep = mae
 
@@ -287,9 +287,9 @@ Public Class ImageCacheForm
         AppState.Entries(AppState.PageStep).Height = inty
         AppState.Entries(AppState.PageStep).ModifiedAt = dttKos
         AppState.Entries(AppState.PageStep).CreatedAt = dttKc
-        AppState.Entries(AppState.PageStep).Rotation = ichos
-        AppState.Entries(AppState.PageStep).Priority = inthyka
-        AppState.Entries(AppState.PageStep).FileSizeText = FormatFileSize(AppState.Entries(AppState.PageStep).Rotation)
+        AppState.Entries(AppState.PageStep).FileSize = ichos
+        AppState.Entries(AppState.PageStep).Rating = inthyka
+        AppState.Entries(AppState.PageStep).FileSizeText = FormatFileSize(AppState.Entries(AppState.PageStep).FileSize)
 
         '保存日順
         Dim cakK As String
@@ -397,7 +397,7 @@ Public Class ImageCacheForm
 
     Public Overloads Function CreateThumbnail(ByRef fromImage As Bitmap, ByVal strPath As String) As Bitmap
 
-        AppState.IsBusy = False
+        AppState.IsAnimated = False
 
         'backgroundはそれぞれの幅及び高さを96pxとした、正方形のBitmap
         Dim background As Bitmap
@@ -424,7 +424,7 @@ Public Class ImageCacheForm
         ' gets the play mark.
         If (strEx = ".tif") Or (strEx = ".tiff") Then
         ElseIf nCount >= 2 Then
-            AppState.IsBusy = True
+            AppState.IsAnimated = True
         End If
 
         Dim Degrees As Integer
@@ -499,7 +499,7 @@ Public Class ImageCacheForm
             End If
         End If
 
-        If AppState.IsBusy = True Then
+        If AppState.IsAnimated = True Then
             Dim brMark As Brush
             Dim fntMark As Font
             Dim sngX, sngY As Single

@@ -256,7 +256,7 @@ EXITLOADQA:
         'ファイル名指定時の保存
         Dim cntchecked As Integer = 0
         For i0 As Integer = 1 To AppState.CurrentPage
-            If AppState.Entries(i0).IsLoaded Then cntchecked += 1
+            If AppState.Entries(i0).IsChecked Then cntchecked += 1
         Next
         If cntchecked <= 1 Then
             MsgBox("該当ファイルが少なすぎて保存できません")
@@ -288,7 +288,7 @@ EXITLOADQA:
                     ' the drive letter of the list file.
                     s1 = _replacementPrefix + Mid(s1, 2, Len(s1) - 1)
                 End If
-                If AppState.Entries(i1).IsLoaded Then
+                If AppState.Entries(i1).IsChecked Then
                     Try
                         _listWriter.WriteLine(s1)
                         itmp += 1

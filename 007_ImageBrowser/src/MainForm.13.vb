@@ -31,16 +31,16 @@ Partial Public Class MainForm
 
     ''' <summary>
     ''' Reads the first frame of an animated picture for the viewer into PlaceholderBitmap and sets
-    ''' AppState.IsBusy when it has two or more frames; sr then plays it.
+    ''' AppState.IsAnimated when it has two or more frames; sr then plays it.
     ''' </summary>
     Private Sub LoadImage(ByVal path As String)
         Try
             Using picture As Image = Image.FromFile(path)
-                AppState.IsBusy = picture.GetFrameCount(New Imaging.FrameDimension(picture.FrameDimensionsList(0))) >= 2
+                AppState.IsAnimated = picture.GetFrameCount(New Imaging.FrameDimension(picture.FrameDimensionsList(0))) >= 2
                 AppState.PlaceholderBitmap = New Bitmap(picture)
             End Using
         Catch ex As Exception
-            AppState.IsBusy = False
+            AppState.IsAnimated = False
             AppState.PlaceholderBitmap = CType(AppState.CurrentBitmap.Clone, Bitmap)
         End Try
     End Sub
@@ -192,9 +192,9 @@ Partial Public Class MainForm
         For i As Integer = 1 To AppState.CurrentPage
             If matches(i) Then
                 count += 1
-                Dim before As Boolean = AppState.Entries(i).IsLoaded
-                AppState.Entries(i).IsLoaded = If(how = 2, Not before, how = 1)
-                If AppState.Entries(i).IsLoaded <> before Then dupli += 1
+                Dim before As Boolean = AppState.Entries(i).IsChecked
+                AppState.Entries(i).IsChecked = If(how = 2, Not before, how = 1)
+                If AppState.Entries(i).IsChecked <> before Then dupli += 1
             End If
         Next
         AllPictureBox.Refresh()

@@ -138,14 +138,14 @@ Partial Public Class MainForm
                 VerticalBarPictureBox.Refresh()
 
                 FolderLabel.Text = Path.GetDirectoryName(AppState.Entries(_currentIndex).FileName)
-                FileNameLabel.Text = AppState.Entries(_currentIndex).FolderName
-                SizeLabel.Text = AppState.Entries(_currentIndex).Source
+                FileNameLabel.Text = AppState.Entries(_currentIndex).Name
+                SizeLabel.Text = AppState.Entries(_currentIndex).SizeText
 
                 UpdatedTimeLabel.Text = "更新日時 " & AppState.Entries(_currentIndex).ModifiedAt
                 CreatedTimeLabel.Text = "作成日時 " & AppState.Entries(_currentIndex).CreatedAt
 
                 RatingLabel.Text = "評価 " & AppState.RatingLabels(AppState.Entries(_currentIndex).Rating)
-                ShowDummySelectedCheckBox.Checked = AppState.Entries(_currentIndex).IsLoaded
+                ShowDummySelectedCheckBox.Checked = AppState.Entries(_currentIndex).IsChecked
 
                 CgPictureBox.Image = AppState.Entries(_currentIndex).Thumbnail
 
@@ -235,7 +235,7 @@ Partial Public Class MainForm
 
                     _currentIndex = index
                     If IsHidden = False Then
-                        AppState.Entries(_currentIndex).IsLoaded = Not AppState.Entries(_currentIndex).IsLoaded
+                        AppState.Entries(_currentIndex).IsChecked = Not AppState.Entries(_currentIndex).IsChecked
                     End If
                 End If
 
@@ -266,20 +266,20 @@ Partial Public Class MainForm
 
 
         FolderLabel.Text = Path.GetDirectoryName(AppState.Entries(_currentIndex).FileName)
-        FileNameLabel.Text = AppState.Entries(_currentIndex).FolderName
-        SizeLabel.Text = AppState.Entries(_currentIndex).Source
+        FileNameLabel.Text = AppState.Entries(_currentIndex).Name
+        SizeLabel.Text = AppState.Entries(_currentIndex).SizeText
 
         UpdatedTimeLabel.Text = "更新日時 " & AppState.Entries(_currentIndex).ModifiedAt
         CreatedTimeLabel.Text = "作成日時 " & AppState.Entries(_currentIndex).CreatedAt
 
         RatingLabel.Text = "評価 " & AppState.RatingLabels(AppState.Entries(_currentIndex).Rating)
-        ShowDummySelectedCheckBox.Checked = AppState.Entries(_currentIndex).IsLoaded
+        ShowDummySelectedCheckBox.Checked = AppState.Entries(_currentIndex).IsChecked
 
         CgPictureBox.Image = AppState.Entries(_currentIndex).Thumbnail
 
 
-        ShowFileNameMenuItem.Text = (AppState.Entries(_currentIndex).FolderName)
-        Dim fileName As String = AppState.Entries(_currentIndex).FolderName
+        ShowFileNameMenuItem.Text = (AppState.Entries(_currentIndex).Name)
+        Dim fileName As String = AppState.Entries(_currentIndex).Name
         ' Names of 24 or more characters become the first 20 characters of the base name, then
         ' "～", then the extension. Example: a 26-letter base name with ".jpg" becomes 20 letters +
         ' "～.jpg".
@@ -404,13 +404,13 @@ Partial Public Class MainForm
                 If 1 <= index And index <= AppState.CurrentPage Then
 
 
-                    ' The size label is filled in once from Rotation and cached in FileSizeText. Later paints
+                    ' The size label is filled in once from FileSize and cached in FileSizeText. Later paints
                     ' reuse it.
                     If AppState.Entries(index).FileSizeText = "" Then
-                        AppState.Entries(index).FileSizeText = AppState.NotificationHub.FormatFileSize(AppState.Entries(index).Rotation)
+                        AppState.Entries(index).FileSizeText = AppState.NotificationHub.FormatFileSize(AppState.Entries(index).FileSize)
                     End If
 
-                    Dim marked As Boolean = AppState.Entries(index).IsLoaded
+                    Dim marked As Boolean = AppState.Entries(index).IsChecked
                     Dim x, y As Integer
                     x = col * cellSize + 10
                     ' Subtracting rowOffset makes partially scrolled rows slide smoothly instead
@@ -435,7 +435,7 @@ Partial Public Class MainForm
                     End If
 
 
-                    label = AppState.Entries(index).Key
+                    label = AppState.Entries(index).DisplayName
 
                     Dim textBrush As New SolidBrush(Color.White)
                     ' White copies shifted by ±1 px, with black drawn on top, give the text an
@@ -648,7 +648,7 @@ Partial Public Class MainForm
         ' Starts at index 0, although the grid uses 1-based indexes, so Entries needs CurrentPage
         ' + 1 slots.
         For i As Integer = 0 To AppState.CurrentPage
-            AppState.Entries(i).IsLoaded = True
+            AppState.Entries(i).IsChecked = True
         Next
         AllPictureBox.Refresh()
         Call UpdateSelectionCount()
@@ -666,7 +666,7 @@ Partial Public Class MainForm
         System.Threading.Thread.Sleep(500)
 
         For i As Integer = 0 To AppState.CurrentPage
-            AppState.Entries(i).IsLoaded = False
+            AppState.Entries(i).IsChecked = False
         Next
         AllPictureBox.Refresh()
         Call UpdateSelectionCount()
@@ -681,7 +681,7 @@ Partial Public Class MainForm
         System.Threading.Thread.Sleep(500)
 
         For i As Integer = 0 To AppState.CurrentPage
-            AppState.Entries(i).IsLoaded = Not AppState.Entries(i).IsLoaded
+            AppState.Entries(i).IsChecked = Not AppState.Entries(i).IsChecked
         Next
         AllPictureBox.Refresh()
         Call UpdateSelectionCount()

@@ -6,7 +6,7 @@ Partial Public Class MainForm
         v = 0
         ' Entries are 1-based, and CurrentPage is the number of entries.
         For i As Integer = 1 To AppState.CurrentPage
-            If AppState.Entries(i).IsLoaded Then v += 1
+            If AppState.Entries(i).IsChecked Then v += 1
         Next
         Lbl_選択数.Text = "選択 " & v & "/" & AppState.CurrentPage
     End Sub
@@ -772,7 +772,7 @@ Partial Public Class MainForm
         Dim Checkd3 As Boolean = Chk_連番.Checked
         Dim Cnt4 As Integer = 0
         For i As Integer = 1 To AppState.CurrentPage
-            If AppState.Entries(i).IsBusy Then
+            If AppState.Entries(i).IsAnimated Then
                 Cnt4 += 1
             ElseIf Checkd3 Then
                 AppState.Entries(i).表示対象 = False

@@ -47,9 +47,9 @@ Partial Public Class MainForm
 
         Try
 
-            ' Cleared before loading so the value copied into the entry's IsBusy at the end does
+            ' Cleared before loading so the value copied into the entry's IsAnimated at the end does
             ' not carry over from an earlier file.
-            AppState.IsBusy = False
+            AppState.IsAnimated = False
 
             If extension = "" Then
                 source = System.Drawing.Image.FromFile(filePath)
@@ -111,22 +111,22 @@ Partial Public Class MainForm
         ' Each read above has its own fallback, so a failing read still yields a filled entry and
         ' a True result.
         AppState.Entries(index).FilePath = filePath
-        AppState.Entries(index).FolderName = fileName
+        AppState.Entries(index).Name = fileName
         ' Bitmap.Clone gives the entry its own copy, independent of the local thumbnail.
         AppState.Entries(index).Thumbnail = thumbnail.Clone
-        AppState.Entries(index).Key = displayName
-        AppState.Entries(index).Source = sizeText
+        AppState.Entries(index).DisplayName = displayName
+        AppState.Entries(index).SizeText = sizeText
         AppState.Entries(index).IsChecked = True
         _currentIndex = index
         AppState.Entries(_currentIndex).Width = imageWidth
         AppState.Entries(_currentIndex).Height = imageHeight
         AppState.Entries(_currentIndex).ModifiedAt = lastWriteTime
         AppState.Entries(_currentIndex).CreatedAt = creationTime
-        AppState.Entries(_currentIndex).Rotation = fileSize
+        AppState.Entries(_currentIndex).FileSize = fileSize
 
         AppState.Entries(_currentIndex).Rating = rating '星の数
-        AppState.Entries(_currentIndex).FileSizeText = AppState.NotificationHub.FormatFileSize(AppState.Entries(_currentIndex).Rotation)
-        AppState.Entries(_currentIndex).IsBusy = AppState.IsBusy
+        AppState.Entries(_currentIndex).FileSizeText = AppState.NotificationHub.FormatFileSize(AppState.Entries(_currentIndex).FileSize)
+        AppState.Entries(_currentIndex).IsAnimated = AppState.IsAnimated
 
         Dim lastWriteLimit As Date
         lastWriteLimit = lastWriteTime
@@ -239,7 +239,7 @@ Partial Public Class MainForm
                 If firstChar <> driveLetter Then
                     mixedDrives = True
                 End If
-                If AppState.Entries(i).IsBusy = True Then
+                If AppState.Entries(i).IsAnimated = True Then
                     busyCount += 1
                 End If
                 checkedCount += 1
@@ -252,7 +252,7 @@ Partial Public Class MainForm
             Exit Sub
         End If
 
-        ' The Glist format is offered only when every checked entry has IsBusy set. A single
+        ' The Glist format is offered only when every checked entry has IsAnimated set. A single
         ' checked entry without it limits the dialog to Plist.
         If checkedCount = busyCount Then allBusy = True
 
@@ -718,8 +718,8 @@ ShowSaveDialog:
         'プロパティービューの更新が必要
         If _currentIndex <= 0 Then _currentIndex = 1
         FolderLabel.Text = System.IO.Path.GetDirectoryName(AppState.Entries(_currentIndex).FilePath)
-        FileNameLabel.Text = AppState.Entries(_currentIndex).FolderName
-        SizeInfoLabel.Text = AppState.Entries(_currentIndex).Source
+        FileNameLabel.Text = AppState.Entries(_currentIndex).Name
+        SizeInfoLabel.Text = AppState.Entries(_currentIndex).SizeText
 
         ModifiedLabel.Text = "更新日時 " & AppState.Entries(_currentIndex).ModifiedAt
         CreatedLabel.Text = "作成日時 " & AppState.Entries(_currentIndex).CreatedAt

@@ -78,17 +78,17 @@ Partial Public Class MainForm
         End If
 
         TextBox11.Text = Path.GetDirectoryName(AppState.Entries(_currentIndex).FileName)
-        TextBox12.Text = AppState.Entries(_currentIndex).FolderName
-        TextBox13.Text = AppState.Entries(_currentIndex).Source
+        TextBox12.Text = AppState.Entries(_currentIndex).Name
+        TextBox13.Text = AppState.Entries(_currentIndex).SizeText
 
         Label8.Text = "更新日時 " & AppState.Entries(_currentIndex).ModifiedAt
         Label7.Text = "作成日時 " & AppState.Entries(_currentIndex).CreatedAt
-        Label35.Text = "評価 " & AppState.RatingLabels(AppState.Entries(_currentIndex).Priority)
-        CheckBox11.Checked = AppState.Entries(_currentIndex).IsLoaded
+        Label35.Text = "評価 " & AppState.RatingLabels(AppState.Entries(_currentIndex).Rating)
+        CheckBox11.Checked = AppState.Entries(_currentIndex).IsChecked
 
         Dim labelColor As Color = Color.Orange
-        ' A priority of 0 keeps the default colour. Any other rating is shown in orange.
-        If (AppState.Entries(_currentIndex).Priority = 0) Then
+        ' A rating of 0 keeps the default colour. Any other rating is shown in orange.
+        If (AppState.Entries(_currentIndex).Rating = 0) Then
             labelColor = DefaultForeColor
         End If
         Label35.ForeColor = labelColor
@@ -255,7 +255,7 @@ Partial Public Class MainForm
 
             If IO.File.Exists(AppState.Entries(i).FileName) Then
 
-                If AppState.Entries(i).IsLoaded = True Then
+                If AppState.Entries(i).IsChecked = True Then
 
                     ' A leading "\\" marks a network path. These are counted apart because the
                     ' loop below never deletes them.
@@ -315,7 +315,7 @@ Partial Public Class MainForm
         Dim deletedCount As Integer : deletedCount = 0
         For i = 1 To AppState.CurrentPage
             Dim fileName As String : fileName = AppState.Entries(i).FileName 'ファイル名を所得
-            If AppState.Entries(i).IsLoaded Then
+            If AppState.Entries(i).IsChecked Then
                 If File.Exists(fileName) Then
                     deletedCount = deletedCount + 1
                     removed(i) = True
@@ -431,7 +431,7 @@ Partial Public Class MainForm
             ' Only entries whose file still exists are counted and removed. Checked entries with
             ' missing files stay in the list.
             If IO.File.Exists(AppState.Entries(i).FileName) Then
-                If AppState.Entries(i).IsLoaded = True Then targetCount = targetCount + 1 'カウント加算
+                If AppState.Entries(i).IsChecked = True Then targetCount = targetCount + 1 'カウント加算
             End If
         Next
 
@@ -453,7 +453,7 @@ Partial Public Class MainForm
         Dim excludedCount As Integer : excludedCount = 0
         For i = 1 To AppState.CurrentPage
             Dim fileName As String : fileName = AppState.Entries(i).FileName 'ファイル名を所得
-            If AppState.Entries(i).IsLoaded Then
+            If AppState.Entries(i).IsChecked Then
 
                 If IO.File.Exists(fileName) Then
                     excludedCount = excludedCount + 1
@@ -524,7 +524,7 @@ Partial Public Class MainForm
     End Sub
 
     ''' <summary>
-    ''' Drops unchecked entries (IsLoaded False) from the list without touching the files.
+    ''' Drops unchecked entries (IsChecked False) from the list without touching the files.
     ''' </summary>
     Private Sub ExcludeUncheckedImages() Handles ExcludeNonSelectedMenuItem.Click
 
@@ -538,7 +538,7 @@ Partial Public Class MainForm
 
             If IO.File.Exists(AppState.Entries(i).FileName) Then
 
-                If AppState.Entries(i).IsLoaded = False Then
+                If AppState.Entries(i).IsChecked = False Then
                     targetCount = targetCount + 1 'カウント加算
                 End If
 
@@ -562,7 +562,7 @@ Partial Public Class MainForm
         Dim excludedCount As Integer : excludedCount = 0
         For i = 1 To AppState.CurrentPage
             Dim fileName As String : fileName = AppState.Entries(i).FileName 'ファイル名を所得
-            If AppState.Entries(i).IsLoaded = False Then
+            If AppState.Entries(i).IsChecked = False Then
 
                 If IO.File.Exists(fileName) Then
                     excludedCount = excludedCount + 1
@@ -634,7 +634,7 @@ Partial Public Class MainForm
     End Sub
 
     ''' <summary>
-    ''' Drops entries with IsSelected False and keeps the selected ones. Entries whose file is
+    ''' Drops entries with IsAnimated False and keeps the animated ones. Entries whose file is
     ''' missing are neither counted nor dropped.
     ''' </summary>
     Private Sub ExcludeAnimatedGifsKept() Handles ExcludeNonGifMenuItem.Click
@@ -648,7 +648,7 @@ Partial Public Class MainForm
             removed(i) = False
 
             If IO.File.Exists(AppState.Entries(i).FileName) Then
-                If AppState.Entries(i).IsBusy = False Then targetCount = targetCount + 1 'カウント加算
+                If AppState.Entries(i).IsAnimated = False Then targetCount = targetCount + 1 'カウント加算
             End If
         Next
 
@@ -669,7 +669,7 @@ Partial Public Class MainForm
         Dim excludedCount As Integer : excludedCount = 0
         For i = 1 To AppState.CurrentPage
             Dim fileName As String : fileName = AppState.Entries(i).FileName 'ファイル名を所得
-            If AppState.Entries(i).IsBusy = False Then
+            If AppState.Entries(i).IsAnimated = False Then
 
                 If IO.File.Exists(fileName) Then
                     excludedCount = excludedCount + 1

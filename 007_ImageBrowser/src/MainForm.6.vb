@@ -194,8 +194,8 @@ Partial Public Class MainForm
         ss = IO.Path.GetExtension(sFileName)
         ss = ss.ToLower
         Dim b As Boolean
-        b = AppState.Entries(_currentIndex).IsBusy
-        ' For IsBusy entries the file is loaded straight from its own path. All other entries are
+        b = AppState.Entries(_currentIndex).IsAnimated
+        ' For animated entries the file is loaded straight from its own path. All other entries are
         ' loaded from a fixed working copy under ApplicationData.
         If b = True Then
             DetectOsName()
@@ -212,7 +212,7 @@ Partial Public Class MainForm
             IO.Directory.CreateDirectory(ファイルのある場所)
         End If
         ファイル名と場所 = ファイルのある場所 + "\Read画像123.gif"
-        If AppState.Entries(_currentIndex).IsBusy = False Then
+        If AppState.Entries(_currentIndex).IsAnimated = False Then
             AppState.JobQueue.BigTimer.Enabled = False
             ' The previous working copy is released before it is deleted and overwritten. The
             ' picture box gets a clone of CurrentBitmap, so it no longer holds the old image.
@@ -255,11 +255,11 @@ Partial Public Class MainForm
             End If
             AppState.PlaceholderBitmap.Dispose()
         End If
-        If AppState.Entries(_currentIndex).IsBusy = True Then
+        If AppState.Entries(_currentIndex).IsAnimated = True Then
             IsExcluded = False
             LoadImage(AppState.Entries(_currentIndex).FileName)
         Else
-            AppState.IsBusy = False
+            AppState.IsAnimated = False
             ' .webp files go through AppState.LoadImage instead of Bitmap.FromFile.
             If ss.ToLower = ".webp" Then
                 IsExcluded = True
@@ -269,7 +269,7 @@ Partial Public Class MainForm
             End If
             LoadBitmapFile(ファイル名と場所)
         End If
-        If AppState.Entries(_currentIndex).IsBusy = True Then
+        If AppState.Entries(_currentIndex).IsAnimated = True Then
         Else
             Dim bx, by As Integer
             Dim 角度 As Integer
@@ -325,7 +325,7 @@ Partial Public Class MainForm
             End If
         End If
 skp:
-        If AppState.IsBusy = False Then
+        If AppState.IsAnimated = False Then
             Try
                 AppState.JobQueue.BigPictureBox.Image = AppState.PlaceholderBitmap
             Catch ex As Exception
@@ -343,17 +343,17 @@ skp:
         StaticNameA = StaticNameB
         StaticNameB = sFileName
         AppState.JobQueue.Icon = System.Drawing.Icon.ExtractAssociatedIcon(Application.ExecutablePath)
-        CType(AppState.JobQueue, Form).Text = "画像" + CStr(_currentIndex) + "番 : " + AppState.Entries(_currentIndex).FolderName
-        AppState.JobQueue.BaseText = "画像" + CStr(_currentIndex) + "番 : " + AppState.Entries(_currentIndex).FolderName
+        CType(AppState.JobQueue, Form).Text = "画像" + CStr(_currentIndex) + "番 : " + AppState.Entries(_currentIndex).Name
+        AppState.JobQueue.BaseText = "画像" + CStr(_currentIndex) + "番 : " + AppState.Entries(_currentIndex).Name
         AppState.JobQueue.OriginalWidth = AppState.PlaceholderBitmap.Width
         AppState.JobQueue.OriginalHeight = AppState.PlaceholderBitmap.Height
         AppState.JobQueue.CreatedAt = CStr(AppState.Entries(_currentIndex).CreatedAt)
         AppState.JobQueue.ModifiedAt = CStr(AppState.Entries(_currentIndex).ModifiedAt)
         AppState.JobQueue.Rating = CStr(AppState.RatingLabels(AppState.Entries(_currentIndex).Rating))
-        AppState.JobQueue.FileSize = AppState.Entries(_currentIndex).Rotation
+        AppState.JobQueue.FileSize = AppState.Entries(_currentIndex).FileSize
         AppState.JobQueue.FileSizeLabel = AppState.Entries(_currentIndex).FileSizeText
         AppState.JobQueue.FolderName = IO.Path.GetDirectoryName(AppState.Entries(_currentIndex).FileName)
-        If AppState.IsBusy = True Then sr(AppState.Entries(_currentIndex).FileName)
+        If AppState.IsAnimated = True Then sr(AppState.Entries(_currentIndex).FileName)
         If IsEnabled = False Then '縮小再拡大で描画が乱れる場合があるので
             If AppState.IsLoading = True Then
                 If IsCompactLayout = True Then

@@ -18,7 +18,7 @@ Partial Public Class MainForm
         For i As Integer = 1 To AppState.CurrentPage
             Dim fn As String = AppState.Entries(i).FilePath
             If IO.File.Exists(fn) Then
-                If AppState.Entries(i).IsSelected Then
+                If AppState.Entries(i).IsChecked Then
                     num += 1
                     Dim contdir As String = GetUniqueDestinationPath(AppState.Entries(i).FilePath)
                     If contdir <> "" Then
@@ -163,12 +163,12 @@ Partial Public Class MainForm
     ''' unchanged.
     ''' </summary>
     Private Function FindNextByInitial(ByVal startwn As Integer, ByVal nowy As Integer, ByVal directionauto As Integer) As Integer
-        Dim nowt As String = AppState.Entries(startwn).FolderName '現在の先頭の頭文字
+        Dim nowt As String = AppState.Entries(startwn).Name '現在の先頭の頭文字
         nowt = Mid(nowt, 1, 1).ToLower
         Dim direction As Integer = startwn '画像番号(1～)
         Dim t As String '先頭の頭文字
         Do
-            t = Mid(AppState.Entries(direction).FolderName, 1, 1).ToLower
+            t = Mid(AppState.Entries(direction).Name, 1, 1).ToLower
             If t = nowt Then
                 direction += directionauto
                 If direction < 0 Then
@@ -231,8 +231,8 @@ Partial Public Class MainForm
             ' read.
             If _currentIndex <= 0 Then _currentIndex = 1
             FolderLabel.Text = IO.Path.GetDirectoryName(AppState.Entries(_currentIndex).FilePath)
-            FileNameLabel.Text = AppState.Entries(_currentIndex).FolderName
-            DetailLabel.Text = AppState.Entries(_currentIndex).Source
+            FileNameLabel.Text = AppState.Entries(_currentIndex).Name
+            DetailLabel.Text = AppState.Entries(_currentIndex).SizeText
             ModifiedLabel.Text = "更新日時 " & AppState.Entries(_currentIndex).ModifiedAt
             CreatedLabel.Text = "作成日時 " & AppState.Entries(_currentIndex).CreatedAt
             CgPictureBox.Image = AppState.Entries(_currentIndex).Thumbnail
@@ -431,14 +431,14 @@ Partial Public Class MainForm
     Private Sub OnSelectSameNameClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles SelectSameFileNameMenuItem.Click
         Dim dupli As Integer = 0
         Dim co As Integer = ApplySelectionByName(1, dupli)
-        Dim filename As String = AppState.Entries(_currentIndex).FolderName
+        Dim filename As String = AppState.Entries(_currentIndex).Name
         ApplyFilters()
         MsgBox("ファイル名 " & filename & " の画像 " & vbCrLf & dupli & "個を新たに選択し" & vbCrLf & co & "個を選択状態にしました")
     End Sub
 
     Private Sub OnSelectSameContentClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles SelectSameContentMenuItem.Click
         Dim dupli As Integer = 0
-        Dim filename As String = AppState.Entries(_currentIndex).FolderName
+        Dim filename As String = AppState.Entries(_currentIndex).Name
         Dim cc As Integer = ApplyToSameNameFiles(1, dupli)
         ApplyFilters()
         MsgBox("ファイル名 " & filename & " と内容が一致する画像 " & vbCrLf & dupli & "個を新たに選択し" & vbCrLf & cc & "個を選択状態しました")
@@ -465,21 +465,21 @@ Partial Public Class MainForm
         fn = IO.Path.GetFileName(fn)
         For i As Integer = 1 To AppState.CurrentPage
             Dim name As String = IO.Path.GetFileName(AppState.Entries(i).FilePath)
-            Dim bef As Boolean = AppState.Entries(i).IsSelected
+            Dim bef As Boolean = AppState.Entries(i).IsChecked
             ' Only the file name is compared, not the folder, so same-named files in every folder
             ' are affected, including the current one.
             If fn = name Then '追加 
                 ApplySelectionByName += 1
                 If how = 1 Then
-                    AppState.Entries(i).IsSelected = True
+                    AppState.Entries(i).IsChecked = True
                 ElseIf how = 0 Then
-                    AppState.Entries(i).IsSelected = False
+                    AppState.Entries(i).IsChecked = False
                 ElseIf how = 2 Then
-                    AppState.Entries(i).IsSelected = Not AppState.Entries(i).IsSelected
+                    AppState.Entries(i).IsChecked = Not AppState.Entries(i).IsChecked
                 End If
                 ' dupli counts only entries whose state actually changed. The return value counts
                 ' every match.
-                If AppState.Entries(i).IsSelected <> bef Then
+                If AppState.Entries(i).IsChecked <> bef Then
                     dupli += 1
                 End If
             End If

@@ -547,7 +547,7 @@ Partial Public Class MainForm
 
         Dim fii As AppState.ImageEntry = AppState.Entries(sender)
         Dim hen As String = AppState.Entries(sender).FileName
-        Dim toi As String = AppState.Entries(sender).FolderName
+        Dim toi As String = AppState.Entries(sender).Name
         Dim _FileLen As Integer
         _FileLen = FileLen(hen)
         Dim n As Integer = _FileLen
@@ -555,11 +555,11 @@ Partial Public Class MainForm
         Dim _NewPos As Integer = 0
 
         Dim Title As String = toi.ToLower
-        ' Entries are ordered by folder name ignoring case, then by Rotation compared with the
-        ' file length. An entry with an equal Rotation lands after the existing ones.
+        ' Entries are ordered by file name ignoring case, then by FileSize compared with the
+        ' file length. An entry with an equal FileSize lands after the existing ones.
         For J As Integer = 1 To Sort
             Dim T As String
-            T = AppState.Entries(J).FolderName.ToLower
+            T = AppState.Entries(J).Name.ToLower
 
             If T > Title Then
                 _NewPos = J
@@ -569,9 +569,9 @@ Partial Public Class MainForm
                 Dim _J As Integer = J
                 For K As Integer = J To Sort
                     Dim t2 As String
-                    t2 = AppState.Entries(K).FolderName.ToLower
+                    t2 = AppState.Entries(K).Name.ToLower
                     If t2 = T Then
-                        Dim _FileSize As Integer = AppState.Entries(K).Rotation
+                        Dim _FileSize As Integer = AppState.Entries(K).FileSize
                         If _FileSize <= n Then
                             _J = K + 1
                             _NewPos = K + 1
@@ -647,23 +647,23 @@ Partial Public Class MainForm
     Private Sub SortImageList(ByRef Lar() As AppState.ImageEntry)
 
         ' Index 0 is never moved; only positions 1 to Length - 1 are reordered. The keys are
-        ' folder name ignoring case, then Rotation, then FileName.
+        ' file name ignoring case, then FileSize, then FileName.
         Dim _Max As Integer = Lar.Length - 1
 
         For J As Integer = _Max To 1 Step -1
-            Dim _s1 As String = Lar(J).FolderName.ToLower
+            Dim _s1 As String = Lar(J).Name.ToLower
             Dim _Pos As Integer = -1
             Dim _s1org As String
-            _s1org = Lar(J).FolderName.ToLower
+            _s1org = Lar(J).Name.ToLower
             For K As Integer = J - 1 To 1 Step -1
-                Dim _s2 As String = Lar(K).FolderName.ToLower
+                Dim _s2 As String = Lar(K).Name.ToLower
                 If _s2 > _s1 Then
                     _s1 = _s2
                     _Pos = K
                 ElseIf _s2 = _s1 Then
                     Dim _sz1 As Integer, _sz2 As Integer
-                    _sz1 = Lar(J).Rotation
-                    _sz2 = Lar(K).Rotation
+                    _sz1 = Lar(J).FileSize
+                    _sz2 = Lar(K).FileSize
                     If _sz2 > _sz1 Then
                         _s1 = _s2
                         _Pos = K

@@ -66,7 +66,7 @@ Public Class BrowseTests
     <Fact>
     Public Sub RightClickShowsTheDetailsOfTheEntry()
         Main.OpenPath(RatedPicture(Folder, "star.jpg", 3))
-        Dim index = Array.FindIndex(AppState.Entries, Function(e) e.FolderName = "star.jpg")
+        Dim index = Array.FindIndex(AppState.Entries, Function(e) e.Name = "star.jpg")
         Click(Main.AllPictureBox, Cell(index).X, Cell(index).Y, MouseButtons.Right)
         Assert.Equal(Folder, Main.FolderLabel.Text)
         Assert.Equal("star.jpg", Main.FileNameLabel.Text)
@@ -104,8 +104,8 @@ Public Class BrowseTests
     <Fact>
     Public Sub ViewerPlaysAnAnimatedGif()
         Main.OpenPath(AnimatedGif(Folder, "anim.gif"))
-        Field("_currentIndex") = Array.FindIndex(AppState.Entries, Function(e) e.FolderName = "anim.gif")
-        Assert.True(AppState.Entries(CInt(Field("_currentIndex"))).IsBusy)
+        Field("_currentIndex") = Array.FindIndex(AppState.Entries, Function(e) e.Name = "anim.gif")
+        Assert.True(AppState.Entries(CInt(Field("_currentIndex"))).IsAnimated)
         Main.LaunchViewerCheckBox.Checked = True
         Assert.True(AppState.JobQueue.BigTimer.Enabled)
         Assert.Equal(2, Main.FrameCount)

@@ -29,8 +29,8 @@ Public Class DeleteTests
         Assert.StartsWith("安全のため", Done().Single())
         Assert.Equal(Color.Red, Main.DeleteLockCheckBox.ForeColor)
         Main.DeleteLockCheckBox.Checked = False
-        AppState.Entries(1).IsLoaded = False
-        AppState.Entries(2).IsLoaded = False
+        AppState.Entries(1).IsChecked = False
+        AppState.Entries(2).IsChecked = False
         Answer(DialogResult.Yes, DialogResult.Yes, DialogResult.No)
         Main.DeleteButton.PerformClick()
         Assert.Equal({"チェックした　✔該当画像 2個を全て削除しますか", "本当に削除してもいいですか"}, Done().Take(2))
@@ -52,7 +52,7 @@ Public Class DeleteTests
 
     <Fact>
     Public Sub ExcludeCheckedKeepsTheFiles()
-        AppState.Entries(3).IsLoaded = False
+        AppState.Entries(3).IsChecked = False
         Answer(DialogResult.Yes, DialogResult.No)
         Main.ExcludeAllSelectedMenuItem.PerformClick()
         Assert.Equal("チェックした　✔該当画像 3個を全て除外しますか", Done()(0))
@@ -66,7 +66,7 @@ Public Class DeleteTests
         Answer(DialogResult.OK)
         Main.ExcludeNonSelectedMenuItem.PerformClick()
         Assert.Equal({"画像全部を除外しようとしているので除外できません"}, Done())
-        AppState.Entries(4).IsLoaded = True
+        AppState.Entries(4).IsChecked = True
         Answer(DialogResult.Yes, DialogResult.Yes)
         Main.ExcludeNonSelectedMenuItem.PerformClick()
         Done()

@@ -29,7 +29,7 @@ Public Class FilterTests
     Public Sub CheckAllNoneAndInvert()
         Main.DeselectAllCheckBox.Checked = True
         Assert.Equal("0000", Checks())
-        AppState.Entries(2).IsLoaded = True
+        AppState.Entries(2).IsChecked = True
         Main.InvertAllCheckBox.Checked = True
         Assert.Equal("1011", Checks())
         Main.SelectAllCheckBox.Checked = True

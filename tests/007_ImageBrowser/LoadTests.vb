@@ -38,7 +38,7 @@ Public Class LoadTests
         Done()
         Assert.Equal("a.jpg,b.png", Names())
         Assert.Equal(Pictures, Main.FolderLabel.Text)
-        Assert.Equal("200 × 100 Pixel   " & FileLen(Path.Combine(Pictures, "a.jpg")) & " Bytes", AppState.Entries(1).Source)
+        Assert.Equal("200 × 100 Pixel   " & FileLen(Path.Combine(Pictures, "a.jpg")) & " Bytes", AppState.Entries(1).SizeText)
         Assert.True(Main.SaveListButton.Enabled)
     End Sub
 
@@ -89,7 +89,7 @@ Public Class LoadTests
         Picture(folder, "b.jpg", 50, 50, Color.Green)
         Picture(folder, "c.jpg", 50, 50, Color.Blue)
         LoadFolder("\\" & folder.Replace("/", "\").TrimStart("\"c))
-        AppState.Entries(2).IsLoaded = False
+        AppState.Entries(2).IsChecked = False
         Answer(DialogResult.OK)
         Main.SaveListButton.PerformClick()
         Done()

@@ -89,11 +89,11 @@ Friend Module Session
     End Sub
 
     Friend Function Names() As String
-        Return String.Join(",", AppState.Entries.Skip(1).Select(Function(e) e.FolderName))
+        Return String.Join(",", AppState.Entries.Skip(1).Select(Function(e) e.Name))
     End Function
 
     Friend Function Checks() As String
-        Return String.Join("", AppState.Entries.Skip(1).Select(Function(e) If(e.IsLoaded, "1", "0")))
+        Return String.Join("", AppState.Entries.Skip(1).Select(Function(e) If(e.IsChecked, "1", "0")))
     End Function
 
     ''' <summary>Lets the window system run (timers, painting) for a while.</summary>
