@@ -99,12 +99,12 @@ Module AppState
     Public ShowToolbar As Boolean
     Public WebpInstalled As Boolean
 
-    Public JobQueue As New BigImageForm
-    Public PageSettings As New TrayForm
-    Public MenuState As New ImageListForm
-    Public NotificationHub As New ImageCacheForm
-    Public UiState As New PhotoMetadata
-    Public ConfigStore As New DotForm
+    Public BigImageWindow As New BigImageForm
+    Public TrayWindow As New TrayForm
+    Public ImageListWindow As New ImageListForm
+    Public ImageCache As New ImageCacheForm
+    Public Metadata As New PhotoMetadata
+    Public DotWindow As New DotForm
 
     ''' <summary>The WebP decoder that the WebP settings program (webp設定.exe) puts in place.</summary>
     Private ReadOnly WebpFolder As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Galrero\Webp設定"

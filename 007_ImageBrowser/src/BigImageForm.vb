@@ -843,11 +843,11 @@ Public Class BigImageForm
 
         If AppState.IsLoading = True Then
 
-            AppState.JobQueue.WindowState = FormWindowState.Maximized
+            AppState.BigImageWindow.WindowState = FormWindowState.Maximized
         Else
 
 
-            AppState.JobQueue.WindowState = FormWindowState.Normal
+            AppState.BigImageWindow.WindowState = FormWindowState.Normal
 
         End If
 

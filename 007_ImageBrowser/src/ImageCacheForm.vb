@@ -82,7 +82,7 @@ Public Class ImageCacheForm
             bmprFv = CreateThumbnail(bmprC, strFilePath)
 
             ' In portrait mode width and height are swapped in both the label and the stored size.
-            If AppState.PageSettings._isRotated = False Then
+            If AppState.TrayWindow._isRotated = False Then
                 initx = bmprC.Width & " × " & bmprC.Height & " Pixel "
                 intx = bmprC.Width
                 inty = bmprC.Height
@@ -134,7 +134,7 @@ Public Class ImageCacheForm
         '評価点
         Dim inthyka As Integer
         Try
-            inthyka = AppState.UiState.LoadFileDetails(strFilePath)
+            inthyka = AppState.Metadata.LoadFileDetails(strFilePath)
         Catch wwe As Exception
             inthyka = 0
         End Try
@@ -428,19 +428,19 @@ Public Class ImageCacheForm
         End If
 
         Dim Degrees As Integer
-        Degrees = AppState.UiState.ReadAngle(strPath)
+        Degrees = AppState.Metadata.ReadAngle(strPath)
 
         Dim longSide As Integer
         Dim shortSide As Integer
 
-        longSide = AppState.UiState.HorizontalResolution
-        shortSide = AppState.UiState.VerticalResolution
+        longSide = AppState.Metadata.HorizontalResolution
+        shortSide = AppState.Metadata.VerticalResolution
 
 
         '縦横回転調整 .4.4.5
         If longSide <> shortSide Then
             If Degrees <> 0 Then
-                AppState.PageSettings.RotateByTag(fromImage, Degrees)
+                AppState.TrayWindow.RotateByTag(fromImage, Degrees)
             End If
             Dim ha, hb, hc As Integer
             ha = intWidth : hb = intHeight
@@ -495,7 +495,7 @@ Public Class ImageCacheForm
         ' With a square aspect the finished thumbnail is rotated instead of the source.
         If (longSide = shortSide) Then
             If (Degrees <> 0) Then
-                AppState.PageSettings.RotateByTag(background, Degrees)
+                AppState.TrayWindow.RotateByTag(background, Degrees)
             End If
         End If
 

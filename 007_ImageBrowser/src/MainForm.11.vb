@@ -111,25 +111,25 @@ Partial Class MainForm
     ''' Does nothing unless the picture window is already marked Shown and IsBusy is set.
     ''' </summary>
     Private Sub ApplyScreenLayout()
-        If Not AppState.JobQueue.Shown Then Exit Sub
+        If Not AppState.BigImageWindow.Shown Then Exit Sub
         If Not IsBusy Then Exit Sub
 
         If AppState.IsLoading Then
             Dim sz As New Size
-            sz = AppState.JobQueue.Size
-            AppState.JobQueue.Opacity = 0.01
-            AppState.JobQueue.WindowState = FormWindowState.Normal
+            sz = AppState.BigImageWindow.Size
+            AppState.BigImageWindow.Opacity = 0.01
+            AppState.BigImageWindow.WindowState = FormWindowState.Normal
             cmb_画面.SelectedIndex = 1
             Dim targetScreen As Screen
             ' The combo items must be Screen objects, and there must be at least two of them,
             ' because index 1 is selected above.
             targetScreen = CType(cmb_画面.Items(AppState.SelectedIndex), Screen)
-            AppState.JobQueue.WindowState = FormWindowState.Normal
-            AppState.JobQueue.Size = sz
-            AppState.JobQueue.Location = targetScreen.Bounds.Location
-            AppState.JobQueue.Size = sz
-            AppState.JobQueue.Width = targetScreen.WorkingArea.Width
-            AppState.JobQueue.Height = targetScreen.WorkingArea.Height
+            AppState.BigImageWindow.WindowState = FormWindowState.Normal
+            AppState.BigImageWindow.Size = sz
+            AppState.BigImageWindow.Location = targetScreen.Bounds.Location
+            AppState.BigImageWindow.Size = sz
+            AppState.BigImageWindow.Width = targetScreen.WorkingArea.Width
+            AppState.BigImageWindow.Height = targetScreen.WorkingArea.Height
 
             ' Zero offsets mean no position has been stored yet, so the first pass records the
             ' target screen's bounds.
@@ -139,24 +139,24 @@ Partial Class MainForm
                 AppState.OffsetX = targetScreen.Bounds.Width
                 AppState.OffsetY = targetScreen.Bounds.Height
             End If
-            AppState.JobQueue.Show()
+            AppState.BigImageWindow.Show()
             If IsCompactLayout Then
-                AppState.JobQueue.WindowState = FormWindowState.Normal
+                AppState.BigImageWindow.WindowState = FormWindowState.Normal
             Else
                 ' A maximized window is first restored and moved to the stored point, so that
                 ' maximizing again happens on that screen.
-                If AppState.JobQueue.WindowState = FormWindowState.Maximized Then
-                    AppState.JobQueue.WindowState = FormWindowState.Normal
-                    AppState.JobQueue.Location = New Point(AppState.WindowWidth, AppState.WindowHeight)
+                If AppState.BigImageWindow.WindowState = FormWindowState.Maximized Then
+                    AppState.BigImageWindow.WindowState = FormWindowState.Normal
+                    AppState.BigImageWindow.Location = New Point(AppState.WindowWidth, AppState.WindowHeight)
                 End If
-                AppState.JobQueue.WindowState = FormWindowState.Maximized
+                AppState.BigImageWindow.WindowState = FormWindowState.Maximized
             End If
-            AppState.JobQueue.Location = targetScreen.Bounds.Location
-            AppState.JobQueue.Opacity = 1
-            AppState.JobQueue.Shown = True
+            AppState.BigImageWindow.Location = targetScreen.Bounds.Location
+            AppState.BigImageWindow.Opacity = 1
+            AppState.BigImageWindow.Shown = True
         Else
-            AppState.JobQueue.Opacity = 0.01
-            AppState.JobQueue.WindowState = FormWindowState.Normal
+            AppState.BigImageWindow.Opacity = 0.01
+            AppState.BigImageWindow.WindowState = FormWindowState.Normal
             Dim rec As Rectangle = UserSettings.DisplayHelper.ComputerHost.Screen.WorkingArea
             ' On a landscape work area, this form takes its minimum width at the right edge and
             ' the picture window fills the rest. For example, a width of 1920 and a minimum of 400
@@ -166,13 +166,13 @@ Partial Class MainForm
                 Left = rec.Width - Width
                 Top = 0
                 Height = rec.Height
-                AppState.JobQueue.Shown = True
-                AppState.JobQueue.Opacity = 0.01
-                AppState.JobQueue.Show()
-                AppState.JobQueue.Left = 0
-                AppState.JobQueue.Width = rec.Width - Width
-                AppState.JobQueue.Top = 0
-                AppState.JobQueue.Height = rec.Height
+                AppState.BigImageWindow.Shown = True
+                AppState.BigImageWindow.Opacity = 0.01
+                AppState.BigImageWindow.Show()
+                AppState.BigImageWindow.Left = 0
+                AppState.BigImageWindow.Width = rec.Width - Width
+                AppState.BigImageWindow.Top = 0
+                AppState.BigImageWindow.Height = rec.Height
             Else
                 ' On a portrait work area, this form spans the full width at the bottom, and the
                 ' picture window's height excludes it.
@@ -180,15 +180,15 @@ Partial Class MainForm
                 Left = 0
                 Top = rec.Height - MinimumSize.Height
                 Height = MinimumSize.Height - p_上部.Top
-                AppState.JobQueue.Shown = True
-                AppState.JobQueue.Show()
-                AppState.JobQueue.Left = 0
-                AppState.JobQueue.Width = rec.Width
-                AppState.JobQueue.Top = 0
-                AppState.JobQueue.Height = rec.Height - ClientSize.Height + p_上部.Top - (Height - ClientSize.Height)
+                AppState.BigImageWindow.Shown = True
+                AppState.BigImageWindow.Show()
+                AppState.BigImageWindow.Left = 0
+                AppState.BigImageWindow.Width = rec.Width
+                AppState.BigImageWindow.Top = 0
+                AppState.BigImageWindow.Height = rec.Height - ClientSize.Height + p_上部.Top - (Height - ClientSize.Height)
             End If
         End If
-        AppState.JobQueue.Opacity = 1
+        AppState.BigImageWindow.Opacity = 1
     End Sub
     Private Sub LaunchPicList(ByVal sender As Object, ByVal e As System.EventArgs) Handles btn_PicList.Click
         If AppState.CurrentPage <= 0 Then Exit Sub
@@ -255,11 +255,11 @@ Partial Class MainForm
         Hide()
         ' The menu form receives the path and writes the list before the viewer starts with that
         ' file, and this application then exits.
-        AppState.MenuState.Show()
-        AppState.MenuState._replacePrefix = onOtherDrive
-        AppState.MenuState._listFilePath = CurrentPath
-        AppState.MenuState.SaveListFile()
-        AppState.MenuState.Hide()
+        AppState.ImageListWindow.Show()
+        AppState.ImageListWindow._replacePrefix = onOtherDrive
+        AppState.ImageListWindow._listFilePath = CurrentPath
+        AppState.ImageListWindow.SaveListFile()
+        AppState.ImageListWindow.Hide()
         IsRunning = True
         System.Diagnostics.Process.Start(AppState.PendingText, CurrentPath)
         ExitApplication()

@@ -69,12 +69,12 @@ Partial Public Class MainForm
         AppState.ScaleFactor = total / 100
         CurrentFrame = -1
         IsAnimated = True
-        AppState.JobQueue.BigTimer.Enabled = True
+        AppState.BigImageWindow.BigTimer.Enabled = True
     End Sub
 
     ''' <summary>Stops the animation that sr started.</summary>
     Private Sub st()
-        AppState.JobQueue.BigTimer.Enabled = False
+        AppState.BigImageWindow.BigTimer.Enabled = False
         IsAnimated = False
     End Sub
 

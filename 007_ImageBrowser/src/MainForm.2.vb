@@ -226,7 +226,7 @@ Partial Public Class MainForm
                     _currentIndex = index
                     If IsHidden = False Then
 
-                        If AppState.JobQueue.Shown = True Then
+                        If AppState.BigImageWindow.Shown = True Then
                             Call RequestImageRefresh()
                         End If
                     End If
@@ -407,7 +407,7 @@ Partial Public Class MainForm
                     ' The size label is filled in once from FileSize and cached in FileSizeText. Later paints
                     ' reuse it.
                     If AppState.Entries(index).FileSizeText = "" Then
-                        AppState.Entries(index).FileSizeText = AppState.NotificationHub.FormatFileSize(AppState.Entries(index).FileSize)
+                        AppState.Entries(index).FileSizeText = AppState.ImageCache.FormatFileSize(AppState.Entries(index).FileSize)
                     End If
 
                     Dim marked As Boolean = AppState.Entries(index).IsChecked
@@ -715,29 +715,29 @@ Partial Public Class MainForm
 
         ' Needs at least one item and a selected index of 1 or more.
         If True AndAlso AppState.CurrentPage >= 1 AndAlso IsBusy = True AndAlso _currentIndex >= 1 Then
-            Dim previousSize As Size = AppState.JobQueue.Size
+            Dim previousSize As Size = AppState.BigImageWindow.Size
             If AppState.IsLoading Then
-                AppState.JobQueue.WindowState = FormWindowState.Normal
+                AppState.BigImageWindow.WindowState = FormWindowState.Normal
                 MultiDisplayComboBox.SelectedIndex = 1
                 Dim targetScreen As Screen = MultiDisplayComboBox.Items(AppState.SelectedIndex)
 
 
                 ' The window is made Normal and placed on the target screen before it is
                 ' maximized, so it maximizes on that screen. The location is set again afterward.
-                AppState.JobQueue.WindowState = FormWindowState.Normal
-                AppState.JobQueue.Size = previousSize
-                AppState.JobQueue.Location = targetScreen.Bounds.Location
-                AppState.JobQueue.Show()
-                AppState.JobQueue.WindowState = FormWindowState.Maximized
-                AppState.JobQueue.Location = targetScreen.Bounds.Location
-                AppState.JobQueue.Shown = True
+                AppState.BigImageWindow.WindowState = FormWindowState.Normal
+                AppState.BigImageWindow.Size = previousSize
+                AppState.BigImageWindow.Location = targetScreen.Bounds.Location
+                AppState.BigImageWindow.Show()
+                AppState.BigImageWindow.WindowState = FormWindowState.Maximized
+                AppState.BigImageWindow.Location = targetScreen.Bounds.Location
+                AppState.BigImageWindow.Shown = True
 
             Else
 
                 If StaticEnabled = False Then
                     StaticEnabled = True
                     For pass As Integer = 1 To 2
-                        AppState.JobQueue.WindowState = FormWindowState.Normal
+                        AppState.BigImageWindow.WindowState = FormWindowState.Normal
 
                         MultiDisplayComboBox.SelectedIndex = 0
 
@@ -745,16 +745,16 @@ Partial Public Class MainForm
                         Dim targetScreen As Screen = MultiDisplayComboBox.Items(0)
 
 
-                        AppState.JobQueue.StartPosition = FormStartPosition.WindowsDefaultLocation
+                        AppState.BigImageWindow.StartPosition = FormStartPosition.WindowsDefaultLocation
 
-                        AppState.JobQueue.Location = targetScreen.Bounds.Location
-                        AppState.JobQueue.Show()
-                        AppState.JobQueue.StartPosition = FormStartPosition.Manual
-                        AppState.JobQueue.Location = targetScreen.Bounds.Location
+                        AppState.BigImageWindow.Location = targetScreen.Bounds.Location
+                        AppState.BigImageWindow.Show()
+                        AppState.BigImageWindow.StartPosition = FormStartPosition.Manual
+                        AppState.BigImageWindow.Location = targetScreen.Bounds.Location
 
-                        AppState.JobQueue.Location = New Point(0, 0)
+                        AppState.BigImageWindow.Location = New Point(0, 0)
 
-                        AppState.JobQueue.WindowState = FormWindowState.Normal
+                        AppState.BigImageWindow.WindowState = FormWindowState.Normal
 
                     Next
 
@@ -762,11 +762,11 @@ Partial Public Class MainForm
                         WindowState = FormWindowState.Normal
                     End If
 
-                    If AppState.JobQueue.Shown = False Then
+                    If AppState.BigImageWindow.Shown = False Then
                         ' While the preview has never been shown, it gets a 10 px placeholder
                         ' image and is made nearly transparent.
-                        AppState.JobQueue.BigPictureBox.Image = New Bitmap(10, 10).Clone
-                        AppState.JobQueue.Opacity = 0.01
+                        AppState.BigImageWindow.BigPictureBox.Image = New Bitmap(10, 10).Clone
+                        AppState.BigImageWindow.Opacity = 0.01
                     End If
 
                     Dim workArea As Rectangle = UserSettings.DisplayHelper.ComputerHost.Screen.WorkingArea
@@ -782,12 +782,12 @@ Partial Public Class MainForm
                         Top = 0
                         Height = workArea.Height
 
-                        AppState.JobQueue.Shown = True
-                        AppState.JobQueue.Show()
-                        AppState.JobQueue.Left = 0
-                        AppState.JobQueue.Width = workArea.Width - Width
-                        AppState.JobQueue.Top = 0
-                        AppState.JobQueue.Height = workArea.Height
+                        AppState.BigImageWindow.Shown = True
+                        AppState.BigImageWindow.Show()
+                        AppState.BigImageWindow.Left = 0
+                        AppState.BigImageWindow.Width = workArea.Width - Width
+                        AppState.BigImageWindow.Top = 0
+                        AppState.BigImageWindow.Height = workArea.Height
 
                     Else
                         ' On a portrait work area, this form sits along the bottom, and the
@@ -799,12 +799,12 @@ Partial Public Class MainForm
                         Height = MinimumSize.Height - AllPictureBox.Top
 
 
-                        AppState.JobQueue.Shown = True
-                        AppState.JobQueue.Show()
-                        AppState.JobQueue.Left = 0
-                        AppState.JobQueue.Width = workArea.Width
-                        AppState.JobQueue.Top = 0
-                        AppState.JobQueue.Height = workArea.Height - Me.ClientSize.Height + AllPictureBox.Top - (Height - ClientSize.Height)
+                        AppState.BigImageWindow.Shown = True
+                        AppState.BigImageWindow.Show()
+                        AppState.BigImageWindow.Left = 0
+                        AppState.BigImageWindow.Width = workArea.Width
+                        AppState.BigImageWindow.Top = 0
+                        AppState.BigImageWindow.Height = workArea.Height - Me.ClientSize.Height + AllPictureBox.Top - (Height - ClientSize.Height)
                     End If
 
                     RequestImageRefresh()

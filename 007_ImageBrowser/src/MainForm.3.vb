@@ -23,28 +23,28 @@ Partial Public Class MainForm
         ' Compact layout takes priority over the maximize checkbox: the viewer is always restored
         ' to Normal and sized to its image.
         If IsCompactLayout Then
-            AppState.JobQueue.WindowState = FormWindowState.Normal
-            AppState.JobQueue.FitWindowToImage()
+            AppState.BigImageWindow.WindowState = FormWindowState.Normal
+            AppState.BigImageWindow.FitWindowToImage()
         ElseIf AppState.IsLoading Then
             ' Location applies only to a Normal window, so a maximized viewer is restored, moved
             ' to the stored point and then maximized again.
-            If AppState.JobQueue.WindowState = FormWindowState.Maximized Then
-                AppState.JobQueue.WindowState = FormWindowState.Normal
+            If AppState.BigImageWindow.WindowState = FormWindowState.Maximized Then
+                AppState.BigImageWindow.WindowState = FormWindowState.Normal
                 Dim vPoint As New Point(AppState.WindowWidth, AppState.WindowHeight)
-                AppState.JobQueue.Location = vPoint
+                AppState.BigImageWindow.Location = vPoint
             End If
-            AppState.JobQueue.WindowState = FormWindowState.Maximized
+            AppState.BigImageWindow.WindowState = FormWindowState.Maximized
         Else
-            AppState.JobQueue.WindowState = FormWindowState.Normal
+            AppState.BigImageWindow.WindowState = FormWindowState.Normal
         End If
     End Sub
 
     Private Sub OnLayoutModeChanged(ByVal thisform As System.Object, ByVal e As System.EventArgs) Handles ShowOriginalSizeCheckBox.CheckedChanged
         IsCompactLayout = Chk_原寸表示.Checked
-        ' Exceptions from the JobQueue menu items are ignored, so ApplyWindowState below still
+        ' Exceptions from the BigImageWindow menu items are ignored, so ApplyWindowState below still
         ' runs.
         Try
-            With AppState.JobQueue
+            With AppState.BigImageWindow
                 If IsCompactLayout Then
                     .OriginalSizeMenuItem.Checked = True
                     .BigDisplayItem.Checked = False
@@ -63,8 +63,8 @@ Partial Public Class MainForm
         ' The label stays disabled for the whole animation, so a click during a slide returns here
         ' instead of starting a second loop.
         If Not Lbl_絞込開閉.Enabled Then Exit Sub
-        AppState.JobQueue.FadeOut()
-        AppState.JobQueue.Hide()
+        AppState.BigImageWindow.FadeOut()
+        AppState.BigImageWindow.Hide()
         Lbl_絞込開閉.Enabled = False
         Dim vNum As Integer
         Dim vY As Integer

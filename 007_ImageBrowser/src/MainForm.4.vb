@@ -64,7 +64,7 @@ Partial Public Class MainForm
             End If
 
             sizeText = source.Width & " × " & source.Height & " Pixel "
-            thumbnail = AppState.NotificationHub.CreateThumbnail(source, filePath)
+            thumbnail = AppState.ImageCache.CreateThumbnail(source, filePath)
             imageWidth = source.Width
             imageHeight = source.Height
             source.Dispose()
@@ -87,7 +87,7 @@ Partial Public Class MainForm
             sizeText = sizeText & "  ### Bytes"
         End Try
         Try
-            displayName = AppState.NotificationHub.GetFittedFileName(filePath)
+            displayName = AppState.ImageCache.GetFittedFileName(filePath)
         Catch ex As Exception
 
             displayName = "###"
@@ -104,7 +104,7 @@ Partial Public Class MainForm
         End Try
         Dim rating As Int32
         Try
-            rating = AppState.UiState.LoadFileDetails(filePath)
+            rating = AppState.Metadata.LoadFileDetails(filePath)
         Catch ex As Exception
             rating = 0
         End Try
@@ -125,7 +125,7 @@ Partial Public Class MainForm
         AppState.Entries(_currentIndex).FileSize = fileSize
 
         AppState.Entries(_currentIndex).Rating = rating '星の数
-        AppState.Entries(_currentIndex).FileSizeText = AppState.NotificationHub.FormatFileSize(AppState.Entries(_currentIndex).FileSize)
+        AppState.Entries(_currentIndex).FileSizeText = AppState.ImageCache.FormatFileSize(AppState.Entries(_currentIndex).FileSize)
         AppState.Entries(_currentIndex).IsAnimated = AppState.IsAnimated
 
         Dim lastWriteLimit As Date
@@ -214,8 +214,8 @@ Partial Public Class MainForm
         Dim checkedCount As Int32 = 0
         Dim firstChar As String
 
-        AppState.JobQueue.FadeOut()
-        AppState.JobQueue.Hide()
+        AppState.BigImageWindow.FadeOut()
+        AppState.BigImageWindow.Hide()
 
         headChars = ""
         driveLetter = ""
@@ -346,20 +346,20 @@ ShowSaveDialog:
 
 
         ' sameDrive is True only when the chosen file lies on the first entry's drive and that
-        ' drive is not C. It is handed to MenuState before SaveList runs.
+        ' drive is not C. It is handed to ImageListWindow before SaveList runs.
         If firstLetter = driveLetter Then
             If driveLetter <> "C" Then
                 sameDrive = True
             End If
         End If
 
-        ' The form stays hidden while MenuState saves and is shown again afterwards.
+        ' The form stays hidden while ImageListWindow saves and is shown again afterwards.
         Me.Hide()
-        AppState.MenuState.Show()
-        AppState.MenuState._replacePrefix = sameDrive
-        AppState.MenuState._listFilePath = CurrentPath
-        AppState.MenuState.SaveListFile()
-        AppState.MenuState.Hide()
+        AppState.ImageListWindow.Show()
+        AppState.ImageListWindow._replacePrefix = sameDrive
+        AppState.ImageListWindow._listFilePath = CurrentPath
+        AppState.ImageListWindow.SaveListFile()
+        AppState.ImageListWindow.Hide()
         IsRunning = True
 
         Me.Show()
@@ -619,9 +619,9 @@ ShowSaveDialog:
         'ドラッグドロップするファイルを獲得
         Dim files() As String
 
-        If AppState.JobQueue.Shown Then
-            AppState.JobQueue.Shown = False
-            AppState.JobQueue.Hide()
+        If AppState.BigImageWindow.Shown Then
+            AppState.BigImageWindow.Shown = False
+            AppState.BigImageWindow.Hide()
             IsBusy = False
 
             ShowSelectionItem.Checked = False
@@ -663,13 +663,13 @@ ShowSaveDialog:
     End Sub
 
     Private Sub OnOpenClick(sender As Object, e As EventArgs) Handles LoadListButton.Click
-        AppState.JobQueue.FadeOut()
+        AppState.BigImageWindow.FadeOut()
         Call LoadSelectedList()
     End Sub
 
     Public Sub LoadSelectedList()
 
-        AppState.JobQueue.Hide()
+        AppState.BigImageWindow.Hide()
         If HasDroppedPath Then
             CurrentPath = DroppedPath
         Else
@@ -699,10 +699,10 @@ ShowSaveDialog:
 
 
         Me.Hide()
-        AppState.MenuState.Show()
-        AppState.MenuState._listFilePath = CurrentPath
-        AppState.MenuState.AppendListFile()
-        AppState.MenuState.Hide()
+        AppState.ImageListWindow.Show()
+        AppState.ImageListWindow._listFilePath = CurrentPath
+        AppState.ImageListWindow.AppendListFile()
+        AppState.ImageListWindow.Hide()
         Me.Show()
         If AppState.CurrentPage = 0 Then Exit Sub
         SlideTimer.Enabled = True

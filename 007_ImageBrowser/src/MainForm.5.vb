@@ -7,8 +7,8 @@ Partial Public Class MainForm
     ''' </summary>
     Private Sub OpenFolderClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LoadFolderButton.Click
 
-        AppState.JobQueue.FadeOut()
-        AppState.JobQueue.Hide()
+        AppState.BigImageWindow.FadeOut()
+        AppState.BigImageWindow.Hide()
 
         ' A dropped path is used as it is, and the folder dialog is not shown.
         If HasDroppedPath Then
@@ -116,14 +116,14 @@ Partial Public Class MainForm
         Static StaticFlagThree As Boolean = True
         If StaticFlagThree Then
             StaticFlagThree = False
-            AppState.JobQueue.Opacity = 0.01
+            AppState.BigImageWindow.Opacity = 0.01
             If AppState.CurrentPage >= 1 Then
                 _currentIndex = 1
                 Call RequestImageRefresh()
             End If
             LinkLabel36.Checked = True
 
-            AppState.JobQueue.Opacity = 1
+            AppState.BigImageWindow.Opacity = 1
 
         End If
 
@@ -153,12 +153,12 @@ Partial Public Class MainForm
     ''' </summary>
     Private Sub OpenFileClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LoadFileButton.Click
 
-        AppState.JobQueue.FadeOut()
-        AppState.JobQueue.Hide()
+        AppState.BigImageWindow.FadeOut()
+        AppState.BigImageWindow.Hide()
 
         If HasDroppedPath Then
             CurrentPath = DroppedPath
-            AppState.NotificationHub.TryAddImage(DroppedPath)
+            AppState.ImageCache.TryAddImage(DroppedPath)
 
             OpenFileDialog1.InitialDirectory = Path.GetDirectoryName(DroppedPath)
         Else
@@ -195,7 +195,7 @@ Partial Public Class MainForm
                 Call OnOpenClick(sender, e)
                 Exit Sub
             Else
-                AppState.NotificationHub.TryAddImage(OpenFileDialog1.FileName)
+                AppState.ImageCache.TryAddImage(OpenFileDialog1.FileName)
 
                 ' The next file dialog opens in the folder of the chosen file.
                 OpenFileDialog1.InitialDirectory = Path.GetDirectoryName(OpenFileDialog1.FileName)
@@ -225,8 +225,8 @@ Partial Public Class MainForm
     ''' </summary>
     Private Sub DeleteCheckedImages(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DeleteButton.Click, TrashAllSelectedMenuItem.Click 'ファイル完全削除
 
-        AppState.JobQueue.FadeOut()
-        AppState.JobQueue.Hide()
+        AppState.BigImageWindow.FadeOut()
+        AppState.BigImageWindow.Hide()
 
         CurrentImage2.Dispose()
 
@@ -307,10 +307,10 @@ Partial Public Class MainForm
         ' Input is disabled, and the job list and its preview are cleared, before the first file
         ' is deleted.
         FlowLayoutPanel1.Enabled = False
-        AppState.JobQueue.BigTimer.Enabled = False
-        AppState.JobQueue.RefreshPreview()
-        AppState.JobQueue.ClearCachedImage() '画面の中のリストを全クリア
-        AppState.JobQueue.BigPictureBox.Image = New Drawing.Bitmap(10, 10)
+        AppState.BigImageWindow.BigTimer.Enabled = False
+        AppState.BigImageWindow.RefreshPreview()
+        AppState.BigImageWindow.ClearCachedImage() '画面の中のリストを全クリア
+        AppState.BigImageWindow.BigPictureBox.Image = New Drawing.Bitmap(10, 10)
 
         Dim deletedCount As Integer : deletedCount = 0
         For i = 1 To AppState.CurrentPage

@@ -148,13 +148,13 @@ Partial Public Class MainForm
             Me.Refresh()
             Application.DoEvents()
             ソフトに被せるメッセージ = "Windows VistaではGifアニメを表示させようとすると" & vbCrLf & "Errorを吐いて動作停止する画像が少なからず存在します" & vbCrLf & "ご了承ください"
-            bTopMost = AppState.JobQueue.TopMost
-            AppState.JobQueue.TopMost = False
-            AppState.JobQueue.Refresh()
-            AppState.ConfigStore.Focus()
+            bTopMost = AppState.BigImageWindow.TopMost
+            AppState.BigImageWindow.TopMost = False
+            AppState.BigImageWindow.Refresh()
+            AppState.DotWindow.Focus()
             MsgBox(ソフトに被せるメッセージ)
-            AppState.JobQueue.TopMost = bTopMost
-            AppState.JobQueue.Refresh()
+            AppState.BigImageWindow.TopMost = bTopMost
+            AppState.BigImageWindow.Refresh()
         End If
         ' AutoPlay is later used to swap width and height for 90 and 270 degree rotations.
         If s1 = "Vista" Then
@@ -172,12 +172,12 @@ Partial Public Class MainForm
         If StaticVisible = True Then Exit Sub
         StaticVisible = True
         ' Busy-waits on the calling thread until no load is in progress.
-        While IsBusy2 = True Or AppState.JobQueue._isLoading = True
+        While IsBusy2 = True Or AppState.BigImageWindow._isLoading = True
             System.Threading.Thread.Sleep(10)
         End While
         IsBusy2 = True
         LoadCurrentImage()
-        AppState.JobQueue.BringToFront()
+        AppState.BigImageWindow.BringToFront()
         IsBusy2 = False
         StaticVisible = False
     End Sub
@@ -213,7 +213,7 @@ Partial Public Class MainForm
         End If
         ファイル名と場所 = ファイルのある場所 + "\Read画像123.gif"
         If AppState.Entries(_currentIndex).IsAnimated = False Then
-            AppState.JobQueue.BigTimer.Enabled = False
+            AppState.BigImageWindow.BigTimer.Enabled = False
             ' The previous working copy is released before it is deleted and overwritten. The
             ' picture box gets a clone of CurrentBitmap, so it no longer holds the old image.
             If IO.File.Exists(ファイル名と場所) = True Then
@@ -229,9 +229,9 @@ Partial Public Class MainForm
 
                 End Try
                 Try
-                    AppState.JobQueue.BigPictureBox.Image = CType(AppState.CurrentBitmap.Clone, Image)
+                    AppState.BigImageWindow.BigPictureBox.Image = CType(AppState.CurrentBitmap.Clone, Image)
                 Catch ex As Exception
-                    AppState.JobQueue.BigPictureBox.Image = New Bitmap(16, 16)
+                    AppState.BigImageWindow.BigPictureBox.Image = New Bitmap(16, 16)
                     Dim i As Integer
                     i = 0
                 End Try
@@ -275,17 +275,17 @@ Partial Public Class MainForm
             Dim 角度 As Integer
             ' If the angle lookup fails, the image is treated as unrotated.
             Try
-                角度 = AppState.UiState.ReadAngle(ファイル名と場所)
+                角度 = AppState.Metadata.ReadAngle(ファイル名と場所)
             Catch ex As Exception
                 角度 = 0
             End Try
-            bx = AppState.UiState.HorizontalResolution
-            by = AppState.UiState.VerticalResolution
+            bx = AppState.Metadata.HorizontalResolution
+            by = AppState.Metadata.VerticalResolution
             ' Rotation happens before resizing. One side is scaled by the ajo/ajp ratio and the
             ' other is kept. For example, with ajo=2 and ajp=1, a 100×100 image becomes 50×100.
             If bx <> by Then
                 If (角度 <> 0) Then
-                    AppState.PageSettings.RotateBitmap(AppState.PlaceholderBitmap, CStr(角度))
+                    AppState.TrayWindow.RotateBitmap(AppState.PlaceholderBitmap, CStr(角度))
                 End If
                 Dim ww, www As Integer
                 Dim hh, hhh As Integer
@@ -320,18 +320,18 @@ Partial Public Class MainForm
             ' When ajo equals ajp only rotation is applied, with no resizing.
             If bx = by Then
                 If (角度 <> 0) Then
-                    AppState.PageSettings.RotateBitmap(AppState.PlaceholderBitmap, CStr(角度))
+                    AppState.TrayWindow.RotateBitmap(AppState.PlaceholderBitmap, CStr(角度))
                 End If
             End If
         End If
 skp:
         If AppState.IsAnimated = False Then
             Try
-                AppState.JobQueue.BigPictureBox.Image = AppState.PlaceholderBitmap
+                AppState.BigImageWindow.BigPictureBox.Image = AppState.PlaceholderBitmap
             Catch ex As Exception
                 Dim i As Integer
                 i = 0
-                AppState.JobQueue.BigPictureBox.Image = CType((New Bitmap(10, 10)).Clone, Image)
+                AppState.BigImageWindow.BigPictureBox.Image = CType((New Bitmap(10, 10)).Clone, Image)
             End Try
         Else
             ' In the busy path the image is not assigned here. Instead the timer interval and
@@ -342,44 +342,44 @@ skp:
         ' Keeps the two previous file names, newest in StaticNameB.
         StaticNameA = StaticNameB
         StaticNameB = sFileName
-        AppState.JobQueue.Icon = System.Drawing.Icon.ExtractAssociatedIcon(Application.ExecutablePath)
-        CType(AppState.JobQueue, Form).Text = "画像" + CStr(_currentIndex) + "番 : " + AppState.Entries(_currentIndex).Name
-        AppState.JobQueue.BaseText = "画像" + CStr(_currentIndex) + "番 : " + AppState.Entries(_currentIndex).Name
-        AppState.JobQueue.OriginalWidth = AppState.PlaceholderBitmap.Width
-        AppState.JobQueue.OriginalHeight = AppState.PlaceholderBitmap.Height
-        AppState.JobQueue.CreatedAt = CStr(AppState.Entries(_currentIndex).CreatedAt)
-        AppState.JobQueue.ModifiedAt = CStr(AppState.Entries(_currentIndex).ModifiedAt)
-        AppState.JobQueue.Rating = CStr(AppState.RatingLabels(AppState.Entries(_currentIndex).Rating))
-        AppState.JobQueue.FileSize = AppState.Entries(_currentIndex).FileSize
-        AppState.JobQueue.FileSizeLabel = AppState.Entries(_currentIndex).FileSizeText
-        AppState.JobQueue.FolderName = IO.Path.GetDirectoryName(AppState.Entries(_currentIndex).FileName)
+        AppState.BigImageWindow.Icon = System.Drawing.Icon.ExtractAssociatedIcon(Application.ExecutablePath)
+        CType(AppState.BigImageWindow, Form).Text = "画像" + CStr(_currentIndex) + "番 : " + AppState.Entries(_currentIndex).Name
+        AppState.BigImageWindow.BaseText = "画像" + CStr(_currentIndex) + "番 : " + AppState.Entries(_currentIndex).Name
+        AppState.BigImageWindow.OriginalWidth = AppState.PlaceholderBitmap.Width
+        AppState.BigImageWindow.OriginalHeight = AppState.PlaceholderBitmap.Height
+        AppState.BigImageWindow.CreatedAt = CStr(AppState.Entries(_currentIndex).CreatedAt)
+        AppState.BigImageWindow.ModifiedAt = CStr(AppState.Entries(_currentIndex).ModifiedAt)
+        AppState.BigImageWindow.Rating = CStr(AppState.RatingLabels(AppState.Entries(_currentIndex).Rating))
+        AppState.BigImageWindow.FileSize = AppState.Entries(_currentIndex).FileSize
+        AppState.BigImageWindow.FileSizeLabel = AppState.Entries(_currentIndex).FileSizeText
+        AppState.BigImageWindow.FolderName = IO.Path.GetDirectoryName(AppState.Entries(_currentIndex).FileName)
         If AppState.IsAnimated = True Then sr(AppState.Entries(_currentIndex).FileName)
         If IsEnabled = False Then '縮小再拡大で描画が乱れる場合があるので
             If AppState.IsLoading = True Then
                 If IsCompactLayout = True Then
-                    AppState.JobQueue.WindowState = FormWindowState.Normal
+                    AppState.BigImageWindow.WindowState = FormWindowState.Normal
                 Else
                     ' A maximized window is first restored and moved to WindowWidth/WindowHeight,
                     ' then maximized again from that position.
-                    If AppState.JobQueue.WindowState = FormWindowState.Maximized Then
-                        AppState.JobQueue.WindowState = FormWindowState.Normal
-                        AppState.JobQueue.Location = New Point(AppState.WindowWidth, AppState.WindowHeight)
+                    If AppState.BigImageWindow.WindowState = FormWindowState.Maximized Then
+                        AppState.BigImageWindow.WindowState = FormWindowState.Normal
+                        AppState.BigImageWindow.Location = New Point(AppState.WindowWidth, AppState.WindowHeight)
                     End If
-                    AppState.JobQueue.WindowState = FormWindowState.Maximized
+                    AppState.BigImageWindow.WindowState = FormWindowState.Maximized
                 End If
             Else
                 If IsCompactLayout = True Then
                 Else
-                    AppState.JobQueue.Location = New Point(AppState.ItemWidth, AppState.ItemHeight)
+                    AppState.BigImageWindow.Location = New Point(AppState.ItemWidth, AppState.ItemHeight)
                 End If
             End If
         End If
         If IsCompactLayout = True Then
-            AppState.JobQueue.FitWindowToImage()
+            AppState.BigImageWindow.FitWindowToImage()
         End If
-        AppState.JobQueue.Shown = True
-        AppState.JobQueue.Show()
-        AppState.JobQueue.FadeIn()
+        AppState.BigImageWindow.Shown = True
+        AppState.BigImageWindow.Show()
+        AppState.BigImageWindow.FadeIn()
     End Sub
 
     ''' <summary>
@@ -467,9 +467,9 @@ skp:
     Private Sub OnWindowReady(ByVal sender As Object, ByVal e As EventArgs)
         ' Before the viewer has been shown, it gets a blank image and near-zero opacity so nothing
         ' is visible until FadeIn. IsBusy2 is reset so RequestImageRefresh does not wait.
-        If AppState.JobQueue.Shown = False Then
-            AppState.JobQueue.BigPictureBox.Image = New Bitmap(10, 10)
-            AppState.JobQueue.Opacity = 0.001
+        If AppState.BigImageWindow.Shown = False Then
+            AppState.BigImageWindow.BigPictureBox.Image = New Bitmap(10, 10)
+            AppState.BigImageWindow.Opacity = 0.001
             IsBusy2 = False
         End If
         RequestImageRefresh()

@@ -79,7 +79,7 @@ Partial Public Class MainForm
         ' turned off and the job window hidden first.
         If IO.Directory.Exists(hidec) AndAlso IO.File.Exists(destfilename) Then
             StayOnTopCheckBox.Checked = False
-            AppState.JobQueue.Hide()
+            AppState.BigImageWindow.Hide()
             Process.Start("explorer", "/Select," & destfilename)
         End If
     End Sub
@@ -239,7 +239,7 @@ Partial Public Class MainForm
             UpdateSelectionCount()
             ' Only the letter-jump bands request an image refresh, and only when AutoRefresh is
             ' on.
-            If line2 AndAlso AppState.JobQueue.Shown Then
+            If line2 AndAlso AppState.BigImageWindow.Shown Then
                 RequestImageRefresh()
             End If
             ScrollPanel.Refresh()

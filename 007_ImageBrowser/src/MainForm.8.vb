@@ -136,11 +136,11 @@ Partial Public Class MainForm
         ' delay minus this tick's own work, with a floor of 10 ms. For example, 100 minus 30 gives
         ' 70.
         If IsNamed = True Then
-            AppState.JobQueue.BigTimer.Interval = 10
+            AppState.BigImageWindow.BigTimer.Interval = 10
         Else
             Dim ef As Integer = FrameDelay - FourthCount
             If ef < 10 Then ef = 10
-            AppState.JobQueue.BigTimer.Interval = ef
+            AppState.BigImageWindow.BigTimer.Interval = ef
         End If
 
         du.DrawImage(CurrentImage2, 0, 0, CurrentImage2.Width, CurrentImage2.Height)

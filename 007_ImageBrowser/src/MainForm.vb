@@ -43,7 +43,7 @@ Partial Public Class MainForm
 
         UpdateFontSizes()
         AppState.DetectWebpInstall()
-        AppState.ConfigStore.Show()
+        AppState.DotWindow.Show()
         SaveSettings()
         ' Slot 0 gets a placeholder because entry lookups and sorts start at index 1.
         AppState.Entries(0).Thumbnail = New Bitmap(10, 10)
@@ -68,7 +68,7 @@ Partial Public Class MainForm
 
         Me.MinimumSize = New Size(550, 600)
         CreateCheckIcon()
-        AppState.UiState.FindColumnIndexes(Application.ExecutablePath)
+        AppState.Metadata.FindColumnIndexes(Application.ExecutablePath)
 
         _Today = Now
         Dim _Now As DateTime = Now
@@ -135,7 +135,7 @@ Partial Public Class MainForm
             Me.Size = New Size(Me.Width, _Work.Height)
         End If
 
-        AppState.JobQueue.Refresh()
+        AppState.BigImageWindow.Refresh()
         Me.Refresh()
         FindViewerExecutable()
 
@@ -191,7 +191,7 @@ Partial Public Class MainForm
             ' A shortcut is replaced by its target only when the target exists. Otherwise the .lnk
             ' path itself is tried below.
             If _Ext = ".lnk" Then
-                AppState.PageSettings.ResolveShortcut(DroppedPath, _LinkPath, _LinkArgs, _LinkFlag)
+                AppState.TrayWindow.ResolveShortcut(DroppedPath, _LinkPath, _LinkArgs, _LinkFlag)
                 If File.Exists(_LinkPath) Then
                     DroppedPath = _LinkPath
                 ElseIf Directory.Exists(_LinkPath) Then
@@ -233,7 +233,7 @@ Partial Public Class MainForm
             SlidePanel.Top = 0 - _Diff2
             SlidePanel.Refresh()
             HasDroppedPath = False
-            AppState.JobQueue.Opacity = 1
+            AppState.BigImageWindow.Opacity = 1
             Opacity = 1
             ' When entries are loaded, the view is shown and startup ends here. The exception is a
             ' single file, which still goes through the layout below.
@@ -281,7 +281,7 @@ Partial Public Class MainForm
         Dim _LY As Integer = CInt(_Last.Height / 2 - Me.Height / 2 + _Last.Y)
         Me.Location = New Point(_LX, _LY)
         Opacity = 1
-        AppState.JobQueue.Opacity = 1
+        AppState.BigImageWindow.Opacity = 1
         UpdateView()
         AppState.ShowToolbar = False
     End Sub
@@ -446,16 +446,16 @@ Partial Public Class MainForm
 
     Private Sub OpenSettings(sender As Object, e As EventArgs) Handles TrayOpenButton.Click
 
-        AppState.JobQueue.FadeOut()
-        AppState.JobQueue.Hide()
-        AppState.PageSettings.Location = Me.Location
-        AppState.PageSettings._formLeft = Me.Left
-        AppState.PageSettings._formTop = Me.Top
-        AppState.PageSettings.Icon = System.Drawing.Icon.ExtractAssociatedIcon(Application.ExecutablePath)
+        AppState.BigImageWindow.FadeOut()
+        AppState.BigImageWindow.Hide()
+        AppState.TrayWindow.Location = Me.Location
+        AppState.TrayWindow._formLeft = Me.Left
+        AppState.TrayWindow._formTop = Me.Top
+        AppState.TrayWindow.Icon = System.Drawing.Icon.ExtractAssociatedIcon(Application.ExecutablePath)
         Me.Hide()
         ' The job queue is stopped and the main form hidden while the settings dialog is modal.
         ' Afterwards the selection resets to entry 1.
-        AppState.PageSettings.ShowDialog()
+        AppState.TrayWindow.ShowDialog()
         Me.Show()
         UpdateSelectionCount()
         _currentIndex = 1
@@ -467,21 +467,21 @@ Partial Public Class MainForm
 
     Private Sub OnDragDropToSide(sender As Object, e As DragEventArgs) Handles TrayOpenButton.DragDrop
 
-        If AppState.JobQueue.Shown = True Then
-            AppState.JobQueue.Shown = False
-            AppState.JobQueue.Hide()
+        If AppState.BigImageWindow.Shown = True Then
+            AppState.BigImageWindow.Shown = False
+            AppState.BigImageWindow.Hide()
             IsBusy = False
             ViewerCheckBox.Checked = False
         End If
 
         Me.Hide()
-        AppState.PageSettings.Show()
-        AppState.PageSettings.Location = Me.Location
-        AppState.PageSettings._formLeft = Me.Left
-        AppState.PageSettings._formTop = Me.Top
-        AppState.PageSettings.Icon = System.Drawing.Icon.ExtractAssociatedIcon(Application.ExecutablePath)
-        AppState.PageSettings.LoadDroppedFile(sender, e)
-        AppState.PageSettings.Hide()
+        AppState.TrayWindow.Show()
+        AppState.TrayWindow.Location = Me.Location
+        AppState.TrayWindow._formLeft = Me.Left
+        AppState.TrayWindow._formTop = Me.Top
+        AppState.TrayWindow.Icon = System.Drawing.Icon.ExtractAssociatedIcon(Application.ExecutablePath)
+        AppState.TrayWindow.LoadDroppedFile(sender, e)
+        AppState.TrayWindow.Hide()
         Me.Show()
     End Sub
 
@@ -490,9 +490,9 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub OnDropFiles(sender As Object, e As DragEventArgs) Handles AllPictureBox.DragDrop, LoadFileButton.DragDrop, LoadFolderButton.DragDrop
-        If AppState.JobQueue.Shown = True Then
-            AppState.JobQueue.Shown = False
-            AppState.JobQueue.Hide()
+        If AppState.BigImageWindow.Shown = True Then
+            AppState.BigImageWindow.Shown = False
+            AppState.BigImageWindow.Hide()
             IsBusy = False
             ViewerCheckBox.Checked = False
         End If
@@ -516,7 +516,7 @@ Partial Public Class MainForm
             FolderDialog.SelectedPath = DroppedPath
             OpenFolderClick(sender, e)
         ElseIf File.Exists(DroppedPath) Then
-            AppState.NotificationHub.TryAddImage(DroppedPath)
+            AppState.ImageCache.TryAddImage(DroppedPath)
         End If
         UpdateView()
     End Sub
@@ -613,19 +613,19 @@ Partial Public Class MainForm
                 If extn = ".lnk" Then
                     Dim _S1, _S2 As String
                     Dim _b As Boolean = False
-                    AppState.PageSettings.ResolveShortcut(_F0, _S1, _S2, _b)
+                    AppState.TrayWindow.ResolveShortcut(_F0, _S1, _S2, _b)
                     If File.Exists(_S1) Then
-                        AppState.NotificationHub.TryAddImage(_S1)
+                        AppState.ImageCache.TryAddImage(_S1)
                     End If
                 Else
-                    AppState.NotificationHub.TryAddImage(_F0)
+                    AppState.ImageCache.TryAddImage(_F0)
                 End If
             End If
             ' Progress runs from 0/N to (N-1)/N. Calling DoEvents every 20 files keeps the window
             ' responding.
-            AppState.PageSettings._overlayText = J & "/" & _F.Length
+            AppState.TrayWindow._overlayText = J & "/" & _F.Length
             Me.Text = "画像集め " & J & "/" & _F.Length
-            AppState.PageSettings.Thumbnail.Refresh()
+            AppState.TrayWindow.Thumbnail.Refresh()
             If (J Mod 20) = 0 Then
                 Application.DoEvents()
             End If
@@ -694,7 +694,7 @@ Partial Public Class MainForm
         If File.Exists(sPath) = True Then
             ' Nothing changes when the image is refused. LoadButton stays disabled while the
             ' filters are applied.
-            If AppState.NotificationHub.TryAddImage(sPath) = True Then
+            If AppState.ImageCache.TryAddImage(sPath) = True Then
                 LoadButton.Enabled = False
                 UpdateSelectionCount()
                 IsLoading = True

@@ -367,7 +367,7 @@ Public Class TrayForm
         g = Graphics.FromImage(_bmp1)
         g.DrawImage(bmp, 0, 0, bmp.Width, bmp.Height)
 
-        Dim ikol As Integer = AppState.UiState.ReadAngle(CStr(imgPath))
+        Dim ikol As Integer = AppState.Metadata.ReadAngle(CStr(imgPath))
 
         ' RotateBitmap replaces _bmp1 with the rotated copy. Values other than 90, 180 or 270
         ' leave it unrotated.

@@ -79,7 +79,7 @@ Public Class BrowseTests
     <Fact>
     Public Sub ViewerShowsTheCurrentPictureAndAClickCyclesItsInformation()
         Main.LaunchViewerCheckBox.Checked = True
-        Dim viewer = AppState.JobQueue
+        Dim viewer = AppState.BigImageWindow
         Assert.True(viewer.Visible)
         Assert.Equal("画像1番 : p1.jpg", viewer.Text)
         Assert.Equal(New Size(101, 80), AppState.PlaceholderBitmap.Size)
@@ -107,7 +107,7 @@ Public Class BrowseTests
         Field("_currentIndex") = Array.FindIndex(AppState.Entries, Function(e) e.Name = "anim.gif")
         Assert.True(AppState.Entries(CInt(Field("_currentIndex"))).IsAnimated)
         Main.LaunchViewerCheckBox.Checked = True
-        Assert.True(AppState.JobQueue.BigTimer.Enabled)
+        Assert.True(AppState.BigImageWindow.BigTimer.Enabled)
         Assert.Equal(2, Main.FrameCount)
         Dim colours As New HashSet(Of Integer)
         For i As Integer = 1 To 20
@@ -115,8 +115,8 @@ Public Class BrowseTests
             colours.Add(AppState.PlaceholderBitmap.GetPixel(25, 25).ToArgb())
         Next
         Assert.Equal({Color.Red.ToArgb(), Color.Blue.ToArgb()}.OrderBy(Function(c) c), colours.OrderBy(Function(c) c))
-        AppState.JobQueue.Close()
-        Assert.False(AppState.JobQueue.BigTimer.Enabled)
+        AppState.BigImageWindow.Close()
+        Assert.False(AppState.BigImageWindow.BigTimer.Enabled)
     End Sub
 
 End Class
