@@ -39,15 +39,15 @@ Module AppState
 
     Public Entries(0) As ImageEntry
     ''' <summary>Number of loaded entries, the last valid index of Entries.</summary>
-    Public CurrentPage As Integer = 0
+    Public EntryCount As Integer = 0
     ''' <summary>Index of the entry stored last by ImageCacheForm.TryAddImage.</summary>
     Public PageStep As Integer = 0
     ''' <summary>Thumbnails per grid row.</summary>
-    Public MaxRecent As Integer = 4
+    Public ThumbnailsPerRow As Integer = 4
     ''' <summary>Scroll range of the grid in pixels.</summary>
-    Public ColumnCount As Integer = 1
+    Public ScrollRange As Integer = 1
     ''' <summary>Whole years added to the date keys of each entry.</summary>
-    Public CurrentIndex As Integer = 0
+    Public YearOffset As Integer = 0
 
     Public DisplayFont As Font = Control.DefaultFont
     Public MinScale As Single = 1
@@ -56,15 +56,15 @@ Module AppState
     Public UnitScale As Single = 1
 
     ''' <summary>The picture shown by the viewer window (one frame of an animation).</summary>
-    Public PlaceholderBitmap As Bitmap = New Bitmap(10, 10)
+    Public ViewerBitmap As Bitmap = New Bitmap(10, 10)
     ''' <summary>The red cross drawn for a picture that cannot be read (MainForm.CreateCheckIcon).</summary>
-    Public CurrentBitmap As Bitmap
+    Public UnreadableBitmap As Bitmap
     ''' <summary>Display quality of the viewer, 1 to 8 (MainForm.SetInterpolationMode).</summary>
-    Public ZoomLevel As Integer = 1
+    Public QualityLevel As Integer = 1
     ''' <summary>Factor on each animation frame's delay.</summary>
-    Public ZoomStep As Single = 1
+    Public FrameDelayFactor As Single = 1
     ''' <summary>Playing time of the current animation in seconds.</summary>
-    Public ScaleFactor As Single = 0
+    Public AnimationSeconds As Single = 0
     Public QualityNames() As String = {"", "通常", "モザイク", "低品質", "高品質", "拡大用高品質1", "拡大用高品質2", "縮小用高品質1", "縮小用高品質2"}
     Public RatingLabels() As String = {"_", "★", "★★", "★★★", "★★★★", "★★★★★"}
 
@@ -81,7 +81,7 @@ Module AppState
 
     Public StatusText As String = ""
     ''' <summary>Path of the translucent viewer found by MainForm.FindViewerExecutable.</summary>
-    Public PendingText As String = ""
+    Public ViewerExePath As String = ""
     ''' <summary>The list of shell column names that PhotoMetadata reads.</summary>
     Public ItemListFileName As String = "plopaty項目一覧.dat"
 

@@ -108,7 +108,7 @@ Public Class BigImageForm
         _windowTop = Me.Top
 
 
-        ' AppState.QualityNames indices 1 to 8 match ZoomLevel values 1 to 8.
+        ' AppState.QualityNames indices 1 to 8 match QualityLevel values 1 to 8.
         NormalQualityItem.Text = AppState.QualityNames(1)
 
         MosaicQualityItem.Text = AppState.QualityNames(2)
@@ -426,9 +426,9 @@ Public Class BigImageForm
         Try
 
             ' At level 1 the PictureBox draws its own Image in Zoom mode, so only the frame is
-            ' added. Other levels draw PlaceholderBitmap here after MainForm's shadow draw with
-            ' the current ZoomLevel.
-            If AppState.ZoomLevel = 1 Then
+            ' added. Other levels draw ViewerBitmap here after MainForm's shadow draw with
+            ' the current QualityLevel.
+            If AppState.QualityLevel = 1 Then
                 表示品質_標準(e.Graphics)
             Else
                 表示品質_通常(e.Graphics)
@@ -444,7 +444,7 @@ Public Class BigImageForm
 
 
                 e.Graphics.FillRectangle(Brushes.Orange, 付いて下座標X2, 付いて下座標Y2, 40, 40)
-                e.Graphics.DrawImage(AppState.CurrentBitmap, 付いて下座標X2, 付いて下座標Y2, 40, 40)
+                e.Graphics.DrawImage(AppState.UnreadableBitmap, 付いて下座標X2, 付いて下座標Y2, 40, 40)
 
             End If
 
@@ -523,7 +523,7 @@ Public Class BigImageForm
                     表示品質 = 表示品質 + "フレーム数　" & MainForm.FrameCount & " 枚"
 
                     表示品質 = 表示品質 + vbNewLine + vbNewLine
-                    表示品質 = 表示品質 + "再生秒数　" & AppState.ScaleFactor & " 秒"
+                    表示品質 = 表示品質 + "再生秒数　" & AppState.AnimationSeconds & " 秒"
 
                     表示品質 = 表示品質 + vbNewLine + vbNewLine
                     表示品質 = 表示品質 + 画像品質DEBUG
@@ -870,14 +870,14 @@ Public Class BigImageForm
 
 
         ' Runs once per raise of MainForm's flag, which is cleared below. At level 1 the box gets
-        ' its own clone of PlaceholderBitmap to scale; otherwise it only repaints.
+        ' its own clone of ViewerBitmap to scale; otherwise it only repaints.
         If MainForm.HasNewFrame = True Then
 
 
-            If AppState.ZoomLevel = 1 Then
+            If AppState.QualityLevel = 1 Then
 
 
-                BigPictureBox.Image = CType(AppState.PlaceholderBitmap.Clone, Image)
+                BigPictureBox.Image = CType(AppState.ViewerBitmap.Clone, Image)
             Else
                 RefreshPreview()
             End If
@@ -926,8 +926,8 @@ Public Class BigImageForm
         Dim Hy, Ry As Integer
 
 
-        Mx = AppState.PlaceholderBitmap.Width
-        My_ = AppState.PlaceholderBitmap.Height
+        Mx = AppState.ViewerBitmap.Width
+        My_ = AppState.ViewerBitmap.Height
 
 
         ComputeAspectFit(0, 0, Hx, Hy, 元画像X2, 元画像Y2, Mx, My_)
@@ -935,10 +935,10 @@ Public Class BigImageForm
         ComputeAspectFit(Mx, My_, Rx, Ry, 元画像X2, 元画像Y2, Mx, My_)
 
 
-        MainForm.SetInterpolationMode(g, AppState.ZoomLevel)
+        MainForm.SetInterpolationMode(g, AppState.QualityLevel)
 
 
-        g.DrawImage(AppState.PlaceholderBitmap, Hx, Hy, (Rx - Hx), (Ry - Hy))
+        g.DrawImage(AppState.ViewerBitmap, Hx, Hy, (Rx - Hx), (Ry - Hy))
         g.DrawRectangle(Pens.Gray, Hx, Hy, (Rx - Hx - 1), (Ry - Hy - 1))
 
 
@@ -963,8 +963,8 @@ Public Class BigImageForm
         Dim Hy, Ry As Integer
 
 
-        Mx = AppState.PlaceholderBitmap.Width
-        My = AppState.PlaceholderBitmap.Height
+        Mx = AppState.ViewerBitmap.Width
+        My = AppState.ViewerBitmap.Height
 
 
         ComputeAspectFit(0, 0, Hx, Hy, 元画像X2, 元画像Y2, Mx, My)
@@ -1030,56 +1030,56 @@ Public Class BigImageForm
     End Sub
 
     Public Sub HandleNormalQualityClick(sender As System.Object, e As System.EventArgs) Handles NormalQualityItem.Click
-        AppState.ZoomLevel = 1
+        AppState.QualityLevel = 1
         Call 品質_切り替え()
 
     End Sub
 
     Private Sub 品質_モザイク_Click(sender As System.Object, e As System.EventArgs) Handles MosaicQualityItem.Click
-        AppState.ZoomLevel = 2
+        AppState.QualityLevel = 2
         Call 品質_切り替え()
 
     End Sub
 
     Private Sub 品質_低品質_Click(sender As System.Object, e As System.EventArgs) Handles LowQualityItem.Click
-        AppState.ZoomLevel = 3
+        AppState.QualityLevel = 3
         Call 品質_切り替え()
 
     End Sub
 
     Private Sub 品質_高品質_Click(sender As System.Object, e As System.EventArgs) Handles HighQualityItem.Click
-        AppState.ZoomLevel = 4
+        AppState.QualityLevel = 4
         Call 品質_切り替え()
 
     End Sub
 
     Private Sub 品質_拡大用高品質1_Click(sender As System.Object, e As System.EventArgs) Handles EnlargeHq1Item.Click
-        AppState.ZoomLevel = 5
+        AppState.QualityLevel = 5
         Call 品質_切り替え()
 
     End Sub
 
     Private Sub 品質_拡大用高品質2_Click(sender As System.Object, e As System.EventArgs) Handles EnlargeHq2Item.Click
-        AppState.ZoomLevel = 6
+        AppState.QualityLevel = 6
         Call 品質_切り替え()
 
     End Sub
 
     Private Sub 品質_縮小用高品質1_Click(sender As System.Object, e As System.EventArgs) Handles ShrinkHq1Item.Click
-        AppState.ZoomLevel = 7
+        AppState.QualityLevel = 7
         Call 品質_切り替え()
 
     End Sub
 
     Private Sub 品質_縮小用高品質2_Click(sender As System.Object, e As System.EventArgs) Handles ShrinkHq2Item.Click
-        AppState.ZoomLevel = 8
+        AppState.QualityLevel = 8
         Call 品質_切り替え()
 
     End Sub
 
     ''' <summary>
-    ''' Clears every quality check, then checks the one for ZoomLevel. An unknown level checks
-    ''' Normal without changing ZoomLevel.
+    ''' Clears every quality check, then checks the one for QualityLevel. An unknown level checks
+    ''' Normal without changing QualityLevel.
     ''' </summary>
     Private Sub 品質_切り替え()
 
@@ -1092,7 +1092,7 @@ Public Class BigImageForm
         NormalQualityItem.Checked = False
         MosaicQualityItem.Checked = False
 
-        Select Case AppState.ZoomLevel
+        Select Case AppState.QualityLevel
 
             Case 1
                 NormalQualityItem.Checked = True
@@ -1127,7 +1127,7 @@ Public Class BigImageForm
         ' small blank bitmap.
         BigPictureBox.Image = CType(BigCGGazoBitmapS.Clone, Image)
 
-        画像品質DEBUG = "画像品質 : " & AppState.QualityNames(AppState.ZoomLevel)
+        画像品質DEBUG = "画像品質 : " & AppState.QualityNames(AppState.QualityLevel)
 
 
     End Sub
@@ -1154,8 +1154,8 @@ Public Class BigImageForm
 
         Catch ex As Exception
 
-            ' If the repaint throws, a clone of AppState.CurrentBitmap is put in its place.
-            BigPictureBox.Image = AppState.CurrentBitmap.Clone
+            ' If the repaint throws, a clone of AppState.UnreadableBitmap is put in its place.
+            BigPictureBox.Image = AppState.UnreadableBitmap.Clone
 
         End Try
     End Sub
@@ -1163,7 +1163,7 @@ Public Class BigImageForm
     Public Sub ClearCachedImage()
 
         ' A 10x10 blank replaces the cached bitmap, so the drawing code here never meets Nothing.
-        AppState.PlaceholderBitmap = New System.Drawing.Bitmap(10, 10)
+        AppState.ViewerBitmap = New System.Drawing.Bitmap(10, 10)
 
     End Sub
 End Class

@@ -14,9 +14,9 @@ Public Class ImageCacheForm
 
         Dim s As Integer = 1
         Dim strNr As String
-        ' Entries is 1-based and CurrentPage is its count. A path already present, compared
+        ' Entries is 1-based and EntryCount is its count. A path already present, compared
         ' exactly and case-sensitively, is rejected with a beep.
-        For s = 1 To AppState.CurrentPage
+        For s = 1 To AppState.EntryCount
             strNr = AppState.Entries(s).FileName
             If strNr = strFilePath Then
 
@@ -96,7 +96,7 @@ Public Class ImageCacheForm
             AppState.IsAnimated = False
             ' When the image cannot be read, the current bitmap stands in as the thumbnail and the
             ' size is recorded as 0 × 0.
-            bmprFv = AppState.CurrentBitmap.Clone
+            bmprFv = AppState.UnreadableBitmap.Clone
             initx = "## × ##"
             intx = 0 : inty = 0
         End Try
@@ -140,9 +140,9 @@ Public Class ImageCacheForm
         End Try
 
         ' In an empty catalog the entry goes straight into index 1; index 0 is never used.
-        If AppState.CurrentPage = 0 Then
-            AppState.CurrentPage = 1
-            ReDim Preserve AppState.Entries(AppState.CurrentPage)
+        If AppState.EntryCount = 0 Then
+            AppState.EntryCount = 1
+            ReDim Preserve AppState.Entries(AppState.EntryCount)
 
             AppState.Entries(1).FileName = strFilePath
             AppState.Entries(1).Name = strNameHitu
@@ -165,13 +165,13 @@ Public Class ImageCacheForm
             ' The order is case-insensitive and based on Name, which holds the file name
             ' without the folder.
             strNaKs = strNameHitu.ToLower
-            For s = 1 To AppState.CurrentPage
+            For s = 1 To AppState.EntryCount
                 strmaJ = AppState.Entries(s).Name.ToLower
 
                 If strmaJ > strNaKs Then
                     '辞書順で後の場合
                     mae = s
-                    s = AppState.CurrentPage
+                    s = AppState.EntryCount
                 ElseIf strmaJ = strNaKs Then
                     '同じファイル名の場合
                     If strmaJ = "01時画像.png" Then
@@ -180,7 +180,7 @@ Public Class ImageCacheForm
 
                     Dim jjj As Integer = s
 
-                    For iinto = s To AppState.CurrentPage
+                    For iinto = s To AppState.EntryCount
 
                         tttd = AppState.Entries(iinto).Name.ToLower
                         If tttd = strmaJ Then
@@ -194,12 +194,12 @@ Public Class ImageCacheForm
                                 '同じファイル名　同じかより大きい場合 上書き 追加
                                 jjj = iinto
                                 mae = iinto
-                                s = AppState.CurrentPage
-                                iinto = AppState.CurrentPage
+                                s = AppState.EntryCount
+                                iinto = AppState.EntryCount
                             End If
                         Else
-                            s = AppState.CurrentPage
-                            iinto = AppState.CurrentPage
+                            s = AppState.EntryCount
+                            iinto = AppState.EntryCount
                         End If
                     Next
 
@@ -207,12 +207,12 @@ Public Class ImageCacheForm
             Next
 
             '追加
-            AppState.CurrentPage = AppState.CurrentPage + 1
-            ReDim Preserve AppState.Entries(AppState.CurrentPage)
+            AppState.EntryCount = AppState.EntryCount + 1
+            ReDim Preserve AppState.Entries(AppState.EntryCount)
 
             If AppState.IsDirty = False Then
                 With UserSettings.DisplayHelper.AppContext.MainForm
-                    If AppState.CurrentPage <= 1 Then
+                    If AppState.EntryCount <= 1 Then
                         'タブの中のデータが１個になった場合
                         .TabPageEx1.Enabled = True
                         .TabPageEx2.Enabled = False
@@ -224,20 +224,20 @@ Public Class ImageCacheForm
             End If
 
             If mae = 0 Then
-                AppState.Entries(AppState.CurrentPage).FileName = strFilePath
-                AppState.Entries(AppState.CurrentPage).Name = strNameHitu
-                AppState.Entries(AppState.CurrentPage).Thumbnail = bmprFv.Clone
-                AppState.Entries(AppState.CurrentPage).DisplayName = strNameFull
-                AppState.Entries(AppState.CurrentPage).SizeText = initx
-                AppState.Entries(AppState.CurrentPage).IsChecked = True '.5.1.6
-                AppState.Entries(AppState.CurrentPage).IsAnimated = AppState.IsAnimated
+                AppState.Entries(AppState.EntryCount).FileName = strFilePath
+                AppState.Entries(AppState.EntryCount).Name = strNameHitu
+                AppState.Entries(AppState.EntryCount).Thumbnail = bmprFv.Clone
+                AppState.Entries(AppState.EntryCount).DisplayName = strNameFull
+                AppState.Entries(AppState.EntryCount).SizeText = initx
+                AppState.Entries(AppState.EntryCount).IsChecked = True '.5.1.6
+                AppState.Entries(AppState.EntryCount).IsAnimated = AppState.IsAnimated
 
-                AppState.PageStep = AppState.CurrentPage
+                AppState.PageStep = AppState.EntryCount
 
             Else
-                ' Shifts entries mae..CurrentPage-1 up by one, walking downward so that no entry
+                ' Shifts entries mae..EntryCount-1 up by one, walking downward so that no entry
                 ' is overwritten before it has been moved.
-                For u = AppState.CurrentPage - 1 To mae + 1 - 1 Step -1
+                For u = AppState.EntryCount - 1 To mae + 1 - 1 Step -1
                     'インデックスを前にずらす
                     AppState.Entries(u + 1) = AppState.Entries(u - 1 + 1)
                 Next
@@ -294,11 +294,11 @@ Public Class ImageCacheForm
         '保存日順
         Dim cakK As String
         ' Cuts the time to midnight by rebuilding the date as a string, which is parsed back under
-        ' the current culture. Then CurrentIndex years are added.
+        ' the current culture. Then YearOffset years are added.
         Dim yearhi As Date = dttKos
         cakK = yearhi.Year & "/" & yearhi.Month & "/" & yearhi.Day & " 00:00:00"
         yearhi = cakK
-        yearhi = DateAdd(DateInterval.Year, AppState.CurrentIndex, yearhi)
+        yearhi = DateAdd(DateInterval.Year, AppState.YearOffset, yearhi)
         AppState.Entries(AppState.PageStep).LastWriteLimit = yearhi
 
         '取り込み日順
@@ -306,21 +306,21 @@ Public Class ImageCacheForm
         Dim torikomi As Date = dttKc
         cakr = torikomi.Year & "/" & torikomi.Month & "/" & torikomi.Day & " 00:00:00"
         torikomi = cakr
-        torikomi = DateAdd(DateInterval.Year, AppState.CurrentIndex, torikomi)
+        torikomi = DateAdd(DateInterval.Year, AppState.YearOffset, torikomi)
         AppState.Entries(AppState.PageStep).CreationLimit = torikomi
 
         ' With ShowHidden on, the entry is fully stored but the column count and the panel refresh
         ' are skipped.
         If AppState.ShowHidden = True Then Return True
 
-        ' The constant terms add up to zero, so this is Int(CurrentPage / MaxRecent). For example
-        ' 25 entries with MaxRecent 10 gives 2 * 120 = 240. Fewer entries than MaxRecent gives 0,
+        ' The constant terms add up to zero, so this is Int(EntryCount / ThumbnailsPerRow). For example
+        ' 25 entries with ThumbnailsPerRow 10 gives 2 * 120 = 240. Fewer entries than ThumbnailsPerRow gives 0,
         ' which is raised to 1.
-        Dim inttot As Integer = Int(AppState.CurrentPage / AppState.MaxRecent) - 3 + 1 + 2 + 0
+        Dim inttot As Integer = Int(AppState.EntryCount / AppState.ThumbnailsPerRow) - 3 + 1 + 2 + 0
         inttot = inttot * 120 '120
         If inttot <= 0 Then inttot = 1
 
-        AppState.ColumnCount = inttot
+        AppState.ScrollRange = inttot
 
         If AppState.IsDirty = False Then
             With UserSettings.DisplayHelper.AppContext.MainForm

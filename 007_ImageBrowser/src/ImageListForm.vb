@@ -138,18 +138,18 @@ FINDDATA:
             End Try
         Next
 EXITNEW:
-        ' Also reached on a bad header or cancel. CurrentPage is the count of loaded entries.
+        ' Also reached on a bad header or cancel. EntryCount is the count of loaded entries.
         _listReader.Close()
         ReDim Preserve AppState.Entries(datacnt)  'サイズ変更
-        AppState.CurrentPage = datacnt
+        AppState.EntryCount = datacnt
     End Sub
     Public Sub AppendListFile()
-        Dim cntloadtotalSave As Integer = AppState.CurrentPage
+        Dim cntloadtotalSave As Integer = AppState.EntryCount
         Dim z As String
         ' Sets strUserFolder and _desktopFolders, which CheckMyPictureConversion needs.
         MPCDesktopGet()
         ' With nothing loaded, appending is the same as a fresh read.
-        If AppState.CurrentPage = 0 Then
+        If AppState.EntryCount = 0 Then
             ReadListFile()
             Exit Sub
         End If
@@ -173,7 +173,7 @@ EXITNEW:
         Dim ltotal As Integer = Val(ss)
         If ltotal <= 1 Then GoTo EXITLOADQA
 
-        cntloadtotalSave = AppState.CurrentPage
+        cntloadtotalSave = AppState.EntryCount
         ' New entries go after the existing ones, from cntloadtotalSave + 1.
         ReDim Preserve AppState.Entries(cntloadtotalSave + ltotal)  'サイズ変更
         Dim iii As Integer
@@ -247,15 +247,15 @@ EXITLOADQA:
         _listReader.Close()
         ' On a bad header datacnt is 0 and the existing list is unchanged.
         ReDim Preserve AppState.Entries(cntloadtotalSave + datacnt)   'サイズ変更
-        AppState.CurrentPage = cntloadtotalSave + datacnt
+        AppState.EntryCount = cntloadtotalSave + datacnt
     End Sub
 
     Public Sub SaveListFile()
         ' Fewer than two entries are never saved, matching the reader's ltotal <= 1 rule.
-        If AppState.CurrentPage <= 1 Then Exit Sub
+        If AppState.EntryCount <= 1 Then Exit Sub
         'ファイル名指定時の保存
         Dim cntchecked As Integer = 0
-        For i0 As Integer = 1 To AppState.CurrentPage
+        For i0 As Integer = 1 To AppState.EntryCount
             If AppState.Entries(i0).IsChecked Then cntchecked += 1
         Next
         If cntchecked <= 1 Then
@@ -266,7 +266,7 @@ EXITLOADQA:
         If IO.File.Exists(_listFilePath) Then IO.File.Delete(_listFilePath)
         Dim tmstart As System.DateTime = Now
         StatusLabel.Text = "一覧保存"
-        Dim cntSave As Integer = AppState.CurrentPage
+        Dim cntSave As Integer = AppState.EntryCount
         _listWriter = My.Computer.FileSystem.OpenTextFileWriter(_listFilePath, True, System.Text.Encoding.Unicode)
         _listWriter.WriteLine(strHeaderText)
         _listWriter.WriteLine(strHeaderText2)

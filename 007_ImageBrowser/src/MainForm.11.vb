@@ -191,7 +191,7 @@ Partial Class MainForm
         AppState.BigImageWindow.Opacity = 1
     End Sub
     Private Sub LaunchPicList(ByVal sender As Object, ByVal e As System.EventArgs) Handles btn_PicList.Click
-        If AppState.CurrentPage <= 0 Then Exit Sub
+        If AppState.EntryCount <= 0 Then Exit Sub
 
         Dim i, localCount, otherCount, foreignCount As Integer
 
@@ -261,7 +261,7 @@ Partial Class MainForm
         AppState.ImageListWindow.SaveListFile()
         AppState.ImageListWindow.Hide()
         IsRunning = True
-        System.Diagnostics.Process.Start(AppState.PendingText, CurrentPath)
+        System.Diagnostics.Process.Start(AppState.ViewerExePath, CurrentPath)
         ExitApplication()
     End Sub
     Private Sub FindViewerExecutable()
@@ -280,7 +280,7 @@ Partial Class MainForm
             Dim exe() As String = {StartDir, "\", MyApp, suffixes(i), ".exe"}
             Dim exePath As String = String.Concat(exe)
             If IO.File.Exists(exePath) Then
-                AppState.PendingText = exePath
+                AppState.ViewerExePath = exePath
                 Exit Sub
             End If
         Next
@@ -291,7 +291,7 @@ Partial Class MainForm
             Dim FileName As String
             FileName = IO.File.ReadAllText(MyFile)
             If IO.File.Exists(FileName) Then
-                AppState.PendingText = FileName
+                AppState.ViewerExePath = FileName
                 Exit Sub
             End If
         End If

@@ -5,8 +5,8 @@ Partial Public Class MainForm
     ''' </summary>
     Friend Sub UpdateView()
         OnResize(Me, EventArgs.Empty)
-        If AppState.CurrentPage = 0 Then Exit Sub
-        If _currentIndex <= 0 Or _currentIndex > AppState.CurrentPage Then _currentIndex = 1
+        If AppState.EntryCount = 0 Then Exit Sub
+        If _currentIndex <= 0 Or _currentIndex > AppState.EntryCount Then _currentIndex = 1
         ShowSelectedDetails()
     End Sub
 
@@ -30,24 +30,24 @@ Partial Public Class MainForm
     End Sub
 
     ''' <summary>
-    ''' Reads the first frame of an animated picture for the viewer into PlaceholderBitmap and sets
+    ''' Reads the first frame of an animated picture for the viewer into ViewerBitmap and sets
     ''' AppState.IsAnimated when it has two or more frames; sr then plays it.
     ''' </summary>
     Private Sub LoadImage(ByVal path As String)
         Try
             Using picture As Image = Image.FromFile(path)
                 AppState.IsAnimated = picture.GetFrameCount(New Imaging.FrameDimension(picture.FrameDimensionsList(0))) >= 2
-                AppState.PlaceholderBitmap = New Bitmap(picture)
+                AppState.ViewerBitmap = New Bitmap(picture)
             End Using
         Catch ex As Exception
             AppState.IsAnimated = False
-            AppState.PlaceholderBitmap = CType(AppState.CurrentBitmap.Clone, Bitmap)
+            AppState.ViewerBitmap = CType(AppState.UnreadableBitmap.Clone, Bitmap)
         End Try
     End Sub
 
     ''' <summary>
     ''' Starts playing an animated picture: the viewer's timer calls TickAnimation, which draws the
-    ''' frames of CurrentImage2. AppState.ScaleFactor gets the playing time of one round in seconds.
+    ''' frames of CurrentImage2. AppState.AnimationSeconds gets the playing time of one round in seconds.
     ''' </summary>
     Private Sub sr(ByVal path As String)
         st()
@@ -66,7 +66,7 @@ Partial Public Class MainForm
             If delay = 0 Then delay = 8
             total += delay
         Next
-        AppState.ScaleFactor = total / 100
+        AppState.AnimationSeconds = total / 100
         CurrentFrame = -1
         IsAnimated = True
         AppState.BigImageWindow.BigTimer.Enabled = True
@@ -83,13 +83,13 @@ Partial Public Class MainForm
     ''' TrashForm.DeleteOrTrash does: to the imitation trash on a removable drive, else to the trash.
     ''' </summary>
     Private Sub DeleteCurrentImage(ByVal toTrash As Boolean)
-        If AppState.CurrentPage <= 0 Then Exit Sub
+        If AppState.EntryCount <= 0 Then Exit Sub
         Dim fileName As String = AppState.Entries(_currentIndex).FileName
         If toTrash Then
             st()
             AppGlobals.TrashBinService.DeleteOrTrash(fileName)
         End If
-        Dim removed(AppState.CurrentPage) As Boolean
+        Dim removed(AppState.EntryCount) As Boolean
         removed(_currentIndex) = True
         RemoveMarkedEntries(removed)
     End Sub
@@ -102,8 +102,8 @@ Partial Public Class MainForm
     ''' <summary>Keeps only the entries whose content another entry also has.</summary>
     Private Sub RemoveNonDuplicates()
         Dim duplicated() As Boolean = FindDuplicates(False)
-        Dim removed(AppState.CurrentPage) As Boolean
-        For i As Integer = 1 To AppState.CurrentPage
+        Dim removed(AppState.EntryCount) As Boolean
+        For i As Integer = 1 To AppState.EntryCount
             removed(i) = Not duplicated(i)
         Next
         RemoveMarkedEntries(removed)
@@ -114,16 +114,16 @@ Partial Public Class MainForm
     ''' the first entry of each such group stays unmarked.
     ''' </summary>
     Private Function FindDuplicates(ByVal keepFirst As Boolean) As Boolean()
-        Dim marked(AppState.CurrentPage) As Boolean
-        Dim signs(AppState.CurrentPage) As String
+        Dim marked(AppState.EntryCount) As Boolean
+        Dim signs(AppState.EntryCount) As String
         Dim fingerprint As New FileFingerprint
         Dim key As String = ""
-        For i As Integer = 1 To AppState.CurrentPage
+        For i As Integer = 1 To AppState.EntryCount
             If IO.File.Exists(AppState.Entries(i).FileName) Then signs(i) = fingerprint.ux(AppState.Entries(i).FileName, key, key)
         Next
         fingerprint.Close()
-        For i As Integer = 1 To AppState.CurrentPage
-            For j As Integer = 1 To AppState.CurrentPage
+        For i As Integer = 1 To AppState.EntryCount
+            For j As Integer = 1 To AppState.EntryCount
                 If j <> i AndAlso signs(i) <> "" AndAlso signs(i) = signs(j) AndAlso (j < i Or Not keepFirst) Then marked(i) = True
             Next
         Next
@@ -136,23 +136,23 @@ Partial Public Class MainForm
     ''' </summary>
     Private Sub RemoveMarkedEntries(ByVal removed() As Boolean)
         Dim kept As Integer = 0
-        For i As Integer = 1 To AppState.CurrentPage
+        For i As Integer = 1 To AppState.EntryCount
             If Not removed(i) Then
                 kept += 1
                 AppState.Entries(kept) = AppState.Entries(i)
             End If
         Next
-        AppState.CurrentPage = kept
-        ReDim Preserve AppState.Entries(AppState.CurrentPage)
+        AppState.EntryCount = kept
+        ReDim Preserve AppState.Entries(AppState.EntryCount)
         _currentIndex = 1
         _scrollOffset = 0
         ScrollPosition = 0
-        If AppState.CurrentPage = 0 Then
+        If AppState.EntryCount = 0 Then
             StartPanel.Enabled = True
             MsgBox("読み込んだ画像が全て除外されたので終了します")
             Call ExitApplication()
         End If
-        AppState.ColumnCount = Math.Max(1, Int(AppState.CurrentPage / AppState.MaxRecent) * 120)
+        AppState.ScrollRange = Math.Max(1, Int(AppState.EntryCount / AppState.ThumbnailsPerRow) * 120)
         AllPictureBox.Refresh()
         VerticalBarPictureBox.Refresh()
         UpdateSelectionCount()
@@ -189,7 +189,7 @@ Partial Public Class MainForm
     Private Function ApplySelection(ByVal how As Integer, ByRef dupli As Integer, ByVal matches As Func(Of Integer, Boolean)) As Integer
         dupli = 0
         Dim count As Integer = 0
-        For i As Integer = 1 To AppState.CurrentPage
+        For i As Integer = 1 To AppState.EntryCount
             If matches(i) Then
                 count += 1
                 Dim before As Boolean = AppState.Entries(i).IsChecked

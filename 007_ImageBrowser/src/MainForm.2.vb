@@ -48,9 +48,9 @@ Partial Public Class MainForm
 
                     Dim delta As Integer = y - PageIndex
                     Dim offset As Integer = _scrollOffset - delta
-                    ' An offset outside 0..AppState.ColumnCount is dropped rather than clamped, so
+                    ' An offset outside 0..AppState.ScrollRange is dropped rather than clamped, so
                     ' the grid stays where it was. Dragging down by 10 px lowers the offset by 10.
-                    If offset >= 0 And offset <= AppState.ColumnCount Then
+                    If offset >= 0 And offset <= AppState.ScrollRange Then
                         _scrollOffset = offset
                         ScrollPosition = offset
 
@@ -110,12 +110,12 @@ Partial Public Class MainForm
             Dim column As Integer = Int(mouseX / cellSize)
             Dim row As Integer = Int((mouseY + rowOffset) / cellSize) + firstRow
 
-            ' Indexes are 1-based and row-major. With MaxRecent 5, row 3 and column 1 give 3 * 5 +
+            ' Indexes are 1-based and row-major. With ThumbnailsPerRow 5, row 3 and column 1 give 3 * 5 +
             ' 1 + 1 = 17.
-            Dim index As Integer = row * AppState.MaxRecent + column + 1
+            Dim index As Integer = row * AppState.ThumbnailsPerRow + column + 1
             ' A pointer to the right of the last column hits no item, even though index was
             ' already computed.
-            If column >= AppState.MaxRecent Then
+            If column >= AppState.ThumbnailsPerRow Then
                 StaticReady = False
                 Exit Sub
             End If
@@ -129,9 +129,9 @@ Partial Public Class MainForm
                 Exit Sub
             End If
 
-            ' AppState.CurrentPage is the highest valid index. Unchanged hovers skip the refresh
+            ' AppState.EntryCount is the highest valid index. Unchanged hovers skip the refresh
             ' and label updates.
-            If index <= AppState.CurrentPage AndAlso index <> _currentIndex Then
+            If index <= AppState.EntryCount AndAlso index <> _currentIndex Then
 
                 _currentIndex = index
                 AllPictureBox.Refresh()
@@ -205,9 +205,9 @@ Partial Public Class MainForm
         ' ItemCount is the first visible index, written by PaintThumbnails.
         CurrentItemIndex = ItemCount
 
-        If column >= AppState.MaxRecent Or row < 0 Then Exit Sub
+        If column >= AppState.ThumbnailsPerRow Or row < 0 Then Exit Sub
 
-        Dim index As Integer = row * AppState.MaxRecent + column + 1
+        Dim index As Integer = row * AppState.ThumbnailsPerRow + column + 1
 
 
         isClick = False
@@ -217,7 +217,7 @@ Partial Public Class MainForm
 
 
         If isClick = True Then
-            If index <= AppState.CurrentPage Then
+            If index <= AppState.EntryCount Then
 
                 ' A click on a different item only selects it. A click on the already-selected
                 ' item toggles its check unless IsHidden is set.
@@ -262,7 +262,7 @@ Partial Public Class MainForm
     Private Sub ShowSelectedDetails()
 
         ' Guard for an empty list, because Entries(_currentIndex) is read unconditionally below.
-        If AppState.CurrentPage <= 0 Then Exit Sub
+        If AppState.EntryCount <= 0 Then Exit Sub
 
 
         FolderLabel.Text = Path.GetDirectoryName(AppState.Entries(_currentIndex).FileName)
@@ -382,9 +382,9 @@ Partial Public Class MainForm
         Dim thumbSize As Integer = 96
 
 
-        ' The first visible index, firstRow * MaxRecent + 1, which the mouse handlers copy into
+        ' The first visible index, firstRow * ThumbnailsPerRow + 1, which the mouse handlers copy into
         ' CurrentItemIndex.
-        ItemCount = 0 + (0 + ScrollPosition * 0 + firstRow) * AppState.MaxRecent + 1
+        ItemCount = 0 + (0 + ScrollPosition * 0 + firstRow) * AppState.ThumbnailsPerRow + 1
 
 
         ' One extra row, plus the inclusive loop bound, covers rows cut off at the top and bottom
@@ -393,15 +393,15 @@ Partial Public Class MainForm
 
 
         Dim band As New SolidBrush(Color.FromArgb(100, 255, 255, 255))
-        e.Graphics.FillRectangle(band, AppState.MaxRecent * cellSize + 10 - 5 - 5, 0, cellSize, AllPictureBox.Height)
+        e.Graphics.FillRectangle(band, AppState.ThumbnailsPerRow * cellSize + 10 - 5 - 5, 0, cellSize, AllPictureBox.Height)
 
         Dim label As String
 
 
-        For col As Integer = 0 To AppState.MaxRecent - 1
+        For col As Integer = 0 To AppState.ThumbnailsPerRow - 1
             For row As Integer = 0 To rowCount
-                Dim index As Integer = col + (row + ScrollPosition * 0 + firstRow) * AppState.MaxRecent + 1
-                If 1 <= index And index <= AppState.CurrentPage Then
+                Dim index As Integer = col + (row + ScrollPosition * 0 + firstRow) * AppState.ThumbnailsPerRow + 1
+                If 1 <= index And index <= AppState.EntryCount Then
 
 
                     ' The size label is filled in once from FileSize and cached in FileSizeText. Later paints
@@ -565,15 +565,15 @@ Partial Public Class MainForm
     End Sub
 
     ''' <summary>
-    ''' Builds two images: a 96 px red-on-yellow cross in AppState.CurrentBitmap, and the
+    ''' Builds two images: a 96 px red-on-yellow cross in AppState.UnreadableBitmap, and the
     ''' checked-box glyph in CurrentImage. _boldFont must be set before this runs.
     ''' </summary>
     Private Sub CreateCheckIcon()
         Dim size As Integer = 96
-        AppState.CurrentBitmap = New Bitmap(size, size)
+        AppState.UnreadableBitmap = New Bitmap(size, size)
 
 
-        Dim gfx As Graphics = Graphics.FromImage(AppState.CurrentBitmap)
+        Dim gfx As Graphics = Graphics.FromImage(AppState.UnreadableBitmap)
         Dim startPos As Integer = 8
         Dim endPos As Integer = size - 8
 
@@ -645,9 +645,9 @@ Partial Public Class MainForm
         SelectAllCheckBox.Refresh()
         System.Threading.Thread.Sleep(500)
 
-        ' Starts at index 0, although the grid uses 1-based indexes, so Entries needs CurrentPage
+        ' Starts at index 0, although the grid uses 1-based indexes, so Entries needs EntryCount
         ' + 1 slots.
-        For i As Integer = 0 To AppState.CurrentPage
+        For i As Integer = 0 To AppState.EntryCount
             AppState.Entries(i).IsChecked = True
         Next
         AllPictureBox.Refresh()
@@ -665,7 +665,7 @@ Partial Public Class MainForm
         DeselectAllCheckBox.Refresh()
         System.Threading.Thread.Sleep(500)
 
-        For i As Integer = 0 To AppState.CurrentPage
+        For i As Integer = 0 To AppState.EntryCount
             AppState.Entries(i).IsChecked = False
         Next
         AllPictureBox.Refresh()
@@ -680,7 +680,7 @@ Partial Public Class MainForm
         InvertAllCheckBox.Refresh()
         System.Threading.Thread.Sleep(500)
 
-        For i As Integer = 0 To AppState.CurrentPage
+        For i As Integer = 0 To AppState.EntryCount
             AppState.Entries(i).IsChecked = Not AppState.Entries(i).IsChecked
         Next
         AllPictureBox.Refresh()
@@ -714,7 +714,7 @@ Partial Public Class MainForm
         If LaunchViewerCheckBox.Checked = True AndAlso ContentPanel.Top >= -16 Then Call AnimatePanelSlide(sender, e)
 
         ' Needs at least one item and a selected index of 1 or more.
-        If True AndAlso AppState.CurrentPage >= 1 AndAlso IsBusy = True AndAlso _currentIndex >= 1 Then
+        If True AndAlso AppState.EntryCount >= 1 AndAlso IsBusy = True AndAlso _currentIndex >= 1 Then
             Dim previousSize As Size = AppState.BigImageWindow.Size
             If AppState.IsLoading Then
                 AppState.BigImageWindow.WindowState = FormWindowState.Normal

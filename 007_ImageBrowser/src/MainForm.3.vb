@@ -4,11 +4,11 @@ Partial Public Class MainForm
     Private Sub UpdateSelectionCount()
         Dim v As Integer
         v = 0
-        ' Entries are 1-based, and CurrentPage is the number of entries.
-        For i As Integer = 1 To AppState.CurrentPage
+        ' Entries are 1-based, and EntryCount is the number of entries.
+        For i As Integer = 1 To AppState.EntryCount
             If AppState.Entries(i).IsChecked Then v += 1
         Next
-        Lbl_選択数.Text = "選択 " & v & "/" & AppState.CurrentPage
+        Lbl_選択数.Text = "選択 " & v & "/" & AppState.EntryCount
     End Sub
 
     Private Sub ApplyWindowState()
@@ -484,9 +484,9 @@ Partial Public Class MainForm
     ''' tick.
     ''' </summary>
     Private Sub UpdateFlickScroll() Handles RefreshTimer.Tick
-        ' With no more than four rows of MaxRecent thumbnails there is nothing to scroll. Example:
+        ' With no more than four rows of ThumbnailsPerRow thumbnails there is nothing to scroll. Example:
         ' 5 per row and 20 entries exit here.
-        If AppState.CurrentPage <= AppState.MaxRecent * 4 Then Exit Sub
+        If AppState.EntryCount <= AppState.ThumbnailsPerRow * 4 Then Exit Sub
         Dim MoveDt As Integer
         Dim gMoveDy As Integer
         Dim MoveMsfromKeijou As String
@@ -523,7 +523,7 @@ Partial Public Class MainForm
                 If IsResized Then
                     ' Example: 500 entries give 500 / 100 * 120 / 5 = 120 pixels per tick in the
                     ' drag's direction.
-                    _scrollVelocity = AppState.CurrentPage / 100 * 120 * Math.Sign(_scrollVelocity) / 5
+                    _scrollVelocity = AppState.EntryCount / 100 * 120 * Math.Sign(_scrollVelocity) / 5
                 End If
 
                 ' A drag that takes longer than one second becomes a 1-pixel-per-tick nudge.
@@ -555,9 +555,9 @@ Partial Public Class MainForm
         If Math.Abs(_scrollVelocity) >= 1 / 4 Then
             ' A positive velocity, from a downward drag, moves toward 0, the top of the list.
             SimulationMoveY = ScaleX - _scrollVelocity
-            ' Valid positions run from 0 to ColumnCount - IntervalMs. Reaching either end clamps
+            ' Valid positions run from 0 to ScrollRange - IntervalMs. Reaching either end clamps
             ' the position there and stops the motion.
-            If 0 <= SimulationMoveY And SimulationMoveY <= AppState.ColumnCount - IntervalMs Then
+            If 0 <= SimulationMoveY And SimulationMoveY <= AppState.ScrollRange - IntervalMs Then
                 ScaleX = SimulationMoveY
                 ScrollPosition = CInt(SimulationMoveY)
                 _scrollOffset = ScrollPosition
@@ -567,7 +567,7 @@ Partial Public Class MainForm
                 If SimulationMoveY <= 0! Then
                     SimulationMoveY = 0!
                 Else
-                    SimulationMoveY = AppState.ColumnCount - IntervalMs
+                    SimulationMoveY = AppState.ScrollRange - IntervalMs
                 End If
                 _scrollVelocity = 0!
                 ScrollPosition = CInt(SimulationMoveY)
@@ -589,7 +589,7 @@ Partial Public Class MainForm
 
     ''' <summary>
     ''' Rebuilds 表示対象 for every entry and recounts each filter's matches. Entries are read from
-    ''' index 1 to CurrentPage; index 0 is reset but never counted or filtered.
+    ''' index 1 to EntryCount; index 0 is reset but never counted or filtered.
     ''' </summary>
     Private Sub ApplyFilters()
         If Not IsLoading And Not IsSelecting And Not IsDirty And Not IsPaused Then Exit Sub
@@ -607,8 +607,8 @@ Partial Public Class MainForm
         IsSelecting = True
         IsDirty = True
         IsPaused = True
-        ReDim bFreshButtons(AppState.CurrentPage)
-        For i As Integer = 0 To AppState.CurrentPage
+        ReDim bFreshButtons(AppState.EntryCount)
+        For i As Integer = 0 To AppState.EntryCount
             AppState.Entries(i).表示対象 = True
             bFreshButtons(i) = True
         Next
@@ -620,7 +620,7 @@ Partial Public Class MainForm
             If Chk_範囲A最小.Checked Then MinButton = True
             If Chk_範囲A最大.Checked Then MaxButton = True
             Dim CounterFromDateOrID As Integer = 0
-            For i As Integer = 1 To AppState.CurrentPage
+            For i As Integer = 1 To AppState.EntryCount
                 Dim AddsForSlide As Boolean = True
                 Dim ThisLeft As Integer = AppState.Entries(i).Width
                 If MinButton Then
@@ -657,7 +657,7 @@ Partial Public Class MainForm
             If Chk_範囲B最小.Checked Then MinButton = True
             If Chk_範囲B最大.Checked Then MaxButton = True
             Dim CounterFromDateOrID As Integer = 0
-            For i As Integer = 1 To AppState.CurrentPage
+            For i As Integer = 1 To AppState.EntryCount
                 Dim AddsForSlide As Boolean = True
                 Dim ThisVar As Integer = AppState.Entries(i).Height
                 If MinButton Then
@@ -689,7 +689,7 @@ Partial Public Class MainForm
             If Not Chk_日付絞込.Checked Then IsCheckedButton = False
 
             Dim CounterFromDateOrID As Integer = 0
-            For i As Integer = 1 To AppState.CurrentPage
+            For i As Integer = 1 To AppState.EntryCount
                 Dim AddsForSlide As Boolean = True
                 Dim ThisDT As DateTime = AppState.Entries(i).CreationLimit
                 ' DateDiff by day ignores the time of day, so an entry on the From or To date is
@@ -720,7 +720,7 @@ Partial Public Class MainForm
             Dim IsCheckedButton As Boolean = Chk_時刻.Checked
             If Not Chk_日付絞込.Checked Then IsCheckedButton = False
             Dim CounterFromDateOrID As Integer = 0
-            For i As Integer = 1 To AppState.CurrentPage
+            For i As Integer = 1 To AppState.EntryCount
                 Dim AddsForSlide As Boolean = True
                 Dim ThisDT As DateTime = AppState.Entries(i).LastWriteLimit
                 Dim D1 As Long = DateDiff(DateInterval.Day, LastCheckTime, ThisDT)
@@ -754,7 +754,7 @@ Partial Public Class MainForm
         If Chk_部屋5.Checked Then MichiRooms(5) = True
 
         Dim Checkd As Boolean = Chk_部屋絞込.Checked
-        For i As Integer = 1 To AppState.CurrentPage
+        For i As Integer = 1 To AppState.EntryCount
             Dim fk As Integer = AppState.Entries(i).Rating
             ' 所属部屋 is used as an index into MichiRooms, so it has to lie between 0 and 5.
             If MichiRooms(fk) Then
@@ -771,7 +771,7 @@ Partial Public Class MainForm
 
         Dim Checkd3 As Boolean = Chk_連番.Checked
         Dim Cnt4 As Integer = 0
-        For i As Integer = 1 To AppState.CurrentPage
+        For i As Integer = 1 To AppState.EntryCount
             If AppState.Entries(i).IsAnimated Then
                 Cnt4 += 1
             ElseIf Checkd3 Then
@@ -791,7 +791,7 @@ Partial Public Class MainForm
             Chk_連番.Checked = False
             Chk_連番.Enabled = False
             Lbl_連番該当.Enabled = False
-        ElseIf Cnt4 = AppState.CurrentPage Then
+        ElseIf Cnt4 = AppState.EntryCount Then
             Chk_連番.Enabled = False
         Else
             Chk_連番.Enabled = True
@@ -803,13 +803,13 @@ Partial Public Class MainForm
         IsPaused = False
         Dim CounterFromAddress As Integer = 0
         ' The total counts the entries that survived every filter, shown like "37 / 120".
-        For q As Integer = 1 To AppState.CurrentPage
+        For q As Integer = 1 To AppState.EntryCount
             If AppState.Entries(q).表示対象 Then CounterFromAddress += 1
         Next
         If CounterFromAddress = 0 Then
             Lbl_絞込結果.Text = lbLv
         Else
-            Lbl_絞込結果.Text = CounterFromAddress & " / " & AppState.CurrentPage
+            Lbl_絞込結果.Text = CounterFromAddress & " / " & AppState.EntryCount
         End If
 
         IsSaved = True
@@ -829,18 +829,18 @@ Partial Public Class MainForm
 
         ' The layout treats 120 pixels as one cell, so the count per row is the width divided by
         ' 120, with a floor of 4.
-        AppState.MaxRecent = CInt(Int(Pic_一覧.Width / 120))
-        If AppState.MaxRecent < 4 Then AppState.MaxRecent = 4
+        AppState.ThumbnailsPerRow = CInt(Int(Pic_一覧.Width / 120))
+        If AppState.ThumbnailsPerRow < 4 Then AppState.ThumbnailsPerRow = 4
         ' The constants cancel, leaving whole rows times 120. Example: 50 entries at a 610-pixel
-        ' width give MaxRecent 5, vTem 1200 and ColumnCount 1201.
-        Dim vTem As Integer = CInt((Int(AppState.CurrentPage / AppState.MaxRecent) - 3 + 1 + 2) * 120)
+        ' width give ThumbnailsPerRow 5, vTem 1200 and ScrollRange 1201.
+        Dim vTem As Integer = CInt((Int(AppState.EntryCount / AppState.ThumbnailsPerRow) - 3 + 1 + 2) * 120)
         If vTem < 0 Then vTem = 0
-        AppState.ColumnCount = vTem + 1
+        AppState.ScrollRange = vTem + 1
         ' Keeps the row of the 1-based CurrentItemIndex at the top after the reflow. Example: item
         ' 12 with 5 per row is in row 2, at offset 240.
-        Dim vTem2 As Integer = CInt(Int((CurrentItemIndex - 1) / AppState.MaxRecent))
+        Dim vTem2 As Integer = CInt(Int((CurrentItemIndex - 1) / AppState.ThumbnailsPerRow))
         vTem2 = vTem2 * 120
-        If 0 <= vTem2 And vTem2 <= AppState.ColumnCount Then
+        If 0 <= vTem2 And vTem2 <= AppState.ScrollRange Then
             _scrollOffset = vTem2
             ScrollPosition = _scrollOffset
             Pic_一覧.Refresh()

@@ -70,7 +70,7 @@ Partial Public Class MainForm
             source.Dispose()
 
         Catch ex As Exception
-            thumbnail = AppState.CurrentBitmap.Clone
+            thumbnail = AppState.UnreadableBitmap.Clone
             sizeText = "## × ##"
             imageWidth = 0
             imageHeight = 0
@@ -131,16 +131,16 @@ Partial Public Class MainForm
         Dim lastWriteLimit As Date
         lastWriteLimit = lastWriteTime
         ' Rebuilding the date from year, month and day drops the time of day, so 14:30 becomes
-        ' midnight of the same day. The next line then moves it forward by AppState.CurrentIndex
+        ' midnight of the same day. The next line then moves it forward by AppState.YearOffset
         ' whole years.
         lastWriteLimit = lastWriteLimit.Year & "/" & lastWriteLimit.Month & "/" & lastWriteLimit.Day & " 00:00:00"
-        lastWriteLimit = DateAdd(DateInterval.Year, AppState.CurrentIndex, lastWriteLimit)
+        lastWriteLimit = DateAdd(DateInterval.Year, AppState.YearOffset, lastWriteLimit)
         AppState.Entries(_currentIndex).LastWriteLimit = lastWriteLimit
 
         Dim creationLimit As Date
         creationLimit = creationTime
         creationLimit = creationLimit.Year & "/" & creationLimit.Month & "/" & creationLimit.Day & " 00:00:00"
-        creationLimit = DateAdd(DateInterval.Year, AppState.CurrentIndex, creationLimit)
+        creationLimit = DateAdd(DateInterval.Year, AppState.YearOffset, creationLimit)
         AppState.Entries(_currentIndex).CreationLimit = creationLimit
 
         ' Sorting runs only after every field of the entry is set.
@@ -162,7 +162,7 @@ Partial Public Class MainForm
             Exit Sub
         End If
 
-        For i = 1 To AppState.CurrentPage
+        For i = 1 To AppState.EntryCount
             With AppState.Entries(i)
                 If .表示対象 = True Then
                     .IsChecked = True
@@ -181,7 +181,7 @@ Partial Public Class MainForm
             Exit Sub
         End If
 
-        For i = 1 To AppState.CurrentPage
+        For i = 1 To AppState.EntryCount
             With AppState.Entries(i)
                 If .表示対象 = True Then
                     .IsChecked = False
@@ -223,16 +223,16 @@ Partial Public Class MainForm
         busyCount = 0
         allBusy = False
 
-        ' Entries is 1-based and CurrentPage is its count, so a list of one entry or none is not
+        ' Entries is 1-based and EntryCount is its count, so a list of one entry or none is not
         ' saved.
-        If AppState.CurrentPage <= 1 Then Exit Sub
+        If AppState.EntryCount <= 1 Then Exit Sub
 
         ' Drive letter and first two characters come from entry 1 even when it is unchecked. "\\"
         ' marks a network path.
         driveLetter = Mid(AppState.Entries(1).FilePath, 1, 1)
         headChars = Mid(AppState.Entries(1).FilePath, 1, 2)
 
-        For i = 1 To AppState.CurrentPage
+        For i = 1 To AppState.EntryCount
             If AppState.Entries(i).IsChecked = True Then
                 firstChar = Mid(AppState.Entries(i).FilePath, 1, 1)
                 ' One checked entry on another letter is enough to send the dialog to DataFolder.
@@ -266,7 +266,7 @@ Partial Public Class MainForm
             listExt = PlistExtension
         End If
 
-        If AppState.CurrentPage <= 1 Then Exit Sub
+        If AppState.EntryCount <= 1 Then Exit Sub
 
         Dim baseDir As String
         Dim listDir As String
@@ -704,16 +704,16 @@ ShowSaveDialog:
         AppState.ImageListWindow.AppendListFile()
         AppState.ImageListWindow.Hide()
         Me.Show()
-        If AppState.CurrentPage = 0 Then Exit Sub
+        If AppState.EntryCount = 0 Then Exit Sub
         SlideTimer.Enabled = True
 
         Dim columns As Int32
-        ' The -3 + 1 + 2 cancel out, so this is Int(CurrentPage / MaxRecent) * 120. With 250
-        ' entries and MaxRecent 100 it gives 2 * 120 = 240. Fewer entries than MaxRecent give 0,
+        ' The -3 + 1 + 2 cancel out, so this is Int(EntryCount / ThumbnailsPerRow) * 120. With 250
+        ' entries and ThumbnailsPerRow 100 it gives 2 * 120 = 240. Fewer entries than ThumbnailsPerRow give 0,
         ' which the next line raises to 1.
-        columns = (Int(AppState.CurrentPage / AppState.MaxRecent) - 3 + 1 + 2) * 120
+        columns = (Int(AppState.EntryCount / AppState.ThumbnailsPerRow) - 3 + 1 + 2) * 120
         If columns <= 0 Then columns = 1
-        AppState.ColumnCount = columns
+        AppState.ScrollRange = columns
 
         'プロパティービューの更新が必要
         If _currentIndex <= 0 Then _currentIndex = 1
@@ -741,7 +741,7 @@ ShowSaveDialog:
         HasDroppedPath = False
 
 
-        If AppState.CurrentPage >= 1 Then
+        If AppState.EntryCount >= 1 Then
             ThumbnailGrid.ContextMenuStrip = GridContextMenu
             SaveListButton.Enabled = True
 
@@ -762,7 +762,7 @@ ShowSaveDialog:
 
         End If
         ShowSelectionItem.Checked = True
-        If AppState.CurrentPage >= 1 Then
+        If AppState.EntryCount >= 1 Then
             _currentIndex = 1
             Call RequestImageRefresh()
         End If

@@ -42,13 +42,13 @@ Partial Public Class MainForm
             form11.ShowDialog()
 
             Dim areaHeight As Integer
-            ' The constants cancel out, so this is Int(CurrentPage / MaxRecent) * 120. For
-            ' example, 25 entries with MaxRecent 5 give 600, and fewer than MaxRecent entries give
+            ' The constants cancel out, so this is Int(EntryCount / ThumbnailsPerRow) * 120. For
+            ' example, 25 entries with ThumbnailsPerRow 5 give 600, and fewer than ThumbnailsPerRow entries give
             ' 0, which the next line raises to 1.
-            areaHeight = (Int(AppState.CurrentPage / AppState.MaxRecent) - 3 + 1 + 2) * 120
+            areaHeight = (Int(AppState.EntryCount / AppState.ThumbnailsPerRow) - 3 + 1 + 2) * 120
 
             If areaHeight <= 0 Then areaHeight = 1
-            AppState.ColumnCount = areaHeight
+            AppState.ScrollRange = areaHeight
 
             AppState.IsDirty = False
 
@@ -73,7 +73,7 @@ Partial Public Class MainForm
 
         ' With nothing loaded, the method stops before reading Entries, so the detail fields keep
         ' their old values.
-        If _currentIndex <= 0 And AppState.CurrentPage = 0 Then
+        If _currentIndex <= 0 And AppState.EntryCount = 0 Then
             _currentIndex = 0 : Exit Sub
         End If
 
@@ -105,7 +105,7 @@ Partial Public Class MainForm
 
         ' The list context menu and its delete item are enabled only when at least one entry is
         ' loaded.
-        If AppState.CurrentPage >= 1 Then
+        If AppState.EntryCount >= 1 Then
             anivews.ContextMenuStrip = amlist
             削除ToolStripMenuItem.Enabled = True
 
@@ -117,7 +117,7 @@ Partial Public Class MainForm
         If StaticFlagThree Then
             StaticFlagThree = False
             AppState.BigImageWindow.Opacity = 0.01
-            If AppState.CurrentPage >= 1 Then
+            If AppState.EntryCount >= 1 Then
                 _currentIndex = 1
                 Call RequestImageRefresh()
             End If
@@ -209,7 +209,7 @@ Partial Public Class MainForm
 
         IsLoading = True
 
-        If AppState.CurrentPage >= 1 Then
+        If AppState.EntryCount >= 1 Then
             anivews.ContextMenuStrip = amlist
             削除ToolStripMenuItem.Enabled = True
 
@@ -241,15 +241,15 @@ Partial Public Class MainForm
             Exit Sub
         End If
 
-        ' Only indices 1 to CurrentPage are used; element 0 stays False.
-        Dim removed(AppState.CurrentPage) As Boolean
+        ' Only indices 1 to EntryCount are used; element 0 stays False.
+        Dim removed(AppState.EntryCount) As Boolean
         Dim deletableCount As Integer 'カウント変数
         Dim networkCount As Integer
         Dim prefix As String
         deletableCount = 0
         networkCount = 0
 
-        For i = 1 To AppState.CurrentPage
+        For i = 1 To AppState.EntryCount
 
             removed(i) = False
 
@@ -270,7 +270,7 @@ Partial Public Class MainForm
             End If
         Next
 
-        If AppState.CurrentPage <= 0 Then
+        If AppState.EntryCount <= 0 Then
             MsgBox("該当画像が 0個なので削除できません")
             Exit Sub
         End If
@@ -313,7 +313,7 @@ Partial Public Class MainForm
         AppState.BigImageWindow.BigPictureBox.Image = New Drawing.Bitmap(10, 10)
 
         Dim deletedCount As Integer : deletedCount = 0
-        For i = 1 To AppState.CurrentPage
+        For i = 1 To AppState.EntryCount
             Dim fileName As String : fileName = AppState.Entries(i).FileName 'ファイル名を所得
             If AppState.Entries(i).IsChecked Then
                 If File.Exists(fileName) Then
@@ -349,14 +349,14 @@ Partial Public Class MainForm
 
         '削除した画像を削除する
 
-        Dim newCount As Integer = AppState.CurrentPage
+        Dim newCount As Integer = AppState.EntryCount
         Dim lastIndex As Integer = 0
 
         ' Walks from the end so that shifting later entries down never moves an unvisited flag
         ' into an index already passed. Example: with 5 entries and 2 and 4 marked, at 4 entry 5
         ' moves to 4 and the count becomes 4; at 2 entries 3 and 4 move down and the count becomes
         ' 3.
-        For i = AppState.CurrentPage To 1 Step -1
+        For i = AppState.EntryCount To 1 Step -1
 
             Dim isRemoved As Boolean
             isRemoved = removed(i)
@@ -375,9 +375,9 @@ Partial Public Class MainForm
             End If
         Next i
 
-        AppState.CurrentPage = newCount
+        AppState.EntryCount = newCount
         ' Entries is 1-based with slot 0 unused, so the upper bound equals the new count.
-        ReDim Preserve AppState.Entries(AppState.CurrentPage)
+        ReDim Preserve AppState.Entries(AppState.EntryCount)
 
         ' After compaction the view returns to the first entry and both scroll values reset.
         _currentIndex = 1
@@ -389,7 +389,7 @@ Partial Public Class MainForm
         ThumbnailView.Refresh()
 
         ' Deleting every loaded picture ends the application here.
-        If AppState.CurrentPage = 0 Then
+        If AppState.EntryCount = 0 Then
             StartPanel.Enabled = True
             MsgBox("読み込んだ画像が全て削除されたので終了します")
             Call ExitApplication()
@@ -397,10 +397,10 @@ Partial Public Class MainForm
         End If
 
         Dim areaHeight As Integer
-        areaHeight = (Int(AppState.CurrentPage / AppState.MaxRecent) - 3 + 1 + 2) * 120
+        areaHeight = (Int(AppState.EntryCount / AppState.ThumbnailsPerRow) - 3 + 1 + 2) * 120
 
         If areaHeight <= 0 Then areaHeight = 1
-        AppState.ColumnCount = areaHeight
+        AppState.ScrollRange = areaHeight
 
         If MsgBox("削除完了しました" & vbNewLine & vbNewLine & "残った画像全部にチェックを入れますか", vbYesNo) = vbYes Then
             LinkLabel45.Checked = True
@@ -420,11 +420,11 @@ Partial Public Class MainForm
     ''' </summary>
     Private Sub ExcludeCheckedImages() 'リストから選択して除く
 
-        Dim removed(AppState.CurrentPage) As Boolean
+        Dim removed(AppState.EntryCount) As Boolean
         Dim targetCount As Integer 'カウント変数
 
         targetCount = 0
-        For i = 1 To AppState.CurrentPage
+        For i = 1 To AppState.EntryCount
 
             removed(i) = False
 
@@ -441,7 +441,7 @@ Partial Public Class MainForm
         End If
 
         ' Excluding every loaded picture is refused, so this path never empties the list.
-        If targetCount = AppState.CurrentPage Then
+        If targetCount = AppState.EntryCount Then
             MsgBox("画像全部を除外しようとしているので除外できません")
             Exit Sub
         End If
@@ -451,7 +451,7 @@ Partial Public Class MainForm
         End If
 
         Dim excludedCount As Integer : excludedCount = 0
-        For i = 1 To AppState.CurrentPage
+        For i = 1 To AppState.EntryCount
             Dim fileName As String : fileName = AppState.Entries(i).FileName 'ファイル名を所得
             If AppState.Entries(i).IsChecked Then
 
@@ -465,10 +465,10 @@ Partial Public Class MainForm
 
         '削除した画像を削除する
 
-        Dim newCount As Integer = AppState.CurrentPage
+        Dim newCount As Integer = AppState.EntryCount
         Dim lastIndex As Integer = 0
 
-        For i = AppState.CurrentPage To 1 Step -1
+        For i = AppState.EntryCount To 1 Step -1
 
             Dim isRemoved As Boolean
             isRemoved = removed(i)
@@ -485,9 +485,9 @@ Partial Public Class MainForm
             End If
         Next i
 
-        AppState.CurrentPage = newCount
+        AppState.EntryCount = newCount
 
-        ReDim Preserve AppState.Entries(AppState.CurrentPage)
+        ReDim Preserve AppState.Entries(AppState.EntryCount)
 
         _currentIndex = 1
 
@@ -498,17 +498,17 @@ Partial Public Class MainForm
         anivews.Refresh()
         ThumbnailView.Refresh()
 
-        If AppState.CurrentPage = 0 Then
+        If AppState.EntryCount = 0 Then
             StartPanel.Enabled = True
             MsgBox("読み込んだ画像が全て除外されたので終了します")
             Call ExitApplication()
         End If
 
         Dim areaHeight As Integer
-        areaHeight = (Int(AppState.CurrentPage / AppState.MaxRecent) - 3 + 1 + 2) * 120
+        areaHeight = (Int(AppState.EntryCount / AppState.ThumbnailsPerRow) - 3 + 1 + 2) * 120
 
         If areaHeight <= 0 Then areaHeight = 1
-        AppState.ColumnCount = areaHeight
+        AppState.ScrollRange = areaHeight
 
         If MsgBox("除外完了しました" & vbNewLine & vbNewLine & "残った画像全部にチェックを入れますか", vbYesNo) = vbYes Then
             LinkLabel45.Checked = True
@@ -528,11 +528,11 @@ Partial Public Class MainForm
     ''' </summary>
     Private Sub ExcludeUncheckedImages() Handles ExcludeNonSelectedMenuItem.Click
 
-        Dim removed(AppState.CurrentPage) As Boolean
+        Dim removed(AppState.EntryCount) As Boolean
         Dim targetCount As Integer 'カウント変数
 
         targetCount = 0
-        For i = 1 To AppState.CurrentPage
+        For i = 1 To AppState.EntryCount
 
             removed(i) = False
 
@@ -550,7 +550,7 @@ Partial Public Class MainForm
             Exit Sub
         End If
 
-        If targetCount = AppState.CurrentPage Then
+        If targetCount = AppState.EntryCount Then
             MsgBox("画像全部を除外しようとしているので除外できません")
             Exit Sub
         End If
@@ -560,7 +560,7 @@ Partial Public Class MainForm
         End If
 
         Dim excludedCount As Integer : excludedCount = 0
-        For i = 1 To AppState.CurrentPage
+        For i = 1 To AppState.EntryCount
             Dim fileName As String : fileName = AppState.Entries(i).FileName 'ファイル名を所得
             If AppState.Entries(i).IsChecked = False Then
 
@@ -574,10 +574,10 @@ Partial Public Class MainForm
 
         '削除した画像を削除する
 
-        Dim newCount As Integer = AppState.CurrentPage
+        Dim newCount As Integer = AppState.EntryCount
         Dim lastIndex As Integer = 0
 
-        For i = AppState.CurrentPage To 1 Step -1
+        For i = AppState.EntryCount To 1 Step -1
 
             Dim isRemoved As Boolean
             isRemoved = removed(i)
@@ -594,11 +594,11 @@ Partial Public Class MainForm
             End If
         Next i
 
-        AppState.CurrentPage = newCount
+        AppState.EntryCount = newCount
 
         _currentIndex = 1
 
-        ReDim Preserve AppState.Entries(AppState.CurrentPage)
+        ReDim Preserve AppState.Entries(AppState.EntryCount)
 
         _scrollOffset = 0
 
@@ -607,7 +607,7 @@ Partial Public Class MainForm
         anivews.Refresh()
         ThumbnailView.Refresh()
 
-        If AppState.CurrentPage = 0 Then
+        If AppState.EntryCount = 0 Then
             StartPanel.Enabled = True
             MsgBox("読み込んだ画像が全て除外されたので終了します")
             Call ExitApplication()
@@ -615,10 +615,10 @@ Partial Public Class MainForm
         End If
 
         Dim areaHeight As Integer
-        areaHeight = (Int(AppState.CurrentPage / AppState.MaxRecent) - 3 + 1 + 2) * 120
+        areaHeight = (Int(AppState.EntryCount / AppState.ThumbnailsPerRow) - 3 + 1 + 2) * 120
 
         If areaHeight <= 0 Then areaHeight = 1
-        AppState.ColumnCount = areaHeight
+        AppState.ScrollRange = areaHeight
 
         If MsgBox("除外完了しました" & vbNewLine & vbNewLine & "残った画像全部にチェックを入れますか", vbYesNo) = vbYes Then
             LinkLabel45.Checked = True
@@ -639,11 +639,11 @@ Partial Public Class MainForm
     ''' </summary>
     Private Sub ExcludeAnimatedGifsKept() Handles ExcludeNonGifMenuItem.Click
 
-        Dim removed(AppState.CurrentPage) As Boolean
+        Dim removed(AppState.EntryCount) As Boolean
         Dim targetCount As Integer 'カウント変数
 
         targetCount = 0
-        For i = 1 To AppState.CurrentPage
+        For i = 1 To AppState.EntryCount
 
             removed(i) = False
 
@@ -657,7 +657,7 @@ Partial Public Class MainForm
             Exit Sub
         End If
 
-        If targetCount = AppState.CurrentPage Then
+        If targetCount = AppState.EntryCount Then
             MsgBox("画像全部を除外しようとしているので除外できません")
             Exit Sub
         End If
@@ -667,7 +667,7 @@ Partial Public Class MainForm
         End If
 
         Dim excludedCount As Integer : excludedCount = 0
-        For i = 1 To AppState.CurrentPage
+        For i = 1 To AppState.EntryCount
             Dim fileName As String : fileName = AppState.Entries(i).FileName 'ファイル名を所得
             If AppState.Entries(i).IsAnimated = False Then
 
@@ -681,10 +681,10 @@ Partial Public Class MainForm
 
         '削除した画像を削除する
 
-        Dim newCount As Integer = AppState.CurrentPage
+        Dim newCount As Integer = AppState.EntryCount
         Dim lastIndex As Integer = 0
 
-        For i = AppState.CurrentPage To 1 Step -1
+        For i = AppState.EntryCount To 1 Step -1
 
             Dim isRemoved As Boolean
             isRemoved = removed(i)
@@ -701,9 +701,9 @@ Partial Public Class MainForm
             End If
         Next i
 
-        AppState.CurrentPage = newCount
+        AppState.EntryCount = newCount
 
-        ReDim Preserve AppState.Entries(AppState.CurrentPage)
+        ReDim Preserve AppState.Entries(AppState.EntryCount)
 
         _currentIndex = 1
 
@@ -714,17 +714,17 @@ Partial Public Class MainForm
         anivews.Refresh()
         ThumbnailView.Refresh()
 
-        If AppState.CurrentPage = 0 Then
+        If AppState.EntryCount = 0 Then
             StartPanel.Enabled = True
             MsgBox("読み込んだ画像が全て除外されたので終了します")
             Call ExitApplication()
         End If
 
         Dim areaHeight As Integer
-        areaHeight = (Int(AppState.CurrentPage / AppState.MaxRecent) - 3 + 1 + 2) * 120
+        areaHeight = (Int(AppState.EntryCount / AppState.ThumbnailsPerRow) - 3 + 1 + 2) * 120
 
         If areaHeight <= 0 Then areaHeight = 1
-        AppState.ColumnCount = areaHeight
+        AppState.ScrollRange = areaHeight
 
         If MsgBox("除外完了しました" & vbNewLine & vbNewLine & "残った画像全部にチェックを入れますか", vbYesNo) = vbYes Then
             LinkLabel45.Checked = True
@@ -745,11 +745,11 @@ Partial Public Class MainForm
     ''' </summary>
     Private Sub ExcludeUnreadableFiles() Handles ExcludeUnreadableMenuItem.Click
 
-        Dim removed(AppState.CurrentPage) As Boolean
+        Dim removed(AppState.EntryCount) As Boolean
         Dim targetCount As Integer 'カウント変数
 
         targetCount = 0
-        For i = 1 To AppState.CurrentPage
+        For i = 1 To AppState.EntryCount
 
             removed(i) = False
 
@@ -765,7 +765,7 @@ Partial Public Class MainForm
             Exit Sub
         End If
 
-        If targetCount = AppState.CurrentPage Then
+        If targetCount = AppState.EntryCount Then
             MsgBox("画像全部を除外しようとしているので除外できません")
             Exit Sub
         End If
@@ -775,7 +775,7 @@ Partial Public Class MainForm
         End If
 
         Dim excludedCount As Integer : excludedCount = 0
-        For i = 1 To AppState.CurrentPage
+        For i = 1 To AppState.EntryCount
             Dim fileName As String : fileName = AppState.Entries(i).FileName 'ファイル名を所得
             If IO.File.Exists(fileName) Then
 
@@ -792,10 +792,10 @@ Partial Public Class MainForm
 
         '削除した画像を削除する
 
-        Dim newCount As Integer = AppState.CurrentPage
+        Dim newCount As Integer = AppState.EntryCount
         Dim lastIndex As Integer = 0
 
-        For i = AppState.CurrentPage To 1 Step -1
+        For i = AppState.EntryCount To 1 Step -1
 
             Dim isRemoved As Boolean
             isRemoved = removed(i)
@@ -812,9 +812,9 @@ Partial Public Class MainForm
             End If
         Next i
 
-        AppState.CurrentPage = newCount
+        AppState.EntryCount = newCount
 
-        ReDim Preserve AppState.Entries(AppState.CurrentPage)
+        ReDim Preserve AppState.Entries(AppState.EntryCount)
 
         _currentIndex = 1
 
@@ -825,17 +825,17 @@ Partial Public Class MainForm
         anivews.Refresh()
         ThumbnailView.Refresh()
 
-        If AppState.CurrentPage = 0 Then
+        If AppState.EntryCount = 0 Then
             StartPanel.Enabled = True
             MsgBox("読み込んだ画像が全て除外されたので終了します")
             Call ExitApplication()
         End If
 
         Dim areaHeight As Integer
-        areaHeight = (Int(AppState.CurrentPage / AppState.MaxRecent) - 3 + 1 + 2) * 120
+        areaHeight = (Int(AppState.EntryCount / AppState.ThumbnailsPerRow) - 3 + 1 + 2) * 120
 
         If areaHeight <= 0 Then areaHeight = 1
-        AppState.ColumnCount = areaHeight
+        AppState.ScrollRange = areaHeight
 
         If MsgBox("除外完了しました" & vbNewLine & vbNewLine & "残った画像全部にチェックを入れますか", vbYesNo) = vbYes Then
             LinkLabel45.Checked = True

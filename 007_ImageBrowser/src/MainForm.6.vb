@@ -187,7 +187,7 @@ Partial Public Class MainForm
         If ContentPanel.Top > -20 Then Exit Sub
         If VerticalLabel.Enabled = False Then Exit Sub
         If _currentIndex = 0 Then Exit Sub
-        If AppState.CurrentPage <= 0 Then Exit Sub
+        If AppState.EntryCount <= 0 Then Exit Sub
         Dim sFileName As String
         sFileName = AppState.Entries(_currentIndex).FileName
         Dim ss As String
@@ -215,21 +215,21 @@ Partial Public Class MainForm
         If AppState.Entries(_currentIndex).IsAnimated = False Then
             AppState.BigImageWindow.BigTimer.Enabled = False
             ' The previous working copy is released before it is deleted and overwritten. The
-            ' picture box gets a clone of CurrentBitmap, so it no longer holds the old image.
+            ' picture box gets a clone of UnreadableBitmap, so it no longer holds the old image.
             If IO.File.Exists(ファイル名と場所) = True Then
                 Try
                     _frameDimension = New Imaging.FrameDimension(ImageResources.ResourceAccessor.UntitledImage.FrameDimensionsList(0))
                     CurrentImage2.Dispose()
                 Catch ex As Exception
                 End Try
-                AppState.PlaceholderBitmap.Dispose()
+                AppState.ViewerBitmap.Dispose()
                 Try
                     IO.File.Delete(ファイル名と場所)
                 Catch ex As Exception
 
                 End Try
                 Try
-                    AppState.BigImageWindow.BigPictureBox.Image = CType(AppState.CurrentBitmap.Clone, Image)
+                    AppState.BigImageWindow.BigPictureBox.Image = CType(AppState.UnreadableBitmap.Clone, Image)
                 Catch ex As Exception
                     AppState.BigImageWindow.BigPictureBox.Image = New Bitmap(16, 16)
                     Dim i As Integer
@@ -250,10 +250,10 @@ Partial Public Class MainForm
 
                 End Try
             Else
-                AppState.PlaceholderBitmap = CType(AppState.CurrentBitmap.Clone, System.Drawing.Bitmap)
+                AppState.ViewerBitmap = CType(AppState.UnreadableBitmap.Clone, System.Drawing.Bitmap)
                 GoTo skp
             End If
-            AppState.PlaceholderBitmap.Dispose()
+            AppState.ViewerBitmap.Dispose()
         End If
         If AppState.Entries(_currentIndex).IsAnimated = True Then
             IsExcluded = False
@@ -285,12 +285,12 @@ Partial Public Class MainForm
             ' other is kept. For example, with ajo=2 and ajp=1, a 100×100 image becomes 50×100.
             If bx <> by Then
                 If (角度 <> 0) Then
-                    AppState.TrayWindow.RotateBitmap(AppState.PlaceholderBitmap, CStr(角度))
+                    AppState.TrayWindow.RotateBitmap(AppState.ViewerBitmap, CStr(角度))
                 End If
                 Dim ww, www As Integer
                 Dim hh, hhh As Integer
-                ww = AppState.PlaceholderBitmap.Width
-                www = AppState.PlaceholderBitmap.Height
+                ww = AppState.ViewerBitmap.Width
+                www = AppState.ViewerBitmap.Height
                 hh = ww
                 hhh = www
                 If bx * hh > by * hhh Then
@@ -308,26 +308,26 @@ Partial Public Class MainForm
                 End If
                 Dim bitER As New Bitmap(ww, www)
                 Dim grphER As Graphics = Graphics.FromImage(bitER)
-                grphER.DrawImage(AppState.PlaceholderBitmap, 0, 0, ww, www)
-                AppState.PlaceholderBitmap.Dispose()
-                ' The result is redrawn into a fresh bitmap of the same size, so PlaceholderBitmap
+                grphER.DrawImage(AppState.ViewerBitmap, 0, 0, ww, www)
+                AppState.ViewerBitmap.Dispose()
+                ' The result is redrawn into a fresh bitmap of the same size, so ViewerBitmap
                 ' never shares an object with bitER.
-                AppState.PlaceholderBitmap = New Bitmap(bitER.Width, bitER.Height)
-                grphER = Graphics.FromImage(AppState.PlaceholderBitmap)
+                AppState.ViewerBitmap = New Bitmap(bitER.Width, bitER.Height)
+                grphER = Graphics.FromImage(AppState.ViewerBitmap)
                 grphER.DrawImage(bitER, 0, 0, bitER.Width, bitER.Height)
                 bitER.Dispose()
             End If
             ' When ajo equals ajp only rotation is applied, with no resizing.
             If bx = by Then
                 If (角度 <> 0) Then
-                    AppState.TrayWindow.RotateBitmap(AppState.PlaceholderBitmap, CStr(角度))
+                    AppState.TrayWindow.RotateBitmap(AppState.ViewerBitmap, CStr(角度))
                 End If
             End If
         End If
 skp:
         If AppState.IsAnimated = False Then
             Try
-                AppState.BigImageWindow.BigPictureBox.Image = AppState.PlaceholderBitmap
+                AppState.BigImageWindow.BigPictureBox.Image = AppState.ViewerBitmap
             Catch ex As Exception
                 Dim i As Integer
                 i = 0
@@ -345,8 +345,8 @@ skp:
         AppState.BigImageWindow.Icon = System.Drawing.Icon.ExtractAssociatedIcon(Application.ExecutablePath)
         CType(AppState.BigImageWindow, Form).Text = "画像" + CStr(_currentIndex) + "番 : " + AppState.Entries(_currentIndex).Name
         AppState.BigImageWindow.BaseText = "画像" + CStr(_currentIndex) + "番 : " + AppState.Entries(_currentIndex).Name
-        AppState.BigImageWindow.OriginalWidth = AppState.PlaceholderBitmap.Width
-        AppState.BigImageWindow.OriginalHeight = AppState.PlaceholderBitmap.Height
+        AppState.BigImageWindow.OriginalWidth = AppState.ViewerBitmap.Width
+        AppState.BigImageWindow.OriginalHeight = AppState.ViewerBitmap.Height
         AppState.BigImageWindow.CreatedAt = CStr(AppState.Entries(_currentIndex).CreatedAt)
         AppState.BigImageWindow.ModifiedAt = CStr(AppState.Entries(_currentIndex).ModifiedAt)
         AppState.BigImageWindow.Rating = CStr(AppState.RatingLabels(AppState.Entries(_currentIndex).Rating))
@@ -385,7 +385,7 @@ skp:
     ''' <summary>
     ''' The decoded image is copied into a new bitmap and then disposed. This frees the file opened
     ''' by Bitmap.FromFile, so the working copy can be deleted on the next load. On any failure a
-    ''' clone of CurrentBitmap is used.
+    ''' clone of UnreadableBitmap is used.
     ''' </summary>
     Private Sub LoadBitmapFile(ByVal sFileName As String)
         If AppState.IsEnabled = False Then
@@ -396,13 +396,13 @@ skp:
                 Else
                     bit = CType(Bitmap.FromFile(sFileName), Bitmap)
                 End If
-                AppState.PlaceholderBitmap = New Bitmap(bit.Width, bit.Height)
-                Dim grphgraph As Graphics = Graphics.FromImage(AppState.PlaceholderBitmap)
+                AppState.ViewerBitmap = New Bitmap(bit.Width, bit.Height)
+                Dim grphgraph As Graphics = Graphics.FromImage(AppState.ViewerBitmap)
                 grphgraph.DrawImage(bit, 0, 0, bit.Width, bit.Height)
                 bit.Dispose()
             Catch ex As Exception
                 bit.Dispose()
-                AppState.PlaceholderBitmap = CType(AppState.CurrentBitmap.Clone, System.Drawing.Bitmap)
+                AppState.ViewerBitmap = CType(AppState.UnreadableBitmap.Clone, System.Drawing.Bitmap)
             End Try
         Else
             Try
@@ -413,53 +413,53 @@ skp:
                     Else
                         bit2 = CType(Bitmap.FromFile(sFileName), Bitmap)
                     End If
-                    AppState.PlaceholderBitmap = New Bitmap(bit2.Width, bit2.Height)
-                    Dim grphgraph2 As Graphics = Graphics.FromImage(AppState.PlaceholderBitmap)
+                    AppState.ViewerBitmap = New Bitmap(bit2.Width, bit2.Height)
+                    Dim grphgraph2 As Graphics = Graphics.FromImage(AppState.ViewerBitmap)
                     grphgraph2.DrawImage(bit2, 0, 0, bit2.Width, bit2.Height)
                     bit2.Dispose()
                 Catch ex As Exception
                     bit2.Dispose()
-                    AppState.PlaceholderBitmap = CType(AppState.CurrentBitmap.Clone, System.Drawing.Bitmap)
+                    AppState.ViewerBitmap = CType(AppState.UnreadableBitmap.Clone, System.Drawing.Bitmap)
                     ' A failed load returns here, so the small-image enlargement below is skipped.
                     Return
                 End Try
                 ' Images under 96 pixels on either side are enlarged with nearest-neighbour so the
                 ' shorter side becomes 96. For example, 24×48 becomes 96×192 and 48×24 becomes
                 ' 192×96.
-                If AppState.PlaceholderBitmap.Width < 96 Or AppState.PlaceholderBitmap.Height < 96 Then
-                    Dim bitER As New Bitmap(AppState.PlaceholderBitmap.Width, AppState.PlaceholderBitmap.Height)
+                If AppState.ViewerBitmap.Width < 96 Or AppState.ViewerBitmap.Height < 96 Then
+                    Dim bitER As New Bitmap(AppState.ViewerBitmap.Width, AppState.ViewerBitmap.Height)
                     Dim grphER As Graphics = Graphics.FromImage(bitER)
                     grphER.InterpolationMode = Drawing2D.InterpolationMode.NearestNeighbor
-                    grphER.DrawImage(AppState.PlaceholderBitmap, 0, 0, AppState.PlaceholderBitmap.Width, AppState.PlaceholderBitmap.Height)
+                    grphER.DrawImage(AppState.ViewerBitmap, 0, 0, AppState.ViewerBitmap.Width, AppState.ViewerBitmap.Height)
                     Dim ww, hh As Integer
-                    ww = AppState.PlaceholderBitmap.Width
-                    hh = AppState.PlaceholderBitmap.Height
+                    ww = AppState.ViewerBitmap.Width
+                    hh = AppState.ViewerBitmap.Height
                     Dim bEr As Boolean
                     bEr = False
                     ' This repeats the outer test, so bEr is always True at this point.
-                    If AppState.PlaceholderBitmap.Width < 96 Or AppState.PlaceholderBitmap.Height < 96 Then
-                        If AppState.PlaceholderBitmap.Width < AppState.PlaceholderBitmap.Height Then
-                            ww = CInt(AppState.PlaceholderBitmap.Width / AppState.PlaceholderBitmap.Width * 96)
-                            hh = CInt(AppState.PlaceholderBitmap.Height / AppState.PlaceholderBitmap.Width * 96)
+                    If AppState.ViewerBitmap.Width < 96 Or AppState.ViewerBitmap.Height < 96 Then
+                        If AppState.ViewerBitmap.Width < AppState.ViewerBitmap.Height Then
+                            ww = CInt(AppState.ViewerBitmap.Width / AppState.ViewerBitmap.Width * 96)
+                            hh = CInt(AppState.ViewerBitmap.Height / AppState.ViewerBitmap.Width * 96)
                         Else
-                            ww = CInt(AppState.PlaceholderBitmap.Width / AppState.PlaceholderBitmap.Height * 96)
-                            hh = CInt(AppState.PlaceholderBitmap.Height / AppState.PlaceholderBitmap.Height * 96)
+                            ww = CInt(AppState.ViewerBitmap.Width / AppState.ViewerBitmap.Height * 96)
+                            hh = CInt(AppState.ViewerBitmap.Height / AppState.ViewerBitmap.Height * 96)
                         End If
                         bEr = True
                     End If
-                    AppState.PlaceholderBitmap.Dispose()
+                    AppState.ViewerBitmap.Dispose()
                     Dim bitER2 As New Bitmap(ww, hh)
                     grphER = Graphics.FromImage(bitER2)
                     If bEr = True Then
                         grphER.InterpolationMode = Drawing2D.InterpolationMode.NearestNeighbor
                         grphER.DrawImage(bitER, 0, 0, ww, hh)
                     End If
-                    AppState.PlaceholderBitmap = CType(bitER2.Clone, Bitmap)
+                    AppState.ViewerBitmap = CType(bitER2.Clone, Bitmap)
                     bitER.Dispose()
                     bitER2.Dispose()
                 End If
             Catch ex As Exception
-                AppState.PlaceholderBitmap = CType(AppState.CurrentBitmap.Clone, System.Drawing.Bitmap)
+                AppState.ViewerBitmap = CType(AppState.UnreadableBitmap.Clone, System.Drawing.Bitmap)
             End Try
         End If
     End Sub

@@ -15,7 +15,7 @@ Partial Public Class MainForm
         Dim destfilename As String = ""
         Dim num As Integer = 0
         Dim num_cp As Integer = 0
-        For i As Integer = 1 To AppState.CurrentPage
+        For i As Integer = 1 To AppState.EntryCount
             Dim fn As String = AppState.Entries(i).FilePath
             If IO.File.Exists(fn) Then
                 If AppState.Entries(i).IsChecked Then
@@ -41,7 +41,7 @@ Partial Public Class MainForm
                         conf.RefreshTimer.Interval = 100
                         conf.StatusLabel.Text = "コピー中"
                         conf.StatusLabel.Refresh()
-                        Dim copiedstring As String = num_cp & "/" & i & "/" & AppState.CurrentPage
+                        Dim copiedstring As String = num_cp & "/" & i & "/" & AppState.EntryCount
                         conf.CountLabel.Text = copiedstring
                         conf.CountLabel.Refresh()
                         Static StaticTotal As Long = -1
@@ -159,7 +159,7 @@ Partial Public Class MainForm
     ''' <summary>
     ''' Walks from startwn in steps of directionauto until the first character differs,
     ''' case-insensitively. The new row times 120 is returned as the offset. For example, entry 25
-    ''' with MaxRecent 10 is on row 2, giving 240. If no different letter is found, nowy is returned
+    ''' with ThumbnailsPerRow 10 is on row 2, giving 240. If no different letter is found, nowy is returned
     ''' unchanged.
     ''' </summary>
     Private Function FindNextByInitial(ByVal startwn As Integer, ByVal nowy As Integer, ByVal directionauto As Integer) As Integer
@@ -176,12 +176,12 @@ Partial Public Class MainForm
                 End If
             Else
                 '行数
-                Dim nowl As Integer = Int((direction - 1) / AppState.MaxRecent)
+                Dim nowl As Integer = Int((direction - 1) / AppState.ThumbnailsPerRow)
                 ' The entry found becomes the current one, so the labels show it.
                 _currentIndex = direction
                 Return nowl * 120
             End If
-        Loop While direction <= AppState.CurrentPage
+        Loop While direction <= AppState.EntryCount
         Return nowy
     End Function
 
@@ -202,7 +202,7 @@ Partial Public Class MainForm
                 ' FirstColumn (-3..3) records the pressed band so Paint can highlight it. Setting
                 ' IsAscending stops MouseMove from dragging until the button is released.
                 FirstColumn = -3
-                y = y - AppState.ColumnCount / 10
+                y = y - AppState.ScrollRange / 10
             ElseIf ty < panelheight * 2 Then
                 FirstColumn = -2
                 y = FindNextByInitial(_currentIndex, _scrollOffset, -1)
@@ -211,7 +211,7 @@ Partial Public Class MainForm
                 y = _scrollOffset - 120
             ElseIf panelh - panelheight < ty Then
                 FirstColumn = 3
-                y = y + AppState.ColumnCount / 10
+                y = y + AppState.ScrollRange / 10
             ElseIf panelh - panelheight * 2 < ty Then
                 FirstColumn = 2
                 y = FindNextByInitial(_currentIndex, _scrollOffset, 1)
@@ -220,7 +220,7 @@ Partial Public Class MainForm
                 y = _scrollOffset + 120
             End If
             If y < 0 Then y = 0
-            If AppState.ColumnCount - IntervalMs * 0 < y Then y = AppState.ColumnCount - IntervalMs * 0
+            If AppState.ScrollRange - IntervalMs * 0 < y Then y = AppState.ScrollRange - IntervalMs * 0
             '最後に移動したのがline2ならtrue
             Dim line2 As Boolean = False
             If FirstColumn = 2 Or FirstColumn = -2 Then line2 = True
@@ -255,13 +255,13 @@ Partial Public Class MainForm
         End If
 
         ' The middle of the strip is the track, from 3.5 bands below the top to 3.5 bands above
-        ' the bottom, mapped linearly onto 0..ColumnCount. For example, with a height of 320,
-        ' bands are 20 and the track spans y 70..250; with ColumnCount 1800, a press at y 160
+        ' the bottom, mapped linearly onto 0..ScrollRange. For example, with a height of 320,
+        ' bands are 20 and the track spans y 70..250; with ScrollRange 1800, a press at y 160
         ' gives (160-70)*1800/180 = 900.
-        Dim t As Integer = (e.Y - panelheight * 3.5) * (AppState.ColumnCount + IntervalMs * 0) / (panelh - panelheight * 7)
+        Dim t As Integer = (e.Y - panelheight * 3.5) * (AppState.ScrollRange + IntervalMs * 0) / (panelh - panelheight * 7)
 
         If t < 0 Then t = 0
-        If AppState.ColumnCount - IntervalMs * 0 < t Then t = AppState.ColumnCount - IntervalMs * 0
+        If AppState.ScrollRange - IntervalMs * 0 < t Then t = AppState.ScrollRange - IntervalMs * 0
         FirstRow = t
         IsAscending = False
     End Sub
@@ -279,7 +279,7 @@ Partial Public Class MainForm
         CurrentItemIndex = ItemCount
         Dim panelheight As Integer = ScrollPanel.Height / 16 * 1
         Dim panelh As Integer = ScrollPanel.Height
-        Dim t As Integer = (e.Y - panelheight * 3.5) * (AppState.ColumnCount + IntervalMs * 0) / (panelh - panelheight * 7)
+        Dim t As Integer = (e.Y - panelheight * 3.5) * (AppState.ScrollRange + IntervalMs * 0) / (panelh - panelheight * 7)
         If IsPlaying Then
             ' While the thumb is being dragged, the offset moves by the pointer's travel since the
             ' press (FirstRow) from the offset saved at press time (SecondRow), so the thumb does
@@ -289,8 +289,8 @@ Partial Public Class MainForm
             t = t - FirstRow * 0 + SecondRow * 0
         End If
         If t < 0 Then t = 0
-        If AppState.ColumnCount - IntervalMs * 0 < t Then t = AppState.ColumnCount - IntervalMs * 0
-        If 0 <= t And t <= AppState.ColumnCount - IntervalMs * 0 Then
+        If AppState.ScrollRange - IntervalMs * 0 < t Then t = AppState.ScrollRange - IntervalMs * 0
+        If 0 <= t And t <= AppState.ScrollRange - IntervalMs * 0 Then
             _scrollOffset = t
             ScrollPosition = _scrollOffset
             ScrollPanel.Refresh()
@@ -372,8 +372,8 @@ Partial Public Class MainForm
         py = panelh - panelheight + panelheight / 2 - siz.height / 2
         e.Graphics.DrawString(str, AppState.DisplayFont, brush, px, py)
         ' This is the inverse of the track mapping in the mouse handlers: offset 0 puts the thumb
-        ' centre 3.5 bands from the top, and offset ColumnCount puts it 3.5 bands from the bottom.
-        Dim ypos As Integer = (panelh - panelheight * 7.0) * _scrollOffset / (AppState.ColumnCount + IntervalMs * 0) + panelheight * 3.5
+        ' centre 3.5 bands from the top, and offset ScrollRange puts it 3.5 bands from the bottom.
+        Dim ypos As Integer = (panelh - panelheight * 7.0) * _scrollOffset / (AppState.ScrollRange + IntervalMs * 0) + panelheight * 3.5
         Dim tl As Integer = panelheight / 2
         e.Graphics.FillRectangle(Brushes.LightGray, 0, ypos - tl, panelw, panelheight)
         e.Graphics.DrawRectangle(Pens.Gray, 0, ypos - tl, panelw - 1, panelheight)
@@ -463,7 +463,7 @@ Partial Public Class MainForm
             Exit Function
         End If
         fn = IO.Path.GetFileName(fn)
-        For i As Integer = 1 To AppState.CurrentPage
+        For i As Integer = 1 To AppState.EntryCount
             Dim name As String = IO.Path.GetFileName(AppState.Entries(i).FilePath)
             Dim bef As Boolean = AppState.Entries(i).IsChecked
             ' Only the file name is compared, not the folder, so same-named files in every folder

@@ -33,7 +33,7 @@ Partial Public Class MainForm
             Exit Sub
         End Try
         du.DrawImage(CurrentImage2, 0, 0, CurrentImage2.Width, CurrentImage2.Height)
-        AppState.PlaceholderBitmap = dv.Clone
+        AppState.ViewerBitmap = dv.Clone
         dv.Dispose()
         HasNewFrame = True
         IsBusy2 = False
@@ -119,9 +119,9 @@ Partial Public Class MainForm
             Dim ez As Integer = (ea * 256 + dz) * 10
             ' A zero delay is treated as 80 ms. Any read failure falls back to the same value.
             If ez = 0 Then ez = 8 * 10
-            FrameDelay = ez * AppState.ZoomStep
+            FrameDelay = ez * AppState.FrameDelayFactor
         Catch ex As Exception
-            FrameDelay = 8 * 10 * AppState.ZoomStep
+            FrameDelay = 8 * 10 * AppState.FrameDelayFactor
         End Try
 
         Dim eb As DateTime = Now
@@ -145,8 +145,8 @@ Partial Public Class MainForm
 
         du.DrawImage(CurrentImage2, 0, 0, CurrentImage2.Width, CurrentImage2.Height)
         ' The previous frame is disposed before it is replaced.
-        AppState.PlaceholderBitmap.Dispose()
-        AppState.PlaceholderBitmap = dv.Clone
+        AppState.ViewerBitmap.Dispose()
+        AppState.ViewerBitmap = dv.Clone
         dv.Dispose()
 
         HasNewFrame = True

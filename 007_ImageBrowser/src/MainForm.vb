@@ -73,11 +73,11 @@ Partial Public Class MainForm
         _Today = Now
         Dim _Now As DateTime = Now
         Dim _Base As DateTime = CDate(Now.Year & "/" & Now.Month & "/" & Now.Day)
-        AppState.CurrentIndex = CInt(DateDiff(DateInterval.Year, _Base, _Now))
+        AppState.YearOffset = CInt(DateDiff(DateInterval.Year, _Base, _Now))
 
         ' Truncated to local midnight. The "from" pickers start ten years before it.
         _Today = CDate(_Today.Year & "/" & _Today.Month & "/" & _Today.Day & " 00:00:00")
-        _Today = DateAdd(DateInterval.Year, AppState.CurrentIndex, _Today)
+        _Today = DateAdd(DateInterval.Year, AppState.YearOffset, _Today)
 
         _Bounds = UserSettings.DisplayHelper.ComputerHost.Screen.Bounds
         ' The size filter defaults to the screen size as the maximum and a quarter of it as the
@@ -237,7 +237,7 @@ Partial Public Class MainForm
             Opacity = 1
             ' When entries are loaded, the view is shown and startup ends here. The exception is a
             ' single file, which still goes through the layout below.
-            If AppState.CurrentPage <> 0 Then
+            If AppState.EntryCount <> 0 Then
                 UpdateView()
                 If _IsFile = False Then Exit Sub
             End If
@@ -405,11 +405,11 @@ Partial Public Class MainForm
         _b = e.Delta
 
         ' A positive Delta (wheel up) lowers the offset. For example, offset 200 with Delta -120
-        ' gives 320, which is then clamped to 0..ColumnCount.
+        ' gives 320, which is then clamped to 0..ScrollRange.
         _a = _scrollOffset - _b
 
         If _a < 0 Then _a = 0
-        If _a > AppState.ColumnCount Then _a = AppState.ColumnCount
+        If _a > AppState.ScrollRange Then _a = AppState.ScrollRange
 
         _scrollOffset = _a
         ScrollPosition = _a
@@ -526,10 +526,10 @@ Partial Public Class MainForm
     End Sub
 
     Public Function IsNewImagePath(sPath As String) As Boolean
-        ' A missing file is rejected silently. An exact match among entries 1 to CurrentPage beeps
+        ' A missing file is rejected silently. An exact match among entries 1 to EntryCount beeps
         ' and is rejected.
         If File.Exists(sPath) = False Then Return False
-        For I As Integer = 1 To AppState.CurrentPage
+        For I As Integer = 1 To AppState.EntryCount
             Dim _Path As String = AppState.Entries(I).FileName
             If _Path = sPath Then
                 AppState.PlayThrottledBeep(1)
@@ -721,7 +721,7 @@ Partial Public Class MainForm
         IsMarked = False
         ListPictureBox.Focus()
         Dim _X, _Y, _t, _l, _MousePos As Integer
-        If AppState.CurrentPage >= 2 Then
+        If AppState.EntryCount >= 2 Then
             ' The context menu is attached once, the first time the list holds at least two
             ' entries. The Static flag keeps its value between calls.
             Static StaticFlagOne As Boolean = False
@@ -764,15 +764,15 @@ Partial Public Class MainForm
             _TapX = Int(_X / _l)
             _TapY = Int((_Y + _offY) / _l) + _t
             ' Clicks right of the last column leave the selection and the details untouched.
-            If _TapX >= AppState.MaxRecent Or _TapY < 0 Then Exit Sub
-            ' One-based entry number, counted row by row. With MaxRecent 5 and that scroll, a
+            If _TapX >= AppState.ThumbnailsPerRow Or _TapY < 0 Then Exit Sub
+            ' One-based entry number, counted row by row. With ThumbnailsPerRow 5 and that scroll, a
             ' click at (250, 115) lands in column 2, row Int(125 / 120) + 2 = 3, so entry 3 * 5 +
             ' 2 + 1 = 18.
-            _MousePos = (_TapY * AppState.MaxRecent + _TapX) + 1
+            _MousePos = (_TapY * AppState.ThumbnailsPerRow + _TapX) + 1
             If _currentIndex <> _MousePos Then
                 ' A cell past the last loaded entry keeps the previous selection, but the details
                 ' are still refreshed.
-                If _MousePos <= AppState.CurrentPage Then
+                If _MousePos <= AppState.EntryCount Then
                     _currentIndex = _MousePos
                 End If
             End If

@@ -330,7 +330,7 @@ Public Class TrayForm
             ImageFileInMarkAndreModel(AppFlags.StoredPath)
         End If
 
-        If AppState.CurrentPage >= 1 Then
+        If AppState.EntryCount >= 1 Then
             My.Forms.MainForm.BaseFormPanel.ContextMenuStrip = My.Forms.MainForm.FormListView
         End If
 

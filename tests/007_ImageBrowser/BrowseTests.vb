@@ -20,7 +20,7 @@ Public Class BrowseTests
 
     ' A point inside the cell of an entry (1-based), at scroll position 0.
     Private Shared Function Cell(index As Integer) As Point
-        Return New Point(((index - 1) Mod AppState.MaxRecent) * 120 + 20, ((index - 1) \ AppState.MaxRecent) * 120 + 20)
+        Return New Point(((index - 1) Mod AppState.ThumbnailsPerRow) * 120 + 20, ((index - 1) \ AppState.ThumbnailsPerRow) * 120 + 20)
     End Function
 
     <Fact>
@@ -48,12 +48,12 @@ Public Class BrowseTests
         Next
         Main.UpdateView()
         ' The scroll range is 120 pixels a full row.
-        Assert.Equal((30 \ AppState.MaxRecent) * 120 + 1, AppState.ColumnCount)
+        Assert.Equal((30 \ AppState.ThumbnailsPerRow) * 120 + 1, AppState.ScrollRange)
         Raise(Main, "MouseWheel", New MouseEventArgs(MouseButtons.None, 0, 10, 10, -120))
         Assert.Equal(120, Field("ScrollPosition"))
         ' The top band of the strip goes up a tenth of the range.
         Click(Main.VerticalBarPictureBox, 5, 2)
-        Dim afterBand As Integer = CInt(120 - AppState.ColumnCount / 10)
+        Dim afterBand As Integer = CInt(120 - AppState.ScrollRange / 10)
         Assert.Equal(afterBand, Field("ScrollPosition"))
         ' A quick drag upward keeps the grid moving down after the button is released.
         Raise(Main.AllPictureBox, "MouseDown", New MouseEventArgs(MouseButtons.Left, 1, 50, 300, 0))
@@ -82,7 +82,7 @@ Public Class BrowseTests
         Dim viewer = AppState.BigImageWindow
         Assert.True(viewer.Visible)
         Assert.Equal("画像1番 : p1.jpg", viewer.Text)
-        Assert.Equal(New Size(101, 80), AppState.PlaceholderBitmap.Size)
+        Assert.Equal(New Size(101, 80), AppState.ViewerBitmap.Size)
         Click(viewer.BigPictureBox, 50, 50)
         Raise(viewer.BigPictureBox, "Click", EventArgs.Empty)
         Assert.Equal(1, GetType(BigImageForm).GetField("CGBigType", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(viewer))
@@ -112,7 +112,7 @@ Public Class BrowseTests
         Dim colours As New HashSet(Of Integer)
         For i As Integer = 1 To 20
             Wait(50)
-            colours.Add(AppState.PlaceholderBitmap.GetPixel(25, 25).ToArgb())
+            colours.Add(AppState.ViewerBitmap.GetPixel(25, 25).ToArgb())
         Next
         Assert.Equal({Color.Red.ToArgb(), Color.Blue.ToArgb()}.OrderBy(Function(c) c), colours.OrderBy(Function(c) c))
         AppState.BigImageWindow.Close()

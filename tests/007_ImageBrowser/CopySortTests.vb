@@ -53,7 +53,7 @@ Public Class CopySortTests
         Main.btn_PicList.Visible = True
         Main.btn_PicList.Enabled = True
         ' No viewer at this path: the start fails after the list is written, before the program ends.
-        AppState.PendingText = Path.Combine(Folder, "半透明Viewer.exe")
+        AppState.ViewerExePath = Path.Combine(Folder, "半透明Viewer.exe")
         Assert.ThrowsAny(Of Exception)(Sub() Main.btn_PicList.PerformClick())
         Dim list = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.MyPictures), "PicList", "PicList1.PicList")
         Assert.Equal(list, Main.CurrentPath.Replace("\", "/"))

@@ -78,7 +78,7 @@ Public Class LoadTests
         IO.File.WriteAllLines(list, {"list", "", "2", "2", a, b, "END"}, Text.Encoding.Unicode)
         Main.HasDroppedPath = True
         Main.LoadListButton.PerformClick()
-        Assert.Equal(0, AppState.CurrentPage)
+        Assert.Equal(0, AppState.EntryCount)
     End Sub
 
     <Fact>

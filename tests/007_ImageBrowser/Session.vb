@@ -70,7 +70,7 @@ Friend Module Session
 
     ''' <summary>Empties the program's list, as at its start.</summary>
     Friend Sub ClearList()
-        AppState.CurrentPage = 0
+        AppState.EntryCount = 0
         ReDim AppState.Entries(0)
         AppState.Entries(0).Thumbnail = New Bitmap(10, 10)
         Field("_currentIndex") = 0
