@@ -41,7 +41,7 @@ Module AppState
     ''' <summary>Number of loaded entries, the last valid index of Entries.</summary>
     Public EntryCount As Integer = 0
     ''' <summary>Index of the entry stored last by ImageCacheForm.TryAddImage.</summary>
-    Public PageStep As Integer = 0
+    Public LastAddedIndex As Integer = 0
     ''' <summary>Thumbnails per grid row.</summary>
     Public ThumbnailsPerRow As Integer = 4
     ''' <summary>Scroll range of the grid in pixels.</summary>
@@ -87,11 +87,11 @@ Module AppState
 
     Public IsAnimated As Boolean        ' the picture just read is animated
     Public IsLoading As Boolean         ' viewer maximized on the chosen monitor
-    Public IsDirty As Boolean           ' a folder with subfolders is being read
-    Public ShowGrid As Boolean          ' grid painting is held back
+    Public IsReadingSubfolders As Boolean ' a folder with subfolders is being read
+    Public IsGridHidden As Boolean      ' grid painting is held back
     Public ShowHidden As Boolean        ' entries are stored without refreshing the grid
     Public IsFullScreen As Boolean
-    Public IsSorted As Boolean          ' file sizes shown on the thumbnails
+    Public ShowFileSize As Boolean      ' file sizes shown on the thumbnails
     Public IsConverting As Boolean      ' list paths are saved unchanged
     Public IsEnabled As Boolean
     Public AutoPlay As Boolean          ' swap width and height for quarter turns

@@ -153,7 +153,7 @@ Public Class ImageCacheForm
             AppState.Entries(1).SizeText = initx
             AppState.Entries(1).IsChecked = True
 
-            AppState.PageStep = 1
+            AppState.LastAddedIndex = 1
 
         Else
             Dim mae As Integer = 0
@@ -210,7 +210,7 @@ Public Class ImageCacheForm
             AppState.EntryCount = AppState.EntryCount + 1
             ReDim Preserve AppState.Entries(AppState.EntryCount)
 
-            If AppState.IsDirty = False Then
+            If AppState.IsReadingSubfolders = False Then
                 With UserSettings.DisplayHelper.AppContext.MainForm
                     If AppState.EntryCount <= 1 Then
                         'タブの中のデータが１個になった場合
@@ -232,7 +232,7 @@ Public Class ImageCacheForm
                 AppState.Entries(AppState.EntryCount).IsChecked = True '.5.1.6
                 AppState.Entries(AppState.EntryCount).IsAnimated = AppState.IsAnimated
 
-                AppState.PageStep = AppState.EntryCount
+                AppState.LastAddedIndex = AppState.EntryCount
 
             Else
                 ' Shifts entries mae..EntryCount-1 up by one, walking downward so that no entry
@@ -250,13 +250,13 @@ Public Class ImageCacheForm
                 AppState.Entries(mae).IsChecked = True '.5.1.6
                 AppState.Entries(mae).IsAnimated = AppState.IsAnimated
 
-                AppState.PageStep = mae
+                AppState.LastAddedIndex = mae
 
             End If
 
         End If
 
-        If AppState.IsDirty = False Then
+        If AppState.IsReadingSubfolders = False Then
             With UserSettings.DisplayHelper.AppContext.MainForm
                 If AppState.ShowHidden = False Then
                     .subFvIkaPicture.Image = bmprFv.Clone
@@ -283,13 +283,13 @@ Public Class ImageCacheForm
         End If
 
         'シフトファイル名　pxをセット
-        AppState.Entries(AppState.PageStep).Width = intx
-        AppState.Entries(AppState.PageStep).Height = inty
-        AppState.Entries(AppState.PageStep).ModifiedAt = dttKos
-        AppState.Entries(AppState.PageStep).CreatedAt = dttKc
-        AppState.Entries(AppState.PageStep).FileSize = ichos
-        AppState.Entries(AppState.PageStep).Rating = inthyka
-        AppState.Entries(AppState.PageStep).FileSizeText = FormatFileSize(AppState.Entries(AppState.PageStep).FileSize)
+        AppState.Entries(AppState.LastAddedIndex).Width = intx
+        AppState.Entries(AppState.LastAddedIndex).Height = inty
+        AppState.Entries(AppState.LastAddedIndex).ModifiedAt = dttKos
+        AppState.Entries(AppState.LastAddedIndex).CreatedAt = dttKc
+        AppState.Entries(AppState.LastAddedIndex).FileSize = ichos
+        AppState.Entries(AppState.LastAddedIndex).Rating = inthyka
+        AppState.Entries(AppState.LastAddedIndex).FileSizeText = FormatFileSize(AppState.Entries(AppState.LastAddedIndex).FileSize)
 
         '保存日順
         Dim cakK As String
@@ -299,7 +299,7 @@ Public Class ImageCacheForm
         cakK = yearhi.Year & "/" & yearhi.Month & "/" & yearhi.Day & " 00:00:00"
         yearhi = cakK
         yearhi = DateAdd(DateInterval.Year, AppState.YearOffset, yearhi)
-        AppState.Entries(AppState.PageStep).LastWriteLimit = yearhi
+        AppState.Entries(AppState.LastAddedIndex).LastWriteLimit = yearhi
 
         '取り込み日順
         Dim cakr As String
@@ -307,7 +307,7 @@ Public Class ImageCacheForm
         cakr = torikomi.Year & "/" & torikomi.Month & "/" & torikomi.Day & " 00:00:00"
         torikomi = cakr
         torikomi = DateAdd(DateInterval.Year, AppState.YearOffset, torikomi)
-        AppState.Entries(AppState.PageStep).CreationLimit = torikomi
+        AppState.Entries(AppState.LastAddedIndex).CreationLimit = torikomi
 
         ' With ShowHidden on, the entry is fully stored but the column count and the panel refresh
         ' are skipped.
@@ -322,9 +322,9 @@ Public Class ImageCacheForm
 
         AppState.ScrollRange = inttot
 
-        If AppState.IsDirty = False Then
+        If AppState.IsReadingSubfolders = False Then
             With UserSettings.DisplayHelper.AppContext.MainForm
-                If AppState.ShowGrid = False Then .dttFvPanel.Refresh()
+                If AppState.IsGridHidden = False Then .dttFvPanel.Refresh()
             End With
         End If
 

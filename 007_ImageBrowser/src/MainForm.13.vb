@@ -19,11 +19,11 @@ Partial Public Class MainForm
     End Sub
 
     ''' <summary>
-    ''' The thumbnail overlays: file size (AppState.IsSorted), pixel size (IsCancelled) and the JPG
+    ''' The thumbnail overlays: file size (AppState.ShowFileSize), pixel size (IsCancelled) and the JPG
     ''' rating (IsCompleted), as PaintThumbnails reads them.
     ''' </summary>
     Private Sub OnOverlayToggled() Handles ShowFileSizeCheckBox.CheckedChanged, ShowImageSizeCheckBox.CheckedChanged, ShowRatingCheckBox.CheckedChanged
-        AppState.IsSorted = ShowFileSizeCheckBox.Checked
+        AppState.ShowFileSize = ShowFileSizeCheckBox.Checked
         IsCancelled = ShowImageSizeCheckBox.Checked
         IsCompleted = ShowRatingCheckBox.Checked
         AllPictureBox.Refresh()

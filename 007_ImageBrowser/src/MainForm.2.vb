@@ -371,7 +371,7 @@ Partial Public Class MainForm
 
 
     Private Sub PaintThumbnails(ByVal sender As Object, ByVal e As PaintEventArgs) Handles AllPictureBox.Paint
-        If AppState.ShowGrid Then Exit Sub
+        If AppState.IsGridHidden Then Exit Sub
 
 
         Dim firstRow As Integer = Int(ScrollPosition / (120))
@@ -448,7 +448,7 @@ Partial Public Class MainForm
                     e.Graphics.DrawString(label, AppState.DisplayFont, textBrush, x, y + thumbSize + pad)
 
 
-                    If AppState.IsSorted Then
+                    If AppState.ShowFileSize Then
                         Dim textSize As SizeF
 
 

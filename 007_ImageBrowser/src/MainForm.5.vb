@@ -25,9 +25,9 @@ Partial Public Class MainForm
         ' A dropped path skips both the folder dialog and this prompt, and always goes through the
         ' subfolder loader.
         If HasDroppedPath OrElse MsgBox("サブフォルダも読み込みますか", vbYesNo) = vbYes Then
-            AppState.IsDirty = True 'サブフォルダを読み込む
+            AppState.IsReadingSubfolders = True 'サブフォルダを読み込む
 
-            AppState.ShowGrid = True '非表示モード
+            AppState.IsGridHidden = True '非表示モード
 
             AppState.ShowHidden = True 'フォルダブラウザでフォルダ作成ボタン使える
 
@@ -50,9 +50,9 @@ Partial Public Class MainForm
             If areaHeight <= 0 Then areaHeight = 1
             AppState.ScrollRange = areaHeight
 
-            AppState.IsDirty = False
+            AppState.IsReadingSubfolders = False
 
-            AppState.ShowGrid = False
+            AppState.IsGridHidden = False
 
             AppState.ShowHidden = False
 
@@ -63,11 +63,11 @@ Partial Public Class MainForm
 
         Else
 
-            AppState.ShowGrid = True
+            AppState.IsGridHidden = True
 
             Call OpenPath(FolderBrowserDialog1.SelectedPath)
 
-            AppState.ShowGrid = False
+            AppState.IsGridHidden = False
 
         End If
 
