@@ -1,5 +1,5 @@
 ''' <summary>
-''' Content signature of a file, to tell files with the same bytes apart from others. ux gives the
+''' Content signature of a file, to tell files with the same bytes apart from others. ComputeSignature gives the
 ''' signature under a key (the hash kind; "" picks MD5) and hands back the key it used, so later
 ''' files are compared under the same one.
 ''' </summary>
@@ -7,7 +7,7 @@ Public Class FileFingerprint
 
     Private _hash As Security.Cryptography.HashAlgorithm
 
-    Public Function ux(ByVal path As String, ByVal key As String, ByRef usedKey As String) As String
+    Public Function ComputeSignature(ByVal path As String, ByVal key As String, ByRef usedKey As String) As String
         If key = "" Then key = "MD5"
         If _hash Is Nothing Then _hash = Security.Cryptography.HashAlgorithm.Create(key)
         usedKey = key

@@ -31,7 +31,7 @@ Partial Public Class MainForm
 
     ''' <summary>
     ''' Reads the first frame of an animated picture for the viewer into ViewerBitmap and sets
-    ''' AppState.IsAnimated when it has two or more frames; sr then plays it.
+    ''' AppState.IsAnimated when it has two or more frames; StartAnimation then plays it.
     ''' </summary>
     Private Sub LoadImage(ByVal path As String)
         Try
@@ -49,8 +49,8 @@ Partial Public Class MainForm
     ''' Starts playing an animated picture: the viewer's timer calls TickAnimation, which draws the
     ''' frames of CurrentImage2. AppState.AnimationSeconds gets the playing time of one round in seconds.
     ''' </summary>
-    Private Sub sr(ByVal path As String)
-        st()
+    Private Sub StartAnimation(ByVal path As String)
+        StopAnimation()
         CurrentImage2.Dispose()
         CurrentImage2 = CType(Image.FromFile(path), Bitmap)
         _frameDimension = New Imaging.FrameDimension(CurrentImage2.FrameDimensionsList(0))
@@ -72,8 +72,8 @@ Partial Public Class MainForm
         AppState.BigImageWindow.BigTimer.Enabled = True
     End Sub
 
-    ''' <summary>Stops the animation that sr started.</summary>
-    Private Sub st()
+    ''' <summary>Stops the animation that StartAnimation started.</summary>
+    Private Sub StopAnimation()
         AppState.BigImageWindow.BigTimer.Enabled = False
         IsAnimated = False
     End Sub
@@ -86,7 +86,7 @@ Partial Public Class MainForm
         If AppState.EntryCount <= 0 Then Exit Sub
         Dim fileName As String = AppState.Entries(_currentIndex).FileName
         If toTrash Then
-            st()
+            StopAnimation()
             AppGlobals.TrashBinService.DeleteOrTrash(fileName)
         End If
         Dim removed(AppState.EntryCount) As Boolean
@@ -119,7 +119,7 @@ Partial Public Class MainForm
         Dim fingerprint As New FileFingerprint
         Dim key As String = ""
         For i As Integer = 1 To AppState.EntryCount
-            If IO.File.Exists(AppState.Entries(i).FileName) Then signs(i) = fingerprint.ux(AppState.Entries(i).FileName, key, key)
+            If IO.File.Exists(AppState.Entries(i).FileName) Then signs(i) = fingerprint.ComputeSignature(AppState.Entries(i).FileName, key, key)
         Next
         fingerprint.Close()
         For i As Integer = 1 To AppState.EntryCount
@@ -175,10 +175,10 @@ Partial Public Class MainForm
         If Not IO.File.Exists(current) Then Return 0
         Dim fingerprint As New FileFingerprint
         Dim key As String = ""
-        Dim sign As String = fingerprint.ux(current, "", key)
+        Dim sign As String = fingerprint.ComputeSignature(current, "", key)
         Dim size As Long = FileLen(current)
         ApplyToSameNameFiles = ApplySelection(how, dupli, Function(i) IO.File.Exists(AppState.Entries(i).FileName) AndAlso
-            FileLen(AppState.Entries(i).FileName) = size AndAlso fingerprint.ux(AppState.Entries(i).FileName, key, key) = sign)
+            FileLen(AppState.Entries(i).FileName) = size AndAlso fingerprint.ComputeSignature(AppState.Entries(i).FileName, key, key) = sign)
         fingerprint.Close()
     End Function
 

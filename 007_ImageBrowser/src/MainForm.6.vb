@@ -353,7 +353,7 @@ skp:
         AppState.BigImageWindow.FileSize = AppState.Entries(_currentIndex).FileSize
         AppState.BigImageWindow.FileSizeLabel = AppState.Entries(_currentIndex).FileSizeText
         AppState.BigImageWindow.FolderName = IO.Path.GetDirectoryName(AppState.Entries(_currentIndex).FileName)
-        If AppState.IsAnimated = True Then sr(AppState.Entries(_currentIndex).FileName)
+        If AppState.IsAnimated = True Then StartAnimation(AppState.Entries(_currentIndex).FileName)
         If IsEnabled = False Then '縮小再拡大で描画が乱れる場合があるので
             If AppState.IsLoading = True Then
                 If IsCompactLayout = True Then
@@ -538,13 +538,13 @@ skp:
         sModoru = ""
         ' The source is fingerprinted once, and sKey from that call is passed to every later
         ' comparison.
-        sOjadと場所 = 画像理解辞書.ux(s, "", sKey)
+        sOjadと場所 = 画像理解辞書.ComputeSignature(s, "", sKey)
         ' Only top-level desktop files are checked. Files of a different size are skipped without
         ' fingerprinting.
         For Each st As String In System.IO.Directory.GetFiles(sDesktop)
             sOjad = CStr(FileLen(st))
             If iSize = CDbl(sOjad) Then
-                sModoru = 画像理解辞書.ux(st, sKey, sWork)
+                sModoru = 画像理解辞書.ComputeSignature(st, sKey, sWork)
                 If sOjadと場所 = sModoru Then
                     MsgBox("コピー元" + vbCrLf + s + vbCrLf + "コピー先" + vbCrLf + st + vbCrLf + so + vbCrLf + "ファイル内容の同じファイルがすでに存在します")
                     画像理解辞書.Close()
@@ -557,7 +557,7 @@ skp:
 hantei:
         sOjad = sDesktop + "\" + kc + sCopy + (IO.Path.GetExtension(s))
         If IO.File.Exists(sOjad) = True Then
-            sModoru = 画像理解辞書.ux(sOjad, sKey, sWork)
+            sModoru = 画像理解辞書.ComputeSignature(sOjad, sKey, sWork)
             If sOjadと場所 = sModoru Then
                 MsgBox("コピー元" + vbCrLf + s + vbCrLf + "コピー先" + vbCrLf + sOjad + vbCrLf + so + vbCrLf + "ファイル内容の同じファイルがすでに存在します")
                 画像理解辞書.Close()

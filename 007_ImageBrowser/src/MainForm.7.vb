@@ -109,8 +109,8 @@ Partial Public Class MainForm
                 'すでにファイルが存在
                 AppState.IsFullScreen = True
                 Dim sig As String
-                Dim md As String = New FileFingerprint().ux(fn, "", sig)
-                Dim md2 As String = New FileFingerprint().ux(contfn, sig, l)
+                Dim md As String = New FileFingerprint().ComputeSignature(fn, "", sig)
+                Dim md2 As String = New FileFingerprint().ComputeSignature(contfn, sig, l)
                 If md = md2 Then
                     Return ""
                 End If

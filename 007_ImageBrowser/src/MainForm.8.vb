@@ -157,7 +157,7 @@ Partial Public Class MainForm
         ' Runs only when CleanUpTempFiles is set.
         If CleanUpTempFiles = False Then Exit Sub
         CurrentImage2.Dispose()
-        st()
+        StopAnimation()
         Dim ek As String = System.Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData)
         ek = ek & "\Galrero\DragDrop\Gif"
         If System.IO.Directory.Exists(ek) = False Then Exit Sub
