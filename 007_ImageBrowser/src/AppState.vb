@@ -10,15 +10,15 @@ Module AppState
     ''' </summary>
     Public Structure ImageEntry
         Public FileName As String       ' full path
-        Public FolderName As String     ' file name without the folder
+        Public Name As String           ' file name without the folder
         Public Thumbnail As Bitmap
-        Public IsLoaded As Boolean      ' checked
-        Public IsBusy As Boolean        ' animated (two or more frames, not TIFF)
-        Public Source As String         ' "W × H Pixel  N Bytes"
-        Public Key As String            ' file name fitted to the 96-pixel cell
+        Public IsChecked As Boolean
+        Public IsAnimated As Boolean    ' two or more frames, not TIFF
+        Public SizeText As String       ' "W × H Pixel  N Bytes"
+        Public DisplayName As String    ' file name fitted to the 96-pixel cell
         Public Width As Integer
         Public Height As Integer
-        Public Rotation As Integer      ' file size in bytes
+        Public FileSize As Integer      ' in bytes
         Public ModifiedAt As Date
         Public CreatedAt As Date
         Public Rating As Integer        ' 0 (none) to 5 stars
@@ -35,127 +35,19 @@ Module AppState
                 FileName = value
             End Set
         End Property
-
-        Public Property akz As String
-            Get
-                Return FileName
-            End Get
-            Set(value As String)
-                FileName = value
-            End Set
-        End Property
-
-        Public Property ala As String
-            Get
-                Return FolderName
-            End Get
-            Set(value As String)
-                FolderName = value
-            End Set
-        End Property
-
-        Public Property alc As Bitmap
-            Get
-                Return Thumbnail
-            End Get
-            Set(value As Bitmap)
-                Thumbnail = value
-            End Set
-        End Property
-
-        Public Property IsChecked As Boolean
-            Get
-                Return IsLoaded
-            End Get
-            Set(value As Boolean)
-                IsLoaded = value
-            End Set
-        End Property
-
-        Public Property IsSelected As Boolean
-            Get
-                Return IsLoaded
-            End Get
-            Set(value As Boolean)
-                IsLoaded = value
-            End Set
-        End Property
-
-        Public Property ald As Boolean
-            Get
-                Return IsLoaded
-            End Get
-            Set(value As Boolean)
-                IsLoaded = value
-            End Set
-        End Property
-
-        Public Property alo As Boolean
-            Get
-                Return IsBusy
-            End Get
-            Set(value As Boolean)
-                IsBusy = value
-            End Set
-        End Property
-
-        Public Property ali As Date
-            Get
-                Return ModifiedAt
-            End Get
-            Set(value As Date)
-                ModifiedAt = value
-            End Set
-        End Property
-
-        Public Property alh As Date
-            Get
-                Return CreatedAt
-            End Get
-            Set(value As Date)
-                CreatedAt = value
-            End Set
-        End Property
-
-        Public Property alm As Integer
-            Get
-                Return Rating
-            End Get
-            Set(value As Integer)
-                Rating = value
-            End Set
-        End Property
-
-        Public Property Priority As Integer
-            Get
-                Return Rating
-            End Get
-            Set(value As Integer)
-                Rating = value
-            End Set
-        End Property
-
-        Public Property aln As String
-            Get
-                Return FileSizeText
-            End Get
-            Set(value As String)
-                FileSizeText = value
-            End Set
-        End Property
     End Structure
 
     Public Entries(0) As ImageEntry
     ''' <summary>Number of loaded entries, the last valid index of Entries.</summary>
-    Public CurrentPage As Integer = 0
+    Public EntryCount As Integer = 0
     ''' <summary>Index of the entry stored last by ImageCacheForm.TryAddImage.</summary>
-    Public PageStep As Integer = 0
+    Public LastAddedIndex As Integer = 0
     ''' <summary>Thumbnails per grid row.</summary>
-    Public MaxRecent As Integer = 4
+    Public ThumbnailsPerRow As Integer = 4
     ''' <summary>Scroll range of the grid in pixels.</summary>
-    Public ColumnCount As Integer = 1
+    Public ScrollRange As Integer = 1
     ''' <summary>Whole years added to the date keys of each entry.</summary>
-    Public CurrentIndex As Integer = 0
+    Public YearOffset As Integer = 0
 
     Public DisplayFont As Font = Control.DefaultFont
     Public MinScale As Single = 1
@@ -164,15 +56,15 @@ Module AppState
     Public UnitScale As Single = 1
 
     ''' <summary>The picture shown by the viewer window (one frame of an animation).</summary>
-    Public PlaceholderBitmap As Bitmap = New Bitmap(10, 10)
+    Public ViewerBitmap As Bitmap = New Bitmap(10, 10)
     ''' <summary>The red cross drawn for a picture that cannot be read (MainForm.CreateCheckIcon).</summary>
-    Public CurrentBitmap As Bitmap
+    Public UnreadableBitmap As Bitmap
     ''' <summary>Display quality of the viewer, 1 to 8 (MainForm.SetInterpolationMode).</summary>
-    Public ZoomLevel As Integer = 1
+    Public QualityLevel As Integer = 1
     ''' <summary>Factor on each animation frame's delay.</summary>
-    Public ZoomStep As Single = 1
+    Public FrameDelayFactor As Single = 1
     ''' <summary>Playing time of the current animation in seconds.</summary>
-    Public ScaleFactor As Single = 0
+    Public AnimationSeconds As Single = 0
     Public QualityNames() As String = {"", "通常", "モザイク", "低品質", "高品質", "拡大用高品質1", "拡大用高品質2", "縮小用高品質1", "縮小用高品質2"}
     Public RatingLabels() As String = {"_", "★", "★★", "★★★", "★★★★", "★★★★★"}
 
@@ -189,17 +81,17 @@ Module AppState
 
     Public StatusText As String = ""
     ''' <summary>Path of the translucent viewer found by MainForm.FindViewerExecutable.</summary>
-    Public PendingText As String = ""
+    Public ViewerExePath As String = ""
     ''' <summary>The list of shell column names that PhotoMetadata reads.</summary>
     Public ItemListFileName As String = "plopaty項目一覧.dat"
 
-    Public IsBusy As Boolean            ' the picture just read is animated
+    Public IsAnimated As Boolean        ' the picture just read is animated
     Public IsLoading As Boolean         ' viewer maximized on the chosen monitor
-    Public IsDirty As Boolean           ' a folder with subfolders is being read
-    Public ShowGrid As Boolean          ' grid painting is held back
+    Public IsReadingSubfolders As Boolean ' a folder with subfolders is being read
+    Public IsGridHidden As Boolean      ' grid painting is held back
     Public ShowHidden As Boolean        ' entries are stored without refreshing the grid
     Public IsFullScreen As Boolean
-    Public IsSorted As Boolean          ' file sizes shown on the thumbnails
+    Public ShowFileSize As Boolean      ' file sizes shown on the thumbnails
     Public IsConverting As Boolean      ' list paths are saved unchanged
     Public IsEnabled As Boolean
     Public AutoPlay As Boolean          ' swap width and height for quarter turns
@@ -207,12 +99,12 @@ Module AppState
     Public ShowToolbar As Boolean
     Public WebpInstalled As Boolean
 
-    Public JobQueue As New BigImageForm
-    Public PageSettings As New TrayForm
-    Public MenuState As New ImageListForm
-    Public NotificationHub As New ImageCacheForm
-    Public UiState As New PhotoMetadata
-    Public ConfigStore As New DotForm
+    Public BigImageWindow As New BigImageForm
+    Public TrayWindow As New TrayForm
+    Public ImageListWindow As New ImageListForm
+    Public ImageCache As New ImageCacheForm
+    Public Metadata As New PhotoMetadata
+    Public DotWindow As New DotForm
 
     ''' <summary>The WebP decoder that the WebP settings program (webp設定.exe) puts in place.</summary>
     Private ReadOnly WebpFolder As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Galrero\Webp設定"

@@ -14,9 +14,9 @@ Public Class ImageCacheForm
 
         Dim s As Integer = 1
         Dim strNr As String
-        ' Entries is 1-based and CurrentPage is its count. A path already present, compared
+        ' Entries is 1-based and EntryCount is its count. A path already present, compared
         ' exactly and case-sensitively, is rejected with a beep.
-        For s = 1 To AppState.CurrentPage
+        For s = 1 To AppState.EntryCount
             strNr = AppState.Entries(s).FileName
             If strNr = strFilePath Then
 
@@ -67,9 +67,9 @@ Public Class ImageCacheForm
         Dim intx, inty As Integer
         '画像の読み込み
         Try
-            ' IsBusy is reset here and in the Catch. Only CreateThumbnail sets it, for a
-            ' multi-frame non-TIFF image, and its value is then copied into IsSelected.
-            AppState.IsBusy = False
+            ' IsAnimated is reset here and in the Catch. Only CreateThumbnail sets it, for a
+            ' multi-frame non-TIFF image, and its value is then copied into the entry's IsAnimated.
+            AppState.IsAnimated = False
             '画像の読み込み
             Dim bmprC As Bitmap
             If strExt = ".webp" Then
@@ -82,7 +82,7 @@ Public Class ImageCacheForm
             bmprFv = CreateThumbnail(bmprC, strFilePath)
 
             ' In portrait mode width and height are swapped in both the label and the stored size.
-            If AppState.PageSettings._isRotated = False Then
+            If AppState.TrayWindow._isRotated = False Then
                 initx = bmprC.Width & " × " & bmprC.Height & " Pixel "
                 intx = bmprC.Width
                 inty = bmprC.Height
@@ -93,10 +93,10 @@ Public Class ImageCacheForm
             End If
             bmprC.Dispose()
         Catch e As Exception
-            AppState.IsBusy = False
+            AppState.IsAnimated = False
             ' When the image cannot be read, the current bitmap stands in as the thumbnail and the
             ' size is recorded as 0 × 0.
-            bmprFv = AppState.CurrentBitmap.Clone
+            bmprFv = AppState.UnreadableBitmap.Clone
             initx = "## × ##"
             intx = 0 : inty = 0
         End Try
@@ -134,26 +134,26 @@ Public Class ImageCacheForm
         '評価点
         Dim inthyka As Integer
         Try
-            inthyka = AppState.UiState.LoadFileDetails(strFilePath)
+            inthyka = AppState.Metadata.LoadFileDetails(strFilePath)
         Catch wwe As Exception
             inthyka = 0
         End Try
 
         ' In an empty catalog the entry goes straight into index 1; index 0 is never used.
-        If AppState.CurrentPage = 0 Then
-            AppState.CurrentPage = 1
-            ReDim Preserve AppState.Entries(AppState.CurrentPage)
+        If AppState.EntryCount = 0 Then
+            AppState.EntryCount = 1
+            ReDim Preserve AppState.Entries(AppState.EntryCount)
 
             AppState.Entries(1).FileName = strFilePath
-            AppState.Entries(1).FolderName = strNameHitu
+            AppState.Entries(1).Name = strNameHitu
             AppState.Entries(1).Thumbnail = bmprFv.Clone
-            AppState.Entries(1).IsBusy = AppState.IsBusy
-            AppState.Entries(1).Key = strNameFull
+            AppState.Entries(1).IsAnimated = AppState.IsAnimated
+            AppState.Entries(1).DisplayName = strNameFull
 
-            AppState.Entries(1).Source = initx
-            AppState.Entries(1).IsLoaded = True
+            AppState.Entries(1).SizeText = initx
+            AppState.Entries(1).IsChecked = True
 
-            AppState.PageStep = 1
+            AppState.LastAddedIndex = 1
 
         Else
             Dim mae As Integer = 0
@@ -162,16 +162,16 @@ Public Class ImageCacheForm
             Dim tttd As String
             Dim iintp As Integer
             Dim iinto As Integer
-            ' The order is case-insensitive and based on FolderName, which holds the file name
+            ' The order is case-insensitive and based on Name, which holds the file name
             ' without the folder.
             strNaKs = strNameHitu.ToLower
-            For s = 1 To AppState.CurrentPage
-                strmaJ = AppState.Entries(s).FolderName.ToLower
+            For s = 1 To AppState.EntryCount
+                strmaJ = AppState.Entries(s).Name.ToLower
 
                 If strmaJ > strNaKs Then
                     '辞書順で後の場合
                     mae = s
-                    s = AppState.CurrentPage
+                    s = AppState.EntryCount
                 ElseIf strmaJ = strNaKs Then
                     '同じファイル名の場合
                     If strmaJ = "01時画像.png" Then
@@ -180,12 +180,12 @@ Public Class ImageCacheForm
 
                     Dim jjj As Integer = s
 
-                    For iinto = s To AppState.CurrentPage
+                    For iinto = s To AppState.EntryCount
 
-                        tttd = AppState.Entries(iinto).FolderName.ToLower
+                        tttd = AppState.Entries(iinto).Name.ToLower
                         If tttd = strmaJ Then
                             '同じファイル名のファイルのサイズ
-                            iintp = AppState.Entries(iinto).Rotation
+                            iintp = AppState.Entries(iinto).FileSize
 
                             If iintp <= ichos Then
                                 jjj = iinto + 1
@@ -194,12 +194,12 @@ Public Class ImageCacheForm
                                 '同じファイル名　同じかより大きい場合 上書き 追加
                                 jjj = iinto
                                 mae = iinto
-                                s = AppState.CurrentPage
-                                iinto = AppState.CurrentPage
+                                s = AppState.EntryCount
+                                iinto = AppState.EntryCount
                             End If
                         Else
-                            s = AppState.CurrentPage
-                            iinto = AppState.CurrentPage
+                            s = AppState.EntryCount
+                            iinto = AppState.EntryCount
                         End If
                     Next
 
@@ -207,12 +207,12 @@ Public Class ImageCacheForm
             Next
 
             '追加
-            AppState.CurrentPage = AppState.CurrentPage + 1
-            ReDim Preserve AppState.Entries(AppState.CurrentPage)
+            AppState.EntryCount = AppState.EntryCount + 1
+            ReDim Preserve AppState.Entries(AppState.EntryCount)
 
-            If AppState.IsDirty = False Then
+            If AppState.IsReadingSubfolders = False Then
                 With UserSettings.DisplayHelper.AppContext.MainForm
-                    If AppState.CurrentPage <= 1 Then
+                    If AppState.EntryCount <= 1 Then
                         'タブの中のデータが１個になった場合
                         .TabPageEx1.Enabled = True
                         .TabPageEx2.Enabled = False
@@ -224,39 +224,39 @@ Public Class ImageCacheForm
             End If
 
             If mae = 0 Then
-                AppState.Entries(AppState.CurrentPage).FileName = strFilePath
-                AppState.Entries(AppState.CurrentPage).FolderName = strNameHitu
-                AppState.Entries(AppState.CurrentPage).Thumbnail = bmprFv.Clone
-                AppState.Entries(AppState.CurrentPage).Key = strNameFull
-                AppState.Entries(AppState.CurrentPage).Source = initx
-                AppState.Entries(AppState.CurrentPage).IsLoaded = True '.5.1.6
-                AppState.Entries(AppState.CurrentPage).IsBusy = AppState.IsBusy
+                AppState.Entries(AppState.EntryCount).FileName = strFilePath
+                AppState.Entries(AppState.EntryCount).Name = strNameHitu
+                AppState.Entries(AppState.EntryCount).Thumbnail = bmprFv.Clone
+                AppState.Entries(AppState.EntryCount).DisplayName = strNameFull
+                AppState.Entries(AppState.EntryCount).SizeText = initx
+                AppState.Entries(AppState.EntryCount).IsChecked = True '.5.1.6
+                AppState.Entries(AppState.EntryCount).IsAnimated = AppState.IsAnimated
 
-                AppState.PageStep = AppState.CurrentPage
+                AppState.LastAddedIndex = AppState.EntryCount
 
             Else
-                ' Shifts entries mae..CurrentPage-1 up by one, walking downward so that no entry
+                ' Shifts entries mae..EntryCount-1 up by one, walking downward so that no entry
                 ' is overwritten before it has been moved.
-                For u = AppState.CurrentPage - 1 To mae + 1 - 1 Step -1
+                For u = AppState.EntryCount - 1 To mae + 1 - 1 Step -1
                     'インデックスを前にずらす
                     AppState.Entries(u + 1) = AppState.Entries(u - 1 + 1)
                 Next
 
                 AppState.Entries(mae).FileName = strFilePath
-                AppState.Entries(mae).FolderName = strNameHitu
+                AppState.Entries(mae).Name = strNameHitu
                 AppState.Entries(mae).Thumbnail = bmprFv.Clone
-                AppState.Entries(mae).Key = strNameFull
-                AppState.Entries(mae).Source = initx
-                AppState.Entries(mae).IsLoaded = True '.5.1.6
-                AppState.Entries(mae).IsBusy = AppState.IsBusy
+                AppState.Entries(mae).DisplayName = strNameFull
+                AppState.Entries(mae).SizeText = initx
+                AppState.Entries(mae).IsChecked = True '.5.1.6
+                AppState.Entries(mae).IsAnimated = AppState.IsAnimated
 
-                AppState.PageStep = mae
+                AppState.LastAddedIndex = mae
 
             End If
 
         End If
 
-        If AppState.IsDirty = False Then
+        If AppState.IsReadingSubfolders = False Then
             With UserSettings.DisplayHelper.AppContext.MainForm
                 If AppState.ShowHidden = False Then
                     .subFvIkaPicture.Image = bmprFv.Clone
@@ -283,48 +283,48 @@ Public Class ImageCacheForm
         End If
 
         'シフトファイル名　pxをセット
-        AppState.Entries(AppState.PageStep).Width = intx
-        AppState.Entries(AppState.PageStep).Height = inty
-        AppState.Entries(AppState.PageStep).ModifiedAt = dttKos
-        AppState.Entries(AppState.PageStep).CreatedAt = dttKc
-        AppState.Entries(AppState.PageStep).Rotation = ichos
-        AppState.Entries(AppState.PageStep).Priority = inthyka
-        AppState.Entries(AppState.PageStep).FileSizeText = FormatFileSize(AppState.Entries(AppState.PageStep).Rotation)
+        AppState.Entries(AppState.LastAddedIndex).Width = intx
+        AppState.Entries(AppState.LastAddedIndex).Height = inty
+        AppState.Entries(AppState.LastAddedIndex).ModifiedAt = dttKos
+        AppState.Entries(AppState.LastAddedIndex).CreatedAt = dttKc
+        AppState.Entries(AppState.LastAddedIndex).FileSize = ichos
+        AppState.Entries(AppState.LastAddedIndex).Rating = inthyka
+        AppState.Entries(AppState.LastAddedIndex).FileSizeText = FormatFileSize(AppState.Entries(AppState.LastAddedIndex).FileSize)
 
         '保存日順
         Dim cakK As String
         ' Cuts the time to midnight by rebuilding the date as a string, which is parsed back under
-        ' the current culture. Then CurrentIndex years are added.
+        ' the current culture. Then YearOffset years are added.
         Dim yearhi As Date = dttKos
         cakK = yearhi.Year & "/" & yearhi.Month & "/" & yearhi.Day & " 00:00:00"
         yearhi = cakK
-        yearhi = DateAdd(DateInterval.Year, AppState.CurrentIndex, yearhi)
-        AppState.Entries(AppState.PageStep).LastWriteLimit = yearhi
+        yearhi = DateAdd(DateInterval.Year, AppState.YearOffset, yearhi)
+        AppState.Entries(AppState.LastAddedIndex).LastWriteLimit = yearhi
 
         '取り込み日順
         Dim cakr As String
         Dim torikomi As Date = dttKc
         cakr = torikomi.Year & "/" & torikomi.Month & "/" & torikomi.Day & " 00:00:00"
         torikomi = cakr
-        torikomi = DateAdd(DateInterval.Year, AppState.CurrentIndex, torikomi)
-        AppState.Entries(AppState.PageStep).CreationLimit = torikomi
+        torikomi = DateAdd(DateInterval.Year, AppState.YearOffset, torikomi)
+        AppState.Entries(AppState.LastAddedIndex).CreationLimit = torikomi
 
         ' With ShowHidden on, the entry is fully stored but the column count and the panel refresh
         ' are skipped.
         If AppState.ShowHidden = True Then Return True
 
-        ' The constant terms add up to zero, so this is Int(CurrentPage / MaxRecent). For example
-        ' 25 entries with MaxRecent 10 gives 2 * 120 = 240. Fewer entries than MaxRecent gives 0,
+        ' The constant terms add up to zero, so this is Int(EntryCount / ThumbnailsPerRow). For example
+        ' 25 entries with ThumbnailsPerRow 10 gives 2 * 120 = 240. Fewer entries than ThumbnailsPerRow gives 0,
         ' which is raised to 1.
-        Dim inttot As Integer = Int(AppState.CurrentPage / AppState.MaxRecent) - 3 + 1 + 2 + 0
+        Dim inttot As Integer = Int(AppState.EntryCount / AppState.ThumbnailsPerRow) - 3 + 1 + 2 + 0
         inttot = inttot * 120 '120
         If inttot <= 0 Then inttot = 1
 
-        AppState.ColumnCount = inttot
+        AppState.ScrollRange = inttot
 
-        If AppState.IsDirty = False Then
+        If AppState.IsReadingSubfolders = False Then
             With UserSettings.DisplayHelper.AppContext.MainForm
-                If AppState.ShowGrid = False Then .dttFvPanel.Refresh()
+                If AppState.IsGridHidden = False Then .dttFvPanel.Refresh()
             End With
         End If
 
@@ -397,7 +397,7 @@ Public Class ImageCacheForm
 
     Public Overloads Function CreateThumbnail(ByRef fromImage As Bitmap, ByVal strPath As String) As Bitmap
 
-        AppState.IsBusy = False
+        AppState.IsAnimated = False
 
         'backgroundはそれぞれの幅及び高さを96pxとした、正方形のBitmap
         Dim background As Bitmap
@@ -424,23 +424,23 @@ Public Class ImageCacheForm
         ' gets the play mark.
         If (strEx = ".tif") Or (strEx = ".tiff") Then
         ElseIf nCount >= 2 Then
-            AppState.IsBusy = True
+            AppState.IsAnimated = True
         End If
 
         Dim Degrees As Integer
-        Degrees = AppState.UiState.ReadAngle(strPath)
+        Degrees = AppState.Metadata.ReadAngle(strPath)
 
         Dim longSide As Integer
         Dim shortSide As Integer
 
-        longSide = AppState.UiState.HorizontalResolution
-        shortSide = AppState.UiState.VerticalResolution
+        longSide = AppState.Metadata.HorizontalResolution
+        shortSide = AppState.Metadata.VerticalResolution
 
 
         '縦横回転調整 .4.4.5
         If longSide <> shortSide Then
             If Degrees <> 0 Then
-                AppState.PageSettings.RotateByTag(fromImage, Degrees)
+                AppState.TrayWindow.RotateByTag(fromImage, Degrees)
             End If
             Dim ha, hb, hc As Integer
             ha = intWidth : hb = intHeight
@@ -495,11 +495,11 @@ Public Class ImageCacheForm
         ' With a square aspect the finished thumbnail is rotated instead of the source.
         If (longSide = shortSide) Then
             If (Degrees <> 0) Then
-                AppState.PageSettings.RotateByTag(background, Degrees)
+                AppState.TrayWindow.RotateByTag(background, Degrees)
             End If
         End If
 
-        If AppState.IsBusy = True Then
+        If AppState.IsAnimated = True Then
             Dim brMark As Brush
             Dim fntMark As Font
             Dim sngX, sngY As Single

@@ -48,14 +48,14 @@ Partial Public Class MainForm
 
                     Dim delta As Integer = y - PageIndex
                     Dim offset As Integer = _scrollOffset - delta
-                    ' An offset outside 0..AppState.ColumnCount is dropped rather than clamped, so
+                    ' An offset outside 0..AppState.ScrollRange is dropped rather than clamped, so
                     ' the grid stays where it was. Dragging down by 10 px lowers the offset by 10.
-                    If offset >= 0 And offset <= AppState.ColumnCount Then
+                    If offset >= 0 And offset <= AppState.ScrollRange Then
                         _scrollOffset = offset
                         ScrollPosition = offset
 
-                        ang.Refresh()
-                        apg.Refresh()
+                        AllPictureBox.Refresh()
+                        VerticalBarPictureBox.Refresh()
                     End If
 
 
@@ -110,12 +110,12 @@ Partial Public Class MainForm
             Dim column As Integer = Int(mouseX / cellSize)
             Dim row As Integer = Int((mouseY + rowOffset) / cellSize) + firstRow
 
-            ' Indexes are 1-based and row-major. With MaxRecent 5, row 3 and column 1 give 3 * 5 +
+            ' Indexes are 1-based and row-major. With ThumbnailsPerRow 5, row 3 and column 1 give 3 * 5 +
             ' 1 + 1 = 17.
-            Dim index As Integer = row * AppState.MaxRecent + column + 1
+            Dim index As Integer = row * AppState.ThumbnailsPerRow + column + 1
             ' A pointer to the right of the last column hits no item, even though index was
             ' already computed.
-            If column >= AppState.MaxRecent Then
+            If column >= AppState.ThumbnailsPerRow Then
                 StaticReady = False
                 Exit Sub
             End If
@@ -129,37 +129,37 @@ Partial Public Class MainForm
                 Exit Sub
             End If
 
-            ' AppState.CurrentPage is the highest valid index. Unchanged hovers skip the refresh
+            ' AppState.EntryCount is the highest valid index. Unchanged hovers skip the refresh
             ' and label updates.
-            If index <= AppState.CurrentPage AndAlso index <> _currentIndex Then
+            If index <= AppState.EntryCount AndAlso index <> _currentIndex Then
 
                 _currentIndex = index
-                ang.Refresh()
-                apg.Refresh()
+                AllPictureBox.Refresh()
+                VerticalBarPictureBox.Refresh()
 
-                ani.Text = Path.GetDirectoryName(AppState.Entries(_currentIndex).akz)
-                anj.Text = AppState.Entries(_currentIndex).ala
-                ank.Text = AppState.Entries(_currentIndex).Source
+                FolderLabel.Text = Path.GetDirectoryName(AppState.Entries(_currentIndex).FileName)
+                FileNameLabel.Text = AppState.Entries(_currentIndex).Name
+                SizeLabel.Text = AppState.Entries(_currentIndex).SizeText
 
-                aos.Text = "更新日時 " & AppState.Entries(_currentIndex).ali
-                aor.Text = "作成日時 " & AppState.Entries(_currentIndex).alh
+                UpdatedTimeLabel.Text = "更新日時 " & AppState.Entries(_currentIndex).ModifiedAt
+                CreatedTimeLabel.Text = "作成日時 " & AppState.Entries(_currentIndex).CreatedAt
 
-                aps.Text = "評価 " & AppState.RatingLabels(AppState.Entries(_currentIndex).alm)
-                apt.Checked = AppState.Entries(_currentIndex).ald
+                RatingLabel.Text = "評価 " & AppState.RatingLabels(AppState.Entries(_currentIndex).Rating)
+                ShowDummySelectedCheckBox.Checked = AppState.Entries(_currentIndex).IsChecked
 
-                anh.Image = AppState.Entries(_currentIndex).alc
+                CgPictureBox.Image = AppState.Entries(_currentIndex).Thumbnail
 
 
                 Dim color As Color
                 color = Color.Orange
                 ' Rating 0 keeps the default color; any other rating shows in orange.
-                If AppState.Entries(_currentIndex).alm = 0 Then
+                If AppState.Entries(_currentIndex).Rating = 0 Then
                     color = Control.DefaultForeColor
                 End If
-                aps.ForeColor = color
+                RatingLabel.ForeColor = color
 
 
-                ' IsBusy mirrors aql.Checked, so the preview follows the hovered item only while
+                ' IsBusy mirrors LaunchViewerCheckBox.Checked, so the preview follows the hovered item only while
                 ' that option is on.
                 If IsBusy Then
                     RequestImageRefresh()
@@ -167,7 +167,7 @@ Partial Public Class MainForm
 
             End If
 
-            ang.Focus()
+            AllPictureBox.Focus()
         End If
 
         StaticReady = False
@@ -190,7 +190,7 @@ Partial Public Class MainForm
 
         Dim isClick As Boolean
         ' IsResized flags a press above or below the grid's client area.
-        If e.Y < 0 Or e.Y > ang.Height Then IsResized = True
+        If e.Y < 0 Or e.Y > AllPictureBox.Height Then IsResized = True
 
         Dim cellSize As Integer = 120
         Dim x As Integer = e.X
@@ -205,9 +205,9 @@ Partial Public Class MainForm
         ' ItemCount is the first visible index, written by PaintThumbnails.
         CurrentItemIndex = ItemCount
 
-        If column >= AppState.MaxRecent Or row < 0 Then Exit Sub
+        If column >= AppState.ThumbnailsPerRow Or row < 0 Then Exit Sub
 
-        Dim index As Integer = row * AppState.MaxRecent + column + 1
+        Dim index As Integer = row * AppState.ThumbnailsPerRow + column + 1
 
 
         isClick = False
@@ -217,7 +217,7 @@ Partial Public Class MainForm
 
 
         If isClick = True Then
-            If index <= AppState.CurrentPage Then
+            If index <= AppState.EntryCount Then
 
                 ' A click on a different item only selects it. A click on the already-selected
                 ' item toggles its check unless IsHidden is set.
@@ -226,7 +226,7 @@ Partial Public Class MainForm
                     _currentIndex = index
                     If IsHidden = False Then
 
-                        If AppState.JobQueue.Shown = True Then
+                        If AppState.BigImageWindow.Shown = True Then
                             Call RequestImageRefresh()
                         End If
                     End If
@@ -235,13 +235,13 @@ Partial Public Class MainForm
 
                     _currentIndex = index
                     If IsHidden = False Then
-                        AppState.Entries(_currentIndex).ald = Not AppState.Entries(_currentIndex).ald
+                        AppState.Entries(_currentIndex).IsChecked = Not AppState.Entries(_currentIndex).IsChecked
                     End If
                 End If
 
                 _currentIndex = index
-                ang.Refresh()
-                apg.Refresh()
+                AllPictureBox.Refresh()
+                VerticalBarPictureBox.Refresh()
 
                 Call ShowSelectedDetails()
 
@@ -262,45 +262,45 @@ Partial Public Class MainForm
     Private Sub ShowSelectedDetails()
 
         ' Guard for an empty list, because Entries(_currentIndex) is read unconditionally below.
-        If AppState.CurrentPage <= 0 Then Exit Sub
+        If AppState.EntryCount <= 0 Then Exit Sub
 
 
-        ani.Text = Path.GetDirectoryName(AppState.Entries(_currentIndex).akz)
-        anj.Text = AppState.Entries(_currentIndex).ala
-        ank.Text = AppState.Entries(_currentIndex).Source
+        FolderLabel.Text = Path.GetDirectoryName(AppState.Entries(_currentIndex).FileName)
+        FileNameLabel.Text = AppState.Entries(_currentIndex).Name
+        SizeLabel.Text = AppState.Entries(_currentIndex).SizeText
 
-        aos.Text = "更新日時 " & AppState.Entries(_currentIndex).ali
-        aor.Text = "作成日時 " & AppState.Entries(_currentIndex).alh
+        UpdatedTimeLabel.Text = "更新日時 " & AppState.Entries(_currentIndex).ModifiedAt
+        CreatedTimeLabel.Text = "作成日時 " & AppState.Entries(_currentIndex).CreatedAt
 
-        aps.Text = "評価 " & AppState.RatingLabels(AppState.Entries(_currentIndex).alm)
-        apt.Checked = AppState.Entries(_currentIndex).ald
+        RatingLabel.Text = "評価 " & AppState.RatingLabels(AppState.Entries(_currentIndex).Rating)
+        ShowDummySelectedCheckBox.Checked = AppState.Entries(_currentIndex).IsChecked
 
-        anh.Image = AppState.Entries(_currentIndex).alc
+        CgPictureBox.Image = AppState.Entries(_currentIndex).Thumbnail
 
 
-        aqi.Text = (AppState.Entries(_currentIndex).ala)
-        Dim fileName As String = AppState.Entries(_currentIndex).ala
+        ShowFileNameMenuItem.Text = (AppState.Entries(_currentIndex).Name)
+        Dim fileName As String = AppState.Entries(_currentIndex).Name
         ' Names of 24 or more characters become the first 20 characters of the base name, then
         ' "～", then the extension. Example: a 26-letter base name with ".jpg" becomes 20 letters +
         ' "～.jpg".
         If Len(fileName) >= 24 Then
-            fileName = AppState.Entries(_currentIndex).akz
+            fileName = AppState.Entries(_currentIndex).FileName
             Dim extension As String = System.IO.Path.GetExtension(fileName)
-            fileName = System.IO.Path.GetFileNameWithoutExtension(AppState.Entries(_currentIndex).akz)
+            fileName = System.IO.Path.GetFileNameWithoutExtension(AppState.Entries(_currentIndex).FileName)
             fileName = Mid(fileName, 1, 20) & "～" & extension
-            aqi.Text = fileName
+            ShowFileNameMenuItem.Text = fileName
         End If
 
 
         Dim color As Color
         color = Color.Orange
-        If AppState.Entries(_currentIndex).alm >= 1 Then
-            aqi.Text &= "(" & AppState.RatingLabels(AppState.Entries(_currentIndex).alm) & ")"
+        If AppState.Entries(_currentIndex).Rating >= 1 Then
+            ShowFileNameMenuItem.Text &= "(" & AppState.RatingLabels(AppState.Entries(_currentIndex).Rating) & ")"
         Else
             color = Control.DefaultForeColor
         End If
 
-        aps.ForeColor = color
+        RatingLabel.ForeColor = color
 
         If True Then
 
@@ -309,16 +309,16 @@ Partial Public Class MainForm
             desktop = System.Environment.GetFolderPath(Environment.SpecialFolder.Desktop).ToLower
 
 
-            folderLower = AppState.Entries(_currentIndex).akz
+            folderLower = AppState.Entries(_currentIndex).FileName
             Dim folder As String
             folder = Path.GetDirectoryName(folderLower)
 
             folderLower = folder.ToLower
-            ' Case-insensitive comparison. A file lying directly on the Desktop disables aqr.
+            ' Case-insensitive comparison. A file lying directly on the Desktop disables CopyImageToDesktopMenuItem.
             If folderLower = desktop Then
-                aqr.Enabled = False
+                CopyImageToDesktopMenuItem.Enabled = False
             Else
-                aqr.Enabled = True
+                CopyImageToDesktopMenuItem.Enabled = True
             End If
 
             Dim folderLabel As String = folder
@@ -343,24 +343,24 @@ Partial Public Class MainForm
             folder = System.IO.Path.GetFileName(folder)
             Dim label As String
             label = folderLabel & " (フォルダ)"
-            aqs.Text = label
+            FolderNameMenuItem.Text = label
 
 
             If Directory.Exists(folderLower) Then
-                aqs.Text &= " を開く"
-                aqs.Enabled = True
+                FolderNameMenuItem.Text &= " を開く"
+                FolderNameMenuItem.Enabled = True
             Else
-                aqs.Enabled = False
+                FolderNameMenuItem.Enabled = False
             End If
 
-            Dim filePath As String = AppState.Entries(_currentIndex).akz
-            ' This runs after the Desktop check, so a missing file disables aqr whatever that
+            Dim filePath As String = AppState.Entries(_currentIndex).FileName
+            ' This runs after the Desktop check, so a missing file disables CopyImageToDesktopMenuItem whatever that
             ' check decided.
             If File.Exists(filePath) = False Then
-                aqe.Enabled = False
-                aqr.Enabled = False
+                ViewInViewerMenuItem.Enabled = False
+                CopyImageToDesktopMenuItem.Enabled = False
             Else
-                aqe.Enabled = True
+                ViewInViewerMenuItem.Enabled = True
             End If
 
         End If
@@ -371,7 +371,7 @@ Partial Public Class MainForm
 
 
     Private Sub PaintThumbnails(ByVal sender As Object, ByVal e As PaintEventArgs) Handles AllPictureBox.Paint
-        If AppState.ShowGrid Then Exit Sub
+        If AppState.IsGridHidden Then Exit Sub
 
 
         Dim firstRow As Integer = Int(ScrollPosition / (120))
@@ -382,35 +382,35 @@ Partial Public Class MainForm
         Dim thumbSize As Integer = 96
 
 
-        ' The first visible index, firstRow * MaxRecent + 1, which the mouse handlers copy into
+        ' The first visible index, firstRow * ThumbnailsPerRow + 1, which the mouse handlers copy into
         ' CurrentItemIndex.
-        ItemCount = 0 + (0 + ScrollPosition * 0 + firstRow) * AppState.MaxRecent + 1
+        ItemCount = 0 + (0 + ScrollPosition * 0 + firstRow) * AppState.ThumbnailsPerRow + 1
 
 
         ' One extra row, plus the inclusive loop bound, covers rows cut off at the top and bottom
         ' by rowOffset.
-        Dim rowCount As Integer = Int(ang.Height / (120)) + 1
+        Dim rowCount As Integer = Int(AllPictureBox.Height / (120)) + 1
 
 
         Dim band As New SolidBrush(Color.FromArgb(100, 255, 255, 255))
-        e.Graphics.FillRectangle(band, AppState.MaxRecent * cellSize + 10 - 5 - 5, 0, cellSize, ang.Height)
+        e.Graphics.FillRectangle(band, AppState.ThumbnailsPerRow * cellSize + 10 - 5 - 5, 0, cellSize, AllPictureBox.Height)
 
         Dim label As String
 
 
-        For col As Integer = 0 To AppState.MaxRecent - 1
+        For col As Integer = 0 To AppState.ThumbnailsPerRow - 1
             For row As Integer = 0 To rowCount
-                Dim index As Integer = col + (row + ScrollPosition * 0 + firstRow) * AppState.MaxRecent + 1
-                If 1 <= index And index <= AppState.CurrentPage Then
+                Dim index As Integer = col + (row + ScrollPosition * 0 + firstRow) * AppState.ThumbnailsPerRow + 1
+                If 1 <= index And index <= AppState.EntryCount Then
 
 
-                    ' The size label is filled in once from alg and cached in aln. Later paints
+                    ' The size label is filled in once from FileSize and cached in FileSizeText. Later paints
                     ' reuse it.
-                    If AppState.Entries(index).aln = "" Then
-                        AppState.Entries(index).aln = AppState.NotificationHub.FormatFileSize(AppState.Entries(index).Rotation)
+                    If AppState.Entries(index).FileSizeText = "" Then
+                        AppState.Entries(index).FileSizeText = AppState.ImageCache.FormatFileSize(AppState.Entries(index).FileSize)
                     End If
 
-                    Dim marked As Boolean = AppState.Entries(index).ald
+                    Dim marked As Boolean = AppState.Entries(index).IsChecked
                     Dim x, y As Integer
                     x = col * cellSize + 10
                     ' Subtracting rowOffset makes partially scrolled rows slide smoothly instead
@@ -427,7 +427,7 @@ Partial Public Class MainForm
                     End If
 
 
-                    e.Graphics.DrawImage(AppState.Entries(index).alc, x, y)
+                    e.Graphics.DrawImage(AppState.Entries(index).Thumbnail, x, y)
                     ' Unchecked thumbnails are dimmed with a translucent gray layer.
                     If marked = False Then
                         Dim shade As New SolidBrush(Color.FromArgb(150, 155, 155, 155))
@@ -435,7 +435,7 @@ Partial Public Class MainForm
                     End If
 
 
-                    label = AppState.Entries(index).Key
+                    label = AppState.Entries(index).DisplayName
 
                     Dim textBrush As New SolidBrush(Color.White)
                     ' White copies shifted by ±1 px, with black drawn on top, give the text an
@@ -448,11 +448,11 @@ Partial Public Class MainForm
                     e.Graphics.DrawString(label, AppState.DisplayFont, textBrush, x, y + thumbSize + pad)
 
 
-                    If AppState.IsSorted Then
+                    If AppState.ShowFileSize Then
                         Dim textSize As SizeF
 
 
-                        label = AppState.Entries(index).aln
+                        label = AppState.Entries(index).FileSizeText
 
 
                         textSize = e.Graphics.MeasureString(label, AppState.DisplayFont)
@@ -463,7 +463,7 @@ Partial Public Class MainForm
 
 
                         ' The unit letter is taken as the third character from the end. Any other
-                        ' character gives the cyan background. aln needs at least 3 characters,
+                        ' character gives the cyan background. FileSizeText needs at least 3 characters,
                         ' because Mid throws for a start below 1.
                         Dim unit As String = Mid(label, Len(label) - 2, 1)  'K/M
 
@@ -526,7 +526,7 @@ Partial Public Class MainForm
 
 
                     If IsCompleted Then
-                        Dim rating As Integer = AppState.Entries(index).alm
+                        Dim rating As Integer = AppState.Entries(index).Rating
                         If rating >= 1 Then
                             Dim shift As Integer = 0
                             ' With the resolution line also shown, the rating moves up one text
@@ -565,15 +565,15 @@ Partial Public Class MainForm
     End Sub
 
     ''' <summary>
-    ''' Builds two images: a 96 px red-on-yellow cross in AppState.CurrentBitmap, and the
+    ''' Builds two images: a 96 px red-on-yellow cross in AppState.UnreadableBitmap, and the
     ''' checked-box glyph in CurrentImage. _boldFont must be set before this runs.
     ''' </summary>
     Private Sub CreateCheckIcon()
         Dim size As Integer = 96
-        AppState.CurrentBitmap = New Bitmap(size, size)
+        AppState.UnreadableBitmap = New Bitmap(size, size)
 
 
-        Dim gfx As Graphics = Graphics.FromImage(AppState.CurrentBitmap)
+        Dim gfx As Graphics = Graphics.FromImage(AppState.UnreadableBitmap)
         Dim startPos As Integer = 8
         Dim endPos As Integer = size - 8
 
@@ -630,30 +630,30 @@ Partial Public Class MainForm
 
     Private Sub OnGridScroll(ByVal sender As Object, ByVal e As ScrollEventArgs) Handles VerticalScrollBar.Scroll
         ScrollPosition = _scrollOffset
-        ang.Refresh()
+        AllPictureBox.Refresh()
 
         CurrentItemIndex = ItemCount
     End Sub
 
     ''' <summary>
-    ''' Acts as a one-shot button: it runs only while anl is checked and clears it at the end. The
+    ''' Acts as a one-shot button: it runs only while SelectAllCheckBox is checked and clears it at the end. The
     ''' 500 ms pause after Refresh blocks the UI thread so the pressed state stays visible.
     ''' </summary>
     Private Sub CheckAllItems(ByVal sender As Object, ByVal e As EventArgs) Handles SelectAllCheckBox.CheckedChanged
 
-        If anl.Checked = False Then Exit Sub
-        anl.Refresh()
+        If SelectAllCheckBox.Checked = False Then Exit Sub
+        SelectAllCheckBox.Refresh()
         System.Threading.Thread.Sleep(500)
 
-        ' Starts at index 0, although the grid uses 1-based indexes, so Entries needs CurrentPage
+        ' Starts at index 0, although the grid uses 1-based indexes, so Entries needs EntryCount
         ' + 1 slots.
-        For i As Integer = 0 To AppState.CurrentPage
-            AppState.Entries(i).ald = True
+        For i As Integer = 0 To AppState.EntryCount
+            AppState.Entries(i).IsChecked = True
         Next
-        ang.Refresh()
+        AllPictureBox.Refresh()
         Call UpdateSelectionCount()
 
-        anl.Checked = False
+        SelectAllCheckBox.Checked = False
 
     End Sub
 
@@ -661,100 +661,100 @@ Partial Public Class MainForm
     Private Sub UncheckAllItems(ByVal sender As Object, ByVal e As EventArgs) Handles DeselectAllCheckBox.CheckedChanged
 
 
-        If anm.Checked = False Then Exit Sub
-        anm.Refresh()
+        If DeselectAllCheckBox.Checked = False Then Exit Sub
+        DeselectAllCheckBox.Refresh()
         System.Threading.Thread.Sleep(500)
 
-        For i As Integer = 0 To AppState.CurrentPage
-            AppState.Entries(i).ald = False
+        For i As Integer = 0 To AppState.EntryCount
+            AppState.Entries(i).IsChecked = False
         Next
-        ang.Refresh()
+        AllPictureBox.Refresh()
         Call UpdateSelectionCount()
 
-        anm.Checked = False
+        DeselectAllCheckBox.Checked = False
     End Sub
 
     Private Sub ToggleAllItems(ByVal sender As Object, ByVal e As EventArgs) Handles InvertAllCheckBox.CheckedChanged
 
-        If api.Checked = False Then Exit Sub
-        api.Refresh()
+        If InvertAllCheckBox.Checked = False Then Exit Sub
+        InvertAllCheckBox.Refresh()
         System.Threading.Thread.Sleep(500)
 
-        For i As Integer = 0 To AppState.CurrentPage
-            AppState.Entries(i).ald = Not AppState.Entries(i).ald
+        For i As Integer = 0 To AppState.EntryCount
+            AppState.Entries(i).IsChecked = Not AppState.Entries(i).IsChecked
         Next
-        ang.Refresh()
+        AllPictureBox.Refresh()
         Call UpdateSelectionCount()
 
-        api.Checked = False
+        InvertAllCheckBox.Checked = False
     End Sub
 
     Private Sub MarkInvertPending(ByVal sender As Object, ByVal e As EventArgs) Handles InvertSelectionMenuItem.Click
 
 
-        ' Setting api.Checked is what ToggleAllItems requires before it does any work.
-        api.Checked = True
+        ' Setting InvertAllCheckBox.Checked is what ToggleAllItems requires before it does any work.
+        InvertAllCheckBox.Checked = True
     End Sub
 
     Private Sub ResetDetailColor(ByVal sender As Object, ByVal e As EventArgs) Handles DeleteLockCheckBox.CheckedChanged
-        aqd.ForeColor = Control.DefaultForeColor
+        DeleteLockCheckBox.ForeColor = Control.DefaultForeColor
     End Sub
 
 
     Private Sub OnFullscreenToggled(ByVal sender As Object, ByVal e As EventArgs) Handles LaunchViewerCheckBox.CheckedChanged
 
-        IsBusy = aql.Checked
-        ' Makes the one-time layout below run once per period in which aql stays checked.
+        IsBusy = LaunchViewerCheckBox.Checked
+        ' Makes the one-time layout below run once per period in which LaunchViewerCheckBox stays checked.
         ' Unchecking resets it.
         Static StaticEnabled As Boolean = False
 
 
         If IsBusy = False Then StaticEnabled = False
 
-        If aql.Checked = True AndAlso ano.Top >= -16 Then Call AnimatePanelSlide(sender, e)
+        If LaunchViewerCheckBox.Checked = True AndAlso ContentPanel.Top >= -16 Then Call AnimatePanelSlide(sender, e)
 
         ' Needs at least one item and a selected index of 1 or more.
-        If True AndAlso AppState.CurrentPage >= 1 AndAlso IsBusy = True AndAlso _currentIndex >= 1 Then
-            Dim previousSize As Size = AppState.JobQueue.Size
+        If True AndAlso AppState.EntryCount >= 1 AndAlso IsBusy = True AndAlso _currentIndex >= 1 Then
+            Dim previousSize As Size = AppState.BigImageWindow.Size
             If AppState.IsLoading Then
-                AppState.JobQueue.WindowState = FormWindowState.Normal
-                arb.SelectedIndex = 1
-                Dim targetScreen As Screen = arb.Items(AppState.SelectedIndex)
+                AppState.BigImageWindow.WindowState = FormWindowState.Normal
+                MultiDisplayComboBox.SelectedIndex = 1
+                Dim targetScreen As Screen = MultiDisplayComboBox.Items(AppState.SelectedIndex)
 
 
                 ' The window is made Normal and placed on the target screen before it is
                 ' maximized, so it maximizes on that screen. The location is set again afterward.
-                AppState.JobQueue.WindowState = FormWindowState.Normal
-                AppState.JobQueue.Size = previousSize
-                AppState.JobQueue.Location = targetScreen.Bounds.Location
-                AppState.JobQueue.Show()
-                AppState.JobQueue.WindowState = FormWindowState.Maximized
-                AppState.JobQueue.Location = targetScreen.Bounds.Location
-                AppState.JobQueue.Shown = True
+                AppState.BigImageWindow.WindowState = FormWindowState.Normal
+                AppState.BigImageWindow.Size = previousSize
+                AppState.BigImageWindow.Location = targetScreen.Bounds.Location
+                AppState.BigImageWindow.Show()
+                AppState.BigImageWindow.WindowState = FormWindowState.Maximized
+                AppState.BigImageWindow.Location = targetScreen.Bounds.Location
+                AppState.BigImageWindow.Shown = True
 
             Else
 
                 If StaticEnabled = False Then
                     StaticEnabled = True
                     For pass As Integer = 1 To 2
-                        AppState.JobQueue.WindowState = FormWindowState.Normal
+                        AppState.BigImageWindow.WindowState = FormWindowState.Normal
 
-                        arb.SelectedIndex = 0
-
-
-                        Dim targetScreen As Screen = arb.Items(0)
+                        MultiDisplayComboBox.SelectedIndex = 0
 
 
-                        AppState.JobQueue.StartPosition = FormStartPosition.WindowsDefaultLocation
+                        Dim targetScreen As Screen = MultiDisplayComboBox.Items(0)
 
-                        AppState.JobQueue.Location = targetScreen.Bounds.Location
-                        AppState.JobQueue.Show()
-                        AppState.JobQueue.StartPosition = FormStartPosition.Manual
-                        AppState.JobQueue.Location = targetScreen.Bounds.Location
 
-                        AppState.JobQueue.Location = New Point(0, 0)
+                        AppState.BigImageWindow.StartPosition = FormStartPosition.WindowsDefaultLocation
 
-                        AppState.JobQueue.WindowState = FormWindowState.Normal
+                        AppState.BigImageWindow.Location = targetScreen.Bounds.Location
+                        AppState.BigImageWindow.Show()
+                        AppState.BigImageWindow.StartPosition = FormStartPosition.Manual
+                        AppState.BigImageWindow.Location = targetScreen.Bounds.Location
+
+                        AppState.BigImageWindow.Location = New Point(0, 0)
+
+                        AppState.BigImageWindow.WindowState = FormWindowState.Normal
 
                     Next
 
@@ -762,11 +762,11 @@ Partial Public Class MainForm
                         WindowState = FormWindowState.Normal
                     End If
 
-                    If AppState.JobQueue.Shown = False Then
+                    If AppState.BigImageWindow.Shown = False Then
                         ' While the preview has never been shown, it gets a 10 px placeholder
                         ' image and is made nearly transparent.
-                        AppState.JobQueue.BigPictureBox.Image = New Bitmap(10, 10).Clone
-                        AppState.JobQueue.Opacity = 0.01
+                        AppState.BigImageWindow.BigPictureBox.Image = New Bitmap(10, 10).Clone
+                        AppState.BigImageWindow.Opacity = 0.01
                     End If
 
                     Dim workArea As Rectangle = UserSettings.DisplayHelper.ComputerHost.Screen.WorkingArea
@@ -782,12 +782,12 @@ Partial Public Class MainForm
                         Top = 0
                         Height = workArea.Height
 
-                        AppState.JobQueue.Shown = True
-                        AppState.JobQueue.Show()
-                        AppState.JobQueue.Left = 0
-                        AppState.JobQueue.Width = workArea.Width - Width
-                        AppState.JobQueue.Top = 0
-                        AppState.JobQueue.Height = workArea.Height
+                        AppState.BigImageWindow.Shown = True
+                        AppState.BigImageWindow.Show()
+                        AppState.BigImageWindow.Left = 0
+                        AppState.BigImageWindow.Width = workArea.Width - Width
+                        AppState.BigImageWindow.Top = 0
+                        AppState.BigImageWindow.Height = workArea.Height
 
                     Else
                         ' On a portrait work area, this form sits along the bottom, and the
@@ -796,15 +796,15 @@ Partial Public Class MainForm
                         Left = 0
 
                         Top = workArea.Height - MinimumSize.Height
-                        Height = MinimumSize.Height - ang.Top
+                        Height = MinimumSize.Height - AllPictureBox.Top
 
 
-                        AppState.JobQueue.Shown = True
-                        AppState.JobQueue.Show()
-                        AppState.JobQueue.Left = 0
-                        AppState.JobQueue.Width = workArea.Width
-                        AppState.JobQueue.Top = 0
-                        AppState.JobQueue.Height = workArea.Height - Me.ClientSize.Height + ang.Top - (Height - ClientSize.Height)
+                        AppState.BigImageWindow.Shown = True
+                        AppState.BigImageWindow.Show()
+                        AppState.BigImageWindow.Left = 0
+                        AppState.BigImageWindow.Width = workArea.Width
+                        AppState.BigImageWindow.Top = 0
+                        AppState.BigImageWindow.Height = workArea.Height - Me.ClientSize.Height + AllPictureBox.Top - (Height - ClientSize.Height)
                     End If
 
                     RequestImageRefresh()

@@ -47,9 +47,9 @@ Partial Public Class MainForm
 
         Try
 
-            ' Cleared before loading so the value copied into the entry's IsBusy at the end does
+            ' Cleared before loading so the value copied into the entry's IsAnimated at the end does
             ' not carry over from an earlier file.
-            AppState.IsBusy = False
+            AppState.IsAnimated = False
 
             If extension = "" Then
                 source = System.Drawing.Image.FromFile(filePath)
@@ -64,13 +64,13 @@ Partial Public Class MainForm
             End If
 
             sizeText = source.Width & " × " & source.Height & " Pixel "
-            thumbnail = AppState.NotificationHub.CreateThumbnail(source, filePath)
+            thumbnail = AppState.ImageCache.CreateThumbnail(source, filePath)
             imageWidth = source.Width
             imageHeight = source.Height
             source.Dispose()
 
         Catch ex As Exception
-            thumbnail = AppState.CurrentBitmap.Clone
+            thumbnail = AppState.UnreadableBitmap.Clone
             sizeText = "## × ##"
             imageWidth = 0
             imageHeight = 0
@@ -87,7 +87,7 @@ Partial Public Class MainForm
             sizeText = sizeText & "  ### Bytes"
         End Try
         Try
-            displayName = AppState.NotificationHub.GetFittedFileName(filePath)
+            displayName = AppState.ImageCache.GetFittedFileName(filePath)
         Catch ex As Exception
 
             displayName = "###"
@@ -104,43 +104,43 @@ Partial Public Class MainForm
         End Try
         Dim rating As Int32
         Try
-            rating = AppState.UiState.LoadFileDetails(filePath)
+            rating = AppState.Metadata.LoadFileDetails(filePath)
         Catch ex As Exception
             rating = 0
         End Try
         ' Each read above has its own fallback, so a failing read still yields a filled entry and
         ' a True result.
         AppState.Entries(index).FilePath = filePath
-        AppState.Entries(index).FolderName = fileName
+        AppState.Entries(index).Name = fileName
         ' Bitmap.Clone gives the entry its own copy, independent of the local thumbnail.
         AppState.Entries(index).Thumbnail = thumbnail.Clone
-        AppState.Entries(index).Key = displayName
-        AppState.Entries(index).Source = sizeText
+        AppState.Entries(index).DisplayName = displayName
+        AppState.Entries(index).SizeText = sizeText
         AppState.Entries(index).IsChecked = True
         _currentIndex = index
         AppState.Entries(_currentIndex).Width = imageWidth
         AppState.Entries(_currentIndex).Height = imageHeight
         AppState.Entries(_currentIndex).ModifiedAt = lastWriteTime
         AppState.Entries(_currentIndex).CreatedAt = creationTime
-        AppState.Entries(_currentIndex).Rotation = fileSize
+        AppState.Entries(_currentIndex).FileSize = fileSize
 
         AppState.Entries(_currentIndex).Rating = rating '星の数
-        AppState.Entries(_currentIndex).FileSizeText = AppState.NotificationHub.FormatFileSize(AppState.Entries(_currentIndex).Rotation)
-        AppState.Entries(_currentIndex).IsBusy = AppState.IsBusy
+        AppState.Entries(_currentIndex).FileSizeText = AppState.ImageCache.FormatFileSize(AppState.Entries(_currentIndex).FileSize)
+        AppState.Entries(_currentIndex).IsAnimated = AppState.IsAnimated
 
         Dim lastWriteLimit As Date
         lastWriteLimit = lastWriteTime
         ' Rebuilding the date from year, month and day drops the time of day, so 14:30 becomes
-        ' midnight of the same day. The next line then moves it forward by AppState.CurrentIndex
+        ' midnight of the same day. The next line then moves it forward by AppState.YearOffset
         ' whole years.
         lastWriteLimit = lastWriteLimit.Year & "/" & lastWriteLimit.Month & "/" & lastWriteLimit.Day & " 00:00:00"
-        lastWriteLimit = DateAdd(DateInterval.Year, AppState.CurrentIndex, lastWriteLimit)
+        lastWriteLimit = DateAdd(DateInterval.Year, AppState.YearOffset, lastWriteLimit)
         AppState.Entries(_currentIndex).LastWriteLimit = lastWriteLimit
 
         Dim creationLimit As Date
         creationLimit = creationTime
         creationLimit = creationLimit.Year & "/" & creationLimit.Month & "/" & creationLimit.Day & " 00:00:00"
-        creationLimit = DateAdd(DateInterval.Year, AppState.CurrentIndex, creationLimit)
+        creationLimit = DateAdd(DateInterval.Year, AppState.YearOffset, creationLimit)
         AppState.Entries(_currentIndex).CreationLimit = creationLimit
 
         ' Sorting runs only after every field of the entry is set.
@@ -162,7 +162,7 @@ Partial Public Class MainForm
             Exit Sub
         End If
 
-        For i = 1 To AppState.CurrentPage
+        For i = 1 To AppState.EntryCount
             With AppState.Entries(i)
                 If .表示対象 = True Then
                     .IsChecked = True
@@ -181,7 +181,7 @@ Partial Public Class MainForm
             Exit Sub
         End If
 
-        For i = 1 To AppState.CurrentPage
+        For i = 1 To AppState.EntryCount
             With AppState.Entries(i)
                 If .表示対象 = True Then
                     .IsChecked = False
@@ -214,8 +214,8 @@ Partial Public Class MainForm
         Dim checkedCount As Int32 = 0
         Dim firstChar As String
 
-        AppState.JobQueue.FadeOut()
-        AppState.JobQueue.Hide()
+        AppState.BigImageWindow.FadeOut()
+        AppState.BigImageWindow.Hide()
 
         headChars = ""
         driveLetter = ""
@@ -223,23 +223,23 @@ Partial Public Class MainForm
         busyCount = 0
         allBusy = False
 
-        ' Entries is 1-based and CurrentPage is its count, so a list of one entry or none is not
+        ' Entries is 1-based and EntryCount is its count, so a list of one entry or none is not
         ' saved.
-        If AppState.CurrentPage <= 1 Then Exit Sub
+        If AppState.EntryCount <= 1 Then Exit Sub
 
         ' Drive letter and first two characters come from entry 1 even when it is unchecked. "\\"
         ' marks a network path.
         driveLetter = Mid(AppState.Entries(1).FilePath, 1, 1)
         headChars = Mid(AppState.Entries(1).FilePath, 1, 2)
 
-        For i = 1 To AppState.CurrentPage
+        For i = 1 To AppState.EntryCount
             If AppState.Entries(i).IsChecked = True Then
                 firstChar = Mid(AppState.Entries(i).FilePath, 1, 1)
                 ' One checked entry on another letter is enough to send the dialog to DataFolder.
                 If firstChar <> driveLetter Then
                     mixedDrives = True
                 End If
-                If AppState.Entries(i).IsBusy = True Then
+                If AppState.Entries(i).IsAnimated = True Then
                     busyCount += 1
                 End If
                 checkedCount += 1
@@ -252,7 +252,7 @@ Partial Public Class MainForm
             Exit Sub
         End If
 
-        ' The Glist format is offered only when every checked entry has IsBusy set. A single
+        ' The Glist format is offered only when every checked entry has IsAnimated set. A single
         ' checked entry without it limits the dialog to Plist.
         If checkedCount = busyCount Then allBusy = True
 
@@ -266,7 +266,7 @@ Partial Public Class MainForm
             listExt = PlistExtension
         End If
 
-        If AppState.CurrentPage <= 1 Then Exit Sub
+        If AppState.EntryCount <= 1 Then Exit Sub
 
         Dim baseDir As String
         Dim listDir As String
@@ -346,20 +346,20 @@ ShowSaveDialog:
 
 
         ' sameDrive is True only when the chosen file lies on the first entry's drive and that
-        ' drive is not C. It is handed to MenuState before SaveList runs.
+        ' drive is not C. It is handed to ImageListWindow before SaveList runs.
         If firstLetter = driveLetter Then
             If driveLetter <> "C" Then
                 sameDrive = True
             End If
         End If
 
-        ' The form stays hidden while MenuState saves and is shown again afterwards.
+        ' The form stays hidden while ImageListWindow saves and is shown again afterwards.
         Me.Hide()
-        AppState.MenuState.Show()
-        AppState.MenuState._replacePrefix = sameDrive
-        AppState.MenuState._listFilePath = CurrentPath
-        AppState.MenuState.SaveListFile()
-        AppState.MenuState.Hide()
+        AppState.ImageListWindow.Show()
+        AppState.ImageListWindow._replacePrefix = sameDrive
+        AppState.ImageListWindow._listFilePath = CurrentPath
+        AppState.ImageListWindow.SaveListFile()
+        AppState.ImageListWindow.Hide()
         IsRunning = True
 
         Me.Show()
@@ -619,9 +619,9 @@ ShowSaveDialog:
         'ドラッグドロップするファイルを獲得
         Dim files() As String
 
-        If AppState.JobQueue.Shown Then
-            AppState.JobQueue.Shown = False
-            AppState.JobQueue.Hide()
+        If AppState.BigImageWindow.Shown Then
+            AppState.BigImageWindow.Shown = False
+            AppState.BigImageWindow.Hide()
             IsBusy = False
 
             ShowSelectionItem.Checked = False
@@ -663,13 +663,13 @@ ShowSaveDialog:
     End Sub
 
     Private Sub OnOpenClick(sender As Object, e As EventArgs) Handles LoadListButton.Click
-        AppState.JobQueue.FadeOut()
+        AppState.BigImageWindow.FadeOut()
         Call LoadSelectedList()
     End Sub
 
     Public Sub LoadSelectedList()
 
-        AppState.JobQueue.Hide()
+        AppState.BigImageWindow.Hide()
         If HasDroppedPath Then
             CurrentPath = DroppedPath
         Else
@@ -699,27 +699,27 @@ ShowSaveDialog:
 
 
         Me.Hide()
-        AppState.MenuState.Show()
-        AppState.MenuState._listFilePath = CurrentPath
-        AppState.MenuState.AppendListFile()
-        AppState.MenuState.Hide()
+        AppState.ImageListWindow.Show()
+        AppState.ImageListWindow._listFilePath = CurrentPath
+        AppState.ImageListWindow.AppendListFile()
+        AppState.ImageListWindow.Hide()
         Me.Show()
-        If AppState.CurrentPage = 0 Then Exit Sub
+        If AppState.EntryCount = 0 Then Exit Sub
         SlideTimer.Enabled = True
 
         Dim columns As Int32
-        ' The -3 + 1 + 2 cancel out, so this is Int(CurrentPage / MaxRecent) * 120. With 250
-        ' entries and MaxRecent 100 it gives 2 * 120 = 240. Fewer entries than MaxRecent give 0,
+        ' The -3 + 1 + 2 cancel out, so this is Int(EntryCount / ThumbnailsPerRow) * 120. With 250
+        ' entries and ThumbnailsPerRow 100 it gives 2 * 120 = 240. Fewer entries than ThumbnailsPerRow give 0,
         ' which the next line raises to 1.
-        columns = (Int(AppState.CurrentPage / AppState.MaxRecent) - 3 + 1 + 2) * 120
+        columns = (Int(AppState.EntryCount / AppState.ThumbnailsPerRow) - 3 + 1 + 2) * 120
         If columns <= 0 Then columns = 1
-        AppState.ColumnCount = columns
+        AppState.ScrollRange = columns
 
         'プロパティービューの更新が必要
         If _currentIndex <= 0 Then _currentIndex = 1
         FolderLabel.Text = System.IO.Path.GetDirectoryName(AppState.Entries(_currentIndex).FilePath)
-        FileNameLabel.Text = AppState.Entries(_currentIndex).FolderName
-        SizeInfoLabel.Text = AppState.Entries(_currentIndex).Source
+        FileNameLabel.Text = AppState.Entries(_currentIndex).Name
+        SizeInfoLabel.Text = AppState.Entries(_currentIndex).SizeText
 
         ModifiedLabel.Text = "更新日時 " & AppState.Entries(_currentIndex).ModifiedAt
         CreatedLabel.Text = "作成日時 " & AppState.Entries(_currentIndex).CreatedAt
@@ -741,7 +741,7 @@ ShowSaveDialog:
         HasDroppedPath = False
 
 
-        If AppState.CurrentPage >= 1 Then
+        If AppState.EntryCount >= 1 Then
             ThumbnailGrid.ContextMenuStrip = GridContextMenu
             SaveListButton.Enabled = True
 
@@ -762,7 +762,7 @@ ShowSaveDialog:
 
         End If
         ShowSelectionItem.Checked = True
-        If AppState.CurrentPage >= 1 Then
+        If AppState.EntryCount >= 1 Then
             _currentIndex = 1
             Call RequestImageRefresh()
         End If

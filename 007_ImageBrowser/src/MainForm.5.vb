@@ -7,8 +7,8 @@ Partial Public Class MainForm
     ''' </summary>
     Private Sub OpenFolderClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LoadFolderButton.Click
 
-        AppState.JobQueue.FadeOut()
-        AppState.JobQueue.Hide()
+        AppState.BigImageWindow.FadeOut()
+        AppState.BigImageWindow.Hide()
 
         ' A dropped path is used as it is, and the folder dialog is not shown.
         If HasDroppedPath Then
@@ -25,9 +25,9 @@ Partial Public Class MainForm
         ' A dropped path skips both the folder dialog and this prompt, and always goes through the
         ' subfolder loader.
         If HasDroppedPath OrElse MsgBox("サブフォルダも読み込みますか", vbYesNo) = vbYes Then
-            AppState.IsDirty = True 'サブフォルダを読み込む
+            AppState.IsReadingSubfolders = True 'サブフォルダを読み込む
 
-            AppState.ShowGrid = True '非表示モード
+            AppState.IsGridHidden = True '非表示モード
 
             AppState.ShowHidden = True 'フォルダブラウザでフォルダ作成ボタン使える
 
@@ -42,17 +42,17 @@ Partial Public Class MainForm
             form11.ShowDialog()
 
             Dim areaHeight As Integer
-            ' The constants cancel out, so this is Int(CurrentPage / MaxRecent) * 120. For
-            ' example, 25 entries with MaxRecent 5 give 600, and fewer than MaxRecent entries give
+            ' The constants cancel out, so this is Int(EntryCount / ThumbnailsPerRow) * 120. For
+            ' example, 25 entries with ThumbnailsPerRow 5 give 600, and fewer than ThumbnailsPerRow entries give
             ' 0, which the next line raises to 1.
-            areaHeight = (Int(AppState.CurrentPage / AppState.MaxRecent) - 3 + 1 + 2) * 120
+            areaHeight = (Int(AppState.EntryCount / AppState.ThumbnailsPerRow) - 3 + 1 + 2) * 120
 
             If areaHeight <= 0 Then areaHeight = 1
-            AppState.ColumnCount = areaHeight
+            AppState.ScrollRange = areaHeight
 
-            AppState.IsDirty = False
+            AppState.IsReadingSubfolders = False
 
-            AppState.ShowGrid = False
+            AppState.IsGridHidden = False
 
             AppState.ShowHidden = False
 
@@ -63,32 +63,32 @@ Partial Public Class MainForm
 
         Else
 
-            AppState.ShowGrid = True
+            AppState.IsGridHidden = True
 
             Call OpenPath(FolderBrowserDialog1.SelectedPath)
 
-            AppState.ShowGrid = False
+            AppState.IsGridHidden = False
 
         End If
 
         ' With nothing loaded, the method stops before reading Entries, so the detail fields keep
         ' their old values.
-        If _currentIndex <= 0 And AppState.CurrentPage = 0 Then
+        If _currentIndex <= 0 And AppState.EntryCount = 0 Then
             _currentIndex = 0 : Exit Sub
         End If
 
         TextBox11.Text = Path.GetDirectoryName(AppState.Entries(_currentIndex).FileName)
-        TextBox12.Text = AppState.Entries(_currentIndex).FolderName
-        TextBox13.Text = AppState.Entries(_currentIndex).Source
+        TextBox12.Text = AppState.Entries(_currentIndex).Name
+        TextBox13.Text = AppState.Entries(_currentIndex).SizeText
 
         Label8.Text = "更新日時 " & AppState.Entries(_currentIndex).ModifiedAt
         Label7.Text = "作成日時 " & AppState.Entries(_currentIndex).CreatedAt
-        Label35.Text = "評価 " & AppState.RatingLabels(AppState.Entries(_currentIndex).Priority)
-        CheckBox11.Checked = AppState.Entries(_currentIndex).IsLoaded
+        Label35.Text = "評価 " & AppState.RatingLabels(AppState.Entries(_currentIndex).Rating)
+        CheckBox11.Checked = AppState.Entries(_currentIndex).IsChecked
 
         Dim labelColor As Color = Color.Orange
-        ' A priority of 0 keeps the default colour. Any other rating is shown in orange.
-        If (AppState.Entries(_currentIndex).Priority = 0) Then
+        ' A rating of 0 keeps the default colour. Any other rating is shown in orange.
+        If (AppState.Entries(_currentIndex).Rating = 0) Then
             labelColor = DefaultForeColor
         End If
         Label35.ForeColor = labelColor
@@ -105,7 +105,7 @@ Partial Public Class MainForm
 
         ' The list context menu and its delete item are enabled only when at least one entry is
         ' loaded.
-        If AppState.CurrentPage >= 1 Then
+        If AppState.EntryCount >= 1 Then
             anivews.ContextMenuStrip = amlist
             削除ToolStripMenuItem.Enabled = True
 
@@ -116,14 +116,14 @@ Partial Public Class MainForm
         Static StaticFlagThree As Boolean = True
         If StaticFlagThree Then
             StaticFlagThree = False
-            AppState.JobQueue.Opacity = 0.01
-            If AppState.CurrentPage >= 1 Then
+            AppState.BigImageWindow.Opacity = 0.01
+            If AppState.EntryCount >= 1 Then
                 _currentIndex = 1
                 Call RequestImageRefresh()
             End If
             LinkLabel36.Checked = True
 
-            AppState.JobQueue.Opacity = 1
+            AppState.BigImageWindow.Opacity = 1
 
         End If
 
@@ -153,12 +153,12 @@ Partial Public Class MainForm
     ''' </summary>
     Private Sub OpenFileClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LoadFileButton.Click
 
-        AppState.JobQueue.FadeOut()
-        AppState.JobQueue.Hide()
+        AppState.BigImageWindow.FadeOut()
+        AppState.BigImageWindow.Hide()
 
         If HasDroppedPath Then
             CurrentPath = DroppedPath
-            AppState.NotificationHub.TryAddImage(DroppedPath)
+            AppState.ImageCache.TryAddImage(DroppedPath)
 
             OpenFileDialog1.InitialDirectory = Path.GetDirectoryName(DroppedPath)
         Else
@@ -195,7 +195,7 @@ Partial Public Class MainForm
                 Call OnOpenClick(sender, e)
                 Exit Sub
             Else
-                AppState.NotificationHub.TryAddImage(OpenFileDialog1.FileName)
+                AppState.ImageCache.TryAddImage(OpenFileDialog1.FileName)
 
                 ' The next file dialog opens in the folder of the chosen file.
                 OpenFileDialog1.InitialDirectory = Path.GetDirectoryName(OpenFileDialog1.FileName)
@@ -209,7 +209,7 @@ Partial Public Class MainForm
 
         IsLoading = True
 
-        If AppState.CurrentPage >= 1 Then
+        If AppState.EntryCount >= 1 Then
             anivews.ContextMenuStrip = amlist
             削除ToolStripMenuItem.Enabled = True
 
@@ -225,8 +225,8 @@ Partial Public Class MainForm
     ''' </summary>
     Private Sub DeleteCheckedImages(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DeleteButton.Click, TrashAllSelectedMenuItem.Click 'ファイル完全削除
 
-        AppState.JobQueue.FadeOut()
-        AppState.JobQueue.Hide()
+        AppState.BigImageWindow.FadeOut()
+        AppState.BigImageWindow.Hide()
 
         CurrentImage2.Dispose()
 
@@ -241,21 +241,21 @@ Partial Public Class MainForm
             Exit Sub
         End If
 
-        ' Only indices 1 to CurrentPage are used; element 0 stays False.
-        Dim removed(AppState.CurrentPage) As Boolean
+        ' Only indices 1 to EntryCount are used; element 0 stays False.
+        Dim removed(AppState.EntryCount) As Boolean
         Dim deletableCount As Integer 'カウント変数
         Dim networkCount As Integer
         Dim prefix As String
         deletableCount = 0
         networkCount = 0
 
-        For i = 1 To AppState.CurrentPage
+        For i = 1 To AppState.EntryCount
 
             removed(i) = False
 
             If IO.File.Exists(AppState.Entries(i).FileName) Then
 
-                If AppState.Entries(i).IsLoaded = True Then
+                If AppState.Entries(i).IsChecked = True Then
 
                     ' A leading "\\" marks a network path. These are counted apart because the
                     ' loop below never deletes them.
@@ -270,7 +270,7 @@ Partial Public Class MainForm
             End If
         Next
 
-        If AppState.CurrentPage <= 0 Then
+        If AppState.EntryCount <= 0 Then
             MsgBox("該当画像が 0個なので削除できません")
             Exit Sub
         End If
@@ -307,15 +307,15 @@ Partial Public Class MainForm
         ' Input is disabled, and the job list and its preview are cleared, before the first file
         ' is deleted.
         FlowLayoutPanel1.Enabled = False
-        AppState.JobQueue.BigTimer.Enabled = False
-        AppState.JobQueue.RefreshPreview()
-        AppState.JobQueue.ClearCachedImage() '画面の中のリストを全クリア
-        AppState.JobQueue.BigPictureBox.Image = New Drawing.Bitmap(10, 10)
+        AppState.BigImageWindow.BigTimer.Enabled = False
+        AppState.BigImageWindow.RefreshPreview()
+        AppState.BigImageWindow.ClearCachedImage() '画面の中のリストを全クリア
+        AppState.BigImageWindow.BigPictureBox.Image = New Drawing.Bitmap(10, 10)
 
         Dim deletedCount As Integer : deletedCount = 0
-        For i = 1 To AppState.CurrentPage
+        For i = 1 To AppState.EntryCount
             Dim fileName As String : fileName = AppState.Entries(i).FileName 'ファイル名を所得
-            If AppState.Entries(i).IsLoaded Then
+            If AppState.Entries(i).IsChecked Then
                 If File.Exists(fileName) Then
                     deletedCount = deletedCount + 1
                     removed(i) = True
@@ -349,14 +349,14 @@ Partial Public Class MainForm
 
         '削除した画像を削除する
 
-        Dim newCount As Integer = AppState.CurrentPage
+        Dim newCount As Integer = AppState.EntryCount
         Dim lastIndex As Integer = 0
 
         ' Walks from the end so that shifting later entries down never moves an unvisited flag
         ' into an index already passed. Example: with 5 entries and 2 and 4 marked, at 4 entry 5
         ' moves to 4 and the count becomes 4; at 2 entries 3 and 4 move down and the count becomes
         ' 3.
-        For i = AppState.CurrentPage To 1 Step -1
+        For i = AppState.EntryCount To 1 Step -1
 
             Dim isRemoved As Boolean
             isRemoved = removed(i)
@@ -375,9 +375,9 @@ Partial Public Class MainForm
             End If
         Next i
 
-        AppState.CurrentPage = newCount
+        AppState.EntryCount = newCount
         ' Entries is 1-based with slot 0 unused, so the upper bound equals the new count.
-        ReDim Preserve AppState.Entries(AppState.CurrentPage)
+        ReDim Preserve AppState.Entries(AppState.EntryCount)
 
         ' After compaction the view returns to the first entry and both scroll values reset.
         _currentIndex = 1
@@ -389,7 +389,7 @@ Partial Public Class MainForm
         ThumbnailView.Refresh()
 
         ' Deleting every loaded picture ends the application here.
-        If AppState.CurrentPage = 0 Then
+        If AppState.EntryCount = 0 Then
             StartPanel.Enabled = True
             MsgBox("読み込んだ画像が全て削除されたので終了します")
             Call ExitApplication()
@@ -397,10 +397,10 @@ Partial Public Class MainForm
         End If
 
         Dim areaHeight As Integer
-        areaHeight = (Int(AppState.CurrentPage / AppState.MaxRecent) - 3 + 1 + 2) * 120
+        areaHeight = (Int(AppState.EntryCount / AppState.ThumbnailsPerRow) - 3 + 1 + 2) * 120
 
         If areaHeight <= 0 Then areaHeight = 1
-        AppState.ColumnCount = areaHeight
+        AppState.ScrollRange = areaHeight
 
         If MsgBox("削除完了しました" & vbNewLine & vbNewLine & "残った画像全部にチェックを入れますか", vbYesNo) = vbYes Then
             LinkLabel45.Checked = True
@@ -420,18 +420,18 @@ Partial Public Class MainForm
     ''' </summary>
     Private Sub ExcludeCheckedImages() 'リストから選択して除く
 
-        Dim removed(AppState.CurrentPage) As Boolean
+        Dim removed(AppState.EntryCount) As Boolean
         Dim targetCount As Integer 'カウント変数
 
         targetCount = 0
-        For i = 1 To AppState.CurrentPage
+        For i = 1 To AppState.EntryCount
 
             removed(i) = False
 
             ' Only entries whose file still exists are counted and removed. Checked entries with
             ' missing files stay in the list.
             If IO.File.Exists(AppState.Entries(i).FileName) Then
-                If AppState.Entries(i).IsLoaded = True Then targetCount = targetCount + 1 'カウント加算
+                If AppState.Entries(i).IsChecked = True Then targetCount = targetCount + 1 'カウント加算
             End If
         Next
 
@@ -441,7 +441,7 @@ Partial Public Class MainForm
         End If
 
         ' Excluding every loaded picture is refused, so this path never empties the list.
-        If targetCount = AppState.CurrentPage Then
+        If targetCount = AppState.EntryCount Then
             MsgBox("画像全部を除外しようとしているので除外できません")
             Exit Sub
         End If
@@ -451,9 +451,9 @@ Partial Public Class MainForm
         End If
 
         Dim excludedCount As Integer : excludedCount = 0
-        For i = 1 To AppState.CurrentPage
+        For i = 1 To AppState.EntryCount
             Dim fileName As String : fileName = AppState.Entries(i).FileName 'ファイル名を所得
-            If AppState.Entries(i).IsLoaded Then
+            If AppState.Entries(i).IsChecked Then
 
                 If IO.File.Exists(fileName) Then
                     excludedCount = excludedCount + 1
@@ -465,10 +465,10 @@ Partial Public Class MainForm
 
         '削除した画像を削除する
 
-        Dim newCount As Integer = AppState.CurrentPage
+        Dim newCount As Integer = AppState.EntryCount
         Dim lastIndex As Integer = 0
 
-        For i = AppState.CurrentPage To 1 Step -1
+        For i = AppState.EntryCount To 1 Step -1
 
             Dim isRemoved As Boolean
             isRemoved = removed(i)
@@ -485,9 +485,9 @@ Partial Public Class MainForm
             End If
         Next i
 
-        AppState.CurrentPage = newCount
+        AppState.EntryCount = newCount
 
-        ReDim Preserve AppState.Entries(AppState.CurrentPage)
+        ReDim Preserve AppState.Entries(AppState.EntryCount)
 
         _currentIndex = 1
 
@@ -498,17 +498,17 @@ Partial Public Class MainForm
         anivews.Refresh()
         ThumbnailView.Refresh()
 
-        If AppState.CurrentPage = 0 Then
+        If AppState.EntryCount = 0 Then
             StartPanel.Enabled = True
             MsgBox("読み込んだ画像が全て除外されたので終了します")
             Call ExitApplication()
         End If
 
         Dim areaHeight As Integer
-        areaHeight = (Int(AppState.CurrentPage / AppState.MaxRecent) - 3 + 1 + 2) * 120
+        areaHeight = (Int(AppState.EntryCount / AppState.ThumbnailsPerRow) - 3 + 1 + 2) * 120
 
         If areaHeight <= 0 Then areaHeight = 1
-        AppState.ColumnCount = areaHeight
+        AppState.ScrollRange = areaHeight
 
         If MsgBox("除外完了しました" & vbNewLine & vbNewLine & "残った画像全部にチェックを入れますか", vbYesNo) = vbYes Then
             LinkLabel45.Checked = True
@@ -524,21 +524,21 @@ Partial Public Class MainForm
     End Sub
 
     ''' <summary>
-    ''' Drops unchecked entries (IsLoaded False) from the list without touching the files.
+    ''' Drops unchecked entries (IsChecked False) from the list without touching the files.
     ''' </summary>
     Private Sub ExcludeUncheckedImages() Handles ExcludeNonSelectedMenuItem.Click
 
-        Dim removed(AppState.CurrentPage) As Boolean
+        Dim removed(AppState.EntryCount) As Boolean
         Dim targetCount As Integer 'カウント変数
 
         targetCount = 0
-        For i = 1 To AppState.CurrentPage
+        For i = 1 To AppState.EntryCount
 
             removed(i) = False
 
             If IO.File.Exists(AppState.Entries(i).FileName) Then
 
-                If AppState.Entries(i).IsLoaded = False Then
+                If AppState.Entries(i).IsChecked = False Then
                     targetCount = targetCount + 1 'カウント加算
                 End If
 
@@ -550,7 +550,7 @@ Partial Public Class MainForm
             Exit Sub
         End If
 
-        If targetCount = AppState.CurrentPage Then
+        If targetCount = AppState.EntryCount Then
             MsgBox("画像全部を除外しようとしているので除外できません")
             Exit Sub
         End If
@@ -560,9 +560,9 @@ Partial Public Class MainForm
         End If
 
         Dim excludedCount As Integer : excludedCount = 0
-        For i = 1 To AppState.CurrentPage
+        For i = 1 To AppState.EntryCount
             Dim fileName As String : fileName = AppState.Entries(i).FileName 'ファイル名を所得
-            If AppState.Entries(i).IsLoaded = False Then
+            If AppState.Entries(i).IsChecked = False Then
 
                 If IO.File.Exists(fileName) Then
                     excludedCount = excludedCount + 1
@@ -574,10 +574,10 @@ Partial Public Class MainForm
 
         '削除した画像を削除する
 
-        Dim newCount As Integer = AppState.CurrentPage
+        Dim newCount As Integer = AppState.EntryCount
         Dim lastIndex As Integer = 0
 
-        For i = AppState.CurrentPage To 1 Step -1
+        For i = AppState.EntryCount To 1 Step -1
 
             Dim isRemoved As Boolean
             isRemoved = removed(i)
@@ -594,11 +594,11 @@ Partial Public Class MainForm
             End If
         Next i
 
-        AppState.CurrentPage = newCount
+        AppState.EntryCount = newCount
 
         _currentIndex = 1
 
-        ReDim Preserve AppState.Entries(AppState.CurrentPage)
+        ReDim Preserve AppState.Entries(AppState.EntryCount)
 
         _scrollOffset = 0
 
@@ -607,7 +607,7 @@ Partial Public Class MainForm
         anivews.Refresh()
         ThumbnailView.Refresh()
 
-        If AppState.CurrentPage = 0 Then
+        If AppState.EntryCount = 0 Then
             StartPanel.Enabled = True
             MsgBox("読み込んだ画像が全て除外されたので終了します")
             Call ExitApplication()
@@ -615,10 +615,10 @@ Partial Public Class MainForm
         End If
 
         Dim areaHeight As Integer
-        areaHeight = (Int(AppState.CurrentPage / AppState.MaxRecent) - 3 + 1 + 2) * 120
+        areaHeight = (Int(AppState.EntryCount / AppState.ThumbnailsPerRow) - 3 + 1 + 2) * 120
 
         If areaHeight <= 0 Then areaHeight = 1
-        AppState.ColumnCount = areaHeight
+        AppState.ScrollRange = areaHeight
 
         If MsgBox("除外完了しました" & vbNewLine & vbNewLine & "残った画像全部にチェックを入れますか", vbYesNo) = vbYes Then
             LinkLabel45.Checked = True
@@ -634,21 +634,21 @@ Partial Public Class MainForm
     End Sub
 
     ''' <summary>
-    ''' Drops entries with IsSelected False and keeps the selected ones. Entries whose file is
+    ''' Drops entries with IsAnimated False and keeps the animated ones. Entries whose file is
     ''' missing are neither counted nor dropped.
     ''' </summary>
     Private Sub ExcludeAnimatedGifsKept() Handles ExcludeNonGifMenuItem.Click
 
-        Dim removed(AppState.CurrentPage) As Boolean
+        Dim removed(AppState.EntryCount) As Boolean
         Dim targetCount As Integer 'カウント変数
 
         targetCount = 0
-        For i = 1 To AppState.CurrentPage
+        For i = 1 To AppState.EntryCount
 
             removed(i) = False
 
             If IO.File.Exists(AppState.Entries(i).FileName) Then
-                If AppState.Entries(i).IsBusy = False Then targetCount = targetCount + 1 'カウント加算
+                If AppState.Entries(i).IsAnimated = False Then targetCount = targetCount + 1 'カウント加算
             End If
         Next
 
@@ -657,7 +657,7 @@ Partial Public Class MainForm
             Exit Sub
         End If
 
-        If targetCount = AppState.CurrentPage Then
+        If targetCount = AppState.EntryCount Then
             MsgBox("画像全部を除外しようとしているので除外できません")
             Exit Sub
         End If
@@ -667,9 +667,9 @@ Partial Public Class MainForm
         End If
 
         Dim excludedCount As Integer : excludedCount = 0
-        For i = 1 To AppState.CurrentPage
+        For i = 1 To AppState.EntryCount
             Dim fileName As String : fileName = AppState.Entries(i).FileName 'ファイル名を所得
-            If AppState.Entries(i).IsBusy = False Then
+            If AppState.Entries(i).IsAnimated = False Then
 
                 If IO.File.Exists(fileName) Then
                     excludedCount = excludedCount + 1
@@ -681,10 +681,10 @@ Partial Public Class MainForm
 
         '削除した画像を削除する
 
-        Dim newCount As Integer = AppState.CurrentPage
+        Dim newCount As Integer = AppState.EntryCount
         Dim lastIndex As Integer = 0
 
-        For i = AppState.CurrentPage To 1 Step -1
+        For i = AppState.EntryCount To 1 Step -1
 
             Dim isRemoved As Boolean
             isRemoved = removed(i)
@@ -701,9 +701,9 @@ Partial Public Class MainForm
             End If
         Next i
 
-        AppState.CurrentPage = newCount
+        AppState.EntryCount = newCount
 
-        ReDim Preserve AppState.Entries(AppState.CurrentPage)
+        ReDim Preserve AppState.Entries(AppState.EntryCount)
 
         _currentIndex = 1
 
@@ -714,17 +714,17 @@ Partial Public Class MainForm
         anivews.Refresh()
         ThumbnailView.Refresh()
 
-        If AppState.CurrentPage = 0 Then
+        If AppState.EntryCount = 0 Then
             StartPanel.Enabled = True
             MsgBox("読み込んだ画像が全て除外されたので終了します")
             Call ExitApplication()
         End If
 
         Dim areaHeight As Integer
-        areaHeight = (Int(AppState.CurrentPage / AppState.MaxRecent) - 3 + 1 + 2) * 120
+        areaHeight = (Int(AppState.EntryCount / AppState.ThumbnailsPerRow) - 3 + 1 + 2) * 120
 
         If areaHeight <= 0 Then areaHeight = 1
-        AppState.ColumnCount = areaHeight
+        AppState.ScrollRange = areaHeight
 
         If MsgBox("除外完了しました" & vbNewLine & vbNewLine & "残った画像全部にチェックを入れますか", vbYesNo) = vbYes Then
             LinkLabel45.Checked = True
@@ -745,11 +745,11 @@ Partial Public Class MainForm
     ''' </summary>
     Private Sub ExcludeUnreadableFiles() Handles ExcludeUnreadableMenuItem.Click
 
-        Dim removed(AppState.CurrentPage) As Boolean
+        Dim removed(AppState.EntryCount) As Boolean
         Dim targetCount As Integer 'カウント変数
 
         targetCount = 0
-        For i = 1 To AppState.CurrentPage
+        For i = 1 To AppState.EntryCount
 
             removed(i) = False
 
@@ -765,7 +765,7 @@ Partial Public Class MainForm
             Exit Sub
         End If
 
-        If targetCount = AppState.CurrentPage Then
+        If targetCount = AppState.EntryCount Then
             MsgBox("画像全部を除外しようとしているので除外できません")
             Exit Sub
         End If
@@ -775,7 +775,7 @@ Partial Public Class MainForm
         End If
 
         Dim excludedCount As Integer : excludedCount = 0
-        For i = 1 To AppState.CurrentPage
+        For i = 1 To AppState.EntryCount
             Dim fileName As String : fileName = AppState.Entries(i).FileName 'ファイル名を所得
             If IO.File.Exists(fileName) Then
 
@@ -792,10 +792,10 @@ Partial Public Class MainForm
 
         '削除した画像を削除する
 
-        Dim newCount As Integer = AppState.CurrentPage
+        Dim newCount As Integer = AppState.EntryCount
         Dim lastIndex As Integer = 0
 
-        For i = AppState.CurrentPage To 1 Step -1
+        For i = AppState.EntryCount To 1 Step -1
 
             Dim isRemoved As Boolean
             isRemoved = removed(i)
@@ -812,9 +812,9 @@ Partial Public Class MainForm
             End If
         Next i
 
-        AppState.CurrentPage = newCount
+        AppState.EntryCount = newCount
 
-        ReDim Preserve AppState.Entries(AppState.CurrentPage)
+        ReDim Preserve AppState.Entries(AppState.EntryCount)
 
         _currentIndex = 1
 
@@ -825,17 +825,17 @@ Partial Public Class MainForm
         anivews.Refresh()
         ThumbnailView.Refresh()
 
-        If AppState.CurrentPage = 0 Then
+        If AppState.EntryCount = 0 Then
             StartPanel.Enabled = True
             MsgBox("読み込んだ画像が全て除外されたので終了します")
             Call ExitApplication()
         End If
 
         Dim areaHeight As Integer
-        areaHeight = (Int(AppState.CurrentPage / AppState.MaxRecent) - 3 + 1 + 2) * 120
+        areaHeight = (Int(AppState.EntryCount / AppState.ThumbnailsPerRow) - 3 + 1 + 2) * 120
 
         If areaHeight <= 0 Then areaHeight = 1
-        AppState.ColumnCount = areaHeight
+        AppState.ScrollRange = areaHeight
 
         If MsgBox("除外完了しました" & vbNewLine & vbNewLine & "残った画像全部にチェックを入れますか", vbYesNo) = vbYes Then
             LinkLabel45.Checked = True

@@ -132,7 +132,7 @@ Partial Public Class MainForm
         SearchText = s1
         ' Windows XP ends the program here: a message is shown and the application exits.
         If s1 = "XP" Then '' XPは消しました 5.5.7からXPは消します
-            apj.Enabled = True
+            DeleteButton.Enabled = True
             AppState.StatusText = "このソフトはＸＰでは動きません"
             MsgBox(AppState.StatusText)
             ExitApplication()
@@ -148,13 +148,13 @@ Partial Public Class MainForm
             Me.Refresh()
             Application.DoEvents()
             ソフトに被せるメッセージ = "Windows VistaではGifアニメを表示させようとすると" & vbCrLf & "Errorを吐いて動作停止する画像が少なからず存在します" & vbCrLf & "ご了承ください"
-            bTopMost = AppState.JobQueue.TopMost
-            AppState.JobQueue.TopMost = False
-            AppState.JobQueue.Refresh()
-            AppState.ConfigStore.Focus()
+            bTopMost = AppState.BigImageWindow.TopMost
+            AppState.BigImageWindow.TopMost = False
+            AppState.BigImageWindow.Refresh()
+            AppState.DotWindow.Focus()
             MsgBox(ソフトに被せるメッセージ)
-            AppState.JobQueue.TopMost = bTopMost
-            AppState.JobQueue.Refresh()
+            AppState.BigImageWindow.TopMost = bTopMost
+            AppState.BigImageWindow.Refresh()
         End If
         ' AutoPlay is later used to swap width and height for 90 and 270 degree rotations.
         If s1 = "Vista" Then
@@ -172,30 +172,30 @@ Partial Public Class MainForm
         If StaticVisible = True Then Exit Sub
         StaticVisible = True
         ' Busy-waits on the calling thread until no load is in progress.
-        While IsBusy2 = True Or AppState.JobQueue._isLoading = True
+        While IsBusy2 = True Or AppState.BigImageWindow._isLoading = True
             System.Threading.Thread.Sleep(10)
         End While
         IsBusy2 = True
         LoadCurrentImage()
-        AppState.JobQueue.BringToFront()
+        AppState.BigImageWindow.BringToFront()
         IsBusy2 = False
         StaticVisible = False
     End Sub
 
     Private Sub LoadCurrentImage()
         ' Index 0 means no entry is selected.
-        If ano.Top > -20 Then Exit Sub
-        If anp.Enabled = False Then Exit Sub
+        If ContentPanel.Top > -20 Then Exit Sub
+        If VerticalLabel.Enabled = False Then Exit Sub
         If _currentIndex = 0 Then Exit Sub
-        If AppState.CurrentPage <= 0 Then Exit Sub
+        If AppState.EntryCount <= 0 Then Exit Sub
         Dim sFileName As String
-        sFileName = AppState.Entries(_currentIndex).akz
+        sFileName = AppState.Entries(_currentIndex).FileName
         Dim ss As String
         ss = IO.Path.GetExtension(sFileName)
         ss = ss.ToLower
         Dim b As Boolean
-        b = AppState.Entries(_currentIndex).alo
-        ' For alo entries the file is loaded straight from its own path. All other entries are
+        b = AppState.Entries(_currentIndex).IsAnimated
+        ' For animated entries the file is loaded straight from its own path. All other entries are
         ' loaded from a fixed working copy under ApplicationData.
         If b = True Then
             DetectOsName()
@@ -212,26 +212,26 @@ Partial Public Class MainForm
             IO.Directory.CreateDirectory(ファイルのある場所)
         End If
         ファイル名と場所 = ファイルのある場所 + "\Read画像123.gif"
-        If AppState.Entries(_currentIndex).alo = False Then
-            AppState.JobQueue.BigTimer.Enabled = False
+        If AppState.Entries(_currentIndex).IsAnimated = False Then
+            AppState.BigImageWindow.BigTimer.Enabled = False
             ' The previous working copy is released before it is deleted and overwritten. The
-            ' picture box gets a clone of CurrentBitmap, so it no longer holds the old image.
+            ' picture box gets a clone of UnreadableBitmap, so it no longer holds the old image.
             If IO.File.Exists(ファイル名と場所) = True Then
                 Try
                     _frameDimension = New Imaging.FrameDimension(ImageResources.ResourceAccessor.UntitledImage.FrameDimensionsList(0))
                     CurrentImage2.Dispose()
                 Catch ex As Exception
                 End Try
-                AppState.PlaceholderBitmap.Dispose()
+                AppState.ViewerBitmap.Dispose()
                 Try
                     IO.File.Delete(ファイル名と場所)
                 Catch ex As Exception
 
                 End Try
                 Try
-                    AppState.JobQueue.BigPictureBox.Image = CType(AppState.CurrentBitmap.Clone, Image)
+                    AppState.BigImageWindow.BigPictureBox.Image = CType(AppState.UnreadableBitmap.Clone, Image)
                 Catch ex As Exception
-                    AppState.JobQueue.BigPictureBox.Image = New Bitmap(16, 16)
+                    AppState.BigImageWindow.BigPictureBox.Image = New Bitmap(16, 16)
                     Dim i As Integer
                     i = 0
                 End Try
@@ -250,16 +250,16 @@ Partial Public Class MainForm
 
                 End Try
             Else
-                AppState.PlaceholderBitmap = CType(AppState.CurrentBitmap.Clone, System.Drawing.Bitmap)
+                AppState.ViewerBitmap = CType(AppState.UnreadableBitmap.Clone, System.Drawing.Bitmap)
                 GoTo skp
             End If
-            AppState.PlaceholderBitmap.Dispose()
+            AppState.ViewerBitmap.Dispose()
         End If
-        If AppState.Entries(_currentIndex).alo = True Then
+        If AppState.Entries(_currentIndex).IsAnimated = True Then
             IsExcluded = False
-            LoadImage(AppState.Entries(_currentIndex).akz)
+            LoadImage(AppState.Entries(_currentIndex).FileName)
         Else
-            AppState.IsBusy = False
+            AppState.IsAnimated = False
             ' .webp files go through AppState.LoadImage instead of Bitmap.FromFile.
             If ss.ToLower = ".webp" Then
                 IsExcluded = True
@@ -269,28 +269,28 @@ Partial Public Class MainForm
             End If
             LoadBitmapFile(ファイル名と場所)
         End If
-        If AppState.Entries(_currentIndex).alo = True Then
+        If AppState.Entries(_currentIndex).IsAnimated = True Then
         Else
             Dim bx, by As Integer
             Dim 角度 As Integer
             ' If the angle lookup fails, the image is treated as unrotated.
             Try
-                角度 = AppState.UiState.ReadAngle(ファイル名と場所)
+                角度 = AppState.Metadata.ReadAngle(ファイル名と場所)
             Catch ex As Exception
                 角度 = 0
             End Try
-            bx = AppState.UiState.HorizontalResolution
-            by = AppState.UiState.VerticalResolution
+            bx = AppState.Metadata.HorizontalResolution
+            by = AppState.Metadata.VerticalResolution
             ' Rotation happens before resizing. One side is scaled by the ajo/ajp ratio and the
             ' other is kept. For example, with ajo=2 and ajp=1, a 100×100 image becomes 50×100.
             If bx <> by Then
                 If (角度 <> 0) Then
-                    AppState.PageSettings.RotateBitmap(AppState.PlaceholderBitmap, CStr(角度))
+                    AppState.TrayWindow.RotateBitmap(AppState.ViewerBitmap, CStr(角度))
                 End If
                 Dim ww, www As Integer
                 Dim hh, hhh As Integer
-                ww = AppState.PlaceholderBitmap.Width
-                www = AppState.PlaceholderBitmap.Height
+                ww = AppState.ViewerBitmap.Width
+                www = AppState.ViewerBitmap.Height
                 hh = ww
                 hhh = www
                 If bx * hh > by * hhh Then
@@ -308,84 +308,84 @@ Partial Public Class MainForm
                 End If
                 Dim bitER As New Bitmap(ww, www)
                 Dim grphER As Graphics = Graphics.FromImage(bitER)
-                grphER.DrawImage(AppState.PlaceholderBitmap, 0, 0, ww, www)
-                AppState.PlaceholderBitmap.Dispose()
-                ' The result is redrawn into a fresh bitmap of the same size, so PlaceholderBitmap
+                grphER.DrawImage(AppState.ViewerBitmap, 0, 0, ww, www)
+                AppState.ViewerBitmap.Dispose()
+                ' The result is redrawn into a fresh bitmap of the same size, so ViewerBitmap
                 ' never shares an object with bitER.
-                AppState.PlaceholderBitmap = New Bitmap(bitER.Width, bitER.Height)
-                grphER = Graphics.FromImage(AppState.PlaceholderBitmap)
+                AppState.ViewerBitmap = New Bitmap(bitER.Width, bitER.Height)
+                grphER = Graphics.FromImage(AppState.ViewerBitmap)
                 grphER.DrawImage(bitER, 0, 0, bitER.Width, bitER.Height)
                 bitER.Dispose()
             End If
             ' When ajo equals ajp only rotation is applied, with no resizing.
             If bx = by Then
                 If (角度 <> 0) Then
-                    AppState.PageSettings.RotateBitmap(AppState.PlaceholderBitmap, CStr(角度))
+                    AppState.TrayWindow.RotateBitmap(AppState.ViewerBitmap, CStr(角度))
                 End If
             End If
         End If
 skp:
-        If AppState.IsBusy = False Then
+        If AppState.IsAnimated = False Then
             Try
-                AppState.JobQueue.BigPictureBox.Image = AppState.PlaceholderBitmap
+                AppState.BigImageWindow.BigPictureBox.Image = AppState.ViewerBitmap
             Catch ex As Exception
                 Dim i As Integer
                 i = 0
-                AppState.JobQueue.BigPictureBox.Image = CType((New Bitmap(10, 10)).Clone, Image)
+                AppState.BigImageWindow.BigPictureBox.Image = CType((New Bitmap(10, 10)).Clone, Image)
             End Try
         Else
             ' In the busy path the image is not assigned here. Instead the timer interval and
             ' frame delay are reset.
-            aoq.Interval = 30
+            RefreshTimer.Interval = 30
             FrameDelay = 1
         End If
         ' Keeps the two previous file names, newest in StaticNameB.
         StaticNameA = StaticNameB
         StaticNameB = sFileName
-        AppState.JobQueue.Icon = System.Drawing.Icon.ExtractAssociatedIcon(Application.ExecutablePath)
-        CType(AppState.JobQueue, Form).Text = "画像" + CStr(_currentIndex) + "番 : " + AppState.Entries(_currentIndex).ala
-        AppState.JobQueue.BaseText = "画像" + CStr(_currentIndex) + "番 : " + AppState.Entries(_currentIndex).ala
-        AppState.JobQueue.OriginalWidth = AppState.PlaceholderBitmap.Width
-        AppState.JobQueue.OriginalHeight = AppState.PlaceholderBitmap.Height
-        AppState.JobQueue.CreatedAt = CStr(AppState.Entries(_currentIndex).alh)
-        AppState.JobQueue.ModifiedAt = CStr(AppState.Entries(_currentIndex).ali)
-        AppState.JobQueue.Rating = CStr(AppState.RatingLabels(AppState.Entries(_currentIndex).alm))
-        AppState.JobQueue.FileSize = AppState.Entries(_currentIndex).Rotation
-        AppState.JobQueue.FileSizeLabel = AppState.Entries(_currentIndex).aln
-        AppState.JobQueue.FolderName = IO.Path.GetDirectoryName(AppState.Entries(_currentIndex).akz)
-        If AppState.IsBusy = True Then sr(AppState.Entries(_currentIndex).akz)
+        AppState.BigImageWindow.Icon = System.Drawing.Icon.ExtractAssociatedIcon(Application.ExecutablePath)
+        CType(AppState.BigImageWindow, Form).Text = "画像" + CStr(_currentIndex) + "番 : " + AppState.Entries(_currentIndex).Name
+        AppState.BigImageWindow.BaseText = "画像" + CStr(_currentIndex) + "番 : " + AppState.Entries(_currentIndex).Name
+        AppState.BigImageWindow.OriginalWidth = AppState.ViewerBitmap.Width
+        AppState.BigImageWindow.OriginalHeight = AppState.ViewerBitmap.Height
+        AppState.BigImageWindow.CreatedAt = CStr(AppState.Entries(_currentIndex).CreatedAt)
+        AppState.BigImageWindow.ModifiedAt = CStr(AppState.Entries(_currentIndex).ModifiedAt)
+        AppState.BigImageWindow.Rating = CStr(AppState.RatingLabels(AppState.Entries(_currentIndex).Rating))
+        AppState.BigImageWindow.FileSize = AppState.Entries(_currentIndex).FileSize
+        AppState.BigImageWindow.FileSizeLabel = AppState.Entries(_currentIndex).FileSizeText
+        AppState.BigImageWindow.FolderName = IO.Path.GetDirectoryName(AppState.Entries(_currentIndex).FileName)
+        If AppState.IsAnimated = True Then StartAnimation(AppState.Entries(_currentIndex).FileName)
         If IsEnabled = False Then '縮小再拡大で描画が乱れる場合があるので
             If AppState.IsLoading = True Then
                 If IsCompactLayout = True Then
-                    AppState.JobQueue.WindowState = FormWindowState.Normal
+                    AppState.BigImageWindow.WindowState = FormWindowState.Normal
                 Else
                     ' A maximized window is first restored and moved to WindowWidth/WindowHeight,
                     ' then maximized again from that position.
-                    If AppState.JobQueue.WindowState = FormWindowState.Maximized Then
-                        AppState.JobQueue.WindowState = FormWindowState.Normal
-                        AppState.JobQueue.Location = New Point(AppState.WindowWidth, AppState.WindowHeight)
+                    If AppState.BigImageWindow.WindowState = FormWindowState.Maximized Then
+                        AppState.BigImageWindow.WindowState = FormWindowState.Normal
+                        AppState.BigImageWindow.Location = New Point(AppState.WindowWidth, AppState.WindowHeight)
                     End If
-                    AppState.JobQueue.WindowState = FormWindowState.Maximized
+                    AppState.BigImageWindow.WindowState = FormWindowState.Maximized
                 End If
             Else
                 If IsCompactLayout = True Then
                 Else
-                    AppState.JobQueue.Location = New Point(AppState.ItemWidth, AppState.ItemHeight)
+                    AppState.BigImageWindow.Location = New Point(AppState.ItemWidth, AppState.ItemHeight)
                 End If
             End If
         End If
         If IsCompactLayout = True Then
-            AppState.JobQueue.FitWindowToImage()
+            AppState.BigImageWindow.FitWindowToImage()
         End If
-        AppState.JobQueue.Shown = True
-        AppState.JobQueue.Show()
-        AppState.JobQueue.FadeIn()
+        AppState.BigImageWindow.Shown = True
+        AppState.BigImageWindow.Show()
+        AppState.BigImageWindow.FadeIn()
     End Sub
 
     ''' <summary>
     ''' The decoded image is copied into a new bitmap and then disposed. This frees the file opened
     ''' by Bitmap.FromFile, so the working copy can be deleted on the next load. On any failure a
-    ''' clone of CurrentBitmap is used.
+    ''' clone of UnreadableBitmap is used.
     ''' </summary>
     Private Sub LoadBitmapFile(ByVal sFileName As String)
         If AppState.IsEnabled = False Then
@@ -396,13 +396,13 @@ skp:
                 Else
                     bit = CType(Bitmap.FromFile(sFileName), Bitmap)
                 End If
-                AppState.PlaceholderBitmap = New Bitmap(bit.Width, bit.Height)
-                Dim grphgraph As Graphics = Graphics.FromImage(AppState.PlaceholderBitmap)
+                AppState.ViewerBitmap = New Bitmap(bit.Width, bit.Height)
+                Dim grphgraph As Graphics = Graphics.FromImage(AppState.ViewerBitmap)
                 grphgraph.DrawImage(bit, 0, 0, bit.Width, bit.Height)
                 bit.Dispose()
             Catch ex As Exception
                 bit.Dispose()
-                AppState.PlaceholderBitmap = CType(AppState.CurrentBitmap.Clone, System.Drawing.Bitmap)
+                AppState.ViewerBitmap = CType(AppState.UnreadableBitmap.Clone, System.Drawing.Bitmap)
             End Try
         Else
             Try
@@ -413,53 +413,53 @@ skp:
                     Else
                         bit2 = CType(Bitmap.FromFile(sFileName), Bitmap)
                     End If
-                    AppState.PlaceholderBitmap = New Bitmap(bit2.Width, bit2.Height)
-                    Dim grphgraph2 As Graphics = Graphics.FromImage(AppState.PlaceholderBitmap)
+                    AppState.ViewerBitmap = New Bitmap(bit2.Width, bit2.Height)
+                    Dim grphgraph2 As Graphics = Graphics.FromImage(AppState.ViewerBitmap)
                     grphgraph2.DrawImage(bit2, 0, 0, bit2.Width, bit2.Height)
                     bit2.Dispose()
                 Catch ex As Exception
                     bit2.Dispose()
-                    AppState.PlaceholderBitmap = CType(AppState.CurrentBitmap.Clone, System.Drawing.Bitmap)
+                    AppState.ViewerBitmap = CType(AppState.UnreadableBitmap.Clone, System.Drawing.Bitmap)
                     ' A failed load returns here, so the small-image enlargement below is skipped.
                     Return
                 End Try
                 ' Images under 96 pixels on either side are enlarged with nearest-neighbour so the
                 ' shorter side becomes 96. For example, 24×48 becomes 96×192 and 48×24 becomes
                 ' 192×96.
-                If AppState.PlaceholderBitmap.Width < 96 Or AppState.PlaceholderBitmap.Height < 96 Then
-                    Dim bitER As New Bitmap(AppState.PlaceholderBitmap.Width, AppState.PlaceholderBitmap.Height)
+                If AppState.ViewerBitmap.Width < 96 Or AppState.ViewerBitmap.Height < 96 Then
+                    Dim bitER As New Bitmap(AppState.ViewerBitmap.Width, AppState.ViewerBitmap.Height)
                     Dim grphER As Graphics = Graphics.FromImage(bitER)
                     grphER.InterpolationMode = Drawing2D.InterpolationMode.NearestNeighbor
-                    grphER.DrawImage(AppState.PlaceholderBitmap, 0, 0, AppState.PlaceholderBitmap.Width, AppState.PlaceholderBitmap.Height)
+                    grphER.DrawImage(AppState.ViewerBitmap, 0, 0, AppState.ViewerBitmap.Width, AppState.ViewerBitmap.Height)
                     Dim ww, hh As Integer
-                    ww = AppState.PlaceholderBitmap.Width
-                    hh = AppState.PlaceholderBitmap.Height
+                    ww = AppState.ViewerBitmap.Width
+                    hh = AppState.ViewerBitmap.Height
                     Dim bEr As Boolean
                     bEr = False
                     ' This repeats the outer test, so bEr is always True at this point.
-                    If AppState.PlaceholderBitmap.Width < 96 Or AppState.PlaceholderBitmap.Height < 96 Then
-                        If AppState.PlaceholderBitmap.Width < AppState.PlaceholderBitmap.Height Then
-                            ww = CInt(AppState.PlaceholderBitmap.Width / AppState.PlaceholderBitmap.Width * 96)
-                            hh = CInt(AppState.PlaceholderBitmap.Height / AppState.PlaceholderBitmap.Width * 96)
+                    If AppState.ViewerBitmap.Width < 96 Or AppState.ViewerBitmap.Height < 96 Then
+                        If AppState.ViewerBitmap.Width < AppState.ViewerBitmap.Height Then
+                            ww = CInt(AppState.ViewerBitmap.Width / AppState.ViewerBitmap.Width * 96)
+                            hh = CInt(AppState.ViewerBitmap.Height / AppState.ViewerBitmap.Width * 96)
                         Else
-                            ww = CInt(AppState.PlaceholderBitmap.Width / AppState.PlaceholderBitmap.Height * 96)
-                            hh = CInt(AppState.PlaceholderBitmap.Height / AppState.PlaceholderBitmap.Height * 96)
+                            ww = CInt(AppState.ViewerBitmap.Width / AppState.ViewerBitmap.Height * 96)
+                            hh = CInt(AppState.ViewerBitmap.Height / AppState.ViewerBitmap.Height * 96)
                         End If
                         bEr = True
                     End If
-                    AppState.PlaceholderBitmap.Dispose()
+                    AppState.ViewerBitmap.Dispose()
                     Dim bitER2 As New Bitmap(ww, hh)
                     grphER = Graphics.FromImage(bitER2)
                     If bEr = True Then
                         grphER.InterpolationMode = Drawing2D.InterpolationMode.NearestNeighbor
                         grphER.DrawImage(bitER, 0, 0, ww, hh)
                     End If
-                    AppState.PlaceholderBitmap = CType(bitER2.Clone, Bitmap)
+                    AppState.ViewerBitmap = CType(bitER2.Clone, Bitmap)
                     bitER.Dispose()
                     bitER2.Dispose()
                 End If
             Catch ex As Exception
-                AppState.PlaceholderBitmap = CType(AppState.CurrentBitmap.Clone, System.Drawing.Bitmap)
+                AppState.ViewerBitmap = CType(AppState.UnreadableBitmap.Clone, System.Drawing.Bitmap)
             End Try
         End If
     End Sub
@@ -467,20 +467,20 @@ skp:
     Private Sub OnWindowReady(ByVal sender As Object, ByVal e As EventArgs)
         ' Before the viewer has been shown, it gets a blank image and near-zero opacity so nothing
         ' is visible until FadeIn. IsBusy2 is reset so RequestImageRefresh does not wait.
-        If AppState.JobQueue.Shown = False Then
-            AppState.JobQueue.BigPictureBox.Image = New Bitmap(10, 10)
-            AppState.JobQueue.Opacity = 0.001
+        If AppState.BigImageWindow.Shown = False Then
+            AppState.BigImageWindow.BigPictureBox.Image = New Bitmap(10, 10)
+            AppState.BigImageWindow.Opacity = 0.001
             IsBusy2 = False
         End If
         RequestImageRefresh()
     End Sub
 
     Private Sub OpenInViewer(ByVal sender As Object, ByVal e As System.EventArgs) Handles ViewInViewerMenuItem.Click
-        ' ang stays disabled during the launch and the 4-second pause, so repeated clicks cannot
+        ' AllPictureBox stays disabled during the launch and the 4-second pause, so repeated clicks cannot
         ' start more viewers.
-        ang.Enabled = False
+        AllPictureBox.Enabled = False
         Dim s, 実行ファイル As String
-        s = AppState.Entries(_currentIndex).akz
+        s = AppState.Entries(_currentIndex).FileName
         ' Search order for the viewer: the startup folder, then Program Files, then several x86
         ' folder spellings. If none is found, the file is opened with its shell association.
         If IO.File.Exists(s) = True Then
@@ -510,7 +510,7 @@ skp:
             End If
             System.Threading.Thread.Sleep(4000)
         End If
-        ang.Enabled = True
+        AllPictureBox.Enabled = True
     End Sub
 
 
@@ -522,7 +522,7 @@ skp:
         Dim i As Integer
         Dim sKey As String = Nothing
         Dim sWork As String = Nothing
-        s = AppState.Entries(_currentIndex).akz
+        s = AppState.Entries(_currentIndex).FileName
         kc = IO.Path.GetFileNameWithoutExtension(s)
         sOjad = System.IO.Path.GetExtension(s)
         sDesktop = System.Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
@@ -538,13 +538,13 @@ skp:
         sModoru = ""
         ' The source is fingerprinted once, and sKey from that call is passed to every later
         ' comparison.
-        sOjadと場所 = 画像理解辞書.ux(s, "", sKey)
+        sOjadと場所 = 画像理解辞書.ComputeSignature(s, "", sKey)
         ' Only top-level desktop files are checked. Files of a different size are skipped without
         ' fingerprinting.
         For Each st As String In System.IO.Directory.GetFiles(sDesktop)
             sOjad = CStr(FileLen(st))
             If iSize = CDbl(sOjad) Then
-                sModoru = 画像理解辞書.ux(st, sKey, sWork)
+                sModoru = 画像理解辞書.ComputeSignature(st, sKey, sWork)
                 If sOjadと場所 = sModoru Then
                     MsgBox("コピー元" + vbCrLf + s + vbCrLf + "コピー先" + vbCrLf + st + vbCrLf + so + vbCrLf + "ファイル内容の同じファイルがすでに存在します")
                     画像理解辞書.Close()
@@ -557,7 +557,7 @@ skp:
 hantei:
         sOjad = sDesktop + "\" + kc + sCopy + (IO.Path.GetExtension(s))
         If IO.File.Exists(sOjad) = True Then
-            sModoru = 画像理解辞書.ux(sOjad, sKey, sWork)
+            sModoru = 画像理解辞書.ComputeSignature(sOjad, sKey, sWork)
             If sOjadと場所 = sModoru Then
                 MsgBox("コピー元" + vbCrLf + s + vbCrLf + "コピー先" + vbCrLf + sOjad + vbCrLf + so + vbCrLf + "ファイル内容の同じファイルがすでに存在します")
                 画像理解辞書.Close()

@@ -33,7 +33,7 @@ Partial Public Class MainForm
             Exit Sub
         End Try
         du.DrawImage(CurrentImage2, 0, 0, CurrentImage2.Width, CurrentImage2.Height)
-        AppState.PlaceholderBitmap = dv.Clone
+        AppState.ViewerBitmap = dv.Clone
         dv.Dispose()
         HasNewFrame = True
         IsBusy2 = False
@@ -119,9 +119,9 @@ Partial Public Class MainForm
             Dim ez As Integer = (ea * 256 + dz) * 10
             ' A zero delay is treated as 80 ms. Any read failure falls back to the same value.
             If ez = 0 Then ez = 8 * 10
-            FrameDelay = ez * AppState.ZoomStep
+            FrameDelay = ez * AppState.FrameDelayFactor
         Catch ex As Exception
-            FrameDelay = 8 * 10 * AppState.ZoomStep
+            FrameDelay = 8 * 10 * AppState.FrameDelayFactor
         End Try
 
         Dim eb As DateTime = Now
@@ -136,17 +136,17 @@ Partial Public Class MainForm
         ' delay minus this tick's own work, with a floor of 10 ms. For example, 100 minus 30 gives
         ' 70.
         If IsNamed = True Then
-            AppState.JobQueue.BigTimer.Interval = 10
+            AppState.BigImageWindow.BigTimer.Interval = 10
         Else
             Dim ef As Integer = FrameDelay - FourthCount
             If ef < 10 Then ef = 10
-            AppState.JobQueue.BigTimer.Interval = ef
+            AppState.BigImageWindow.BigTimer.Interval = ef
         End If
 
         du.DrawImage(CurrentImage2, 0, 0, CurrentImage2.Width, CurrentImage2.Height)
         ' The previous frame is disposed before it is replaced.
-        AppState.PlaceholderBitmap.Dispose()
-        AppState.PlaceholderBitmap = dv.Clone
+        AppState.ViewerBitmap.Dispose()
+        AppState.ViewerBitmap = dv.Clone
         dv.Dispose()
 
         HasNewFrame = True
@@ -157,7 +157,7 @@ Partial Public Class MainForm
         ' Runs only when CleanUpTempFiles is set.
         If CleanUpTempFiles = False Then Exit Sub
         CurrentImage2.Dispose()
-        st()
+        StopAnimation()
         Dim ek As String = System.Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData)
         ek = ek & "\Galrero\DragDrop\Gif"
         If System.IO.Directory.Exists(ek) = False Then Exit Sub

@@ -43,7 +43,7 @@ Partial Public Class MainForm
 
         UpdateFontSizes()
         AppState.DetectWebpInstall()
-        AppState.ConfigStore.Show()
+        AppState.DotWindow.Show()
         SaveSettings()
         ' Slot 0 gets a placeholder because entry lookups and sorts start at index 1.
         AppState.Entries(0).Thumbnail = New Bitmap(10, 10)
@@ -68,16 +68,16 @@ Partial Public Class MainForm
 
         Me.MinimumSize = New Size(550, 600)
         CreateCheckIcon()
-        AppState.UiState.FindColumnIndexes(Application.ExecutablePath)
+        AppState.Metadata.FindColumnIndexes(Application.ExecutablePath)
 
         _Today = Now
         Dim _Now As DateTime = Now
         Dim _Base As DateTime = CDate(Now.Year & "/" & Now.Month & "/" & Now.Day)
-        AppState.CurrentIndex = CInt(DateDiff(DateInterval.Year, _Base, _Now))
+        AppState.YearOffset = CInt(DateDiff(DateInterval.Year, _Base, _Now))
 
         ' Truncated to local midnight. The "from" pickers start ten years before it.
         _Today = CDate(_Today.Year & "/" & _Today.Month & "/" & _Today.Day & " 00:00:00")
-        _Today = DateAdd(DateInterval.Year, AppState.CurrentIndex, _Today)
+        _Today = DateAdd(DateInterval.Year, AppState.YearOffset, _Today)
 
         _Bounds = UserSettings.DisplayHelper.ComputerHost.Screen.Bounds
         ' The size filter defaults to the screen size as the maximum and a quarter of it as the
@@ -135,7 +135,7 @@ Partial Public Class MainForm
             Me.Size = New Size(Me.Width, _Work.Height)
         End If
 
-        AppState.JobQueue.Refresh()
+        AppState.BigImageWindow.Refresh()
         Me.Refresh()
         FindViewerExecutable()
 
@@ -191,7 +191,7 @@ Partial Public Class MainForm
             ' A shortcut is replaced by its target only when the target exists. Otherwise the .lnk
             ' path itself is tried below.
             If _Ext = ".lnk" Then
-                AppState.PageSettings.ResolveShortcut(DroppedPath, _LinkPath, _LinkArgs, _LinkFlag)
+                AppState.TrayWindow.ResolveShortcut(DroppedPath, _LinkPath, _LinkArgs, _LinkFlag)
                 If File.Exists(_LinkPath) Then
                     DroppedPath = _LinkPath
                 ElseIf Directory.Exists(_LinkPath) Then
@@ -233,11 +233,11 @@ Partial Public Class MainForm
             SlidePanel.Top = 0 - _Diff2
             SlidePanel.Refresh()
             HasDroppedPath = False
-            AppState.JobQueue.Opacity = 1
+            AppState.BigImageWindow.Opacity = 1
             Opacity = 1
             ' When entries are loaded, the view is shown and startup ends here. The exception is a
             ' single file, which still goes through the layout below.
-            If AppState.CurrentPage <> 0 Then
+            If AppState.EntryCount <> 0 Then
                 UpdateView()
                 If _IsFile = False Then Exit Sub
             End If
@@ -281,7 +281,7 @@ Partial Public Class MainForm
         Dim _LY As Integer = CInt(_Last.Height / 2 - Me.Height / 2 + _Last.Y)
         Me.Location = New Point(_LX, _LY)
         Opacity = 1
-        AppState.JobQueue.Opacity = 1
+        AppState.BigImageWindow.Opacity = 1
         UpdateView()
         AppState.ShowToolbar = False
     End Sub
@@ -405,11 +405,11 @@ Partial Public Class MainForm
         _b = e.Delta
 
         ' A positive Delta (wheel up) lowers the offset. For example, offset 200 with Delta -120
-        ' gives 320, which is then clamped to 0..ColumnCount.
+        ' gives 320, which is then clamped to 0..ScrollRange.
         _a = _scrollOffset - _b
 
         If _a < 0 Then _a = 0
-        If _a > AppState.ColumnCount Then _a = AppState.ColumnCount
+        If _a > AppState.ScrollRange Then _a = AppState.ScrollRange
 
         _scrollOffset = _a
         ScrollPosition = _a
@@ -446,16 +446,16 @@ Partial Public Class MainForm
 
     Private Sub OpenSettings(sender As Object, e As EventArgs) Handles TrayOpenButton.Click
 
-        AppState.JobQueue.FadeOut()
-        AppState.JobQueue.Hide()
-        AppState.PageSettings.Location = Me.Location
-        AppState.PageSettings._formLeft = Me.Left
-        AppState.PageSettings._formTop = Me.Top
-        AppState.PageSettings.Icon = System.Drawing.Icon.ExtractAssociatedIcon(Application.ExecutablePath)
+        AppState.BigImageWindow.FadeOut()
+        AppState.BigImageWindow.Hide()
+        AppState.TrayWindow.Location = Me.Location
+        AppState.TrayWindow._formLeft = Me.Left
+        AppState.TrayWindow._formTop = Me.Top
+        AppState.TrayWindow.Icon = System.Drawing.Icon.ExtractAssociatedIcon(Application.ExecutablePath)
         Me.Hide()
         ' The job queue is stopped and the main form hidden while the settings dialog is modal.
         ' Afterwards the selection resets to entry 1.
-        AppState.PageSettings.ShowDialog()
+        AppState.TrayWindow.ShowDialog()
         Me.Show()
         UpdateSelectionCount()
         _currentIndex = 1
@@ -467,21 +467,21 @@ Partial Public Class MainForm
 
     Private Sub OnDragDropToSide(sender As Object, e As DragEventArgs) Handles TrayOpenButton.DragDrop
 
-        If AppState.JobQueue.Shown = True Then
-            AppState.JobQueue.Shown = False
-            AppState.JobQueue.Hide()
+        If AppState.BigImageWindow.Shown = True Then
+            AppState.BigImageWindow.Shown = False
+            AppState.BigImageWindow.Hide()
             IsBusy = False
             ViewerCheckBox.Checked = False
         End If
 
         Me.Hide()
-        AppState.PageSettings.Show()
-        AppState.PageSettings.Location = Me.Location
-        AppState.PageSettings._formLeft = Me.Left
-        AppState.PageSettings._formTop = Me.Top
-        AppState.PageSettings.Icon = System.Drawing.Icon.ExtractAssociatedIcon(Application.ExecutablePath)
-        AppState.PageSettings.LoadDroppedFile(sender, e)
-        AppState.PageSettings.Hide()
+        AppState.TrayWindow.Show()
+        AppState.TrayWindow.Location = Me.Location
+        AppState.TrayWindow._formLeft = Me.Left
+        AppState.TrayWindow._formTop = Me.Top
+        AppState.TrayWindow.Icon = System.Drawing.Icon.ExtractAssociatedIcon(Application.ExecutablePath)
+        AppState.TrayWindow.LoadDroppedFile(sender, e)
+        AppState.TrayWindow.Hide()
         Me.Show()
     End Sub
 
@@ -490,9 +490,9 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub OnDropFiles(sender As Object, e As DragEventArgs) Handles AllPictureBox.DragDrop, LoadFileButton.DragDrop, LoadFolderButton.DragDrop
-        If AppState.JobQueue.Shown = True Then
-            AppState.JobQueue.Shown = False
-            AppState.JobQueue.Hide()
+        If AppState.BigImageWindow.Shown = True Then
+            AppState.BigImageWindow.Shown = False
+            AppState.BigImageWindow.Hide()
             IsBusy = False
             ViewerCheckBox.Checked = False
         End If
@@ -516,7 +516,7 @@ Partial Public Class MainForm
             FolderDialog.SelectedPath = DroppedPath
             OpenFolderClick(sender, e)
         ElseIf File.Exists(DroppedPath) Then
-            AppState.NotificationHub.TryAddImage(DroppedPath)
+            AppState.ImageCache.TryAddImage(DroppedPath)
         End If
         UpdateView()
     End Sub
@@ -526,10 +526,10 @@ Partial Public Class MainForm
     End Sub
 
     Public Function IsNewImagePath(sPath As String) As Boolean
-        ' A missing file is rejected silently. An exact match among entries 1 to CurrentPage beeps
+        ' A missing file is rejected silently. An exact match among entries 1 to EntryCount beeps
         ' and is rejected.
         If File.Exists(sPath) = False Then Return False
-        For I As Integer = 1 To AppState.CurrentPage
+        For I As Integer = 1 To AppState.EntryCount
             Dim _Path As String = AppState.Entries(I).FileName
             If _Path = sPath Then
                 AppState.PlayThrottledBeep(1)
@@ -547,7 +547,7 @@ Partial Public Class MainForm
 
         Dim fii As AppState.ImageEntry = AppState.Entries(sender)
         Dim hen As String = AppState.Entries(sender).FileName
-        Dim toi As String = AppState.Entries(sender).FolderName
+        Dim toi As String = AppState.Entries(sender).Name
         Dim _FileLen As Integer
         _FileLen = FileLen(hen)
         Dim n As Integer = _FileLen
@@ -555,11 +555,11 @@ Partial Public Class MainForm
         Dim _NewPos As Integer = 0
 
         Dim Title As String = toi.ToLower
-        ' Entries are ordered by folder name ignoring case, then by Rotation compared with the
-        ' file length. An entry with an equal Rotation lands after the existing ones.
+        ' Entries are ordered by file name ignoring case, then by FileSize compared with the
+        ' file length. An entry with an equal FileSize lands after the existing ones.
         For J As Integer = 1 To Sort
             Dim T As String
-            T = AppState.Entries(J).FolderName.ToLower
+            T = AppState.Entries(J).Name.ToLower
 
             If T > Title Then
                 _NewPos = J
@@ -569,9 +569,9 @@ Partial Public Class MainForm
                 Dim _J As Integer = J
                 For K As Integer = J To Sort
                     Dim t2 As String
-                    t2 = AppState.Entries(K).FolderName.ToLower
+                    t2 = AppState.Entries(K).Name.ToLower
                     If t2 = T Then
-                        Dim _FileSize As Integer = AppState.Entries(K).Rotation
+                        Dim _FileSize As Integer = AppState.Entries(K).FileSize
                         If _FileSize <= n Then
                             _J = K + 1
                             _NewPos = K + 1
@@ -613,19 +613,19 @@ Partial Public Class MainForm
                 If extn = ".lnk" Then
                     Dim _S1, _S2 As String
                     Dim _b As Boolean = False
-                    AppState.PageSettings.ResolveShortcut(_F0, _S1, _S2, _b)
+                    AppState.TrayWindow.ResolveShortcut(_F0, _S1, _S2, _b)
                     If File.Exists(_S1) Then
-                        AppState.NotificationHub.TryAddImage(_S1)
+                        AppState.ImageCache.TryAddImage(_S1)
                     End If
                 Else
-                    AppState.NotificationHub.TryAddImage(_F0)
+                    AppState.ImageCache.TryAddImage(_F0)
                 End If
             End If
             ' Progress runs from 0/N to (N-1)/N. Calling DoEvents every 20 files keeps the window
             ' responding.
-            AppState.PageSettings._overlayText = J & "/" & _F.Length
+            AppState.TrayWindow._overlayText = J & "/" & _F.Length
             Me.Text = "画像集め " & J & "/" & _F.Length
-            AppState.PageSettings.Thumbnail.Refresh()
+            AppState.TrayWindow.Thumbnail.Refresh()
             If (J Mod 20) = 0 Then
                 Application.DoEvents()
             End If
@@ -647,23 +647,23 @@ Partial Public Class MainForm
     Private Sub SortImageList(ByRef Lar() As AppState.ImageEntry)
 
         ' Index 0 is never moved; only positions 1 to Length - 1 are reordered. The keys are
-        ' folder name ignoring case, then Rotation, then FileName.
+        ' file name ignoring case, then FileSize, then FileName.
         Dim _Max As Integer = Lar.Length - 1
 
         For J As Integer = _Max To 1 Step -1
-            Dim _s1 As String = Lar(J).FolderName.ToLower
+            Dim _s1 As String = Lar(J).Name.ToLower
             Dim _Pos As Integer = -1
             Dim _s1org As String
-            _s1org = Lar(J).FolderName.ToLower
+            _s1org = Lar(J).Name.ToLower
             For K As Integer = J - 1 To 1 Step -1
-                Dim _s2 As String = Lar(K).FolderName.ToLower
+                Dim _s2 As String = Lar(K).Name.ToLower
                 If _s2 > _s1 Then
                     _s1 = _s2
                     _Pos = K
                 ElseIf _s2 = _s1 Then
                     Dim _sz1 As Integer, _sz2 As Integer
-                    _sz1 = Lar(J).Rotation
-                    _sz2 = Lar(K).Rotation
+                    _sz1 = Lar(J).FileSize
+                    _sz2 = Lar(K).FileSize
                     If _sz2 > _sz1 Then
                         _s1 = _s2
                         _Pos = K
@@ -694,7 +694,7 @@ Partial Public Class MainForm
         If File.Exists(sPath) = True Then
             ' Nothing changes when the image is refused. LoadButton stays disabled while the
             ' filters are applied.
-            If AppState.NotificationHub.TryAddImage(sPath) = True Then
+            If AppState.ImageCache.TryAddImage(sPath) = True Then
                 LoadButton.Enabled = False
                 UpdateSelectionCount()
                 IsLoading = True
@@ -721,7 +721,7 @@ Partial Public Class MainForm
         IsMarked = False
         ListPictureBox.Focus()
         Dim _X, _Y, _t, _l, _MousePos As Integer
-        If AppState.CurrentPage >= 2 Then
+        If AppState.EntryCount >= 2 Then
             ' The context menu is attached once, the first time the list holds at least two
             ' entries. The Static flag keeps its value between calls.
             Static StaticFlagOne As Boolean = False
@@ -764,15 +764,15 @@ Partial Public Class MainForm
             _TapX = Int(_X / _l)
             _TapY = Int((_Y + _offY) / _l) + _t
             ' Clicks right of the last column leave the selection and the details untouched.
-            If _TapX >= AppState.MaxRecent Or _TapY < 0 Then Exit Sub
-            ' One-based entry number, counted row by row. With MaxRecent 5 and that scroll, a
+            If _TapX >= AppState.ThumbnailsPerRow Or _TapY < 0 Then Exit Sub
+            ' One-based entry number, counted row by row. With ThumbnailsPerRow 5 and that scroll, a
             ' click at (250, 115) lands in column 2, row Int(125 / 120) + 2 = 3, so entry 3 * 5 +
             ' 2 + 1 = 18.
-            _MousePos = (_TapY * AppState.MaxRecent + _TapX) + 1
+            _MousePos = (_TapY * AppState.ThumbnailsPerRow + _TapX) + 1
             If _currentIndex <> _MousePos Then
                 ' A cell past the last loaded entry keeps the previous selection, but the details
                 ' are still refreshed.
-                If _MousePos <= AppState.CurrentPage Then
+                If _MousePos <= AppState.EntryCount Then
                     _currentIndex = _MousePos
                 End If
             End If
