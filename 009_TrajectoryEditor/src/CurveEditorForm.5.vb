@@ -553,7 +553,7 @@ SkipToAlpha:
         RefreshData()
     End Sub
     Private Sub RefreshData()
-        MotionData.Tracker.aqq()
+        MotionData.Tracker.RecalculateTimings()
     End Sub
     Private Sub OnTimerTick(ByVal sender As Object, ByVal e As EventArgs) Handles RefreshTimer.Tick
 

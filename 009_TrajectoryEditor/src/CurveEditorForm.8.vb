@@ -352,7 +352,7 @@ Partial Public Class CurveEditorForm
                                         If cwidth >= 0 Then
                                             keys(SelectedIndex).Padding = ptime
                                             keys(SelectedIndex).ValueX += i
-                                            MotionData.Tracker.aqq()
+                                            MotionData.Tracker.RecalculateTimings()
                                             Canvas = New Bitmap(CanvasBox.Width, CanvasBox.Height)
                                         End If
                                     End If
@@ -387,7 +387,7 @@ Partial Public Class CurveEditorForm
                                         If ctime12 >= 0 Then
                                             keys(SelectedIndex).KeyTime = cTime
                                             keys(SelectedIndex).ValueY += i
-                                            MotionData.Tracker.aqq() : Canvas = New Bitmap(CanvasBox.Width, CanvasBox.Height)
+                                            MotionData.Tracker.RecalculateTimings() : Canvas = New Bitmap(CanvasBox.Width, CanvasBox.Height)
                                         End If
                                     End If
                                 End If

@@ -77,7 +77,7 @@ Public Class PlaybackEngine
     ''' redraws the four key lists of the numeric form: the editor's steps that change the keys
     ''' (even timing, no stops, the mirrors) show their new values there at once.
     ''' </summary>
-    Public Sub aqq()
+    Public Sub RecalculateTimings()
         FormViewer軌跡リスト再表示()
     End Sub
 
@@ -115,7 +115,7 @@ Public Class PlaybackEngine
     ''' </summary>
     Public Sub CreateDefaultData()
         My.Forms.MainForm.Host.軌該データ設定()
-        aqq()
+        RecalculateTimings()
         AppState.PosSaveFilePath = AppState.TrailDataPath & "\" & 初期setting3
         My.Forms.MainForm.WriteSaveFile()
         For i As Integer = 0 To MotionData.PositionKeys.Length - 1

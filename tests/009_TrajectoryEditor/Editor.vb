@@ -180,7 +180,7 @@ Friend Module Ed
             RotateKeys(i) = New AnimationKeyframe With {.ValueX = t}
             AlphaKeys(i) = New AnimationKeyframe With {.Step = 100, .ValueX = t}
         Next
-        Tracker.aqq()
+        Tracker.RecalculateTimings()
         F.ActiveGroup = 1 : F.ToolMode = 1 : F.SelectedIndex = -1 : F.ActiveIndex = -1
         F.FirstGroupTool = 1 : F.Divisor = 1 : F.KindFourState = 1
         F.Canvas = New Bitmap(F.CanvasBox.Width, F.CanvasBox.Height)

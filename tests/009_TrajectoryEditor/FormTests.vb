@@ -80,7 +80,7 @@ Public Class FormTests
     Public Sub PlayLarge_FillsTheScreenPlaysInScreenPixelsAndAClickStopsIt()
         PathOf(10, 10, 90, 90)
         AlphaKeys(1).Step = 40
-        Tracker.aqq()
+        Tracker.RecalculateTimings()
         F.MenuItem132.PerformClick()
         Assert.Equal(Screen.PrimaryScreen.Bounds, F.Path.Bounds)
         Pump(1500)
@@ -90,7 +90,7 @@ Public Class FormTests
         Assert.Equal(102, DisplaySettings.LastIndex)
 
         PositionKeys(1).PositionX = 60000
-        Tracker.aqq()
+        Tracker.RecalculateTimings()
         F.MenuItem132.PerformClick()
         Pump(300)
         Mouse(F.Path.PictureBoxLarge, "Click")

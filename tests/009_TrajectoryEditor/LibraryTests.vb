@@ -45,7 +45,7 @@ Public Class LibraryTests
 
         PathOf(30, 30, 70, 70)
         PositionKeys(1).PositionX = 2000
-        Tracker.aqq()
+        Tracker.RecalculateTimings()
         list.OverwriteButton.PerformClick()
         PathOf(1, 2, 3, 4)
         Modal(Loaded(Sub(dialog)

@@ -108,7 +108,7 @@ Public Class TrackTests
         PathOf(10, 10, 90, 90)
         PositionKeys(1).PositionX = 300 : ScaleKeys(1).ValueX = 300 : RotateKeys(1).ValueX = 300 : AlphaKeys(1).ValueX = 300
         ScaleKeys(1).KeyStart = 80 : RotateKeys(1).KeyEnd = 180 : AlphaKeys(1).Step = 40
-        Tracker.aqq()
+        Tracker.RecalculateTimings()
         ' The end notice closes itself after 3 s or as soon as the pointer is over it.
         For Each play In {F.MenuItem22, F.MenuItem08}
             Mouse(F.MenuItem11, "MouseEnter")
