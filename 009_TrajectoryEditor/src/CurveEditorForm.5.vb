@@ -559,7 +559,7 @@ SkipToAlpha:
 
         ' While IsReady is True, every tick does nothing.
         If IsReady = True Then Exit Sub
-        If DisplaySettings.IsAutoSave = False Then MotionData.Tracker.aqh()
+        If DisplaySettings.IsAutoSave = False Then MotionData.Tracker.AdvancePlayback()
         If ActiveGroup = 1 Then
             ' In this mode OnSecondTick replaces the normal tick, and the enlarged view refresh
             ' and debug exit below are skipped.
@@ -643,7 +643,7 @@ SkipToAlpha:
 
         MotionData.MaxKeyCount = AppState.MaxFrames
 
-        ' The current view offset and scale are handed over before aqn is called.
+        ' The current view offset and scale are handed over before BeginPlayback is called.
         With MotionData.Tracker
             .apc = OffsetX
             .apd = OffsetY
@@ -653,7 +653,7 @@ SkipToAlpha:
         If IsLoop = False Then
             Me.BringToFront()
         End If
-        MotionData.Tracker.aqn()
+        MotionData.Tracker.BeginPlayback()
         ' 17 ms is roughly 59 ticks a second.
         RefreshTimer.Interval = 17
         RefreshTimer.Enabled = 1

@@ -135,15 +135,15 @@ Public Class PlaybackEngine
     End Sub
 
     ''' <summary>
-    ''' Starts playback at time 0. The editor's timer then calls aqh on every tick while IsAutoSave
+    ''' Starts playback at time 0. The editor's timer then calls AdvancePlayback on every tick while IsAutoSave
     ''' is False.
     ''' </summary>
-    Public Sub aqn()
+    Public Sub BeginPlayback()
         開始時刻 = Environment.TickCount
         DisplaySettings.IsDebug = False
         DisplaySettings.IsAutoSave = False
         DisplaySettings.IsTrailVisible = True
-        aqh()
+        AdvancePlayback()
     End Sub
 
     ''' <summary>
@@ -151,7 +151,7 @@ Public Class PlaybackEngine
     ''' as fast. Past the longest track, or once IsDebug was set by a click, playback ends: IsDebug
     ''' tells the editor to stop and IsAutoSave stops the calls.
     ''' </summary>
-    Public Sub aqh()
+    Public Sub AdvancePlayback()
         If DisplaySettings.IsDebug Then
             DisplaySettings.IsAutoSave = True
             Exit Sub
