@@ -419,8 +419,8 @@ Partial Public Class CurveEditorForm
         OpenImageDialog.Filter = "Text|*.txt;*.dat;"
         If OpenImageDialog.ShowDialog = DialogResult.Cancel Then Exit Sub
         AppState.PosSaveFilePath = OpenImageDialog.FileName
-        ' The chosen path is stored in AppState before aqu is called with it.
-        MotionData.Tracker.aqu(AppState.PosSaveFilePath)
+        ' The chosen path is stored in AppState before LoadTrajectory is called with it.
+        MotionData.Tracker.LoadTrajectory(AppState.PosSaveFilePath)
         ShowPreviewForm(sender, e)
     End Sub
 
@@ -645,10 +645,10 @@ SkipToAlpha:
 
         ' The current view offset and scale are handed over before BeginPlayback is called.
         With MotionData.Tracker
-            .apc = OffsetX
-            .apd = OffsetY
-            .apa = ScaleX
-            .apb = ScaleY
+            .OffsetX = OffsetX
+            .OffsetY = OffsetY
+            .ScaleX = ScaleX
+            .ScaleY = ScaleY
         End With
         If IsLoop = False Then
             Me.BringToFront()

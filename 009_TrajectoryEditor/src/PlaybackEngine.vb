@@ -19,42 +19,6 @@ Public Class PlaybackEngine
     Private 現在X, 現在Y, 現在拡大, 現在角度, 現在透明 As Single
 
     ''' <summary>
-    ''' The editor hands its canvas offset and scale over under these names before playback.
-    ''' </summary>
-    Public Property apc As Single
-        Get
-            Return OffsetX
-        End Get
-        Set(value As Single)
-            OffsetX = value
-        End Set
-    End Property
-    Public Property apd As Single
-        Get
-            Return OffsetY
-        End Get
-        Set(value As Single)
-            OffsetY = value
-        End Set
-    End Property
-    Public Property apa As Single
-        Get
-            Return ScaleX
-        End Get
-        Set(value As Single)
-            ScaleX = value
-        End Set
-    End Property
-    Public Property apb As Single
-        Get
-            Return ScaleY
-        End Get
-        Set(value As Single)
-            ScaleY = value
-        End Set
-    End Property
-
-    ''' <summary>
     ''' Reads a trajectory file through the editor's reader. A path with no file changes nothing.
     ''' </summary>
     Public Sub LoadTrajectory(ByVal path As String)
@@ -65,10 +29,6 @@ Public Class PlaybackEngine
     End Sub
 
     Public Sub LoadPositions(ByVal path As String)
-        LoadTrajectory(path)
-    End Sub
-
-    Public Sub aqu(ByVal path As String)
         LoadTrajectory(path)
     End Sub
 
