@@ -663,8 +663,8 @@ SkipToAlpha:
     End Sub
 
     ''' <summary>
-    ''' Hovering over bkm restarts the animation counters from 0 with step 1, clears the canvas and
-    ''' highlights MenuItem11.
+    ''' Hovering over MenuItem11 restarts the animation counters from 0 with step 1, clears the canvas and
+    ''' highlights it.
     ''' </summary>
     Private Sub BeginResetAnimation(ByVal sender As Object, ByVal e As EventArgs) Handles MenuItem11.MouseEnter
         IsAligned = True
