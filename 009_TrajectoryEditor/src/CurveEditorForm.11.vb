@@ -355,18 +355,18 @@ Partial Public Class CurveEditorForm
         ' compared through their OLE values.
         If ColorTranslator.ToOle(Control.DefaultBackColor) <> ColorTranslator.ToOle(Me.LineColor) Then
             '塗り潰す矩形を描く
-            g.FillRectangle(New SolidBrush(Me.LineColor), CInt(NextButton.Width + 5), 0, drawSize.Width, drawSize.Height)
+            g.FillRectangle(New SolidBrush(Me.LineColor), NextButton.Width + 5, 0, drawSize.Width, drawSize.Height)
             ' This covers the title and body together: its height is the title height plus the
             ' body height.
-            g.FillRectangle(New SolidBrush(Me.LineColor), CInt(NextButton.Width + 5), 0, drawSize2.Width, drawSize.Height + drawSize2.Height)
+            g.FillRectangle(New SolidBrush(Me.LineColor), NextButton.Width + 5, 0, drawSize2.Width, drawSize.Height + drawSize2.Height)
         End If
 
         g.DrawString(Me.SaveDirectory, titleFont, _
-            Brushes.Black, CInt(NextButton.Width + 5), 0)
+            Brushes.Black, NextButton.Width + 5, 0)
 
         ' The body starts 5 px below the measured title height.
         g.DrawString(Me.LoadPath, bodyFont, _
-        Brushes.Black, CInt(NextButton.Width + 5), drawSize.Height + 5)
+        Brushes.Black, NextButton.Width + 5, drawSize.Height + 5)
     End Sub
 
     ''' <summary>

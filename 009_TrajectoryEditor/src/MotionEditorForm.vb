@@ -391,20 +391,20 @@ Public Class MotionEditorForm
         Dim c4 As Integer = 24
         Dim c5 As Integer = 36
         line = 0
-        x1 = CInt(width * c1) : y1 = CInt(line)
+        x1 = CInt(width * c1) : y1 = line
         s1 = "No" : myGraphics.DrawString(s1, mihon, Brushes.Black, x1, y1) '文字を描画する
-        x1 = CInt(width * c2) : y1 = CInt(line)
+        x1 = CInt(width * c2) : y1 = line
         s1 = "時間ms(総時間)" : myGraphics.DrawString(s1, mihon, Brushes.Black, x1, y1) '文字を描画する
-        x1 = CInt(width * c3) : y1 = CInt(line)
+        x1 = CInt(width * c3) : y1 = line
         s1 = " x% , y%" : myGraphics.DrawString(s1, mihon, Brushes.Black, x1, y1)
-        x1 = CInt(width * c4) : y1 = CInt(line)
+        x1 = CInt(width * c4) : y1 = line
         s1 = "停止ms(総時間)" : myGraphics.DrawString(s1, mihon, Brushes.Black, x1, y1)
-        x1 = CInt(width * c5) : y1 = CInt(line)
+        x1 = CInt(width * c5) : y1 = line
         s1 = "移動開始　移動終了　停止終了"
         myGraphics.DrawString(s1, mihon, Brushes.Black, x1, y1)
 
         For i11 As Integer = 0 To 4
-            x1 = 0 : y1 = CInt((i11 + 1) * 18)
+            x1 = 0 : y1 = (i11 + 1) * 18
             Dim index As Integer = i11 + 位置ロー4
             If index <= MotionData.PositionKeys.Length - 1 Then
 
@@ -1269,19 +1269,19 @@ Public Class MotionEditorForm
         Dim c4 As Integer = 25
         Dim c5 As Integer = 36
         line = 0
-        x1 = CInt(width * c1) : y1 = CInt(line)
+        x1 = CInt(width * c1) : y1 = line
         s1 = "No" : myGraphics.DrawString(s1, mihon, Brushes.Black, x1, y1) '文字を描画する
-        x1 = CInt(width * c2) : y1 = CInt(line)
+        x1 = CInt(width * c2) : y1 = line
         s1 = "時間ms(総時間)" : myGraphics.DrawString(s1, mihon, Brushes.Black, x1, y1) '文字を描画する
-        x1 = CInt(width * c3) : y1 = CInt(line)
+        x1 = CInt(width * c3) : y1 = line
         s1 = " 拡大率" : myGraphics.DrawString(s1, mihon, Brushes.Black, x1, y1)
-        x1 = CInt(width * c4) : y1 = CInt(line)
+        x1 = CInt(width * c4) : y1 = line
         s1 = "停止ms(総時間)" : myGraphics.DrawString(s1, mihon, Brushes.Black, x1, y1)
-        x1 = CInt(width * c5) : y1 = CInt(line)
+        x1 = CInt(width * c5) : y1 = line
         s1 = " 拡大位置　停止位置" : myGraphics.DrawString(s1, mihon, Brushes.Black, x1, y1)
 
         For i11 As Integer = 0 To 4
-            x1 = 0 : y1 = CInt((i11 + 1) * 18)
+            x1 = 0 : y1 = (i11 + 1) * 18
             Dim index As Integer = i11 + 拡大ロー4
             If index <= MotionData.ScaleKeys.Length - 1 Then
 
@@ -1459,19 +1459,19 @@ Public Class MotionEditorForm
         Dim c4 As Integer = 25
         Dim c5 As Integer = 36
         line = 0
-        x1 = CInt(width * c1) : y1 = CInt(line)
+        x1 = CInt(width * c1) : y1 = line
         s1 = "No" : myGraphics.DrawString(s1, mihon, Brushes.Black, x1, y1) '文字を描画する
-        x1 = CInt(width * c2) : y1 = CInt(line)
+        x1 = CInt(width * c2) : y1 = line
         s1 = "時間ms(総時間)" : myGraphics.DrawString(s1, mihon, Brushes.Black, x1, y1) '文字を描画する
-        x1 = CInt(width * c3) : y1 = CInt(line)
+        x1 = CInt(width * c3) : y1 = line
         s1 = " 増分(総角度)" : myGraphics.DrawString(s1, mihon, Brushes.Black, x1, y1)
-        x1 = CInt(width * c4) : y1 = CInt(line)
+        x1 = CInt(width * c4) : y1 = line
         s1 = "停止ms(総時間)" : myGraphics.DrawString(s1, mihon, Brushes.Black, x1, y1)
-        x1 = CInt(width * c5) : y1 = CInt(line)
+        x1 = CInt(width * c5) : y1 = line
         s1 = " 回転位置　停止位置" : myGraphics.DrawString(s1, mihon, Brushes.Black, x1, y1)
 
         For i11 As Integer = 0 To 4
-            x1 = 0 : y1 = CInt((i11 + 1) * 18)
+            x1 = 0 : y1 = (i11 + 1) * 18
             Dim index As Integer = i11 + 回転ロー4
             If index <= MotionData.RotateKeys.Length - 1 Then
 
@@ -1701,20 +1701,20 @@ Public Class MotionEditorForm
         Dim c4 As Integer = 25
         Dim c5 As Integer = 36
         line = 0
-        x1 = CInt(width * c1) : y1 = CInt(line)
+        x1 = CInt(width * c1) : y1 = line
         s1 = "No" : myGraphics.DrawString(s1, mihon, Brushes.Black, x1, y1) '文字を描画する
-        x1 = CInt(width * c2) : y1 = CInt(line)
+        x1 = CInt(width * c2) : y1 = line
         s1 = "時間ms(総時間)" : myGraphics.DrawString(s1, mihon, Brushes.Black, x1, y1) '文字を描画する
-        x1 = CInt(width * c3) : y1 = CInt(line)
+        x1 = CInt(width * c3) : y1 = line
         s1 = " 透明度" : myGraphics.DrawString(s1, mihon, Brushes.Black, x1, y1) '文字を描画する
-        x1 = CInt(width * c4) : y1 = CInt(line)
+        x1 = CInt(width * c4) : y1 = line
         s1 = "停止ms(総時間)" : myGraphics.DrawString(s1, mihon, Brushes.Black, x1, y1)
-        x1 = CInt(width * c5) : y1 = CInt(line)
+        x1 = CInt(width * c5) : y1 = line
         s1 = " 透明位置　停止位置"
         myGraphics.DrawString(s1, mihon, Brushes.Black, x1, y1)
 
         For i11 As Integer = 0 To 4
-            x1 = 0 : y1 = CInt((i11 + 1) * 18)
+            x1 = 0 : y1 = (i11 + 1) * 18
             Dim index As Integer = i11 + 透明ロー4
             If index <= MotionData.AlphaKeys.Length - 1 Then
 
