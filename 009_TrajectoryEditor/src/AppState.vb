@@ -1,7 +1,7 @@
 Module AppState
     Public DrawScale As Single
-    Public FrameCounter As Integer
-    Public FrameLimit As Integer
+    Public ScreenWidth As Integer
+    Public ScreenHeight As Integer
     Public PositionIcon As Bitmap
     Public ScaleIcon As Bitmap
     Public RotateIcon As Bitmap

@@ -51,8 +51,8 @@ Partial Public Class CurveEditorForm
         Path.Show() : IsLoop = True
         Call StartPlayback()
         With MotionData.Tracker
-            ' These values are percentages scaled down: a FrameCounter of 250 gives 2.5.
-            .AwX = 0.0# : .AwY = 0.0# : .ClientSzX = AppState.FrameCounter / 100.0# : .CliensSzY = AppState.FrameLimit / 100.0#
+            ' These values are percentages scaled down: a ScreenWidth of 250 gives 2.5.
+            .AwX = 0.0# : .AwY = 0.0# : .ClientSzX = AppState.ScreenWidth / 100.0# : .CliensSzY = AppState.ScreenHeight / 100.0#
         End With
     End Sub
     Public Sub BrowseImage(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem142.Click

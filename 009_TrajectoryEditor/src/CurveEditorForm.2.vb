@@ -121,10 +121,10 @@ Partial Public Class CurveEditorForm
         End If
         ' These use the stored sizes from before the screen bounds are read. All of them are set
         ' again after the screen size is taken below.
-        AppState.PositionIndex = AppState.FrameCounter
-        AppState.ScaleIndex = AppState.FrameLimit
-        ScaleX = AppState.FrameCounter / 100 / 2
-        ScaleY = AppState.FrameLimit / 100 / 2
+        AppState.PositionIndex = AppState.ScreenWidth
+        AppState.ScaleIndex = AppState.ScreenHeight
+        ScaleX = AppState.ScreenWidth / 100 / 2
+        ScaleY = AppState.ScreenHeight / 100 / 2
         OffsetX = 20
         OffsetY = 20
 
@@ -170,21 +170,21 @@ Partial Public Class CurveEditorForm
 
         '起動時のRECTを取得(画面幅と高さ)
         Dim iPanelRect As Drawing.Rectangle = My.Computer.Screen.Bounds
-        AppState.FrameCounter = iPanelRect.Width
-        AppState.FrameLimit = iPanelRect.Height
+        AppState.ScreenWidth = iPanelRect.Width
+        AppState.ScreenHeight = iPanelRect.Height
 
-        AppState.PositionIndex = AppState.FrameCounter
-        AppState.ScaleIndex = AppState.FrameLimit
+        AppState.PositionIndex = AppState.ScreenWidth
+        AppState.ScaleIndex = AppState.ScreenHeight
         ' These are recomputed now that the screen size is known. For a 1920-pixel-wide screen,
         ' ScaleX = 1920/100/2 = 9.6 and the box is 1920/2+40 = 1000 wide. A coordinate from 0 to
         ' 100 then maps to pixels 20 to 980, which leaves a 20-pixel margin on each side.
-        ScaleX = AppState.FrameCounter / 100 / 2
-        ScaleY = AppState.FrameLimit / 100 / 2
+        ScaleX = AppState.ScreenWidth / 100 / 2
+        ScaleY = AppState.ScreenHeight / 100 / 2
         OffsetX = 20
         OffsetY = 20
 
-        CanvasBox.Width = AppState.FrameCounter / 2 + 40
-        CanvasBox.Height = AppState.FrameLimit / 2 + 40
+        CanvasBox.Width = AppState.ScreenWidth / 2 + 40
+        CanvasBox.Height = AppState.ScreenHeight / 2 + 40
 
         ' The form size adds its border and title area to the box, plus another 40 pixels of
         ' height.

@@ -11,8 +11,8 @@ Partial Public Class CurveEditorForm
         Dim y = e.Y
 
         ' Recomputed on every move, so the hit test always uses the current frame counter and
-        ' limit. Example: FrameCounter 800 gives ScaleX 4.
-        ScaleX = CSng(AppState.FrameCounter / 100 / 2) : ScaleY = CSng(AppState.FrameLimit / 100 / 2)
+        ' limit. Example: ScreenWidth 800 gives ScaleX 4.
+        ScaleX = CSng(AppState.ScreenWidth / 100 / 2) : ScaleY = CSng(AppState.ScreenHeight / 100 / 2)
         OffsetX = 20 : OffsetY = 20
 
         '左ボタンが押されたマウスの座標

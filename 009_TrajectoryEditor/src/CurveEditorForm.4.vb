@@ -23,11 +23,11 @@ Partial Public Class CurveEditorForm
         gr_ghost = Graphics.FromImage(Canvas)
 
         ' Key coordinates use a 0 to 100 range and are mapped to pixels as key * Scale + Offset.
-        ' For example, FrameCounter 800 gives ScaleX 4, so 100 units span 400 pixels, matching the
-        ' rectangle drawn below. If FrameCounter or FrameLimit is 0, the later inverse conversions
+        ' For example, ScreenWidth 800 gives ScaleX 4, so 100 units span 400 pixels, matching the
+        ' rectangle drawn below. If ScreenWidth or ScreenHeight is 0, the later inverse conversions
         ' divide by zero and the Integer assignment overflows.
-        ScaleX = AppState.FrameCounter / 100 / 2
-        ScaleY = AppState.FrameLimit / 100 / 2
+        ScaleX = AppState.ScreenWidth / 100 / 2
+        ScaleY = AppState.ScreenHeight / 100 / 2
         OffsetX = 20
         OffsetY = 20
 

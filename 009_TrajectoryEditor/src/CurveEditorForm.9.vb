@@ -426,8 +426,8 @@ Partial Public Class CurveEditorForm
         Dim spanY As Single
         Dim canvasSize As Integer = CanvasBox.Width + CanvasBox.Height
 
-        幅 = AppState.FrameCounter / 32
-        線間隔 = AppState.FrameCounter / 32 * 16
+        幅 = AppState.ScreenWidth / 32
+        線間隔 = AppState.ScreenWidth / 32 * 16
         spanX = ScaleX * 100 / 2
         spanY = ScaleY * 100 / 2
 
@@ -442,8 +442,8 @@ Partial Public Class CurveEditorForm
         Dim columnCount As Single = Int(ScaleX * 100 / stepY)
         spanX = Int(stepY * columnCount)
 
-        gridLeft = OffsetX - AppState.FrameCounter / 2 Mod 幅 '位置変換
-        gridTop = OffsetY - AppState.FrameLimit / 2 Mod 幅
+        gridLeft = OffsetX - AppState.ScreenWidth / 2 Mod 幅 '位置変換
+        gridTop = OffsetY - AppState.ScreenHeight / 2 Mod 幅
 
         座標を調べる = False
         ' This is the same deformation-mode condition ApplyDeformation requires. The grid then

@@ -599,8 +599,8 @@ Public Class MotionEditorForm
         ' These are the primary screen's full bounds, so they include the taskbar, unlike the
         ' working area used in 画像サイズ計算.
         Dim デスクトップ As Rectangle = My.Computer.Screen.Bounds
-        AppState.FrameCounter = デスクトップ.Width
-        AppState.FrameLimit = デスクトップ.Height
+        AppState.ScreenWidth = デスクトップ.Width
+        AppState.ScreenHeight = デスクトップ.Height
         start = 0
 
         ' Length is the running total up to the end of this row's move, and Time adds this row's
@@ -883,8 +883,8 @@ Public Class MotionEditorForm
         Dim 透明重み As Integer
 
         Dim デスクトップ As Rectangle = My.Computer.Screen.Bounds
-        AppState.FrameCounter = デスクトップ.Width
-        AppState.FrameLimit = デスクトップ.Height
+        AppState.ScreenWidth = デスクトップ.Width
+        AppState.ScreenHeight = デスクトップ.Height
         start = 0
 
         For i1 As Integer = 0 To MotionData.PositionKeys.Length - 1

@@ -85,8 +85,8 @@ Public Class FormTests
         Assert.Equal(Screen.PrimaryScreen.Bounds, F.Path.Bounds)
         Pump(1500)
         Assert.False(F.Path.Visible)
-        Assert.Equal(AppState.FrameCounter * 90 / 100, DisplaySettings.RotationAngle, 1)
-        Assert.Equal(AppState.FrameLimit * 90 / 100, DisplaySettings.PositionSpeed, 1)
+        Assert.Equal(AppState.ScreenWidth * 90 / 100, DisplaySettings.RotationAngle, 1)
+        Assert.Equal(AppState.ScreenHeight * 90 / 100, DisplaySettings.PositionSpeed, 1)
         Assert.Equal(102, DisplaySettings.LastIndex)
 
         PositionKeys(1).PositionX = 60000
@@ -97,7 +97,7 @@ Public Class FormTests
         Pump(300)
         Assert.False(F.RefreshTimer.Enabled)
         Assert.True(AppState.IsPlaying)
-        Assert.InRange(DisplaySettings.RotationAngle, 0, AppState.FrameCounter * 0.2)
+        Assert.InRange(DisplaySettings.RotationAngle, 0, AppState.ScreenWidth * 0.2)
     End Sub
 
     <Fact>
