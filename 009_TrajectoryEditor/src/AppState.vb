@@ -9,8 +9,8 @@ Module AppState
     Public PlayIcon As Bitmap
     Public StopIcon As Bitmap
     Public ResetIcon As Bitmap
-    Public PositionIndex As Integer
-    Public ScaleIndex As Integer
+    Public StartScreenWidth As Integer
+    Public StartScreenHeight As Integer
     Public RotateIndex As Integer
     Public AlphaIndex As Integer
     Public PlaybackSpeed As Single = 1

@@ -121,8 +121,8 @@ Partial Public Class CurveEditorForm
         End If
         ' These use the stored sizes from before the screen bounds are read. All of them are set
         ' again after the screen size is taken below.
-        AppState.PositionIndex = AppState.ScreenWidth
-        AppState.ScaleIndex = AppState.ScreenHeight
+        AppState.StartScreenWidth = AppState.ScreenWidth
+        AppState.StartScreenHeight = AppState.ScreenHeight
         ScaleX = AppState.ScreenWidth / 100 / 2
         ScaleY = AppState.ScreenHeight / 100 / 2
         OffsetX = 20
@@ -173,8 +173,8 @@ Partial Public Class CurveEditorForm
         AppState.ScreenWidth = iPanelRect.Width
         AppState.ScreenHeight = iPanelRect.Height
 
-        AppState.PositionIndex = AppState.ScreenWidth
-        AppState.ScaleIndex = AppState.ScreenHeight
+        AppState.StartScreenWidth = AppState.ScreenWidth
+        AppState.StartScreenHeight = AppState.ScreenHeight
         ' These are recomputed now that the screen size is known. For a 1920-pixel-wide screen,
         ' ScaleX = 1920/100/2 = 9.6 and the box is 1920/2+40 = 1000 wide. A coordinate from 0 to
         ' 100 then maps to pixels 20 to 980, which leaves a 20-pixel margin on each side.

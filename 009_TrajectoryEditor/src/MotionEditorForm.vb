@@ -1892,12 +1892,12 @@ Public Class MotionEditorForm
             高さ = CInt(元高さ / 元幅 * 画面幅 * 比率 / 100)
         End If
         If 高さ > 画面高 Then
-            比率 = 画面高 / AppState.ScaleIndex * 100
+            比率 = 画面高 / AppState.StartScreenHeight * 100
             幅 = CInt(画面高 / 元高さ * 元幅)
             高さ = CInt(画面高 / 元高さ * 元高さ)
         End If
         If 幅 > 画面幅 Then
-            比率 = 画面幅 / AppState.PositionIndex * 100
+            比率 = 画面幅 / AppState.StartScreenWidth * 100
             幅 = CInt(画面幅 / 元幅 * 元幅)
             高さ = CInt(画面幅 / 元幅 * 元高さ)
         End If
