@@ -14,7 +14,7 @@ Module AppState
     Public RotateIndex As Integer
     Public AlphaIndex As Integer
     Public PlaybackSpeed As Single = 1
-    Public MaxFrames As Integer = 100
+    Public TimeRatio As Integer = 100
     Public IsPlaying As Boolean = False
     Public IsRecording As Boolean = False
     Public IsPaused As Boolean = False

@@ -309,9 +309,9 @@ Partial Public Class CurveEditorForm
         Host.Enabled = False
         MainMenuStrip.Enabled = False
 
-        ' The arguments look like this: with DefaultDelay 30 and MaxFrames 120.7 the result is "
+        ' The arguments look like this: with ImageDesktopRatio 30 and TimeRatio 120.7 the result is "
         ' /軌跡0/S30/軌跡時間比120". Int drops the fraction.
-        Dim パスmsg As String = " /軌跡0/S" & DisplaySettings.DefaultDelay & "/軌跡時間比" & Int(AppState.MaxFrames)
+        Dim パスmsg As String = " /軌跡0/S" & DisplaySettings.ImageDesktopRatio & "/軌跡時間比" & Int(AppState.TimeRatio)
         If AppState.IsRecording = True Then
             パスmsg = パスmsg & "/軌跡繰返"
         End If
@@ -756,9 +756,9 @@ Found:
     Private Sub InitTrailText(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles SearchTextBox.Paint
         If SearchTextBox.Text = "" Then
 
-            ' This refills the default whenever the box is painted empty. With DefaultDelay 30 and
-            ' MaxFrames 120 the box shows "/軌跡0/型=0/S30/軌跡時間比120/軌跡繰返".
-            Me.ShapeFolder = "/型=0/S" & DisplaySettings.DefaultDelay & "/軌跡時間比" & Int(AppState.MaxFrames) & "/軌跡繰返"
+            ' This refills the default whenever the box is painted empty. With ImageDesktopRatio 30 and
+            ' TimeRatio 120 the box shows "/軌跡0/型=0/S30/軌跡時間比120/軌跡繰返".
+            Me.ShapeFolder = "/型=0/S" & DisplaySettings.ImageDesktopRatio & "/軌跡時間比" & Int(AppState.TimeRatio) & "/軌跡繰返"
             TrajectoryFolder = "/軌跡0"
             SearchTextBox.Text = TrajectoryFolder + ShapeFolder
             Exit Sub

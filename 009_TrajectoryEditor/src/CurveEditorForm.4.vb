@@ -67,11 +67,11 @@ Partial Public Class CurveEditorForm
             girew = girew * 1.5
             gireh = gireh * 1.5
 
-            ' The half-size is ScaleMin percent times DefaultDelay percent of the canvas height.
-            ' ScaleMin 50, DefaultDelay 80 and height 400 give 0.5 * 0.8 * 400 = 160. This value
+            ' The half-size is ScaleMin percent times ImageDesktopRatio percent of the canvas height.
+            ' ScaleMin 50, ImageDesktopRatio 80 and height 400 give 0.5 * 0.8 * 400 = 160. This value
             ' replaces both earlier assignments.
-            girew = DisplaySettings.ScaleMin / 100 * DisplaySettings.DefaultDelay / 100 * CanvasBox.Height
-            gireh = DisplaySettings.ScaleMin / 100 * DisplaySettings.DefaultDelay / 100 * CanvasBox.Height
+            girew = DisplaySettings.ScaleMin / 100 * DisplaySettings.ImageDesktopRatio / 100 * CanvasBox.Height
+            gireh = DisplaySettings.ScaleMin / 100 * DisplaySettings.ImageDesktopRatio / 100 * CanvasBox.Height
 
             If IsBusy = True Then
                 gr.DrawEllipse(Pens.Red, DisplaySettings.OffsetX - girew, DisplaySettings.OffsetY - gireh, girew + girew, gireh + gireh)

@@ -641,7 +641,7 @@ SkipToAlpha:
         AppState.IsPlaying = 0
         Host.Enabled = False
 
-        MotionData.MaxKeyCount = AppState.MaxFrames
+        MotionData.PlaybackTimeRatio = AppState.TimeRatio
 
         ' The current view offset and scale are handed over before BeginPlayback is called.
         With MotionData.Tracker

@@ -28,7 +28,7 @@ Module DisplaySettings
     Public IsTrailVisible As Boolean = False
     Public IsAutoSave As Boolean = True
     Public IsDebug As Boolean = False
-    Public DefaultDelay As Integer = 50
+    Public ImageDesktopRatio As Integer = 50
     Public DefaultScale As Single = 1
     Public LastIndex As Integer = 0
     Public MaxSpeed As Single = 10.0

@@ -30,11 +30,11 @@ Partial Public Class EnlargedViewForm
             .DrawString(s表示文字, New Font("ＭＳ 明朝", 15), Brushes.Black, x文字, y文字)
             If DisplaySettings.IsTrailVisible = True Then
                 For I色 = 1 To 1
-                    ' Half-extents of the outline. Example: AlphaStart 100, DefaultDelay 100 and
+                    ' Half-extents of the outline. Example: AlphaStart 100, ImageDesktopRatio 100 and
                     ' ScreenHeight 64 give w = 32. h also scales by the icon's height over width, so
                     ' a 40x20 icon gives h = 16.
-                    Dim w As Single = DisplaySettings.AlphaStart / 100 * DisplaySettings.DefaultDelay / 100 * AppState.StopIcon.Width / AppState.StopIcon.Width * AppState.ScreenHeight / 2
-                    Dim h As Single = DisplaySettings.AlphaStart / 100 * DisplaySettings.DefaultDelay / 100 * AppState.StopIcon.Height / AppState.StopIcon.Width * AppState.ScreenHeight / 2
+                    Dim w As Single = DisplaySettings.AlphaStart / 100 * DisplaySettings.ImageDesktopRatio / 100 * AppState.StopIcon.Width / AppState.StopIcon.Width * AppState.ScreenHeight / 2
+                    Dim h As Single = DisplaySettings.AlphaStart / 100 * DisplaySettings.ImageDesktopRatio / 100 * AppState.StopIcon.Height / AppState.StopIcon.Width * AppState.ScreenHeight / 2
                     Dim x中 As Single
                     Dim y中 As Single
                     Select Case I色

@@ -4,14 +4,13 @@ Module MotionData
     ''' </summary>
     Public Tracker As New PlaybackEngine()
     ''' <summary>
-    ''' (6) is the upper bound, so each array has 7 elements, indices 0 to 6. MaxKeyCount does not
-    ''' size them.
+    ''' (6) is the upper bound, so each array has 7 elements, indices 0 to 6.
     ''' </summary>
     Public PositionKeys(6) As PositionKeyframe
     Public ScaleKeys(6) As AnimationKeyframe
     Public RotateKeys(6) As AnimationKeyframe
     Public AlphaKeys(6) As AnimationKeyframe
-    Public MaxKeyCount As Integer = 100
+    Public PlaybackTimeRatio As Integer = 100
 
     ''' <summary>
     ''' A value type, so elements must be edited in place, as RatioForm does with

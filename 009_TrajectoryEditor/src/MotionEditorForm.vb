@@ -80,7 +80,7 @@ Public Class MotionEditorForm
     Private Sub Form数値_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
         Me.Icon = System.Drawing.Icon.ExtractAssociatedIcon(Application.ExecutablePath)
         ' Value must lie within this input's range of 5..100, or the assignment throws.
-        ImageDesktopRatioInput.Value = DisplaySettings.DefaultDelay
+        ImageDesktopRatioInput.Value = DisplaySettings.ImageDesktopRatio
 
         フォント倍率計算()
         MotionData.Tracker.FormViewer軌跡リスト再表示()
@@ -1856,11 +1856,11 @@ Public Class MotionEditorForm
     End Sub
 
     ''' <summary>
-    ''' Writes DefaultDelay only after loading is done.
+    ''' Writes ImageDesktopRatio only after loading is done.
     ''' </summary>
     Private Sub ImageDesktopRatioInput_ValueChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ImageDesktopRatioInput.ValueChanged
         If 初期化完了 Then Exit Sub
-        DisplaySettings.DefaultDelay = System.Convert.ToInt32(Me.ImageDesktopRatioInput.Value)
+        DisplaySettings.ImageDesktopRatio = System.Convert.ToInt32(Me.ImageDesktopRatioInput.Value)
     End Sub
 
     ''' <summary>
@@ -1882,7 +1882,7 @@ Public Class MotionEditorForm
         元高さ = AppState.ResetIcon.Height
         幅 = AppState.ResetIcon.Width
         高さ = AppState.ResetIcon.Height
-        DisplaySettings.DefaultDelay = System.Convert.ToInt32(ImageDesktopRatioInput.Value)
+        DisplaySettings.ImageDesktopRatio = System.Convert.ToInt32(ImageDesktopRatioInput.Value)
         比率 = ビュー画像サイズ比率
         If 幅 >= 高さ Then
             幅 = CInt(元幅 / 元高さ * 画面高 * 比率 / 100)
@@ -1902,7 +1902,7 @@ Public Class MotionEditorForm
             高さ = CInt(画面幅 / 元幅 * 元高さ)
         End If
         ' The ratio written here replaces the value copied from the input at the start.
-        DisplaySettings.DefaultDelay = CInt(比率)
+        DisplaySettings.ImageDesktopRatio = CInt(比率)
     End Sub
 
     ''' <summary>
@@ -1970,8 +1970,8 @@ Public Class MotionEditorForm
     End Sub
 
     Private Sub TimeRatioInput_ValueChanged(sender As Object, e As EventArgs) Handles TimeRatioInput.ValueChanged
-        ' Has no 初期化完了 guard, so MaxFrames follows this input from the first change on.
-        AppState.MaxFrames = System.Convert.ToInt32(TimeRatioInput.Value)
+        ' Has no 初期化完了 guard, so TimeRatio follows this input from the first change on.
+        AppState.TimeRatio = System.Convert.ToInt32(TimeRatioInput.Value)
     End Sub
 
     Private Sub ViewerLoopButton_Click(sender As Object, e As EventArgs) Handles ViewerLoopButton.Click

@@ -107,7 +107,7 @@ Public Class PlaybackEngine
     End Sub
 
     ''' <summary>
-    ''' One playback step. Key times run at MaxKeyCount percent (the time ratio), so 200 plays half
+    ''' One playback step. Key times run at PlaybackTimeRatio percent, so 200 plays half
     ''' as fast. Past the longest track, or once IsDebug was set by a click, playback ends: IsDebug
     ''' tells the editor to stop and IsAutoSave stops the calls.
     ''' </summary>
@@ -116,7 +116,7 @@ Public Class PlaybackEngine
             DisplaySettings.IsAutoSave = True
             Exit Sub
         End If
-        Dim t As Single = (Environment.TickCount - 開始時刻) * 100.0F / MotionData.MaxKeyCount
+        Dim t As Single = (Environment.TickCount - 開始時刻) * 100.0F / MotionData.PlaybackTimeRatio
         Dim r As Single
         Dim p() As MotionData.PositionKeyframe = MotionData.PositionKeys
         DisplaySettings.Mode = 区間(p, Function(k) k.Length, Function(k) k.Time, t, r)

@@ -48,7 +48,7 @@ Public Class FormTests
 
         host.MainTabControl.SelectedTab = host.ExecuteTab
         host.TimeRatioInput.Value = 150
-        Assert.Equal(150, AppState.MaxFrames)
+        Assert.Equal(150, AppState.TimeRatio)
         host.TimeRatioInput.Value = 100
         Dim onEditTab As Boolean = False
         Modal(Loaded(Sub(list)

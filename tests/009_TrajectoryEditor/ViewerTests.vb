@@ -25,7 +25,7 @@ Public Class ViewerTests
     <Fact>
     Public Sub Viewer_RunsOnceInALoopAndWithTheCommandPrefixOfTheItemUnderThePointer()
         PathOf(10, 10, 90, 90)
-        Dim tail As String = "/S" & DisplaySettings.DefaultDelay & "/軌跡時間比100"
+        Dim tail As String = "/S" & DisplaySettings.ImageDesktopRatio & "/軌跡時間比100"
         Assert.Equal(" /軌跡0" & tail, Launch(F.MenuItem312))
         Assert.Equal(" /軌跡0" & tail & "/軌跡繰返", Launch(F.MenuItem352))
         Mouse(F.MenuItem382, "MouseEnter")
