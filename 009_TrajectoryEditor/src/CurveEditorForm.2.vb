@@ -143,10 +143,10 @@ Partial Public Class CurveEditorForm
         t2 = Now()
 
         Me.MenuItem05.Checked = True
-        Me.IsPaused = True
+        Me.IsGridLineVisible = True
 
         Me.MenuItem06.Checked = True
-        Me.IsStopped = True
+        Me.IsGuideCircleVisible = True
 
 
         Me.Hide()

@@ -41,7 +41,7 @@ Partial Public Class CurveEditorForm
         ' With handles hidden, the grid is drawn first, under everything. With handles shown, it
         ' is drawn last, on top, which is why the same test repeats at the end.
         If _showHandles = False Then
-            If IsPaused = True Or IsStopped = True Or b0406 = True Then
+            If IsGridLineVisible = True Or IsGuideCircleVisible = True Or b0406 = True Then
                 Call DrawGrid(gr)
             End If
         End If
@@ -1084,7 +1084,7 @@ kbskoue:
 
         ' This is the later half of the grid rule: with handles shown, the grid goes over all
         ' other drawing.
-        If _showHandles = True AndAlso (IsPaused = True Or IsStopped = True Or b0406 = True) Then
+        If _showHandles = True AndAlso (IsGridLineVisible = True Or IsGuideCircleVisible = True Or b0406 = True) Then
             Call DrawGrid(gr)
         End If
 

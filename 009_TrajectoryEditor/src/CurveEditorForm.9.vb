@@ -463,7 +463,7 @@ Partial Public Class CurveEditorForm
 
         If Not 座標を調べる Then
 
-            If IsPaused Then
+            If IsGridLineVisible Then
                 For gridX = halfWidth - spanX To halfWidth + spanX Step stepY
                     x1 = OffsetX + gridX
                     x2 = OffsetX + gridX
@@ -486,7 +486,7 @@ Partial Public Class CurveEditorForm
                 Next
             End If
 
-            If IsStopped Then
+            If IsGuideCircleVisible Then
 
                 twoPi = 6.2831855F
 
@@ -558,7 +558,7 @@ Partial Public Class CurveEditorForm
 
             Next
 
-            If IsStopped Then
+            If IsGuideCircleVisible Then
                 twoPi = 6.2831855F
 
                 x1 = (SelectionStart + SelectionEnd) / 2 + OffsetX
@@ -804,17 +804,15 @@ L1:
     End Sub
     Private Sub OnGridMenuClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem05.Click
 
-        ' IsPaused is the flag DrawGrid reads for the straight grid lines.
-        IsPaused = Not MenuItem05.Checked
-        MenuItem05.Checked = IsPaused
+        IsGridLineVisible = Not MenuItem05.Checked
+        MenuItem05.Checked = IsGridLineVisible
         CanvasBox.Refresh()
 
     End Sub
     Private Sub OnCircleMenuClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem06.Click
 
-        ' IsStopped is the flag DrawGrid reads for the guide circles.
-        IsStopped = Not MenuItem06.Checked
-        MenuItem06.Checked = IsStopped
+        IsGuideCircleVisible = Not MenuItem06.Checked
+        MenuItem06.Checked = IsGuideCircleVisible
         CanvasBox.Refresh()
 
     End Sub

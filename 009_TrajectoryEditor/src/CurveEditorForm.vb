@@ -271,8 +271,8 @@ Partial Public Class CurveEditorForm
     Private SecondGroupStartValue As Integer = 0
     Private Frame As Integer = 0
 
-    Private IsPaused As Boolean = False
-    Private IsStopped As Boolean = False
+    Private IsGridLineVisible As Boolean = False
+    Private IsGuideCircleVisible As Boolean = False
 
     Private Interval As Integer
 
