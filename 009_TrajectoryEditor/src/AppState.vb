@@ -17,8 +17,8 @@ Module AppState
     Public TimeRatio As Integer = 100
     Public IsPlaying As Boolean = False
     Public IsRecording As Boolean = False
-    Public IsPaused As Boolean = False
-    Public IsLooping As Boolean = False
+    Public IsLibraryChanged As Boolean = False
+    Public IsOrderChanged As Boolean = False
     Public CurrentPosition As Integer = 0
     Public CurrentScale As Integer = 0
     ''' <summary>

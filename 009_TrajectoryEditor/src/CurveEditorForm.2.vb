@@ -67,9 +67,9 @@ Partial Public Class CurveEditorForm
 
         Try
 
-            ' Trajectories are copied to the transfer folder only while paused or looping. The
+            ' Trajectories are copied to the transfer folder only after the library or order changed. The
             ' order file is loaded first.
-            If AppState.IsPaused Or AppState.IsLooping Then
+            If AppState.IsLibraryChanged Or AppState.IsOrderChanged Then
                 Dim saveForm As New LoadSaveForm()
                 saveForm.LoadOrderFile()
                 copyResult = saveForm.CopyTrajectoriesToTransferFolder()

@@ -179,7 +179,7 @@ k0:
         Else
             FileIndexUpdate(AppState.CurrentScale + 1)
         End If
-        If AppState.IsPaused Or AppState.IsLooping Then
+        If AppState.IsLibraryChanged Or AppState.IsOrderChanged Then
             Me.TransferButton.Enabled = True
         End If
         Dim EXEpath As String = Application.StartupPath & "\" &
@@ -470,7 +470,7 @@ k0:
             FileIndexUpdate(AppState.CurrentScale)
             軌跡indexに移動をUpdate(AppState.CurrentPosition)
 
-            AppState.IsPaused = True
+            AppState.IsLibraryChanged = True
             Me.TransferButton.Enabled = True
         End If
 
@@ -519,7 +519,7 @@ k0:
 
             FileIndexUpdate(AppState.CurrentScale)
             軌跡indexに移動をUpdate(AppState.CurrentPosition)
-            AppState.IsPaused = True
+            AppState.IsLibraryChanged = True
             '軌跡の転送ボタンを使用可能にする
             Me.TransferButton.Enabled = True
 
@@ -563,7 +563,7 @@ k0:
         FileIndexUpdate(AppState.CurrentScale)
         軌跡indexに移動をUpdate(AppState.CurrentPosition)
         リストに軌跡一覧を表示()
-        AppState.IsPaused = True
+        AppState.IsLibraryChanged = True
         Me.TransferButton.Enabled = True
     End Sub
 
@@ -628,7 +628,7 @@ k0:
         MotionData.Tracker.ResetOrderInfo()
 
         順番情報を初期化()
-        AppState.IsPaused = True
+        AppState.IsLibraryChanged = True
         Me.TransferButton.Enabled = True
         If 軌跡dataFileEx And 一覧textFileEx Then
             MsgBox("全軌跡情報を削除して初期化しました")
@@ -800,7 +800,7 @@ k0:
             FileIndexUpdate(AppState.CurrentScale)
             軌跡indexに移動をUpdate(AppState.CurrentPosition)
 
-            AppState.IsLooping = True
+            AppState.IsOrderChanged = True
             Me.TransferButton.Enabled = True
             If AppState.IsSaved And AppState.SavedCount = 16 Then
                 転送後終了フラグ = True
@@ -1069,7 +1069,7 @@ error_line:
         EditUpdate()
         軌跡indexに移動をUpdate(AppState.CurrentPosition)
         FileIndexUpdate(AppState.CurrentScale)
-        AppState.IsLooping = True
+        AppState.IsOrderChanged = True
         Me.TransferButton.Enabled = True
     End Sub
 
@@ -1114,7 +1114,7 @@ error_line:
         軌跡indexに移動をUpdate(AppState.CurrentPosition)
         FileIndexUpdate(AppState.CurrentScale)
 
-        AppState.IsLooping = True
+        AppState.IsOrderChanged = True
         Me.TransferButton.Enabled = True
 
         ' After a deletion, editing stays enabled only while the selection is above the last row.
@@ -1211,7 +1211,7 @@ error_line:
         軌跡indexに移動をUpdate(AppState.CurrentPosition)
         FileIndexUpdate(AppState.CurrentScale)
 
-        AppState.IsLooping = True
+        AppState.IsOrderChanged = True
         Me.TransferButton.Enabled = True
 
     End Sub
