@@ -32,8 +32,8 @@ Module AppState
     Public TranslucentSessionPath As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Galrero\半透明Viewer_"
     Public TrailLogPath As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Galrero\Viewer軌跡"
     Public TrailDataPath As String = Environment.GetFolderPath(Environment.SpecialFolder.MyPictures) & "\Viewer保存\軌跡data"
-    Public IsSaved As Boolean = False
-    Public SavedCount As Integer = 0
+    Public IsTourOn As Boolean = False
+    Public TourStep As Integer = 0
     ''' <summary>
     ''' Reference width over the measured width of a "■", set when the numeric form loads.
     ''' </summary>

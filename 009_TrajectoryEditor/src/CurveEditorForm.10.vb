@@ -453,7 +453,7 @@ Partial Public Class CurveEditorForm
 
     Public Sub OpenFileOrderEditor(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem322.Click
         Dim dlg As New LoadSaveForm()
-        If AppState.IsSaved And AppState.SavedCount = 16 Then
+        If AppState.IsTourOn And AppState.TourStep = 16 Then
             dlg.OrderTextBox.Enabled = True
         End If
         dlg.Text = "ファイル順番編集"
@@ -504,7 +504,7 @@ Partial Public Class CurveEditorForm
         dlg.DeleteFileButton.Enabled = False
 
         dlg.Text = "ファイル保存"
-        If AppState.IsSaved And AppState.SavedCount = 15 Then
+        If AppState.IsTourOn And AppState.TourStep = 15 Then
             dlg.NewSaveButton.BackColor = Color.Yellow
         End If
 

@@ -263,11 +263,11 @@ Partial Public Class CurveEditorForm
     End Sub
 
     ''' <summary>
-    ''' AppState.IsSaved serves as the tour-on flag, and the menu check mirrors it.
+    ''' The menu check mirrors AppState.IsTourOn.
     ''' </summary>
     Private Sub ToggleNavigationPanel(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles WhatMenuItem.Click
-        AppState.IsSaved = Not AppState.IsSaved
-        Me.WhatMenuItem.Checked = AppState.IsSaved
+        AppState.IsTourOn = Not AppState.IsTourOn
+        Me.WhatMenuItem.Checked = AppState.IsTourOn
         ' Places Next at the bottom-right corner of the canvas, using the canvas size at the time
         ' of the toggle.
         Me.NextButton.Left = Me.CanvasBox.Left + Me.CanvasBox.Width - Me.NextButton.Width
@@ -275,8 +275,8 @@ Partial Public Class CurveEditorForm
         ' Previous sits directly left of Next and is offset by Next's width, not its own.
         Me.PreviousButton.Left = Me.NextButton.Left - Me.NextButton.Width
         Me.PreviousButton.Top = Me.NextButton.Top
-        Me.NextButton.Visible = AppState.IsSaved
-        Me.PreviousButton.Visible = AppState.IsSaved
+        Me.NextButton.Visible = AppState.IsTourOn
+        Me.PreviousButton.Visible = AppState.IsTourOn
     End Sub
     ''' <summary>
     ''' Both buttons stay disabled while the step is redrawn, and are enabled again afterwards.
@@ -286,9 +286,9 @@ Partial Public Class CurveEditorForm
         Me.NextButton.Enabled = False
 
         ' The step number never goes below 0.
-        AppState.SavedCount = AppState.SavedCount - 1
-        If AppState.SavedCount < 0 Then
-            AppState.SavedCount = 0
+        AppState.TourStep = AppState.TourStep - 1
+        If AppState.TourStep < 0 Then
+            AppState.TourStep = 0
         End If
 
         Me.ResetMenuHighlights()
@@ -306,21 +306,21 @@ Partial Public Class CurveEditorForm
         Me.PreviousButton.Enabled = False
         Me.NextButton.Enabled = False
 
-        AppState.SavedCount = AppState.SavedCount + 1
+        AppState.TourStep = AppState.TourStep + 1
 
         Me.ResetMenuHighlights()
         Me.ShowCurrentStep()
 
-        If AppState.SavedCount = 17 Then
+        If AppState.TourStep = 17 Then
             ' Keeps the final message on screen for 1 s. The UI thread blocks meanwhile.
             System.Threading.Thread.Sleep(1000)
-            AppState.IsSaved = False
-            Me.WhatMenuItem.Checked = AppState.IsSaved
-            Me.NextButton.Visible = AppState.IsSaved
-            Me.PreviousButton.Visible = AppState.IsSaved
+            AppState.IsTourOn = False
+            Me.WhatMenuItem.Checked = AppState.IsTourOn
+            Me.NextButton.Visible = AppState.IsTourOn
+            Me.PreviousButton.Visible = AppState.IsTourOn
             ' The tour is switched off and rewound to step 0, so the next toggle starts from the
             ' beginning.
-            AppState.SavedCount = 0
+            AppState.TourStep = 0
             Me.ShowCurrentStep()
 
         End If
@@ -370,7 +370,7 @@ Partial Public Class CurveEditorForm
     End Sub
 
     ''' <summary>
-    ''' SavedCount picks the tour step. Title and body go into SaveDirectory and LoadPath for
+    ''' TourStep picks the step. Title and body go into SaveDirectory and LoadPath for
     ''' DrawStepOverlay. menuNow is highlighted yellow and menuAfter has its dropdown opened.
     ''' </summary>
     Private Sub ShowCurrentStep()
@@ -390,7 +390,7 @@ Partial Public Class CurveEditorForm
 
         isFinal = False
 
-        Select Case AppState.SavedCount
+        Select Case AppState.TourStep
 
             Case 0
                 '開始時
@@ -518,9 +518,9 @@ Partial Public Class CurveEditorForm
                 isFinal = True
             Case Else
                 '初期
-                AppState.SavedCount = 0
+                AppState.TourStep = 0
                 Me.WhatMenuItem.Checked = False
-                AppState.IsSaved = False
+                AppState.IsTourOn = False
                 Me.NextButton.Visible = False
                 Me.PreviousButton.Visible = False
         End Select
@@ -556,7 +556,7 @@ Partial Public Class CurveEditorForm
         blinkCount = 3
         ' The final step blinks 7 times at 60 ms, 840 ms in all, against 3 times at 100 ms, 600 ms
         ' in all, for other steps.
-        If AppState.SavedCount = 17 Then
+        If AppState.TourStep = 17 Then
             waitMs = 60
             blinkCount = 7
         End If
@@ -565,7 +565,7 @@ Partial Public Class CurveEditorForm
 ' before each half so that leaving the form stops it early.
 Blink:
         Me.NextButton.Refresh()
-        If AppState.IsSaved Then
+        If AppState.IsTourOn Then
             If Not Me.IsCursorOutside() Then
                 For i As Integer = 1 To blinkCount
                     If Me.IsCursorOutside() Then
@@ -574,7 +574,7 @@ Blink:
                     Me.LineColor = Color.Orange
                     ' On steps 0 and 17 the first half uses the default back colour, so the
                     ' overlay draws no background in that half.
-                    If AppState.SavedCount = 17 Or AppState.SavedCount = 0 Then
+                    If AppState.TourStep = 17 Or AppState.TourStep = 0 Then
                         Me.LineColor = Control.DefaultBackColor '色変更
                     End If
                     Me.CanvasBox.Refresh()

@@ -1090,7 +1090,7 @@ kbskoue:
 
         ' The step overlay is drawn only for a saved state, with handles hidden and the form not
         ' closing.
-        If AppState.IsSaved = True Then
+        If AppState.IsTourOn = True Then
 
             If _showHandles = False And IsClosing = False Then
 

@@ -173,7 +173,7 @@ k0:
         OrderTextBox.SelectionStart = OrderTextBox.TextLength
         OrderTextBox.ScrollToCaret()
         ' In this state the master list is disabled, so no other file can be picked.
-        If AppState.IsSaved And AppState.SavedCount = 16 Then
+        If AppState.IsTourOn And AppState.TourStep = 16 Then
             FileIndexUpdate(AppState.CurrentScale + 1)
             ListTextBox.Enabled = False
         Else
@@ -524,7 +524,7 @@ k0:
             Me.TransferButton.Enabled = True
 
             ' In this saved state the form closes right after a new save.
-            If AppState.IsSaved And AppState.SavedCount = 15 Then
+            If AppState.IsTourOn And AppState.TourStep = 15 Then
                 Me.Close()
             End If
         End If
@@ -802,7 +802,7 @@ k0:
 
             AppState.IsOrderChanged = True
             Me.TransferButton.Enabled = True
-            If AppState.IsSaved And AppState.SavedCount = 16 Then
+            If AppState.IsTourOn And AppState.TourStep = 16 Then
                 転送後終了フラグ = True
                 ' Flashes the transfer button yellow five times, 200 ms per cycle, blocking the
                 ' form for about one second.
@@ -1476,7 +1476,7 @@ k1:
         ' saved state still holds.
         If usbcopy転送() Then
             If 転送後終了フラグ Then
-                If AppState.IsSaved And AppState.SavedCount = 16 Then
+                If AppState.IsTourOn And AppState.TourStep = 16 Then
                     Close()
                 End If
             End If
