@@ -342,11 +342,11 @@ Partial Public Class CurveEditorForm
         '文字描画（背景色と同じならば描かない）
 
         Dim titleFont As Font = New Font(Control.DefaultFont.Name, 12)
-        Dim drawSize As SizeF = g.MeasureString(Me.SaveDirectory, titleFont)
+        Dim drawSize As SizeF = g.MeasureString(Me.TourTitle, titleFont)
 
         Dim bodyFont As Font = New Font(Control.DefaultFont.Name, 11)
         ' The extra line in the measured text makes the background reach below the last body line.
-        Dim drawSize2 As SizeF = g.MeasureString(Me.LoadPath & vbNewLine & "  ", _
+        Dim drawSize2 As SizeF = g.MeasureString(Me.TourBody & vbNewLine & "  ", _
         bodyFont)
 
         Dim canvasHeight As Integer = CanvasBox.Height
@@ -361,16 +361,16 @@ Partial Public Class CurveEditorForm
             g.FillRectangle(New SolidBrush(Me.LineColor), NextButton.Width + 5, 0, drawSize2.Width, drawSize.Height + drawSize2.Height)
         End If
 
-        g.DrawString(Me.SaveDirectory, titleFont, _
+        g.DrawString(Me.TourTitle, titleFont, _
             Brushes.Black, NextButton.Width + 5, 0)
 
         ' The body starts 5 px below the measured title height.
-        g.DrawString(Me.LoadPath, bodyFont, _
+        g.DrawString(Me.TourBody, bodyFont, _
         Brushes.Black, NextButton.Width + 5, drawSize.Height + 5)
     End Sub
 
     ''' <summary>
-    ''' TourStep picks the step. Title and body go into SaveDirectory and LoadPath for
+    ''' TourStep picks the step. Title and body go into TourTitle and TourBody for
     ''' DrawStepOverlay. menuNow is highlighted yellow and menuAfter has its dropdown opened.
     ''' </summary>
     Private Sub ShowCurrentStep()
@@ -397,8 +397,8 @@ Partial Public Class CurveEditorForm
                 title = "_何するの　　：( ファイル － 何するの )"
                 body = "ナビ機能をOnにします" & vbNewLine & _
                 "「次」ボタンで次にすることが１つ進みます"
-                Me.SaveDirectory = title
-                Me.LoadPath = body
+                Me.TourTitle = title
+                Me.TourBody = body
                 Me.ActiveGroup = 0
                 Me.NextButton.BackColor = Color.Red
                 Me.NextButton.ForeColor = Color.Yellow
@@ -528,8 +528,8 @@ Partial Public Class CurveEditorForm
         ' Every step other than 0 draws Next as red on yellow.
         Me.NextButton.BackColor = Color.Yellow
         Me.NextButton.ForeColor = Color.Red
-        Me.SaveDirectory = title
-        Me.LoadPath = body
+        Me.TourTitle = title
+        Me.TourBody = body
 
         Me.IsGridVisible = False
         Me.IsLocked = False

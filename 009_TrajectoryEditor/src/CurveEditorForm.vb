@@ -327,9 +327,9 @@ Partial Public Class CurveEditorForm
 
     Private IsFirstRun As Boolean = True
     Public Arguments As String = ""
-    Private SaveDirectory As String = ""
+    Private TourTitle As String = ""
 
-    Private LoadPath As String = ""
+    Private TourBody As String = ""
 
     '■■　色
     Private LineColor As Color = Color.Black
