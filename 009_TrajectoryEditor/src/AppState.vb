@@ -15,7 +15,7 @@ Module AppState
     Public AlphaIndex As Integer
     Public PlaybackSpeed As Single = 1
     Public TimeRatio As Integer = 100
-    Public IsPlaying As Boolean = False
+    Public IsStoppedEarly As Boolean = False
     Public IsRecording As Boolean = False
     Public IsLibraryChanged As Boolean = False
     Public IsOrderChanged As Boolean = False

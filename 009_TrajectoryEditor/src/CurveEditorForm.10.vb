@@ -327,7 +327,7 @@ Partial Public Class CurveEditorForm
         ' exits.
         Shell(Kome & Org半透明Viewer & Kome & " " & Kome & LastPath & Kome & パスmsg, AppWinStyle.MinimizedFocus, True, -1)
         RefreshTimer.Enabled = True
-        DisplaySettings.IsDebug = True
+        DisplaySettings.IsPlaybackDone = True
 
         Host.Enabled = True
         MainMenuStrip.Enabled = True

@@ -408,11 +408,11 @@ Partial Public Class CurveEditorForm
             IsClosing = True
         End If
 
-        ' Tool 6 only switches on debug playback and skips all editing.
+        ' Tool 6 only ends the playback and skips all editing.
         If ToolMode = 6 Then
-            DisplaySettings.IsDebug = True
+            DisplaySettings.IsPlaybackDone = True
 
-            AppState.IsPlaying = True
+            AppState.IsStoppedEarly = True
             Exit Sub 'コード実行
         End If
 

@@ -559,10 +559,10 @@ SkipToAlpha:
 
         ' While IsReady is True, every tick does nothing.
         If IsReady = True Then Exit Sub
-        If DisplaySettings.IsAutoSave = False Then MotionData.Tracker.AdvancePlayback()
+        If DisplaySettings.IsPlaybackIdle = False Then MotionData.Tracker.AdvancePlayback()
         If ActiveGroup = 1 Then
             ' In this mode OnSecondTick replaces the normal tick, and the enlarged view refresh
-            ' and debug exit below are skipped.
+            ' and playback end below are skipped.
             If ToolMode = 8 Then
                 OnSecondTick()
                 CanvasBox.Refresh()
@@ -577,7 +577,7 @@ SkipToAlpha:
             Catch ex As Exception
             End Try
         End If
-        If DisplaySettings.IsDebug = True Then
+        If DisplaySettings.IsPlaybackDone = True Then
             ' The timer is stopped before the modal notice. Windows Forms timers keep firing while
             ' a modal dialog runs its message loop, so leaving it on would reenter this handler.
             RefreshTimer.Enabled = 0
@@ -597,7 +597,7 @@ SkipToAlpha:
             IsHighlighted = False
             ToolMode = 1
             RefreshTimer.Enabled = False
-            DisplaySettings.IsDebug = False
+            DisplaySettings.IsPlaybackDone = False
             Host.Enabled = True
             Exit Sub
         End If
@@ -635,10 +635,10 @@ SkipToAlpha:
         CanvasBox.Refresh()
         System.Threading.Thread.Sleep(500)
         ToolMode = 6
-        ' The menu and host stay disabled for the whole playback; only OnTimerTick's debug branch
+        ' The menu and host stay disabled for the whole playback; only OnTimerTick's playback-end branch
         ' turns them back on.
         MainMenuStrip.Enabled = 0
-        AppState.IsPlaying = 0
+        AppState.IsStoppedEarly = 0
         Host.Enabled = False
 
         MotionData.PlaybackTimeRatio = AppState.TimeRatio

@@ -26,8 +26,8 @@ Module DisplaySettings
     Public Selection As Integer = 0
     Public Cursor As Integer = 0
     Public IsTrailVisible As Boolean = False
-    Public IsAutoSave As Boolean = True
-    Public IsDebug As Boolean = False
+    Public IsPlaybackIdle As Boolean = True
+    Public IsPlaybackDone As Boolean = False
     Public ImageDesktopRatio As Integer = 50
     Public DefaultScale As Single = 1
     Public LastIndex As Integer = 0

@@ -9,8 +9,8 @@ Partial Public Class EnlargedViewForm
     ''' Hidden rather than closed, so the same form instance can be shown again.
     ''' </summary>
     Private Sub ピクチャーボックス_Click(sender As Object, e As EventArgs) Handles PictureBoxLarge.Click
-        DisplaySettings.IsDebug = True
-        AppState.IsPlaying = True
+        DisplaySettings.IsPlaybackDone = True
+        AppState.IsStoppedEarly = True
         Me.Hide()
     End Sub
 

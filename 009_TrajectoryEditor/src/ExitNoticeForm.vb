@@ -7,7 +7,7 @@ Public Class ExitNoticeForm
     ''' <summary>フォームのロード</summary>
     Private Sub FormMsg終了_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Icon = System.Drawing.Icon.ExtractAssociatedIcon(Windows.Forms.Application.ExecutablePath)
-        If AppState.IsPlaying Then MessageLabel.Text = "表示途中終了"
+        If AppState.IsStoppedEarly Then MessageLabel.Text = "表示途中終了"
     End Sub
 
     ''' <summary>タイマーの処理</summary>

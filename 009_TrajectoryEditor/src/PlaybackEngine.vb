@@ -95,25 +95,25 @@ Public Class PlaybackEngine
     End Sub
 
     ''' <summary>
-    ''' Starts playback at time 0. The editor's timer then calls AdvancePlayback on every tick while IsAutoSave
+    ''' Starts playback at time 0. The editor's timer then calls AdvancePlayback on every tick while IsPlaybackIdle
     ''' is False.
     ''' </summary>
     Public Sub BeginPlayback()
         開始時刻 = Environment.TickCount
-        DisplaySettings.IsDebug = False
-        DisplaySettings.IsAutoSave = False
+        DisplaySettings.IsPlaybackDone = False
+        DisplaySettings.IsPlaybackIdle = False
         DisplaySettings.IsTrailVisible = True
         AdvancePlayback()
     End Sub
 
     ''' <summary>
     ''' One playback step. Key times run at PlaybackTimeRatio percent, so 200 plays half
-    ''' as fast. Past the longest track, or once IsDebug was set by a click, playback ends: IsDebug
-    ''' tells the editor to stop and IsAutoSave stops the calls.
+    ''' as fast. Past the longest track, or once IsPlaybackDone was set by a click, playback ends: IsPlaybackDone
+    ''' tells the editor to stop and IsPlaybackIdle stops the calls.
     ''' </summary>
     Public Sub AdvancePlayback()
-        If DisplaySettings.IsDebug Then
-            DisplaySettings.IsAutoSave = True
+        If DisplaySettings.IsPlaybackDone Then
+            DisplaySettings.IsPlaybackIdle = True
             Exit Sub
         End If
         Dim t As Single = (Environment.TickCount - 開始時刻) * 100.0F / MotionData.PlaybackTimeRatio
@@ -139,8 +139,8 @@ Public Class PlaybackEngine
         Dim 終了時刻 As Integer = Math.Max(Math.Max(p(p.Length - 1).Time, MotionData.ScaleKeys(MotionData.ScaleKeys.Length - 1).KeyTime),
             Math.Max(MotionData.RotateKeys(MotionData.RotateKeys.Length - 1).KeyTime, MotionData.AlphaKeys(MotionData.AlphaKeys.Length - 1).KeyTime))
         If t >= 終了時刻 Then
-            DisplaySettings.IsDebug = True
-            DisplaySettings.IsAutoSave = True
+            DisplaySettings.IsPlaybackDone = True
+            DisplaySettings.IsPlaybackIdle = True
         End If
     End Sub
 

@@ -96,7 +96,7 @@ Public Class FormTests
         Mouse(F.Path.PictureBoxLarge, "Click")
         Pump(300)
         Assert.False(F.RefreshTimer.Enabled)
-        Assert.True(AppState.IsPlaying)
+        Assert.True(AppState.IsStoppedEarly)
         Assert.InRange(DisplaySettings.RotationAngle, 0, AppState.ScreenWidth * 0.2)
     End Sub
 
