@@ -16,7 +16,7 @@ Module AppState
     Public PlaybackSpeed As Single = 1
     Public TimeRatio As Integer = 100
     Public IsStoppedEarly As Boolean = False
-    Public IsRecording As Boolean = False
+    Public IsViewerLoop As Boolean = False
     Public IsLibraryChanged As Boolean = False
     Public IsOrderChanged As Boolean = False
     Public CurrentPosition As Integer = 0

@@ -312,7 +312,7 @@ Partial Public Class CurveEditorForm
         ' The arguments look like this: with ImageDesktopRatio 30 and TimeRatio 120.7 the result is "
         ' /軌跡0/S30/軌跡時間比120". Int drops the fraction.
         Dim パスmsg As String = " /軌跡0/S" & DisplaySettings.ImageDesktopRatio & "/軌跡時間比" & Int(AppState.TimeRatio)
-        If AppState.IsRecording = True Then
+        If AppState.IsViewerLoop = True Then
             パスmsg = パスmsg & "/軌跡繰返"
         End If
         ' When launched from a trail menu item, the text-box value replaces the whole argument
@@ -387,7 +387,7 @@ Partial Public Class CurveEditorForm
     Private Sub LaunchWithTrail(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem352.Click
 
 
-        AppState.IsRecording = True
+        AppState.IsViewerLoop = True
 
         LaunchViewerExe(sender, e)
     End Sub
@@ -681,7 +681,7 @@ Found:
     ''' pressed.
     ''' </summary>
     Private Sub ClearTrailFlag(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MenuItem312.MouseDown
-        AppState.IsRecording = False
+        AppState.IsViewerLoop = False
     End Sub
 
 

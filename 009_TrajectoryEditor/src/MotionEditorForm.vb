@@ -1965,7 +1965,7 @@ Public Class MotionEditorForm
         Me.Enabled = False
         ' This flag is the only difference between the single viewer run (False) and
         ' ViewerLoopButton (True).
-        AppState.IsRecording = False
+        AppState.IsViewerLoop = False
         My.Forms.MainForm.LaunchViewerExe(sender, e)
     End Sub
 
@@ -1976,7 +1976,7 @@ Public Class MotionEditorForm
 
     Private Sub ViewerLoopButton_Click(sender As Object, e As EventArgs) Handles ViewerLoopButton.Click
         Me.Enabled = False
-        AppState.IsRecording = True
+        AppState.IsViewerLoop = True
         My.Forms.MainForm.LaunchViewerExe(sender, e)
     End Sub
 
