@@ -52,26 +52,26 @@ Partial Public Class CurveEditorForm
 
             If ActiveGroup = 1 Then
 
-                ' Color.FromArgb needs ElapsedFrames from 0 to 255 as the alpha, or it throws.
-                gr.FillEllipse(New SolidBrush(Color.FromArgb(DisplaySettings.ElapsedFrames, 0, 0, 0)), DisplaySettings.OffsetX - 10, DisplaySettings.OffsetY - 10, 20, 20)
+                ' Color.FromArgb needs PlayAlpha from 0 to 255 as the alpha, or it throws.
+                gr.FillEllipse(New SolidBrush(Color.FromArgb(DisplaySettings.PlayAlpha, 0, 0, 0)), DisplaySettings.OffsetX - 10, DisplaySettings.OffsetY - 10, 20, 20)
 
             End If
 
             Dim girew, gireh, girer As Integer
 
-            girew = DisplaySettings.ScaleMin
-            gireh = DisplaySettings.ScaleMin
-            girer = DisplaySettings.FrameIndex
+            girew = DisplaySettings.PlayScale
+            gireh = DisplaySettings.PlayScale
+            girer = DisplaySettings.PlayAngle
 
             '角度分で１飛ばすので
             girew = girew * 1.5
             gireh = gireh * 1.5
 
-            ' The half-size is ScaleMin percent times ImageDesktopRatio percent of the canvas height.
-            ' ScaleMin 50, ImageDesktopRatio 80 and height 400 give 0.5 * 0.8 * 400 = 160. This value
+            ' The half-size is PlayScale percent times ImageDesktopRatio percent of the canvas height.
+            ' PlayScale 50, ImageDesktopRatio 80 and height 400 give 0.5 * 0.8 * 400 = 160. This value
             ' replaces both earlier assignments.
-            girew = DisplaySettings.ScaleMin / 100 * DisplaySettings.ImageDesktopRatio / 100 * CanvasBox.Height
-            gireh = DisplaySettings.ScaleMin / 100 * DisplaySettings.ImageDesktopRatio / 100 * CanvasBox.Height
+            girew = DisplaySettings.PlayScale / 100 * DisplaySettings.ImageDesktopRatio / 100 * CanvasBox.Height
+            gireh = DisplaySettings.PlayScale / 100 * DisplaySettings.ImageDesktopRatio / 100 * CanvasBox.Height
 
             If IsBusy = True Then
                 gr.DrawEllipse(Pens.Red, DisplaySettings.OffsetX - girew, DisplaySettings.OffsetY - gireh, girew + girew, gireh + gireh)
@@ -105,7 +105,7 @@ Partial Public Class CurveEditorForm
                     Dim cm As New ColorMatrix()
 
                     'デフォルトをセット
-                    cm.Matrix33 = DisplaySettings.TotalFrames / 255
+                    cm.Matrix33 = DisplaySettings.IconAlpha / 255
 
                     'ImageAttributesにColorMatrixを設定
                     imgAttr.SetColorMatrix(cm)
@@ -119,18 +119,18 @@ Partial Public Class CurveEditorForm
                     If ActiveGroup = 3 Then
                         girew = 49
                         gireh = 48
-                        ' This writes 200 into the shared DisplaySettings.TotalFrames, so it
+                        ' This writes 200 into the shared DisplaySettings.IconAlpha, so it
                         ' persists after this paint and changes the alpha used below to 200 / 255,
                         ' about 0.78.
-                        DisplaySettings.TotalFrames = 200
+                        DisplaySettings.IconAlpha = 200
                     End If
 
                     Dim a0, a1 As Single
                     Dim x0, y0, x1, y1 As Single
 
-                    ' The angle is FrameIndex degrees turned back by 135 degrees, and a1 is 90
+                    ' The angle is PlayAngle degrees turned back by 135 degrees, and a1 is 90
                     ' degrees past a0. The four corners (x0,y0), (x1,y1), (-x0,-y0) and (-x1,-y1)
-                    ' then form a rotated rectangle. For FrameIndex 0 with radius r, a0 is -135
+                    ' then form a rotated rectangle. For PlayAngle 0 with radius r, a0 is -135
                     ' and a1 is -45 degrees, so the corners are (-0.71r,-0.71r) and
                     ' (0.71r,-0.71r): an upright square with side r times the square root of 2.
                     a0 = 2 * Math.PI * girer / 360 - 135 / 180 * Math.PI
@@ -167,7 +167,7 @@ Partial Public Class CurveEditorForm
                     Dim cm As New ColorMatrix()
 
                     'デフォルトをセット
-                    cm.Matrix33 = DisplaySettings.TotalFrames / 255
+                    cm.Matrix33 = DisplaySettings.IconAlpha / 255
 
                     'ImageAttributesにColorMatrixを設定
                     imgAttr.SetColorMatrix(cm)
@@ -184,12 +184,12 @@ Partial Public Class CurveEditorForm
 
             Dim u10 As String
 
-            u10 = "" & vbCrLf & "角度     " & DisplaySettings.FrameIndex
+            u10 = "" & vbCrLf & "角度     " & DisplaySettings.PlayAngle
 
             ' Int floors, so this cuts to two decimals toward minus infinity. 1.237 shows 1.23,
             ' and -1.237 shows -1.24.
-            u10 = u10 & vbCrLf & "拡大率   " & Int(DisplaySettings.ScaleMin * 100) / 100
-            u10 = u10 & vbCrLf & "透明度   " & DisplaySettings.ElapsedFrames
+            u10 = u10 & vbCrLf & "拡大率   " & Int(DisplaySettings.PlayScale * 100) / 100
+            u10 = u10 & vbCrLf & "透明度   " & DisplaySettings.PlayAlpha
             u10 = u10 & vbCrLf & "位置     " & "(" & Int(DisplaySettings.OffsetX) & "," & Int(DisplaySettings.OffsetY) & ")"
 
             Dim sz0406 As SizeF = gr.MeasureString(u10, New Font("ＭＳ 明朝", 15))

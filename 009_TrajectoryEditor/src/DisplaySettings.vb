@@ -1,13 +1,13 @@
 Module DisplaySettings
     ''' <summary>
-    ''' Fields with no initializer start at 0 or False. ScaleMin, ZoomX and ZoomY are 0 until
+    ''' Fields with no initializer start at 0 or False. PlayScale, ZoomX and ZoomY are 0 until
     ''' assigned and must be set before serving as factors or divisors.
     ''' </summary>
-    Public ScaleMin As Single
-    Public FrameIndex As Integer
+    Public PlayScale As Single
+    Public PlayAngle As Integer
     Public RotationSpeed As Single
-    Public ElapsedFrames As Integer
-    Public TotalFrames As Integer
+    Public PlayAlpha As Integer
+    Public IconAlpha As Integer
     Public OffsetX As Single
     Public OffsetY As Single
     Public ZoomX As Single

@@ -18,9 +18,9 @@ Partial Public Class EnlargedViewForm
         Dim グラ As Graphics = e.Graphics
         MotionData.Tracker.システムから描画()
         With グラ
-            Dim s表示文字 As String = vbCrLf & "角度     " & DisplaySettings.FrameIndex & vbCrLf & _
-                                     "拡大率   " & Int(DisplaySettings.ScaleMin * 100) / 100 & vbCrLf & _
-                                     "透明度   " & DisplaySettings.TotalFrames & vbCrLf & _
+            Dim s表示文字 As String = vbCrLf & "角度     " & DisplaySettings.PlayAngle & vbCrLf & _
+                                     "拡大率   " & Int(DisplaySettings.PlayScale * 100) / 100 & vbCrLf & _
+                                     "透明度   " & DisplaySettings.IconAlpha & vbCrLf & _
                                      "位置     (" & Int(DisplaySettings.OffsetX) & "," & Int(DisplaySettings.OffsetY) & ")"
             Dim SL文字 As SizeF = .MeasureString(s表示文字, New Font("ＭＳ 明朝", 15))
             Dim x文字 As Integer = 32

@@ -131,10 +131,10 @@ Public Class PlaybackEngine
 
         DisplaySettings.OffsetX = OffsetX + 現在X * ScaleX
         DisplaySettings.OffsetY = OffsetY + 現在Y * ScaleY
-        DisplaySettings.ScaleMin = 現在拡大
-        DisplaySettings.FrameIndex = CInt(現在角度)
-        DisplaySettings.ElapsedFrames = 透明度255()
-        DisplaySettings.TotalFrames = DisplaySettings.ElapsedFrames
+        DisplaySettings.PlayScale = 現在拡大
+        DisplaySettings.PlayAngle = CInt(現在角度)
+        DisplaySettings.PlayAlpha = 透明度255()
+        DisplaySettings.IconAlpha = DisplaySettings.PlayAlpha
 
         Dim 終了時刻 As Integer = Math.Max(Math.Max(p(p.Length - 1).Time, MotionData.ScaleKeys(MotionData.ScaleKeys.Length - 1).KeyTime),
             Math.Max(MotionData.RotateKeys(MotionData.RotateKeys.Length - 1).KeyTime, MotionData.AlphaKeys(MotionData.AlphaKeys.Length - 1).KeyTime))
@@ -153,7 +153,7 @@ Public Class PlaybackEngine
         DisplaySettings.AlphaStart = 現在拡大
         DisplaySettings.AlphaFrames = CInt(現在角度)
         DisplaySettings.LastIndex = 透明度255()
-        DisplaySettings.TotalFrames = DisplaySettings.LastIndex
+        DisplaySettings.IconAlpha = DisplaySettings.LastIndex
     End Sub
 
     ''' <summary>

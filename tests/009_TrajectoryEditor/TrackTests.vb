@@ -122,8 +122,8 @@ Public Class TrackTests
         Next
         Assert.True(F.MainMenuStrip.Enabled)
         Assert.Equal(F.OffsetX + 90 * F.ScaleX, DisplaySettings.OffsetX, 1)
-        Assert.Equal(80.0F, DisplaySettings.ScaleMin)
-        Assert.Equal(180, DisplaySettings.FrameIndex)
-        Assert.Equal(102, DisplaySettings.ElapsedFrames)
+        Assert.Equal(80.0F, DisplaySettings.PlayScale)
+        Assert.Equal(180, DisplaySettings.PlayAngle)
+        Assert.Equal(102, DisplaySettings.PlayAlpha)
     End Sub
 End Class
