@@ -12,11 +12,11 @@ Module DisplaySettings
     Public OffsetY As Single
     Public ZoomX As Single
     Public ZoomY As Single
-    Public AlphaStart As Single
-    Public AlphaFrames As Integer
+    Public EnlargedScale As Single
+    Public EnlargedAngle As Integer
     Public AlphaSpeed As Single
-    Public RotationAngle As Single
-    Public PositionSpeed As Single
+    Public EnlargedX As Single
+    Public EnlargedY As Single
     Public ScaleSpeed As Single
     Public AlphaValue As Single
     Public PanX As Single
@@ -30,7 +30,7 @@ Module DisplaySettings
     Public IsPlaybackDone As Boolean = False
     Public ImageDesktopRatio As Integer = 50
     Public DefaultScale As Single = 1
-    Public LastIndex As Integer = 0
+    Public EnlargedAlpha As Integer = 0
     Public MaxSpeed As Single = 10.0
     Public MinSpeed As Single = 10.0
     Public MaxZoom As Single = 10.0

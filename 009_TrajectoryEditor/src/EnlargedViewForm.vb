@@ -30,28 +30,28 @@ Partial Public Class EnlargedViewForm
             .DrawString(s表示文字, New Font("ＭＳ 明朝", 15), Brushes.Black, x文字, y文字)
             If DisplaySettings.IsTrailVisible = True Then
                 For I色 = 1 To 1
-                    ' Half-extents of the outline. Example: AlphaStart 100, ImageDesktopRatio 100 and
+                    ' Half-extents of the outline. Example: EnlargedScale 100, ImageDesktopRatio 100 and
                     ' ScreenHeight 64 give w = 32. h also scales by the icon's height over width, so
                     ' a 40x20 icon gives h = 16.
-                    Dim w As Single = DisplaySettings.AlphaStart / 100 * DisplaySettings.ImageDesktopRatio / 100 * AppState.StopIcon.Width / AppState.StopIcon.Width * AppState.ScreenHeight / 2
-                    Dim h As Single = DisplaySettings.AlphaStart / 100 * DisplaySettings.ImageDesktopRatio / 100 * AppState.StopIcon.Height / AppState.StopIcon.Width * AppState.ScreenHeight / 2
+                    Dim w As Single = DisplaySettings.EnlargedScale / 100 * DisplaySettings.ImageDesktopRatio / 100 * AppState.StopIcon.Width / AppState.StopIcon.Width * AppState.ScreenHeight / 2
+                    Dim h As Single = DisplaySettings.EnlargedScale / 100 * DisplaySettings.ImageDesktopRatio / 100 * AppState.StopIcon.Height / AppState.StopIcon.Width * AppState.ScreenHeight / 2
                     Dim x中 As Single
                     Dim y中 As Single
                     Select Case I色
                         Case 1
-                            x中 = DisplaySettings.RotationAngle
-                            y中 = DisplaySettings.PositionSpeed
+                            x中 = DisplaySettings.EnlargedX
+                            y中 = DisplaySettings.EnlargedY
                         Case 2
-                            x中 = DisplaySettings.RotationAngle
+                            x中 = DisplaySettings.EnlargedX
                             y中 = DisplaySettings.PanY
                         Case 3
                             x中 = DisplaySettings.PanX
                             y中 = DisplaySettings.PanY
                         Case 4
                             x中 = DisplaySettings.PanX
-                            y中 = DisplaySettings.PositionSpeed
+                            y中 = DisplaySettings.EnlargedY
                     End Select
-                    Dim r As Single = DisplaySettings.AlphaFrames
+                    Dim r As Single = DisplaySettings.EnlargedAngle
                     ' Degrees to radians, 2π·r/360. For example, r = 90 gives π/2.
                     Dim r1 As Single = 2.0 * Math.PI * r / 360 - 1.5 * Math.PI / 2
                     Dim r2 As Single = 2.0 * Math.PI * r / 360 + Math.PI / 2 - 1.5 * Math.PI / 2
@@ -95,9 +95,9 @@ Partial Public Class EnlargedViewForm
                     Dim ia As New System.Drawing.Imaging.ImageAttributes()
                     Dim cm As New System.Drawing.Imaging.ColorMatrix()
 
-                    ' Matrix33 scales alpha, and the other entries stay at identity. LastIndex 255
+                    ' Matrix33 scales alpha, and the other entries stay at identity. EnlargedAlpha 255
                     ' draws opaque, and 128 draws about half transparent.
-                    cm.Matrix33 = DisplaySettings.LastIndex / 255
+                    cm.Matrix33 = DisplaySettings.EnlargedAlpha / 255
                     ia.SetColorMatrix(cm)
                     .DrawLine(Pens.Red, x中 + x1, y中 + y1, x中 + x2, y中 + y2)
                     .DrawLine(Pens.Red, x中 + x2, y中 + y2, x中 - x1, y中 - y1)

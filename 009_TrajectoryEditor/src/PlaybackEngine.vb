@@ -148,12 +148,12 @@ Public Class PlaybackEngine
     ''' Sets the large view's fields from the current playback state, in screen pixels.
     ''' </summary>
     Public Sub システムから描画()
-        DisplaySettings.RotationAngle = AwX + 現在X * ClientSzX
-        DisplaySettings.PositionSpeed = AwY + 現在Y * CliensSzY
-        DisplaySettings.AlphaStart = 現在拡大
-        DisplaySettings.AlphaFrames = CInt(現在角度)
-        DisplaySettings.LastIndex = 透明度255()
-        DisplaySettings.IconAlpha = DisplaySettings.LastIndex
+        DisplaySettings.EnlargedX = AwX + 現在X * ClientSzX
+        DisplaySettings.EnlargedY = AwY + 現在Y * CliensSzY
+        DisplaySettings.EnlargedScale = 現在拡大
+        DisplaySettings.EnlargedAngle = CInt(現在角度)
+        DisplaySettings.EnlargedAlpha = 透明度255()
+        DisplaySettings.IconAlpha = DisplaySettings.EnlargedAlpha
     End Sub
 
     ''' <summary>

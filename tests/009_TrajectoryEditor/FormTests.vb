@@ -85,9 +85,9 @@ Public Class FormTests
         Assert.Equal(Screen.PrimaryScreen.Bounds, F.Path.Bounds)
         Pump(1500)
         Assert.False(F.Path.Visible)
-        Assert.Equal(AppState.ScreenWidth * 90 / 100, DisplaySettings.RotationAngle, 1)
-        Assert.Equal(AppState.ScreenHeight * 90 / 100, DisplaySettings.PositionSpeed, 1)
-        Assert.Equal(102, DisplaySettings.LastIndex)
+        Assert.Equal(AppState.ScreenWidth * 90 / 100, DisplaySettings.EnlargedX, 1)
+        Assert.Equal(AppState.ScreenHeight * 90 / 100, DisplaySettings.EnlargedY, 1)
+        Assert.Equal(102, DisplaySettings.EnlargedAlpha)
 
         PositionKeys(1).PositionX = 60000
         Tracker.RecalculateTimings()
@@ -97,7 +97,7 @@ Public Class FormTests
         Pump(300)
         Assert.False(F.RefreshTimer.Enabled)
         Assert.True(AppState.IsStoppedEarly)
-        Assert.InRange(DisplaySettings.RotationAngle, 0, AppState.ScreenWidth * 0.2)
+        Assert.InRange(DisplaySettings.EnlargedX, 0, AppState.ScreenWidth * 0.2)
     End Sub
 
     <Fact>
