@@ -48,7 +48,7 @@ Partial Public Class CurveEditorForm
 
     Public Sub StartPlayback(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem132.Click
         ActiveGroup = 0
-        Path.Show() : IsLoop = True
+        EnlargedView.Show() : IsLoop = True
         Call StartPlayback()
         With MotionData.Tracker
             ' These values are percentages scaled down: a ScreenWidth of 250 gives 2.5.

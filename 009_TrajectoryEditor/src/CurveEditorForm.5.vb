@@ -573,7 +573,7 @@ SkipToAlpha:
         If IsLoop = True Then
             ' Any exception from refreshing the enlarged view is swallowed so the tick carries on.
             Try
-                Path.PictureBoxLarge.Refresh()
+                EnlargedView.PictureBoxLarge.Refresh()
             Catch ex As Exception
             End Try
         End If
@@ -589,7 +589,7 @@ SkipToAlpha:
             CanvasBox.Refresh()
             Dim notice As New ExitNoticeForm
             notice.ShowDialog()
-            Path.Hide()
+            EnlargedView.Hide()
             ' Re-enables the menu and host form that StartPlayback disabled.
             MainMenuStrip.Enabled = True
             IsBusy = False

@@ -202,12 +202,10 @@ Partial Public Class CurveEditorForm
     '■■共通変数
     Public Host As New MotionEditorForm
     ''' <summary>
-    ''' Inside this class the name Path means this field, not System.IO.Path from the Imports above,
-    ''' so file-path helpers here must be written as System.IO.Path. This form and Host are built by
-    ''' field initializers, which run before the constructor body, so both exist before
-    ''' InitializeComponent is called.
+    ''' This form and Host are built by field initializers, which run before the constructor body,
+    ''' so both exist before InitializeComponent is called.
     ''' </summary>
-    Public Path As New EnlargedViewForm
+    Public EnlargedView As New EnlargedViewForm
     Public IsActive As Boolean = False
     ''' <summary>
     ''' IsReady starts True, as do IsEnabled and IsFirstRun. Every other Boolean flag in this class
