@@ -355,8 +355,8 @@ Partial Public Class CurveEditorForm
         text = ""
 
         ' The header total is the Time of the last position key; an empty array throws here.
-        [Step] = MotionData.PositionKeys(MotionData.PositionKeys.Length - 1).Time
-        text = "AllTime ," & fileTitle & "," & [Step]
+        AllTime = MotionData.PositionKeys(MotionData.PositionKeys.Length - 1).Time
+        text = "AllTime ," & fileTitle & "," & AllTime
 
 
         PrintLine(fileNum, warning)

@@ -213,11 +213,7 @@ Partial Public Class CurveEditorForm
     ''' </summary>
     Private IsReady As Boolean = True
     Public IsLoop As Boolean = False
-    ''' <summary>
-    ''' Step is a Visual Basic keyword, so the bare name needs brackets. After "Me." it may be
-    ''' written plain.
-    ''' </summary>
-    Public [Step] As Integer = 0
+    Public AllTime As Integer = 0
     Private IsEnabled As Boolean = True
     Public Canvas As Bitmap
     Public SelectedIndex As Integer = 0

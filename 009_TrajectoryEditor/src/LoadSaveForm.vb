@@ -456,7 +456,7 @@ k0:
         If File.Exists(現putpath) Then
             AppState.PosSaveFilePath = 現putpath
             My.Forms.MainForm.WriteSaveFile()
-            全軌跡(AppState.CurrentPosition).ElapsedMs = CStr(My.Forms.MainForm.Step)
+            全軌跡(AppState.CurrentPosition).ElapsedMs = CStr(My.Forms.MainForm.AllTime)
             軌跡indexに移動をUpdate(AppState.CurrentPosition)
             LabelsUpdate()
             軌跡一覧を読み込み()
@@ -493,7 +493,7 @@ k0:
         If Not File.Exists(現putpath) Then
             AppState.PosSaveFilePath = 現putpath
             My.Forms.MainForm.WriteSaveFile()
-            全軌跡(AppState.CurrentPosition).ElapsedMs = CStr(My.Forms.MainForm.Step)
+            全軌跡(AppState.CurrentPosition).ElapsedMs = CStr(My.Forms.MainForm.AllTime)
             軌跡一覧を読み込み()
 
             Dim putFname As String
