@@ -1,7 +1,7 @@
 Module AppState
     Public DrawScale As Single
-    Public FrameCounter As Integer
-    Public FrameLimit As Integer
+    Public ScreenWidth As Integer
+    Public ScreenHeight As Integer
     Public PositionIcon As Bitmap
     Public ScaleIcon As Bitmap
     Public RotateIcon As Bitmap
@@ -9,16 +9,16 @@ Module AppState
     Public PlayIcon As Bitmap
     Public StopIcon As Bitmap
     Public ResetIcon As Bitmap
-    Public PositionIndex As Integer
-    Public ScaleIndex As Integer
+    Public StartScreenWidth As Integer
+    Public StartScreenHeight As Integer
     Public RotateIndex As Integer
     Public AlphaIndex As Integer
     Public PlaybackSpeed As Single = 1
-    Public MaxFrames As Integer = 100
-    Public IsPlaying As Boolean = False
-    Public IsRecording As Boolean = False
-    Public IsPaused As Boolean = False
-    Public IsLooping As Boolean = False
+    Public TimeRatio As Integer = 100
+    Public IsStoppedEarly As Boolean = False
+    Public IsViewerLoop As Boolean = False
+    Public IsLibraryChanged As Boolean = False
+    Public IsOrderChanged As Boolean = False
     Public CurrentPosition As Integer = 0
     Public CurrentScale As Integer = 0
     ''' <summary>
@@ -32,8 +32,8 @@ Module AppState
     Public TranslucentSessionPath As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Galrero\半透明Viewer_"
     Public TrailLogPath As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Galrero\Viewer軌跡"
     Public TrailDataPath As String = Environment.GetFolderPath(Environment.SpecialFolder.MyPictures) & "\Viewer保存\軌跡data"
-    Public IsSaved As Boolean = False
-    Public SavedCount As Integer = 0
+    Public IsTourOn As Boolean = False
+    Public TourStep As Integer = 0
     ''' <summary>
     ''' Reference width over the measured width of a "■", set when the numeric form loads.
     ''' </summary>

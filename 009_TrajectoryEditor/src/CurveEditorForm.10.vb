@@ -48,11 +48,11 @@ Partial Public Class CurveEditorForm
 
     Public Sub StartPlayback(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem132.Click
         ActiveGroup = 0
-        Path.Show() : IsLoop = True
+        EnlargedView.Show() : IsLoop = True
         Call StartPlayback()
         With MotionData.Tracker
-            ' These values are percentages scaled down: a FrameCounter of 250 gives 2.5.
-            .AwX = 0.0# : .AwY = 0.0# : .ClientSzX = AppState.FrameCounter / 100.0# : .CliensSzY = AppState.FrameLimit / 100.0#
+            ' These values are percentages scaled down: a ScreenWidth of 250 gives 2.5.
+            .AwX = 0.0# : .AwY = 0.0# : .ClientSzX = AppState.ScreenWidth / 100.0# : .CliensSzY = AppState.ScreenHeight / 100.0#
         End With
     End Sub
     Public Sub BrowseImage(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem142.Click
@@ -309,10 +309,10 @@ Partial Public Class CurveEditorForm
         Host.Enabled = False
         MainMenuStrip.Enabled = False
 
-        ' The arguments look like this: with DefaultDelay 30 and MaxFrames 120.7 the result is "
+        ' The arguments look like this: with ImageDesktopRatio 30 and TimeRatio 120.7 the result is "
         ' /軌跡0/S30/軌跡時間比120". Int drops the fraction.
-        Dim パスmsg As String = " /軌跡0/S" & DisplaySettings.DefaultDelay & "/軌跡時間比" & Int(AppState.MaxFrames)
-        If AppState.IsRecording = True Then
+        Dim パスmsg As String = " /軌跡0/S" & DisplaySettings.ImageDesktopRatio & "/軌跡時間比" & Int(AppState.TimeRatio)
+        If AppState.IsViewerLoop = True Then
             パスmsg = パスmsg & "/軌跡繰返"
         End If
         ' When launched from a trail menu item, the text-box value replaces the whole argument
@@ -327,7 +327,7 @@ Partial Public Class CurveEditorForm
         ' exits.
         Shell(Kome & Org半透明Viewer & Kome & " " & Kome & LastPath & Kome & パスmsg, AppWinStyle.MinimizedFocus, True, -1)
         RefreshTimer.Enabled = True
-        DisplaySettings.IsDebug = True
+        DisplaySettings.IsPlaybackDone = True
 
         Host.Enabled = True
         MainMenuStrip.Enabled = True
@@ -387,7 +387,7 @@ Partial Public Class CurveEditorForm
     Private Sub LaunchWithTrail(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem352.Click
 
 
-        AppState.IsRecording = True
+        AppState.IsViewerLoop = True
 
         LaunchViewerExe(sender, e)
     End Sub
@@ -453,7 +453,7 @@ Partial Public Class CurveEditorForm
 
     Public Sub OpenFileOrderEditor(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem322.Click
         Dim dlg As New LoadSaveForm()
-        If AppState.IsSaved And AppState.SavedCount = 16 Then
+        If AppState.IsTourOn And AppState.TourStep = 16 Then
             dlg.OrderTextBox.Enabled = True
         End If
         dlg.Text = "ファイル順番編集"
@@ -504,7 +504,7 @@ Partial Public Class CurveEditorForm
         dlg.DeleteFileButton.Enabled = False
 
         dlg.Text = "ファイル保存"
-        If AppState.IsSaved And AppState.SavedCount = 15 Then
+        If AppState.IsTourOn And AppState.TourStep = 15 Then
             dlg.NewSaveButton.BackColor = Color.Yellow
         End If
 
@@ -681,7 +681,7 @@ Found:
     ''' pressed.
     ''' </summary>
     Private Sub ClearTrailFlag(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MenuItem312.MouseDown
-        AppState.IsRecording = False
+        AppState.IsViewerLoop = False
     End Sub
 
 
@@ -756,9 +756,9 @@ Found:
     Private Sub InitTrailText(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles SearchTextBox.Paint
         If SearchTextBox.Text = "" Then
 
-            ' This refills the default whenever the box is painted empty. With DefaultDelay 30 and
-            ' MaxFrames 120 the box shows "/軌跡0/型=0/S30/軌跡時間比120/軌跡繰返".
-            Me.ShapeFolder = "/型=0/S" & DisplaySettings.DefaultDelay & "/軌跡時間比" & Int(AppState.MaxFrames) & "/軌跡繰返"
+            ' This refills the default whenever the box is painted empty. With ImageDesktopRatio 30 and
+            ' TimeRatio 120 the box shows "/軌跡0/型=0/S30/軌跡時間比120/軌跡繰返".
+            Me.ShapeFolder = "/型=0/S" & DisplaySettings.ImageDesktopRatio & "/軌跡時間比" & Int(AppState.TimeRatio) & "/軌跡繰返"
             TrajectoryFolder = "/軌跡0"
             SearchTextBox.Text = TrajectoryFolder + ShapeFolder
             Exit Sub

@@ -67,9 +67,9 @@ Partial Public Class CurveEditorForm
 
         Try
 
-            ' Trajectories are copied to the transfer folder only while paused or looping. The
+            ' Trajectories are copied to the transfer folder only after the library or order changed. The
             ' order file is loaded first.
-            If AppState.IsPaused Or AppState.IsLooping Then
+            If AppState.IsLibraryChanged Or AppState.IsOrderChanged Then
                 Dim saveForm As New LoadSaveForm()
                 saveForm.LoadOrderFile()
                 copyResult = saveForm.CopyTrajectoriesToTransferFolder()
@@ -121,10 +121,10 @@ Partial Public Class CurveEditorForm
         End If
         ' These use the stored sizes from before the screen bounds are read. All of them are set
         ' again after the screen size is taken below.
-        AppState.PositionIndex = AppState.FrameCounter
-        AppState.ScaleIndex = AppState.FrameLimit
-        ScaleX = AppState.FrameCounter / 100 / 2
-        ScaleY = AppState.FrameLimit / 100 / 2
+        AppState.StartScreenWidth = AppState.ScreenWidth
+        AppState.StartScreenHeight = AppState.ScreenHeight
+        ScaleX = AppState.ScreenWidth / 100 / 2
+        ScaleY = AppState.ScreenHeight / 100 / 2
         OffsetX = 20
         OffsetY = 20
 
@@ -143,10 +143,10 @@ Partial Public Class CurveEditorForm
         t2 = Now()
 
         Me.MenuItem05.Checked = True
-        Me.IsPaused = True
+        Me.IsGridLineVisible = True
 
         Me.MenuItem06.Checked = True
-        Me.IsStopped = True
+        Me.IsGuideCircleVisible = True
 
 
         Me.Hide()
@@ -170,21 +170,21 @@ Partial Public Class CurveEditorForm
 
         '起動時のRECTを取得(画面幅と高さ)
         Dim iPanelRect As Drawing.Rectangle = My.Computer.Screen.Bounds
-        AppState.FrameCounter = iPanelRect.Width
-        AppState.FrameLimit = iPanelRect.Height
+        AppState.ScreenWidth = iPanelRect.Width
+        AppState.ScreenHeight = iPanelRect.Height
 
-        AppState.PositionIndex = AppState.FrameCounter
-        AppState.ScaleIndex = AppState.FrameLimit
+        AppState.StartScreenWidth = AppState.ScreenWidth
+        AppState.StartScreenHeight = AppState.ScreenHeight
         ' These are recomputed now that the screen size is known. For a 1920-pixel-wide screen,
         ' ScaleX = 1920/100/2 = 9.6 and the box is 1920/2+40 = 1000 wide. A coordinate from 0 to
         ' 100 then maps to pixels 20 to 980, which leaves a 20-pixel margin on each side.
-        ScaleX = AppState.FrameCounter / 100 / 2
-        ScaleY = AppState.FrameLimit / 100 / 2
+        ScaleX = AppState.ScreenWidth / 100 / 2
+        ScaleY = AppState.ScreenHeight / 100 / 2
         OffsetX = 20
         OffsetY = 20
 
-        CanvasBox.Width = AppState.FrameCounter / 2 + 40
-        CanvasBox.Height = AppState.FrameLimit / 2 + 40
+        CanvasBox.Width = AppState.ScreenWidth / 2 + 40
+        CanvasBox.Height = AppState.ScreenHeight / 2 + 40
 
         ' The form size adds its border and title area to the box, plus another 40 pixels of
         ' height.
@@ -408,11 +408,11 @@ Partial Public Class CurveEditorForm
             IsClosing = True
         End If
 
-        ' Tool 6 only switches on debug playback and skips all editing.
+        ' Tool 6 only ends the playback and skips all editing.
         If ToolMode = 6 Then
-            DisplaySettings.IsDebug = True
+            DisplaySettings.IsPlaybackDone = True
 
-            AppState.IsPlaying = True
+            AppState.IsStoppedEarly = True
             Exit Sub 'コード実行
         End If
 

@@ -355,8 +355,8 @@ Partial Public Class CurveEditorForm
         text = ""
 
         ' The header total is the Time of the last position key; an empty array throws here.
-        [Step] = MotionData.PositionKeys(MotionData.PositionKeys.Length - 1).Time
-        text = "AllTime ," & fileTitle & "," & [Step]
+        AllTime = MotionData.PositionKeys(MotionData.PositionKeys.Length - 1).Time
+        text = "AllTime ," & fileTitle & "," & AllTime
 
 
         PrintLine(fileNum, warning)
@@ -419,8 +419,8 @@ Partial Public Class CurveEditorForm
         OpenImageDialog.Filter = "Text|*.txt;*.dat;"
         If OpenImageDialog.ShowDialog = DialogResult.Cancel Then Exit Sub
         AppState.PosSaveFilePath = OpenImageDialog.FileName
-        ' The chosen path is stored in AppState before aqu is called with it.
-        MotionData.Tracker.aqu(AppState.PosSaveFilePath)
+        ' The chosen path is stored in AppState before LoadTrajectory is called with it.
+        MotionData.Tracker.LoadTrajectory(AppState.PosSaveFilePath)
         ShowPreviewForm(sender, e)
     End Sub
 
@@ -553,16 +553,16 @@ SkipToAlpha:
         RefreshData()
     End Sub
     Private Sub RefreshData()
-        MotionData.Tracker.aqq()
+        MotionData.Tracker.RecalculateTimings()
     End Sub
     Private Sub OnTimerTick(ByVal sender As Object, ByVal e As EventArgs) Handles RefreshTimer.Tick
 
         ' While IsReady is True, every tick does nothing.
         If IsReady = True Then Exit Sub
-        If DisplaySettings.IsAutoSave = False Then MotionData.Tracker.aqh()
+        If DisplaySettings.IsPlaybackIdle = False Then MotionData.Tracker.AdvancePlayback()
         If ActiveGroup = 1 Then
             ' In this mode OnSecondTick replaces the normal tick, and the enlarged view refresh
-            ' and debug exit below are skipped.
+            ' and playback end below are skipped.
             If ToolMode = 8 Then
                 OnSecondTick()
                 CanvasBox.Refresh()
@@ -573,11 +573,11 @@ SkipToAlpha:
         If IsLoop = True Then
             ' Any exception from refreshing the enlarged view is swallowed so the tick carries on.
             Try
-                Path.PictureBoxLarge.Refresh()
+                EnlargedView.PictureBoxLarge.Refresh()
             Catch ex As Exception
             End Try
         End If
-        If DisplaySettings.IsDebug = True Then
+        If DisplaySettings.IsPlaybackDone = True Then
             ' The timer is stopped before the modal notice. Windows Forms timers keep firing while
             ' a modal dialog runs its message loop, so leaving it on would reenter this handler.
             RefreshTimer.Enabled = 0
@@ -589,7 +589,7 @@ SkipToAlpha:
             CanvasBox.Refresh()
             Dim notice As New ExitNoticeForm
             notice.ShowDialog()
-            Path.Hide()
+            EnlargedView.Hide()
             ' Re-enables the menu and host form that StartPlayback disabled.
             MainMenuStrip.Enabled = True
             IsBusy = False
@@ -597,7 +597,7 @@ SkipToAlpha:
             IsHighlighted = False
             ToolMode = 1
             RefreshTimer.Enabled = False
-            DisplaySettings.IsDebug = False
+            DisplaySettings.IsPlaybackDone = False
             Host.Enabled = True
             Exit Sub
         End If
@@ -635,25 +635,25 @@ SkipToAlpha:
         CanvasBox.Refresh()
         System.Threading.Thread.Sleep(500)
         ToolMode = 6
-        ' The menu and host stay disabled for the whole playback; only OnTimerTick's debug branch
+        ' The menu and host stay disabled for the whole playback; only OnTimerTick's playback-end branch
         ' turns them back on.
         MainMenuStrip.Enabled = 0
-        AppState.IsPlaying = 0
+        AppState.IsStoppedEarly = 0
         Host.Enabled = False
 
-        MotionData.MaxKeyCount = AppState.MaxFrames
+        MotionData.PlaybackTimeRatio = AppState.TimeRatio
 
-        ' The current view offset and scale are handed over before aqn is called.
+        ' The current view offset and scale are handed over before BeginPlayback is called.
         With MotionData.Tracker
-            .apc = OffsetX
-            .apd = OffsetY
-            .apa = ScaleX
-            .apb = ScaleY
+            .OffsetX = OffsetX
+            .OffsetY = OffsetY
+            .ScaleX = ScaleX
+            .ScaleY = ScaleY
         End With
         If IsLoop = False Then
             Me.BringToFront()
         End If
-        MotionData.Tracker.aqn()
+        MotionData.Tracker.BeginPlayback()
         ' 17 ms is roughly 59 ticks a second.
         RefreshTimer.Interval = 17
         RefreshTimer.Enabled = 1
@@ -663,8 +663,8 @@ SkipToAlpha:
     End Sub
 
     ''' <summary>
-    ''' Hovering over bkm restarts the animation counters from 0 with step 1, clears the canvas and
-    ''' highlights MenuItem11.
+    ''' Hovering over MenuItem11 restarts the animation counters from 0 with step 1, clears the canvas and
+    ''' highlights it.
     ''' </summary>
     Private Sub BeginResetAnimation(ByVal sender As Object, ByVal e As EventArgs) Handles MenuItem11.MouseEnter
         IsAligned = True

@@ -202,12 +202,10 @@ Partial Public Class CurveEditorForm
     '■■共通変数
     Public Host As New MotionEditorForm
     ''' <summary>
-    ''' Inside this class the name Path means this field, not System.IO.Path from the Imports above,
-    ''' so file-path helpers here must be written as System.IO.Path. This form and Host are built by
-    ''' field initializers, which run before the constructor body, so both exist before
-    ''' InitializeComponent is called.
+    ''' This form and Host are built by field initializers, which run before the constructor body,
+    ''' so both exist before InitializeComponent is called.
     ''' </summary>
-    Public Path As New EnlargedViewForm
+    Public EnlargedView As New EnlargedViewForm
     Public IsActive As Boolean = False
     ''' <summary>
     ''' IsReady starts True, as do IsEnabled and IsFirstRun. Every other Boolean flag in this class
@@ -215,11 +213,7 @@ Partial Public Class CurveEditorForm
     ''' </summary>
     Private IsReady As Boolean = True
     Public IsLoop As Boolean = False
-    ''' <summary>
-    ''' Step is a Visual Basic keyword, so the bare name needs brackets. After "Me." it may be
-    ''' written plain.
-    ''' </summary>
-    Public [Step] As Integer = 0
+    Public AllTime As Integer = 0
     Private IsEnabled As Boolean = True
     Public Canvas As Bitmap
     Public SelectedIndex As Integer = 0
@@ -271,8 +265,8 @@ Partial Public Class CurveEditorForm
     Private SecondGroupStartValue As Integer = 0
     Private Frame As Integer = 0
 
-    Private IsPaused As Boolean = False
-    Private IsStopped As Boolean = False
+    Private IsGridLineVisible As Boolean = False
+    Private IsGuideCircleVisible As Boolean = False
 
     Private Interval As Integer
 
@@ -327,9 +321,9 @@ Partial Public Class CurveEditorForm
 
     Private IsFirstRun As Boolean = True
     Public Arguments As String = ""
-    Private SaveDirectory As String = ""
+    Private TourTitle As String = ""
 
-    Private LoadPath As String = ""
+    Private TourBody As String = ""
 
     '■■　色
     Private LineColor As Color = Color.Black

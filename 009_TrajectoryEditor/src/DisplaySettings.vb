@@ -1,22 +1,22 @@
 Module DisplaySettings
     ''' <summary>
-    ''' Fields with no initializer start at 0 or False. ScaleMin, ZoomX and ZoomY are 0 until
+    ''' Fields with no initializer start at 0 or False. PlayScale, ZoomX and ZoomY are 0 until
     ''' assigned and must be set before serving as factors or divisors.
     ''' </summary>
-    Public ScaleMin As Single
-    Public FrameIndex As Integer
+    Public PlayScale As Single
+    Public PlayAngle As Integer
     Public RotationSpeed As Single
-    Public ElapsedFrames As Integer
-    Public TotalFrames As Integer
+    Public PlayAlpha As Integer
+    Public IconAlpha As Integer
     Public OffsetX As Single
     Public OffsetY As Single
     Public ZoomX As Single
     Public ZoomY As Single
-    Public AlphaStart As Single
-    Public AlphaFrames As Integer
+    Public EnlargedScale As Single
+    Public EnlargedAngle As Integer
     Public AlphaSpeed As Single
-    Public RotationAngle As Single
-    Public PositionSpeed As Single
+    Public EnlargedX As Single
+    Public EnlargedY As Single
     Public ScaleSpeed As Single
     Public AlphaValue As Single
     Public PanX As Single
@@ -26,11 +26,11 @@ Module DisplaySettings
     Public Selection As Integer = 0
     Public Cursor As Integer = 0
     Public IsTrailVisible As Boolean = False
-    Public IsAutoSave As Boolean = True
-    Public IsDebug As Boolean = False
-    Public DefaultDelay As Integer = 50
+    Public IsPlaybackIdle As Boolean = True
+    Public IsPlaybackDone As Boolean = False
+    Public ImageDesktopRatio As Integer = 50
     Public DefaultScale As Single = 1
-    Public LastIndex As Integer = 0
+    Public EnlargedAlpha As Integer = 0
     Public MaxSpeed As Single = 10.0
     Public MinSpeed As Single = 10.0
     Public MaxZoom As Single = 10.0

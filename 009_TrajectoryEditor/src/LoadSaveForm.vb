@@ -173,13 +173,13 @@ k0:
         OrderTextBox.SelectionStart = OrderTextBox.TextLength
         OrderTextBox.ScrollToCaret()
         ' In this state the master list is disabled, so no other file can be picked.
-        If AppState.IsSaved And AppState.SavedCount = 16 Then
+        If AppState.IsTourOn And AppState.TourStep = 16 Then
             FileIndexUpdate(AppState.CurrentScale + 1)
             ListTextBox.Enabled = False
         Else
             FileIndexUpdate(AppState.CurrentScale + 1)
         End If
-        If AppState.IsPaused Or AppState.IsLooping Then
+        If AppState.IsLibraryChanged Or AppState.IsOrderChanged Then
             Me.TransferButton.Enabled = True
         End If
         Dim EXEpath As String = Application.StartupPath & "\" &
@@ -456,7 +456,7 @@ k0:
         If File.Exists(現putpath) Then
             AppState.PosSaveFilePath = 現putpath
             My.Forms.MainForm.WriteSaveFile()
-            全軌跡(AppState.CurrentPosition).ElapsedMs = CStr(My.Forms.MainForm.Step)
+            全軌跡(AppState.CurrentPosition).ElapsedMs = CStr(My.Forms.MainForm.AllTime)
             軌跡indexに移動をUpdate(AppState.CurrentPosition)
             LabelsUpdate()
             軌跡一覧を読み込み()
@@ -470,7 +470,7 @@ k0:
             FileIndexUpdate(AppState.CurrentScale)
             軌跡indexに移動をUpdate(AppState.CurrentPosition)
 
-            AppState.IsPaused = True
+            AppState.IsLibraryChanged = True
             Me.TransferButton.Enabled = True
         End If
 
@@ -493,7 +493,7 @@ k0:
         If Not File.Exists(現putpath) Then
             AppState.PosSaveFilePath = 現putpath
             My.Forms.MainForm.WriteSaveFile()
-            全軌跡(AppState.CurrentPosition).ElapsedMs = CStr(My.Forms.MainForm.Step)
+            全軌跡(AppState.CurrentPosition).ElapsedMs = CStr(My.Forms.MainForm.AllTime)
             軌跡一覧を読み込み()
 
             Dim putFname As String
@@ -519,12 +519,12 @@ k0:
 
             FileIndexUpdate(AppState.CurrentScale)
             軌跡indexに移動をUpdate(AppState.CurrentPosition)
-            AppState.IsPaused = True
+            AppState.IsLibraryChanged = True
             '軌跡の転送ボタンを使用可能にする
             Me.TransferButton.Enabled = True
 
             ' In this saved state the form closes right after a new save.
-            If AppState.IsSaved And AppState.SavedCount = 15 Then
+            If AppState.IsTourOn And AppState.TourStep = 15 Then
                 Me.Close()
             End If
         End If
@@ -563,7 +563,7 @@ k0:
         FileIndexUpdate(AppState.CurrentScale)
         軌跡indexに移動をUpdate(AppState.CurrentPosition)
         リストに軌跡一覧を表示()
-        AppState.IsPaused = True
+        AppState.IsLibraryChanged = True
         Me.TransferButton.Enabled = True
     End Sub
 
@@ -628,7 +628,7 @@ k0:
         MotionData.Tracker.ResetOrderInfo()
 
         順番情報を初期化()
-        AppState.IsPaused = True
+        AppState.IsLibraryChanged = True
         Me.TransferButton.Enabled = True
         If 軌跡dataFileEx And 一覧textFileEx Then
             MsgBox("全軌跡情報を削除して初期化しました")
@@ -800,9 +800,9 @@ k0:
             FileIndexUpdate(AppState.CurrentScale)
             軌跡indexに移動をUpdate(AppState.CurrentPosition)
 
-            AppState.IsLooping = True
+            AppState.IsOrderChanged = True
             Me.TransferButton.Enabled = True
-            If AppState.IsSaved And AppState.SavedCount = 16 Then
+            If AppState.IsTourOn And AppState.TourStep = 16 Then
                 転送後終了フラグ = True
                 ' Flashes the transfer button yellow five times, 200 ms per cycle, blocking the
                 ' form for about one second.
@@ -1069,7 +1069,7 @@ error_line:
         EditUpdate()
         軌跡indexに移動をUpdate(AppState.CurrentPosition)
         FileIndexUpdate(AppState.CurrentScale)
-        AppState.IsLooping = True
+        AppState.IsOrderChanged = True
         Me.TransferButton.Enabled = True
     End Sub
 
@@ -1114,7 +1114,7 @@ error_line:
         軌跡indexに移動をUpdate(AppState.CurrentPosition)
         FileIndexUpdate(AppState.CurrentScale)
 
-        AppState.IsLooping = True
+        AppState.IsOrderChanged = True
         Me.TransferButton.Enabled = True
 
         ' After a deletion, editing stays enabled only while the selection is above the last row.
@@ -1211,7 +1211,7 @@ error_line:
         軌跡indexに移動をUpdate(AppState.CurrentPosition)
         FileIndexUpdate(AppState.CurrentScale)
 
-        AppState.IsLooping = True
+        AppState.IsOrderChanged = True
         Me.TransferButton.Enabled = True
 
     End Sub
@@ -1476,7 +1476,7 @@ k1:
         ' saved state still holds.
         If usbcopy転送() Then
             If 転送後終了フラグ Then
-                If AppState.IsSaved And AppState.SavedCount = 16 Then
+                If AppState.IsTourOn And AppState.TourStep = 16 Then
                     Close()
                 End If
             End If

@@ -80,7 +80,7 @@ Public Class MotionEditorForm
     Private Sub Form数値_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
         Me.Icon = System.Drawing.Icon.ExtractAssociatedIcon(Application.ExecutablePath)
         ' Value must lie within this input's range of 5..100, or the assignment throws.
-        ImageDesktopRatioInput.Value = DisplaySettings.DefaultDelay
+        ImageDesktopRatioInput.Value = DisplaySettings.ImageDesktopRatio
 
         フォント倍率計算()
         MotionData.Tracker.FormViewer軌跡リスト再表示()
@@ -391,20 +391,20 @@ Public Class MotionEditorForm
         Dim c4 As Integer = 24
         Dim c5 As Integer = 36
         line = 0
-        x1 = CInt(width * c1) : y1 = CInt(line)
+        x1 = CInt(width * c1) : y1 = line
         s1 = "No" : myGraphics.DrawString(s1, mihon, Brushes.Black, x1, y1) '文字を描画する
-        x1 = CInt(width * c2) : y1 = CInt(line)
+        x1 = CInt(width * c2) : y1 = line
         s1 = "時間ms(総時間)" : myGraphics.DrawString(s1, mihon, Brushes.Black, x1, y1) '文字を描画する
-        x1 = CInt(width * c3) : y1 = CInt(line)
+        x1 = CInt(width * c3) : y1 = line
         s1 = " x% , y%" : myGraphics.DrawString(s1, mihon, Brushes.Black, x1, y1)
-        x1 = CInt(width * c4) : y1 = CInt(line)
+        x1 = CInt(width * c4) : y1 = line
         s1 = "停止ms(総時間)" : myGraphics.DrawString(s1, mihon, Brushes.Black, x1, y1)
-        x1 = CInt(width * c5) : y1 = CInt(line)
+        x1 = CInt(width * c5) : y1 = line
         s1 = "移動開始　移動終了　停止終了"
         myGraphics.DrawString(s1, mihon, Brushes.Black, x1, y1)
 
         For i11 As Integer = 0 To 4
-            x1 = 0 : y1 = CInt((i11 + 1) * 18)
+            x1 = 0 : y1 = (i11 + 1) * 18
             Dim index As Integer = i11 + 位置ロー4
             If index <= MotionData.PositionKeys.Length - 1 Then
 
@@ -599,8 +599,8 @@ Public Class MotionEditorForm
         ' These are the primary screen's full bounds, so they include the taskbar, unlike the
         ' working area used in 画像サイズ計算.
         Dim デスクトップ As Rectangle = My.Computer.Screen.Bounds
-        AppState.FrameCounter = デスクトップ.Width
-        AppState.FrameLimit = デスクトップ.Height
+        AppState.ScreenWidth = デスクトップ.Width
+        AppState.ScreenHeight = デスクトップ.Height
         start = 0
 
         ' Length is the running total up to the end of this row's move, and Time adds this row's
@@ -883,8 +883,8 @@ Public Class MotionEditorForm
         Dim 透明重み As Integer
 
         Dim デスクトップ As Rectangle = My.Computer.Screen.Bounds
-        AppState.FrameCounter = デスクトップ.Width
-        AppState.FrameLimit = デスクトップ.Height
+        AppState.ScreenWidth = デスクトップ.Width
+        AppState.ScreenHeight = デスクトップ.Height
         start = 0
 
         For i1 As Integer = 0 To MotionData.PositionKeys.Length - 1
@@ -1269,19 +1269,19 @@ Public Class MotionEditorForm
         Dim c4 As Integer = 25
         Dim c5 As Integer = 36
         line = 0
-        x1 = CInt(width * c1) : y1 = CInt(line)
+        x1 = CInt(width * c1) : y1 = line
         s1 = "No" : myGraphics.DrawString(s1, mihon, Brushes.Black, x1, y1) '文字を描画する
-        x1 = CInt(width * c2) : y1 = CInt(line)
+        x1 = CInt(width * c2) : y1 = line
         s1 = "時間ms(総時間)" : myGraphics.DrawString(s1, mihon, Brushes.Black, x1, y1) '文字を描画する
-        x1 = CInt(width * c3) : y1 = CInt(line)
+        x1 = CInt(width * c3) : y1 = line
         s1 = " 拡大率" : myGraphics.DrawString(s1, mihon, Brushes.Black, x1, y1)
-        x1 = CInt(width * c4) : y1 = CInt(line)
+        x1 = CInt(width * c4) : y1 = line
         s1 = "停止ms(総時間)" : myGraphics.DrawString(s1, mihon, Brushes.Black, x1, y1)
-        x1 = CInt(width * c5) : y1 = CInt(line)
+        x1 = CInt(width * c5) : y1 = line
         s1 = " 拡大位置　停止位置" : myGraphics.DrawString(s1, mihon, Brushes.Black, x1, y1)
 
         For i11 As Integer = 0 To 4
-            x1 = 0 : y1 = CInt((i11 + 1) * 18)
+            x1 = 0 : y1 = (i11 + 1) * 18
             Dim index As Integer = i11 + 拡大ロー4
             If index <= MotionData.ScaleKeys.Length - 1 Then
 
@@ -1459,19 +1459,19 @@ Public Class MotionEditorForm
         Dim c4 As Integer = 25
         Dim c5 As Integer = 36
         line = 0
-        x1 = CInt(width * c1) : y1 = CInt(line)
+        x1 = CInt(width * c1) : y1 = line
         s1 = "No" : myGraphics.DrawString(s1, mihon, Brushes.Black, x1, y1) '文字を描画する
-        x1 = CInt(width * c2) : y1 = CInt(line)
+        x1 = CInt(width * c2) : y1 = line
         s1 = "時間ms(総時間)" : myGraphics.DrawString(s1, mihon, Brushes.Black, x1, y1) '文字を描画する
-        x1 = CInt(width * c3) : y1 = CInt(line)
+        x1 = CInt(width * c3) : y1 = line
         s1 = " 増分(総角度)" : myGraphics.DrawString(s1, mihon, Brushes.Black, x1, y1)
-        x1 = CInt(width * c4) : y1 = CInt(line)
+        x1 = CInt(width * c4) : y1 = line
         s1 = "停止ms(総時間)" : myGraphics.DrawString(s1, mihon, Brushes.Black, x1, y1)
-        x1 = CInt(width * c5) : y1 = CInt(line)
+        x1 = CInt(width * c5) : y1 = line
         s1 = " 回転位置　停止位置" : myGraphics.DrawString(s1, mihon, Brushes.Black, x1, y1)
 
         For i11 As Integer = 0 To 4
-            x1 = 0 : y1 = CInt((i11 + 1) * 18)
+            x1 = 0 : y1 = (i11 + 1) * 18
             Dim index As Integer = i11 + 回転ロー4
             If index <= MotionData.RotateKeys.Length - 1 Then
 
@@ -1701,20 +1701,20 @@ Public Class MotionEditorForm
         Dim c4 As Integer = 25
         Dim c5 As Integer = 36
         line = 0
-        x1 = CInt(width * c1) : y1 = CInt(line)
+        x1 = CInt(width * c1) : y1 = line
         s1 = "No" : myGraphics.DrawString(s1, mihon, Brushes.Black, x1, y1) '文字を描画する
-        x1 = CInt(width * c2) : y1 = CInt(line)
+        x1 = CInt(width * c2) : y1 = line
         s1 = "時間ms(総時間)" : myGraphics.DrawString(s1, mihon, Brushes.Black, x1, y1) '文字を描画する
-        x1 = CInt(width * c3) : y1 = CInt(line)
+        x1 = CInt(width * c3) : y1 = line
         s1 = " 透明度" : myGraphics.DrawString(s1, mihon, Brushes.Black, x1, y1) '文字を描画する
-        x1 = CInt(width * c4) : y1 = CInt(line)
+        x1 = CInt(width * c4) : y1 = line
         s1 = "停止ms(総時間)" : myGraphics.DrawString(s1, mihon, Brushes.Black, x1, y1)
-        x1 = CInt(width * c5) : y1 = CInt(line)
+        x1 = CInt(width * c5) : y1 = line
         s1 = " 透明位置　停止位置"
         myGraphics.DrawString(s1, mihon, Brushes.Black, x1, y1)
 
         For i11 As Integer = 0 To 4
-            x1 = 0 : y1 = CInt((i11 + 1) * 18)
+            x1 = 0 : y1 = (i11 + 1) * 18
             Dim index As Integer = i11 + 透明ロー4
             If index <= MotionData.AlphaKeys.Length - 1 Then
 
@@ -1856,11 +1856,11 @@ Public Class MotionEditorForm
     End Sub
 
     ''' <summary>
-    ''' Writes DefaultDelay only after loading is done.
+    ''' Writes ImageDesktopRatio only after loading is done.
     ''' </summary>
     Private Sub ImageDesktopRatioInput_ValueChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ImageDesktopRatioInput.ValueChanged
         If 初期化完了 Then Exit Sub
-        DisplaySettings.DefaultDelay = System.Convert.ToInt32(Me.ImageDesktopRatioInput.Value)
+        DisplaySettings.ImageDesktopRatio = System.Convert.ToInt32(Me.ImageDesktopRatioInput.Value)
     End Sub
 
     ''' <summary>
@@ -1882,7 +1882,7 @@ Public Class MotionEditorForm
         元高さ = AppState.ResetIcon.Height
         幅 = AppState.ResetIcon.Width
         高さ = AppState.ResetIcon.Height
-        DisplaySettings.DefaultDelay = System.Convert.ToInt32(ImageDesktopRatioInput.Value)
+        DisplaySettings.ImageDesktopRatio = System.Convert.ToInt32(ImageDesktopRatioInput.Value)
         比率 = ビュー画像サイズ比率
         If 幅 >= 高さ Then
             幅 = CInt(元幅 / 元高さ * 画面高 * 比率 / 100)
@@ -1892,17 +1892,17 @@ Public Class MotionEditorForm
             高さ = CInt(元高さ / 元幅 * 画面幅 * 比率 / 100)
         End If
         If 高さ > 画面高 Then
-            比率 = 画面高 / AppState.ScaleIndex * 100
+            比率 = 画面高 / AppState.StartScreenHeight * 100
             幅 = CInt(画面高 / 元高さ * 元幅)
             高さ = CInt(画面高 / 元高さ * 元高さ)
         End If
         If 幅 > 画面幅 Then
-            比率 = 画面幅 / AppState.PositionIndex * 100
+            比率 = 画面幅 / AppState.StartScreenWidth * 100
             幅 = CInt(画面幅 / 元幅 * 元幅)
             高さ = CInt(画面幅 / 元幅 * 元高さ)
         End If
         ' The ratio written here replaces the value copied from the input at the start.
-        DisplaySettings.DefaultDelay = CInt(比率)
+        DisplaySettings.ImageDesktopRatio = CInt(比率)
     End Sub
 
     ''' <summary>
@@ -1965,18 +1965,18 @@ Public Class MotionEditorForm
         Me.Enabled = False
         ' This flag is the only difference between the single viewer run (False) and
         ' ViewerLoopButton (True).
-        AppState.IsRecording = False
+        AppState.IsViewerLoop = False
         My.Forms.MainForm.LaunchViewerExe(sender, e)
     End Sub
 
     Private Sub TimeRatioInput_ValueChanged(sender As Object, e As EventArgs) Handles TimeRatioInput.ValueChanged
-        ' Has no 初期化完了 guard, so MaxFrames follows this input from the first change on.
-        AppState.MaxFrames = System.Convert.ToInt32(TimeRatioInput.Value)
+        ' Has no 初期化完了 guard, so TimeRatio follows this input from the first change on.
+        AppState.TimeRatio = System.Convert.ToInt32(TimeRatioInput.Value)
     End Sub
 
     Private Sub ViewerLoopButton_Click(sender As Object, e As EventArgs) Handles ViewerLoopButton.Click
         Me.Enabled = False
-        AppState.IsRecording = True
+        AppState.IsViewerLoop = True
         My.Forms.MainForm.LaunchViewerExe(sender, e)
     End Sub
 

@@ -19,42 +19,6 @@ Public Class PlaybackEngine
     Private 現在X, 現在Y, 現在拡大, 現在角度, 現在透明 As Single
 
     ''' <summary>
-    ''' The editor hands its canvas offset and scale over under these names before playback.
-    ''' </summary>
-    Public Property apc As Single
-        Get
-            Return OffsetX
-        End Get
-        Set(value As Single)
-            OffsetX = value
-        End Set
-    End Property
-    Public Property apd As Single
-        Get
-            Return OffsetY
-        End Get
-        Set(value As Single)
-            OffsetY = value
-        End Set
-    End Property
-    Public Property apa As Single
-        Get
-            Return ScaleX
-        End Get
-        Set(value As Single)
-            ScaleX = value
-        End Set
-    End Property
-    Public Property apb As Single
-        Get
-            Return ScaleY
-        End Get
-        Set(value As Single)
-            ScaleY = value
-        End Set
-    End Property
-
-    ''' <summary>
     ''' Reads a trajectory file through the editor's reader. A path with no file changes nothing.
     ''' </summary>
     Public Sub LoadTrajectory(ByVal path As String)
@@ -68,16 +32,12 @@ Public Class PlaybackEngine
         LoadTrajectory(path)
     End Sub
 
-    Public Sub aqu(ByVal path As String)
-        LoadTrajectory(path)
-    End Sub
-
     ''' <summary>
     ''' Rebuilds the running times of all four tracks and where each key lies on the path, and
     ''' redraws the four key lists of the numeric form: the editor's steps that change the keys
     ''' (even timing, no stops, the mirrors) show their new values there at once.
     ''' </summary>
-    Public Sub aqq()
+    Public Sub RecalculateTimings()
         FormViewer軌跡リスト再表示()
     End Sub
 
@@ -115,7 +75,7 @@ Public Class PlaybackEngine
     ''' </summary>
     Public Sub CreateDefaultData()
         My.Forms.MainForm.Host.軌該データ設定()
-        aqq()
+        RecalculateTimings()
         AppState.PosSaveFilePath = AppState.TrailDataPath & "\" & 初期setting3
         My.Forms.MainForm.WriteSaveFile()
         For i As Integer = 0 To MotionData.PositionKeys.Length - 1
@@ -135,28 +95,28 @@ Public Class PlaybackEngine
     End Sub
 
     ''' <summary>
-    ''' Starts playback at time 0. The editor's timer then calls aqh on every tick while IsAutoSave
+    ''' Starts playback at time 0. The editor's timer then calls AdvancePlayback on every tick while IsPlaybackIdle
     ''' is False.
     ''' </summary>
-    Public Sub aqn()
+    Public Sub BeginPlayback()
         開始時刻 = Environment.TickCount
-        DisplaySettings.IsDebug = False
-        DisplaySettings.IsAutoSave = False
+        DisplaySettings.IsPlaybackDone = False
+        DisplaySettings.IsPlaybackIdle = False
         DisplaySettings.IsTrailVisible = True
-        aqh()
+        AdvancePlayback()
     End Sub
 
     ''' <summary>
-    ''' One playback step. Key times run at MaxKeyCount percent (the time ratio), so 200 plays half
-    ''' as fast. Past the longest track, or once IsDebug was set by a click, playback ends: IsDebug
-    ''' tells the editor to stop and IsAutoSave stops the calls.
+    ''' One playback step. Key times run at PlaybackTimeRatio percent, so 200 plays half
+    ''' as fast. Past the longest track, or once IsPlaybackDone was set by a click, playback ends: IsPlaybackDone
+    ''' tells the editor to stop and IsPlaybackIdle stops the calls.
     ''' </summary>
-    Public Sub aqh()
-        If DisplaySettings.IsDebug Then
-            DisplaySettings.IsAutoSave = True
+    Public Sub AdvancePlayback()
+        If DisplaySettings.IsPlaybackDone Then
+            DisplaySettings.IsPlaybackIdle = True
             Exit Sub
         End If
-        Dim t As Single = (Environment.TickCount - 開始時刻) * 100.0F / MotionData.MaxKeyCount
+        Dim t As Single = (Environment.TickCount - 開始時刻) * 100.0F / MotionData.PlaybackTimeRatio
         Dim r As Single
         Dim p() As MotionData.PositionKeyframe = MotionData.PositionKeys
         DisplaySettings.Mode = 区間(p, Function(k) k.Length, Function(k) k.Time, t, r)
@@ -171,16 +131,16 @@ Public Class PlaybackEngine
 
         DisplaySettings.OffsetX = OffsetX + 現在X * ScaleX
         DisplaySettings.OffsetY = OffsetY + 現在Y * ScaleY
-        DisplaySettings.ScaleMin = 現在拡大
-        DisplaySettings.FrameIndex = CInt(現在角度)
-        DisplaySettings.ElapsedFrames = 透明度255()
-        DisplaySettings.TotalFrames = DisplaySettings.ElapsedFrames
+        DisplaySettings.PlayScale = 現在拡大
+        DisplaySettings.PlayAngle = CInt(現在角度)
+        DisplaySettings.PlayAlpha = 透明度255()
+        DisplaySettings.IconAlpha = DisplaySettings.PlayAlpha
 
         Dim 終了時刻 As Integer = Math.Max(Math.Max(p(p.Length - 1).Time, MotionData.ScaleKeys(MotionData.ScaleKeys.Length - 1).KeyTime),
             Math.Max(MotionData.RotateKeys(MotionData.RotateKeys.Length - 1).KeyTime, MotionData.AlphaKeys(MotionData.AlphaKeys.Length - 1).KeyTime))
         If t >= 終了時刻 Then
-            DisplaySettings.IsDebug = True
-            DisplaySettings.IsAutoSave = True
+            DisplaySettings.IsPlaybackDone = True
+            DisplaySettings.IsPlaybackIdle = True
         End If
     End Sub
 
@@ -188,12 +148,12 @@ Public Class PlaybackEngine
     ''' Sets the large view's fields from the current playback state, in screen pixels.
     ''' </summary>
     Public Sub システムから描画()
-        DisplaySettings.RotationAngle = AwX + 現在X * ClientSzX
-        DisplaySettings.PositionSpeed = AwY + 現在Y * CliensSzY
-        DisplaySettings.AlphaStart = 現在拡大
-        DisplaySettings.AlphaFrames = CInt(現在角度)
-        DisplaySettings.LastIndex = 透明度255()
-        DisplaySettings.TotalFrames = DisplaySettings.LastIndex
+        DisplaySettings.EnlargedX = AwX + 現在X * ClientSzX
+        DisplaySettings.EnlargedY = AwY + 現在Y * CliensSzY
+        DisplaySettings.EnlargedScale = 現在拡大
+        DisplaySettings.EnlargedAngle = CInt(現在角度)
+        DisplaySettings.EnlargedAlpha = 透明度255()
+        DisplaySettings.IconAlpha = DisplaySettings.EnlargedAlpha
     End Sub
 
     ''' <summary>

@@ -48,7 +48,7 @@ Public Class FormTests
 
         host.MainTabControl.SelectedTab = host.ExecuteTab
         host.TimeRatioInput.Value = 150
-        Assert.Equal(150, AppState.MaxFrames)
+        Assert.Equal(150, AppState.TimeRatio)
         host.TimeRatioInput.Value = 100
         Dim onEditTab As Boolean = False
         Modal(Loaded(Sub(list)
@@ -80,24 +80,24 @@ Public Class FormTests
     Public Sub PlayLarge_FillsTheScreenPlaysInScreenPixelsAndAClickStopsIt()
         PathOf(10, 10, 90, 90)
         AlphaKeys(1).Step = 40
-        Tracker.aqq()
+        Tracker.RecalculateTimings()
         F.MenuItem132.PerformClick()
-        Assert.Equal(Screen.PrimaryScreen.Bounds, F.Path.Bounds)
+        Assert.Equal(Screen.PrimaryScreen.Bounds, F.EnlargedView.Bounds)
         Pump(1500)
-        Assert.False(F.Path.Visible)
-        Assert.Equal(AppState.FrameCounter * 90 / 100, DisplaySettings.RotationAngle, 1)
-        Assert.Equal(AppState.FrameLimit * 90 / 100, DisplaySettings.PositionSpeed, 1)
-        Assert.Equal(102, DisplaySettings.LastIndex)
+        Assert.False(F.EnlargedView.Visible)
+        Assert.Equal(AppState.ScreenWidth * 90 / 100, DisplaySettings.EnlargedX, 1)
+        Assert.Equal(AppState.ScreenHeight * 90 / 100, DisplaySettings.EnlargedY, 1)
+        Assert.Equal(102, DisplaySettings.EnlargedAlpha)
 
         PositionKeys(1).PositionX = 60000
-        Tracker.aqq()
+        Tracker.RecalculateTimings()
         F.MenuItem132.PerformClick()
         Pump(300)
-        Mouse(F.Path.PictureBoxLarge, "Click")
+        Mouse(F.EnlargedView.PictureBoxLarge, "Click")
         Pump(300)
         Assert.False(F.RefreshTimer.Enabled)
-        Assert.True(AppState.IsPlaying)
-        Assert.InRange(DisplaySettings.RotationAngle, 0, AppState.FrameCounter * 0.2)
+        Assert.True(AppState.IsStoppedEarly)
+        Assert.InRange(DisplaySettings.EnlargedX, 0, AppState.ScreenWidth * 0.2)
     End Sub
 
     <Fact>
