@@ -1,6 +1,6 @@
 ''' <summary>
 ''' The program's globals. Each value has one home (a field); the other names under which the
-''' forms, the two option builders, the sample shortcuts and ConfigStore write and read it are
+''' forms, the two option builders and the sample shortcuts write and read it are
 ''' properties that point at that field, so a value set under one name is read under the others.
 ''' The fields start at working values, because InitializeComponent already runs handlers.
 ''' </summary>
@@ -35,14 +35,6 @@ Public Module AppSettings
             FadeEnabled = value
         End Set
     End Property
-    Public Property ake As Boolean
-        Get
-            Return FadeEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            FadeEnabled = value
-        End Set
-    End Property
 
     ' 画面全体 SecondOptionCheckBox
     Public AutoFitEnabled As Boolean
@@ -55,14 +47,6 @@ Public Module AppSettings
         End Set
     End Property
     Public Property UseFullScreen As Boolean
-        Get
-            Return AutoFitEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            AutoFitEnabled = value
-        End Set
-    End Property
-    Public Property akg As Boolean
         Get
             Return AutoFitEnabled
         End Get
@@ -89,14 +73,6 @@ Public Module AppSettings
             AltEnabled = value
         End Set
     End Property
-    Public Property akl As Boolean
-        Get
-            Return AltEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            AltEnabled = value
-        End Set
-    End Property
 
     ' フェードインアウト FourthOptionCheckBox
     Public FormEnabled As Boolean
@@ -116,14 +92,6 @@ Public Module AppSettings
             FormEnabled = value
         End Set
     End Property
-    Public Property akm As Boolean
-        Get
-            Return FormEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            FormEnabled = value
-        End Set
-    End Property
 
     ' 端位置 FifthOptionCheckBox
     Public PositionEnabled As Boolean
@@ -136,14 +104,6 @@ Public Module AppSettings
         End Set
     End Property
     Public Property UseWindowMode As Boolean
-        Get
-            Return PositionEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            PositionEnabled = value
-        End Set
-    End Property
-    Public Property akn As Boolean
         Get
             Return PositionEnabled
         End Get
@@ -178,14 +138,6 @@ Public Module AppSettings
             PositionName = value
         End Set
     End Property
-    Public Property aka As String
-        Get
-            Return PositionName
-        End Get
-        Set(ByVal value As String)
-            PositionName = value
-        End Set
-    End Property
 
     ' 拡大率 SixthOptionCheckBox
     Public ZoomEnabled As Boolean
@@ -198,14 +150,6 @@ Public Module AppSettings
         End Set
     End Property
     Public Property UseZoom As Boolean
-        Get
-            Return ZoomEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            ZoomEnabled = value
-        End Set
-    End Property
-    Public Property ako As Boolean
         Get
             Return ZoomEnabled
         End Get
@@ -232,14 +176,6 @@ Public Module AppSettings
             ZoomPercent = value
         End Set
     End Property
-    Public Property akb As Integer
-        Get
-            Return ZoomPercent
-        End Get
-        Set(ByVal value As Integer)
-            ZoomPercent = value
-        End Set
-    End Property
 
     ' 表示時間 SeventhOptionCheckBox
     Public DisplayTimeEnabled As Boolean
@@ -259,14 +195,6 @@ Public Module AppSettings
             DisplayTimeEnabled = value
         End Set
     End Property
-    Public Property akp As Boolean
-        Get
-            Return DisplayTimeEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            DisplayTimeEnabled = value
-        End Set
-    End Property
 
     ' 表示時間 SecondValueSpinner
     Public DisplayTimeSeconds As Integer
@@ -279,14 +207,6 @@ Public Module AppSettings
         End Set
     End Property
     Public Property DisplayTime As Integer
-        Get
-            Return DisplayTimeSeconds
-        End Get
-        Set(ByVal value As Integer)
-            DisplayTimeSeconds = value
-        End Set
-    End Property
-    Public Property akc As Integer
         Get
             Return DisplayTimeSeconds
         End Get
@@ -321,14 +241,6 @@ Public Module AppSettings
             OpacityEnabled = value
         End Set
     End Property
-    Public Property akq As Boolean
-        Get
-            Return OpacityEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            OpacityEnabled = value
-        End Set
-    End Property
 
     ' 透明度 ThirdValueSpinner
     Public OpacityPercent As Integer
@@ -349,14 +261,6 @@ Public Module AppSettings
         End Set
     End Property
     Public Property TransparencyLevel As Integer
-        Get
-            Return OpacityPercent
-        End Get
-        Set(ByVal value As Integer)
-            OpacityPercent = value
-        End Set
-    End Property
-    Public Property akd As Integer
         Get
             Return OpacityPercent
         End Get
@@ -391,14 +295,6 @@ Public Module AppSettings
             ShapeEnabled = value
         End Set
     End Property
-    Public Property akr As Boolean
-        Get
-            Return ShapeEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            ShapeEnabled = value
-        End Set
-    End Property
 
     ' 形状 SecondSelectionComboBox
     Public ShapeName As String = ""
@@ -426,14 +322,6 @@ Public Module AppSettings
             ShapeName = value
         End Set
     End Property
-    Public Property akf As String
-        Get
-            Return ShapeName
-        End Get
-        Set(ByVal value As String)
-            ShapeName = value
-        End Set
-    End Property
 
     ' 大きさ TenthOptionCheckBox
     Public SizeEnabled As Boolean
@@ -446,14 +334,6 @@ Public Module AppSettings
         End Set
     End Property
     Public Property UseSize As Boolean
-        Get
-            Return SizeEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            SizeEnabled = value
-        End Set
-    End Property
-    Public Property aks As Boolean
         Get
             Return SizeEnabled
         End Get
@@ -480,14 +360,6 @@ Public Module AppSettings
             SizePercent = value
         End Set
     End Property
-    Public Property akh As Integer
-        Get
-            Return SizePercent
-        End Get
-        Set(ByVal value As Integer)
-            SizePercent = value
-        End Set
-    End Property
 
     ' 中心位置 EleventhOptionCheckBox
     Public OffsetEnabled As Boolean
@@ -500,14 +372,6 @@ Public Module AppSettings
         End Set
     End Property
     Public Property UsePosition As Boolean
-        Get
-            Return OffsetEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            OffsetEnabled = value
-        End Set
-    End Property
-    Public Property akt As Boolean
         Get
             Return OffsetEnabled
         End Get
@@ -542,14 +406,6 @@ Public Module AppSettings
             OffsetX = value
         End Set
     End Property
-    Public Property aki As Integer
-        Get
-            Return OffsetX
-        End Get
-        Set(ByVal value As Integer)
-            OffsetX = value
-        End Set
-    End Property
 
     ' 中心位置 Y FifthValueSpinner
     Public OffsetY As Integer
@@ -577,26 +433,10 @@ Public Module AppSettings
             OffsetY = value
         End Set
     End Property
-    Public Property akj As Integer
-        Get
-            Return OffsetY
-        End Get
-        Set(ByVal value As Integer)
-            OffsetY = value
-        End Set
-    End Property
 
     ' 日本語 TwelfthOptionCheckBox
     Public JapaneseStyleLabels As Boolean = True
     Public Property TwelfthOption As Boolean
-        Get
-            Return JapaneseStyleLabels
-        End Get
-        Set(ByVal value As Boolean)
-            JapaneseStyleLabels = value
-        End Set
-    End Property
-    Public Property ajz As Boolean
         Get
             Return JapaneseStyleLabels
         End Get
@@ -616,14 +456,6 @@ Public Module AppSettings
         End Set
     End Property
     Public Property b処理時間計測 As Boolean
-        Get
-            Return MjOptionEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            MjOptionEnabled = value
-        End Set
-    End Property
-    Public Property aln As Boolean
         Get
             Return MjOptionEnabled
         End Get
@@ -651,14 +483,6 @@ Public Module AppSettings
         End Set
     End Property
     Public Property bマスク As Boolean
-        Get
-            Return SaveEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            SaveEnabled = value
-        End Set
-    End Property
-    Public Property alm As Boolean
         Get
             Return SaveEnabled
         End Get
@@ -705,14 +529,6 @@ Public Module AppSettings
             TextEnabled = value
         End Set
     End Property
-    Public Property aku As Boolean
-        Get
-            Return TextEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            TextEnabled = value
-        End Set
-    End Property
 
     ' SearchTextBox の文字を OnMessageTextChanged が符号化したもの
     Public MessageText As String = ""
@@ -732,26 +548,10 @@ Public Module AppSettings
             MessageText = value
         End Set
     End Property
-    Public Property akk As String
-        Get
-            Return MessageText
-        End Get
-        Set(ByVal value As String)
-            MessageText = value
-        End Set
-    End Property
 
     ' 文字透明度 NumericUpDown10
     Public TextOpacity As Integer
     Public Property NumberValue10 As Integer
-        Get
-            Return TextOpacity
-        End Get
-        Set(ByVal value As Integer)
-            TextOpacity = value
-        End Set
-    End Property
-    Public Property akv As Integer
         Get
             Return TextOpacity
         End Get
@@ -778,26 +578,10 @@ Public Module AppSettings
             TextLayoutName = value
         End Set
     End Property
-    Public Property akw As String
-        Get
-            Return TextLayoutName
-        End Get
-        Set(ByVal value As String)
-            TextLayoutName = value
-        End Set
-    End Property
 
     ' その番号
     Public TextLayoutIndex As Integer
     Public Property TextPosition As Integer
-        Get
-            Return TextLayoutIndex
-        End Get
-        Set(ByVal value As Integer)
-            TextLayoutIndex = value
-        End Set
-    End Property
-    Public Property akx As Integer
         Get
             Return TextLayoutIndex
         End Get
@@ -840,14 +624,6 @@ Public Module AppSettings
             ExtraTextA = value
         End Set
     End Property
-    Public Property aky As String
-        Get
-            Return ExtraTextA
-        End Get
-        Set(ByVal value As String)
-            ExtraTextA = value
-        End Set
-    End Property
 
     ' その番号 (先頭の「－」を除く)
     Public ExtraIndexA As Integer = -1
@@ -868,14 +644,6 @@ Public Module AppSettings
         End Set
     End Property
     Public Property ShadowColorIndex As Integer
-        Get
-            Return ExtraIndexA
-        End Get
-        Set(ByVal value As Integer)
-            ExtraIndexA = value
-        End Set
-    End Property
-    Public Property akz As Integer
         Get
             Return ExtraIndexA
         End Get
@@ -918,14 +686,6 @@ Public Module AppSettings
             ExtraTextB = value
         End Set
     End Property
-    Public Property ala As String
-        Get
-            Return ExtraTextB
-        End Get
-        Set(ByVal value As String)
-            ExtraTextB = value
-        End Set
-    End Property
 
     ' その番号
     Public ExtraIndexB As Integer = -1
@@ -946,14 +706,6 @@ Public Module AppSettings
         End Set
     End Property
     Public Property EdgeColorIndex As Integer
-        Get
-            Return ExtraIndexB
-        End Get
-        Set(ByVal value As Integer)
-            ExtraIndexB = value
-        End Set
-    End Property
-    Public Property alb As Integer
         Get
             Return ExtraIndexB
         End Get
@@ -988,14 +740,6 @@ Public Module AppSettings
             FontEnabled = value
         End Set
     End Property
-    Public Property alc As Boolean
-        Get
-            Return FontEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            FontEnabled = value
-        End Set
-    End Property
 
     ' StatusLabel に出るフォント名
     Public FontName As String = Control.DefaultFont.Name
@@ -1023,26 +767,10 @@ Public Module AppSettings
             FontName = value
         End Set
     End Property
-    Public Property ald As String
-        Get
-            Return FontName
-        End Get
-        Set(ByVal value As String)
-            FontName = value
-        End Set
-    End Property
 
     ' フォントの初期値
     Public DefaultFontName As String = Control.DefaultFont.Name
     Public Property sテキスト用フォント初期値 As String
-        Get
-            Return DefaultFontName
-        End Get
-        Set(ByVal value As String)
-            DefaultFontName = value
-        End Set
-    End Property
-    Public Property alh As String
         Get
             Return DefaultFontName
         End Get
@@ -1077,14 +805,6 @@ Public Module AppSettings
             FontBold = value
         End Set
     End Property
-    Public Property ale As Boolean
-        Get
-            Return FontBold
-        End Get
-        Set(ByVal value As Boolean)
-            FontBold = value
-        End Set
-    End Property
 
     ' 斜 SeventeenthOptionCheckBox
     Public FontItalic As Boolean
@@ -1112,14 +832,6 @@ Public Module AppSettings
             FontItalic = value
         End Set
     End Property
-    Public Property alf As Boolean
-        Get
-            Return FontItalic
-        End Get
-        Set(ByVal value As Boolean)
-            FontItalic = value
-        End Set
-    End Property
 
     ' 線 EighteenthOptionCheckBox
     Public FontUnderline As Boolean
@@ -1140,14 +852,6 @@ Public Module AppSettings
         End Set
     End Property
     Public Property bテキスト下線 As Boolean
-        Get
-            Return FontUnderline
-        End Get
-        Set(ByVal value As Boolean)
-            FontUnderline = value
-        End Set
-    End Property
-    Public Property alg As Boolean
         Get
             Return FontUnderline
         End Get
@@ -1193,14 +897,6 @@ Public Module AppSettings
             ClockEnabled = value
         End Set
     End Property
-    Public Property ali As Boolean
-        Get
-            Return ClockEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            ClockEnabled = value
-        End Set
-    End Property
 
     ' 目盛 TwentiethOptionCheckBox
     Public ClockShowM As Boolean
@@ -1229,14 +925,6 @@ Public Module AppSettings
         End Set
     End Property
     Public Property ShowHourHand As Boolean
-        Get
-            Return ClockShowM
-        End Get
-        Set(ByVal value As Boolean)
-            ClockShowM = value
-        End Set
-    End Property
-    Public Property alk As Boolean
         Get
             Return ClockShowM
         End Get
@@ -1279,14 +967,6 @@ Public Module AppSettings
             ClockShowD = value
         End Set
     End Property
-    Public Property all As Boolean
-        Get
-            Return ClockShowD
-        End Get
-        Set(ByVal value As Boolean)
-            ClockShowD = value
-        End Set
-    End Property
 
     ' 秒 TwentySecondOptionCheckBox
     Public ClockShowB As Boolean
@@ -1315,14 +995,6 @@ Public Module AppSettings
         End Set
     End Property
     Public Property ShowClockSeconds As Boolean
-        Get
-            Return ClockShowB
-        End Get
-        Set(ByVal value As Boolean)
-            ClockShowB = value
-        End Set
-    End Property
-    Public Property alj As Boolean
         Get
             Return ClockShowB
         End Get
@@ -1369,14 +1041,6 @@ Public Module AppSettings
             ColorEnabled = value
         End Set
     End Property
-    Public Property alr As Boolean
-        Get
-            Return ColorEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            ColorEnabled = value
-        End Set
-    End Property
 
     ' 0 通常色, 1 白黒, 2 セピア, 3～7 パレット1～5
     Public ColorMode As Integer
@@ -1405,14 +1069,6 @@ Public Module AppSettings
         End Set
     End Property
     Public Property ColorTone As Integer
-        Get
-            Return ColorMode
-        End Get
-        Set(ByVal value As Integer)
-            ColorMode = value
-        End Set
-    End Property
-    Public Property amy As Integer
         Get
             Return ColorMode
         End Get
@@ -1450,14 +1106,6 @@ Public Module AppSettings
             DisplaySelectEnabled = value
         End Set
     End Property
-    Public Property alv As Boolean
-        Get
-            Return DisplaySelectEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            DisplaySelectEnabled = value
-        End Set
-    End Property
 
     ' ComboBox19 の番号
     Public DisplayIndex As Integer
@@ -1470,14 +1118,6 @@ Public Module AppSettings
         End Set
     End Property
     Public Property DefaultSelectionIndex As Integer
-        Get
-            Return DisplayIndex
-        End Get
-        Set(ByVal value As Integer)
-            DisplayIndex = value
-        End Set
-    End Property
-    Public Property alu As Integer
         Get
             Return DisplayIndex
         End Get
@@ -1543,14 +1183,6 @@ Public Module AppSettings
             FormModeEnabled = value
         End Set
     End Property
-    Public Property alo As Boolean
-        Get
-            Return FormModeEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            FormModeEnabled = value
-        End Set
-    End Property
 
     ' 型反転 CheckBox06
     Public FormModeExtra As Boolean
@@ -1571,14 +1203,6 @@ Public Module AppSettings
         End Set
     End Property
     Public Property GridInverted As Boolean
-        Get
-            Return FormModeExtra
-        End Get
-        Set(ByVal value As Boolean)
-            FormModeExtra = value
-        End Set
-    End Property
-    Public Property alp As Boolean
         Get
             Return FormModeExtra
         End Get
@@ -1621,14 +1245,6 @@ Public Module AppSettings
             FormModeValue = value
         End Set
     End Property
-    Public Property alq As Integer
-        Get
-            Return FormModeValue
-        End Get
-        Set(ByVal value As Integer)
-            FormModeValue = value
-        End Set
-    End Property
 
     ' 型最低透明度 CheckBox09
     Public FormMinEnabled As Boolean
@@ -1664,14 +1280,6 @@ Public Module AppSettings
             FormMinEnabled = value
         End Set
     End Property
-    Public Property als As Boolean
-        Get
-            Return FormMinEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            FormMinEnabled = value
-        End Set
-    End Property
 
     ' 型最低透明度 NumericUpDown11
     Public FormMinValue As Integer
@@ -1699,14 +1307,6 @@ Public Module AppSettings
             FormMinValue = value
         End Set
     End Property
-    Public Property alt As Integer
-        Get
-            Return FormMinValue
-        End Get
-        Set(ByVal value As Integer)
-            FormMinValue = value
-        End Set
-    End Property
 
     ' 正方形 CheckBox44
     Public SquareEnabled As Boolean
@@ -1727,14 +1327,6 @@ Public Module AppSettings
         End Set
     End Property
     Public Property SecondaryOption As Boolean
-        Get
-            Return SquareEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            SquareEnabled = value
-        End Set
-    End Property
-    Public Property alx As Boolean
         Get
             Return SquareEnabled
         End Get
@@ -1780,26 +1372,10 @@ Public Module AppSettings
             LineEnabled = value
         End Set
     End Property
-    Public Property aly As Boolean
-        Get
-            Return LineEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            LineEnabled = value
-        End Set
-    End Property
 
     ' 軌跡番号 NumericUpDown20
     Public TrajectoryNumber As Integer
     Public Property NumberValue20 As Integer
-        Get
-            Return TrajectoryNumber
-        End Get
-        Set(ByVal value As Integer)
-            TrajectoryNumber = value
-        End Set
-    End Property
-    Public Property alz As Integer
         Get
             Return TrajectoryNumber
         End Get
@@ -1819,14 +1395,6 @@ Public Module AppSettings
         End Set
     End Property
     Public Property TrajectoryKind As Integer
-        Get
-            Return LineMode
-        End Get
-        Set(ByVal value As Integer)
-            LineMode = value
-        End Set
-    End Property
-    Public Property ami As Integer
         Get
             Return LineMode
         End Get
@@ -1861,14 +1429,6 @@ Public Module AppSettings
             LineOpacity = value
         End Set
     End Property
-    Public Property ama As Integer
-        Get
-            Return LineOpacity
-        End Get
-        Set(ByVal value As Integer)
-            LineOpacity = value
-        End Set
-    End Property
 
     ' 繰り返し CheckBox26
     Public LineLoopEnabled As Boolean
@@ -1889,14 +1449,6 @@ Public Module AppSettings
         End Set
     End Property
     Public Property RepeatEnabled As Boolean
-        Get
-            Return LineLoopEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            LineLoopEnabled = value
-        End Set
-    End Property
-    Public Property amb As Boolean
         Get
             Return LineLoopEnabled
         End Get
@@ -1931,14 +1483,6 @@ Public Module AppSettings
             LineLoopCountEnabled = value
         End Set
     End Property
-    Public Property ame As Boolean
-        Get
-            Return LineLoopCountEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            LineLoopCountEnabled = value
-        End Set
-    End Property
 
     ' 繰り返し回数 NumericUpDown33
     Public LineLoopCount As Integer
@@ -1959,14 +1503,6 @@ Public Module AppSettings
         End Set
     End Property
     Public Property GroupValue As Integer
-        Get
-            Return LineLoopCount
-        End Get
-        Set(ByVal value As Integer)
-            LineLoopCount = value
-        End Set
-    End Property
-    Public Property amg As Integer
         Get
             Return LineLoopCount
         End Get
@@ -2001,14 +1537,6 @@ Public Module AppSettings
             LineLoopSpeedEnabled = value
         End Set
     End Property
-    Public Property amf As Boolean
-        Get
-            Return LineLoopSpeedEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            LineLoopSpeedEnabled = value
-        End Set
-    End Property
 
     ' 繰り返し秒 NumericUpDown36
     Public LineLoopSpeed As Integer
@@ -2021,14 +1549,6 @@ Public Module AppSettings
         End Set
     End Property
     Public Property TrajectoryRepeatSeconds As Integer
-        Get
-            Return LineLoopSpeed
-        End Get
-        Set(ByVal value As Integer)
-            LineLoopSpeed = value
-        End Set
-    End Property
-    Public Property amh As Integer
         Get
             Return LineLoopSpeed
         End Get
@@ -2063,14 +1583,6 @@ Public Module AppSettings
             KakuEnabled = value
         End Set
     End Property
-    Public Property amc As Boolean
-        Get
-            Return KakuEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            KakuEnabled = value
-        End Set
-    End Property
 
     ' 角度 NumericUpDown28
     Public KakuValue As Integer
@@ -2091,14 +1603,6 @@ Public Module AppSettings
         End Set
     End Property
     Public Property GazeAngle As Integer
-        Get
-            Return KakuValue
-        End Get
-        Set(ByVal value As Integer)
-            KakuValue = value
-        End Set
-    End Property
-    Public Property amd As Integer
         Get
             Return KakuValue
         End Get
@@ -2136,14 +1640,6 @@ Public Module AppSettings
             SlideShowEnabled = value
         End Set
     End Property
-    Public Property ExtraFlag As Boolean
-        Get
-            Return SlideShowEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            SlideShowEnabled = value
-        End Set
-    End Property
 
     ' スライド毎 NumericUpDown57
     Public SlideSeconds As Integer
@@ -2156,14 +1652,6 @@ Public Module AppSettings
         End Set
     End Property
     Public Property SlideshowInterval As Integer
-        Get
-            Return SlideSeconds
-        End Get
-        Set(ByVal value As Integer)
-            SlideSeconds = value
-        End Set
-    End Property
-    Public Property amj As Integer
         Get
             Return SlideSeconds
         End Get
@@ -2190,14 +1678,6 @@ Public Module AppSettings
             SlideAlways = value
         End Set
     End Property
-    Public Property anb As Boolean
-        Get
-            Return SlideAlways
-        End Get
-        Set(ByVal value As Boolean)
-            SlideAlways = value
-        End Set
-    End Property
 
     ' SlideSingleLoopCheckBox
     Public SlideOnce As Boolean
@@ -2217,26 +1697,10 @@ Public Module AppSettings
             SlideOnce = value
         End Set
     End Property
-    Public Property anc As Boolean
-        Get
-            Return SlideOnce
-        End Get
-        Set(ByVal value As Boolean)
-            SlideOnce = value
-        End Set
-    End Property
 
     ' SlideRightClickExitCheckBox
     Public SlideRightButtonEnd As Boolean
     Public Property SlideRightClickExit As Boolean
-        Get
-            Return SlideRightButtonEnd
-        End Get
-        Set(ByVal value As Boolean)
-            SlideRightButtonEnd = value
-        End Set
-    End Property
-    Public Property ane As Boolean
         Get
             Return SlideRightButtonEnd
         End Get
@@ -2255,14 +1719,6 @@ Public Module AppSettings
             SlideNumberEnabled = value
         End Set
     End Property
-    Public Property anf As Boolean
-        Get
-            Return SlideNumberEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            SlideNumberEnabled = value
-        End Set
-    End Property
 
     ' 0 右下, 1 中央
     Public SlideNumberPosition As Integer
@@ -2274,25 +1730,9 @@ Public Module AppSettings
             SlideNumberPosition = value
         End Set
     End Property
-    Public Property ang As Integer
-        Get
-            Return SlideNumberPosition
-        End Get
-        Set(ByVal value As Integer)
-            SlideNumberPosition = value
-        End Set
-    End Property
 
     ' SlideOrderComboBox
     Public SlideOrder As Integer
-    Public Property anh As Integer
-        Get
-            Return SlideOrder
-        End Get
-        Set(ByVal value As Integer)
-            SlideOrder = value
-        End Set
-    End Property
 
     ' 0 なし, 1 白, 2 黒, 3 灰
     Public SlideBackground As Integer
@@ -2305,14 +1745,6 @@ Public Module AppSettings
         End Set
     End Property
     Public Property BackgroundColor As Integer
-        Get
-            Return SlideBackground
-        End Get
-        Set(ByVal value As Integer)
-            SlideBackground = value
-        End Set
-    End Property
-    Public Property ani As Integer
         Get
             Return SlideBackground
         End Get
@@ -2351,14 +1783,6 @@ Public Module AppSettings
             SnipEdgeEnabled = value
         End Set
     End Property
-    Public Property amk As Boolean
-        Get
-            Return SnipEdgeEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            SnipEdgeEnabled = value
-        End Set
-    End Property
 
     ' 中心と幅 CropCenterCheckBox
     Public SnipSizeEnabled As Boolean
@@ -2379,14 +1803,6 @@ Public Module AppSettings
         End Set
     End Property
     Public Property bベッド表示 As Boolean
-        Get
-            Return SnipSizeEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            SnipSizeEnabled = value
-        End Set
-    End Property
-    Public Property aml As Boolean
         Get
             Return SnipSizeEnabled
         End Get
@@ -2429,14 +1845,6 @@ Public Module AppSettings
             SnipUp = value
         End Set
     End Property
-    Public Property amm As Integer
-        Get
-            Return SnipUp
-        End Get
-        Set(ByVal value As Integer)
-            SnipUp = value
-        End Set
-    End Property
 
     ' 下端 NumericUpDown65
     Public SnipDown As Integer
@@ -2465,14 +1873,6 @@ Public Module AppSettings
         End Set
     End Property
     Public Property nトリム下 As Integer
-        Get
-            Return SnipDown
-        End Get
-        Set(ByVal value As Integer)
-            SnipDown = value
-        End Set
-    End Property
-    Public Property amn As Integer
         Get
             Return SnipDown
         End Get
@@ -2515,14 +1915,6 @@ Public Module AppSettings
             SnipLeft = value
         End Set
     End Property
-    Public Property amo As Integer
-        Get
-            Return SnipLeft
-        End Get
-        Set(ByVal value As Integer)
-            SnipLeft = value
-        End Set
-    End Property
 
     ' 右端 NumericUpDown64
     Public SnipRight As Integer
@@ -2551,14 +1943,6 @@ Public Module AppSettings
         End Set
     End Property
     Public Property nトリム右 As Integer
-        Get
-            Return SnipRight
-        End Get
-        Set(ByVal value As Integer)
-            SnipRight = value
-        End Set
-    End Property
-    Public Property amp As Integer
         Get
             Return SnipRight
         End Get
@@ -2601,14 +1985,6 @@ Public Module AppSettings
             SnipSize = value
         End Set
     End Property
-    Public Property amq As Integer
-        Get
-            Return SnipSize
-        End Get
-        Set(ByVal value As Integer)
-            SnipSize = value
-        End Set
-    End Property
 
     ' 中心X NumericUpDown61
     Public SnipX As Integer
@@ -2637,14 +2013,6 @@ Public Module AppSettings
         End Set
     End Property
     Public Property n位置X As Integer
-        Get
-            Return SnipX
-        End Get
-        Set(ByVal value As Integer)
-            SnipX = value
-        End Set
-    End Property
-    Public Property amr As Integer
         Get
             Return SnipX
         End Get
@@ -2687,14 +2055,6 @@ Public Module AppSettings
             SnipY = value
         End Set
     End Property
-    Public Property ams As Integer
-        Get
-            Return SnipY
-        End Get
-        Set(ByVal value As Integer)
-            SnipY = value
-        End Set
-    End Property
 
 #End Region
 #Region "開始秒, 注釈, 落書き"
@@ -2709,26 +2069,10 @@ Public Module AppSettings
             StartSecondEnabled = value
         End Set
     End Property
-    Public Property ana As Boolean
-        Get
-            Return StartSecondEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            StartSecondEnabled = value
-        End Set
-    End Property
 
     ' 開始秒 StartSecondUpDown
     Public StartSecond As Integer
     Public Property StartSeconds As Integer
-        Get
-            Return StartSecond
-        End Get
-        Set(ByVal value As Integer)
-            StartSecond = value
-        End Set
-    End Property
-    Public Property amz As Integer
         Get
             Return StartSecond
         End Get
@@ -2763,14 +2107,6 @@ Public Module AppSettings
             RemoveZeroEnabled = value
         End Set
     End Property
-    Public Property __ As Boolean
-        Get
-            Return RemoveZeroEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            RemoveZeroEnabled = value
-        End Set
-    End Property
 
     ' 注釈ファイル名 CommentTextBox
     Public RemoveZeroValue As String = ""
@@ -2791,14 +2127,6 @@ Public Module AppSettings
         End Set
     End Property
     Public Property FileName As String
-        Get
-            Return RemoveZeroValue
-        End Get
-        Set(ByVal value As String)
-            RemoveZeroValue = value
-        End Set
-    End Property
-    Public Property anj As String
         Get
             Return RemoveZeroValue
         End Get
@@ -2885,28 +2213,12 @@ Public Module AppSettings
 
     ' 落書きファイル DoodleComboBox
     Public DoodleFileName As String = ""
-    Public Property amx As String
-        Get
-            Return DoodleFileName
-        End Get
-        Set(ByVal value As String)
-            DoodleFileName = value
-        End Set
-    End Property
 
 #End Region
 #Region "場所と倍率"
 
     ' Viewer と共有するデータの場所 (004 ViewerState.AppDataFolder, 013 ViewerDataPrefixDirect と同じ)
     Public DataFolder As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Galrero\半透明Viewer_"
-    Public Property anm As String
-        Get
-            Return DataFolder
-        End Get
-        Set(ByVal value As String)
-            DataFolder = value
-        End Set
-    End Property
     Public Property sMyPict As String
         Get
             Return DataFolder
@@ -2970,14 +2282,6 @@ Public Module AppSettings
         End Set
     End Property
     Public Property ZoomScale As Single
-        Get
-            Return DpiScale
-        End Get
-        Set(ByVal value As Single)
-            DpiScale = value
-        End Set
-    End Property
-    Public Property ank As Single
         Get
             Return DpiScale
         End Get

@@ -24,10 +24,10 @@ Public Class ConfigStore
     Private 一連設定保存雛形_dim As Integer = 0
 
     ''' <summary>
-    ''' Read once, when ConfigStore is created. Changing AppSettings.anm later does not move the
+    ''' Read once, when ConfigStore is created. Changing AppSettings.DataFolder later does not move the
     ''' folder this instance uses.
     ''' </summary>
-    Private 設定一連保存 As String = AppSettings.anm
+    Private 設定一連保存 As String = AppSettings.DataFolder
 
     Private spareIntOne As Integer
     Private spareIntTwo As Integer
@@ -152,7 +152,7 @@ Public Class ConfigStore
 
         ExecutableName = System.IO.Path.GetFileNameWithoutExtension(Application.ExecutablePath)
 
-        ' With Viewer.exe this gives <folder>\Viewer保存設定.dat, where <folder> is AppSettings.anm as
+        ' With Viewer.exe this gives <folder>\Viewer保存設定.dat, where <folder> is AppSettings.DataFolder as
         ' read at construction. The starting value of SaveFilePath applies only if Initialize is
         ' never called.
         SaveFilePath = 設定一連保存 & "\" & ExecutableName & "保存設定.dat"
@@ -196,83 +196,83 @@ Public Class ConfigStore
         SampleFloatOne = 3.1415F
         SampleFloatTwo = -9650.777F
 
-        AppSettings.ajz = True
-        AppSettings.aka = "左上"
-        AppSettings.akb = 100
-        AppSettings.akc = 5
-        AppSettings.akd = 50
-        AppSettings.ake = False
-        AppSettings.akf = "フチぼかし"
-        AppSettings.akh = 70
-        AppSettings.aki = 50
-        AppSettings.akj = 50
-        AppSettings.akv = 100
-        AppSettings.akg = False
-        AppSettings.akl = False
-        AppSettings.akm = True
-        AppSettings.akn = False
-        AppSettings.ako = False
-        AppSettings.akp = False
-        AppSettings.akq = True
-        AppSettings.akr = True
-        AppSettings.aks = True
-        AppSettings.akt = False
-        AppSettings.aku = False
-        AppSettings.akk = "半透明@\nViewer"
-        AppSettings.akw = "赤"
-        AppSettings.alc = False
-        AppSettings.ale = False
-        AppSettings.alf = False
-        AppSettings.alg = False
-        AppSettings.ald = AppSettings.alh
-        AppSettings.ali = False
-        AppSettings.alj = True
-        AppSettings.alk = True
-        AppSettings.all = True
-        AppSettings.amy = 0
-        AppSettings.alo = False
-        AppSettings.alp = False
-        AppSettings.alq = 0
-        AppSettings.als = False
-        AppSettings.alt = 0
-        AppSettings.alr = False
-        AppSettings.amc = False
-        AppSettings.amd = 0
-        AppSettings.aly = False
-        AppSettings.alz = 1
-        AppSettings.amb = True
-        AppSettings.ama = 100
-        AppSettings.alv = False
-        AppSettings.alu = 0
-        AppSettings.ame = False
-        AppSettings.amg = 5
-        AppSettings.amf = False
-        AppSettings.amh = 30
-        AppSettings.amj = 10
-        AppSettings.aky = "－"
-        AppSettings.ala = "－"
-        AppSettings.alm = False
-        AppSettings.alx = True
-        AppSettings.amk = False
-        AppSettings.aml = False
-        AppSettings.amm = 20
-        AppSettings.amn = 80
-        AppSettings.amo = 20
-        AppSettings.amp = 80
-        AppSettings.amq = 40
-        AppSettings.amr = 50
-        AppSettings.ams = 50
-        AppSettings.amz = 0
-        AppSettings.ana = False
-        AppSettings.__ = False
-        AppSettings.anj = "Viewerで使用"
-        AppSettings.anb = False
-        AppSettings.anc = True
-        AppSettings.ane = True
-        AppSettings.anf = True
-        AppSettings.ang = 0
-        AppSettings.anh = 0
-        AppSettings.ani = 2
+        AppSettings.JapaneseStyleLabels = True
+        AppSettings.PositionName = "左上"
+        AppSettings.ZoomPercent = 100
+        AppSettings.DisplayTimeSeconds = 5
+        AppSettings.OpacityPercent = 50
+        AppSettings.FadeEnabled = False
+        AppSettings.ShapeName = "フチぼかし"
+        AppSettings.SizePercent = 70
+        AppSettings.OffsetX = 50
+        AppSettings.OffsetY = 50
+        AppSettings.TextOpacity = 100
+        AppSettings.AutoFitEnabled = False
+        AppSettings.AltEnabled = False
+        AppSettings.FormEnabled = True
+        AppSettings.PositionEnabled = False
+        AppSettings.ZoomEnabled = False
+        AppSettings.DisplayTimeEnabled = False
+        AppSettings.OpacityEnabled = True
+        AppSettings.ShapeEnabled = True
+        AppSettings.SizeEnabled = True
+        AppSettings.OffsetEnabled = False
+        AppSettings.TextEnabled = False
+        AppSettings.MessageText = "半透明@\nViewer"
+        AppSettings.TextLayoutName = "赤"
+        AppSettings.FontEnabled = False
+        AppSettings.FontBold = False
+        AppSettings.FontItalic = False
+        AppSettings.FontUnderline = False
+        AppSettings.FontName = AppSettings.DefaultFontName
+        AppSettings.ClockEnabled = False
+        AppSettings.ClockShowB = True
+        AppSettings.ClockShowM = True
+        AppSettings.ClockShowD = True
+        AppSettings.ColorMode = 0
+        AppSettings.FormModeEnabled = False
+        AppSettings.FormModeExtra = False
+        AppSettings.FormModeValue = 0
+        AppSettings.FormMinEnabled = False
+        AppSettings.FormMinValue = 0
+        AppSettings.ColorEnabled = False
+        AppSettings.KakuEnabled = False
+        AppSettings.KakuValue = 0
+        AppSettings.LineEnabled = False
+        AppSettings.TrajectoryNumber = 1
+        AppSettings.LineLoopEnabled = True
+        AppSettings.LineOpacity = 100
+        AppSettings.DisplaySelectEnabled = False
+        AppSettings.DisplayIndex = 0
+        AppSettings.LineLoopCountEnabled = False
+        AppSettings.LineLoopCount = 5
+        AppSettings.LineLoopSpeedEnabled = False
+        AppSettings.LineLoopSpeed = 30
+        AppSettings.SlideSeconds = 10
+        AppSettings.ExtraTextA = "－"
+        AppSettings.ExtraTextB = "－"
+        AppSettings.SaveEnabled = False
+        AppSettings.SquareEnabled = True
+        AppSettings.SnipEdgeEnabled = False
+        AppSettings.SnipSizeEnabled = False
+        AppSettings.SnipUp = 20
+        AppSettings.SnipDown = 80
+        AppSettings.SnipLeft = 20
+        AppSettings.SnipRight = 80
+        AppSettings.SnipSize = 40
+        AppSettings.SnipX = 50
+        AppSettings.SnipY = 50
+        AppSettings.StartSecond = 0
+        AppSettings.StartSecondEnabled = False
+        AppSettings.RemoveZeroEnabled = False
+        AppSettings.RemoveZeroValue = "Viewerで使用"
+        AppSettings.SlideAlways = False
+        AppSettings.SlideOnce = True
+        AppSettings.SlideRightButtonEnd = True
+        AppSettings.SlideNumberEnabled = True
+        AppSettings.SlideNumberPosition = 0
+        AppSettings.SlideOrder = 0
+        AppSettings.SlideBackground = 2
 
     End Sub
 
@@ -299,7 +299,7 @@ Public Class ConfigStore
         URコマンド一覧設定()
 
         ' By now the values from the file are already in AppSettings. ResetDefaults overwrites
-        ' only the fields it sets, so akx, ami, ExtraFlag, akz and alb keep what was read from the
+        ' only the fields it sets, so TextLayoutIndex, LineMode, SlideShowEnabled, ExtraIndexA and ExtraIndexB keep what was read from the
         ' mismatched file. Any state other than None leads here.
         If LastResult <> SaveState.None Then
             '読込に失敗したらデフォルトで保存し直す
@@ -350,339 +350,339 @@ Public Class ConfigStore
         一連設定保存雛形_dim = 0
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.ajz)
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.JapaneseStyleLabels)
         ' The Saved* fields are set only in this method. They hold a snapshot of exactly what the
         ' last save wrote.
-        SavedLayoutFlag = AppSettings.ajz
+        SavedLayoutFlag = AppSettings.JapaneseStyleLabels
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = AppSettings.aka
-        SavedAnchor = AppSettings.aka
+        設定保存(一連設定保存雛形_dim) = AppSettings.PositionName
+        SavedAnchor = AppSettings.PositionName
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.akb)
-        SavedWidth = AppSettings.akb
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.ZoomPercent)
+        SavedWidth = AppSettings.ZoomPercent
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.akc)
-        SavedBorderSize = AppSettings.akc
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.DisplayTimeSeconds)
+        SavedBorderSize = AppSettings.DisplayTimeSeconds
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.akd)
-        SavedShadowOffset = AppSettings.akd
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.OpacityPercent)
+        SavedShadowOffset = AppSettings.OpacityPercent
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.ake)
-        SavedBlurEdge = AppSettings.ake
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.FadeEnabled)
+        SavedBlurEdge = AppSettings.FadeEnabled
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = AppSettings.akf
-        SavedOutlineStyle = AppSettings.akf
+        設定保存(一連設定保存雛形_dim) = AppSettings.ShapeName
+        SavedOutlineStyle = AppSettings.ShapeName
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.akg)
-        SavedOutlineEnabled = AppSettings.akg
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.AutoFitEnabled)
+        SavedOutlineEnabled = AppSettings.AutoFitEnabled
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.akh)
-        SavedOutlineWidth = AppSettings.akh
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.SizePercent)
+        SavedOutlineWidth = AppSettings.SizePercent
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.aki)
-        SavedOutlineOpacity = AppSettings.aki
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.OffsetX)
+        SavedOutlineOpacity = AppSettings.OffsetX
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.akj)
-        SavedShadowOpacity = AppSettings.akj
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.OffsetY)
+        SavedShadowOpacity = AppSettings.OffsetY
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = AppSettings.akk
-        SavedOverlayText = AppSettings.akk
+        設定保存(一連設定保存雛形_dim) = AppSettings.MessageText
+        SavedOverlayText = AppSettings.MessageText
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.akl)
-        SavedOptionOne = AppSettings.akl
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.AltEnabled)
+        SavedOptionOne = AppSettings.AltEnabled
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.akm)
-        SavedOptionTwo = AppSettings.akm
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.FormEnabled)
+        SavedOptionTwo = AppSettings.FormEnabled
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.akn)
-        SavedOptionThree = AppSettings.akn
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.PositionEnabled)
+        SavedOptionThree = AppSettings.PositionEnabled
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.ako)
-        SavedOptionFour = AppSettings.ako
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.ZoomEnabled)
+        SavedOptionFour = AppSettings.ZoomEnabled
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.akp)
-        SavedOptionFive = AppSettings.akp
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.DisplayTimeEnabled)
+        SavedOptionFive = AppSettings.DisplayTimeEnabled
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.akq)
-        SavedOptionSix = AppSettings.akq
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.OpacityEnabled)
+        SavedOptionSix = AppSettings.OpacityEnabled
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.akr)
-        SavedOptionSeven = AppSettings.akr
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.ShapeEnabled)
+        SavedOptionSeven = AppSettings.ShapeEnabled
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.aks)
-        SavedOptionEight = AppSettings.aks
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.SizeEnabled)
+        SavedOptionEight = AppSettings.SizeEnabled
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.akt)
-        SavedOptionNine = AppSettings.akt
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.OffsetEnabled)
+        SavedOptionNine = AppSettings.OffsetEnabled
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.aku)
-        SavedOptionTen = AppSettings.aku
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.TextEnabled)
+        SavedOptionTen = AppSettings.TextEnabled
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.akv)
-        SavedOpacity = AppSettings.akv
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.TextOpacity)
+        SavedOpacity = AppSettings.TextOpacity
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = AppSettings.akw
-        SavedColorName = AppSettings.akw
+        設定保存(一連設定保存雛形_dim) = AppSettings.TextLayoutName
+        SavedColorName = AppSettings.TextLayoutName
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.akx)
-        SavedColorIndex = AppSettings.akx
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.TextLayoutIndex)
+        SavedColorIndex = AppSettings.TextLayoutIndex
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.alc)
-        SavedFlagA = AppSettings.alc
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.FontEnabled)
+        SavedFlagA = AppSettings.FontEnabled
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = AppSettings.ald
-        SavedFontName = AppSettings.ald
+        設定保存(一連設定保存雛形_dim) = AppSettings.FontName
+        SavedFontName = AppSettings.FontName
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.ale)
-        SavedFlagB = AppSettings.ale
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.FontBold)
+        SavedFlagB = AppSettings.FontBold
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.alf)
-        SavedFlagC = AppSettings.alf
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.FontItalic)
+        SavedFlagC = AppSettings.FontItalic
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.alg)
-        SavedFlagD = AppSettings.alg
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.FontUnderline)
+        SavedFlagD = AppSettings.FontUnderline
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.ali)
-        SavedFlagE = AppSettings.ali
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.ClockEnabled)
+        SavedFlagE = AppSettings.ClockEnabled
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.alj)
-        SavedFlagF = AppSettings.alj
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.ClockShowB)
+        SavedFlagF = AppSettings.ClockShowB
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.alk)
-        SavedFlagG = AppSettings.alk
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.ClockShowM)
+        SavedFlagG = AppSettings.ClockShowM
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.all)
-        SavedFlagH = AppSettings.all
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.ClockShowD)
+        SavedFlagH = AppSettings.ClockShowD
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.alm)
-        SavedFlagI = AppSettings.alm
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.SaveEnabled)
+        SavedFlagI = AppSettings.SaveEnabled
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.amy)
-        ' CBool is True for any non-zero amy, so 2 gives True here while the file keeps the number
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.ColorMode)
+        ' CBool is True for any non-zero ColorMode, so 2 gives True here while the file keeps the number
         ' 2.
-        SavedFlagJ = CBool(AppSettings.amy)
+        SavedFlagJ = CBool(AppSettings.ColorMode)
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.alo)
-        SavedFlagK = AppSettings.alo
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.FormModeEnabled)
+        SavedFlagK = AppSettings.FormModeEnabled
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.alp)
-        SavedFlagL = AppSettings.alp
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.FormModeExtra)
+        SavedFlagL = AppSettings.FormModeExtra
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.alq)
-        SavedCountA = AppSettings.alq
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.FormModeValue)
+        SavedCountA = AppSettings.FormModeValue
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.als)
-        SavedFlagM = AppSettings.als
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.FormMinEnabled)
+        SavedFlagM = AppSettings.FormMinEnabled
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.alt)
-        SavedCountB = AppSettings.alt
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.FormMinValue)
+        SavedCountB = AppSettings.FormMinValue
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.alr)
-        SavedFlagN = AppSettings.alr
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.ColorEnabled)
+        SavedFlagN = AppSettings.ColorEnabled
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.alv)
-        SavedFlagO = AppSettings.alv
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.DisplaySelectEnabled)
+        SavedFlagO = AppSettings.DisplaySelectEnabled
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.alu)
-        SavedCountC = AppSettings.alu
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.DisplayIndex)
+        SavedCountC = AppSettings.DisplayIndex
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.aly)
-        SavedValueA = AppSettings.aly
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.LineEnabled)
+        SavedValueA = AppSettings.LineEnabled
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.alz)
-        SavedValueB = AppSettings.alz
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.TrajectoryNumber)
+        SavedValueB = AppSettings.TrajectoryNumber
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.ama)
-        SavedValueC = AppSettings.ama
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.LineOpacity)
+        SavedValueC = AppSettings.LineOpacity
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.amb)
-        SavedValueD = AppSettings.amb
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.LineLoopEnabled)
+        SavedValueD = AppSettings.LineLoopEnabled
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.amd)
-        SavedValueE = AppSettings.amd
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.KakuValue)
+        SavedValueE = AppSettings.KakuValue
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.amc)
-        SavedValueF = AppSettings.amc
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.KakuEnabled)
+        SavedValueF = AppSettings.KakuEnabled
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.ame)
-        SavedFlagP = AppSettings.ame
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.LineLoopCountEnabled)
+        SavedFlagP = AppSettings.LineLoopCountEnabled
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.amf)
-        SavedFlagQ = AppSettings.amf
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.LineLoopSpeedEnabled)
+        SavedFlagQ = AppSettings.LineLoopSpeedEnabled
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.amg)
-        SavedSizeA = AppSettings.amg
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.LineLoopCount)
+        SavedSizeA = AppSettings.LineLoopCount
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.amh)
-        SavedSizeB = AppSettings.amh
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.LineLoopSpeed)
+        SavedSizeB = AppSettings.LineLoopSpeed
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.alx)
-        ' CInt of a Boolean gives -1 for True and 0 for False, so SavedSizeC holds -1 when alx is
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.SquareEnabled)
+        ' CInt of a Boolean gives -1 for True and 0 for False, so SavedSizeC holds -1 when SquareEnabled is
         ' set, and the file stores "True".
-        SavedSizeC = CInt(AppSettings.alx)
+        SavedSizeC = CInt(AppSettings.SquareEnabled)
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.ami)
-        SavedSizeD = AppSettings.ami
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.LineMode)
+        SavedSizeD = AppSettings.LineMode
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.ExtraFlag)
-        ' As with alx, True becomes -1 here.
-        SavedSizeE = CInt(AppSettings.ExtraFlag)
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.SlideShowEnabled)
+        ' As with SquareEnabled, True becomes -1 here.
+        SavedSizeE = CInt(AppSettings.SlideShowEnabled)
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.amj)
-        SavedSizeF = AppSettings.amj
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.SlideSeconds)
+        SavedSizeF = AppSettings.SlideSeconds
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = AppSettings.aky
-        SavedLabelA = AppSettings.aky
+        設定保存(一連設定保存雛形_dim) = AppSettings.ExtraTextA
+        SavedLabelA = AppSettings.ExtraTextA
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.akz)
-        SavedIndexA = AppSettings.akz
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.ExtraIndexA)
+        SavedIndexA = AppSettings.ExtraIndexA
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = AppSettings.ala
-        SavedLabelB = AppSettings.ala
+        設定保存(一連設定保存雛形_dim) = AppSettings.ExtraTextB
+        SavedLabelB = AppSettings.ExtraTextB
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.alb)
-        SavedIndexB = AppSettings.alb
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.ExtraIndexB)
+        SavedIndexB = AppSettings.ExtraIndexB
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.amk)
-        SavedFlagR = AppSettings.amk
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.SnipEdgeEnabled)
+        SavedFlagR = AppSettings.SnipEdgeEnabled
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.aml)
-        SavedFlagS = AppSettings.aml
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.SnipSizeEnabled)
+        SavedFlagS = AppSettings.SnipSizeEnabled
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.amm)
-        SavedMarginA = AppSettings.amm
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.SnipUp)
+        SavedMarginA = AppSettings.SnipUp
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.amn)
-        SavedMarginB = AppSettings.amn
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.SnipDown)
+        SavedMarginB = AppSettings.SnipDown
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.amo)
-        SavedMarginC = AppSettings.amo
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.SnipLeft)
+        SavedMarginC = AppSettings.SnipLeft
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.amp)
-        SavedMarginD = AppSettings.amp
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.SnipRight)
+        SavedMarginD = AppSettings.SnipRight
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.amq)
-        SavedMarginE = AppSettings.amq
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.SnipSize)
+        SavedMarginE = AppSettings.SnipSize
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.amr)
-        SavedMarginF = AppSettings.amr
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.SnipX)
+        SavedMarginF = AppSettings.SnipX
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.ams)
-        SavedMarginG = AppSettings.ams
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.SnipY)
+        SavedMarginG = AppSettings.SnipY
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.ana)
-        SavedFlagT = AppSettings.ana
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.StartSecondEnabled)
+        SavedFlagT = AppSettings.StartSecondEnabled
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.amz)
-        SavedCountD = AppSettings.amz
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.StartSecond)
+        SavedCountD = AppSettings.StartSecond
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.__)
-        SavedFlagU = AppSettings.__
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.RemoveZeroEnabled)
+        SavedFlagU = AppSettings.RemoveZeroEnabled
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = AppSettings.anj
-        SavedNote = AppSettings.anj
+        設定保存(一連設定保存雛形_dim) = AppSettings.RemoveZeroValue
+        SavedNote = AppSettings.RemoveZeroValue
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.anb)
-        SavedFlagV = AppSettings.anb
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.SlideAlways)
+        SavedFlagV = AppSettings.SlideAlways
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.anc)
-        SavedFlagW = AppSettings.anc
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.SlideOnce)
+        SavedFlagW = AppSettings.SlideOnce
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.ane)
-        SavedFlagX = AppSettings.ane
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.SlideRightButtonEnd)
+        SavedFlagX = AppSettings.SlideRightButtonEnd
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.anf)
-        SavedFlagY = AppSettings.anf
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.SlideNumberEnabled)
+        SavedFlagY = AppSettings.SlideNumberEnabled
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.ang)
-        SavedLevelA = AppSettings.ang
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.SlideNumberPosition)
+        SavedLevelA = AppSettings.SlideNumberPosition
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.anh)
-        SavedLevelB = AppSettings.anh
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.SlideOrder)
+        SavedLevelB = AppSettings.SlideOrder
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.ani)
-        SavedValueG = AppSettings.ani
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.SlideBackground)
+        SavedValueG = AppSettings.SlideBackground
 
     End Sub
 
@@ -698,172 +698,172 @@ Public Class ConfigStore
         Dim i As Integer = 0
         Dim Tag As String = ""
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.ajz = ParseBool(Tag)
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.JapaneseStyleLabels = ParseBool(Tag)
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.aka = Tag
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.PositionName = Tag
         i += 1
         ' CInt rounds halves to the even neighbour ("2.5" gives 2), and it raises
         ' OverflowException for results outside Integer range, such as "3000000000". This holds
         ' for every CInt(ParseNumber(...)) below.
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.akb = CInt(ParseNumber(Tag))
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.ZoomPercent = CInt(ParseNumber(Tag))
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.akc = CInt(ParseNumber(Tag))
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.DisplayTimeSeconds = CInt(ParseNumber(Tag))
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.akd = CInt(ParseNumber(Tag))
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.OpacityPercent = CInt(ParseNumber(Tag))
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.ake = ParseBool(Tag)
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.FadeEnabled = ParseBool(Tag)
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.akf = Tag
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.ShapeName = Tag
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.akg = ParseBool(Tag)
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.AutoFitEnabled = ParseBool(Tag)
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.akh = CInt(ParseNumber(Tag))
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.SizePercent = CInt(ParseNumber(Tag))
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.aki = CInt(ParseNumber(Tag))
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.OffsetX = CInt(ParseNumber(Tag))
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.akj = CInt(ParseNumber(Tag))
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.OffsetY = CInt(ParseNumber(Tag))
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.akk = Tag
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.MessageText = Tag
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.akl = ParseBool(Tag)
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.AltEnabled = ParseBool(Tag)
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.akm = ParseBool(Tag)
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.FormEnabled = ParseBool(Tag)
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.akn = ParseBool(Tag)
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.PositionEnabled = ParseBool(Tag)
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.ako = ParseBool(Tag)
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.ZoomEnabled = ParseBool(Tag)
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.akp = ParseBool(Tag)
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.DisplayTimeEnabled = ParseBool(Tag)
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.akq = ParseBool(Tag)
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.OpacityEnabled = ParseBool(Tag)
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.akr = ParseBool(Tag)
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.ShapeEnabled = ParseBool(Tag)
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.aks = ParseBool(Tag)
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.SizeEnabled = ParseBool(Tag)
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.akt = ParseBool(Tag)
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.OffsetEnabled = ParseBool(Tag)
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.aku = ParseBool(Tag)
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.TextEnabled = ParseBool(Tag)
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.akv = CInt(ParseNumber(Tag))
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.TextOpacity = CInt(ParseNumber(Tag))
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.akw = Tag
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.TextLayoutName = Tag
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.akx = CInt(ParseNumber(Tag))
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.TextLayoutIndex = CInt(ParseNumber(Tag))
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.alc = ParseBool(Tag)
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.FontEnabled = ParseBool(Tag)
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.ald = Tag
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.FontName = Tag
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.ale = ParseBool(Tag)
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.FontBold = ParseBool(Tag)
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.alf = ParseBool(Tag)
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.FontItalic = ParseBool(Tag)
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.alg = ParseBool(Tag)
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.FontUnderline = ParseBool(Tag)
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.ali = ParseBool(Tag)
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.ClockEnabled = ParseBool(Tag)
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.alj = ParseBool(Tag)
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.ClockShowB = ParseBool(Tag)
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.alk = ParseBool(Tag)
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.ClockShowM = ParseBool(Tag)
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.all = ParseBool(Tag)
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.ClockShowD = ParseBool(Tag)
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.alm = ParseBool(Tag)
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.SaveEnabled = ParseBool(Tag)
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.amy = CInt(ParseNumber(Tag))
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.ColorMode = CInt(ParseNumber(Tag))
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.alo = ParseBool(Tag)
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.FormModeEnabled = ParseBool(Tag)
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.alp = ParseBool(Tag)
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.FormModeExtra = ParseBool(Tag)
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.alq = CInt(ParseNumber(Tag))
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.FormModeValue = CInt(ParseNumber(Tag))
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.als = ParseBool(Tag)
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.FormMinEnabled = ParseBool(Tag)
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.alt = CInt(ParseNumber(Tag))
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.FormMinValue = CInt(ParseNumber(Tag))
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.alr = ParseBool(Tag)
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.ColorEnabled = ParseBool(Tag)
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.alv = ParseBool(Tag)
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.DisplaySelectEnabled = ParseBool(Tag)
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.alu = CInt(ParseNumber(Tag))
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.DisplayIndex = CInt(ParseNumber(Tag))
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.aly = ParseBool(Tag)
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.LineEnabled = ParseBool(Tag)
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.alz = CInt(ParseNumber(Tag))
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.TrajectoryNumber = CInt(ParseNumber(Tag))
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.ama = CInt(ParseNumber(Tag))
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.LineOpacity = CInt(ParseNumber(Tag))
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.amb = ParseBool(Tag)
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.LineLoopEnabled = ParseBool(Tag)
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.amd = CInt(ParseNumber(Tag))
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.KakuValue = CInt(ParseNumber(Tag))
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.amc = ParseBool(Tag)
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.KakuEnabled = ParseBool(Tag)
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.ame = ParseBool(Tag)
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.LineLoopCountEnabled = ParseBool(Tag)
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.amf = ParseBool(Tag)
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.LineLoopSpeedEnabled = ParseBool(Tag)
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.amg = CInt(ParseNumber(Tag))
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.LineLoopCount = CInt(ParseNumber(Tag))
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.amh = CInt(ParseNumber(Tag))
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.LineLoopSpeed = CInt(ParseNumber(Tag))
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.alx = ParseBool(Tag)
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.SquareEnabled = ParseBool(Tag)
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.ami = CInt(ParseNumber(Tag))
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.LineMode = CInt(ParseNumber(Tag))
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.ExtraFlag = ParseBool(Tag)
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.SlideShowEnabled = ParseBool(Tag)
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.amj = CInt(ParseNumber(Tag))
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.SlideSeconds = CInt(ParseNumber(Tag))
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.aky = Tag
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.ExtraTextA = Tag
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.akz = CInt(ParseNumber(Tag))
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.ExtraIndexA = CInt(ParseNumber(Tag))
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.ala = Tag
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.ExtraTextB = Tag
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.alb = CInt(ParseNumber(Tag))
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.ExtraIndexB = CInt(ParseNumber(Tag))
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.amk = ParseBool(Tag)
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.SnipEdgeEnabled = ParseBool(Tag)
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.aml = ParseBool(Tag)
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.SnipSizeEnabled = ParseBool(Tag)
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.amm = CInt(ParseNumber(Tag))
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.SnipUp = CInt(ParseNumber(Tag))
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.amn = CInt(ParseNumber(Tag))
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.SnipDown = CInt(ParseNumber(Tag))
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.amo = CInt(ParseNumber(Tag))
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.SnipLeft = CInt(ParseNumber(Tag))
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.amp = CInt(ParseNumber(Tag))
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.SnipRight = CInt(ParseNumber(Tag))
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.amq = CInt(ParseNumber(Tag))
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.SnipSize = CInt(ParseNumber(Tag))
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.amr = CInt(ParseNumber(Tag))
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.SnipX = CInt(ParseNumber(Tag))
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.ams = CInt(ParseNumber(Tag))
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.SnipY = CInt(ParseNumber(Tag))
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.ana = ParseBool(Tag)
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.StartSecondEnabled = ParseBool(Tag)
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.amz = CInt(ParseNumber(Tag))
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.StartSecond = CInt(ParseNumber(Tag))
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.__ = ParseBool(Tag)
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.RemoveZeroEnabled = ParseBool(Tag)
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.anj = Tag
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.RemoveZeroValue = Tag
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.anb = ParseBool(Tag)
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.SlideAlways = ParseBool(Tag)
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.anc = ParseBool(Tag)
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.SlideOnce = ParseBool(Tag)
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.ane = ParseBool(Tag)
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.SlideRightButtonEnd = ParseBool(Tag)
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.anf = ParseBool(Tag)
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.SlideNumberEnabled = ParseBool(Tag)
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.ang = CInt(ParseNumber(Tag))
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.SlideNumberPosition = CInt(ParseNumber(Tag))
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.anh = CInt(ParseNumber(Tag))
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.SlideOrder = CInt(ParseNumber(Tag))
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.ani = CInt(ParseNumber(Tag))
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.SlideBackground = CInt(ParseNumber(Tag))
     End Sub
 
 

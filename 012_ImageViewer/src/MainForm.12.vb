@@ -7,13 +7,13 @@ Partial Public Class MainForm
     Private Sub LoadSavedImage()
         ' Shows the selected doodle from the save folder. When the file is absent, a red
         ' placeholder is drawn to the box size instead.
-        Dim p_file As String = Environment.GetFolderPath(Environment.SpecialFolder.MyPictures) & "\Viewer保存\落書き\" & AppSettings.amx
+        Dim p_file As String = Environment.GetFolderPath(Environment.SpecialFolder.MyPictures) & "\Viewer保存\落書き\" & AppSettings.DoodleFileName
         If Not IO.File.Exists(p_file) Then
             Dim bmp As New Bitmap(DoodlePictureBox.Width, DoodlePictureBox.Height)
             Dim g As Graphics = Graphics.FromImage(bmp)
 
             Dim str As String = "画像なし"
-            Dim fnt As New Font(DefaultFont.Name, 25 * AppSettings.ank)
+            Dim fnt As New Font(DefaultFont.Name, 25 * AppSettings.DpiScale)
             Dim syz As SizeF = g.MeasureString(str, fnt)
             ' Centers the text. A 200-pixel-wide box and 100-pixel-wide text give posX = 50.
             Dim posX As Integer = CInt(DoodlePictureBox.Width / 2 - syz.Width / 2)
@@ -99,16 +99,16 @@ Partial Public Class MainForm
             Next
             If Not selected Then
                 ' Falls back to the first file when the previous name no longer exists. Changing
-                ' SelectedIndex raises SelectedIndexChanged, which updates AppSettings.amx.
+                ' SelectedIndex raises SelectedIndexChanged, which updates AppSettings.DoodleFileName.
                 .SelectedIndex = 0
             End If
         End With
     End Sub
     Private Sub OnFileSelectionChanged(ByVal sender As Object, ByVal e As EventArgs) Handles DoodleComboBox.SelectedIndexChanged
         Try
-            AppSettings.amx = DoodleComboBox.SelectedItem.ToString
+            AppSettings.DoodleFileName = DoodleComboBox.SelectedItem.ToString
         Catch ex As Exception
-            AppSettings.amx = ""
+            AppSettings.DoodleFileName = ""
         End Try
 
         If DoodleFileCheckBox.Checked Then
@@ -213,14 +213,14 @@ Partial Public Class MainForm
         ' While the flag is set, the TextChanged handlers return at once, so nothing raised during
         ' the writes starts a nested save.
         _hasUnsavedChanges = True
-        Dim p_file As String = AppSettings.anm & "\" & _commandNotesPath
+        Dim p_file As String = AppSettings.DataFolder & "\" & _commandNotesPath
         ' All four memos are written on every save, whichever one changed.
         IO.File.WriteAllText(p_file, MemoTextBox.Text)
-        p_file = AppSettings.anm & "\" & _commandNotes2Path
+        p_file = AppSettings.DataFolder & "\" & _commandNotes2Path
         IO.File.WriteAllText(p_file, Memo2TextBox.Text)
-        p_file = AppSettings.anm & "\" & _commandNotes3Path
+        p_file = AppSettings.DataFolder & "\" & _commandNotes3Path
         IO.File.WriteAllText(p_file, Memo3TextBox.Text)
-        p_file = AppSettings.anm & "\" & _commandNotes4Path
+        p_file = AppSettings.DataFolder & "\" & _commandNotes4Path
         IO.File.WriteAllText(p_file, Memo4TextBox.Text)
         _hasUnsavedChanges = False
 
@@ -239,7 +239,7 @@ Partial Public Class MainForm
         MemoTextBox.Refresh()
     End Sub
     Private Sub LoadNotes()
-        Dim p_file As String = AppSettings.anm & "\" & _commandNotes4Path
+        Dim p_file As String = AppSettings.DataFolder & "\" & _commandNotes4Path
         ' The fourth file decides whether this is a first run. If it is missing, all four memos
         ' get default text and are saved.
         If Not IO.File.Exists(p_file) Then
@@ -264,13 +264,13 @@ Partial Public Class MainForm
             ' one. Otherwise the first assignment could write the older text of boxes two to four
             ' over files not yet read.
             _hasUnsavedChanges = True
-            p_file = AppSettings.anm & "\" & _commandNotesPath
+            p_file = AppSettings.DataFolder & "\" & _commandNotesPath
             MemoTextBox.Text = IO.File.ReadAllText(p_file)
-            p_file = AppSettings.anm & "\" & _commandNotes2Path
+            p_file = AppSettings.DataFolder & "\" & _commandNotes2Path
             Memo2TextBox.Text = IO.File.ReadAllText(p_file)
-            p_file = AppSettings.anm & "\" & _commandNotes3Path
+            p_file = AppSettings.DataFolder & "\" & _commandNotes3Path
             Memo3TextBox.Text = IO.File.ReadAllText(p_file)
-            p_file = AppSettings.anm & "\" & _commandNotes4Path
+            p_file = AppSettings.DataFolder & "\" & _commandNotes4Path
             Memo4TextBox.Text = IO.File.ReadAllText(p_file)
             _hasUnsavedChanges = False
         End If

@@ -273,10 +273,10 @@ Partial Public Class MainForm
 
 
     Private Sub TimeStampToggled(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles TwentyFourthOptionCheckBox.CheckedChanged
-        AppSettings.aln = TwentyFourthOptionCheckBox.Checked
+        AppSettings.MjOptionEnabled = TwentyFourthOptionCheckBox.Checked
         BuildOptionString()
         ' Enabling the option restarts the timing from now.
-        If AppSettings.aln Then
+        If AppSettings.MjOptionEnabled Then
             _startTime = VB.Now
         End If
     End Sub
@@ -287,14 +287,14 @@ Partial Public Class MainForm
             Exit Sub
         End If
         ' The flag stops re-entry: unchecking the other box fires its own CheckedChanged, which
-        ' would otherwise reset amy to 0. Example: checking this box while box 26 is checked
-        ' unchecks 26 and leaves amy = 2.
+        ' would otherwise reset ColorMode to 0. Example: checking this box while box 26 is checked
+        ' unchecks 26 and leaves ColorMode = 2.
         _hasChanges = True
         If TwentyFifthOptionCheckBox.Checked Then
             TwentySixthOptionCheckBox.Checked = False
-            AppSettings.amy = 2
+            AppSettings.ColorMode = 2
         Else
-            AppSettings.amy = 0
+            AppSettings.ColorMode = 0
         End If
         BuildOptionString()
         _hasChanges = False
@@ -306,13 +306,13 @@ Partial Public Class MainForm
             Exit Sub
         End If
         ' The flag stops re-entry from the other box's handler, so the two boxes stay mutually
-        ' exclusive and both unchecked means amy = 0.
+        ' exclusive and both unchecked means ColorMode = 0.
         _hasChanges = True
         If TwentySixthOptionCheckBox.Checked Then
             TwentyFifthOptionCheckBox.Checked = False
-            AppSettings.amy = 1
+            AppSettings.ColorMode = 1
         Else
-            AppSettings.amy = 0
+            AppSettings.ColorMode = 0
         End If
         BuildOptionString()
         _hasChanges = False
