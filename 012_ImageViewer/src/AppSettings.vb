@@ -10,29 +10,29 @@ Public Module AppSettings
     ' 主なオプション (MainForm.6 の各ハンドラが書き、BuildCommandLine / BuildOptionString が読み、LoadOptionsFromSettings が戻し、ConfigStore が保存する)
 
     ' 透過 FirstOptionCheckBox
-    Public FadeEnabled As Boolean
+    Public TransparentEnabled As Boolean
     Public Property FirstOption As Boolean
         Get
-            Return FadeEnabled
+            Return TransparentEnabled
         End Get
         Set(ByVal value As Boolean)
-            FadeEnabled = value
+            TransparentEnabled = value
         End Set
     End Property
     Public Property UseTransparent As Boolean
         Get
-            Return FadeEnabled
+            Return TransparentEnabled
         End Get
         Set(ByVal value As Boolean)
-            FadeEnabled = value
+            TransparentEnabled = value
         End Set
     End Property
     Public Property Transparent As Boolean
         Get
-            Return FadeEnabled
+            Return TransparentEnabled
         End Get
         Set(ByVal value As Boolean)
-            FadeEnabled = value
+            TransparentEnabled = value
         End Set
     End Property
 
@@ -56,40 +56,40 @@ Public Module AppSettings
     End Property
 
     ' 時報 ThirdOptionCheckBox
-    Public AltEnabled As Boolean
+    Public TimeSignalEnabled As Boolean
     Public Property ThirdOption As Boolean
         Get
-            Return AltEnabled
+            Return TimeSignalEnabled
         End Get
         Set(ByVal value As Boolean)
-            AltEnabled = value
+            TimeSignalEnabled = value
         End Set
     End Property
     Public Property UseTimeSignal As Boolean
         Get
-            Return AltEnabled
+            Return TimeSignalEnabled
         End Get
         Set(ByVal value As Boolean)
-            AltEnabled = value
+            TimeSignalEnabled = value
         End Set
     End Property
 
     ' フェードインアウト FourthOptionCheckBox
-    Public FormEnabled As Boolean
+    Public FadeInOutEnabled As Boolean
     Public Property FourthOption As Boolean
         Get
-            Return FormEnabled
+            Return FadeInOutEnabled
         End Get
         Set(ByVal value As Boolean)
-            FormEnabled = value
+            FadeInOutEnabled = value
         End Set
     End Property
     Public Property UseFadeInOut As Boolean
         Get
-            Return FormEnabled
+            Return FadeInOutEnabled
         End Get
         Set(ByVal value As Boolean)
-            FormEnabled = value
+            FadeInOutEnabled = value
         End Set
     End Property
 

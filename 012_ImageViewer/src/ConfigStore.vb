@@ -201,15 +201,15 @@ Public Class ConfigStore
         AppSettings.ZoomPercent = 100
         AppSettings.DisplayTimeSeconds = 5
         AppSettings.OpacityPercent = 50
-        AppSettings.FadeEnabled = False
+        AppSettings.TransparentEnabled = False
         AppSettings.ShapeName = "フチぼかし"
         AppSettings.SizePercent = 70
         AppSettings.OffsetX = 50
         AppSettings.OffsetY = 50
         AppSettings.TextOpacity = 100
         AppSettings.AutoFitEnabled = False
-        AppSettings.AltEnabled = False
-        AppSettings.FormEnabled = True
+        AppSettings.TimeSignalEnabled = False
+        AppSettings.FadeInOutEnabled = True
         AppSettings.PositionEnabled = False
         AppSettings.ZoomEnabled = False
         AppSettings.DisplayTimeEnabled = False
@@ -372,8 +372,8 @@ Public Class ConfigStore
         SavedShadowOffset = AppSettings.OpacityPercent
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.FadeEnabled)
-        SavedBlurEdge = AppSettings.FadeEnabled
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.TransparentEnabled)
+        SavedBlurEdge = AppSettings.TransparentEnabled
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = AppSettings.ShapeName
@@ -400,12 +400,12 @@ Public Class ConfigStore
         SavedOverlayText = AppSettings.MessageText
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.AltEnabled)
-        SavedOptionOne = AppSettings.AltEnabled
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.TimeSignalEnabled)
+        SavedOptionOne = AppSettings.TimeSignalEnabled
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.FormEnabled)
-        SavedOptionTwo = AppSettings.FormEnabled
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.FadeInOutEnabled)
+        SavedOptionTwo = AppSettings.FadeInOutEnabled
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.PositionEnabled)
@@ -711,7 +711,7 @@ Public Class ConfigStore
         i += 1
         If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.OpacityPercent = CInt(ParseNumber(Tag))
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.FadeEnabled = ParseBool(Tag)
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.TransparentEnabled = ParseBool(Tag)
         i += 1
         If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.ShapeName = Tag
         i += 1
@@ -725,9 +725,9 @@ Public Class ConfigStore
         i += 1
         If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.MessageText = Tag
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.AltEnabled = ParseBool(Tag)
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.TimeSignalEnabled = ParseBool(Tag)
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.FormEnabled = ParseBool(Tag)
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.FadeInOutEnabled = ParseBool(Tag)
         i += 1
         If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.PositionEnabled = ParseBool(Tag)
         i += 1

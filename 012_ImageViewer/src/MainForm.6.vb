@@ -47,7 +47,7 @@ Partial Public Class MainForm
             If AppSettings.OpacityEnabled Then
                 If AppSettings.OpacityPercent > 0 Then _commandArgument &= "/H" & AppSettings.OpacityPercent
             End If
-            If AppSettings.FadeEnabled Then _commandArgument &= "/T"
+            If AppSettings.TransparentEnabled Then _commandArgument &= "/T"
             If AppSettings.ShapeEnabled Then
                 If AppSettings.ShapeName <> "なし" Then
                     Select Case AppSettings.ShapeName
@@ -73,8 +73,8 @@ Partial Public Class MainForm
             If AppSettings.SizeEnabled Then
                 If AppSettings.SizePercent > 0 Then _commandArgument &= "/S=" & AppSettings.SizePercent
             End If
-            If AppSettings.AltEnabled Then _commandArgument &= "/A"
-            If AppSettings.FormEnabled Then _commandArgument &= "/F"
+            If AppSettings.TimeSignalEnabled Then _commandArgument &= "/A"
+            If AppSettings.FadeInOutEnabled Then _commandArgument &= "/F"
             If AppSettings.OffsetEnabled Then _commandArgument &= "/X" & AppSettings.OffsetX & "/Y" & AppSettings.OffsetY
             If AppSettings.ColorEnabled Then
                 ' ColorMode 0 emits nothing, 1 gives /GR and 2 gives /SEP. Modes 3 to 7 become
@@ -333,9 +333,9 @@ Partial Public Class MainForm
         If AppSettings.StartSecondEnabled Then StartSecondLabel.Text = "開始秒" & AppSettings.StartSecond
         Dim tss As Boolean = False
         ' The button is enabled only for a display time of 20 s or less, or for opacity of 75% or
-        ' less with fade on. An image path is required as well.
+        ' less with transparency on. An image path is required as well.
         If AppSettings.DisplayTimeEnabled And AppSettings.DisplayTimeSeconds <= 20 Then tss = True
-        If AppSettings.OpacityEnabled And AppSettings.OpacityPercent <= 75 And AppSettings.FadeEnabled Then tss = True
+        If AppSettings.OpacityEnabled And AppSettings.OpacityPercent <= 75 And AppSettings.TransparentEnabled Then tss = True
         ' In VB string comparison, Nothing equals "", so an unset path also disables the button.
         If _imagePath = "" Then tss = False
         Button03.Enabled = tss
@@ -438,7 +438,7 @@ Partial Public Class MainForm
         If AppSettings.OpacityEnabled Then
             ThirdValueSpinner.Enabled = True
             SeventhScrollBar.Enabled = True
-            ' Opacity and the alternate option exclude each other. Display time, fade, form and
+            ' Opacity and the time signal exclude each other. Display time, transparency, fade-in/out and
             ' text do the same at their own handlers.
             ThirdOptionCheckBox.Checked = False
         Else
@@ -447,11 +447,11 @@ Partial Public Class MainForm
         End If
         BuildOptionString()
     End Sub
-    Private Sub OnFadeCheckedChanged(ByVal asen As System.Object, ByVal as_ As System.EventArgs) Handles FirstOptionCheckBox.CheckedChanged
-        AppSettings.FadeEnabled = FirstOptionCheckBox.Checked
-        If AppSettings.FadeEnabled Then
+    Private Sub OnTransparentCheckedChanged(ByVal asen As System.Object, ByVal as_ As System.EventArgs) Handles FirstOptionCheckBox.CheckedChanged
+        AppSettings.TransparentEnabled = FirstOptionCheckBox.Checked
+        If AppSettings.TransparentEnabled Then
             ThirdOptionCheckBox.Checked = False
-            ' Fade caps opacity at 65 and turns opacity on. It only lowers the value, never raises
+            ' Transparency caps opacity at 65 and turns opacity on. It only lowers the value, never raises
             ' it. Setting the spinner runs OnOpacityValueChanged, which updates the label and
             ' scroll bar.
             If AppSettings.OpacityPercent > 65 Then
@@ -506,10 +506,10 @@ Partial Public Class MainForm
         End If
         BuildOptionString()
     End Sub
-    Private Sub OnAltCheckedChanged(ByVal asen As System.Object, ByVal as_ As System.EventArgs) Handles ThirdOptionCheckBox.CheckedChanged
-        AppSettings.AltEnabled = ThirdOptionCheckBox.Checked
-        ' The alternate option clears display time, opacity, fade, form and text.
-        If AppSettings.AltEnabled Then
+    Private Sub OnTimeSignalCheckedChanged(ByVal asen As System.Object, ByVal as_ As System.EventArgs) Handles ThirdOptionCheckBox.CheckedChanged
+        AppSettings.TimeSignalEnabled = ThirdOptionCheckBox.Checked
+        ' The time signal clears display time, opacity, transparency, fade-in/out and text.
+        If AppSettings.TimeSignalEnabled Then
             SeventhOptionCheckBox.Checked = False
             EighthOptionCheckBox.Checked = False
             FirstOptionCheckBox.Checked = False
@@ -518,9 +518,9 @@ Partial Public Class MainForm
         End If
         BuildOptionString()
     End Sub
-    Private Sub OnFormCheckedChanged(ByVal asen As System.Object, ByVal as_ As System.EventArgs) Handles FourthOptionCheckBox.CheckedChanged
-        AppSettings.FormEnabled = FourthOptionCheckBox.Checked
-        If AppSettings.FormEnabled Then
+    Private Sub OnFadeInOutCheckedChanged(ByVal asen As System.Object, ByVal as_ As System.EventArgs) Handles FourthOptionCheckBox.CheckedChanged
+        AppSettings.FadeInOutEnabled = FourthOptionCheckBox.Checked
+        If AppSettings.FadeInOutEnabled Then
             ThirdOptionCheckBox.Checked = False
         End If
         BuildOptionString()
