@@ -1404,29 +1404,29 @@ Public Module AppSettings
     End Property
 
     ' 時間比 NumericUpDown23
-    Public LineOpacity As Integer
+    Public LineTimeRatio As Integer
     Public Property NumberValue23 As Integer
         Get
-            Return LineOpacity
+            Return LineTimeRatio
         End Get
         Set(ByVal value As Integer)
-            LineOpacity = value
+            LineTimeRatio = value
         End Set
     End Property
     Public Property TrajectoryTimeRatio As Integer
         Get
-            Return LineOpacity
+            Return LineTimeRatio
         End Get
         Set(ByVal value As Integer)
-            LineOpacity = value
+            LineTimeRatio = value
         End Set
     End Property
     Public Property RepeatCount As Integer
         Get
-            Return LineOpacity
+            Return LineTimeRatio
         End Get
         Set(ByVal value As Integer)
-            LineOpacity = value
+            LineTimeRatio = value
         End Set
     End Property
 
@@ -1512,48 +1512,48 @@ Public Module AppSettings
     End Property
 
     ' 秒 CheckBox34
-    Public LineLoopSpeedEnabled As Boolean
+    Public LineLoopSecondsEnabled As Boolean
     Public Property CheckValue34 As Boolean
         Get
-            Return LineLoopSpeedEnabled
+            Return LineLoopSecondsEnabled
         End Get
         Set(ByVal value As Boolean)
-            LineLoopSpeedEnabled = value
+            LineLoopSecondsEnabled = value
         End Set
     End Property
     Public Property TrajectoryRepeatBySeconds As Boolean
         Get
-            Return LineLoopSpeedEnabled
+            Return LineLoopSecondsEnabled
         End Get
         Set(ByVal value As Boolean)
-            LineLoopSpeedEnabled = value
+            LineLoopSecondsEnabled = value
         End Set
     End Property
     Public Property RoundTrip As Boolean
         Get
-            Return LineLoopSpeedEnabled
+            Return LineLoopSecondsEnabled
         End Get
         Set(ByVal value As Boolean)
-            LineLoopSpeedEnabled = value
+            LineLoopSecondsEnabled = value
         End Set
     End Property
 
     ' 繰り返し秒 NumericUpDown36
-    Public LineLoopSpeed As Integer
+    Public LineLoopSeconds As Integer
     Public Property NumberValue36 As Integer
         Get
-            Return LineLoopSpeed
+            Return LineLoopSeconds
         End Get
         Set(ByVal value As Integer)
-            LineLoopSpeed = value
+            LineLoopSeconds = value
         End Set
     End Property
     Public Property TrajectoryRepeatSeconds As Integer
         Get
-            Return LineLoopSpeed
+            Return LineLoopSeconds
         End Get
         Set(ByVal value As Integer)
-            LineLoopSpeed = value
+            LineLoopSeconds = value
         End Set
     End Property
 
@@ -2082,56 +2082,56 @@ Public Module AppSettings
     End Property
 
     ' 注釈 CommentCheckBox
-    Public RemoveZeroEnabled As Boolean
+    Public AnnotationEnabled As Boolean
     Public Property CommentEnabled As Boolean
         Get
-            Return RemoveZeroEnabled
+            Return AnnotationEnabled
         End Get
         Set(ByVal value As Boolean)
-            RemoveZeroEnabled = value
+            AnnotationEnabled = value
         End Set
     End Property
     Public Property UseAnnotation As Boolean
         Get
-            Return RemoveZeroEnabled
+            Return AnnotationEnabled
         End Get
         Set(ByVal value As Boolean)
-            RemoveZeroEnabled = value
+            AnnotationEnabled = value
         End Set
     End Property
     Public Property UseFileName As Boolean
         Get
-            Return RemoveZeroEnabled
+            Return AnnotationEnabled
         End Get
         Set(ByVal value As Boolean)
-            RemoveZeroEnabled = value
+            AnnotationEnabled = value
         End Set
     End Property
 
     ' 注釈ファイル名 CommentTextBox
-    Public RemoveZeroValue As String = ""
+    Public AnnotationFileName As String = ""
     Public Property CommentText As String
         Get
-            Return RemoveZeroValue
+            Return AnnotationFileName
         End Get
         Set(ByVal value As String)
-            RemoveZeroValue = value
+            AnnotationFileName = value
         End Set
     End Property
     Public Property AnnotationText As String
         Get
-            Return RemoveZeroValue
+            Return AnnotationFileName
         End Get
         Set(ByVal value As String)
-            RemoveZeroValue = value
+            AnnotationFileName = value
         End Set
     End Property
     Public Property FileName As String
         Get
-            Return RemoveZeroValue
+            Return AnnotationFileName
         End Get
         Set(ByVal value As String)
-            RemoveZeroValue = value
+            AnnotationFileName = value
         End Set
     End Property
 

@@ -241,13 +241,13 @@ Public Class ConfigStore
         AppSettings.LineEnabled = False
         AppSettings.TrajectoryNumber = 1
         AppSettings.LineLoopEnabled = True
-        AppSettings.LineOpacity = 100
+        AppSettings.LineTimeRatio = 100
         AppSettings.DisplaySelectEnabled = False
         AppSettings.DisplayIndex = 0
         AppSettings.LineLoopCountEnabled = False
         AppSettings.LineLoopCount = 5
-        AppSettings.LineLoopSpeedEnabled = False
-        AppSettings.LineLoopSpeed = 30
+        AppSettings.LineLoopSecondsEnabled = False
+        AppSettings.LineLoopSeconds = 30
         AppSettings.SlideSeconds = 10
         AppSettings.ExtraTextA = "－"
         AppSettings.ExtraTextB = "－"
@@ -264,8 +264,8 @@ Public Class ConfigStore
         AppSettings.SnipY = 50
         AppSettings.StartSecond = 0
         AppSettings.StartSecondEnabled = False
-        AppSettings.RemoveZeroEnabled = False
-        AppSettings.RemoveZeroValue = "Viewerで使用"
+        AppSettings.AnnotationEnabled = False
+        AppSettings.AnnotationFileName = "Viewerで使用"
         AppSettings.SlideAlways = False
         AppSettings.SlideOnce = True
         AppSettings.SlideRightButtonEnd = True
@@ -538,8 +538,8 @@ Public Class ConfigStore
         SavedValueB = AppSettings.TrajectoryNumber
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.LineOpacity)
-        SavedValueC = AppSettings.LineOpacity
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.LineTimeRatio)
+        SavedValueC = AppSettings.LineTimeRatio
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.LineLoopEnabled)
@@ -558,16 +558,16 @@ Public Class ConfigStore
         SavedFlagP = AppSettings.LineLoopCountEnabled
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.LineLoopSpeedEnabled)
-        SavedFlagQ = AppSettings.LineLoopSpeedEnabled
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.LineLoopSecondsEnabled)
+        SavedFlagQ = AppSettings.LineLoopSecondsEnabled
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.LineLoopCount)
         SavedSizeA = AppSettings.LineLoopCount
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.LineLoopSpeed)
-        SavedSizeB = AppSettings.LineLoopSpeed
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.LineLoopSeconds)
+        SavedSizeB = AppSettings.LineLoopSeconds
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.SquareEnabled)
@@ -649,12 +649,12 @@ Public Class ConfigStore
         SavedCountD = AppSettings.StartSecond
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.RemoveZeroEnabled)
-        SavedFlagU = AppSettings.RemoveZeroEnabled
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.AnnotationEnabled)
+        SavedFlagU = AppSettings.AnnotationEnabled
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = AppSettings.RemoveZeroValue
-        SavedNote = AppSettings.RemoveZeroValue
+        設定保存(一連設定保存雛形_dim) = AppSettings.AnnotationFileName
+        SavedNote = AppSettings.AnnotationFileName
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.SlideAlways)
@@ -793,7 +793,7 @@ Public Class ConfigStore
         i += 1
         If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.TrajectoryNumber = CInt(ParseNumber(Tag))
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.LineOpacity = CInt(ParseNumber(Tag))
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.LineTimeRatio = CInt(ParseNumber(Tag))
         i += 1
         If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.LineLoopEnabled = ParseBool(Tag)
         i += 1
@@ -803,11 +803,11 @@ Public Class ConfigStore
         i += 1
         If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.LineLoopCountEnabled = ParseBool(Tag)
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.LineLoopSpeedEnabled = ParseBool(Tag)
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.LineLoopSecondsEnabled = ParseBool(Tag)
         i += 1
         If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.LineLoopCount = CInt(ParseNumber(Tag))
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.LineLoopSpeed = CInt(ParseNumber(Tag))
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.LineLoopSeconds = CInt(ParseNumber(Tag))
         i += 1
         If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.SquareEnabled = ParseBool(Tag)
         i += 1
@@ -847,9 +847,9 @@ Public Class ConfigStore
         i += 1
         If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.StartSecond = CInt(ParseNumber(Tag))
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.RemoveZeroEnabled = ParseBool(Tag)
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.AnnotationEnabled = ParseBool(Tag)
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.RemoveZeroValue = Tag
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.AnnotationFileName = Tag
         i += 1
         If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.SlideAlways = ParseBool(Tag)
         i += 1

@@ -5,7 +5,7 @@ Partial Public Class MainForm
 
     Private Sub BuildCommandLine()
         _commandArgument = ""
-        If AppSettings.RemoveZeroEnabled Then _commandArgument &= "/REM0" & AppSettings.RemoveZeroValue
+        If AppSettings.AnnotationEnabled Then _commandArgument &= "/REM0" & AppSettings.AnnotationFileName
         ' When both display selection and always-display are on, every other option is skipped and
         ' the string holds only any /REM0 prefix, /ADn and /MJ.
         If AppSettings.DisplaySelectEnabled And AppSettings.AlwaysDisplayEnabled Then
@@ -183,16 +183,16 @@ Partial Public Class MainForm
                     Case 4
                         _commandArgument &= "/LINEP" & NumericUpDown20.Value
                 End Select
-                ' An opacity of 100 is treated as the default and omitted. /LT then takes its
+                ' A time ratio of 100 is treated as the default and omitted. /LT then takes its
                 ' number from NumericUpDown23.
-                If AppSettings.LineOpacity <> 100 Then _commandArgument &= "/LT" & NumericUpDown23.Value
+                If AppSettings.LineTimeRatio <> 100 Then _commandArgument &= "/LT" & NumericUpDown23.Value
                 If AppSettings.LineLoopEnabled Then
-                    ' A loop count takes precedence over a loop speed. With neither set, a bare
+                    ' A loop count takes precedence over loop seconds. With neither set, a bare
                     ' /LLP is emitted.
                     If AppSettings.LineLoopCountEnabled = True Then
                         _commandArgument &= "/LLP" & AppSettings.LineLoopCount
-                    ElseIf AppSettings.LineLoopSpeedEnabled Then
-                        _commandArgument &= "/LLPS" & AppSettings.LineLoopSpeed
+                    ElseIf AppSettings.LineLoopSecondsEnabled Then
+                        _commandArgument &= "/LLPS" & AppSettings.LineLoopSeconds
                     Else
                         _commandArgument &= "/LLP"
                     End If
