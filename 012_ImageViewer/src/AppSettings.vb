@@ -561,34 +561,18 @@ Public Module AppSettings
     End Property
 
     ' 文字色 ThirdSelectionComboBox
-    Public TextLayoutName As String = ""
+    Public TextColorName As String = ""
     Public Property ThirdSelectionText As String
         Get
-            Return TextLayoutName
+            Return TextColorName
         End Get
         Set(ByVal value As String)
-            TextLayoutName = value
-        End Set
-    End Property
-    Public Property TextColorName As String
-        Get
-            Return TextLayoutName
-        End Get
-        Set(ByVal value As String)
-            TextLayoutName = value
+            TextColorName = value
         End Set
     End Property
 
     ' その番号
-    Public TextLayoutIndex As Integer
-    Public Property TextPosition As Integer
-        Get
-            Return TextLayoutIndex
-        End Get
-        Set(ByVal value As Integer)
-            TextLayoutIndex = value
-        End Set
-    End Property
+    Public TextColorIndex As Integer
 
     ' 色2 FourthSelectionComboBox
     Public ExtraTextA As String = ""

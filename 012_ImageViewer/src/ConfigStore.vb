@@ -219,7 +219,7 @@ Public Class ConfigStore
         AppSettings.OffsetEnabled = False
         AppSettings.TextEnabled = False
         AppSettings.MessageText = "半透明@\nViewer"
-        AppSettings.TextLayoutName = "赤"
+        AppSettings.TextColorName = "赤"
         AppSettings.FontEnabled = False
         AppSettings.FontBold = False
         AppSettings.FontItalic = False
@@ -299,7 +299,7 @@ Public Class ConfigStore
         URコマンド一覧設定()
 
         ' By now the values from the file are already in AppSettings. ResetDefaults overwrites
-        ' only the fields it sets, so TextLayoutIndex, LineMode, SlideShowEnabled, ExtraIndexA and ExtraIndexB keep what was read from the
+        ' only the fields it sets, so TextColorIndex, LineMode, SlideShowEnabled, ExtraIndexA and ExtraIndexB keep what was read from the
         ' mismatched file. Any state other than None leads here.
         If LastResult <> SaveState.None Then
             '読込に失敗したらデフォルトで保存し直す
@@ -444,12 +444,12 @@ Public Class ConfigStore
         SavedOpacity = AppSettings.TextOpacity
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = AppSettings.TextLayoutName
-        SavedColorName = AppSettings.TextLayoutName
+        設定保存(一連設定保存雛形_dim) = AppSettings.TextColorName
+        SavedColorName = AppSettings.TextColorName
 
         一連設定保存雛形_dim += 1
-        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.TextLayoutIndex)
-        SavedColorIndex = AppSettings.TextLayoutIndex
+        設定保存(一連設定保存雛形_dim) = CStr(AppSettings.TextColorIndex)
+        SavedColorIndex = AppSettings.TextColorIndex
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.FontEnabled)
@@ -747,9 +747,9 @@ Public Class ConfigStore
         i += 1
         If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.TextOpacity = CInt(ParseNumber(Tag))
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.TextLayoutName = Tag
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.TextColorName = Tag
         i += 1
-        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.TextLayoutIndex = CInt(ParseNumber(Tag))
+        If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.TextColorIndex = CInt(ParseNumber(Tag))
         i += 1
         If i <= 一連設定保存雛形_dim Then Tag = 設定保存(i) : AppSettings.FontEnabled = ParseBool(Tag)
         i += 1

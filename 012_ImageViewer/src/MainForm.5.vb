@@ -316,17 +316,17 @@ NextProc:
                 ' both emitted.
                 Dim tempZ As String = _commandArgument
 
-                _commandArgument = _commandArgument & "/文字=""@" & AppSettings.TextPosition & AppSettings.TextContent & """"
+                _commandArgument = _commandArgument & "/文字=""@" & AppSettings.TextColorIndex & AppSettings.TextContent & """"
 
                 Dim temp1 As String = ""
 
 
                 ' A missing foreground colour defaults to 白. A missing background defaults to 黒
                 ' when a foreground is named, and to 白 otherwise. For example, fore 赤 with no back
-                ' gives "@P" & position & "赤黒" & text.
+                ' gives "@P" & colour & "赤黒" & text.
                 If AppSettings.TextForeColorName <> "" Or AppSettings.TextBackColorName <> "" Then
 
-                    temp1 = "@P" & AppSettings.TextPosition
+                    temp1 = "@P" & AppSettings.TextColorIndex
 
                     If AppSettings.TextForeColorName <> "" And AppSettings.TextForeColorIndex <> -1 Then
                         temp1 = temp1 & AppSettings.TextForeColorName

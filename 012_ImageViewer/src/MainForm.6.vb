@@ -105,17 +105,17 @@ Partial Public Class MainForm
                 ' This snapshot is taken before /MSG is added, so the extended caption form can
                 ' replace the plain /MSG rather than add a second one.
                 Dim ts1 As String = _commandArgument
-                ' Form: /MSG"@<layout index><encoded message>". MessageText is already encoded by
+                ' Form: /MSG"@<colour index><encoded message>". MessageText is already encoded by
                 ' OnMessageTextChanged, so it holds no raw quotes or slashes.
-                _commandArgument &= "/MSG""@" & AppSettings.TextLayoutIndex & AppSettings.MessageText & """"
+                _commandArgument &= "/MSG""@" & AppSettings.TextColorIndex & AppSettings.MessageText & """"
 
                 '----------拡張テロップの処理------------
                 Dim ts As String = ""
-                ' Extended form: "@P<layout><A index><B index>". Layout 2 with A index 3 and B
-                ' empty gives "@P230". Layout 2 with B filled but no B index, while A is set,
+                ' Extended form: "@P<colour><A index><B index>". Colour 2 with A index 3 and B
+                ' empty gives "@P230". Colour 2 with B filled but no B index, while A is set,
                 ' gives "@P231".
                 If AppSettings.ExtraTextA <> "" Or AppSettings.ExtraTextB <> "" Then
-                    ts = "@P" & AppSettings.TextLayoutIndex
+                    ts = "@P" & AppSettings.TextColorIndex
                     If AppSettings.ExtraTextA <> "" And Not AppSettings.ExtraIndexA = -1 Then
                         ts &= AppSettings.ExtraIndexA
                     Else
@@ -700,11 +700,11 @@ Partial Public Class MainForm
         FifthScrollBar.Value = AppSettings.TextOpacity
         BuildOptionString()
     End Sub
-    Private Sub OnLayoutSelected(ByVal asen As System.Object, ByVal as_ As System.EventArgs) Handles ThirdSelectionComboBox.SelectedIndexChanged
-        AppSettings.TextLayoutName = ThirdSelectionComboBox.SelectedItem
+    Private Sub OnTextColorSelected(ByVal asen As System.Object, ByVal as_ As System.EventArgs) Handles ThirdSelectionComboBox.SelectedIndexChanged
+        AppSettings.TextColorName = ThirdSelectionComboBox.SelectedItem
         ' The index is stored as well as the name, because BuildCommandLine writes the index as
-        ' the layout digit in /MSG.
-        AppSettings.TextLayoutIndex = ThirdSelectionComboBox.SelectedIndex
+        ' the colour digit in /MSG.
+        AppSettings.TextColorIndex = ThirdSelectionComboBox.SelectedIndex
         BuildOptionString()
         PictureBox51.Refresh()
     End Sub
