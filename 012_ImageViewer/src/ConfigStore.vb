@@ -61,88 +61,88 @@ Public Class ConfigStore
     Private checkFloatOne As Single
     Private checkFloatTwo As Single
 
-    Public SavedLayoutFlag As Boolean
-    Public SavedAnchor As String
-    Public SavedWidth As Integer
-    Public SavedBorderSize As Integer
-    Public SavedShadowOffset As Integer
-    Public SavedBlurEdge As Boolean
-    Public SavedOutlineStyle As String
-    Public SavedOutlineEnabled As Boolean
-    Public SavedOutlineWidth As Integer
-    Public SavedOutlineOpacity As Integer
-    Public SavedShadowOpacity As Integer
-    Public SavedOverlayText As String
-    Public SavedOptionOne As Boolean
-    Public SavedOptionTwo As Boolean
-    Public SavedOptionThree As Boolean
-    Public SavedOptionFour As Boolean
-    Public SavedOptionFive As Boolean
-    Public SavedOptionSix As Boolean
-    Public SavedOptionSeven As Boolean
-    Public SavedOptionEight As Boolean
-    Public SavedOptionNine As Boolean
-    Public SavedOptionTen As Boolean
-    Public SavedOpacity As Integer = 5
-    Public SavedColorName As String
-    Public SavedColorIndex As Integer
-    Public SavedFlagA As Boolean
+    Public SavedJapaneseStyleLabels As Boolean
+    Public SavedPositionName As String
+    Public SavedZoomPercent As Integer
+    Public SavedDisplayTimeSeconds As Integer
+    Public SavedOpacityPercent As Integer
+    Public SavedTransparentEnabled As Boolean
+    Public SavedShapeName As String
+    Public SavedAutoFitEnabled As Boolean
+    Public SavedSizePercent As Integer
+    Public SavedOffsetX As Integer
+    Public SavedOffsetY As Integer
+    Public SavedMessageText As String
+    Public SavedTimeSignalEnabled As Boolean
+    Public SavedFadeInOutEnabled As Boolean
+    Public SavedPositionEnabled As Boolean
+    Public SavedZoomEnabled As Boolean
+    Public SavedDisplayTimeEnabled As Boolean
+    Public SavedOpacityEnabled As Boolean
+    Public SavedShapeEnabled As Boolean
+    Public SavedSizeEnabled As Boolean
+    Public SavedOffsetEnabled As Boolean
+    Public SavedTextEnabled As Boolean
+    Public SavedTextOpacity As Integer = 5
+    Public SavedTextColorName As String
+    Public SavedTextColorIndex As Integer
+    Public SavedFontEnabled As Boolean
     Public SavedFontName As String
-    Public SavedFlagB As Boolean
-    Public SavedFlagC As Boolean
-    Public SavedFlagD As Boolean
-    Public SavedFlagE As Boolean = False
-    Public SavedFlagF As Boolean = True
-    Public SavedFlagG As Boolean = True
-    Public SavedFlagH As Boolean = True
-    Public SavedFlagI As Boolean
-    Public SavedFlagJ As Boolean
-    Public SavedFlagK As Boolean
-    Public SavedFlagL As Boolean
-    Public SavedCountA As Integer
-    Public SavedFlagM As Boolean
-    Public SavedCountB As Integer
-    Public SavedFlagN As Boolean
-    Public SavedFlagO As Boolean
-    Public SavedCountC As Integer
-    Public SavedValueA As Object
-    Public SavedValueB As Object
-    Public SavedValueC As Object
-    Public SavedValueD As Object
-    Public SavedValueE As Object
-    Public SavedValueF As Object
-    Public SavedFlagP As Boolean
-    Public SavedFlagQ As Boolean
-    Public SavedSizeA As Integer
-    Public SavedSizeB As Integer
-    Public SavedSizeC As Integer
-    Public SavedSizeD As Integer
-    Public SavedSizeE As Integer
-    Public SavedSizeF As Integer
-    Public SavedLabelA As String
-    Public SavedIndexA As Integer
-    Public SavedLabelB As String
-    Public SavedIndexB As Integer
-    Public SavedFlagR As Boolean = False
-    Public SavedFlagS As Boolean = False
-    Public SavedMarginA As Integer = 10
-    Public SavedMarginB As Integer = 90
-    Public SavedMarginC As Integer = 10
-    Public SavedMarginD As Integer = 90
-    Public SavedMarginE As Integer = 90
-    Public SavedMarginF As Integer = 50
-    Public SavedMarginG As Integer = 50
-    Public SavedFlagT As Boolean
-    Public SavedCountD As Integer
-    Public SavedFlagU As Boolean
-    Public SavedNote As String
-    Public SavedFlagV As Boolean = False
-    Public SavedFlagW As Boolean = False
-    Public SavedFlagX As Boolean = False
-    Public SavedFlagY As Boolean = False
-    Public SavedLevelA As Integer
-    Public SavedLevelB As Integer
-    Public SavedValueG As Object
+    Public SavedFontBold As Boolean
+    Public SavedFontItalic As Boolean
+    Public SavedFontUnderline As Boolean
+    Public SavedClockEnabled As Boolean = False
+    Public SavedClockShowB As Boolean = True
+    Public SavedClockShowM As Boolean = True
+    Public SavedClockShowD As Boolean = True
+    Public SavedSaveEnabled As Boolean
+    Public SavedColorMode As Boolean
+    Public SavedFormModeEnabled As Boolean
+    Public SavedFormModeExtra As Boolean
+    Public SavedFormModeValue As Integer
+    Public SavedFormMinEnabled As Boolean
+    Public SavedFormMinValue As Integer
+    Public SavedColorEnabled As Boolean
+    Public SavedDisplaySelectEnabled As Boolean
+    Public SavedDisplayIndex As Integer
+    Public SavedLineEnabled As Object
+    Public SavedTrajectoryNumber As Object
+    Public SavedLineTimeRatio As Object
+    Public SavedLineLoopEnabled As Object
+    Public SavedKakuValue As Object
+    Public SavedKakuEnabled As Object
+    Public SavedLineLoopCountEnabled As Boolean
+    Public SavedLineLoopSecondsEnabled As Boolean
+    Public SavedLineLoopCount As Integer
+    Public SavedLineLoopSeconds As Integer
+    Public SavedSquareEnabled As Integer
+    Public SavedLineMode As Integer
+    Public SavedSlideShowEnabled As Integer
+    Public SavedSlideSeconds As Integer
+    Public SavedExtraTextA As String
+    Public SavedExtraIndexA As Integer
+    Public SavedExtraTextB As String
+    Public SavedExtraIndexB As Integer
+    Public SavedSnipEdgeEnabled As Boolean = False
+    Public SavedSnipSizeEnabled As Boolean = False
+    Public SavedSnipUp As Integer = 10
+    Public SavedSnipDown As Integer = 90
+    Public SavedSnipLeft As Integer = 10
+    Public SavedSnipRight As Integer = 90
+    Public SavedSnipSize As Integer = 90
+    Public SavedSnipX As Integer = 50
+    Public SavedSnipY As Integer = 50
+    Public SavedStartSecondEnabled As Boolean
+    Public SavedStartSecond As Integer
+    Public SavedAnnotationEnabled As Boolean
+    Public SavedAnnotationFileName As String
+    Public SavedSlideAlways As Boolean = False
+    Public SavedSlideOnce As Boolean = False
+    Public SavedSlideRightButtonEnd As Boolean = False
+    Public SavedSlideNumberEnabled As Boolean = False
+    Public SavedSlideNumberPosition As Integer
+    Public SavedSlideOrder As Integer
+    Public SavedSlideBackground As Object
 
     Public Sub Initialize()
 
@@ -353,107 +353,107 @@ Public Class ConfigStore
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.JapaneseStyleLabels)
         ' The Saved* fields are set only in this method. They hold a snapshot of exactly what the
         ' last save wrote.
-        SavedLayoutFlag = AppSettings.JapaneseStyleLabels
+        SavedJapaneseStyleLabels = AppSettings.JapaneseStyleLabels
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = AppSettings.PositionName
-        SavedAnchor = AppSettings.PositionName
+        SavedPositionName = AppSettings.PositionName
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.ZoomPercent)
-        SavedWidth = AppSettings.ZoomPercent
+        SavedZoomPercent = AppSettings.ZoomPercent
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.DisplayTimeSeconds)
-        SavedBorderSize = AppSettings.DisplayTimeSeconds
+        SavedDisplayTimeSeconds = AppSettings.DisplayTimeSeconds
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.OpacityPercent)
-        SavedShadowOffset = AppSettings.OpacityPercent
+        SavedOpacityPercent = AppSettings.OpacityPercent
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.TransparentEnabled)
-        SavedBlurEdge = AppSettings.TransparentEnabled
+        SavedTransparentEnabled = AppSettings.TransparentEnabled
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = AppSettings.ShapeName
-        SavedOutlineStyle = AppSettings.ShapeName
+        SavedShapeName = AppSettings.ShapeName
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.AutoFitEnabled)
-        SavedOutlineEnabled = AppSettings.AutoFitEnabled
+        SavedAutoFitEnabled = AppSettings.AutoFitEnabled
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.SizePercent)
-        SavedOutlineWidth = AppSettings.SizePercent
+        SavedSizePercent = AppSettings.SizePercent
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.OffsetX)
-        SavedOutlineOpacity = AppSettings.OffsetX
+        SavedOffsetX = AppSettings.OffsetX
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.OffsetY)
-        SavedShadowOpacity = AppSettings.OffsetY
+        SavedOffsetY = AppSettings.OffsetY
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = AppSettings.MessageText
-        SavedOverlayText = AppSettings.MessageText
+        SavedMessageText = AppSettings.MessageText
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.TimeSignalEnabled)
-        SavedOptionOne = AppSettings.TimeSignalEnabled
+        SavedTimeSignalEnabled = AppSettings.TimeSignalEnabled
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.FadeInOutEnabled)
-        SavedOptionTwo = AppSettings.FadeInOutEnabled
+        SavedFadeInOutEnabled = AppSettings.FadeInOutEnabled
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.PositionEnabled)
-        SavedOptionThree = AppSettings.PositionEnabled
+        SavedPositionEnabled = AppSettings.PositionEnabled
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.ZoomEnabled)
-        SavedOptionFour = AppSettings.ZoomEnabled
+        SavedZoomEnabled = AppSettings.ZoomEnabled
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.DisplayTimeEnabled)
-        SavedOptionFive = AppSettings.DisplayTimeEnabled
+        SavedDisplayTimeEnabled = AppSettings.DisplayTimeEnabled
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.OpacityEnabled)
-        SavedOptionSix = AppSettings.OpacityEnabled
+        SavedOpacityEnabled = AppSettings.OpacityEnabled
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.ShapeEnabled)
-        SavedOptionSeven = AppSettings.ShapeEnabled
+        SavedShapeEnabled = AppSettings.ShapeEnabled
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.SizeEnabled)
-        SavedOptionEight = AppSettings.SizeEnabled
+        SavedSizeEnabled = AppSettings.SizeEnabled
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.OffsetEnabled)
-        SavedOptionNine = AppSettings.OffsetEnabled
+        SavedOffsetEnabled = AppSettings.OffsetEnabled
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.TextEnabled)
-        SavedOptionTen = AppSettings.TextEnabled
+        SavedTextEnabled = AppSettings.TextEnabled
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.TextOpacity)
-        SavedOpacity = AppSettings.TextOpacity
+        SavedTextOpacity = AppSettings.TextOpacity
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = AppSettings.TextColorName
-        SavedColorName = AppSettings.TextColorName
+        SavedTextColorName = AppSettings.TextColorName
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.TextColorIndex)
-        SavedColorIndex = AppSettings.TextColorIndex
+        SavedTextColorIndex = AppSettings.TextColorIndex
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.FontEnabled)
-        SavedFlagA = AppSettings.FontEnabled
+        SavedFontEnabled = AppSettings.FontEnabled
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = AppSettings.FontName
@@ -461,228 +461,228 @@ Public Class ConfigStore
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.FontBold)
-        SavedFlagB = AppSettings.FontBold
+        SavedFontBold = AppSettings.FontBold
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.FontItalic)
-        SavedFlagC = AppSettings.FontItalic
+        SavedFontItalic = AppSettings.FontItalic
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.FontUnderline)
-        SavedFlagD = AppSettings.FontUnderline
+        SavedFontUnderline = AppSettings.FontUnderline
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.ClockEnabled)
-        SavedFlagE = AppSettings.ClockEnabled
+        SavedClockEnabled = AppSettings.ClockEnabled
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.ClockShowB)
-        SavedFlagF = AppSettings.ClockShowB
+        SavedClockShowB = AppSettings.ClockShowB
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.ClockShowM)
-        SavedFlagG = AppSettings.ClockShowM
+        SavedClockShowM = AppSettings.ClockShowM
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.ClockShowD)
-        SavedFlagH = AppSettings.ClockShowD
+        SavedClockShowD = AppSettings.ClockShowD
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.SaveEnabled)
-        SavedFlagI = AppSettings.SaveEnabled
+        SavedSaveEnabled = AppSettings.SaveEnabled
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.ColorMode)
         ' CBool is True for any non-zero ColorMode, so 2 gives True here while the file keeps the number
         ' 2.
-        SavedFlagJ = CBool(AppSettings.ColorMode)
+        SavedColorMode = CBool(AppSettings.ColorMode)
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.FormModeEnabled)
-        SavedFlagK = AppSettings.FormModeEnabled
+        SavedFormModeEnabled = AppSettings.FormModeEnabled
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.FormModeExtra)
-        SavedFlagL = AppSettings.FormModeExtra
+        SavedFormModeExtra = AppSettings.FormModeExtra
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.FormModeValue)
-        SavedCountA = AppSettings.FormModeValue
+        SavedFormModeValue = AppSettings.FormModeValue
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.FormMinEnabled)
-        SavedFlagM = AppSettings.FormMinEnabled
+        SavedFormMinEnabled = AppSettings.FormMinEnabled
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.FormMinValue)
-        SavedCountB = AppSettings.FormMinValue
+        SavedFormMinValue = AppSettings.FormMinValue
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.ColorEnabled)
-        SavedFlagN = AppSettings.ColorEnabled
+        SavedColorEnabled = AppSettings.ColorEnabled
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.DisplaySelectEnabled)
-        SavedFlagO = AppSettings.DisplaySelectEnabled
+        SavedDisplaySelectEnabled = AppSettings.DisplaySelectEnabled
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.DisplayIndex)
-        SavedCountC = AppSettings.DisplayIndex
+        SavedDisplayIndex = AppSettings.DisplayIndex
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.LineEnabled)
-        SavedValueA = AppSettings.LineEnabled
+        SavedLineEnabled = AppSettings.LineEnabled
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.TrajectoryNumber)
-        SavedValueB = AppSettings.TrajectoryNumber
+        SavedTrajectoryNumber = AppSettings.TrajectoryNumber
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.LineTimeRatio)
-        SavedValueC = AppSettings.LineTimeRatio
+        SavedLineTimeRatio = AppSettings.LineTimeRatio
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.LineLoopEnabled)
-        SavedValueD = AppSettings.LineLoopEnabled
+        SavedLineLoopEnabled = AppSettings.LineLoopEnabled
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.KakuValue)
-        SavedValueE = AppSettings.KakuValue
+        SavedKakuValue = AppSettings.KakuValue
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.KakuEnabled)
-        SavedValueF = AppSettings.KakuEnabled
+        SavedKakuEnabled = AppSettings.KakuEnabled
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.LineLoopCountEnabled)
-        SavedFlagP = AppSettings.LineLoopCountEnabled
+        SavedLineLoopCountEnabled = AppSettings.LineLoopCountEnabled
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.LineLoopSecondsEnabled)
-        SavedFlagQ = AppSettings.LineLoopSecondsEnabled
+        SavedLineLoopSecondsEnabled = AppSettings.LineLoopSecondsEnabled
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.LineLoopCount)
-        SavedSizeA = AppSettings.LineLoopCount
+        SavedLineLoopCount = AppSettings.LineLoopCount
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.LineLoopSeconds)
-        SavedSizeB = AppSettings.LineLoopSeconds
+        SavedLineLoopSeconds = AppSettings.LineLoopSeconds
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.SquareEnabled)
-        ' CInt of a Boolean gives -1 for True and 0 for False, so SavedSizeC holds -1 when SquareEnabled is
+        ' CInt of a Boolean gives -1 for True and 0 for False, so SavedSquareEnabled holds -1 when SquareEnabled is
         ' set, and the file stores "True".
-        SavedSizeC = CInt(AppSettings.SquareEnabled)
+        SavedSquareEnabled = CInt(AppSettings.SquareEnabled)
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.LineMode)
-        SavedSizeD = AppSettings.LineMode
+        SavedLineMode = AppSettings.LineMode
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.SlideShowEnabled)
         ' As with SquareEnabled, True becomes -1 here.
-        SavedSizeE = CInt(AppSettings.SlideShowEnabled)
+        SavedSlideShowEnabled = CInt(AppSettings.SlideShowEnabled)
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.SlideSeconds)
-        SavedSizeF = AppSettings.SlideSeconds
+        SavedSlideSeconds = AppSettings.SlideSeconds
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = AppSettings.ExtraTextA
-        SavedLabelA = AppSettings.ExtraTextA
+        SavedExtraTextA = AppSettings.ExtraTextA
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.ExtraIndexA)
-        SavedIndexA = AppSettings.ExtraIndexA
+        SavedExtraIndexA = AppSettings.ExtraIndexA
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = AppSettings.ExtraTextB
-        SavedLabelB = AppSettings.ExtraTextB
+        SavedExtraTextB = AppSettings.ExtraTextB
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.ExtraIndexB)
-        SavedIndexB = AppSettings.ExtraIndexB
+        SavedExtraIndexB = AppSettings.ExtraIndexB
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.SnipEdgeEnabled)
-        SavedFlagR = AppSettings.SnipEdgeEnabled
+        SavedSnipEdgeEnabled = AppSettings.SnipEdgeEnabled
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.SnipSizeEnabled)
-        SavedFlagS = AppSettings.SnipSizeEnabled
+        SavedSnipSizeEnabled = AppSettings.SnipSizeEnabled
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.SnipUp)
-        SavedMarginA = AppSettings.SnipUp
+        SavedSnipUp = AppSettings.SnipUp
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.SnipDown)
-        SavedMarginB = AppSettings.SnipDown
+        SavedSnipDown = AppSettings.SnipDown
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.SnipLeft)
-        SavedMarginC = AppSettings.SnipLeft
+        SavedSnipLeft = AppSettings.SnipLeft
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.SnipRight)
-        SavedMarginD = AppSettings.SnipRight
+        SavedSnipRight = AppSettings.SnipRight
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.SnipSize)
-        SavedMarginE = AppSettings.SnipSize
+        SavedSnipSize = AppSettings.SnipSize
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.SnipX)
-        SavedMarginF = AppSettings.SnipX
+        SavedSnipX = AppSettings.SnipX
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.SnipY)
-        SavedMarginG = AppSettings.SnipY
+        SavedSnipY = AppSettings.SnipY
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.StartSecondEnabled)
-        SavedFlagT = AppSettings.StartSecondEnabled
+        SavedStartSecondEnabled = AppSettings.StartSecondEnabled
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.StartSecond)
-        SavedCountD = AppSettings.StartSecond
+        SavedStartSecond = AppSettings.StartSecond
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.AnnotationEnabled)
-        SavedFlagU = AppSettings.AnnotationEnabled
+        SavedAnnotationEnabled = AppSettings.AnnotationEnabled
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = AppSettings.AnnotationFileName
-        SavedNote = AppSettings.AnnotationFileName
+        SavedAnnotationFileName = AppSettings.AnnotationFileName
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.SlideAlways)
-        SavedFlagV = AppSettings.SlideAlways
+        SavedSlideAlways = AppSettings.SlideAlways
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.SlideOnce)
-        SavedFlagW = AppSettings.SlideOnce
+        SavedSlideOnce = AppSettings.SlideOnce
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.SlideRightButtonEnd)
-        SavedFlagX = AppSettings.SlideRightButtonEnd
+        SavedSlideRightButtonEnd = AppSettings.SlideRightButtonEnd
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.SlideNumberEnabled)
-        SavedFlagY = AppSettings.SlideNumberEnabled
+        SavedSlideNumberEnabled = AppSettings.SlideNumberEnabled
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.SlideNumberPosition)
-        SavedLevelA = AppSettings.SlideNumberPosition
+        SavedSlideNumberPosition = AppSettings.SlideNumberPosition
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.SlideOrder)
-        SavedLevelB = AppSettings.SlideOrder
+        SavedSlideOrder = AppSettings.SlideOrder
 
         一連設定保存雛形_dim += 1
         設定保存(一連設定保存雛形_dim) = CStr(AppSettings.SlideBackground)
-        SavedValueG = AppSettings.SlideBackground
+        SavedSlideBackground = AppSettings.SlideBackground
 
     End Sub
 
