@@ -169,9 +169,9 @@ Partial Public Class MainForm
                     PathTextBox.Refresh()
                     Label15.Visible = True
                     Label15.Refresh()
-                    ' The blink is skipped while _allowNavigation is set or in quiet mode. The
+                    ' The blink is skipped while _isLoading is set or in quiet mode. The
                     ' pink colour and Label15 still change.
-                    If Not _allowNavigation AndAlso Not AppSettings.QuietMode Then
+                    If Not _isLoading AndAlso Not AppSettings.QuietMode Then
                         Dim startPosition As Point = Windows.Forms.Cursor.Position
                         Label14.Visible = True
                         ' The warning blinks for at most 40 cycles of 300 ms, about 12
@@ -294,8 +294,8 @@ Partial Public Class MainForm
         BuildOptionString()
     End Sub
     Private Sub OnSelectedIndexChanged2(ByVal sender As Object, ByVal e As EventArgs) Handles ComboBox19.SelectedIndexChanged
-        ' Selection changes are ignored while _allowNavigation is set.
-        If _allowNavigation Then Exit Sub
+        ' Selection changes are ignored while _isLoading is set.
+        If _isLoading Then Exit Sub
         AppSettings.DefaultSelectionIndex = ComboBox19.SelectedIndex
         BuildOptionString()
     End Sub

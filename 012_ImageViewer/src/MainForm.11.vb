@@ -666,8 +666,8 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub OnTopGuideChanged(ByVal sender As Object, ByVal e As EventArgs) Handles NumericUpDown66.ValueChanged
-        ' While _allowNavigation is set, box changes are neither checked nor stored.
-        If _allowNavigation = True Then Exit Sub
+        ' While _isLoading is set, box changes are neither checked nor stored.
+        If _isLoading = True Then Exit Sub
         Dim nowValue As Integer = Convert.ToInt32(NumericUpDown66.Value)
         ' Out-of-range input is clamped by setting Value, which raises this handler again with the
         ' clamped value; that second pass stores it, so exit here.
@@ -680,7 +680,7 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub OnBottomGuideChanged(ByVal sender As Object, ByVal e As EventArgs) Handles NumericUpDown65.ValueChanged
-        If _allowNavigation = True Then Exit Sub
+        If _isLoading = True Then Exit Sub
         Dim nowValue As Integer = Convert.ToInt32(NumericUpDown65.Value)
         If nowValue < AppSettings.GuideTop + 5 Then
             NumericUpDown65.Value = AppSettings.GuideTop + 5
@@ -691,7 +691,7 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub OnLeftGuideChanged(ByVal sender As Object, ByVal e As EventArgs) Handles NumericUpDown63.ValueChanged
-        If _allowNavigation = True Then Exit Sub
+        If _isLoading = True Then Exit Sub
         Dim nowValue As Integer = Convert.ToInt32(NumericUpDown63.Value)
         If nowValue > AppSettings.GuideRight - 5 Then
             NumericUpDown63.Value = AppSettings.GuideRight - 5
@@ -702,7 +702,7 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub OnRightGuideChanged(ByVal sender As Object, ByVal e As EventArgs) Handles NumericUpDown64.ValueChanged
-        If _allowNavigation = True Then Exit Sub
+        If _isLoading = True Then Exit Sub
         Dim nowValue As Integer = Convert.ToInt32(NumericUpDown64.Value)
         If nowValue < AppSettings.GuideLeft + 5 Then
             NumericUpDown64.Value = AppSettings.GuideLeft + 5
@@ -713,7 +713,7 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub OnCropYChanged(ByVal sender As Object, ByVal e As EventArgs) Handles NumericUpDown61.ValueChanged
-        If _allowNavigation = True Then Exit Sub
+        If _isLoading = True Then Exit Sub
         Dim nowValue As Integer = Convert.ToInt32(NumericUpDown61.Value)
         ' The centre is accepted only if the current square still fits; otherwise the box is reset
         ' to the stored centre, and that re-entry stores the same value.
@@ -728,7 +728,7 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub OnCropXChanged(ByVal sender As Object, ByVal e As EventArgs) Handles NumericUpDown62.ValueChanged
-        If _allowNavigation = True Then Exit Sub
+        If _isLoading = True Then Exit Sub
         Dim nowValue As Integer = Convert.ToInt32(NumericUpDown62.Value)
         If 0 <= nowValue - AppSettings.CropSize / 2 And nowValue + AppSettings.CropSize / 2 <= 100 Then
             AppSettings.CropY = nowValue
@@ -740,7 +740,7 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub OnCropSizeChanged(ByVal sender As Object, ByVal e As EventArgs) Handles NumericUpDown60.ValueChanged
-        If _allowNavigation = True Then Exit Sub
+        If _isLoading = True Then Exit Sub
         Dim nowValue As Integer = Convert.ToInt32(NumericUpDown60.Value)
         ' The size is accepted only if a square that size around the current centre fits. Example:
         ' centre X 30 with size 70 reaches -5 and is reset.

@@ -127,7 +127,7 @@ Partial Public Class MainForm
         SaveNotes()
     End Sub
     Private Sub OnFirstNoteTextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles MemoTextBox.TextChanged
-        If _allowNavigation Then Exit Sub
+        If _isLoading Then Exit Sub
         If _hasUnsavedChanges Then Exit Sub
         Dim cnt As Integer = MemoTextBox.Lines.Length
         ' Saves only when the line count changes, so typing within a line writes nothing but Enter
@@ -149,7 +149,7 @@ Partial Public Class MainForm
         SaveNotes()
     End Sub
     Private Sub OnSecondNoteTextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles Memo2TextBox.TextChanged
-        If _allowNavigation Then Exit Sub
+        If _isLoading Then Exit Sub
         If _hasUnsavedChanges Then Exit Sub
         Dim cnt As Integer = Memo2TextBox.Lines.Length
         If cnt <> _frameIndex Then
@@ -168,7 +168,7 @@ Partial Public Class MainForm
         SaveNotes()
     End Sub
     Private Sub OnThirdNoteTextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles Memo3TextBox.TextChanged
-        If _allowNavigation Then Exit Sub
+        If _isLoading Then Exit Sub
         If _hasUnsavedChanges Then Exit Sub
         Dim cnt As Integer = Memo3TextBox.Lines.Length
         If cnt <> _frameIndex Then
@@ -187,7 +187,7 @@ Partial Public Class MainForm
         SaveNotes()
     End Sub
     Private Sub OnFourthNoteTextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles Memo4TextBox.TextChanged
-        If _allowNavigation Then Exit Sub
+        If _isLoading Then Exit Sub
         If _hasUnsavedChanges Then Exit Sub
         Dim cnt As Integer = Memo4TextBox.Lines.Length
         If cnt <> _frameIndex Then

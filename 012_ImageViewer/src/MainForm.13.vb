@@ -391,9 +391,9 @@ Partial Public Class MainForm
         With AppSettings.ScreenItems(AppSettings.ScreenIndex)
             areaWidth = .Bounds.Width
             areaHeight = .Bounds.Height
-            ' The screen's left and top are kept in _pictureX and _cropWidth.
-            _pictureX = .Bounds.X
-            _cropWidth = .Bounds.Y
+            ' The screen's left and top are kept in _screenLeft and _screenTop.
+            _screenLeft = .Bounds.X
+            _screenTop = .Bounds.Y
         End With
         ' Landscape screens scale by height against 800: 1080 high gives 1.35. Portrait screens
         ' scale by width against 1280, times 1.5: 1080 wide gives about 1.27.
@@ -405,18 +405,18 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub OnFormResize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
-        If _allowNavigation Then
+        If _isLoading Then
             Exit Sub
         End If
-        ' _cropHeight and _cropOffset hold the last handled width and height. An unchanged size
+        ' _lastFormWidth and _lastFormHeight hold the last handled width and height. An unchanged size
         ' does nothing.
-        If _cropHeight = Me.Width And _cropOffset = Me.Height Then
+        If _lastFormWidth = Me.Width And _lastFormHeight = Me.Height Then
             Exit Sub
         End If
         ' The size is recorded before the guard. Resizes caused by the layout pass itself are
         ' remembered and do not start another pass.
-        _cropHeight = Me.Width
-        _cropOffset = Me.Height
+        _lastFormWidth = Me.Width
+        _lastFormHeight = Me.Height
         ' Static guard against UpdateNoticeLayout re-entering through Resize.
         Static _isResizing As Boolean = False
         If _isResizing Then
@@ -429,15 +429,15 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub OnFormRefreshRequested(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.ResizeEnd
-        If _allowNavigation Then
+        If _isLoading Then
             Exit Sub
         End If
         ' At the end of a drag, layout is redone only if the form now sits on a different screen.
         If AppSettings.ScreenIndex = AppSettings.ScreenFinder.GetScreenIndex("今") Then
             Exit Sub
         End If
-        _cropHeight = Me.Width
-        _cropOffset = Me.Height
+        _lastFormWidth = Me.Width
+        _lastFormHeight = Me.Height
         Static _isRefreshing As Boolean = False
         If _isRefreshing Then
             Exit Sub

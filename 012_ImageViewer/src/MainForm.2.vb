@@ -13,7 +13,7 @@ Partial Public Class MainForm
 
     Public IsLaunched As Boolean = False
 
-    Dim _allowNavigation As Boolean = True
+    Dim _isLoading As Boolean = True
 
     Dim _allowResize As Boolean = True
 
@@ -86,9 +86,9 @@ Partial Public Class MainForm
 
     Dim _isDrawing As Boolean = False
 
-    Dim _cropHeight As Integer = 0
+    Dim _lastFormWidth As Integer = 0
 
-    Dim _cropOffset As Integer = 0
+    Dim _lastFormHeight As Integer = 0
 
 #End Region
 

@@ -282,7 +282,7 @@ LabReStart_1:
         Me.LoadTrajectoryName()
         SlidePanel.Location = Panel53.Location
 
-        Me._allowNavigation = False
+        Me._isLoading = False
         ' Only when started without command-line arguments, the UI thread blocks for 1 s and
         ' then flashes the label 7 times at 200 ms per cycle, about 2.4 s in all.
         If Command() = "" Then

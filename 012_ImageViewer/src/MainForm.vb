@@ -225,7 +225,7 @@ Partial Public Class MainForm
     ''' </summary>
     Private _gridBitmap As System.Drawing.Bitmap
     Public FileFilter As String
-    Private _pictureX As Integer
-    Private _cropWidth As Integer
+    Private _screenLeft As Integer
+    Private _screenTop As Integer
 
 End Class
