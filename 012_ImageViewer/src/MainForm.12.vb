@@ -128,7 +128,7 @@ Partial Public Class MainForm
     End Sub
     Private Sub OnFirstNoteTextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles MemoTextBox.TextChanged
         If _isLoading Then Exit Sub
-        If _hasUnsavedChanges Then Exit Sub
+        If _isAccessingNotes Then Exit Sub
         Dim cnt As Integer = MemoTextBox.Lines.Length
         ' Saves only when the line count changes, so typing within a line writes nothing but Enter
         ' or removing a line break does. The count is shared by all four memos, so the first edit
@@ -150,7 +150,7 @@ Partial Public Class MainForm
     End Sub
     Private Sub OnSecondNoteTextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles Memo2TextBox.TextChanged
         If _isLoading Then Exit Sub
-        If _hasUnsavedChanges Then Exit Sub
+        If _isAccessingNotes Then Exit Sub
         Dim cnt As Integer = Memo2TextBox.Lines.Length
         If cnt <> _frameIndex Then
             _frameIndex = cnt
@@ -169,7 +169,7 @@ Partial Public Class MainForm
     End Sub
     Private Sub OnThirdNoteTextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles Memo3TextBox.TextChanged
         If _isLoading Then Exit Sub
-        If _hasUnsavedChanges Then Exit Sub
+        If _isAccessingNotes Then Exit Sub
         Dim cnt As Integer = Memo3TextBox.Lines.Length
         If cnt <> _frameIndex Then
             _frameIndex = cnt
@@ -188,7 +188,7 @@ Partial Public Class MainForm
     End Sub
     Private Sub OnFourthNoteTextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles Memo4TextBox.TextChanged
         If _isLoading Then Exit Sub
-        If _hasUnsavedChanges Then Exit Sub
+        If _isAccessingNotes Then Exit Sub
         Dim cnt As Integer = Memo4TextBox.Lines.Length
         If cnt <> _frameIndex Then
             _frameIndex = cnt
@@ -212,7 +212,7 @@ Partial Public Class MainForm
         MemoTextBox.Refresh()
         ' While the flag is set, the TextChanged handlers return at once, so nothing raised during
         ' the writes starts a nested save.
-        _hasUnsavedChanges = True
+        _isAccessingNotes = True
         Dim p_file As String = AppSettings.DataFolder & "\" & _commandNotesPath
         ' All four memos are written on every save, whichever one changed.
         IO.File.WriteAllText(p_file, MemoTextBox.Text)
@@ -222,7 +222,7 @@ Partial Public Class MainForm
         IO.File.WriteAllText(p_file, Memo3TextBox.Text)
         p_file = AppSettings.DataFolder & "\" & _commandNotes4Path
         IO.File.WriteAllText(p_file, Memo4TextBox.Text)
-        _hasUnsavedChanges = False
+        _isAccessingNotes = False
 
         MemoLengthLabel.ForeColor = DefaultForeColor
         MemoLengthLabel.BackColor = Color.White
@@ -263,7 +263,7 @@ Partial Public Class MainForm
             ' Raising the flag keeps TextChanged from saving while the boxes are filled one by
             ' one. Otherwise the first assignment could write the older text of boxes two to four
             ' over files not yet read.
-            _hasUnsavedChanges = True
+            _isAccessingNotes = True
             p_file = AppSettings.DataFolder & "\" & _commandNotesPath
             MemoTextBox.Text = IO.File.ReadAllText(p_file)
             p_file = AppSettings.DataFolder & "\" & _commandNotes2Path
@@ -272,7 +272,7 @@ Partial Public Class MainForm
             Memo3TextBox.Text = IO.File.ReadAllText(p_file)
             p_file = AppSettings.DataFolder & "\" & _commandNotes4Path
             Memo4TextBox.Text = IO.File.ReadAllText(p_file)
-            _hasUnsavedChanges = False
+            _isAccessingNotes = False
         End If
     End Sub
     Private Sub OnOpenSaveFolderClick(ByVal sender As Object, ByVal e As EventArgs) Handles ViewerSaveCheckBox.CheckedChanged

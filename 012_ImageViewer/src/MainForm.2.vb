@@ -72,7 +72,7 @@ Partial Public Class MainForm
 
     Dim _frameIndex As Integer = 0
 
-    Dim _hasUnsavedChanges As Boolean = False
+    Dim _isAccessingNotes As Boolean = False
 
     Dim _commandNotesPath As String = "Viewerのコマンド_メモ.txt"
 
