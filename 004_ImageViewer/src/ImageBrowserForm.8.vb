@@ -421,18 +421,18 @@ b1:
         InputCooldown = True
     End Sub
     Private Sub OnMenuClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripDropDownClosingEventArgs) Handles EditContextMenu.Closing
-        ' This pairs with the Opening handler, which disables ipa on both viewers. When
+        ' This pairs with the Opening handler, which disables FrameTimer on both viewers. When
         ' IsExportRecursive is False, this handler returns before re-enabling them.
         If Not ViewerState.IsExportRecursive Then Exit Sub
-        ViewerState.ViewerWindowInstance.ipa.Enabled = True
-        ViewerState.SecondViewerInstance.ipa.Enabled = True
+        ViewerState.ViewerWindowInstance.FrameTimer.Enabled = True
+        ViewerState.SecondViewerInstance.FrameTimer.Enabled = True
     End Sub
     Private Sub OnFormClosing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles EditContextMenu.Opening
         '開く前に選択中のファイルに応じてメニューの表示を修正する 
         '基本はfalse 
         If Not ViewerState.IsExportRecursive Then EditContextMenu.Close()
-        ViewerState.ViewerWindowInstance.ipa.Enabled = False
-        ViewerState.SecondViewerInstance.ipa.Enabled = False
+        ViewerState.ViewerWindowInstance.FrameTimer.Enabled = False
+        ViewerState.SecondViewerInstance.FrameTimer.Enabled = False
         ImageCheckMenuItem2.Text = ""
         ThisImageMenuItem2.Text = ""
 
@@ -594,9 +594,9 @@ b1:
 
             Me.Hide()
 
-            If ViewerState.ViewerWindowInstance.ipa.Enabled = False Then
-                ViewerState.ViewerWindowInstance.ipa.Enabled = True
-                ViewerState.SecondViewerInstance.ipa.Enabled = True
+            If ViewerState.ViewerWindowInstance.FrameTimer.Enabled = False Then
+                ViewerState.ViewerWindowInstance.FrameTimer.Enabled = True
+                ViewerState.SecondViewerInstance.FrameTimer.Enabled = True
             End If
         End If
     End Sub
@@ -1023,7 +1023,7 @@ found:
         If Not LayoutFrozen Then
 
             ' A ClickCount of 0 shows the first panel, and anything else shows the second.
-            ' LayoutFrozen keeps the current panel, but bxi still runs.
+            ' LayoutFrozen keeps the current panel, but RedrawPicture still runs.
             If ViewerState.ClickCount = 0 Then
 
 
@@ -1036,7 +1036,7 @@ found:
             End If
         End If
 
-        ViewerState.ViewerWindowInstance.bxi()
+        ViewerState.ViewerWindowInstance.RedrawPicture()
     End Sub
     Private Sub OnTimeToggled(ByVal sender As Object, ByVal e As EventArgs) Handles MenuItemTwentyFive.Click
         ViewerState.IsEditable = MenuItemTwentyFive.Checked
@@ -1064,7 +1064,7 @@ found:
     End Sub
     Private Sub OnShadowToggled(ByVal sender As Object, ByVal e As EventArgs) Handles MenuItemTwentySix.Click
         ViewerState.IsSettingsLocked = MenuItemTwentySix.Checked
-        ViewerState.ViewerWindowInstance.bxi()
+        ViewerState.ViewerWindowInstance.RedrawPicture()
     End Sub
     Private Sub OnFormLoaded(ByVal sender As Object, ByVal e As EventArgs) Handles SecondPictureBox.Click
 
@@ -1081,7 +1081,7 @@ found:
 
         SecondPictureBox.Refresh()
         ViewerState.ViewerWindowInstance._rotationAngle = 10
-        ViewerState.ViewerWindowInstance.bxi()
+        ViewerState.ViewerWindowInstance.RedrawPicture()
         _hoverHandled = False
     End Sub
     Private Sub OnPreviewKeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles SecondPictureBox.KeyDown

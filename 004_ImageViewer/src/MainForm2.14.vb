@@ -597,7 +597,7 @@ Partial Public Class MainForm2
         ViewerState.AlarmMinutes = savedAngle
         ViewerState.SelectedStarIndex = 0
 
-        bxi()
+        RedrawPicture()
         CanvasController.tb(0)
 
     End Sub
@@ -668,7 +668,7 @@ Partial Public Class MainForm2
         ColorTables.IsPaletteDirty = True
 
         RefreshLayerView()
-        bxi() : ViewerState.ViewerWindowInstance.bwl() : ViewerState.IsLayoutVertical = False
+        RedrawPicture() : ViewerState.ViewerWindowInstance.bwl() : ViewerState.IsLayoutVertical = False
         If ViewerState.IsCommandHidden Then
             ViewerState.IsToolbarVisible = True
 
@@ -699,7 +699,7 @@ Partial Public Class MainForm2
         ColorTables.IsPaletteDirty = True
 
         RefreshLayerView()
-        bxi() : ViewerState.ViewerWindowInstance.bwl() : ViewerState.IsLayoutVertical = False
+        RedrawPicture() : ViewerState.ViewerWindowInstance.bwl() : ViewerState.IsLayoutVertical = False
         If ViewerState.IsCommandHidden Then
             ViewerState.IsToolbarVisible = True
 
@@ -740,7 +740,7 @@ Partial Public Class MainForm2
         ColorTables.IsPaletteDirty = True
 
         RefreshLayerView()
-        bxi() : ViewerState.ViewerWindowInstance.bwl() : ViewerState.IsLayoutVertical = False
+        RedrawPicture() : ViewerState.ViewerWindowInstance.bwl() : ViewerState.IsLayoutVertical = False
         If ViewerState.IsCommandHidden Then
             ViewerState.IsToolbarVisible = True
 

@@ -203,7 +203,7 @@ Partial Public Class MainForm2
         ViewerState.AlphaMax = 70
         ViewerState.IsSmoothScroll = True
         ViewerState.IsTitleVisible = False
-        ViewerState.SecondViewerInstance.bxi()
+        ViewerState.SecondViewerInstance.RedrawPicture()
     End Sub
 
     Private Sub OnMaskBarMouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MenuItem362.MouseUp
@@ -230,7 +230,7 @@ Partial Public Class MainForm2
             CanvasController.ry(ViewerState.ImageHover, index, ViewerState.IsActionUndoable)
         End If
         CanvasController.sz()
-        bxi()
+        RedrawPicture()
         ColorTables.IsPaletteDirty = True
         ResetSlideshowState()
     End Sub
@@ -336,7 +336,7 @@ Partial Public Class MainForm2
             CanvasController.ry(ViewerState.ImageHover, index, ViewerState.IsActionUndoable)
         End If
         CanvasController.sz()
-        bxi()
+        RedrawPicture()
         ColorTables.IsPaletteDirty = True
         ResetSlideshowState()
     End Sub
@@ -464,7 +464,7 @@ Partial Public Class MainForm2
             CanvasController.ry(ViewerState.ImageHover, ViewerState.ActionIndex, True)
         End If
         CanvasController.sz()
-        bxi()
+        RedrawPicture()
         ColorTables.IsPaletteDirty = True
 
         ViewerState.ViewerWindowInstance.Refresh()
@@ -479,7 +479,7 @@ Partial Public Class MainForm2
         TopMost = False
         ViewerState.HistoryCursor = 0
         _inRenameDialog = True
-        bxi()
+        RedrawPicture()
         Dim dialog As New RenameDialog
         dialog.ShowDialog()
         ' On this path bwk runs and _inRenameDialog stays True with TopMost off, which keeps
@@ -544,7 +544,7 @@ Partial Public Class MainForm2
             ViewerState.ZoomY = savedY
             ViewerState.PanX = savedWidth
             ViewerState.PanY = savedHeight
-            bxi()
+            RedrawPicture()
             Exit Sub
         End If
         ' After a successful load the view covers the whole canvas from 0,0.
@@ -560,7 +560,7 @@ Partial Public Class MainForm2
         LayerContextMenu.Hide()
         ViewerState.CanvasInstance.cxs()
         ViewerState.IsScreenDimmed = True
-        bxi()
+        RedrawPicture()
         _isPreviewBlank = True
         IsDirty = False
         IsPanning = False
@@ -607,8 +607,8 @@ Partial Public Class MainForm2
         IsPanning = False
         IsLocked = False
         IsImageLoaded = False
-        ViewerState.ViewerWindowInstance.bxi()
-        ViewerState.SecondViewerInstance.bxi()
+        ViewerState.ViewerWindowInstance.RedrawPicture()
+        ViewerState.SecondViewerInstance.RedrawPicture()
         ViewerState.ViewerWindowInstance.Hide()
         ViewerState.CanvasInstance.cxs()
         ViewerState.IsScreenDimmed = True
@@ -623,7 +623,7 @@ Partial Public Class MainForm2
     End Sub
     Public Sub LaunchTrayApp()
         ViewerState.HistoryCursor = 0
-        bxi()
+        RedrawPicture()
         Dim trayPath As String = Application.StartupPath & "\Viewer用トレイ表示.exe"
         ' A missing helper exe disables the menu item. Shell does not wait for the helper to
         ' finish.
@@ -830,7 +830,7 @@ Partial Public Class MainForm2
         _isPreviewDone = True
         ViewerState.TimerInstance.frj()
         _dragMode = True
-        bxi()
+        RedrawPicture()
         _isPreviewDone = False
         ViewerState.IsActionSkipped = False
         BringViewToFront()
@@ -839,7 +839,7 @@ Partial Public Class MainForm2
         _isPreviewDone = True
         ViewerState.TimerInstance.frm()
         _dragMode = False
-        bxi()
+        RedrawPicture()
         _isPreviewDone = False
         BringViewToFront()
     End Sub
@@ -862,7 +862,7 @@ Partial Public Class MainForm2
         ViewerState.TimerInstance.frp(e.X)
         _isPreviewError = False
         _isPreviewDone = False
-        bxi()
+        RedrawPicture()
         BringViewToFront()
     End Sub
     Public Sub BringViewToFront()
@@ -894,7 +894,7 @@ Partial Public Class MainForm2
         Dim menuFont As Font
         Dim pairCount As Integer = ViewerState.RectPairs.Count()
 
-        ' With one pair or fewer nothing is changed, not even the enabled state of ipa.
+        ' With one pair or fewer nothing is changed, not even the enabled state of FrameTimer.
         If pairCount <= 1 Then Exit Sub
         menuFont = ipx.Font
         ViewerState.ImageNormal = New Bitmap(ViewerState.SelectedIndex, ViewerState.PreviousIndex)
@@ -903,8 +903,8 @@ Partial Public Class MainForm2
 
         _busyFlag = True
 
-        ' ipa stays disabled and _busyFlag stays set until the end of the switch.
-        ipa.Enabled = False
+        ' FrameTimer stays disabled and _busyFlag stays set until the end of the switch.
+        FrameTimer.Enabled = False
         ' Toggles ClickCount between 0 and HoverCount.
         If ViewerState.ClickCount = 0 Then
             ViewerState.ClickCount = ViewerState.HoverCount
@@ -938,12 +938,12 @@ Partial Public Class MainForm2
         ViewerState.ImageNormal = New Bitmap(ViewerState.SelectedIndex, ViewerState.PreviousIndex)
         _isPreviewCancelled = False
         ViewerState.IsSecureMode = False
-        bxi()
+        RedrawPicture()
         AnimateCursorToImage()
         UpdateActiveView()
         _busyFlag = False
         _idleTicks = 10
-        ipa.Enabled = True
+        FrameTimer.Enabled = True
     End Sub
     ''' <summary>
     ''' Stores the view as fractions of the smaller of SelectedIndex and PreviousIndex so it can be

@@ -9,7 +9,7 @@ Partial Public Class MainForm2
         If IsLocked = True Then Exit Sub
 
         If ViewerState.IsCursorCustom = False Then
-            If ipa.Enabled = False Then ipa.Enabled = True
+            If FrameTimer.Enabled = False Then FrameTimer.Enabled = True
         End If
 
         If _isLocked = True Then Exit Sub
@@ -30,7 +30,7 @@ Partial Public Class MainForm2
         If ViewerState.ThumbnailInstance.ejd = True Then GoTo jump2
         If ViewerState.PanX < 2500 And ViewerState.PanY < 2500 Then
             If ViewerState.ThumbnailInstance.ejd = False Then
-                bxi()
+                RedrawPicture()
                 Static _hasStarted As Boolean = False
                 If _hasStarted = False Then _hasStarted = True
             End If
@@ -165,7 +165,7 @@ afterEdge:
                     _createdTime = DateAdd(DateInterval.Second, -2, _createdTime)
                     _isCutMode = False
                     _hasInteracted = True
-                    bxi()
+                    RedrawPicture()
                     If ViewerState.IsCursorOverridden = False Then
                         ViewerState.ViewerWindowInstance.iow.Focus()
                     End If
@@ -244,7 +244,7 @@ jump5:
         _createdTime = DateAdd(DateInterval.Second, -2, _createdTime)
         _isCutMode = False
 
-        bxi()
+        RedrawPicture()
         If ViewerState.IsExportOverwrite = True And ViewerState.IsExportConfirmed = False Then
             ViewerState.ThumbnailInstance.TopMost = True
         End If

@@ -780,6 +780,6 @@ Partial Class MainForm2
     Friend ReadOnly PlaybackTimer As New System.Windows.Forms.Timer
     Friend ReadOnly AnimationTimer As New System.Windows.Forms.Timer
     Friend ReadOnly PreviewTimer As New System.Windows.Forms.Timer
-    Friend WithEvents ipa As New System.Windows.Forms.Timer With {.Enabled = True}
+    Friend WithEvents FrameTimer As New System.Windows.Forms.Timer With {.Enabled = True}
 
 End Class

@@ -174,7 +174,7 @@ Partial Public Class OptionsDialog
         ' box.
         Me.SameDialogCheckBox.Checked = ViewerState.IsReady
 
-        ViewerState.ViewerWindowInstance.bxi()
+        ViewerState.ViewerWindowInstance.RedrawPicture()
 
         ReturnToPosition()
         CountTimer.Enabled = True
@@ -205,7 +205,7 @@ Partial Public Class OptionsDialog
         ViewerState.IsRulerShown = False
         ViewerState.ViewerWindowInstance.CompactMode = False
         ViewerState.ViewerWindowInstance.IsCentered = False
-        ViewerState.ViewerWindowInstance.bxi()
+        ViewerState.ViewerWindowInstance.RedrawPicture()
         CountTimer.Enabled = True
 
     End Sub
@@ -450,16 +450,16 @@ Partial Public Class OptionsDialog
                 ViewerState.ViewerWindowInstance.FitImageToWindow()
                 ViewerState.ViewerWindowInstance.IsRefreshing2 = False
                 ViewerState.IsWheelZoom = False
-                ViewerState.ViewerWindowInstance.bxi()
+                ViewerState.ViewerWindowInstance.RedrawPicture()
 
                 If Not ViewerState.ViewerWindowInstance._isSelectionVisible Or Not ViewerState.ViewerWindowInstance._isSelectionLocked Then
                     ViewerState.IsEditable = False
                     ViewerState.ViewerWindowInstance.FitImageToWindow()
                     ViewerState.ViewerWindowInstance.IsRefreshing2 = False
                     ViewerState.IsWheelZoom = False
-                    ViewerState.ViewerWindowInstance.bxi()
+                    ViewerState.ViewerWindowInstance.RedrawPicture()
                     ViewerState.IsWheelZoom = False
-                    ViewerState.ViewerWindowInstance.bxi()
+                    ViewerState.ViewerWindowInstance.RedrawPicture()
                 End If
 
             ' This exact text is present only when there are exactly two displays. With three
@@ -612,47 +612,47 @@ Partial Public Class OptionsDialog
             ' follow the list order: 低品質 is 3 and 高品質 is 4.
             Case "おまかせ", "おまかせ品質"
                 ViewerState.ActionPriority = 0
-                ViewerState.ViewerWindowInstance.bxi()
+                ViewerState.ViewerWindowInstance.RedrawPicture()
                 Global.App.Settings.Core.Imaging2.CanvasController.ti()
 
             Case "通常", "通常品質"
                 ViewerState.ActionPriority = 1
-                ViewerState.ViewerWindowInstance.bxi()
+                ViewerState.ViewerWindowInstance.RedrawPicture()
                 Global.App.Settings.Core.Imaging2.CanvasController.ti()
 
             Case "モザイク", "弱モザイク状"
                 ViewerState.ActionPriority = 2
-                ViewerState.ViewerWindowInstance.bxi()
+                ViewerState.ViewerWindowInstance.RedrawPicture()
                 Global.App.Settings.Core.Imaging2.CanvasController.ti()
 
             Case "高品質"
                 ViewerState.ActionPriority = 4
-                ViewerState.ViewerWindowInstance.bxi()
+                ViewerState.ViewerWindowInstance.RedrawPicture()
                 Global.App.Settings.Core.Imaging2.CanvasController.ti()
 
             Case "低品質"
                 ViewerState.ActionPriority = 3
-                ViewerState.ViewerWindowInstance.bxi()
+                ViewerState.ViewerWindowInstance.RedrawPicture()
                 Global.App.Settings.Core.Imaging2.CanvasController.ti()
 
             Case "拡大用高品質2", "品質BL"
                 ViewerState.ActionPriority = 5
-                ViewerState.ViewerWindowInstance.bxi()
+                ViewerState.ViewerWindowInstance.RedrawPicture()
                 Global.App.Settings.Core.Imaging2.CanvasController.ti()
 
             Case "拡大用高品質3", "品質BC"
                 ViewerState.ActionPriority = 6
-                ViewerState.ViewerWindowInstance.bxi()
+                ViewerState.ViewerWindowInstance.RedrawPicture()
                 Global.App.Settings.Core.Imaging2.CanvasController.ti()
 
             Case "縮小用高品質2", "高品質HQBL"
                 ViewerState.ActionPriority = 7
-                ViewerState.ViewerWindowInstance.bxi()
+                ViewerState.ViewerWindowInstance.RedrawPicture()
                 Global.App.Settings.Core.Imaging2.CanvasController.ti()
 
             Case "縮小用高品質3", "高品質HQBC"
                 ViewerState.ActionPriority = 8
-                ViewerState.ViewerWindowInstance.bxi()
+                ViewerState.ViewerWindowInstance.RedrawPicture()
                 Global.App.Settings.Core.Imaging2.CanvasController.ti()
         End Select
 
@@ -818,7 +818,7 @@ Partial Public Class OptionsDialog
         ViewerState.ViewerWindowInstance.TopMost = False
         ViewerState.ViewerWindowInstance.MenuItem55.Checked = False
         ViewerState.hex = False
-        ViewerState.ViewerWindowInstance.bxi()
+        ViewerState.ViewerWindowInstance.RedrawPicture()
         System.Diagnostics.Process.Start(_commandToolPath)
         Me.Close()
 
@@ -893,7 +893,7 @@ Partial Public Class OptionsDialog
     Private Sub GridPaperRadio_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles GridPaperRadio.CheckedChanged
 
         ViewerState.IsBlinking = Not ViewerState.IsBlinking
-        ViewerState.ViewerWindowInstance.bxi()
+        ViewerState.ViewerWindowInstance.RedrawPicture()
         Me.Close()
     End Sub
 
@@ -992,7 +992,7 @@ Partial Public Class OptionsDialog
             ViewerState.AlphaMax = 255
             ViewerState.RedMax = ViewerState.AlphaMax
             ViewerState.IsSettingsLocked = True
-            ViewerState.ViewerWindowInstance.bxi()
+            ViewerState.ViewerWindowInstance.RedrawPicture()
 
         ElseIf selected = "背色白" Then
             ViewerState.BorderWidth = 0
@@ -1000,7 +1000,7 @@ Partial Public Class OptionsDialog
             ViewerState.AlphaMax = 255
             ViewerState.RedMax = ViewerState.AlphaMax
             ViewerState.IsSettingsLocked = True
-            ViewerState.ViewerWindowInstance.bxi()
+            ViewerState.ViewerWindowInstance.RedrawPicture()
 
         ElseIf selected = "背色黒" Then
             ViewerState.BorderWidth = 1
@@ -1008,7 +1008,7 @@ Partial Public Class OptionsDialog
             ViewerState.AlphaMax = 255
             ViewerState.RedMax = ViewerState.AlphaMax
             ViewerState.IsSettingsLocked = True
-            ViewerState.ViewerWindowInstance.bxi()
+            ViewerState.ViewerWindowInstance.RedrawPicture()
 
         ElseIf selected = "背色灰" Then
             ViewerState.BorderWidth = 2
@@ -1016,7 +1016,7 @@ Partial Public Class OptionsDialog
             ViewerState.AlphaMax = 255
             ViewerState.RedMax = ViewerState.AlphaMax
             ViewerState.IsSettingsLocked = True
-            ViewerState.ViewerWindowInstance.bxi()
+            ViewerState.ViewerWindowInstance.RedrawPicture()
         Else
             Exit Sub
         End If
@@ -1037,7 +1037,7 @@ Partial Public Class OptionsDialog
             ViewerState.AlphaMax = level
             ViewerState.RedMax = ViewerState.AlphaMax
 
-            ViewerState.ViewerWindowInstance.bxi()
+            ViewerState.ViewerWindowInstance.RedrawPicture()
         End If
 
         Select Case selected

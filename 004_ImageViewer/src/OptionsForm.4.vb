@@ -147,7 +147,7 @@ Partial Public Class OptionsForm
                     ' FilterMode - 40 keeps ZoomX above 30.
                     ZoomX = FilterMode - PanX - 10
                     ZoomY = FilterLevel - PanY - 10
-                    ViewerWindowInstance.bxi()
+                    ViewerWindowInstance.RedrawPicture()
 
                     If ZoomX < Me.Left Or ZoomY < Me.Top Then
                         Me.Location = New Point(0, 0)

@@ -218,7 +218,7 @@ Partial Public Class OptionsForm
         OptionCheck16.Refresh()
         ViewerWindowInstance.MenuItem133.Checked = OptionCheck16.Checked
         ViewerWindowInstance.UpdateClockTime(sender, e)
-        ViewerWindowInstance.bxi()
+        ViewerWindowInstance.RedrawPicture()
         RefreshControls()
     End Sub
 
@@ -233,7 +233,7 @@ Partial Public Class OptionsForm
             OptionCheck23.Checked = True
         End If
         ViewerWindowInstance.FitImageToWindow2()
-        ViewerWindowInstance.bxi()
+        ViewerWindowInstance.RedrawPicture()
         Dim k As Boolean
         k = (Not (IsAutoSave)) 'でない IsAutoSave
         k = (Not (IsCursorWrapped)) 'でない IsCursorWrapped
@@ -884,7 +884,7 @@ Partial Public Class OptionsForm
         OverallOpacityScroll.Value = ValueScrollBar.Value
         OverallOpacityLabel.Text = "全体透明度　" & CStr(t) & "%"
         OverallPercentLabel.Text = CStr(t) & "%"
-        ViewerWindowInstance.bxi()
+        ViewerWindowInstance.RedrawPicture()
 
 
     End Sub

@@ -714,7 +714,7 @@ Partial Public Class OptionsForm2
         ViewerState.AlphaMax = i
         ViewerState.MinAlpha = ViewerState.AlphaMax
         ViewerState.ViewerWindowInstance._savedState = ViewerState.AlphaMax
-        ViewerState.ViewerWindowInstance.bxi()
+        ViewerState.ViewerWindowInstance.RedrawPicture()
 
     End Sub
     ''' <summary>
@@ -767,7 +767,7 @@ Partial Public Class OptionsForm2
         End Select
         ViewerState.CropText = ViewerState.FilePath
         ViewerState.ViewerWindowInstance.NavigateToImage(0)
-        ViewerState.ViewerWindowInstance.bxi()
+        ViewerState.ViewerWindowInstance.RedrawPicture()
     End Sub
 #End Region
 
@@ -806,7 +806,7 @@ Partial Public Class OptionsForm2
             End If
 
             ViewerState.ThumbnailInstance.ese()
-            ViewerState.ViewerWindowInstance.bxi()
+            ViewerState.ViewerWindowInstance.RedrawPicture()
 
         End If
         Thread.Sleep(200)

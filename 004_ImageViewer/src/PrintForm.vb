@@ -184,7 +184,7 @@ Public Class PrintForm
         If ViewerState.RetryCount <> ViewerState.ClickCount Then
             ViewerState.IsLayoutWrapped = False
             ViewerState.ViewerWindowInstance.Show()
-            ViewerState.ViewerWindowInstance.bxi()
+            ViewerState.ViewerWindowInstance.RedrawPicture()
         Else
             ViewerState.ViewerWindowInstance.Hide()
         End If

@@ -399,15 +399,15 @@ org:
         LastFrameMs = fpt
 
         If PasteDepth >= 0 Then                                          '反転中の更新速度を向上
-            ViewerWindowInstance.ipa.Interval = 10
-            SecondViewerInstance.ipa.Interval = 10
+            ViewerWindowInstance.FrameTimer.Interval = 10
+            SecondViewerInstance.FrameTimer.Interval = 10
             ' The timer polls every 10 ms, and the wait check at the top holds the next frame back
             ' until this much time has passed.
             _frameWaitMs = FrameDelayMs - LastFrameMs
         Else
             If IsCursorVisibleFlag = True Then                           'コマ送り擬時間、更新
-                ViewerWindowInstance.ipa.Interval = 10
-                SecondViewerInstance.ipa.Interval = 10
+                ViewerWindowInstance.FrameTimer.Interval = 10
+                SecondViewerInstance.FrameTimer.Interval = 10
             Else
                 Dim prk As Integer
                 ' Timer interval is the time left before the next frame, kept within 10 to 250 ms:
@@ -416,8 +416,8 @@ org:
                 prk = FrameDelayMs - LastFrameMs
                 If prk < 10 Then prk = 10
                 If prk > 250 Then prk = 250
-                ViewerWindowInstance.ipa.Interval = prk
-                SecondViewerInstance.ipa.Interval = prk
+                ViewerWindowInstance.FrameTimer.Interval = prk
+                SecondViewerInstance.FrameTimer.Interval = prk
             End If
         End If
 
