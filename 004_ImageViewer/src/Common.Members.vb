@@ -1,15 +1,15 @@
 Partial Public Class ScreenLayout
 
     ''' <summary>
-    ''' One RectPair per screen, the primary screen first: hvi its bounds, hvj its working area.
+    ''' One RectPair per screen, the primary screen first: ScreenBounds its bounds, ScreenWorkingArea its working area.
     ''' </summary>
     Private Sub BuildScreenRects()
         Dim screens As New List(Of Screen)(Screen.AllScreens)
         screens.Sort(Function(a, b) If(a.Primary, -1, If(b.Primary, 1, 0)))
         ReDim RectPairs(screens.Count - 1)
         For i As Integer = 0 To screens.Count - 1
-            RectPairs(i).hvi = screens(i).Bounds
-            RectPairs(i).hvj = screens(i).WorkingArea
+            RectPairs(i).ScreenBounds = screens(i).Bounds
+            RectPairs(i).ScreenWorkingArea = screens(i).WorkingArea
         Next
     End Sub
 

@@ -117,7 +117,7 @@ Partial Public Class MainForm2
                 CanvasController.iog.Checked = False : CanvasController.ioh.Checked = True
                 Try   'シングルモニターの変更に伴い追加
                     Dim screenPair As ViewerState.RectPair = ViewerState.RectPairs(ViewerState.ClickCount)
-                    Dim topLeft As New Point(screenPair.hvi.X, screenPair.hvi.Y)
+                    Dim topLeft As New Point(screenPair.ScreenBounds.X, screenPair.ScreenBounds.Y)
                     Me.Location = topLeft
 
                     '複数モニター
@@ -350,16 +350,16 @@ Partial Public Class MainForm2
                         ' An index beyond the list throws and the Catch treats it as a size
                         ' change.
                         Dim currentScreen As Screen = CanvasController.inz.Items(ViewerState.ClickCount)
-                        If savedPair.hvi.Width <> currentScreen.Bounds.Width Then sizeChange = 1 : Exit For
-                        If savedPair.hvi.Height <> currentScreen.Bounds.Height Then sizeChange = 1 : Exit For
-                        If savedPair.hvi.X <> currentScreen.Bounds.X Then sizeChange = 1 : Exit For
-                        If savedPair.hvi.Y <> currentScreen.Bounds.Y Then sizeChange = 1 : Exit For
+                        If savedPair.ScreenBounds.Width <> currentScreen.Bounds.Width Then sizeChange = 1 : Exit For
+                        If savedPair.ScreenBounds.Height <> currentScreen.Bounds.Height Then sizeChange = 1 : Exit For
+                        If savedPair.ScreenBounds.X <> currentScreen.Bounds.X Then sizeChange = 1 : Exit For
+                        If savedPair.ScreenBounds.Y <> currentScreen.Bounds.Y Then sizeChange = 1 : Exit For
 
 
-                        If savedPair.hvj.Width <> currentScreen.WorkingArea.Width Then sizeChange = 2 : Exit For
-                        If savedPair.hvj.Height <> currentScreen.WorkingArea.Height Then sizeChange = 2 : Exit For
-                        If savedPair.hvj.X <> currentScreen.WorkingArea.X Then sizeChange = 2 : Exit For
-                        If savedPair.hvj.Y <> currentScreen.WorkingArea.Y Then sizeChange = 2 : Exit For
+                        If savedPair.ScreenWorkingArea.Width <> currentScreen.WorkingArea.Width Then sizeChange = 2 : Exit For
+                        If savedPair.ScreenWorkingArea.Height <> currentScreen.WorkingArea.Height Then sizeChange = 2 : Exit For
+                        If savedPair.ScreenWorkingArea.X <> currentScreen.WorkingArea.X Then sizeChange = 2 : Exit For
+                        If savedPair.ScreenWorkingArea.Y <> currentScreen.WorkingArea.Y Then sizeChange = 2 : Exit For
                     Catch ex As Exception
                         sizeChange = 1
                         Exit For

@@ -95,8 +95,8 @@ Partial Public Class OptionsDialog
         If ViewerState.RectPairs.Count() <= 1 Then SameDialogCheckBox.Checked = True : SameDialogCheckBox.Visible = False
 
         Dim c1 As ViewerState.RectPair = ViewerState.RectPairs(ViewerState.RetryCount)
-        Dim px As Integer = CInt(c1.hvj.Width / 2 - Me.Width / 2)
-        Dim py As Integer = c1.hvj.Height - Me.Height
+        Dim px As Integer = CInt(c1.ScreenWorkingArea.Width / 2 - Me.Width / 2)
+        Dim py As Integer = c1.ScreenWorkingArea.Height - Me.Height
 
         _targetX = Me.Left
         _targetY = Me.Top
@@ -250,11 +250,11 @@ Partial Public Class OptionsDialog
             t2 = ViewerState.RectPairs(ViewerState.RetryCount)
         End If
 
-        Dim px As Integer = CInt(t2.hvj.Width / 2 - Me.Width / 2 + t2.hvi.X + ViewerState.SearchHits)
-        Dim py As Integer = t2.hvj.Height - Me.Height + t2.hvi.Y
+        Dim px As Integer = CInt(t2.ScreenWorkingArea.Width / 2 - Me.Width / 2 + t2.ScreenBounds.X + ViewerState.SearchHits)
+        Dim py As Integer = t2.ScreenWorkingArea.Height - Me.Height + t2.ScreenBounds.Y
 
         If _isTopPosition Then
-            py = t2.hvi.Y
+            py = t2.ScreenBounds.Y
         End If
 
         _targetX = px
@@ -476,7 +476,7 @@ Partial Public Class OptionsDialog
                 ' screen.
                 ViewerState.ViewerWindowInstance.SaveLayoutRatios()
                 c1 = ViewerState.RectPairs(0)
-                ViewerState.ViewerWindowInstance.Location = c1.hvi.Location
+                ViewerState.ViewerWindowInstance.Location = c1.ScreenBounds.Location
                 ViewerState.ClickCount = 0
                 ViewerState.ViewerWindowInstance.RunLayerSwitch()
                 ViewerState.ViewerWindowInstance.RestoreFromRatios()
@@ -525,7 +525,7 @@ Partial Public Class OptionsDialog
                         Me.Opacity = 0.01
                         ViewerState.ViewerWindowInstance.SaveLayoutRatios()
                         c1 = ViewerState.RectPairs(0)
-                        ViewerState.ViewerWindowInstance.Location = c1.hvi.Location
+                        ViewerState.ViewerWindowInstance.Location = c1.ScreenBounds.Location
                         ViewerState.ClickCount = 0
                         ViewerState.ViewerWindowInstance.RunLayerSwitch()
                         ViewerState.ViewerWindowInstance.RestoreFromRatios()

@@ -175,10 +175,10 @@ Public Class PrintForm
             選択矩形 = ViewerState.RectPairs(ViewerState.ClickCount)
             基準矩形 = ViewerState.RectPairs(ViewerState.RetryCount)
         End If
-        ' Centres the form on 基準矩形. With hvi.X 100, hvj.Width 800 and Me.Width 467: 400 - 233.5 +
+        ' Centres the form on 基準矩形. With ScreenBounds.X 100, ScreenWorkingArea.Width 800 and Me.Width 467: 400 - 233.5 +
         ' 100 = 266.5, which CInt rounds to 266, then SearchHits is added.
-        Dim 位置X As Integer = CInt(基準矩形.hvj.Width / 2 - Me.Width / 2 + 基準矩形.hvi.X + ViewerState.SearchHits)
-        Dim 位置Y As Integer = CInt(基準矩形.hvj.Height / 2 - Me.Height / 2 + 基準矩形.hvi.Y)
+        Dim 位置X As Integer = CInt(基準矩形.ScreenWorkingArea.Width / 2 - Me.Width / 2 + 基準矩形.ScreenBounds.X + ViewerState.SearchHits)
+        Dim 位置Y As Integer = CInt(基準矩形.ScreenWorkingArea.Height / 2 - Me.Height / 2 + 基準矩形.ScreenBounds.Y)
         Me.Location = New Point(位置X, 位置Y)
 
         If ViewerState.RetryCount <> ViewerState.ClickCount Then

@@ -254,34 +254,34 @@ HN2:
                 rectPair = ViewerState.RectPairs(0)
             End If
 
-            ViewerState.Opacity = rectPair.hvi.Width
-            ViewerState.Brightness = rectPair.hvi.Height
-            ViewerState.Contrast = rectPair.hvi.X
-            ViewerState.Saturation = rectPair.hvi.Y
+            ViewerState.Opacity = rectPair.ScreenBounds.Width
+            ViewerState.Brightness = rectPair.ScreenBounds.Height
+            ViewerState.Contrast = rectPair.ScreenBounds.X
+            ViewerState.Saturation = rectPair.ScreenBounds.Y
 
             rectPair = ViewerState.RectPairs(ViewerState.ActionStage)
 
-            ViewerState.FrameIndex = rectPair.hvi.Width
-            ViewerState.FrameCount = rectPair.hvi.Height
-            ViewerState.DelayMs = rectPair.hvi.X
-            ViewerState.LoopCount = rectPair.hvi.Y
+            ViewerState.FrameIndex = rectPair.ScreenBounds.Width
+            ViewerState.FrameCount = rectPair.ScreenBounds.Height
+            ViewerState.DelayMs = rectPair.ScreenBounds.X
+            ViewerState.LoopCount = rectPair.ScreenBounds.Y
 
             rectPair = ViewerState.RectPairs(ViewerState.ClickCount)
 
-            ViewerState.SelectedIndex = rectPair.hvi.Width
-            ViewerState.PreviousIndex = rectPair.hvi.Height
-            ViewerState.SearchEnd = rectPair.hvj.Width
-            ViewerState.ReplaceCount = rectPair.hvj.Height
-            ViewerState.UndoDepth = rectPair.hvj.X
-            ViewerState.RedoDepth = rectPair.hvj.Y
+            ViewerState.SelectedIndex = rectPair.ScreenBounds.Width
+            ViewerState.PreviousIndex = rectPair.ScreenBounds.Height
+            ViewerState.SearchEnd = rectPair.ScreenWorkingArea.Width
+            ViewerState.ReplaceCount = rectPair.ScreenWorkingArea.Height
+            ViewerState.UndoDepth = rectPair.ScreenWorkingArea.X
+            ViewerState.RedoDepth = rectPair.ScreenWorkingArea.Y
 
-            ViewerState.Gamma = rectPair.hvi.X
-            ViewerState.RedLevel = rectPair.hvi.Y
+            ViewerState.Gamma = rectPair.ScreenBounds.X
+            ViewerState.RedLevel = rectPair.ScreenBounds.Y
 
-            ' These overwrite the values set above with the offset of hvj's origin from hvi's. For
+            ' These overwrite the values set above with the offset of ScreenWorkingArea's origin from ScreenBounds's. For
             ' example, X values of 1920 and 1960 give 40.
-            ViewerState.UndoDepth = rectPair.hvj.X - rectPair.hvi.X
-            ViewerState.RedoDepth = rectPair.hvj.Y - rectPair.hvi.Y
+            ViewerState.UndoDepth = rectPair.ScreenWorkingArea.X - rectPair.ScreenBounds.X
+            ViewerState.RedoDepth = rectPair.ScreenWorkingArea.Y - rectPair.ScreenBounds.Y
 
             ' RetryCount is not clamped above, so an out-of-range index falls back to pair 0.
             Try
@@ -290,20 +290,20 @@ HN2:
             Catch pairError
                 rectPair = ViewerState.RectPairs(0)
             End Try
-            ViewerState.NextIndex = rectPair.hvi.Width
-            ViewerState.RepeatCount = rectPair.hvi.Height
-            ViewerState.has = rectPair.hvj.Width
-            ViewerState.ExportQuality = rectPair.hvj.Height
-            ViewerState.ExportWidth = rectPair.hvj.X - rectPair.hvi.X
-            ViewerState.ExportHeight = rectPair.hvj.Y - rectPair.hvi.Y
+            ViewerState.NextIndex = rectPair.ScreenBounds.Width
+            ViewerState.RepeatCount = rectPair.ScreenBounds.Height
+            ViewerState.has = rectPair.ScreenWorkingArea.Width
+            ViewerState.ExportQuality = rectPair.ScreenWorkingArea.Height
+            ViewerState.ExportWidth = rectPair.ScreenWorkingArea.X - rectPair.ScreenBounds.X
+            ViewerState.ExportHeight = rectPair.ScreenWorkingArea.Y - rectPair.ScreenBounds.Y
 
-            ViewerState.GreenLevel = rectPair.hvi.X
-            ViewerState.BlueLevel = rectPair.hvi.Y
+            ViewerState.GreenLevel = rectPair.ScreenBounds.X
+            ViewerState.BlueLevel = rectPair.ScreenBounds.Y
 
             rectPair = ViewerState.RectPairs(0)
             ' The +2 keeps the panel 2 px inside the origin of pair 0, matching the (2, 2) used on
             ' the HE1 path.
-            ViewerState.CommandPanelInstance.Location = New Point(rectPair.hvi.X + 2, rectPair.hvi.Y + 2)
+            ViewerState.CommandPanelInstance.Location = New Point(rectPair.ScreenBounds.X + 2, rectPair.ScreenBounds.Y + 2)
             PositionWindowsAtCurrent()
             ViewerState.CommandPanelInstance.Show()
             ViewerState.CommandPanelInstanceTwo.Show()
@@ -364,10 +364,10 @@ HN4:
 
             ' This writes the narrowed size into pair 0, so later reads of RectPairs(0) see it.
             With ViewerState.RectPairs(0)
-                .hvi.Width = ViewerState.CurrentIndex
-                .hvi.Height = ViewerState.TotalCount
-                .hvj.Width = ViewerState.FilterMode
-                .hvj.Height = ViewerState.FilterLevel
+                .ScreenBounds.Width = ViewerState.CurrentIndex
+                .ScreenBounds.Height = ViewerState.TotalCount
+                .ScreenWorkingArea.Width = ViewerState.FilterMode
+                .ScreenWorkingArea.Height = ViewerState.FilterLevel
 
             End With
 
@@ -455,7 +455,7 @@ HN5:
         Catch ex As Exception
             targetPair = ViewerState.RectPairs(1)
         End Try
-        ViewerState.CommandPanelInstanceTwo.Location = New Point(targetPair.hvi.X + 2, targetPair.hvi.Y + 2)
+        ViewerState.CommandPanelInstanceTwo.Location = New Point(targetPair.ScreenBounds.X + 2, targetPair.ScreenBounds.Y + 2)
 
         ViewerState.CommandPanelInstanceTwo.Show()
         ViewerState.CommandPanelInstance.Show()

@@ -1,102 +1,102 @@
 Partial Module ViewerState
 
-    ' The records' fields under the names their callers use. RectPair: hvi is the screen's
-    ' bounds and hvj its working area (one pair per screen, RectPairs(i) = Screen.AllScreens(i)).
+    ' The records' fields under the names their callers use. RectPair: ScreenBounds is the screen's
+    ' bounds and ScreenWorkingArea its working area (one pair per screen, RectPairs(i) = Screen.AllScreens(i)).
     Partial Public Structure RectPair
         Public Property Bounds As Rectangle
             Get
-                Return hvi
+                Return ScreenBounds
             End Get
             Set(value As Rectangle)
-                hvi = value
+                ScreenBounds = value
             End Set
         End Property
         Public Property Origin As Rectangle
             Get
-                Return hvi
+                Return ScreenBounds
             End Get
             Set(value As Rectangle)
-                hvi = value
+                ScreenBounds = value
             End Set
         End Property
         Public Property OuterBounds As Rectangle
             Get
-                Return hvi
+                Return ScreenBounds
             End Get
             Set(value As Rectangle)
-                hvi = value
+                ScreenBounds = value
             End Set
         End Property
         Public Property rフォームBounds5 As Rectangle
             Get
-                Return hvi
+                Return ScreenBounds
             End Get
             Set(value As Rectangle)
-                hvi = value
+                ScreenBounds = value
             End Set
         End Property
         Public Property WindowPosition As Rectangle
             Get
-                Return hvi
+                Return ScreenBounds
             End Get
             Set(value As Rectangle)
-                hvi = value
+                ScreenBounds = value
             End Set
         End Property
         Public Property Offset As Rectangle
             Get
-                Return hvi
+                Return ScreenBounds
             End Get
             Set(value As Rectangle)
-                hvi = value
+                ScreenBounds = value
             End Set
         End Property
         Public Property WorkingArea As Rectangle
             Get
-                Return hvj
+                Return ScreenWorkingArea
             End Get
             Set(value As Rectangle)
-                hvj = value
+                ScreenWorkingArea = value
             End Set
         End Property
         Public Property Area As Rectangle
             Get
-                Return hvj
+                Return ScreenWorkingArea
             End Get
             Set(value As Rectangle)
-                hvj = value
+                ScreenWorkingArea = value
             End Set
         End Property
         Public Property InnerBounds As Rectangle
             Get
-                Return hvj
+                Return ScreenWorkingArea
             End Get
             Set(value As Rectangle)
-                hvj = value
+                ScreenWorkingArea = value
             End Set
         End Property
         Public Property rSetRect As Rectangle
             Get
-                Return hvj
+                Return ScreenWorkingArea
             End Get
             Set(value As Rectangle)
-                hvj = value
+                ScreenWorkingArea = value
             End Set
         End Property
         Public Property Location As Point
             Get
-                Return hvi.Location
+                Return ScreenBounds.Location
             End Get
             Set(value As Point)
-                hvi.Location = value
+                ScreenBounds.Location = value
             End Set
         End Property
         Public Property Size As Size
             Get
-                Return hvj.Size
+                Return ScreenWorkingArea.Size
             End Get
             Set(value As Size)
-                hvj.Size = value
+                ScreenWorkingArea.Size = value
             End Set
         End Property
     End Structure

@@ -80,8 +80,8 @@ Module ViewerState
     Public IsFirstRun As Boolean = False
     Public IsUpdatePending As Boolean = False
     Public Structure RectPair
-        Public hvi As Rectangle
-        Public hvj As Rectangle
+        Public ScreenBounds As Rectangle
+        Public ScreenWorkingArea As Rectangle
     End Structure
 
     Public CurrentIndex As Integer
