@@ -3,22 +3,22 @@ Partial Public Class ImageBrowserForm
     Inherits System.Windows.Forms.Form
 
     Private Sub HandleToolbarClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles ThumbnailPictureBox.MouseDown
-        Dim clickY, nuc As Integer
+        Dim clickY, buttonSize As Integer
         Dim found As Boolean
 
-        nuc = ThumbnailPictureBox.Width
+        buttonSize = ThumbnailPictureBox.Width
         clickY = e.Y '縦基準
 
         ' Buttons are squares stacked top to bottom, each as tall as the box is wide. A click
         ' picks the first band whose bottom edge it is at or above. With width 40, y = 95 picks
         ' the third button (81 to 120).
-        If clickY <= nuc Then
+        If clickY <= buttonSize Then
             ShowIndexNumbers = Not ShowIndexNumbers
             ' Turning numbers on also flips IsFullScreen2; turning them off leaves it alone.
             If ShowIndexNumbers Then IsFullScreen2 = Not IsFullScreen2
             ViewerState.ViewerWindowInstance.RepaintDelay = 10
             ViewerState.ViewerWindowInstance.RefreshView()
-        ElseIf clickY <= nuc * 2 Then
+        ElseIf clickY <= buttonSize * 2 Then
             ShowFileNames = Not ShowFileNames
             ' Only turning names on flips the click sound, and both menu checks follow it.
             If ShowFileNames Then
@@ -27,7 +27,7 @@ Partial Public Class ImageBrowserForm
                 ViewerState.ViewerWindowInstance.ClickSoundMenuItem.Checked = ViewerState.IsClickSound
                 ViewerState.ViewerWindowInstance.RepaintDelay = 10
             End If
-        ElseIf clickY <= nuc * 3 Then
+        ElseIf clickY <= buttonSize * 3 Then
             IsMapMode = Not IsMapMode
             If IsMapMode Then ConfirmExit = Not ConfirmExit
             ' When both detail flags end up off while info is still drawn, the user may clear it
@@ -44,9 +44,9 @@ Partial Public Class ImageBrowserForm
             End If
             ViewerState.ViewerWindowInstance.RepaintDelay = 10
             ViewerState.ViewerWindowInstance.RefreshView()
-        ElseIf clickY <= nuc * 4 Then
+        ElseIf clickY <= buttonSize * 4 Then
             IsFullScreen = Not IsFullScreen
-        ElseIf clickY <= nuc * 5 Then
+        ElseIf clickY <= buttonSize * 5 Then
             If ViewerState.IsSettingsLocked = False Then
                 ViewerState.BorderWidth = 0
                 ViewerState.IsSettingsLocked = True
@@ -65,7 +65,7 @@ Partial Public Class ImageBrowserForm
                 End Select
             End If
             ViewerState.ViewerWindowInstance.RefreshView()
-        ElseIf clickY <= nuc * 6 Then
+        ElseIf clickY <= buttonSize * 6 Then
             ' IsBusy stays set until the re-sort and the respin finish.
             ViewerState.ViewerWindowInstance.IsBusy = True
             Dim toh As Boolean
@@ -115,7 +115,7 @@ Partial Public Class ImageBrowserForm
 
             ViewerState.ViewerWindowInstance.IsBusy = False
             JumpToItem(resolved)
-        ElseIf clickY <= nuc * 7 Then
+        ElseIf clickY <= buttonSize * 7 Then
             StackFront = Not StackFront
             MenuItemThirtySeven.Checked = StackFront
             ' Same logic as ToggleAlwaysOnTop; keep the two in step.
@@ -127,7 +127,7 @@ Partial Public Class ImageBrowserForm
                 Me.SendToBack()
                 Me.SendToBack()
             End If
-        ElseIf clickY <= nuc * 8 Then
+        ElseIf clickY <= buttonSize * 8 Then
             ButtonStrokeMode = Not ButtonStrokeMode
         End If
         ' The click effect plays for every press, including one below the last button.
@@ -158,15 +158,15 @@ Partial Public Class ImageBrowserForm
 
 
     Private Sub HandleToolbarMouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles ThumbnailPictureBox.MouseMove
-        Dim nuc As Integer
-        nuc = ThumbnailPictureBox.Width
+        Dim buttonSize As Integer
+        buttonSize = ThumbnailPictureBox.Width
         MenuY = e.Y
         ' Runs once per entry. SuppressHint is cleared here and set again only by MouseEnter.
         If SuppressHint = True Then
             SuppressHint = False
             ' Entering at or below the top of the eighth button shows the overlay circles on the
             ' first four buttons.
-            If e.Y >= nuc * 7 Then
+            If e.Y >= buttonSize * 7 Then
                 _isAligned = True
                 ThumbnailPictureBox.Refresh()
                 SecondPictureBox.Refresh()
@@ -177,14 +177,14 @@ Partial Public Class ImageBrowserForm
                 Exit Sub
             End If
             ' In stroke mode, sliding onto one of the first four buttons toggles it as a click
-            ' would, but without the third button's dialog. The test here is strict, so y = nuc
+            ' would, but without the third button's dialog. The test here is strict, so y = buttonSize
             ' counts as the second button.
-            If e.Y < nuc Then
+            If e.Y < buttonSize Then
                 ShowIndexNumbers = Not ShowIndexNumbers
                 App.Settings.Core.Imaging2.CanvasController.PlayEffect(2)
                 If ShowIndexNumbers Then IsFullScreen2 = Not IsFullScreen2
                 ViewerState.ViewerWindowInstance.RefreshView()
-            ElseIf e.Y <= nuc * 2 Then
+            ElseIf e.Y <= buttonSize * 2 Then
                 ShowFileNames = Not ShowFileNames
                 App.Settings.Core.Imaging2.CanvasController.PlayEffect(2)
                 If ShowFileNames Then
@@ -193,13 +193,13 @@ Partial Public Class ImageBrowserForm
                     ViewerState.ViewerWindowInstance.ClickSoundMenuItem.Checked = ViewerState.IsClickSound
                     ViewerState.ViewerWindowInstance.RepaintDelay = 10
                 End If
-            ElseIf e.Y <= nuc * 3 Then
+            ElseIf e.Y <= buttonSize * 3 Then
                 App.Settings.Core.Imaging2.CanvasController.PlayEffect(2)
                 IsMapMode = Not IsMapMode
                 If IsMapMode Then ConfirmExit = Not ConfirmExit
                 ViewerState.ViewerWindowInstance.RepaintDelay = 10
                 ViewerState.ViewerWindowInstance.RefreshView()
-            ElseIf e.Y <= nuc * 4 Then
+            ElseIf e.Y <= buttonSize * 4 Then
                 App.Settings.Core.Imaging2.CanvasController.PlayEffect(2)
                 IsFullScreen = Not IsFullScreen
             End If
@@ -219,12 +219,12 @@ Partial Public Class ImageBrowserForm
         ' for a valid font.
         Dim newFont As System.Drawing.Font = New System.Drawing.Font(ViewerState.LabelFont.Name, 12 * ViewerState.LabelScale / DisplayScale, System.Drawing.FontStyle.Bold)
         Dim i As Integer
-        Dim nuc As Integer
+        Dim buttonSize As Integer
         Dim g As Graphics = e.Graphics
         Dim brs1 As Brush
         Dim sz As SizeF
         Dim x, y As Integer
-        nuc = ThumbnailPictureBox.Width
+        buttonSize = ThumbnailPictureBox.Width
         Dim SldPS As SolidBrush = New SolidBrush(Color.Black)
         Dim SldOR As SolidBrush = New SolidBrush(Color.FromArgb(100, 255, 100, 100))
         If ShowIndexNumbers = True Then
@@ -236,17 +236,17 @@ Partial Public Class ImageBrowserForm
             brs1 = New SolidBrush(Color.Snow)
             SldOR = New SolidBrush(Color.FromArgb(150, 100, 100, 255))
         End If
-        g.FillRectangle(SldPS, 0, 0, nuc, nuc)
+        g.FillRectangle(SldPS, 0, 0, buttonSize, buttonSize)
         Dim sji As String
         sji = "数"
         sz = g.MeasureString(sji, newFont)
-        ' Centres each label in its square. For example, nuc 40 and text 16 wide give x = 12.
-        x = nuc / 2 - sz.Width / 2
-        y = nuc / 2 - sz.Height / 2
+        ' Centres each label in its square. For example, buttonSize 40 and text 16 wide give x = 12.
+        x = buttonSize / 2 - sz.Width / 2
+        y = buttonSize / 2 - sz.Height / 2
         g.DrawString(sji, newFont, brs1, x, y)
         ' The translucent circles cover only the first four buttons.
         If _isAligned = True Then
-            g.FillEllipse(SldOR, 0, 0, nuc, nuc)
+            g.FillEllipse(SldOR, 0, 0, buttonSize, buttonSize)
         End If
         If ShowFileNames = True Then
             SldPS = New SolidBrush(Color.Yellow)
@@ -257,14 +257,14 @@ Partial Public Class ImageBrowserForm
             brs1 = New SolidBrush(Color.Snow)
             SldOR = New SolidBrush(Color.FromArgb(150, 100, 100, 255))
         End If
-        g.FillRectangle(SldPS, 0, nuc, nuc, nuc)
+        g.FillRectangle(SldPS, 0, buttonSize, buttonSize, buttonSize)
         sji = "名"
         sz = g.MeasureString(sji, newFont)
-        x = nuc / 2 - sz.Width / 2
-        y = (nuc / 2 - sz.Height / 2) + nuc
+        x = buttonSize / 2 - sz.Width / 2
+        y = (buttonSize / 2 - sz.Height / 2) + buttonSize
         g.DrawString(sji, newFont, brs1, x, y)
         If _isAligned = True Then
-            g.FillEllipse(SldOR, 0, nuc, nuc, nuc)
+            g.FillEllipse(SldOR, 0, buttonSize, buttonSize, buttonSize)
         End If
         '詳細
         If IsMapMode = True Then
@@ -276,14 +276,14 @@ Partial Public Class ImageBrowserForm
             brs1 = New SolidBrush(Color.Snow)
             SldOR = New SolidBrush(Color.FromArgb(150, 100, 100, 255))
         End If
-        g.FillRectangle(SldPS, 0, nuc + nuc, nuc, nuc)
+        g.FillRectangle(SldPS, 0, buttonSize + buttonSize, buttonSize, buttonSize)
         sji = "詳"
         sz = g.MeasureString(sji, newFont)
-        x = nuc / 2 - sz.Width / 2
-        y = (nuc / 2 - sz.Height / 2) + nuc * 2
+        x = buttonSize / 2 - sz.Width / 2
+        y = (buttonSize / 2 - sz.Height / 2) + buttonSize * 2
         g.DrawString(sji, newFont, brs1, x, y)
         If _isAligned = True Then
-            g.FillEllipse(SldOR, 0, nuc * 2, nuc, nuc)
+            g.FillEllipse(SldOR, 0, buttonSize * 2, buttonSize, buttonSize)
         End If
         '移動
         If IsFullScreen = True Then
@@ -295,14 +295,14 @@ Partial Public Class ImageBrowserForm
             brs1 = New SolidBrush(Color.Snow)
             SldOR = New SolidBrush(Color.FromArgb(150, 100, 100, 255))
         End If
-        g.FillRectangle(SldPS, 0, nuc + nuc + nuc, nuc, nuc)
+        g.FillRectangle(SldPS, 0, buttonSize + buttonSize + buttonSize, buttonSize, buttonSize)
         sji = "移"
         sz = g.MeasureString(sji, newFont)
-        x = nuc / 2 - sz.Width / 2
-        y = (nuc / 2 - sz.Height / 2) + nuc * 3
+        x = buttonSize / 2 - sz.Width / 2
+        y = (buttonSize / 2 - sz.Height / 2) + buttonSize * 3
         g.DrawString(sji, newFont, brs1, x, y)
         If _isAligned = True Then
-            g.FillEllipse(SldOR, 0, nuc * 3, nuc, nuc)
+            g.FillEllipse(SldOR, 0, buttonSize * 3, buttonSize, buttonSize)
         End If
 
         '色変え
@@ -325,10 +325,10 @@ Partial Public Class ImageBrowserForm
             string_m = "灰"
             brs1 = New SolidBrush(Color.Black)
         End If
-        g.FillRectangle(SldKKW, 0, nuc + nuc + nuc + nuc, nuc, nuc)
+        g.FillRectangle(SldKKW, 0, buttonSize + buttonSize + buttonSize + buttonSize, buttonSize, buttonSize)
         sz = g.MeasureString(string_m, newFont)
-        x = nuc / 2 - sz.Width / 2
-        y = (nuc / 2 - sz.Height / 2) + nuc * 4
+        x = buttonSize / 2 - sz.Width / 2
+        y = (buttonSize / 2 - sz.Height / 2) + buttonSize * 4
         g.DrawString(string_m, newFont, brs1, x, y)
 
         brs1 = New SolidBrush(Color.Black)
@@ -349,10 +349,10 @@ Partial Public Class ImageBrowserForm
                 string_m2 = "更"
         End Select
         SldKS = New SolidBrush(Color.LightCyan)
-        g.FillRectangle(SldKS, 0, nuc + nuc + nuc + nuc + nuc, nuc, nuc)
+        g.FillRectangle(SldKS, 0, buttonSize + buttonSize + buttonSize + buttonSize + buttonSize, buttonSize, buttonSize)
         sz2 = g.MeasureString(string_m2, newFont)
-        x = nuc / 2 - sz2.Width / 2
-        y = (nuc / 2 - sz2.Height / 2) + nuc * 5
+        x = buttonSize / 2 - sz2.Width / 2
+        y = (buttonSize / 2 - sz2.Height / 2) + buttonSize * 5
         g.DrawString(string_m2, newFont, brs1, x, y)
 
         If StackFront = True Then
@@ -364,15 +364,15 @@ Partial Public Class ImageBrowserForm
             SldPS = New SolidBrush(Color.Black)
             brs1 = New SolidBrush(Color.Snow)
         End If
-        g.FillRectangle(SldPS, 0, nuc * 6, nuc, nuc)
+        g.FillRectangle(SldPS, 0, buttonSize * 6, buttonSize, buttonSize)
         Dim string_mm As String
         string_mm = "背"
         If StackFront = True Then
             string_mm = "前"
         End If
         sz = g.MeasureString(string_mm, newFont)
-        x = nuc / 2 - sz.Width / 2
-        y = (nuc / 2 - sz.Height / 2) + nuc * 6
+        x = buttonSize / 2 - sz.Width / 2
+        y = (buttonSize / 2 - sz.Height / 2) + buttonSize * 6
         g.DrawString(string_mm, newFont, brs1, x, y)
 
         If ShowOverlayMenu = True Then
@@ -386,22 +386,22 @@ Partial Public Class ImageBrowserForm
             brs1 = New SolidBrush(Color.Snow)
         End If
         ' The square takes the text colour and the circle the background colour.
-        g.FillRectangle(brs1, 0, nuc * 7, nuc, nuc)
-        g.FillEllipse(SldPS, 0, nuc * 7, nuc, nuc)
+        g.FillRectangle(brs1, 0, buttonSize * 7, buttonSize, buttonSize)
+        g.FillEllipse(SldPS, 0, buttonSize * 7, buttonSize, buttonSize)
         sji = "押"
         If ButtonStrokeMode = True Then
             sji = "即"
         End If
         sz = g.MeasureString(sji, newFont)
-        x = nuc / 2 - sz.Width / 2
-        y = (nuc / 2 - sz.Height / 2) + nuc * 7 + 1
+        x = buttonSize / 2 - sz.Width / 2
+        y = (buttonSize / 2 - sz.Height / 2) + buttonSize * 7 + 1
         g.DrawString(sji, newFont, brs1, x, y)
 
         '境界線作成
         For i = 0 To 3
             ' Outlines only the first four buttons.
-            y = nuc * (i)
-            g.DrawRectangle(System.Drawing.Pens.Snow, 0, y, nuc - 1, nuc - 1)
+            y = buttonSize * (i)
+            g.DrawRectangle(System.Drawing.Pens.Snow, 0, y, buttonSize - 1, buttonSize - 1)
         Next
     End Sub
 

@@ -404,53 +404,53 @@ Partial Public Class ImageBrowserForm
         If ViewerState.IsDebugMode Then
             labelFont = New Font(" ", 17 * ViewerState.LabelScale / DisplayScale)
         End If
-        Dim wjx As Integer
-        wjx = 48 / DisplayScale
+        Dim iconSize As Integer
+        iconSize = 48 / DisplayScale
         Dim px As Integer
         ' px is a quarter of the icon cell. Each IconLarge is drawn px smaller and shifted px / 2,
-        ' centring it in its cell. Example: wjx 48 gives a 36-pixel icon offset by 6.
-        px = wjx * 0.25
+        ' centring it in its cell. Example: iconSize 48 gives a 36-pixel icon offset by 6.
+        px = iconSize * 0.25
         canvasSize = _canvasBitmap.Width
         sx = 0
         ' Vertical positions also use the bitmap width, not its height.
-        sy = canvasSize - wjx
+        sy = canvasSize - iconSize
         qstr = "<<"
-        g.DrawImage(ViewerState.IconZoomOut, sx, sy, wjx, wjx)
-        sx = canvasSize - wjx
-        sy = canvasSize - wjx
+        g.DrawImage(ViewerState.IconZoomOut, sx, sy, iconSize, iconSize)
+        sx = canvasSize - iconSize
+        sy = canvasSize - iconSize
         qstr = ">>"
-        g.DrawImage(ViewerState.IconZoomIn, sx, sy, wjx, wjx)
-        sx = (0 + wjx)
-        sy = (canvasSize - wjx)
+        g.DrawImage(ViewerState.IconZoomIn, sx, sy, iconSize, iconSize)
+        sx = (0 + iconSize)
+        sy = (canvasSize - iconSize)
         qstr = " <"
-        g.DrawImage(ViewerState.IconRotateRight, sx, sy, wjx, wjx)
-        sx = canvasSize - wjx - wjx
-        sy = canvasSize - wjx
+        g.DrawImage(ViewerState.IconRotateRight, sx, sy, iconSize, iconSize)
+        sx = canvasSize - iconSize - iconSize
+        sy = canvasSize - iconSize
         qstr = " >"
-        g.DrawImage(ViewerState.IconRotateLeft, sx, sy, wjx, wjx)
-        sx = canvasSize - wjx - wjx * 0
-        sy = 0 - wjx * 0
-        g.DrawImage(ViewerState.IconPlay, sx, sy, wjx, wjx)
-        sx = (0 + wjx * 0)
-        sy = 0 - wjx * 0
-        g.DrawImage(ViewerState.IconPause, sx, sy, wjx, wjx)
+        g.DrawImage(ViewerState.IconRotateLeft, sx, sy, iconSize, iconSize)
+        sx = canvasSize - iconSize - iconSize * 0
+        sy = 0 - iconSize * 0
+        g.DrawImage(ViewerState.IconPlay, sx, sy, iconSize, iconSize)
+        sx = (0 + iconSize * 0)
+        sy = 0 - iconSize * 0
+        g.DrawImage(ViewerState.IconPause, sx, sy, iconSize, iconSize)
 
-        sx = canvasSize - wjx - wjx
-        sy = (0 - wjx * 0)
+        sx = canvasSize - iconSize - iconSize
+        sy = (0 - iconSize * 0)
         sx = sx - px / 2
         sy = sy + px / 2
-        g.DrawImage(ViewerState.IconLarge, sx, sy, wjx - px, wjx - px)
+        g.DrawImage(ViewerState.IconLarge, sx, sy, iconSize - px, iconSize - px)
 
-        sx = (0 + wjx)
-        sy = (0 - wjx * 0)
+        sx = (0 + iconSize)
+        sy = (0 - iconSize * 0)
         sx = sx + px / 2
         sy = sy + px / 2
-        g.DrawImage(ViewerState.IconLarge, sx, sy, wjx - px, wjx - px)
+        g.DrawImage(ViewerState.IconLarge, sx, sy, iconSize - px, iconSize - px)
 
-        sx = canvasSize - wjx
-        sy = canvasSize - wjx - wjx
+        sx = canvasSize - iconSize
+        sy = canvasSize - iconSize - iconSize
         qstr = ">>"
-        g.DrawImage(ViewerState.IconPin, sx, sy, wjx, wjx)
+        g.DrawImage(ViewerState.IconPin, sx, sy, iconSize, iconSize)
 
         If ViewerState.IsDebugMode Then
             g.DrawString(CurrentStep + 1, labelFont, snowBrush, 0, 50)

@@ -831,7 +831,7 @@ h1:
         Dim omo As String
         Dim omoNN As String
 
-        Dim zzz As String = System.IO.Path.GetFileNameWithoutExtension(soyurakek)
+        Dim baseName As String = System.IO.Path.GetFileNameWithoutExtension(soyurakek)
 
 
         saki = System.IO.Path.GetDirectoryName(soyurakek)
@@ -861,27 +861,27 @@ h1:
 
         saki = ViewerState.SaveFolder + "\変更"
 
-        If Mid(zzz, Len(zzz), 1) = "_" Then
+        If Mid(baseName, Len(baseName), 1) = "_" Then
 
-            zzz = Strings.Left(zzz, Len(zzz) - 1)
+            baseName = Strings.Left(baseName, Len(baseName) - 1)
             dai = "_"
         End If
 
 
 
 
-        If Mid(zzz, Len(zzz), 1) = ")" Then
+        If Mid(baseName, Len(baseName), 1) = ")" Then
 
             ' Scans back from the character before ")". Digits are gathered into IOP1, and a "("
             ' cuts the name there. Any other character clears IOP1 and leaves the name whole, so
             ' "photo(a)" becomes "photo(a)(2)" and "photo()" becomes "photo(2)". Setting lop1 to
             ' -1 ends the loop.
-            For lop1 = Len(zzz) - 1 To 1 Step -1
+            For lop1 = Len(baseName) - 1 To 1 Step -1
 
                 Dim Lm2 As String
-                Lm2 = Mid(zzz, lop1, 1)
+                Lm2 = Mid(baseName, lop1, 1)
                 If Lm2 = "(" Then
-                    zzz = Mid(zzz, 1, lop1 - 1)
+                    baseName = Mid(baseName, 1, lop1 - 1)
                     lop1 = -1
 
                 ElseIf "0" <= Lm2 And Lm2 <= "9" Then
@@ -909,7 +909,7 @@ h1:
 
         ' The first candidate is tried before the loop, so a free starting number is returned
         ' without counting up.
-        NoE = zzz + "(" + CStr(lopLop) + ")" + dai + go
+        NoE = baseName + "(" + CStr(lopLop) + ")" + dai + go
         config1 = saki + "\" + NoE
         config2 = omo + "\" + NoE
         config3 = omoNN + "\" + NoE
@@ -932,7 +932,7 @@ h1:
 hantei:
 
         lopLop = lopLop + 1
-        NoE = zzz + "(" + CStr(lopLop) + ")" + dai + go
+        NoE = baseName + "(" + CStr(lopLop) + ")" + dai + go
         config1 = saki + "\" + NoE
         config2 = omo + "\" + NoE
         config3 = omoNN + "\" + NoE

@@ -1091,26 +1091,26 @@ Public Class ThumbnailBarForm
         Dim kaitenn As Integer = 0
         Dim out2 As Bitmap = New Bitmap(ori, ori)
         ViewerState.LastValue = False
-        Dim fur As Bitmap
+        Dim picture As Bitmap
 
         Try
             ' A file that fails to load shows a copy of IconLarge and skips rotation.
-            fur = ViewerState.LoadBitmap(p_filename_)
+            picture = ViewerState.LoadBitmap(p_filename_)
 
         Catch ex As Exception
-            fur = CType(ViewerState.IconLarge.Clone, Bitmap)
+            picture = CType(ViewerState.IconLarge.Clone, Bitmap)
             GoTo SkipRotation
         End Try
 
         ' For images over 2000 pixels, queued window messages run between the slow steps. Event
         ' handlers can therefore run in the middle of this method.
-        If fur.Width > 2000 Or fur.Height > 2000 Then
+        If picture.Width > 2000 Or picture.Height > 2000 Then
             ViewerState.LastValue = True
             Application.DoEvents()
         End If
-        _frameDimension = New FrameDimension(fur.FrameDimensionsList(0))
+        _frameDimension = New FrameDimension(picture.FrameDimensionsList(0))
 
-        Dim count As Integer = fur.GetFrameCount(_frameDimension)
+        Dim count As Integer = picture.GetFrameCount(_frameDimension)
 
         ' Two or more frames in the first frame dimension adds the play mark below.
         If count >= 2 Then
@@ -1130,17 +1130,17 @@ Public Class ThumbnailBarForm
             '横にする必要のある画像の場合
 
             If reDo <> 0 Then
-                App.Settings.Core.Imaging2.CanvasController.RotateImage(fur, reDo)
+                App.Settings.Core.Imaging2.CanvasController.RotateImage(picture, reDo)
                 If ViewerState.LastValue = True Then
                     Application.DoEvents()
                 End If
 
             Else
-                App.Settings.Core.Imaging2.CanvasController.RotateImage(fur, 90)
+                App.Settings.Core.Imaging2.CanvasController.RotateImage(picture, 90)
                 If ViewerState.LastValue = True Then
                     Application.DoEvents()
                 End If
-                App.Settings.Core.Imaging2.CanvasController.RotateImage(fur, 270)
+                App.Settings.Core.Imaging2.CanvasController.RotateImage(picture, 270)
                 If ViewerState.LastValue = True Then
                     Application.DoEvents()
                 End If
@@ -1153,8 +1153,8 @@ Public Class ThumbnailBarForm
             Dim fromY2 As Integer
             Dim moto As Integer
 
-            FromX2 = fur.Width
-            fromY2 = fur.Height
+            FromX2 = picture.Width
+            fromY2 = picture.Height
             OriginalWidth_2 = FromX2
             OriginalHeight_2 = fromY2
 
@@ -1174,10 +1174,10 @@ Public Class ThumbnailBarForm
 
             Dim resized As Bitmap = New Bitmap(FromX2, fromY2)
             Dim rg As Graphics = Graphics.FromImage(resized)
-            rg.DrawImage(fur, 0, 0, FromX2, fromY2)
-            fur.Dispose()
-            fur = New Bitmap(resized.Width, resized.Height)
-            rg = Graphics.FromImage(fur)
+            rg.DrawImage(picture, 0, 0, FromX2, fromY2)
+            picture.Dispose()
+            picture = New Bitmap(resized.Width, resized.Height)
+            rg = Graphics.FromImage(picture)
             rg.DrawImage(resized, 0, 0, resized.Width, resized.Height)
             resized.Dispose()
 
@@ -1186,12 +1186,12 @@ Public Class ThumbnailBarForm
         If fromX = fromY Then
             If reDo <> 0 Then
                 '縦にするべき画像の場合
-                App.Settings.Core.Imaging2.CanvasController.RotateImage(fur, reDo)
+                App.Settings.Core.Imaging2.CanvasController.RotateImage(picture, reDo)
             End If
         End If
 
 SkipRotation:
-        App.Settings.Core.Imaging2.CanvasController.PrepareImage(fur)
+        App.Settings.Core.Imaging2.CanvasController.PrepareImage(picture)
 
         If ViewerState.LastValue = True Then
             Application.DoEvents()
@@ -1203,9 +1203,9 @@ SkipRotation:
 
         ' Destination corners for source points (0,0) and (width,height). They are clamped to the
         ' ori square below.
-        ViewerState.ThumbnailInstance.CalculateCenteredPosition(0, 0, leftX, topY, ori, ori, fur.Width, fur.Height)
+        ViewerState.ThumbnailInstance.CalculateCenteredPosition(0, 0, leftX, topY, ori, ori, picture.Width, picture.Height)
 
-        ViewerState.ThumbnailInstance.CalculateCenteredPosition(fur.Width, fur.Height, rightX, bottomY, ori, ori, fur.Width, fur.Height)
+        ViewerState.ThumbnailInstance.CalculateCenteredPosition(picture.Width, picture.Height, rightX, bottomY, ori, ori, picture.Width, picture.Height)
 
         If leftX < 0 Then leftX = 0
 
@@ -1222,7 +1222,7 @@ SkipRotation:
         Dim paintW As Integer = Int(rightX - leftX - 2)
         Dim paintH As Integer = Int(bottomY - topY - 2)
 
-        g.DrawImage(fur, paintX + 2, paintY + 2, paintW - 4 + 1, paintH - 4 + 1)
+        g.DrawImage(picture, paintX + 2, paintY + 2, paintW - 4 + 1, paintH - 4 + 1)
 
         If kaitenn >= 2 Then
 
@@ -1255,7 +1255,7 @@ SkipRotation:
         g.DrawRectangle(New Pen(Color.Snow), paintX + 1, paintY + 1, paintW - 2, paintH - 2)
         g.DrawRectangle(New Pen(Color.Black), paintX, paintY, paintW, paintH)
 
-        fur.Dispose()
+        picture.Dispose()
         ViewerState.LastValue = False
         ' The caller owns the returned bitmap. The source bitmap is disposed here.
         Return out2
@@ -1277,27 +1277,27 @@ SkipRotation:
         Dim kaitenn As Integer = 0
         Dim out2 As Bitmap = New Bitmap(ori, ori)
         Dim out As Boolean = False
-        Dim fur As Bitmap
+        Dim picture As Bitmap
 
         Try
             ' A loaded image that is not a Bitmap, such as a metafile, fails the cast and also
             ' falls back to the icon. Image.FromFile keeps the file open until the image is
             ' disposed.
-            fur = DirectCast(Image.FromFile(p_filename_), Bitmap)
+            picture = DirectCast(Image.FromFile(p_filename_), Bitmap)
         Catch ex As Exception
-            fur = CType(ViewerState.IconLarge.Clone, Bitmap)
+            picture = CType(ViewerState.IconLarge.Clone, Bitmap)
             GoTo SkipRotation
         End Try
 
-        If fur.Width > 2000 Or fur.Height > 2000 Then
+        If picture.Width > 2000 Or picture.Height > 2000 Then
             ' Local flag here, where RenderThumbnail uses ViewerState.LastValue.
             out = True
             Application.DoEvents()
         End If
 
-        _frameDimension = New FrameDimension(fur.FrameDimensionsList(0))
+        _frameDimension = New FrameDimension(picture.FrameDimensionsList(0))
 
-        Dim count As Integer = fur.GetFrameCount(_frameDimension)
+        Dim count As Integer = picture.GetFrameCount(_frameDimension)
 
         If count >= 2 Then
             kaitenn = count
@@ -1307,7 +1307,7 @@ SkipRotation:
 
         If oriAndro <> 0 Then
 
-            App.Settings.Core.Imaging2.CanvasController.RotateImage(fur, oriAndro)
+            App.Settings.Core.Imaging2.CanvasController.RotateImage(picture, oriAndro)
 
             If out Then
                 Application.DoEvents()
@@ -1315,7 +1315,7 @@ SkipRotation:
         End If
 
 SkipRotation:
-        App.Settings.Core.Imaging2.CanvasController.PrepareImage(fur)
+        App.Settings.Core.Imaging2.CanvasController.PrepareImage(picture)
 
         If out Then
             Application.DoEvents()
@@ -1325,9 +1325,9 @@ SkipRotation:
 
         Dim leftX, topY, rightX, bottomY As Integer
 
-        ViewerState.ThumbnailInstance.CalculateCenteredPosition(0, 0, leftX, topY, ori, ori, fur.Width, fur.Height)
+        ViewerState.ThumbnailInstance.CalculateCenteredPosition(0, 0, leftX, topY, ori, ori, picture.Width, picture.Height)
 
-        ViewerState.ThumbnailInstance.CalculateCenteredPosition(fur.Width, fur.Height, rightX, bottomY, ori, ori, fur.Width, fur.Height)
+        ViewerState.ThumbnailInstance.CalculateCenteredPosition(picture.Width, picture.Height, rightX, bottomY, ori, ori, picture.Width, picture.Height)
 
         If leftX < 0 Then leftX = 0
 
@@ -1342,7 +1342,7 @@ SkipRotation:
         Dim int_Long As Integer = Int(rightX - leftX - 2)
         Dim int_Long2 As Integer = Int(bottomY - topY - 2)
 
-        g.DrawImage(fur, PaintX_Single + 2, PaintY_Single + 2, int_Long - 4 + 1, int_Long2 - 4 + 1)
+        g.DrawImage(picture, PaintX_Single + 2, PaintY_Single + 2, int_Long - 4 + 1, int_Long2 - 4 + 1)
 
         If kaitenn >= 2 Then
 
@@ -1373,7 +1373,7 @@ SkipRotation:
         g.FillRectangle(SynonymW, PaintX_Single + 2, PaintY_Single + 2, int_Long - 4 + 1, int_Long2 - 4 + 1)
         g.DrawRectangle(New Pen(Color.Snow), PaintX_Single + 1, PaintY_Single + 1, int_Long - 2, int_Long2 - 2)
         g.DrawRectangle(New Pen(Color.Black), PaintX_Single, PaintY_Single, int_Long, int_Long2)
-        fur.Dispose()
+        picture.Dispose()
 
         Return out2
 

@@ -49,11 +49,11 @@ step1:
             zt = Strings.Left(zt, 5)
 
             For h As Integer = 1 To Len(t)
-                Dim zzz As String = ""
+                Dim toolName As String = ""
                 ' A tag starting with gif動画 yields only that five-character prefix as one name,
                 ' and the rest of the tag is skipped.
                 If zt.ToLower = "gif動画" Then
-                    zzz = zt
+                    toolName = zt
                     h = Len(t)
                 Else
 
@@ -66,11 +66,11 @@ step1:
                             j = Len(t)
                         Else
                             h = j
-                            zzz = zzz & z
+                            toolName = toolName & z
                         End If
                     Next
                     ' Empty pieces, as from ";;" or a leading ";", add nothing.
-                    If zzz = "" Then
+                    If toolName = "" Then
                         Continue For
                     End If
                 End If
@@ -80,13 +80,13 @@ step1:
                 If i = -1 Then
                     i = 0
                     ReDim ViewerState.ToolNames(i)
-                    ViewerState.ToolNames(i) = zzz
+                    ViewerState.ToolNames(i) = toolName
                 Else
 
                     Dim k2 As Boolean = False
 
                     For n As Integer = 0 To ViewerState.ToolNames.Length - 1
-                        If zzz = ViewerState.ToolNames(n) Then
+                        If toolName = ViewerState.ToolNames(n) Then
                             k2 = True
                             n = ViewerState.ToolNames.Length
                         End If
@@ -95,7 +95,7 @@ step1:
                     If k2 = False Then
                         i = i + 1
                         ReDim Preserve ViewerState.ToolNames(i)
-                        ViewerState.ToolNames(i) = zzz
+                        ViewerState.ToolNames(i) = toolName
                     End If
 
                 End If

@@ -288,8 +288,8 @@ ans:
 org:
         ' The frame is drawn into this new bitmap so cropping and effects never touch
         ' CursorBitmap.
-        Dim tgf As New Bitmap(CursorBitmap.Width, CursorBitmap.Height)
-        Dim tge As Graphics = Graphics.FromImage(tgf)
+        Dim frameImage As New Bitmap(CursorBitmap.Width, CursorBitmap.Height)
+        Dim frameGraphics As Graphics = Graphics.FromImage(frameImage)
 
         'アクティブフレームを選択
         _frameDimension = New FrameDimension(CursorBitmap.FrameDimensionsList(0))
@@ -331,7 +331,7 @@ org:
         End Try
 
 
-        tge.DrawImage(CursorBitmap, 0, 0, CursorBitmap.Width, CursorBitmap.Height)
+        frameGraphics.DrawImage(CursorBitmap, 0, 0, CursorBitmap.Width, CursorBitmap.Height)
 
         'フレーム数表示
         If IsCursorCaptured = True Then
@@ -349,30 +349,30 @@ org:
         ' Only one crop applies per frame, in this priority; CropToSquare follows CropRectangle
         ' when both flags are set.
         If IsLayerMuted = True Then
-            CropRectangle(tgf)
-            If IsLayerVisible = True Then CropToSquare(tgf)
+            CropRectangle(frameImage)
+            If IsLayerVisible = True Then CropToSquare(frameImage)
         ElseIf IsLayerGrouped = True Then
-            CropCircle(tgf)
+            CropCircle(frameImage)
         ElseIf IsLayerVisible = True Then                                        '全体をぼかす
-            CropToSquare(tgf)
+            CropToSquare(frameImage)
         End If
 
         If IsToolHidden = True Or SelectedStarIndex = 3 Then
-            tgf = ConverterInstance.gqm(tgf, AlphaMax, ActionCount)           'フォトレタッチ
+            frameImage = ConverterInstance.gqm(frameImage, AlphaMax, ActionCount)           'フォトレタッチ
         End If
 
 
-        ' Retried every 10 ms until Clone succeeds; ImageHover then holds its own copy, so tgf can
+        ' Retried every 10 ms until Clone succeeds; ImageHover then holds its own copy, so frameImage can
         ' be disposed.
         Do
             Try
-                ImageHover = CType(tgf.Clone, Bitmap)                     'Clipboard  用
+                ImageHover = CType(frameImage.Clone, Bitmap)                     'Clipboard  用
                 Exit Do
             Catch ex As Exception                                 'System.ArgumentException: パラメータが無効です。
                 Thread.Sleep(10)
             End Try
         Loop
-        tgf.Dispose()
+        frameImage.Dispose()
 
         RotateForOrientation(ImageHover)
         ' This copy is taken after rotation but before resizing.
@@ -435,7 +435,7 @@ org:
                 End If
 
                 'ファイルのアニメーション
-                tge = Graphics.FromImage(ImageHover)
+                frameGraphics = Graphics.FromImage(ImageHover)
                 Dim cm As New ColorMatrix
                 Dim ia As New ImageAttributes
                 ' Matrix33 scales alpha: PasteAlpha 128 draws the overlay at about half opacity.
@@ -443,7 +443,7 @@ org:
                 ia.SetColorMatrix(cm)
                 Dim rc As Rectangle
                 rc = New Rectangle(0, 0, ImageHover.Width, ImageHover.Height)
-                tge.DrawImage(_overlayImage, rc, 0, 0, ImageHover.Width, ImageHover.Height,
+                frameGraphics.DrawImage(_overlayImage, rc, 0, 0, ImageHover.Width, ImageHover.Height,
                           GraphicsUnit.Pixel, ia)
             End If
         End If
@@ -456,11 +456,11 @@ ritn:
     End Sub
 
     ''' <summary>
-    ''' Crops tgf to edges given as percentages of _defaultRows and _defaultColumns, replacing tgf.
+    ''' Crops frameImage to edges given as percentages of _defaultRows and _defaultColumns, replacing frameImage.
     ''' Height 200 with LayerOffset 10 and LayerOpacity 60 gives rows 20 to 120. Those sizes must
-    ''' fit tgf, because Bitmap.Clone throws when the rectangle falls outside it.
+    ''' fit frameImage, because Bitmap.Clone throws when the rectangle falls outside it.
     ''' </summary>
-    Private Sub CropRectangle(ByRef tgf As Bitmap)
+    Private Sub CropRectangle(ByRef frameImage As Bitmap)
 
         'フォトレタッチ函数からコピー
         Dim cropTop As Integer
@@ -498,27 +498,27 @@ ritn:
         End If
 
 
-        Dim source As Bitmap = tgf
+        Dim source As Bitmap = frameImage
         Dim cropRect As Rectangle = New Rectangle(cropLeft, cropTop, cropRight - cropLeft, cropBottom - cropTop)
         cropped = source.Clone(cropRect, PixelFormat.Format32bppArgb)
 
-        tgf = cropped.Clone
+        frameImage = cropped.Clone
 
         cropped.Dispose()
 
-        LayoutColumns = tgf.Width                                                              'スタンプのサイズ
-        LayoutRows = tgf.Height
-        LayoutColumns = CInt(tgf.Width * stampScale)
-        LayoutRows = CInt(tgf.Height * stampScale)
-        BorderRadius = tgf.Width                                                               'スタンプの大きさ = BorderRadius * BorderSpacing
-        BorderSpacing = tgf.Height
+        LayoutColumns = frameImage.Width                                                              'スタンプのサイズ
+        LayoutRows = frameImage.Height
+        LayoutColumns = CInt(frameImage.Width * stampScale)
+        LayoutRows = CInt(frameImage.Height * stampScale)
+        BorderRadius = frameImage.Width                                                               'スタンプの大きさ = BorderRadius * BorderSpacing
+        BorderSpacing = frameImage.Height
 
     End Sub
 
     '範囲選択ブラー文理
-    Private Sub CropCircle(ByRef tgf As Bitmap)
+    Private Sub CropCircle(ByRef frameImage As Bitmap)
 
-        ' Crops tgf to the square around a circle. GridColumns and GridRows place the centre as
+        ' Crops frameImage to the square around a circle. GridColumns and GridRows place the centre as
         ' percentages of the frame, and GridCellSize / 2 is the radius as a percentage of the
         ' longer side.
         Dim frameHeight As Integer = _defaultRows
@@ -584,20 +584,20 @@ ritn:
             End If
         End If
 
-        Dim source As Bitmap = tgf
+        Dim source As Bitmap = frameImage
         Dim cropRect As Rectangle = New Rectangle(cropLeft, cropTop, cropRight - cropLeft, cropBottom - cropTop)
         cropped = source.Clone(cropRect, PixelFormat.Format32bppArgb)
 
-        tgf = cropped.Clone
+        frameImage = cropped.Clone
 
         cropped.Dispose()
 
-        LayoutColumns = tgf.Width                                                               'スタンプのサイズ
-        LayoutRows = tgf.Height
-        LayoutColumns = CInt(tgf.Width * stampScale)
-        LayoutRows = CInt(tgf.Height * stampScale)
-        BorderRadius = tgf.Width                                                               'スタンプの大きさ = BorderRadius * BorderSpacing
-        BorderSpacing = tgf.Height
+        LayoutColumns = frameImage.Width                                                               'スタンプのサイズ
+        LayoutRows = frameImage.Height
+        LayoutColumns = CInt(frameImage.Width * stampScale)
+        LayoutRows = CInt(frameImage.Height * stampScale)
+        BorderRadius = frameImage.Width                                                               'スタンプの大きさ = BorderRadius * BorderSpacing
+        BorderSpacing = frameImage.Height
 
     End Sub
 
