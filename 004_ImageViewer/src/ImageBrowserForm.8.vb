@@ -590,7 +590,7 @@ b1:
             ViewerState.ViewerWindowInstance.MenuItem52.Enabled = True
             ViewerState.IsExportOverwrite = False
             ViewerState.CanvasInstance.cyb()
-            ViewerState.ViewerWindowInstance.iow.Focus()
+            ViewerState.ViewerWindowInstance.ScreenPictureBox.Focus()
 
             Me.Hide()
 

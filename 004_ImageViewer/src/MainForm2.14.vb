@@ -236,7 +236,7 @@ Partial Public Class MainForm2
             If idleSeconds >= 30 Then
                 Dim idleCount As Integer = 0
                 ' Called on every check after 30 seconds, until the cursor moves.
-                bwk()
+                CloseWindow()
             End If
         Else
             _cacheDateC = Now
@@ -321,7 +321,7 @@ Partial Public Class MainForm2
                 ViewerState.NotYetText = "※ デスクトップの向きが変更されたので強制終了します"
                 ViewerState.hnh(ViewerState.NotYetText)
                 CanvasController.tb(0)
-                CanvasController.qb() : bwk()
+                CanvasController.qb() : CloseWindow()
             End If
         End If
 
@@ -399,7 +399,7 @@ Partial Public Class MainForm2
             CanvasController.tb(0)
             CanvasController.qb()
 
-            bwk()
+            CloseWindow()
         End If
         ' Returns True for work-area offset or size changes even when no shutdown was started.
         Return changed
@@ -540,7 +540,7 @@ Partial Public Class MainForm2
 
             Else
                 IsRotationPending = True
-                cac()
+                ReapplyMask()
                 IsRotationPending = False
             End If
 

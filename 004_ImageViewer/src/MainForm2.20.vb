@@ -43,7 +43,7 @@ Partial Public Class MainForm2
         Dim autoClose As Boolean
         ' If reading AutoClose throws, autoClose stays False and the menu is forced closed anyway.
         Try
-            autoClose = iow.ContextMenuStrip.AutoClose
+            autoClose = ScreenPictureBox.ContextMenuStrip.AutoClose
         Catch ex As Exception
         End Try
 
@@ -53,8 +53,8 @@ Partial Public Class MainForm2
             IsImageLoaded = False
             _autoCloseGuard = False
             Try
-                iow.ContextMenuStrip.AutoClose = True
-                iow.ContextMenuStrip.Close()
+                ScreenPictureBox.ContextMenuStrip.AutoClose = True
+                ScreenPictureBox.ContextMenuStrip.Close()
             Catch ex As Exception
             End Try
         End If
@@ -65,7 +65,7 @@ Partial Public Class MainForm2
     End Sub
     ''' <summary>
     ''' Counts consecutive calls in the settled state and resets on the first call that is not
-    ''' settled. On the 61st consecutive settled call the windows are hidden and bwk runs.
+    ''' settled. On the 61st consecutive settled call the windows are hidden and CloseWindow runs.
     ''' </summary>
     Private Sub CheckStuckState()
         Dim limit As Integer = 60
@@ -91,7 +91,7 @@ Partial Public Class MainForm2
                 ViewerState.SecondViewerInstance.Hide()
                 CanvasController.ino.Enabled = True
                 ViewerState.hnh("操作困難な状態が長時間続いているので、安全のために強制終了します")
-                bwk()
+                CloseWindow()
             End If
         End If
     End Sub
@@ -215,12 +215,12 @@ Partial Public Class MainForm2
         Dim barHeight As Integer = MenuItem362.Height
         barWidth = MenuItem362.Width
         ' Cells are square and each is barHeight wide, so the cell is floor(X / height). With a
-        ' height of 24, X = 50 gives cell 2. A click past the tenth cell runs cac and clears
+        ' height of 24, X = 50 gives cell 2. A click past the tenth cell runs ReapplyMask and clears
         ' ActionIndex to -1.
         index = CInt(Int(index / barHeight))
         If index < 0 Then index = 0
         If index >= 10 Then
-            cac()
+            ReapplyMask()
             ViewerState.ActionIndex = -1
         Else
             ViewerState.ActionIndex = index
@@ -323,10 +323,10 @@ Partial Public Class MainForm2
 
         ' The reversal runs before the clamp. A click past the right edge gives a negative index
         ' and clamps to 0. X = -5 with height 24 gives Int = -1, which becomes 10 and goes to the
-        ' cac branch.
+        ' ReapplyMask branch.
         If index < 0 Then index = 0
         If index >= 10 Then
-            cac()
+            ReapplyMask()
             ViewerState.ActionIndex = -1
         Else
             ViewerState.ActionIndex = index
@@ -361,7 +361,7 @@ Partial Public Class MainForm2
         System.IO.File.Delete(posPath)
         _maskPositive = New Bitmap(1, 1)
         EnsureMaskImages()
-        If ViewerState.IsBorderVisible Then cac()
+        If ViewerState.IsBorderVisible Then ReapplyMask()
     End Sub
     Private Sub OnResetMaskClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ivs.Click, ivt.Click
         Dim dialog As MaskTypeDialog
@@ -378,7 +378,7 @@ Partial Public Class MainForm2
         System.IO.File.Delete(posPath)
         _maskPositive = New Bitmap(1, 1)
         EnsureMaskImages()
-        If ViewerState.IsBorderVisible Then cac()
+        If ViewerState.IsBorderVisible Then ReapplyMask()
         ViewerState.hnh("型マスクを初期化しました")
     End Sub
     Private Sub OnResetMaskToBallClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ivu.Click
@@ -395,7 +395,7 @@ Partial Public Class MainForm2
         System.IO.File.Delete(posPath)
         _maskPositive = New Bitmap(1, 1)
         EnsureMaskImages()
-        If ViewerState.IsBorderVisible Then cac()
+        If ViewerState.IsBorderVisible Then ReapplyMask()
         ViewerState.hnh("型マスクを初期化しました")
     End Sub
     Private Sub OnResetMaskWithInit(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ivv.Click
@@ -413,7 +413,7 @@ Partial Public Class MainForm2
         System.IO.File.Delete(posPath)
         _maskPositive = New Bitmap(1, 1)
         EnsureMaskImages()
-        If ViewerState.IsBorderVisible Then cac()
+        If ViewerState.IsBorderVisible Then ReapplyMask()
         ViewerState.hnh("型マスクを初期化しました")
     End Sub
     Private Sub OnOpacityDropDown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem382.MouseEnter
@@ -468,7 +468,7 @@ Partial Public Class MainForm2
         ColorTables.IsPaletteDirty = True
 
         ViewerState.ViewerWindowInstance.Refresh()
-        ViewerState.ViewerWindowInstance.iow.Focus()
+        ViewerState.ViewerWindowInstance.ScreenPictureBox.Focus()
         CanvasController.ti()
     End Sub
     Private Sub OnStrokeClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ivw.Click
@@ -482,13 +482,13 @@ Partial Public Class MainForm2
         RedrawPicture()
         Dim dialog As New RenameDialog
         dialog.ShowDialog()
-        ' On this path bwk runs and _inRenameDialog stays True with TopMost off, which keeps
+        ' On this path CloseWindow runs and _inRenameDialog stays True with TopMost off, which keeps
         ' CanAutoHide returning False.
         If dialog.ezh Then
             CanvasController.tb(0)
             CanvasController.qb()
             ViewerState.NotYetText = "ファイル名変更"
-            bwk()
+            CloseWindow()
             Exit Sub
         End If
         _inRenameDialog = False
@@ -571,7 +571,7 @@ Partial Public Class MainForm2
         If ViewerState.IsActionQueued Then
             ViewerState.IsActionQueued = False
             ViewerState.TimerInstance.Hide()
-            ViewerState.ViewerWindowInstance.iqr.Hide()
+            ViewerState.ViewerWindowInstance.StripPictureBox.Hide()
         End If
         ViewerState.HistoryCursor = 0
         ViewerState.ExportFolder = Environment.GetFolderPath(Environment.SpecialFolder.MyPictures) & "\Viewer保存\落書き\無題"
@@ -866,12 +866,12 @@ Partial Public Class MainForm2
         BringViewToFront()
     End Sub
     Public Sub BringViewToFront()
-        ' iqr is shown, iow sent back and iqr raised before the refresh, so iqr is drawn above
-        ' iow.
-        iqr.Show()
-        iow.SendToBack()
-        iqr.BringToFront()
-        iqr.Refresh()
+        ' StripPictureBox is shown, ScreenPictureBox sent back and StripPictureBox raised before the refresh, so StripPictureBox is drawn above
+        ' ScreenPictureBox.
+        StripPictureBox.Show()
+        ScreenPictureBox.SendToBack()
+        StripPictureBox.BringToFront()
+        StripPictureBox.Refresh()
     End Sub
 
     Private Sub OnToolbarClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ivl.Click, メインディスプレイに画像表示ToolStripMenuItem.Click

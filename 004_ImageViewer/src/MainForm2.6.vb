@@ -122,8 +122,8 @@ afterEdge:
                 ViewerState.WatcherInstance.Refresh()
             Else
                 If IsImageLoaded = True Then
-                    iow.SendToBack()
-                    iow.ContextMenuStrip.BringToFront()
+                    ScreenPictureBox.SendToBack()
+                    ScreenPictureBox.ContextMenuStrip.BringToFront()
                 Else
                     Dim pt As Point
                     pt = Me.Location
@@ -167,7 +167,7 @@ afterEdge:
                     _hasInteracted = True
                     RedrawPicture()
                     If ViewerState.IsCursorOverridden = False Then
-                        ViewerState.ViewerWindowInstance.iow.Focus()
+                        ViewerState.ViewerWindowInstance.ScreenPictureBox.Focus()
                     End If
                     App.Settings.Core.Imaging2.CanvasController.tb(4)
                 End If

@@ -40,7 +40,7 @@ Partial Class MainForm2
         End Get
     End Property
 
-    Friend ReadOnly Property iow As System.Windows.Forms.PictureBox
+    Friend ReadOnly Property ScreenPictureBox As System.Windows.Forms.PictureBox
         Get
             Return PictureBoxScreen
         End Get
@@ -71,7 +71,7 @@ Partial Class MainForm2
     End Property
 
     ' The strip inside the picture window, raised over the picture after the strip's pen events.
-    Friend ReadOnly Property iqr As System.Windows.Forms.PictureBox
+    Friend ReadOnly Property StripPictureBox As System.Windows.Forms.PictureBox
         Get
             Return PictureBoxBarT矢印含む
         End Get

@@ -111,7 +111,7 @@ Partial Class MainForm2
         If Not IO.File.Exists(ViewerState.PasteToolExeName) Then Exit Sub
         Hide()
         Process.Start(ViewerState.PasteToolExeName, ViewerState.ExportFolder)
-        bwk()
+        CloseWindow()
     End Sub
 
 End Class

@@ -83,7 +83,7 @@ Partial Public Class OptionsDialog
         If ViewerState.IsActionQueued Then
             ViewerState.IsActionQueued = False
             ViewerState.TimerInstance.Hide()
-            ViewerState.ViewerWindowInstance.iqr.Hide()
+            ViewerState.ViewerWindowInstance.StripPictureBox.Hide()
         End If
 
         UpdateBaseScale()
@@ -741,7 +741,7 @@ Partial Public Class OptionsDialog
             ViewerState.ViewerWindowInstance.Hide()
             Me.Hide()
             System.Diagnostics.Process.Start(ViewerState.PasteToolExeName, ViewerState.ExportFolder)
-            ViewerState.ViewerWindowInstance.bwk()
+            ViewerState.ViewerWindowInstance.CloseWindow()
         End If
 
     End Sub
@@ -1415,7 +1415,7 @@ Partial Public Class OptionsDialog
         ' it out.
         If Mid(selected, 1, 2) = "表示" Then
             ViewerState.IsEnabled = True
-            ViewerState.ViewerWindowInstance.iow.ContextMenuStrip = ViewerState.ViewerWindowInstance.ToolContextMenu
+            ViewerState.ViewerWindowInstance.ScreenPictureBox.ContextMenuStrip = ViewerState.ViewerWindowInstance.ToolContextMenu
             ViewerState.ViewerWindowInstance.EnterPresentationMode()
         ElseIf Mid(selected, 1, 4) = "シンプル" Then
             ViewerState.IsEnabled = False

@@ -1036,7 +1036,7 @@ ritn:
         CreateThumbnail()
         IsActionQueued = False
 
-        ViewerWindowInstance.iqr.Hide()
+        ViewerWindowInstance.StripPictureBox.Hide()
         ViewerWindowInstance.RefreshWindowState()
 
         ShowWaitCursor()

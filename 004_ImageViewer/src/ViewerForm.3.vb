@@ -417,12 +417,12 @@ HN4:
                 GoTo HN5
             End If
         End If
-        ' ApplyLayout runs before the viewer windows and their iow controls get the new size.
+        ' ApplyLayout runs before the viewer windows and their ScreenPictureBox controls get the new size.
         ApplyLayout("BoundSetから")
         ViewerState.ViewerWindowInstance.Size = New Size(ViewerState.SelectedIndex, ViewerState.PreviousIndex)
         ViewerState.SecondViewerInstance.Size = New Size(ViewerState.SelectedIndex, ViewerState.PreviousIndex)
-        ViewerState.ViewerWindowInstance.iow.Size = New Size(ViewerState.SelectedIndex, ViewerState.PreviousIndex)
-        ViewerState.SecondViewerInstance.iow.Size = New Size(ViewerState.SelectedIndex, ViewerState.PreviousIndex)
+        ViewerState.ViewerWindowInstance.ScreenPictureBox.Size = New Size(ViewerState.SelectedIndex, ViewerState.PreviousIndex)
+        ViewerState.SecondViewerInstance.ScreenPictureBox.Size = New Size(ViewerState.SelectedIndex, ViewerState.PreviousIndex)
 HN5:
 
     End Sub
