@@ -3,12 +3,12 @@ Partial Public Class CursorTracker
     ''' <summary>
     ''' Builds the two masks from a shape bitmap (ApplyEdgeEffect).
     ''' </summary>
-    Public Sub SetMask(ByVal wbm As Bitmap, ByVal tgh As Boolean)
-        ApplyEdgeEffect(wbm, tgh)
+    Public Sub SetMask(ByVal shape As Bitmap, ByVal keyOutsideEllipse As Boolean)
+        ApplyEdgeEffect(shape, keyOutsideEllipse)
     End Sub
 
-    Public Sub SetFaceImage(ByVal wbm As Bitmap, ByVal tgh As Boolean)
-        ApplyEdgeEffect(wbm, tgh)
+    Public Sub SetFaceImage(ByVal shape As Bitmap, ByVal keyOutsideEllipse As Boolean)
+        ApplyEdgeEffect(shape, keyOutsideEllipse)
     End Sub
 
     ''' <summary>

@@ -26,46 +26,46 @@ Public Class CursorTracker
 
     ''' <summary>
     ''' Assumes 32 bits per pixel with no row padding, since buffers hold Width*Height*4 bytes or
-    ''' Width*Height Int32 values. Overwrites pixel (0,0) of wbm. When tgh is True, pixels outside
+    ''' Width*Height Int32 values. Overwrites pixel (0,0) of shape. When keyOutsideEllipse is True, pixels outside
     ''' the inset ellipse become the key in both masks.
     ''' </summary>
-    Public Sub ApplyEdgeEffect(ByVal wbm As Bitmap, ByVal tgh As Boolean)
+    Public Sub ApplyEdgeEffect(ByVal shape As Bitmap, ByVal keyOutsideEllipse As Boolean)
         ' Written before cloning so the copies carry it; the key value is later read back from
         ' pixel 0 as a packed Int32.
-        wbm.SetPixel(0, 0, KeyColor)
+        shape.SetPixel(0, 0, KeyColor)
         Dim rImg1pxBuf(), fvbn() As Byte
         Dim rImg1pxSize, fImg1pxSize As Integer
         Dim fImg1pxBuf(), fImg22pxBuf() As Integer
         Dim thr As Integer
-        Dim cux, wfy As Integer
+        Dim cux, ellipseBlue As Integer
         Dim Wtx, gejo As Integer
-        Dim mjk, cpju, wxc, ngx As Integer
+        Dim shapeBlue, cpju, x, y As Integer
         Dim wco, hfjk As Long
         Dim vcfcvb As Integer
 
         Dim w, h As Integer
         Dim cg As Graphics
-        w = wbm.Width
-        h = wbm.Height
+        w = shape.Width
+        h = shape.Height
         Dim dstBmp1, dstBmp2 As Bitmap
-        dstBmp1 = New Bitmap(wbm.Width, wbm.Height)
-        dstBmp1 = CType(wbm.Clone(), Bitmap)
-        dstBmp2 = New Bitmap(wbm.Width, wbm.Height)
-        dstBmp2 = CType(wbm.Clone(), Bitmap)
+        dstBmp1 = New Bitmap(shape.Width, shape.Height)
+        dstBmp1 = CType(shape.Clone(), Bitmap)
+        dstBmp2 = New Bitmap(shape.Width, shape.Height)
+        dstBmp2 = CType(shape.Clone(), Bitmap)
 
         Dim dst1Size As Integer
         Dim fcI2 As Integer
         Dim ff1pxPtr, rImg1pxPtr, fImg1pxPtr, fcI As IntPtr
 
         '作業用Bitmapをロック
-        Dim rcT As New Rectangle(0, 0, wbm.Width, wbm.Height)
+        Dim rcT As New Rectangle(0, 0, shape.Width, shape.Height)
         Dim asF As System.Drawing.Imaging.BitmapData = _
-            wbm.LockBits(rcT, _
+            shape.LockBits(rcT, _
                          System.Drawing.Imaging.ImageLockMode.ReadWrite, _
-                         wbm.PixelFormat)
+                         shape.PixelFormat)
 
         ff1pxPtr = asF.Scan0
-        rImg1pxSize = wbm.Width * wbm.Height * 4
+        rImg1pxSize = shape.Width * shape.Height * 4
         ReDim rImg1pxBuf(rImg1pxSize - 1)
 
         ' In 32bpp memory each pixel is stored B, G, R, A, so offset 0 is blue and offset 3 is
@@ -140,7 +140,7 @@ Public Class CursorTracker
 
         '空の画像を作成
         Dim bg As Bitmap
-        bg = New Bitmap(wbm.Width, wbm.Height)
+        bg = New Bitmap(shape.Width, shape.Height)
         'ImageオブジェクトのGraphicsオブジェクトを作成する
         cg = Graphics.FromImage(bg)
         'Bitmapオブジェクトに描画する
@@ -148,10 +148,10 @@ Public Class CursorTracker
         cg.InterpolationMode =
     System.Drawing.Drawing2D.InterpolationMode.NearestNeighbor
 
-        cg.FillRectangle(Brushes.White, 0, 0, wbm.Width, wbm.Height)
+        cg.FillRectangle(Brushes.White, 0, 0, shape.Width, shape.Height)
         ' Inset by one pixel, so the border and corners stay white; blue reads 255 outside the
         ' ellipse and 0 inside.
-        cg.FillEllipse(Brushes.Black, 1, 1, wbm.Width - 2, wbm.Height - 2)
+        cg.FillEllipse(Brushes.Black, 1, 1, shape.Width - 2, shape.Height - 2)
 
         'Bitmapをロック
         Dim rc As New Rectangle(0, 0, bg.Width, bg.Height)
@@ -177,21 +177,21 @@ Public Class CursorTracker
         ' Int32.
         rt = fImg1pxBuf(0)
         vcfcvb = &H0
-        For wxc = 0 To w - 1
+        For x = 0 To w - 1
 
-            For ngx = 0 To h - 1
+            For y = 0 To h - 1
 
                 Dim kafa As Long
-                kafa = (wxc + ngx * w) * 4
-                mjk = rImg1pxBuf(kafa)
-                wco = wxc + ngx * w
+                kafa = (x + y * w) * 4
+                shapeBlue = rImg1pxBuf(kafa)
+                wco = x + y * w
                 cpju = fImg1pxBuf(wco)
-                hfjk = (wxc + ngx * w) * 4
-                wfy = fvbn(hfjk)
+                hfjk = (x + y * w) * 4
+                ellipseBlue = fvbn(hfjk)
 
                 ' Outside the ellipse both masks get the key; elsewhere the masks are
                 ' complementary, split by blue >= thr.
-                If tgh = True AndAlso wfy > 4 Then
+                If keyOutsideEllipse = True AndAlso ellipseBlue > 4 Then
 
                     fImg1pxBuf(wco) = rt
                     fImg22pxBuf(wco) = rt
@@ -199,7 +199,7 @@ Public Class CursorTracker
                 Else
 
                     'マークある所はストローク指定
-                    Select Case mjk
+                    Select Case shapeBlue
                         Case Is >= thr
                             fImg1pxBuf(wco) = rt
                             fImg22pxBuf(wco) = vcfcvb
@@ -215,7 +215,7 @@ Public Class CursorTracker
 
         'Bitmapをアンロック
         System.Runtime.InteropServices.Marshal.Copy(rImg1pxBuf, 0, ff1pxPtr, rImg1pxSize)
-        wbm.UnlockBits(asF)
+        shape.UnlockBits(asF)
         ' Each copy-back must precede its UnlockBits, as Scan0 is valid only while the bits are
         ' locked.
         System.Runtime.InteropServices.Marshal.Copy(fImg1pxBuf, 0, rImg1pxPtr, dst1Size)
