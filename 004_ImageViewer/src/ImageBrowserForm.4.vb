@@ -229,33 +229,33 @@ Partial Public Class ImageBrowserForm
                                 ' visible image bounds. Setting the loop variable to 1000 or -1000
                                 ' ends the scan early.
                                 For lvi = 0 To cdh
-                                    Dim epc As Color
-                                    epc = Thumbnails(qObjNum).GetPixel(lvi, cdw)
-                                    If epc.A > 0 Then
+                                    Dim pixel As Color
+                                    pixel = Thumbnails(qObjNum).GetPixel(lvi, cdw)
+                                    If pixel.A > 0 Then
                                         l = lvi
                                         lvi = 1000
                                     End If
                                 Next
                                 For asx2 = cdh To 0 Step -1
-                                    Dim epc As Color
-                                    epc = Thumbnails(qObjNum).GetPixel(asx2, cdw)
-                                    If epc.A > 0 Then
+                                    Dim pixel As Color
+                                    pixel = Thumbnails(qObjNum).GetPixel(asx2, cdw)
+                                    If pixel.A > 0 Then
                                         r = asx2
                                         asx2 = -1000
                                     End If
                                 Next
                                 For lvi = 0 To cdh
-                                    Dim epc As Color
-                                    epc = Thumbnails(qObjNum).GetPixel(cdw, lvi)
-                                    If epc.A > 0 Then
+                                    Dim pixel As Color
+                                    pixel = Thumbnails(qObjNum).GetPixel(cdw, lvi)
+                                    If pixel.A > 0 Then
                                         t = lvi
                                         lvi = 1000
                                     End If
                                 Next
                                 For asx2 = cdh To 0 Step -1
-                                    Dim epc As Color
-                                    epc = Thumbnails(qObjNum).GetPixel(cdw, asx2)
-                                    If epc.A > 0 Then
+                                    Dim pixel As Color
+                                    pixel = Thumbnails(qObjNum).GetPixel(cdw, asx2)
+                                    If pixel.A > 0 Then
                                         b = asx2
                                         asx2 = -1000
                                     End If
@@ -295,7 +295,7 @@ Partial Public Class ImageBrowserForm
                         qs1 = qs1 & vbCrLf & ViewerState.StarLabels(Indices(qObjNum))
                         Dim dak2 As Boolean
                         dak2 = 0
-                        Dim mst As String = ""
+                        Dim dateText As String = ""
                         Select Case ViewerState.SelectedToolIndex
                             Case 0, 4
                                 If sttr = "－ － －" Then dak2 = True
@@ -303,16 +303,16 @@ Partial Public Class ImageBrowserForm
                                 If sttr = "－ － －" Then dak2 = True
                             Case 1
                                 '更新日時
-                                mst = mst & ViewerState.PictureEntries(qObjNum).UpdatedAt
+                                dateText = dateText & ViewerState.PictureEntries(qObjNum).UpdatedAt
                                 ' Keeps the 8 characters starting at the third character of the
                                 ' date's string form.
-                                mst = Mid(mst, 3, 8)
-                                qs1 = FolderNames(qObjNum) & vbCrLf & mst
+                                dateText = Mid(dateText, 3, 8)
+                                qs1 = FolderNames(qObjNum) & vbCrLf & dateText
                             Case 2
                                 '作成日時
-                                mst = mst & ViewerState.PictureEntries(qObjNum).CreatedAt
-                                mst = Mid(mst, 3, 8)
-                                qs1 = FolderNames(qObjNum) & vbCrLf & mst
+                                dateText = dateText & ViewerState.PictureEntries(qObjNum).CreatedAt
+                                dateText = Mid(dateText, 3, 8)
+                                qs1 = FolderNames(qObjNum) & vbCrLf & dateText
                         End Select
                         Try
                             DrawWrappedCaption(qs1, fnCX, fnCY, g, dak2)

@@ -35,7 +35,7 @@ Partial Public Class MainForm2
 
         Dim g As Graphics = Graphics.FromImage(ViewerState.ImageHover)
 
-        Dim rrr As New Rectangle(ox, oy, tx - ox, ty - oy)
+        Dim cropRect As New Rectangle(ox, oy, tx - ox, ty - oy)
 
         Dim cnt As Int32 = 50
 
@@ -44,9 +44,9 @@ lp1:
 
             ' Width and height count both edges. For example, ox = 10 and tx = 109 give 100
             ' pixels.
-            rrr = New Rectangle(ox, oy, tx - ox + 1, ty - oy + 1)
+            cropRect = New Rectangle(ox, oy, tx - ox + 1, ty - oy + 1)
 
-            ViewerState.ImageHover = ViewerState.ImageHover.Clone(rrr, PixelFormat.Format32bppArgb)
+            ViewerState.ImageHover = ViewerState.ImageHover.Clone(cropRect, PixelFormat.Format32bppArgb)
 
         Catch ex As Exception
             ' Clone threw, so the right and bottom edges shrink by one pixel each. A step that
@@ -111,9 +111,9 @@ ok:
 
 lp2:
         Try
-            rrr = New Rectangle(ox, oy, tx - ox + 1, ty - oy + 1)
+            cropRect = New Rectangle(ox, oy, tx - ox + 1, ty - oy + 1)
 
-            ViewerState.ImageDisabled = ViewerState.ImageDisabled.Clone(rrr, PixelFormat.Format32bppArgb)
+            ViewerState.ImageDisabled = ViewerState.ImageDisabled.Clone(cropRect, PixelFormat.Format32bppArgb)
 
         Catch ex As Exception
             tx = tx - 1
@@ -393,13 +393,13 @@ lp2:
 
         Dim myBitmap As Bitmap  'ビットマップ作成
 
-        Dim rrr As New Rectangle(ox, oy, tx - ox, ty - oy)
+        Dim cropRect As New Rectangle(ox, oy, tx - ox, ty - oy)
 lp1:
         Try
 
-            rrr = New Rectangle(ox, oy, tx - ox + 1, ty - oy + 1)
+            cropRect = New Rectangle(ox, oy, tx - ox + 1, ty - oy + 1)
 
-            myBitmap = ViewerState.ImageDisabled.Clone(rrr, PixelFormat.Format32bppArgb)
+            myBitmap = ViewerState.ImageDisabled.Clone(cropRect, PixelFormat.Format32bppArgb)
 
         Catch ex As Exception
             ' This uses the same shrink rule as CropAndSave but has no attempt counter, so the
@@ -422,19 +422,19 @@ lp1:
 
             ' This rectangle is tx - ox wide, without the +1 used above, so ox = 10 and tx = 109
             ' give 99 pixels. No retry covers this Clone.
-            rrr = New Rectangle(ox, oy, tx - ox, ty - oy)
-            myBitmap = ViewerState.ImageHover.Clone(rrr, PixelFormat.Format32bppArgb)
+            cropRect = New Rectangle(ox, oy, tx - ox, ty - oy)
+            myBitmap = ViewerState.ImageHover.Clone(cropRect, PixelFormat.Format32bppArgb)
         End If
 
 
         '// グラフィック作成
         Dim g As Graphics = Graphics.FromImage(myBitmap)
 
-        Dim nmf As String
-        nmf = ViewerState.SaveFolder & "\切り抜き"
+        Dim folder As String
+        folder = ViewerState.SaveFolder & "\切り抜き"
 
-        If System.IO.Directory.Exists(nmf) = False Then
-            System.IO.Directory.CreateDirectory(nmf)
+        If System.IO.Directory.Exists(folder) = False Then
+            System.IO.Directory.CreateDirectory(folder)
         End If
 
         Dim nf As String
@@ -453,7 +453,7 @@ lp2:
         filee2 = StripNumberedSuffix(ViewerState.DefaultImageName) & "_切抜" & bk & ".png"
 
         nf = Environment.GetFolderPath(Environment.SpecialFolder.Desktop) & "\" & filee
-        nf2 = nmf & "\" & filee2
+        nf2 = folder & "\" & filee2
 
         ' Only the folder copy is numbered. If name_切抜.png exists the next try is name_切抜(2).png,
         ' then (3). The desktop copy keeps the unnumbered name every time.
@@ -467,7 +467,7 @@ lp2:
 
         App.Settings.Core.Imaging2.CanvasController.SaveBitmap(myBitmap, nf2)
 
-        ViewerState.GridLabelA = nmf
+        ViewerState.GridLabelA = folder
         ViewerState.GridLabelB = nf2
         ViewerState.GridOriginX += 1
         IsCropStarted = False
@@ -522,17 +522,17 @@ lp2:
         If PreviousZoom >= 1 Then
 
             Dim myBitmap As Bitmap
-            Dim nmf As String
-            nmf = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData)
-            nmf = nmf & "\Galrero\DragDrop"
+            Dim folder As String
+            folder = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData)
+            folder = folder & "\Galrero\DragDrop"
 
 
             Dim g As Graphics
 
 
-            nmf = ViewerState.AppDataFolder
+            folder = ViewerState.AppDataFolder
             Dim fn As String
-            fn = nmf & "\Viewer画像CG切り抜き.png"
+            fn = folder & "\Viewer画像CG切り抜き.png"
             myBitmap = ViewerState.LoadBitmap(fn)
 
             ' The image is copied into a fresh Bitmap so the loaded one can be disposed straight
@@ -544,7 +544,7 @@ lp2:
             myBitmap.Dispose()
 
 
-            fn = nmf & "\Viewer画像元型CG切り抜き.png"
+            fn = folder & "\Viewer画像元型CG切り抜き.png"
             myBitmap = ViewerState.LoadBitmap(fn)
 
             ViewerState.ImageDisabled = New Bitmap(myBitmap.Width, myBitmap.Height)

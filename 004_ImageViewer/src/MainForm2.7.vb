@@ -25,8 +25,8 @@ Partial Public Class MainForm2
         Else
             If ViewerState.IsLabelItalic Then
                 '★表示更新
-                Dim grj As Graphics = Graphics.FromImage(ViewerState.ImageNormal)
-                Dim S3 As SizeF = grj.MeasureString("■", ViewerState.LabelFont)
+                Dim measureGraphics As Graphics = Graphics.FromImage(ViewerState.ImageNormal)
+                Dim S3 As SizeF = measureGraphics.MeasureString("■", ViewerState.LabelFont)
 
                 ' The starting point size comes from the height of "■". With TotalCount 1500 and a
                 ' height of 18, it is 1500/15/18*9 = 50.
@@ -90,12 +90,12 @@ Partial Public Class MainForm2
                     ' dakia.
                     dakif = ViewerState.FilterName & " (" & ViewerState.LabelSeed & ")"
                     _menuFont = New Font(DefaultFont.Name, dakijoh * ViewerState.LabelScale)
-                    s = grj.MeasureString(ViewerState.FilterName, _menuFont)
-                    s2 = grj.MeasureString(dakif & ViewerState.TooltipText, _menuFont)
+                    s = measureGraphics.MeasureString(ViewerState.FilterName, _menuFont)
+                    s2 = measureGraphics.MeasureString(dakif & ViewerState.TooltipText, _menuFont)
                     If s.Height > h / 2 Then
                         dakijoh = (CSng((ViewerState.TotalCount / dako) / S3.Height * 9))
                         _captionFont = New Font(DefaultFont.Name, dakijoh * ViewerState.LabelScale)
-                        s = grj.MeasureString(dakia, _captionFont)
+                        s = measureGraphics.MeasureString(dakia, _captionFont)
 
                         If dakijoh > 9 Then
                             Continue Do
@@ -113,23 +113,23 @@ Partial Public Class MainForm2
                             _menuFont = ViewerState.LabelFont
                         End If
                     Else
-                        s = grj.MeasureString(dakif, _menuFont)
+                        s = measureGraphics.MeasureString(dakif, _menuFont)
                         If dakiq >= ViewerState.SelectedIndex / 4 Or h >= ViewerState.PreviousIndex / 4 Then
                             If dakiq - (ViewerState.IconHover.Width * daks * 2) <= s.Width + kai And s.Height < h / 2 Then
                                 dakijoh = (CSng((ViewerState.PreviousIndex / dako) / S3.Height * 9))
                                 _menuFont = New Font(DefaultFont.Name, dakijoh * ViewerState.LabelScale)
-                                s = grj.MeasureString(dakif, _menuFont)
+                                s = measureGraphics.MeasureString(dakif, _menuFont)
                                 If dakijoh > 9 Then
                                     Continue Do
                                 End If
                                 _menuFont = ViewerState.LabelFont
                             End If
                         End If
-                        s = grj.MeasureString(ViewerState.FilterName, _menuFont)
+                        s = measureGraphics.MeasureString(ViewerState.FilterName, _menuFont)
                         If dakiq - (ViewerState.IconHover.Width * daks * 2) <= s.Width + kai And s.Height < h / 2 Then
                             dakijoh = (CSng((ViewerState.TotalCount / dako) / S3.Height * 9))
                             _menuFont = New Font(DefaultFont.Name, dakijoh * ViewerState.LabelScale)
-                            s = grj.MeasureString(ViewerState.FilterName, _menuFont)
+                            s = measureGraphics.MeasureString(ViewerState.FilterName, _menuFont)
                             If dakijoh > 9 Then
                                 Continue Do
                             End If
@@ -151,11 +151,11 @@ Partial Public Class MainForm2
                     dako = dako + 2
 
                     _captionFont = New Font(DefaultFont.Name, dakijoh * ViewerState.LabelScale)
-                    Dim ss2 As SizeF = grj.MeasureString(dakia, _captionFont)
+                    Dim ss2 As SizeF = measureGraphics.MeasureString(dakia, _captionFont)
                     If s.Height > h / 2 Then
                         dakijoh = (CSng((ViewerState.TotalCount / dako) / S3.Height * 9))
                         _captionFont = New Font(DefaultFont.Name, dakijoh * ViewerState.LabelScale)
-                        s = grj.MeasureString(dakia, _captionFont)
+                        s = measureGraphics.MeasureString(dakia, _captionFont)
 
                         If dakijoh > 9 Then
                             Continue Do
@@ -165,7 +165,7 @@ Partial Public Class MainForm2
                     If dakik - (ViewerState.IconHover.Width * daks * 2) <= ss2.Width + kai Then
                         dakijoh = (CSng((ViewerState.TotalCount / dako) / S3.Height * 9))
                         _captionFont = New Font(DefaultFont.Name, dakijoh * ViewerState.LabelScale)
-                        s = grj.MeasureString(dakia, _captionFont)
+                        s = measureGraphics.MeasureString(dakia, _captionFont)
                         If dakijoh > 9 Then
                             Continue Do
                         End If

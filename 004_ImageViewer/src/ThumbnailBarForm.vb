@@ -606,7 +606,7 @@ Public Class ThumbnailBarForm
         Dim sizeText As String = ""
         Static callCount As Integer = 0
 
-        Dim szf As Integer
+        Dim thirdWidth As Integer
 
         callCount = callCount + 1
         ' Static call counter. For the first nine calls FrameDelayMs follows the fit mode, and
@@ -626,10 +626,10 @@ Public Class ThumbnailBarForm
         ' the cycle above. Example cell 96: x below 32 gives 2 (original), above 64 gives 1 (70%),
         ' otherwise 0 (desktop).
         If _cellMouseY > _cellSize / 2 Then
-            szf = CInt(_cellSize / 3)
-            If _cellMouseX < szf Then
+            thirdWidth = CInt(_cellSize / 3)
+            If _cellMouseX < thirdWidth Then
                 _fitMode = 2
-            ElseIf _cellMouseX > _cellSize - szf Then
+            ElseIf _cellMouseX > _cellSize - thirdWidth Then
                 _fitMode = 1
             Else
                 _fitMode = 0
@@ -717,14 +717,14 @@ Public Class ThumbnailBarForm
             If _viewSizeMode >= 4 Then _viewSizeMode = 0
         End If
 
-        Dim szf As Integer
+        Dim thirdWidth As Integer
         ' Same bottom-quarter thirds as ApplyFitMode, but with this method's numbering: left gives
         ' 2, right gives 0, middle gives 3.
         If _cellMouseY > _cellSize / 2 Then
-            szf = CInt(_cellSize / 3)
-            If _cellMouseX < szf Then
+            thirdWidth = CInt(_cellSize / 3)
+            If _cellMouseX < thirdWidth Then
                 _viewSizeMode = 2
-            ElseIf _cellMouseX > _cellSize - szf Then
+            ElseIf _cellMouseX > _cellSize - thirdWidth Then
                 _viewSizeMode = 0
             Else
                 _viewSizeMode = 3

@@ -1001,25 +1001,25 @@ ritn:
         ShowFirstPanel()
 
         ' Mode and window items are enabled only when none of these states is active.
-        Dim lls As Boolean
-        lls = True
-        If IsGridRotated = True Then lls = False
-        If IsCursorLocked = True Then lls = False
-        If ColorPickerInstance.ffm = True Then lls = False
-        If IsActionDone = True Then lls = False
-        If IsScreenCaptured = True Then lls = False
-        If IsPasteToolFound = True Then lls = False
-        If IsLayerLocked = True Then lls = False
-        If IsCursorFrozen = True Then lls = False
-        If IsSmoothScroll = True Then lls = False
+        Dim menusEnabled As Boolean
+        menusEnabled = True
+        If IsGridRotated = True Then menusEnabled = False
+        If IsCursorLocked = True Then menusEnabled = False
+        If ColorPickerInstance.ffm = True Then menusEnabled = False
+        If IsActionDone = True Then menusEnabled = False
+        If IsScreenCaptured = True Then menusEnabled = False
+        If IsPasteToolFound = True Then menusEnabled = False
+        If IsLayerLocked = True Then menusEnabled = False
+        If IsCursorFrozen = True Then menusEnabled = False
+        If IsSmoothScroll = True Then menusEnabled = False
         If _exitRequested = False Then
-            lls = False
+            menusEnabled = False
         End If
 
-        NormalDisplayMenuItem.Enabled = lls
-        MultiDisplayMenuItem.Enabled = lls
-        OpenSimpleButtonMenuItem.Enabled = lls
-        OpenSettingsMenuItem.Enabled = lls
+        NormalDisplayMenuItem.Enabled = menusEnabled
+        MultiDisplayMenuItem.Enabled = menusEnabled
+        OpenSimpleButtonMenuItem.Enabled = menusEnabled
+        OpenSettingsMenuItem.Enabled = menusEnabled
         IsOverlay = True
         If IsCursorWrapped = True Then
             OpenSettingsMenuItem.Enabled = False

@@ -383,7 +383,7 @@ Partial Public Class ViewerForm
         Try
             w2 = ViewerState.ImageHover.Width
             h2 = ViewerState.ImageHover.Height
-            Dim bnp As Bitmap
+            Dim scaled As Bitmap
             Dim cm As System.Drawing.Imaging.ColorMatrix
             Dim rg As System.Drawing.Graphics
             Dim ia As System.Drawing.Imaging.ImageAttributes
@@ -403,7 +403,7 @@ Partial Public Class ViewerForm
             End If
             ' A zero or oversized width or height makes the Bitmap constructor throw, which ends
             ' in the Catch below.
-            bnp = New Bitmap(w2, h2)
+            scaled = New Bitmap(w2, h2)
 
             'ColorMatrix、ImageAttributesオブジェクトの作成
             cm = New System.Drawing.Imaging.ColorMatrix()
@@ -416,8 +416,8 @@ Partial Public Class ViewerForm
             ia.SetColorMatrix(cm)
 
             'Imageオブジェクトを描画する長方形（Rectangle）を指定する
-            rg = System.Drawing.Graphics.FromImage(bnp)
-            rctDest = New System.Drawing.Rectangle(0, 0, bnp.Width, bnp.Height)
+            rg = System.Drawing.Graphics.FromImage(scaled)
+            rctDest = New System.Drawing.Rectangle(0, 0, scaled.Width, scaled.Height)
             '------timer
             If ViewerState.IsChanged = True Then
                 Dim memory As ULong = 0
@@ -436,11 +436,11 @@ Partial Public Class ViewerForm
             End If
             rg.DrawImage(ViewerState.ImageHover, rctDest, 0, 0, ViewerState.ImageHover.Width, ViewerState.ImageHover.Height, System.Drawing.GraphicsUnit.Pixel, ia)
 
-            ' ImageHover takes the clone so that bnp can be disposed. ImagePressed gets its own
+            ' ImageHover takes the clone so that scaled can be disposed. ImagePressed gets its own
             ' copy, so that a turn of both (each in place) turns each once.
-            ViewerState.ImageHover = CType(bnp.Clone(), Bitmap)
+            ViewerState.ImageHover = CType(scaled.Clone(), Bitmap)
             ResizeMemory = App.Settings.Core.SystemInfo.Info.AvailablePhysicalMemory
-            bnp.Dispose()
+            scaled.Dispose()
             ViewerState.ImagePressed = CType(ViewerState.ImageHover.Clone(), Bitmap)
         Catch ex As Exception
             ' Any exception, not only low memory, shows the RAM message and calls ShutdownApp.
@@ -459,8 +459,8 @@ Partial Public Class ViewerForm
         Try
             Dim w2 As Integer = ViewerState.ImageHover.Width * 1
             Dim h2 As Integer = ViewerState.ImageHover.Height * 1
-            Dim bnp As Bitmap
-            bnp = New Bitmap(w2, h2)
+            Dim scaled As Bitmap
+            scaled = New Bitmap(w2, h2)
 
             '------透明化　step1
             'ColorMatrix、ImageAttributesオブジェクトの作成
@@ -475,8 +475,8 @@ Partial Public Class ViewerForm
 
             '------透明化　step2
             'Imageオブジェクトを描画する長方形（Rectangle）を指定する
-            Dim rg As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(bnp)
-            Dim rctDest As New System.Drawing.Rectangle(0, 0, bnp.Width, bnp.Height)
+            Dim rg As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(scaled)
+            Dim rctDest As New System.Drawing.Rectangle(0, 0, scaled.Width, scaled.Height)
             '------timer
             If ViewerState.IsChanged = True Then
                 Dim memory As ULong = 0
@@ -493,10 +493,10 @@ Partial Public Class ViewerForm
             '------透明化　step3
             rg.DrawImage(ViewerState.ImageHover, rctDest, 0, 0, ViewerState.ImageHover.Width, ViewerState.ImageHover.Height, System.Drawing.GraphicsUnit.Pixel, ia)
 
-            ViewerState.ImageHover = CType(bnp.Clone(), Bitmap)
+            ViewerState.ImageHover = CType(scaled.Clone(), Bitmap)
             ' This reading is the 透明 line and the end point of dif in ShowMemoryReport.
             ScaleMemory = App.Settings.Core.SystemInfo.Info.AvailablePhysicalMemory
-            bnp.Dispose()
+            scaled.Dispose()
             ViewerState.ImagePressed = CType(ViewerState.ImageHover.Clone(), Bitmap)  '動作相違 '完了
         Catch ex As Exception
             RefreshTimer.Enabled = True
