@@ -1,12 +1,12 @@
 Partial Public Class AnimationSettingsForm
 
-    Friend ReadOnly Property jcd As Label
+    Friend ReadOnly Property FrameCountLabel As Label
         Get
             Return DisplayLabel
         End Get
     End Property
 
-    Public Sub czg()
+    Public Sub ShowCurrentSettings()
         SyncFromState()
     End Sub
 

@@ -9,7 +9,7 @@ Partial Public Class MainForm2
         ResetContextMenu()
         ViewerState.IsCursorCaptured = True
         ViewerState.LoaderInstance.Show()
-        ViewerState.LoaderInstance.czg()
+        ViewerState.LoaderInstance.ShowCurrentSettings()
         ' hex is saved here and cleared, and the viewer window stops being topmost while the
         ' loader is shown.
         _isHistogramEnabled = ViewerState.hex

@@ -342,8 +342,8 @@ org:
             End If
             ' + binds tighter than &, so the index is shown 1-based: "(2)4/10" is frame 4 of 10
             ' with two frames skipped.
-            LoaderInstance.jcd.Text = nmb & CursorHeight + 1 & "/" & CursorWidth
-            LoaderInstance.jcd.Refresh()
+            LoaderInstance.FrameCountLabel.Text = nmb & CursorHeight + 1 & "/" & CursorWidth
+            LoaderInstance.FrameCountLabel.Refresh()
         End If
 
         ' Only one crop applies per frame, in this priority; CropToSquare follows CropRectangle

@@ -227,7 +227,7 @@ Public Class OtherWindowsTests
         Dim gif = Pictures & "/four.gif"
         File.WriteAllBytes(gif, Convert.FromBase64String("R0lGODlhKAAeAPAAAP8AAAAAACH5BAAyAAAAIf8LTkVUU0NBUEUyLjADAQAAACwAAAAAKAAeAAACIYSPqcvtD6OctNqLs968+w+G4kiW5omm6sq27gvH8kxzBQAh+QQAMgAAACwAAAAAKAAeAIAA/wAAAAACIYSPqcvtD6OctNqLs968+w+G4kiW5omm6sq27gvH8kxzBQAh+QQAMgAAACwAAAAAKAAeAIAAAP8AAAACIYSPqcvtD6OctNqLs968+w+G4kiW5omm6sq27gvH8kxzBQAh+QQAMgAAACwAAAAAKAAeAID//wAAAAACIYSPqcvtD6OctNqLs968+w+G4kiW5omm6sq27gvH8kxzBQA7"))
         Dim run As New ViewerRun(Q(gif), "wait;mark:Normal;sleep:5;do:ViewerWindowInstance.MenuItem102;sleep:2;read:LoaderInstance.Visible;do:LoaderInstance.Speed2xRadio;sleep:1;mark:Fast;sleep:5;" &
-            "read:LoaderInstance.jcd.Text;do:LoaderInstance.FrameSkipCheckBox;sleep:1;read:LoaderInstance.jcd.Text;close:AnimationSettingsForm;sleep:1;read:LoaderInstance.Visible;read:LoaderInstance.IsDisposed" & Quit, wait:=False)
+            "read:LoaderInstance.FrameCountLabel.Text;do:LoaderInstance.FrameSkipCheckBox;sleep:1;read:LoaderInstance.FrameCountLabel.Text;close:AnimationSettingsForm;sleep:1;read:LoaderInstance.Visible;read:LoaderInstance.IsDisposed" & Quit, wait:=False)
         Dim normal = Frames(run, "Normal")
         Dim fast = Frames(run, "Fast")
         run.WaitForEnd()
@@ -237,8 +237,8 @@ Public Class OtherWindowsTests
         Assert.InRange(fast.Item2, 150, normal.Item2 * 0.75)
         Assert.Equal("True", Value(run, "LoaderInstance.Visible"))
         ' The window counts the frame shown, and the frames skipped once フレーム間引き is on.
-        Assert.Matches("^[1-4]/4$", Value(run, "LoaderInstance.jcd.Text"))
-        Assert.Matches("^\(\d+\)[1-4]/4$", Value(run, "LoaderInstance.jcd.Text", 1))
+        Assert.Matches("^[1-4]/4$", Value(run, "LoaderInstance.FrameCountLabel.Text"))
+        Assert.Matches("^\(\d+\)[1-4]/4$", Value(run, "LoaderInstance.FrameCountLabel.Text", 1))
         Assert.Equal("False", Value(run, "LoaderInstance.Visible", 1))
         Assert.Equal("False", Value(run, "LoaderInstance.IsDisposed"))
     End Sub
