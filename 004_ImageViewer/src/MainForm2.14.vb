@@ -602,7 +602,7 @@ Partial Public Class MainForm2
 
     End Sub
 
-    Private Sub OnHideClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles izw.Click, 画面を隠すToolStripMenuItemEasy.Click
+    Private Sub OnHideClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles HideMenuItem.Click, 画面を隠すToolStripMenuItemEasy.Click
         ResetContextMenu() : HideViewer()
     End Sub
 
@@ -639,11 +639,11 @@ Partial Public Class MainForm2
     End Sub
 
 
-    Private Sub OnSpacerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles iwr.Click
+    Private Sub OnSpacerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Rotate0Item.Click
 
     End Sub
 
-    Public Sub OnRotate180Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles iwt.Click
+    Public Sub OnRotate180Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Rotate180Item.Click
 
         ViewerState.IsCursorTrapped = False : ViewerState.HistoryCursor = 0
 
@@ -679,7 +679,7 @@ Partial Public Class MainForm2
 
     End Sub
 
-    Public Sub OnRotate90Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles iwu.Click
+    Public Sub OnRotate90Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Rotate90LeftItem.Click
         ViewerState.IsCursorTrapped = False : ViewerState.HistoryCursor = 0
 
         ViewerState.IsRowSelect = False '枠描画を考慮
@@ -709,7 +709,7 @@ Partial Public Class MainForm2
         ViewerState.IsGridFlipped = True
     End Sub
 
-    Public Sub OnMirrorClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles iwv.Click
+    Public Sub OnMirrorClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MirrorItem.Click
         ViewerState.IsCursorTrapped = False : ViewerState.HistoryCursor = 0
 
         ViewerState.IsRowSelect = False '枠描画を考慮

@@ -5,7 +5,7 @@ Imports App.Settings.Core.Imaging2
 Partial Public Class MainForm2
     Inherits System.Windows.Forms.Form
 
-    Private Sub OnOpenClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ixd.Click
+    Private Sub OnOpenClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GifSettingsMenuItem.Click
         ResetContextMenu()
         ViewerState.IsCursorCaptured = True
         ViewerState.LoaderInstance.Show()
@@ -175,7 +175,7 @@ Partial Public Class MainForm2
         Return r1
 
     End Function
-    Public Sub OnRefreshClick3(ByVal sender As Object, ByVal e As System.EventArgs) Handles iwa.Click, izn.Click
+    Public Sub OnRefreshClick3(ByVal sender As Object, ByVal e As System.EventArgs) Handles EasyTracingMenuItem.Click, EasyTracingMenuItem2.Click
         StartViewing()
     End Sub
     Public Sub StartViewing()
@@ -308,7 +308,7 @@ Partial Public Class MainForm2
 
     End Sub
 
-    Private Sub OnMaskBarMouseDownReversed(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles ivp.MouseUp
+    Private Sub OnMaskBarMouseDownReversed(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles ReversedMaskBarItem.MouseUp
         ViewerState.ImageHover = DirectCast(ViewerState.ImagePressed.Clone, Bitmap)
         Dim barWidth As Integer
         Dim index As Integer = e.X
@@ -341,14 +341,14 @@ Partial Public Class MainForm2
         ResetSlideshowState()
     End Sub
 
-    Private Sub OnMaskBarPaintNegative(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles ivp.Paint
+    Private Sub OnMaskBarPaintNegative(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles ReversedMaskBarItem.Paint
         EnsureMaskImages()
         Dim barHeight As Integer = MenuItem362.Height
         MenuItem362.ForeColor = Color.White
         e.Graphics.DrawImage(_maskNegative, 0, 0, barHeight * 10, barHeight)
     End Sub
 
-    Private Sub OnEditMaskClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ivr.Click
+    Private Sub OnEditMaskClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LoadMaskMenuItem.Click
         ' The viewer stays hidden while the modal dialog runs. Afterwards the cache is deleted and
         ' the bars are rebuilt so they pick up the edited cells.
         Hide()
@@ -363,7 +363,7 @@ Partial Public Class MainForm2
         EnsureMaskImages()
         If ViewerState.IsBorderVisible Then ReapplyMask()
     End Sub
-    Private Sub OnResetMaskClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ivs.Click, ivt.Click
+    Private Sub OnResetMaskClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ivs.Click, ResetMaskToCardsMenuItem.Click
         Dim dialog As MaskTypeDialog
         Dim caption As String = "現在の型マスクを削除して初期マスクに戻しますか"
         ' Answering No leaves the mask and its cache untouched.
@@ -381,7 +381,7 @@ Partial Public Class MainForm2
         If ViewerState.IsBorderVisible Then ReapplyMask()
         ViewerState.hnh("型マスクを初期化しました")
     End Sub
-    Private Sub OnResetMaskToBallClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ivu.Click
+    Private Sub OnResetMaskToBallClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ResetMaskToBallMenuItem.Click
         Dim dialog As MaskTypeDialog
         Dim caption As String = "現在の型マスクを削除して球技状マスクに戻しますか"
         If ViewerState.hnh(caption, MsgBoxStyle.YesNo) = MsgBoxResult.No Then
@@ -398,7 +398,7 @@ Partial Public Class MainForm2
         If ViewerState.IsBorderVisible Then ReapplyMask()
         ViewerState.hnh("型マスクを初期化しました")
     End Sub
-    Private Sub OnResetMaskWithInit(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ivv.Click
+    Private Sub OnResetMaskWithInit(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ResetMaskToTranslucentMenuItem.Click
         Dim dialog As MaskTypeDialog
         Dim caption As String = "現在の型マスクを削除して球技状マスクに戻しますか"
         If ViewerState.hnh(caption, MsgBoxStyle.YesNo) = MsgBoxResult.No Then
@@ -471,11 +471,11 @@ Partial Public Class MainForm2
         ViewerState.ViewerWindowInstance.ScreenPictureBox.Focus()
         CanvasController.ti()
     End Sub
-    Private Sub OnStrokeClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ivw.Click
+    Private Sub OnStrokeClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SlowMaskCutMenuItem.Click
         _isPreviewVisible = True
         CloseFloatingPanels()
     End Sub
-    Public Sub OnRenameClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles isc.Click, iuh.Click
+    Public Sub OnRenameClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles RenameItem.Click, RenameItem2.Click
         TopMost = False
         ViewerState.HistoryCursor = 0
         _inRenameDialog = True
@@ -496,7 +496,7 @@ Partial Public Class MainForm2
         TopMost = ViewerState.hex
         Me.Refresh()
     End Sub
-    Public Sub OnOpenFolderClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles iwc.Click, izo.Click
+    Public Sub OnOpenFolderClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OpenScribbleMenuItem.Click, OpenScribbleMenuItem2.Click
         Dim previousFolder As String
         Dim savedX, savedY, savedWidth, savedHeight As Integer
         Dim folder As String = Environment.GetFolderPath(Environment.SpecialFolder.MyPictures) & "\Viewer保存\落書き"
@@ -567,7 +567,7 @@ Partial Public Class MainForm2
         IsLocked = False
         IsImageLoaded = False
     End Sub
-    Public Sub OnNewDrawingClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles iwd.Click
+    Public Sub OnNewDrawingClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NewScribbleMenuItem.Click
         If ViewerState.IsActionQueued Then
             ViewerState.IsActionQueued = False
             ViewerState.TimerInstance.Hide()
@@ -874,12 +874,12 @@ Partial Public Class MainForm2
         StripPictureBox.Refresh()
     End Sub
 
-    Private Sub OnToolbarClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ivl.Click, メインディスプレイに画像表示ToolStripMenuItem.Click
+    Private Sub OnToolbarClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MainScreenMenuItem.Click, メインディスプレイに画像表示ToolStripMenuItem.Click
         ReloadImages()
         AnimateCursorToImage()
     End Sub
 
-    Private Sub OnSizeClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ivm.Click, サブディスプレイに画像表示ToolStripMenuItem.Click
+    Private Sub OnSizeClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SubScreenMenuItem.Click, サブディスプレイに画像表示ToolStripMenuItem.Click
         ' Ratios are saved before ClickCount changes, so the later restore sees a different
         ' ClickCount and rescales the view.
         SaveLayoutRatios()
@@ -889,7 +889,7 @@ Partial Public Class MainForm2
         AnimateCursorToImage()
     End Sub
 
-    Private Sub OnCaptureClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles jai.Click, 別ディスプレイに表示2ToolStripMenuItem.Click, SelectAllItem.Click
+    Private Sub OnCaptureClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles OtherScreenMenuItem.Click, 別ディスプレイに表示2ToolStripMenuItem.Click, SelectAllItem.Click
         SaveLayoutRatios()
         Dim menuFont As Font
         Dim pairCount As Integer = ViewerState.RectPairs.Count()

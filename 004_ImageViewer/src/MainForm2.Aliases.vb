@@ -17,11 +17,11 @@ Partial Class MainForm2
     Friend WithEvents SaveMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ExportMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents FinishEditingMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents izw As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents iwr As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents iwt As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents iwu As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents iwv As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents HideMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Rotate0Item As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Rotate180Item As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Rotate90LeftItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MirrorItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents Zoom400Item As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ZoomPow3Item As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents Zoom200Item As System.Windows.Forms.ToolStripMenuItem
@@ -84,25 +84,25 @@ Partial Class MainForm2
     Friend WithEvents RevertItem1 As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents RevertItem2 As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents RevertItem3 As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents ixd As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents GifSettingsMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents isq As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents iwa As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents izn As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents ivp As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents ivr As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents EasyTracingMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents EasyTracingMenuItem2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ReversedMaskBarItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents LoadMaskMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ivs As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents ivt As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents ivu As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents ivv As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents ivw As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents isc As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents iuh As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents iwc As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents izo As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents iwd As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents ivl As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents ivm As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents jai As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ResetMaskToCardsMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ResetMaskToBallMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ResetMaskToTranslucentMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SlowMaskCutMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents RenameItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents RenameItem2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents OpenScribbleMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents OpenScribbleMenuItem2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents NewScribbleMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MainScreenMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SubScreenMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents OtherScreenMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ToggleButton As System.Windows.Forms.Button
     Friend WithEvents IncreaseButton As System.Windows.Forms.Button
     Friend WithEvents DecreaseButton As System.Windows.Forms.Button
@@ -127,10 +127,10 @@ Partial Class MainForm2
 
     Private Sub BindControls()
         TransparentMenuItem = ZoomFitItem
-        izw = RotateLeftItem
-        iwt = MenuItem682
-        iwu = MenuItem013
-        iwv = MenuItem023
+        HideMenuItem = RotateLeftItem
+        Rotate180Item = MenuItem682
+        Rotate90LeftItem = MenuItem013
+        MirrorItem = MenuItem023
         Zoom400Item = MenuItem562
         ZoomPow3Item = MenuItem572
         Zoom200Item = MenuItem582
@@ -150,13 +150,13 @@ Partial Class MainForm2
         OpenAppFolderItem = MenuItem26
         ResetSettingsItem = MenuItem29
         PreviewItem = ZoomOutItem
-        ixd = MenuItem102
-        ivp = MenuItem372
-        isc = MenuItem032
-        iuh = MenuItem19
-        iwc = MenuItem502
-        izo = MenuItem643
-        iwd = MenuItem512
+        GifSettingsMenuItem = MenuItem102
+        ReversedMaskBarItem = MenuItem372
+        RenameItem = MenuItem032
+        RenameItem2 = MenuItem19
+        OpenScribbleMenuItem = MenuItem502
+        OpenScribbleMenuItem2 = MenuItem643
+        NewScribbleMenuItem = MenuItem512
         FollowCursorMenuItem = BrushSizeItem
         FollowCursorButton = LockLayerItem
         FollowCursorContextItem = EraserSizeItem

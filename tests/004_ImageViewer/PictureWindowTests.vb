@@ -617,7 +617,7 @@ Public Class MaskRun
             "do:ViewerWindowInstance.MenuItem352.DropDown.BringToFront", "sleep:1", "shot:bars",
             "mark:bars", "get:Layer.MenuItem362.Owner.Bounds", "get:Layer.MenuItem362.Bounds", "do:ViewerWindowInstance.LayerContextMenu.Close", "open",
             "down:Layer.MenuItem362@1", "mark:bar", "get:ViewerState.ActionIndex", "get:ViewerState.IsActionUndoable",
-            "open", "down:Layer.ivp@1", "mark:reversed", "get:ViewerState.ActionIndex", "get:ViewerState.IsActionUndoable",
+            "open", "down:Layer.ReversedMaskBarItem@1", "mark:reversed", "get:ViewerState.ActionIndex", "get:ViewerState.IsActionUndoable",
             "open", "click:Layer.MenuItem292", "mark:ellipse", "get:ViewerState.SelectedStarIndex",
             "open", "click:Layer.MenuItem302", "mark:edge", "get:ViewerState.SelectedStarIndex",
             "open", "click:Layer.MenuItem312", "mark:radial", "get:ViewerState.SelectedStarIndex",
