@@ -563,7 +563,7 @@ b1:
 
                 hintShown = True
                 ViewerState.GridStep = 40
-                ViewerState.hng("情報表示は　右クリック　－　□情報表示　でチェックを入れることで復活できます。")
+                ViewerState.ShowMessageDialog("情報表示は　右クリック　－　□情報表示　でチェックを入れることで復活できます。")
                 ViewerState.GridStep = 0
             End If
         End If

@@ -319,7 +319,7 @@ Partial Public Class MainForm2
                 CanvasController.ino.Enabled = True
                 Me.TopMost = True
                 ViewerState.NotYetText = "※ デスクトップの向きが変更されたので強制終了します"
-                ViewerState.hnh(ViewerState.NotYetText)
+                ViewerState.ShowMessageBox(ViewerState.NotYetText)
                 CanvasController.tb(0)
                 CanvasController.qb() : CloseWindow()
             End If
@@ -395,7 +395,7 @@ Partial Public Class MainForm2
             CanvasController.ino.Enabled = True
             Me.TopMost = True
 
-            ViewerState.hnh(ViewerState.NotYetText)
+            ViewerState.ShowMessageBox(ViewerState.NotYetText)
             CanvasController.tb(0)
             CanvasController.qb()
 

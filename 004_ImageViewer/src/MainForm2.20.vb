@@ -90,7 +90,7 @@ Partial Public Class MainForm2
                 ViewerState.ViewerWindowInstance.Hide()
                 ViewerState.SecondViewerInstance.Hide()
                 CanvasController.ino.Enabled = True
-                ViewerState.hnh("操作困難な状態が長時間続いているので、安全のために強制終了します")
+                ViewerState.ShowMessageBox("操作困難な状態が長時間続いているので、安全のために強制終了します")
                 CloseWindow()
             End If
         End If
@@ -367,7 +367,7 @@ Partial Public Class MainForm2
         Dim dialog As MaskTypeDialog
         Dim caption As String = "現在の型マスクを削除して初期マスクに戻しますか"
         ' Answering No leaves the mask and its cache untouched.
-        If ViewerState.hnh(caption, MsgBoxStyle.YesNo) = MsgBoxResult.No Then
+        If ViewerState.ShowMessageBox(caption, MsgBoxStyle.YesNo) = MsgBoxResult.No Then
             Exit Sub
         End If
         dialog = New MaskTypeDialog()
@@ -379,12 +379,12 @@ Partial Public Class MainForm2
         _maskPositive = New Bitmap(1, 1)
         EnsureMaskImages()
         If ViewerState.IsBorderVisible Then ReapplyMask()
-        ViewerState.hnh("型マスクを初期化しました")
+        ViewerState.ShowMessageBox("型マスクを初期化しました")
     End Sub
     Private Sub OnResetMaskToBallClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ResetMaskToBallMenuItem.Click
         Dim dialog As MaskTypeDialog
         Dim caption As String = "現在の型マスクを削除して球技状マスクに戻しますか"
-        If ViewerState.hnh(caption, MsgBoxStyle.YesNo) = MsgBoxResult.No Then
+        If ViewerState.ShowMessageBox(caption, MsgBoxStyle.YesNo) = MsgBoxResult.No Then
             Exit Sub
         End If
         dialog = New MaskTypeDialog()
@@ -396,12 +396,12 @@ Partial Public Class MainForm2
         _maskPositive = New Bitmap(1, 1)
         EnsureMaskImages()
         If ViewerState.IsBorderVisible Then ReapplyMask()
-        ViewerState.hnh("型マスクを初期化しました")
+        ViewerState.ShowMessageBox("型マスクを初期化しました")
     End Sub
     Private Sub OnResetMaskWithInit(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ResetMaskToTranslucentMenuItem.Click
         Dim dialog As MaskTypeDialog
         Dim caption As String = "現在の型マスクを削除して球技状マスクに戻しますか"
-        If ViewerState.hnh(caption, MsgBoxStyle.YesNo) = MsgBoxResult.No Then
+        If ViewerState.ShowMessageBox(caption, MsgBoxStyle.YesNo) = MsgBoxResult.No Then
             Exit Sub
         End If
         dialog = New MaskTypeDialog()
@@ -414,7 +414,7 @@ Partial Public Class MainForm2
         _maskPositive = New Bitmap(1, 1)
         EnsureMaskImages()
         If ViewerState.IsBorderVisible Then ReapplyMask()
-        ViewerState.hnh("型マスクを初期化しました")
+        ViewerState.ShowMessageBox("型マスクを初期化しました")
     End Sub
     Private Sub OnOpacityDropDown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem382.MouseEnter
         ' Captures the committed level on entry.

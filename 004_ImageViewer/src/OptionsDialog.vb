@@ -1316,7 +1316,7 @@ Partial Public Class OptionsDialog
 
     Private Sub PlaceBesideExport()
         Dim w, h As Integer
-        Dim centerX As Integer = CInt(ViewerState.ExportWidth + ViewerState.has / 2)
+        Dim centerX As Integer = CInt(ViewerState.ExportWidth + ViewerState.DisplayAreaWidth / 2)
         Dim centerY As Integer = CInt(ViewerState.ExportHeight + ViewerState.ExportQuality / 2)
         w = Me.Width
         h = Me.Height

@@ -912,7 +912,7 @@ Partial Public Class OptionsForm
                     "スライドショー設定画面を開いて詳細を変更しますか"
                 GridStep = 40
                 Dim j As MsgBoxResult
-                j = hng(t, MsgBoxStyle.YesNo)
+                j = ShowMessageDialog(t, MsgBoxStyle.YesNo)
 
                 ' Yes leaves the box checked and MenuItem153 untouched, and closes the panel
                 ' without calling ApplyPreviewOption.

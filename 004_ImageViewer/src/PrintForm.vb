@@ -93,7 +93,7 @@ Public Class PrintForm
 
                     ViewerState.GridStep = 30
                     Me.TopMost = False
-                    ViewerState.hng("用紙サイズの設定が異常です")
+                    ViewerState.ShowMessageDialog("用紙サイズの設定が異常です")
                     ViewerState.GridStep = 0
                     Me.Close()
 
@@ -115,7 +115,7 @@ Public Class PrintForm
 
                 ViewerState.GridStep = 30
                 Me.TopMost = False
-                ViewerState.hng("使用可能トレイの設定が異常です")
+                ViewerState.ShowMessageDialog("使用可能トレイの設定が異常です")
                 ViewerState.GridStep = 0
                 Me.Close()
 
@@ -341,7 +341,7 @@ Public Class PrintForm
 
             ViewerState.GridStep = 30
             Me.TopMost = False
-            ViewerState.hng("画像がないか、画像の大きさに問題があるか、扱えない画像形式か、なので印刷でできません")
+            ViewerState.ShowMessageDialog("画像がないか、画像の大きさに問題があるか、扱えない画像形式か、なので印刷でできません")
             ViewerState.GridStep = 0
 
             Exit Sub
@@ -359,7 +359,7 @@ Public Class PrintForm
         Me.TopMost = False
 
         ViewerState.GridStep = 60
-        If ViewerState.hng("プリンタに画像を送りました" + vbCrLf + "印刷画面を閉じますか？", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
+        If ViewerState.ShowMessageDialog("プリンタに画像を送りました" + vbCrLf + "印刷画面を閉じますか？", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
             ViewerState.GridStep = 0
             Me.Close()
         End If

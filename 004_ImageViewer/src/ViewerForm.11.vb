@@ -480,7 +480,7 @@ Partial Public Class ViewerForm
             RefreshTimer.Enabled = True
             ViewerState.ViewerWindowInstance.TopMost = False
             ViewerState.NotYetText = "画像が大きすぎてこの未使用RAM容量では実行できません" & vbCrLf & "強制終了します"
-            ViewerState.hnh(ViewerState.NotYetText)
+            ViewerState.ShowMessageBox(ViewerState.NotYetText)
             ShutdownApp()
         End Try
         ViewerState.IsHelpFileFound = True
@@ -564,7 +564,7 @@ Partial Public Class ViewerForm
             RefreshTimer.Enabled = True
             ViewerState.ViewerWindowInstance.TopMost = False
             ViewerState.NotYetText = "画像が大きすぎてこの未使用RAM容量では実行できません" & vbCrLf & "強制終了します"
-            ViewerState.hnh(ViewerState.NotYetText)
+            ViewerState.ShowMessageBox(ViewerState.NotYetText)
             ShutdownApp()
         End Try
         ViewerState.IsHelpFileFound = True
@@ -667,7 +667,7 @@ Partial Public Class ViewerForm
             RefreshTimer.Enabled = True
             ViewerState.ViewerWindowInstance.TopMost = False
             ViewerState.NotYetText = " 画像のぼかしで異常が検出されたので実行できません" & vbCrLf & "強制終了します"
-            ViewerState.hnh(ViewerState.NotYetText)
+            ViewerState.ShowMessageBox(ViewerState.NotYetText)
             ShutdownApp()
         End Try
         ViewerState.IsHelpFileFound = True

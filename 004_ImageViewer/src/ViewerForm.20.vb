@@ -652,7 +652,7 @@ ritn:
     Public Sub ComputeFitPosition(ByRef ghostX As Single, ByRef ghostY As Single, ByVal pointX As Single, ByVal pointY As Single, ByVal imageWidth As Single, ByVal imageHeight As Single, ByVal canvasWidth As Single, ByVal canvasHeight As Single)
         '画像の大きさ
         If canvasWidth = 0 Or canvasHeight = 0 Or imageWidth = 0 Or imageHeight = 0 Then
-            hnh("画像の大きさが０は計算できません")
+            ShowMessageBox("画像の大きさが０は計算できません")
             Exit Sub
         End If
 
@@ -686,7 +686,7 @@ ritn:
         '文字小数オーバーフロー注意
 
         If canvasWidth = 0 Or canvasHeight = 0 Or imageWidth = 0 Or imageHeight = 0 Then
-            hnh("画像の大きさが０は計算できません")
+            ShowMessageBox("画像の大きさが０は計算できません")
             Exit Sub
         End If
 

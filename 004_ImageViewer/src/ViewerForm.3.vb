@@ -292,7 +292,7 @@ HN2:
             End Try
             ViewerState.NextIndex = rectPair.ScreenBounds.Width
             ViewerState.RepeatCount = rectPair.ScreenBounds.Height
-            ViewerState.has = rectPair.ScreenWorkingArea.Width
+            ViewerState.DisplayAreaWidth = rectPair.ScreenWorkingArea.Width
             ViewerState.ExportQuality = rectPair.ScreenWorkingArea.Height
             ViewerState.ExportWidth = rectPair.ScreenWorkingArea.X - rectPair.ScreenBounds.X
             ViewerState.ExportHeight = rectPair.ScreenWorkingArea.Y - rectPair.ScreenBounds.Y
@@ -321,7 +321,7 @@ HN3:
         ViewerState.RedoDepth = gamenn.WorkingArea.Y
         ViewerState.NextIndex = gamenn.Bounds.Width
         ViewerState.RepeatCount = gamenn.Bounds.Height
-        ViewerState.has = gamenn.WorkingArea.Width
+        ViewerState.DisplayAreaWidth = gamenn.WorkingArea.Width
         ViewerState.ExportQuality = gamenn.WorkingArea.Height
         ViewerState.ExportWidth = gamenn.WorkingArea.X
         ViewerState.ExportHeight = gamenn.WorkingArea.Y
@@ -349,7 +349,7 @@ HN4:
             Static _portraitWarningShown As Boolean
             If _portraitWarningShown = False Then
                 _portraitWarningShown = True
-                ViewerState.hng("＊＊＊＊＊＊＊＊＊" & vbCrLf & "縦長試験Mode　後で消す" & vbCrLf & "＊＊＊＊＊＊＊＊＊")
+                ViewerState.ShowMessageDialog("＊＊＊＊＊＊＊＊＊" & vbCrLf & "縦長試験Mode　後で消す" & vbCrLf & "＊＊＊＊＊＊＊＊＊")
             End If
             ' Width becomes three quarters of the height. For example, a height of 1080 gives 810.
             ViewerState.CurrentIndex = ViewerState.TotalCount / 4 * 3

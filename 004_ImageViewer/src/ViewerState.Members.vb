@@ -15,7 +15,7 @@ Partial Module ViewerState
 
     ' The message boxes under the names their callers use: notices and questions go through
     ' ShowMessage, confirmations through ShowConfirmMessage, errors and warnings through ShowAlertMessage.
-    Public Function hnh(message As String, Optional style As MsgBoxStyle = MsgBoxStyle.OkOnly) As MsgBoxResult
+    Public Function ShowMessageBox(message As String, Optional style As MsgBoxStyle = MsgBoxStyle.OkOnly) As MsgBoxResult
         Return ShowMessage(message, style)
     End Function
 
@@ -23,7 +23,7 @@ Partial Module ViewerState
         Return ShowMessage(message, style)
     End Function
 
-    Public Function hng(message As String, Optional style As MsgBoxStyle = MsgBoxStyle.OkOnly) As MsgBoxResult
+    Public Function ShowMessageDialog(message As String, Optional style As MsgBoxStyle = MsgBoxStyle.OkOnly) As MsgBoxResult
         Return ShowMessage(message, style)
     End Function
 
@@ -155,7 +155,7 @@ Partial Module ViewerState
     End Property
 
     ' Sizes of the screens as UpdateScreenLayout stores them: the picture's screen (width, height,
-    ' working area) and the display screen (NextIndex = its width, has = its working width).
+    ' working area) and the display screen (NextIndex = its width, DisplayAreaWidth = its working width).
     Public Property ScreenWidth As Integer
         Get
             Return SelectedIndex
@@ -214,14 +214,14 @@ Partial Module ViewerState
     End Property
     Public Property ScreenAreaWidth As Integer
         Get
-            Return has
+            Return DisplayAreaWidth
         End Get
         Set(value As Integer)
-            has = value
+            DisplayAreaWidth = value
         End Set
     End Property
 
-    Public has As Integer
+    Public DisplayAreaWidth As Integer
     Public hex As Boolean
     Public _スタートアップ As Boolean
     Public IsOverlayVisible As Boolean
