@@ -10,19 +10,19 @@ Partial Public Class ColorSettingsForm
     End Property
 
     ' The tone list of the print window: 通常色, 白黒, セピア, 色１-５.
-    Public Sub fyf(ByVal sender As Object, ByVal e As EventArgs)
+    Public Sub OnOriginalColorsClick(ByVal sender As Object, ByVal e As EventArgs)
         HandleOriginalClick(sender, e)
     End Sub
 
-    Public Sub fyq(ByVal sender As Object, ByVal e As EventArgs)
+    Public Sub OnNeutralPresetClick(ByVal sender As Object, ByVal e As EventArgs)
         HandleNeutralPresetClick(sender, e)
     End Sub
 
-    Public Sub fyr(ByVal sender As Object, ByVal e As EventArgs)
+    Public Sub OnMonochromeClick(ByVal sender As Object, ByVal e As EventArgs)
         HandleMonochromeClick(sender, e)
     End Sub
 
-    Public Sub fzb(ByVal index As Integer)
+    Public Sub ApplyColorPreset(ByVal index As Integer)
         LoadPreset(index)
     End Sub
 

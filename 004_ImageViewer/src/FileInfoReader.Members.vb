@@ -40,7 +40,7 @@ Partial Public Class FileInfoReader
         Return ReadNumericDetails(s)
     End Function
 
-    Public Function hqi(ByVal st As Date) As String
+    Public Function FormatDateText(ByVal st As Date) As String
         Return FormatDate(st)
     End Function
 

@@ -13,10 +13,10 @@ Public Class FileSorter
             Dim sname As String = ViewerState.ThumbnailInstance.egt(i)
             If System.IO.File.Exists(sname) Then
                 Dim dtm As DateTime = System.IO.File.GetCreationTime(sname)
-                ViewerState.PictureEntries(i).htu = ViewerState.ZoomInstance.hqi(dtm.ToString)
+                ViewerState.PictureEntries(i).htu = ViewerState.ZoomInstance.FormatDateText(dtm.ToString)
             Else
                 Dim dtm As DateTime = DateAdd(DateInterval.Year, 100, Now)
-                ViewerState.PictureEntries(i).htu = ViewerState.ZoomInstance.hqi(dtm.ToString)
+                ViewerState.PictureEntries(i).htu = ViewerState.ZoomInstance.FormatDateText(dtm.ToString)
             End If
         Next
         ' Starts the position list as the identity, 0..c.
@@ -56,10 +56,10 @@ Public Class FileSorter
             Dim sname As String = ViewerState.ThumbnailInstance.egt(i)
             If System.IO.File.Exists(sname) Then
                 Dim dtm As DateTime = System.IO.File.GetLastWriteTime(sname)
-                ViewerState.PictureEntries(i).htt = ViewerState.ZoomInstance.hqi(dtm.ToString)
+                ViewerState.PictureEntries(i).htt = ViewerState.ZoomInstance.FormatDateText(dtm.ToString)
             Else
                 Dim dtm As DateTime = DateAdd(DateInterval.Year, 100, Now)
-                ViewerState.PictureEntries(i).htt = ViewerState.ZoomInstance.hqi(dtm.ToString)
+                ViewerState.PictureEntries(i).htt = ViewerState.ZoomInstance.FormatDateText(dtm.ToString)
             End If
         Next
         For i As Integer = 0 To c

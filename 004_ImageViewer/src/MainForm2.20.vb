@@ -859,7 +859,7 @@ Partial Public Class MainForm2
     Private Sub OnPenMouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBoxBarT矢印含む.MouseUp
         _isPreviewDone = True
         _isPreviewError = True
-        ViewerState.TimerInstance.frp(e.X)
+        ViewerState.TimerInstance.ClickBarAt(e.X)
         _isPreviewError = False
         _isPreviewDone = False
         RedrawPicture()

@@ -667,21 +667,21 @@ Public Class PrintForm
 
         Select Case 選択文字列
             Case "通常色"
-                ViewerState.WatcherInstance.fyf(sender, e)
+                ViewerState.WatcherInstance.OnOriginalColorsClick(sender, e)
             Case "白黒"
-                ViewerState.WatcherInstance.fyq(sender, e)
+                ViewerState.WatcherInstance.OnNeutralPresetClick(sender, e)
             Case "セピア"
-                ViewerState.WatcherInstance.fyr(sender, e)
+                ViewerState.WatcherInstance.OnMonochromeClick(sender, e)
             Case "色１"
-                ViewerState.WatcherInstance.fzb(1)
+                ViewerState.WatcherInstance.ApplyColorPreset(1)
             Case "色２"
-                ViewerState.WatcherInstance.fzb(2)
+                ViewerState.WatcherInstance.ApplyColorPreset(2)
             Case "色３"
-                ViewerState.WatcherInstance.fzb(3)
+                ViewerState.WatcherInstance.ApplyColorPreset(3)
             Case "色４"
-                ViewerState.WatcherInstance.fzb(4)
+                ViewerState.WatcherInstance.ApplyColorPreset(4)
             Case "色５"
-                ViewerState.WatcherInstance.fzb(5)
+                ViewerState.WatcherInstance.ApplyColorPreset(5)
         End Select
 
         ViewerState.ViewerWindowInstance.SwapArguments = True

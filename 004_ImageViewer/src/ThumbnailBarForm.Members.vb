@@ -74,7 +74,7 @@ Partial Class ThumbnailBarForm
         HandleMouseMove(x, y)
     End Sub
 
-    Public Sub frp(ByVal x As Integer)
+    Public Sub ClickBarAt(ByVal x As Integer)
         OnBarClick(x)
     End Sub
 

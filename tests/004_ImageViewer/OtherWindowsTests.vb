@@ -114,7 +114,7 @@ Public Class OtherWindowsTests
         ' The cell left of the centre clicked as the picture window takes the pen on the strip.
         Dim run As New ViewerRun(Q(FourPictures()), "wait;do:ViewerWindowInstance.MenuItem33;sleep:4;do:ThumbnailInstance.MenuItemThirtyOne;sleep:2;do:ThumbnailInstance.OnTileSelected x,x;sleep:3;" &
             "read:ViewerWindowInstance.ImagePanel.Visible;read:ViewerWindowInstance.ImagePanel.Bounds;shot:Strip;read:TimerInstance.PageFiles;" &
-            "do:ViewerWindowInstance.OnPenMouseUp x,Left 200 10;sleep:2;read:FilePath;report;do:TimerInstance.frp 10;sleep:2;read:TimerInstance.PageFiles" & Quit)
+            "do:ViewerWindowInstance.OnPenMouseUp x,Left 200 10;sleep:2;read:FilePath;report;do:TimerInstance.ClickBarAt 10;sleep:2;read:TimerInstance.PageFiles" & Quit)
         Assert.Equal("True", Value(run, "ViewerWindowInstance.ImagePanel.Visible"))
         ' On its first show the four pictures fill four cells.
         Assert.Equal(4, StripCells(run, "Strip", Value(run, "ViewerWindowInstance.ImagePanel.Bounds")).Count(Function(c) CInt(c.R) + c.G + c.B > 100))
