@@ -229,33 +229,33 @@ Partial Public Class ImageBrowserForm
                                 ' visible image bounds. Setting the loop variable to 1000 or -1000
                                 ' ends the scan early.
                                 For lvi = 0 To cdh
-                                    Dim epc As Color
-                                    epc = Thumbnails(qObjNum).GetPixel(lvi, cdw)
-                                    If epc.A > 0 Then
+                                    Dim pixel As Color
+                                    pixel = Thumbnails(qObjNum).GetPixel(lvi, cdw)
+                                    If pixel.A > 0 Then
                                         l = lvi
                                         lvi = 1000
                                     End If
                                 Next
                                 For asx2 = cdh To 0 Step -1
-                                    Dim epc As Color
-                                    epc = Thumbnails(qObjNum).GetPixel(asx2, cdw)
-                                    If epc.A > 0 Then
+                                    Dim pixel As Color
+                                    pixel = Thumbnails(qObjNum).GetPixel(asx2, cdw)
+                                    If pixel.A > 0 Then
                                         r = asx2
                                         asx2 = -1000
                                     End If
                                 Next
                                 For lvi = 0 To cdh
-                                    Dim epc As Color
-                                    epc = Thumbnails(qObjNum).GetPixel(cdw, lvi)
-                                    If epc.A > 0 Then
+                                    Dim pixel As Color
+                                    pixel = Thumbnails(qObjNum).GetPixel(cdw, lvi)
+                                    If pixel.A > 0 Then
                                         t = lvi
                                         lvi = 1000
                                     End If
                                 Next
                                 For asx2 = cdh To 0 Step -1
-                                    Dim epc As Color
-                                    epc = Thumbnails(qObjNum).GetPixel(cdw, asx2)
-                                    If epc.A > 0 Then
+                                    Dim pixel As Color
+                                    pixel = Thumbnails(qObjNum).GetPixel(cdw, asx2)
+                                    If pixel.A > 0 Then
                                         b = asx2
                                         asx2 = -1000
                                     End If
@@ -295,7 +295,7 @@ Partial Public Class ImageBrowserForm
                         qs1 = qs1 & vbCrLf & ViewerState.StarLabels(Indices(qObjNum))
                         Dim dak2 As Boolean
                         dak2 = 0
-                        Dim mst As String = ""
+                        Dim dateText As String = ""
                         Select Case ViewerState.SelectedToolIndex
                             Case 0, 4
                                 If sttr = "－ － －" Then dak2 = True
@@ -303,16 +303,16 @@ Partial Public Class ImageBrowserForm
                                 If sttr = "－ － －" Then dak2 = True
                             Case 1
                                 '更新日時
-                                mst = mst & ViewerState.PictureEntries(qObjNum).UpdatedAt
+                                dateText = dateText & ViewerState.PictureEntries(qObjNum).UpdatedAt
                                 ' Keeps the 8 characters starting at the third character of the
                                 ' date's string form.
-                                mst = Mid(mst, 3, 8)
-                                qs1 = FolderNames(qObjNum) & vbCrLf & mst
+                                dateText = Mid(dateText, 3, 8)
+                                qs1 = FolderNames(qObjNum) & vbCrLf & dateText
                             Case 2
                                 '作成日時
-                                mst = mst & ViewerState.PictureEntries(qObjNum).CreatedAt
-                                mst = Mid(mst, 3, 8)
-                                qs1 = FolderNames(qObjNum) & vbCrLf & mst
+                                dateText = dateText & ViewerState.PictureEntries(qObjNum).CreatedAt
+                                dateText = Mid(dateText, 3, 8)
+                                qs1 = FolderNames(qObjNum) & vbCrLf & dateText
                         End Select
                         Try
                             DrawWrappedCaption(qs1, fnCX, fnCY, g, dak2)
@@ -404,53 +404,53 @@ Partial Public Class ImageBrowserForm
         If ViewerState.IsDebugMode Then
             labelFont = New Font(" ", 17 * ViewerState.LabelScale / DisplayScale)
         End If
-        Dim wjx As Integer
-        wjx = 48 / DisplayScale
+        Dim iconSize As Integer
+        iconSize = 48 / DisplayScale
         Dim px As Integer
         ' px is a quarter of the icon cell. Each IconLarge is drawn px smaller and shifted px / 2,
-        ' centring it in its cell. Example: wjx 48 gives a 36-pixel icon offset by 6.
-        px = wjx * 0.25
+        ' centring it in its cell. Example: iconSize 48 gives a 36-pixel icon offset by 6.
+        px = iconSize * 0.25
         canvasSize = _canvasBitmap.Width
         sx = 0
         ' Vertical positions also use the bitmap width, not its height.
-        sy = canvasSize - wjx
+        sy = canvasSize - iconSize
         qstr = "<<"
-        g.DrawImage(ViewerState.IconZoomOut, sx, sy, wjx, wjx)
-        sx = canvasSize - wjx
-        sy = canvasSize - wjx
+        g.DrawImage(ViewerState.IconZoomOut, sx, sy, iconSize, iconSize)
+        sx = canvasSize - iconSize
+        sy = canvasSize - iconSize
         qstr = ">>"
-        g.DrawImage(ViewerState.IconZoomIn, sx, sy, wjx, wjx)
-        sx = (0 + wjx)
-        sy = (canvasSize - wjx)
+        g.DrawImage(ViewerState.IconZoomIn, sx, sy, iconSize, iconSize)
+        sx = (0 + iconSize)
+        sy = (canvasSize - iconSize)
         qstr = " <"
-        g.DrawImage(ViewerState.IconRotateRight, sx, sy, wjx, wjx)
-        sx = canvasSize - wjx - wjx
-        sy = canvasSize - wjx
+        g.DrawImage(ViewerState.IconRotateRight, sx, sy, iconSize, iconSize)
+        sx = canvasSize - iconSize - iconSize
+        sy = canvasSize - iconSize
         qstr = " >"
-        g.DrawImage(ViewerState.IconRotateLeft, sx, sy, wjx, wjx)
-        sx = canvasSize - wjx - wjx * 0
-        sy = 0 - wjx * 0
-        g.DrawImage(ViewerState.IconPlay, sx, sy, wjx, wjx)
-        sx = (0 + wjx * 0)
-        sy = 0 - wjx * 0
-        g.DrawImage(ViewerState.IconPause, sx, sy, wjx, wjx)
+        g.DrawImage(ViewerState.IconRotateLeft, sx, sy, iconSize, iconSize)
+        sx = canvasSize - iconSize - iconSize * 0
+        sy = 0 - iconSize * 0
+        g.DrawImage(ViewerState.IconPlay, sx, sy, iconSize, iconSize)
+        sx = (0 + iconSize * 0)
+        sy = 0 - iconSize * 0
+        g.DrawImage(ViewerState.IconPause, sx, sy, iconSize, iconSize)
 
-        sx = canvasSize - wjx - wjx
-        sy = (0 - wjx * 0)
+        sx = canvasSize - iconSize - iconSize
+        sy = (0 - iconSize * 0)
         sx = sx - px / 2
         sy = sy + px / 2
-        g.DrawImage(ViewerState.IconLarge, sx, sy, wjx - px, wjx - px)
+        g.DrawImage(ViewerState.IconLarge, sx, sy, iconSize - px, iconSize - px)
 
-        sx = (0 + wjx)
-        sy = (0 - wjx * 0)
+        sx = (0 + iconSize)
+        sy = (0 - iconSize * 0)
         sx = sx + px / 2
         sy = sy + px / 2
-        g.DrawImage(ViewerState.IconLarge, sx, sy, wjx - px, wjx - px)
+        g.DrawImage(ViewerState.IconLarge, sx, sy, iconSize - px, iconSize - px)
 
-        sx = canvasSize - wjx
-        sy = canvasSize - wjx - wjx
+        sx = canvasSize - iconSize
+        sy = canvasSize - iconSize - iconSize
         qstr = ">>"
-        g.DrawImage(ViewerState.IconPin, sx, sy, wjx, wjx)
+        g.DrawImage(ViewerState.IconPin, sx, sy, iconSize, iconSize)
 
         If ViewerState.IsDebugMode Then
             g.DrawString(CurrentStep + 1, labelFont, snowBrush, 0, 50)

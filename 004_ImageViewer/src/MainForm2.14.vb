@@ -117,7 +117,7 @@ Partial Public Class MainForm2
                 CanvasController.iog.Checked = False : CanvasController.ioh.Checked = True
                 Try   'シングルモニターの変更に伴い追加
                     Dim screenPair As ViewerState.RectPair = ViewerState.RectPairs(ViewerState.ClickCount)
-                    Dim topLeft As New Point(screenPair.hvi.X, screenPair.hvi.Y)
+                    Dim topLeft As New Point(screenPair.ScreenBounds.X, screenPair.ScreenBounds.Y)
                     Me.Location = topLeft
 
                     '複数モニター
@@ -236,7 +236,7 @@ Partial Public Class MainForm2
             If idleSeconds >= 30 Then
                 Dim idleCount As Integer = 0
                 ' Called on every check after 30 seconds, until the cursor moves.
-                bwk()
+                CloseWindow()
             End If
         Else
             _cacheDateC = Now
@@ -319,9 +319,9 @@ Partial Public Class MainForm2
                 CanvasController.ino.Enabled = True
                 Me.TopMost = True
                 ViewerState.NotYetText = "※ デスクトップの向きが変更されたので強制終了します"
-                ViewerState.hnh(ViewerState.NotYetText)
+                ViewerState.ShowMessageBox(ViewerState.NotYetText)
                 CanvasController.tb(0)
-                CanvasController.qb() : bwk()
+                CanvasController.qb() : CloseWindow()
             End If
         End If
 
@@ -350,16 +350,16 @@ Partial Public Class MainForm2
                         ' An index beyond the list throws and the Catch treats it as a size
                         ' change.
                         Dim currentScreen As Screen = CanvasController.inz.Items(ViewerState.ClickCount)
-                        If savedPair.hvi.Width <> currentScreen.Bounds.Width Then sizeChange = 1 : Exit For
-                        If savedPair.hvi.Height <> currentScreen.Bounds.Height Then sizeChange = 1 : Exit For
-                        If savedPair.hvi.X <> currentScreen.Bounds.X Then sizeChange = 1 : Exit For
-                        If savedPair.hvi.Y <> currentScreen.Bounds.Y Then sizeChange = 1 : Exit For
+                        If savedPair.ScreenBounds.Width <> currentScreen.Bounds.Width Then sizeChange = 1 : Exit For
+                        If savedPair.ScreenBounds.Height <> currentScreen.Bounds.Height Then sizeChange = 1 : Exit For
+                        If savedPair.ScreenBounds.X <> currentScreen.Bounds.X Then sizeChange = 1 : Exit For
+                        If savedPair.ScreenBounds.Y <> currentScreen.Bounds.Y Then sizeChange = 1 : Exit For
 
 
-                        If savedPair.hvj.Width <> currentScreen.WorkingArea.Width Then sizeChange = 2 : Exit For
-                        If savedPair.hvj.Height <> currentScreen.WorkingArea.Height Then sizeChange = 2 : Exit For
-                        If savedPair.hvj.X <> currentScreen.WorkingArea.X Then sizeChange = 2 : Exit For
-                        If savedPair.hvj.Y <> currentScreen.WorkingArea.Y Then sizeChange = 2 : Exit For
+                        If savedPair.ScreenWorkingArea.Width <> currentScreen.WorkingArea.Width Then sizeChange = 2 : Exit For
+                        If savedPair.ScreenWorkingArea.Height <> currentScreen.WorkingArea.Height Then sizeChange = 2 : Exit For
+                        If savedPair.ScreenWorkingArea.X <> currentScreen.WorkingArea.X Then sizeChange = 2 : Exit For
+                        If savedPair.ScreenWorkingArea.Y <> currentScreen.WorkingArea.Y Then sizeChange = 2 : Exit For
                     Catch ex As Exception
                         sizeChange = 1
                         Exit For
@@ -395,11 +395,11 @@ Partial Public Class MainForm2
             CanvasController.ino.Enabled = True
             Me.TopMost = True
 
-            ViewerState.hnh(ViewerState.NotYetText)
+            ViewerState.ShowMessageBox(ViewerState.NotYetText)
             CanvasController.tb(0)
             CanvasController.qb()
 
-            bwk()
+            CloseWindow()
         End If
         ' Returns True for work-area offset or size changes even when no shutdown was started.
         Return changed
@@ -540,7 +540,7 @@ Partial Public Class MainForm2
 
             Else
                 IsRotationPending = True
-                cac()
+                ReapplyMask()
                 IsRotationPending = False
             End If
 
@@ -597,12 +597,12 @@ Partial Public Class MainForm2
         ViewerState.AlarmMinutes = savedAngle
         ViewerState.SelectedStarIndex = 0
 
-        bxi()
+        RedrawPicture()
         CanvasController.tb(0)
 
     End Sub
 
-    Private Sub OnHideClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles izw.Click, 画面を隠すToolStripMenuItemEasy.Click
+    Private Sub OnHideClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles HideMenuItem.Click, 画面を隠すToolStripMenuItemEasy.Click
         ResetContextMenu() : HideViewer()
     End Sub
 
@@ -639,11 +639,11 @@ Partial Public Class MainForm2
     End Sub
 
 
-    Private Sub OnSpacerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles iwr.Click
+    Private Sub OnSpacerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Rotate0Item.Click
 
     End Sub
 
-    Public Sub OnRotate180Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles iwt.Click
+    Public Sub OnRotate180Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Rotate180Item.Click
 
         ViewerState.IsCursorTrapped = False : ViewerState.HistoryCursor = 0
 
@@ -668,7 +668,7 @@ Partial Public Class MainForm2
         ColorTables.IsPaletteDirty = True
 
         RefreshLayerView()
-        bxi() : ViewerState.ViewerWindowInstance.bwl() : ViewerState.IsLayoutVertical = False
+        RedrawPicture() : ViewerState.ViewerWindowInstance.bwl() : ViewerState.IsLayoutVertical = False
         If ViewerState.IsCommandHidden Then
             ViewerState.IsToolbarVisible = True
 
@@ -679,7 +679,7 @@ Partial Public Class MainForm2
 
     End Sub
 
-    Public Sub OnRotate90Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles iwu.Click
+    Public Sub OnRotate90Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Rotate90LeftItem.Click
         ViewerState.IsCursorTrapped = False : ViewerState.HistoryCursor = 0
 
         ViewerState.IsRowSelect = False '枠描画を考慮
@@ -699,7 +699,7 @@ Partial Public Class MainForm2
         ColorTables.IsPaletteDirty = True
 
         RefreshLayerView()
-        bxi() : ViewerState.ViewerWindowInstance.bwl() : ViewerState.IsLayoutVertical = False
+        RedrawPicture() : ViewerState.ViewerWindowInstance.bwl() : ViewerState.IsLayoutVertical = False
         If ViewerState.IsCommandHidden Then
             ViewerState.IsToolbarVisible = True
 
@@ -709,7 +709,7 @@ Partial Public Class MainForm2
         ViewerState.IsGridFlipped = True
     End Sub
 
-    Public Sub OnMirrorClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles iwv.Click
+    Public Sub OnMirrorClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MirrorItem.Click
         ViewerState.IsCursorTrapped = False : ViewerState.HistoryCursor = 0
 
         ViewerState.IsRowSelect = False '枠描画を考慮
@@ -740,7 +740,7 @@ Partial Public Class MainForm2
         ColorTables.IsPaletteDirty = True
 
         RefreshLayerView()
-        bxi() : ViewerState.ViewerWindowInstance.bwl() : ViewerState.IsLayoutVertical = False
+        RedrawPicture() : ViewerState.ViewerWindowInstance.bwl() : ViewerState.IsLayoutVertical = False
         If ViewerState.IsCommandHidden Then
             ViewerState.IsToolbarVisible = True
 

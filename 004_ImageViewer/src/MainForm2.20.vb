@@ -5,11 +5,11 @@ Imports App.Settings.Core.Imaging2
 Partial Public Class MainForm2
     Inherits System.Windows.Forms.Form
 
-    Private Sub OnOpenClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ixd.Click
+    Private Sub OnOpenClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GifSettingsMenuItem.Click
         ResetContextMenu()
         ViewerState.IsCursorCaptured = True
         ViewerState.LoaderInstance.Show()
-        ViewerState.LoaderInstance.czg()
+        ViewerState.LoaderInstance.ShowCurrentSettings()
         ' hex is saved here and cleared, and the viewer window stops being topmost while the
         ' loader is shown.
         _isHistogramEnabled = ViewerState.hex
@@ -43,7 +43,7 @@ Partial Public Class MainForm2
         Dim autoClose As Boolean
         ' If reading AutoClose throws, autoClose stays False and the menu is forced closed anyway.
         Try
-            autoClose = iow.ContextMenuStrip.AutoClose
+            autoClose = ScreenPictureBox.ContextMenuStrip.AutoClose
         Catch ex As Exception
         End Try
 
@@ -53,8 +53,8 @@ Partial Public Class MainForm2
             IsImageLoaded = False
             _autoCloseGuard = False
             Try
-                iow.ContextMenuStrip.AutoClose = True
-                iow.ContextMenuStrip.Close()
+                ScreenPictureBox.ContextMenuStrip.AutoClose = True
+                ScreenPictureBox.ContextMenuStrip.Close()
             Catch ex As Exception
             End Try
         End If
@@ -65,7 +65,7 @@ Partial Public Class MainForm2
     End Sub
     ''' <summary>
     ''' Counts consecutive calls in the settled state and resets on the first call that is not
-    ''' settled. On the 61st consecutive settled call the windows are hidden and bwk runs.
+    ''' settled. On the 61st consecutive settled call the windows are hidden and CloseWindow runs.
     ''' </summary>
     Private Sub CheckStuckState()
         Dim limit As Integer = 60
@@ -90,8 +90,8 @@ Partial Public Class MainForm2
                 ViewerState.ViewerWindowInstance.Hide()
                 ViewerState.SecondViewerInstance.Hide()
                 CanvasController.ino.Enabled = True
-                ViewerState.hnh("操作困難な状態が長時間続いているので、安全のために強制終了します")
-                bwk()
+                ViewerState.ShowMessageBox("操作困難な状態が長時間続いているので、安全のために強制終了します")
+                CloseWindow()
             End If
         End If
     End Sub
@@ -175,7 +175,7 @@ Partial Public Class MainForm2
         Return r1
 
     End Function
-    Public Sub OnRefreshClick3(ByVal sender As Object, ByVal e As System.EventArgs) Handles iwa.Click, izn.Click
+    Public Sub OnRefreshClick3(ByVal sender As Object, ByVal e As System.EventArgs) Handles EasyTracingMenuItem.Click, EasyTracingMenuItem2.Click
         StartViewing()
     End Sub
     Public Sub StartViewing()
@@ -203,7 +203,7 @@ Partial Public Class MainForm2
         ViewerState.AlphaMax = 70
         ViewerState.IsSmoothScroll = True
         ViewerState.IsTitleVisible = False
-        ViewerState.SecondViewerInstance.bxi()
+        ViewerState.SecondViewerInstance.RedrawPicture()
     End Sub
 
     Private Sub OnMaskBarMouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MenuItem362.MouseUp
@@ -215,12 +215,12 @@ Partial Public Class MainForm2
         Dim barHeight As Integer = MenuItem362.Height
         barWidth = MenuItem362.Width
         ' Cells are square and each is barHeight wide, so the cell is floor(X / height). With a
-        ' height of 24, X = 50 gives cell 2. A click past the tenth cell runs cac and clears
+        ' height of 24, X = 50 gives cell 2. A click past the tenth cell runs ReapplyMask and clears
         ' ActionIndex to -1.
         index = CInt(Int(index / barHeight))
         If index < 0 Then index = 0
         If index >= 10 Then
-            cac()
+            ReapplyMask()
             ViewerState.ActionIndex = -1
         Else
             ViewerState.ActionIndex = index
@@ -230,7 +230,7 @@ Partial Public Class MainForm2
             CanvasController.ry(ViewerState.ImageHover, index, ViewerState.IsActionUndoable)
         End If
         CanvasController.sz()
-        bxi()
+        RedrawPicture()
         ColorTables.IsPaletteDirty = True
         ResetSlideshowState()
     End Sub
@@ -308,7 +308,7 @@ Partial Public Class MainForm2
 
     End Sub
 
-    Private Sub OnMaskBarMouseDownReversed(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles ivp.MouseUp
+    Private Sub OnMaskBarMouseDownReversed(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles ReversedMaskBarItem.MouseUp
         ViewerState.ImageHover = DirectCast(ViewerState.ImagePressed.Clone, Bitmap)
         Dim barWidth As Integer
         Dim index As Integer = e.X
@@ -323,10 +323,10 @@ Partial Public Class MainForm2
 
         ' The reversal runs before the clamp. A click past the right edge gives a negative index
         ' and clamps to 0. X = -5 with height 24 gives Int = -1, which becomes 10 and goes to the
-        ' cac branch.
+        ' ReapplyMask branch.
         If index < 0 Then index = 0
         If index >= 10 Then
-            cac()
+            ReapplyMask()
             ViewerState.ActionIndex = -1
         Else
             ViewerState.ActionIndex = index
@@ -336,19 +336,19 @@ Partial Public Class MainForm2
             CanvasController.ry(ViewerState.ImageHover, index, ViewerState.IsActionUndoable)
         End If
         CanvasController.sz()
-        bxi()
+        RedrawPicture()
         ColorTables.IsPaletteDirty = True
         ResetSlideshowState()
     End Sub
 
-    Private Sub OnMaskBarPaintNegative(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles ivp.Paint
+    Private Sub OnMaskBarPaintNegative(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles ReversedMaskBarItem.Paint
         EnsureMaskImages()
         Dim barHeight As Integer = MenuItem362.Height
         MenuItem362.ForeColor = Color.White
         e.Graphics.DrawImage(_maskNegative, 0, 0, barHeight * 10, barHeight)
     End Sub
 
-    Private Sub OnEditMaskClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ivr.Click
+    Private Sub OnEditMaskClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LoadMaskMenuItem.Click
         ' The viewer stays hidden while the modal dialog runs. Afterwards the cache is deleted and
         ' the bars are rebuilt so they pick up the edited cells.
         Hide()
@@ -361,13 +361,13 @@ Partial Public Class MainForm2
         System.IO.File.Delete(posPath)
         _maskPositive = New Bitmap(1, 1)
         EnsureMaskImages()
-        If ViewerState.IsBorderVisible Then cac()
+        If ViewerState.IsBorderVisible Then ReapplyMask()
     End Sub
-    Private Sub OnResetMaskClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ivs.Click, ivt.Click
+    Private Sub OnResetMaskClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ivs.Click, ResetMaskToCardsMenuItem.Click
         Dim dialog As MaskTypeDialog
         Dim caption As String = "現在の型マスクを削除して初期マスクに戻しますか"
         ' Answering No leaves the mask and its cache untouched.
-        If ViewerState.hnh(caption, MsgBoxStyle.YesNo) = MsgBoxResult.No Then
+        If ViewerState.ShowMessageBox(caption, MsgBoxStyle.YesNo) = MsgBoxResult.No Then
             Exit Sub
         End If
         dialog = New MaskTypeDialog()
@@ -378,13 +378,13 @@ Partial Public Class MainForm2
         System.IO.File.Delete(posPath)
         _maskPositive = New Bitmap(1, 1)
         EnsureMaskImages()
-        If ViewerState.IsBorderVisible Then cac()
-        ViewerState.hnh("型マスクを初期化しました")
+        If ViewerState.IsBorderVisible Then ReapplyMask()
+        ViewerState.ShowMessageBox("型マスクを初期化しました")
     End Sub
-    Private Sub OnResetMaskToBallClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ivu.Click
+    Private Sub OnResetMaskToBallClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ResetMaskToBallMenuItem.Click
         Dim dialog As MaskTypeDialog
         Dim caption As String = "現在の型マスクを削除して球技状マスクに戻しますか"
-        If ViewerState.hnh(caption, MsgBoxStyle.YesNo) = MsgBoxResult.No Then
+        If ViewerState.ShowMessageBox(caption, MsgBoxStyle.YesNo) = MsgBoxResult.No Then
             Exit Sub
         End If
         dialog = New MaskTypeDialog()
@@ -395,13 +395,13 @@ Partial Public Class MainForm2
         System.IO.File.Delete(posPath)
         _maskPositive = New Bitmap(1, 1)
         EnsureMaskImages()
-        If ViewerState.IsBorderVisible Then cac()
-        ViewerState.hnh("型マスクを初期化しました")
+        If ViewerState.IsBorderVisible Then ReapplyMask()
+        ViewerState.ShowMessageBox("型マスクを初期化しました")
     End Sub
-    Private Sub OnResetMaskWithInit(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ivv.Click
+    Private Sub OnResetMaskWithInit(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ResetMaskToTranslucentMenuItem.Click
         Dim dialog As MaskTypeDialog
         Dim caption As String = "現在の型マスクを削除して球技状マスクに戻しますか"
-        If ViewerState.hnh(caption, MsgBoxStyle.YesNo) = MsgBoxResult.No Then
+        If ViewerState.ShowMessageBox(caption, MsgBoxStyle.YesNo) = MsgBoxResult.No Then
             Exit Sub
         End If
         dialog = New MaskTypeDialog()
@@ -413,8 +413,8 @@ Partial Public Class MainForm2
         System.IO.File.Delete(posPath)
         _maskPositive = New Bitmap(1, 1)
         EnsureMaskImages()
-        If ViewerState.IsBorderVisible Then cac()
-        ViewerState.hnh("型マスクを初期化しました")
+        If ViewerState.IsBorderVisible Then ReapplyMask()
+        ViewerState.ShowMessageBox("型マスクを初期化しました")
     End Sub
     Private Sub OnOpacityDropDown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem382.MouseEnter
         ' Captures the committed level on entry.
@@ -464,31 +464,31 @@ Partial Public Class MainForm2
             CanvasController.ry(ViewerState.ImageHover, ViewerState.ActionIndex, True)
         End If
         CanvasController.sz()
-        bxi()
+        RedrawPicture()
         ColorTables.IsPaletteDirty = True
 
         ViewerState.ViewerWindowInstance.Refresh()
-        ViewerState.ViewerWindowInstance.iow.Focus()
+        ViewerState.ViewerWindowInstance.ScreenPictureBox.Focus()
         CanvasController.ti()
     End Sub
-    Private Sub OnStrokeClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ivw.Click
+    Private Sub OnStrokeClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SlowMaskCutMenuItem.Click
         _isPreviewVisible = True
         CloseFloatingPanels()
     End Sub
-    Public Sub OnRenameClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles isc.Click, iuh.Click
+    Public Sub OnRenameClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles RenameItem.Click, RenameItem2.Click
         TopMost = False
         ViewerState.HistoryCursor = 0
         _inRenameDialog = True
-        bxi()
+        RedrawPicture()
         Dim dialog As New RenameDialog
         dialog.ShowDialog()
-        ' On this path bwk runs and _inRenameDialog stays True with TopMost off, which keeps
+        ' On this path CloseWindow runs and _inRenameDialog stays True with TopMost off, which keeps
         ' CanAutoHide returning False.
         If dialog.ezh Then
             CanvasController.tb(0)
             CanvasController.qb()
             ViewerState.NotYetText = "ファイル名変更"
-            bwk()
+            CloseWindow()
             Exit Sub
         End If
         _inRenameDialog = False
@@ -496,7 +496,7 @@ Partial Public Class MainForm2
         TopMost = ViewerState.hex
         Me.Refresh()
     End Sub
-    Public Sub OnOpenFolderClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles iwc.Click, izo.Click
+    Public Sub OnOpenFolderClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OpenScribbleMenuItem.Click, OpenScribbleMenuItem2.Click
         Dim previousFolder As String
         Dim savedX, savedY, savedWidth, savedHeight As Integer
         Dim folder As String = Environment.GetFolderPath(Environment.SpecialFolder.MyPictures) & "\Viewer保存\落書き"
@@ -544,7 +544,7 @@ Partial Public Class MainForm2
             ViewerState.ZoomY = savedY
             ViewerState.PanX = savedWidth
             ViewerState.PanY = savedHeight
-            bxi()
+            RedrawPicture()
             Exit Sub
         End If
         ' After a successful load the view covers the whole canvas from 0,0.
@@ -560,18 +560,18 @@ Partial Public Class MainForm2
         LayerContextMenu.Hide()
         ViewerState.CanvasInstance.cxs()
         ViewerState.IsScreenDimmed = True
-        bxi()
+        RedrawPicture()
         _isPreviewBlank = True
         IsDirty = False
         IsPanning = False
         IsLocked = False
         IsImageLoaded = False
     End Sub
-    Public Sub OnNewDrawingClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles iwd.Click
+    Public Sub OnNewDrawingClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NewScribbleMenuItem.Click
         If ViewerState.IsActionQueued Then
             ViewerState.IsActionQueued = False
             ViewerState.TimerInstance.Hide()
-            ViewerState.ViewerWindowInstance.iqr.Hide()
+            ViewerState.ViewerWindowInstance.StripPictureBox.Hide()
         End If
         ViewerState.HistoryCursor = 0
         ViewerState.ExportFolder = Environment.GetFolderPath(Environment.SpecialFolder.MyPictures) & "\Viewer保存\落書き\無題"
@@ -607,8 +607,8 @@ Partial Public Class MainForm2
         IsPanning = False
         IsLocked = False
         IsImageLoaded = False
-        ViewerState.ViewerWindowInstance.bxi()
-        ViewerState.SecondViewerInstance.bxi()
+        ViewerState.ViewerWindowInstance.RedrawPicture()
+        ViewerState.SecondViewerInstance.RedrawPicture()
         ViewerState.ViewerWindowInstance.Hide()
         ViewerState.CanvasInstance.cxs()
         ViewerState.IsScreenDimmed = True
@@ -623,7 +623,7 @@ Partial Public Class MainForm2
     End Sub
     Public Sub LaunchTrayApp()
         ViewerState.HistoryCursor = 0
-        bxi()
+        RedrawPicture()
         Dim trayPath As String = Application.StartupPath & "\Viewer用トレイ表示.exe"
         ' A missing helper exe disables the menu item. Shell does not wait for the helper to
         ' finish.
@@ -830,7 +830,7 @@ Partial Public Class MainForm2
         _isPreviewDone = True
         ViewerState.TimerInstance.frj()
         _dragMode = True
-        bxi()
+        RedrawPicture()
         _isPreviewDone = False
         ViewerState.IsActionSkipped = False
         BringViewToFront()
@@ -839,7 +839,7 @@ Partial Public Class MainForm2
         _isPreviewDone = True
         ViewerState.TimerInstance.frm()
         _dragMode = False
-        bxi()
+        RedrawPicture()
         _isPreviewDone = False
         BringViewToFront()
     End Sub
@@ -859,27 +859,27 @@ Partial Public Class MainForm2
     Private Sub OnPenMouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBoxBarT矢印含む.MouseUp
         _isPreviewDone = True
         _isPreviewError = True
-        ViewerState.TimerInstance.frp(e.X)
+        ViewerState.TimerInstance.ClickBarAt(e.X)
         _isPreviewError = False
         _isPreviewDone = False
-        bxi()
+        RedrawPicture()
         BringViewToFront()
     End Sub
     Public Sub BringViewToFront()
-        ' iqr is shown, iow sent back and iqr raised before the refresh, so iqr is drawn above
-        ' iow.
-        iqr.Show()
-        iow.SendToBack()
-        iqr.BringToFront()
-        iqr.Refresh()
+        ' StripPictureBox is shown, ScreenPictureBox sent back and StripPictureBox raised before the refresh, so StripPictureBox is drawn above
+        ' ScreenPictureBox.
+        StripPictureBox.Show()
+        ScreenPictureBox.SendToBack()
+        StripPictureBox.BringToFront()
+        StripPictureBox.Refresh()
     End Sub
 
-    Private Sub OnToolbarClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ivl.Click, メインディスプレイに画像表示ToolStripMenuItem.Click
+    Private Sub OnToolbarClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MainScreenMenuItem.Click, メインディスプレイに画像表示ToolStripMenuItem.Click
         ReloadImages()
         AnimateCursorToImage()
     End Sub
 
-    Private Sub OnSizeClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ivm.Click, サブディスプレイに画像表示ToolStripMenuItem.Click
+    Private Sub OnSizeClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SubScreenMenuItem.Click, サブディスプレイに画像表示ToolStripMenuItem.Click
         ' Ratios are saved before ClickCount changes, so the later restore sees a different
         ' ClickCount and rescales the view.
         SaveLayoutRatios()
@@ -889,12 +889,12 @@ Partial Public Class MainForm2
         AnimateCursorToImage()
     End Sub
 
-    Private Sub OnCaptureClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles jai.Click, 別ディスプレイに表示2ToolStripMenuItem.Click, SelectAllItem.Click
+    Private Sub OnCaptureClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles OtherScreenMenuItem.Click, 別ディスプレイに表示2ToolStripMenuItem.Click, SelectAllItem.Click
         SaveLayoutRatios()
         Dim menuFont As Font
         Dim pairCount As Integer = ViewerState.RectPairs.Count()
 
-        ' With one pair or fewer nothing is changed, not even the enabled state of ipa.
+        ' With one pair or fewer nothing is changed, not even the enabled state of FrameTimer.
         If pairCount <= 1 Then Exit Sub
         menuFont = ipx.Font
         ViewerState.ImageNormal = New Bitmap(ViewerState.SelectedIndex, ViewerState.PreviousIndex)
@@ -903,8 +903,8 @@ Partial Public Class MainForm2
 
         _busyFlag = True
 
-        ' ipa stays disabled and _busyFlag stays set until the end of the switch.
-        ipa.Enabled = False
+        ' FrameTimer stays disabled and _busyFlag stays set until the end of the switch.
+        FrameTimer.Enabled = False
         ' Toggles ClickCount between 0 and HoverCount.
         If ViewerState.ClickCount = 0 Then
             ViewerState.ClickCount = ViewerState.HoverCount
@@ -938,12 +938,12 @@ Partial Public Class MainForm2
         ViewerState.ImageNormal = New Bitmap(ViewerState.SelectedIndex, ViewerState.PreviousIndex)
         _isPreviewCancelled = False
         ViewerState.IsSecureMode = False
-        bxi()
+        RedrawPicture()
         AnimateCursorToImage()
         UpdateActiveView()
         _busyFlag = False
         _idleTicks = 10
-        ipa.Enabled = True
+        FrameTimer.Enabled = True
     End Sub
     ''' <summary>
     ''' Stores the view as fractions of the smaller of SelectedIndex and PreviousIndex so it can be

@@ -43,17 +43,17 @@ Partial Class MainForm2
         RevertItem1 = MenuItem052
         RevertItem2 = MenuItem60
         RevertItem3 = MenuItem63
-        iwa = MenuItem482
-        izn = MenuItem633
-        ivr = MenuItem392
-        ivt = MenuItem412
-        ivu = MenuItem422
-        ivv = MenuItem432
-        ivw = MenuItem442
-        ivl = MenuItem332
-        ivm = MenuItem342
-        jai = _別ディスプレイToolStripMenuItem7
-        iwr = MenuItem662
+        EasyTracingMenuItem = MenuItem482
+        EasyTracingMenuItem2 = MenuItem633
+        LoadMaskMenuItem = MenuItem392
+        ResetMaskToCardsMenuItem = MenuItem412
+        ResetMaskToBallMenuItem = MenuItem422
+        ResetMaskToTranslucentMenuItem = MenuItem432
+        SlowMaskCutMenuItem = MenuItem442
+        MainScreenMenuItem = MenuItem332
+        SubScreenMenuItem = MenuItem342
+        OtherScreenMenuItem = _別ディスプレイToolStripMenuItem7
+        Rotate0Item = MenuItem662
         CreateDragDropItem = MenuItem27
         DeleteDragDropItem = MenuItem28
     End Sub
@@ -111,7 +111,7 @@ Partial Class MainForm2
         If Not IO.File.Exists(ViewerState.PasteToolExeName) Then Exit Sub
         Hide()
         Process.Start(ViewerState.PasteToolExeName, ViewerState.ExportFolder)
-        bwk()
+        CloseWindow()
     End Sub
 
 End Class

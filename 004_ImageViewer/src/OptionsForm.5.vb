@@ -218,7 +218,7 @@ Partial Public Class OptionsForm
         OptionCheck16.Refresh()
         ViewerWindowInstance.MenuItem133.Checked = OptionCheck16.Checked
         ViewerWindowInstance.UpdateClockTime(sender, e)
-        ViewerWindowInstance.bxi()
+        ViewerWindowInstance.RedrawPicture()
         RefreshControls()
     End Sub
 
@@ -233,7 +233,7 @@ Partial Public Class OptionsForm
             OptionCheck23.Checked = True
         End If
         ViewerWindowInstance.FitImageToWindow2()
-        ViewerWindowInstance.bxi()
+        ViewerWindowInstance.RedrawPicture()
         Dim k As Boolean
         k = (Not (IsAutoSave)) 'でない IsAutoSave
         k = (Not (IsCursorWrapped)) 'でない IsCursorWrapped
@@ -793,7 +793,7 @@ Partial Public Class OptionsForm
         Me.Close()
         ViewerWindowInstance.OnCropButtonClick(sender, e)
         System.Threading.Thread.Sleep(200)
-        ViewerWindowInstance.iow.ContextMenuStrip = ViewerWindowInstance.ipp
+        ViewerWindowInstance.ScreenPictureBox.ContextMenuStrip = ViewerWindowInstance.ipp
     End Sub
 
 
@@ -884,7 +884,7 @@ Partial Public Class OptionsForm
         OverallOpacityScroll.Value = ValueScrollBar.Value
         OverallOpacityLabel.Text = "全体透明度　" & CStr(t) & "%"
         OverallPercentLabel.Text = CStr(t) & "%"
-        ViewerWindowInstance.bxi()
+        ViewerWindowInstance.RedrawPicture()
 
 
     End Sub
@@ -912,7 +912,7 @@ Partial Public Class OptionsForm
                     "スライドショー設定画面を開いて詳細を変更しますか"
                 GridStep = 40
                 Dim j As MsgBoxResult
-                j = hng(t, MsgBoxStyle.YesNo)
+                j = ShowMessageDialog(t, MsgBoxStyle.YesNo)
 
                 ' Yes leaves the box checked and MenuItem153 untouched, and closes the panel
                 ' without calling ApplyPreviewOption.

@@ -93,7 +93,7 @@ Public Class PrintForm
 
                     ViewerState.GridStep = 30
                     Me.TopMost = False
-                    ViewerState.hng("用紙サイズの設定が異常です")
+                    ViewerState.ShowMessageDialog("用紙サイズの設定が異常です")
                     ViewerState.GridStep = 0
                     Me.Close()
 
@@ -115,7 +115,7 @@ Public Class PrintForm
 
                 ViewerState.GridStep = 30
                 Me.TopMost = False
-                ViewerState.hng("使用可能トレイの設定が異常です")
+                ViewerState.ShowMessageDialog("使用可能トレイの設定が異常です")
                 ViewerState.GridStep = 0
                 Me.Close()
 
@@ -175,16 +175,16 @@ Public Class PrintForm
             選択矩形 = ViewerState.RectPairs(ViewerState.ClickCount)
             基準矩形 = ViewerState.RectPairs(ViewerState.RetryCount)
         End If
-        ' Centres the form on 基準矩形. With hvi.X 100, hvj.Width 800 and Me.Width 467: 400 - 233.5 +
+        ' Centres the form on 基準矩形. With ScreenBounds.X 100, ScreenWorkingArea.Width 800 and Me.Width 467: 400 - 233.5 +
         ' 100 = 266.5, which CInt rounds to 266, then SearchHits is added.
-        Dim 位置X As Integer = CInt(基準矩形.hvj.Width / 2 - Me.Width / 2 + 基準矩形.hvi.X + ViewerState.SearchHits)
-        Dim 位置Y As Integer = CInt(基準矩形.hvj.Height / 2 - Me.Height / 2 + 基準矩形.hvi.Y)
+        Dim 位置X As Integer = CInt(基準矩形.ScreenWorkingArea.Width / 2 - Me.Width / 2 + 基準矩形.ScreenBounds.X + ViewerState.SearchHits)
+        Dim 位置Y As Integer = CInt(基準矩形.ScreenWorkingArea.Height / 2 - Me.Height / 2 + 基準矩形.ScreenBounds.Y)
         Me.Location = New Point(位置X, 位置Y)
 
         If ViewerState.RetryCount <> ViewerState.ClickCount Then
             ViewerState.IsLayoutWrapped = False
             ViewerState.ViewerWindowInstance.Show()
-            ViewerState.ViewerWindowInstance.bxi()
+            ViewerState.ViewerWindowInstance.RedrawPicture()
         Else
             ViewerState.ViewerWindowInstance.Hide()
         End If
@@ -341,7 +341,7 @@ Public Class PrintForm
 
             ViewerState.GridStep = 30
             Me.TopMost = False
-            ViewerState.hng("画像がないか、画像の大きさに問題があるか、扱えない画像形式か、なので印刷でできません")
+            ViewerState.ShowMessageDialog("画像がないか、画像の大きさに問題があるか、扱えない画像形式か、なので印刷でできません")
             ViewerState.GridStep = 0
 
             Exit Sub
@@ -359,7 +359,7 @@ Public Class PrintForm
         Me.TopMost = False
 
         ViewerState.GridStep = 60
-        If ViewerState.hng("プリンタに画像を送りました" + vbCrLf + "印刷画面を閉じますか？", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
+        If ViewerState.ShowMessageDialog("プリンタに画像を送りました" + vbCrLf + "印刷画面を閉じますか？", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
             ViewerState.GridStep = 0
             Me.Close()
         End If
@@ -667,21 +667,21 @@ Public Class PrintForm
 
         Select Case 選択文字列
             Case "通常色"
-                ViewerState.WatcherInstance.fyf(sender, e)
+                ViewerState.WatcherInstance.OnOriginalColorsClick(sender, e)
             Case "白黒"
-                ViewerState.WatcherInstance.fyq(sender, e)
+                ViewerState.WatcherInstance.OnNeutralPresetClick(sender, e)
             Case "セピア"
-                ViewerState.WatcherInstance.fyr(sender, e)
+                ViewerState.WatcherInstance.OnMonochromeClick(sender, e)
             Case "色１"
-                ViewerState.WatcherInstance.fzb(1)
+                ViewerState.WatcherInstance.ApplyColorPreset(1)
             Case "色２"
-                ViewerState.WatcherInstance.fzb(2)
+                ViewerState.WatcherInstance.ApplyColorPreset(2)
             Case "色３"
-                ViewerState.WatcherInstance.fzb(3)
+                ViewerState.WatcherInstance.ApplyColorPreset(3)
             Case "色４"
-                ViewerState.WatcherInstance.fzb(4)
+                ViewerState.WatcherInstance.ApplyColorPreset(4)
             Case "色５"
-                ViewerState.WatcherInstance.fzb(5)
+                ViewerState.WatcherInstance.ApplyColorPreset(5)
         End Select
 
         ViewerState.ViewerWindowInstance.SwapArguments = True

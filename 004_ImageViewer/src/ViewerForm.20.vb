@@ -288,8 +288,8 @@ ans:
 org:
         ' The frame is drawn into this new bitmap so cropping and effects never touch
         ' CursorBitmap.
-        Dim tgf As New Bitmap(CursorBitmap.Width, CursorBitmap.Height)
-        Dim tge As Graphics = Graphics.FromImage(tgf)
+        Dim frameImage As New Bitmap(CursorBitmap.Width, CursorBitmap.Height)
+        Dim frameGraphics As Graphics = Graphics.FromImage(frameImage)
 
         'アクティブフレームを選択
         _frameDimension = New FrameDimension(CursorBitmap.FrameDimensionsList(0))
@@ -331,7 +331,7 @@ org:
         End Try
 
 
-        tge.DrawImage(CursorBitmap, 0, 0, CursorBitmap.Width, CursorBitmap.Height)
+        frameGraphics.DrawImage(CursorBitmap, 0, 0, CursorBitmap.Width, CursorBitmap.Height)
 
         'フレーム数表示
         If IsCursorCaptured = True Then
@@ -342,37 +342,37 @@ org:
             End If
             ' + binds tighter than &, so the index is shown 1-based: "(2)4/10" is frame 4 of 10
             ' with two frames skipped.
-            LoaderInstance.jcd.Text = nmb & CursorHeight + 1 & "/" & CursorWidth
-            LoaderInstance.jcd.Refresh()
+            LoaderInstance.FrameCountLabel.Text = nmb & CursorHeight + 1 & "/" & CursorWidth
+            LoaderInstance.FrameCountLabel.Refresh()
         End If
 
         ' Only one crop applies per frame, in this priority; CropToSquare follows CropRectangle
         ' when both flags are set.
         If IsLayerMuted = True Then
-            CropRectangle(tgf)
-            If IsLayerVisible = True Then CropToSquare(tgf)
+            CropRectangle(frameImage)
+            If IsLayerVisible = True Then CropToSquare(frameImage)
         ElseIf IsLayerGrouped = True Then
-            CropCircle(tgf)
+            CropCircle(frameImage)
         ElseIf IsLayerVisible = True Then                                        '全体をぼかす
-            CropToSquare(tgf)
+            CropToSquare(frameImage)
         End If
 
         If IsToolHidden = True Or SelectedStarIndex = 3 Then
-            tgf = ConverterInstance.gqm(tgf, AlphaMax, ActionCount)           'フォトレタッチ
+            frameImage = ConverterInstance.gqm(frameImage, AlphaMax, ActionCount)           'フォトレタッチ
         End If
 
 
-        ' Retried every 10 ms until Clone succeeds; ImageHover then holds its own copy, so tgf can
+        ' Retried every 10 ms until Clone succeeds; ImageHover then holds its own copy, so frameImage can
         ' be disposed.
         Do
             Try
-                ImageHover = CType(tgf.Clone, Bitmap)                     'Clipboard  用
+                ImageHover = CType(frameImage.Clone, Bitmap)                     'Clipboard  用
                 Exit Do
             Catch ex As Exception                                 'System.ArgumentException: パラメータが無効です。
                 Thread.Sleep(10)
             End Try
         Loop
-        tgf.Dispose()
+        frameImage.Dispose()
 
         RotateForOrientation(ImageHover)
         ' This copy is taken after rotation but before resizing.
@@ -399,15 +399,15 @@ org:
         LastFrameMs = fpt
 
         If PasteDepth >= 0 Then                                          '反転中の更新速度を向上
-            ViewerWindowInstance.ipa.Interval = 10
-            SecondViewerInstance.ipa.Interval = 10
+            ViewerWindowInstance.FrameTimer.Interval = 10
+            SecondViewerInstance.FrameTimer.Interval = 10
             ' The timer polls every 10 ms, and the wait check at the top holds the next frame back
             ' until this much time has passed.
             _frameWaitMs = FrameDelayMs - LastFrameMs
         Else
             If IsCursorVisibleFlag = True Then                           'コマ送り擬時間、更新
-                ViewerWindowInstance.ipa.Interval = 10
-                SecondViewerInstance.ipa.Interval = 10
+                ViewerWindowInstance.FrameTimer.Interval = 10
+                SecondViewerInstance.FrameTimer.Interval = 10
             Else
                 Dim prk As Integer
                 ' Timer interval is the time left before the next frame, kept within 10 to 250 ms:
@@ -416,8 +416,8 @@ org:
                 prk = FrameDelayMs - LastFrameMs
                 If prk < 10 Then prk = 10
                 If prk > 250 Then prk = 250
-                ViewerWindowInstance.ipa.Interval = prk
-                SecondViewerInstance.ipa.Interval = prk
+                ViewerWindowInstance.FrameTimer.Interval = prk
+                SecondViewerInstance.FrameTimer.Interval = prk
             End If
         End If
 
@@ -435,7 +435,7 @@ org:
                 End If
 
                 'ファイルのアニメーション
-                tge = Graphics.FromImage(ImageHover)
+                frameGraphics = Graphics.FromImage(ImageHover)
                 Dim cm As New ColorMatrix
                 Dim ia As New ImageAttributes
                 ' Matrix33 scales alpha: PasteAlpha 128 draws the overlay at about half opacity.
@@ -443,7 +443,7 @@ org:
                 ia.SetColorMatrix(cm)
                 Dim rc As Rectangle
                 rc = New Rectangle(0, 0, ImageHover.Width, ImageHover.Height)
-                tge.DrawImage(_overlayImage, rc, 0, 0, ImageHover.Width, ImageHover.Height,
+                frameGraphics.DrawImage(_overlayImage, rc, 0, 0, ImageHover.Width, ImageHover.Height,
                           GraphicsUnit.Pixel, ia)
             End If
         End If
@@ -456,11 +456,11 @@ ritn:
     End Sub
 
     ''' <summary>
-    ''' Crops tgf to edges given as percentages of _defaultRows and _defaultColumns, replacing tgf.
+    ''' Crops frameImage to edges given as percentages of _defaultRows and _defaultColumns, replacing frameImage.
     ''' Height 200 with LayerOffset 10 and LayerOpacity 60 gives rows 20 to 120. Those sizes must
-    ''' fit tgf, because Bitmap.Clone throws when the rectangle falls outside it.
+    ''' fit frameImage, because Bitmap.Clone throws when the rectangle falls outside it.
     ''' </summary>
-    Private Sub CropRectangle(ByRef tgf As Bitmap)
+    Private Sub CropRectangle(ByRef frameImage As Bitmap)
 
         'フォトレタッチ函数からコピー
         Dim cropTop As Integer
@@ -498,27 +498,27 @@ ritn:
         End If
 
 
-        Dim source As Bitmap = tgf
+        Dim source As Bitmap = frameImage
         Dim cropRect As Rectangle = New Rectangle(cropLeft, cropTop, cropRight - cropLeft, cropBottom - cropTop)
         cropped = source.Clone(cropRect, PixelFormat.Format32bppArgb)
 
-        tgf = cropped.Clone
+        frameImage = cropped.Clone
 
         cropped.Dispose()
 
-        LayoutColumns = tgf.Width                                                              'スタンプのサイズ
-        LayoutRows = tgf.Height
-        LayoutColumns = CInt(tgf.Width * stampScale)
-        LayoutRows = CInt(tgf.Height * stampScale)
-        BorderRadius = tgf.Width                                                               'スタンプの大きさ = BorderRadius * BorderSpacing
-        BorderSpacing = tgf.Height
+        LayoutColumns = frameImage.Width                                                              'スタンプのサイズ
+        LayoutRows = frameImage.Height
+        LayoutColumns = CInt(frameImage.Width * stampScale)
+        LayoutRows = CInt(frameImage.Height * stampScale)
+        BorderRadius = frameImage.Width                                                               'スタンプの大きさ = BorderRadius * BorderSpacing
+        BorderSpacing = frameImage.Height
 
     End Sub
 
     '範囲選択ブラー文理
-    Private Sub CropCircle(ByRef tgf As Bitmap)
+    Private Sub CropCircle(ByRef frameImage As Bitmap)
 
-        ' Crops tgf to the square around a circle. GridColumns and GridRows place the centre as
+        ' Crops frameImage to the square around a circle. GridColumns and GridRows place the centre as
         ' percentages of the frame, and GridCellSize / 2 is the radius as a percentage of the
         ' longer side.
         Dim frameHeight As Integer = _defaultRows
@@ -584,20 +584,20 @@ ritn:
             End If
         End If
 
-        Dim source As Bitmap = tgf
+        Dim source As Bitmap = frameImage
         Dim cropRect As Rectangle = New Rectangle(cropLeft, cropTop, cropRight - cropLeft, cropBottom - cropTop)
         cropped = source.Clone(cropRect, PixelFormat.Format32bppArgb)
 
-        tgf = cropped.Clone
+        frameImage = cropped.Clone
 
         cropped.Dispose()
 
-        LayoutColumns = tgf.Width                                                               'スタンプのサイズ
-        LayoutRows = tgf.Height
-        LayoutColumns = CInt(tgf.Width * stampScale)
-        LayoutRows = CInt(tgf.Height * stampScale)
-        BorderRadius = tgf.Width                                                               'スタンプの大きさ = BorderRadius * BorderSpacing
-        BorderSpacing = tgf.Height
+        LayoutColumns = frameImage.Width                                                               'スタンプのサイズ
+        LayoutRows = frameImage.Height
+        LayoutColumns = CInt(frameImage.Width * stampScale)
+        LayoutRows = CInt(frameImage.Height * stampScale)
+        BorderRadius = frameImage.Width                                                               'スタンプの大きさ = BorderRadius * BorderSpacing
+        BorderSpacing = frameImage.Height
 
     End Sub
 
@@ -652,7 +652,7 @@ ritn:
     Public Sub ComputeFitPosition(ByRef ghostX As Single, ByRef ghostY As Single, ByVal pointX As Single, ByVal pointY As Single, ByVal imageWidth As Single, ByVal imageHeight As Single, ByVal canvasWidth As Single, ByVal canvasHeight As Single)
         '画像の大きさ
         If canvasWidth = 0 Or canvasHeight = 0 Or imageWidth = 0 Or imageHeight = 0 Then
-            hnh("画像の大きさが０は計算できません")
+            ShowMessageBox("画像の大きさが０は計算できません")
             Exit Sub
         End If
 
@@ -686,7 +686,7 @@ ritn:
         '文字小数オーバーフロー注意
 
         If canvasWidth = 0 Or canvasHeight = 0 Or imageWidth = 0 Or imageHeight = 0 Then
-            hnh("画像の大きさが０は計算できません")
+            ShowMessageBox("画像の大きさが０は計算できません")
             Exit Sub
         End If
 
@@ -1001,25 +1001,25 @@ ritn:
         ShowFirstPanel()
 
         ' Mode and window items are enabled only when none of these states is active.
-        Dim lls As Boolean
-        lls = True
-        If IsGridRotated = True Then lls = False
-        If IsCursorLocked = True Then lls = False
-        If ColorPickerInstance.ffm = True Then lls = False
-        If IsActionDone = True Then lls = False
-        If IsScreenCaptured = True Then lls = False
-        If IsPasteToolFound = True Then lls = False
-        If IsLayerLocked = True Then lls = False
-        If IsCursorFrozen = True Then lls = False
-        If IsSmoothScroll = True Then lls = False
+        Dim menusEnabled As Boolean
+        menusEnabled = True
+        If IsGridRotated = True Then menusEnabled = False
+        If IsCursorLocked = True Then menusEnabled = False
+        If ColorPickerInstance.ffm = True Then menusEnabled = False
+        If IsActionDone = True Then menusEnabled = False
+        If IsScreenCaptured = True Then menusEnabled = False
+        If IsPasteToolFound = True Then menusEnabled = False
+        If IsLayerLocked = True Then menusEnabled = False
+        If IsCursorFrozen = True Then menusEnabled = False
+        If IsSmoothScroll = True Then menusEnabled = False
         If _exitRequested = False Then
-            lls = False
+            menusEnabled = False
         End If
 
-        NormalDisplayMenuItem.Enabled = lls
-        MultiDisplayMenuItem.Enabled = lls
-        OpenSimpleButtonMenuItem.Enabled = lls
-        OpenSettingsMenuItem.Enabled = lls
+        NormalDisplayMenuItem.Enabled = menusEnabled
+        MultiDisplayMenuItem.Enabled = menusEnabled
+        OpenSimpleButtonMenuItem.Enabled = menusEnabled
+        OpenSettingsMenuItem.Enabled = menusEnabled
         IsOverlay = True
         If IsCursorWrapped = True Then
             OpenSettingsMenuItem.Enabled = False
@@ -1036,7 +1036,7 @@ ritn:
         CreateThumbnail()
         IsActionQueued = False
 
-        ViewerWindowInstance.iqr.Hide()
+        ViewerWindowInstance.StripPictureBox.Hide()
         ViewerWindowInstance.RefreshWindowState()
 
         ShowWaitCursor()

@@ -114,7 +114,7 @@ Public Class OtherWindowsTests
         ' The cell left of the centre clicked as the picture window takes the pen on the strip.
         Dim run As New ViewerRun(Q(FourPictures()), "wait;do:ViewerWindowInstance.MenuItem33;sleep:4;do:ThumbnailInstance.MenuItemThirtyOne;sleep:2;do:ThumbnailInstance.OnTileSelected x,x;sleep:3;" &
             "read:ViewerWindowInstance.ImagePanel.Visible;read:ViewerWindowInstance.ImagePanel.Bounds;shot:Strip;read:TimerInstance.PageFiles;" &
-            "do:ViewerWindowInstance.OnPenMouseUp x,Left 200 10;sleep:2;read:FilePath;report;do:TimerInstance.frp 10;sleep:2;read:TimerInstance.PageFiles" & Quit)
+            "do:ViewerWindowInstance.OnPenMouseUp x,Left 200 10;sleep:2;read:FilePath;report;do:TimerInstance.ClickBarAt 10;sleep:2;read:TimerInstance.PageFiles" & Quit)
         Assert.Equal("True", Value(run, "ViewerWindowInstance.ImagePanel.Visible"))
         ' On its first show the four pictures fill four cells.
         Assert.Equal(4, StripCells(run, "Strip", Value(run, "ViewerWindowInstance.ImagePanel.Bounds")).Count(Function(c) CInt(c.R) + c.G + c.B > 100))
@@ -227,7 +227,7 @@ Public Class OtherWindowsTests
         Dim gif = Pictures & "/four.gif"
         File.WriteAllBytes(gif, Convert.FromBase64String("R0lGODlhKAAeAPAAAP8AAAAAACH5BAAyAAAAIf8LTkVUU0NBUEUyLjADAQAAACwAAAAAKAAeAAACIYSPqcvtD6OctNqLs968+w+G4kiW5omm6sq27gvH8kxzBQAh+QQAMgAAACwAAAAAKAAeAIAA/wAAAAACIYSPqcvtD6OctNqLs968+w+G4kiW5omm6sq27gvH8kxzBQAh+QQAMgAAACwAAAAAKAAeAIAAAP8AAAACIYSPqcvtD6OctNqLs968+w+G4kiW5omm6sq27gvH8kxzBQAh+QQAMgAAACwAAAAAKAAeAID//wAAAAACIYSPqcvtD6OctNqLs968+w+G4kiW5omm6sq27gvH8kxzBQA7"))
         Dim run As New ViewerRun(Q(gif), "wait;mark:Normal;sleep:5;do:ViewerWindowInstance.MenuItem102;sleep:2;read:LoaderInstance.Visible;do:LoaderInstance.Speed2xRadio;sleep:1;mark:Fast;sleep:5;" &
-            "read:LoaderInstance.jcd.Text;do:LoaderInstance.FrameSkipCheckBox;sleep:1;read:LoaderInstance.jcd.Text;close:AnimationSettingsForm;sleep:1;read:LoaderInstance.Visible;read:LoaderInstance.IsDisposed" & Quit, wait:=False)
+            "read:LoaderInstance.FrameCountLabel.Text;do:LoaderInstance.FrameSkipCheckBox;sleep:1;read:LoaderInstance.FrameCountLabel.Text;close:AnimationSettingsForm;sleep:1;read:LoaderInstance.Visible;read:LoaderInstance.IsDisposed" & Quit, wait:=False)
         Dim normal = Frames(run, "Normal")
         Dim fast = Frames(run, "Fast")
         run.WaitForEnd()
@@ -237,8 +237,8 @@ Public Class OtherWindowsTests
         Assert.InRange(fast.Item2, 150, normal.Item2 * 0.75)
         Assert.Equal("True", Value(run, "LoaderInstance.Visible"))
         ' The window counts the frame shown, and the frames skipped once フレーム間引き is on.
-        Assert.Matches("^[1-4]/4$", Value(run, "LoaderInstance.jcd.Text"))
-        Assert.Matches("^\(\d+\)[1-4]/4$", Value(run, "LoaderInstance.jcd.Text", 1))
+        Assert.Matches("^[1-4]/4$", Value(run, "LoaderInstance.FrameCountLabel.Text"))
+        Assert.Matches("^\(\d+\)[1-4]/4$", Value(run, "LoaderInstance.FrameCountLabel.Text", 1))
         Assert.Equal("False", Value(run, "LoaderInstance.Visible", 1))
         Assert.Equal("False", Value(run, "LoaderInstance.IsDisposed"))
     End Sub
