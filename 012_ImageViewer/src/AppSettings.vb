@@ -2201,7 +2201,7 @@ Public Module AppSettings
 #End Region
 #Region "場所と倍率"
 
-    ' Viewer と共有するデータの場所 (004 ViewerState.AppDataFolder, 013 ViewerDataPrefixDirect と同じ)
+    ' Viewer と共有するデータの場所 (004 ViewerState.AppDataFolder, 013 ViewerDataFolderDirect と同じ)
     Public DataFolder As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Galrero\半透明Viewer_"
     Public Property sMyPict As String
         Get
