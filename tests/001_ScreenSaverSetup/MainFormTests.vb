@@ -173,37 +173,31 @@ Public Class MainFormTests
     <Fact>
     Public Sub RunStartsTheProgramWithOptionsAndFile()
         Using form = StartForm()
-            Dim source = MakeFile("a.txt")
-            Dim target = Path.Combine(Work, "copied.txt")
-            ' cp -p "source" target: the options before, the quoted file and the options after.
+            ' Types the options, the file and the options after as the user does (the options are taken
+            ' on MouseLeave), presses 実行 and reads the file that the started program makes.
+            Dim run = Function(before As String, file As String, after As String, made As String) As String
+                          form.OptionBeforeTextBox.Text = before
+                          Raise(form.OptionBeforeTextBox, "OnMouseLeave", EventArgs.Empty)
+                          form.FileNameTextBox.Text = file
+                          form.OptionAfterTextBox.Text = after
+                          Raise(form.OptionAfterTextBox, "OnMouseLeave", EventArgs.Empty)
+                          form.RunButton.PerformClick()
+                          For i = 1 To 50
+                              If IO.File.Exists(made) Then Exit For
+                              Threading.Thread.Sleep(100)
+                          Next
+                          Return IO.File.ReadAllText(made)
+                      End Function
             form.ExeTextBox.Text = "/bin/cp"
-            form.OptionBeforeTextBox.Text = "-p"
-            Raise(form.OptionBeforeTextBox, "OnMouseLeave", EventArgs.Empty)
-            form.FileNameTextBox.Text = source
-            form.OptionAfterTextBox.Text = target
-            Raise(form.OptionAfterTextBox, "OnMouseLeave", EventArgs.Empty)
-            form.RunButton.PerformClick()
-            For i = 1 To 50
-                If File.Exists(target) Then Exit For
-                Threading.Thread.Sleep(100)
-            Next
-            Assert.Equal("x", File.ReadAllText(target))
+            ' cp -p "source" target: the options before, the quoted file and the options after.
+            Dim target = Path.Combine(Work, "copied.txt")
+            Assert.Equal("x", run("-p", MakeFile("a.txt"), target, target))
             ' A folder in the file box, which 保存 accepts, is run too: cp -r "folder" target.
             Dim folder = Path.Combine(Work, "folder")
             Directory.CreateDirectory(folder)
             File.WriteAllText(Path.Combine(folder, "b.txt"), "y")
             Dim folderTarget = Path.Combine(Work, "copied")
-            form.OptionBeforeTextBox.Text = "-r"
-            Raise(form.OptionBeforeTextBox, "OnMouseLeave", EventArgs.Empty)
-            form.FileNameTextBox.Text = folder
-            form.OptionAfterTextBox.Text = folderTarget
-            Raise(form.OptionAfterTextBox, "OnMouseLeave", EventArgs.Empty)
-            form.RunButton.PerformClick()
-            For i = 1 To 50
-                If File.Exists(Path.Combine(folderTarget, "b.txt")) Then Exit For
-                Threading.Thread.Sleep(100)
-            Next
-            Assert.Equal("y", File.ReadAllText(Path.Combine(folderTarget, "b.txt")))
+            Assert.Equal("y", run("-r", folder, folderTarget, Path.Combine(folderTarget, "b.txt")))
         End Using
     End Sub
 
