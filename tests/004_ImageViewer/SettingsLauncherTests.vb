@@ -15,7 +15,7 @@ Public Class LauncherRun
             OpenSettings, "press:OptionsForm.ActionButton", "value:Colour=ColorSettingsForm.Visible",
             OpenSettings, "press:OptionsForm.OptionCheckBox35", "value:Gif=AnimationSettingsForm.Visible",
             OpenSettings, "press:OptionsForm.StartupCheck", "value:Buttons=ControlPanelForm.Visible",
-            OpenSettings, "press:OptionsForm.ResetButton", "value:Circle=ViewerState.IsExportConfirmed", "wait:ViewerState.ThumbnailInstance.Visible=True", "value:CircleAsked=ViewerState.ThumbnailInstance.Visible",
+            OpenSettings, "press:OptionsForm.ResetButton", "value:Circle=ViewerState.IsExportConfirmed", "wait:ViewerState.ThumbnailInstance.Visible=True", "value:CircleAsked=ViewerState.ThumbnailInstance.Visible", "press:ImageBrowserForm.MenuItemThirteen", "sleep:2",
             OpenSettings, "press:OptionsForm.ApplyButton2", "value:Grid36=ViewerState.IsExportConfirmed",
             OpenSettings, "press:OptionsForm.OptionCheck26", "value:SeeThrough=ViewerState.SecondViewerInstance.Visible",
             OpenSettings, "press:OptionsForm.OptionCheckBox24", "sleep:2",
