@@ -70,6 +70,10 @@ Public Class DriveSelectForm
 
             Dim RD As String = ドライブ名s(i)
 
+            If My.Computer.FileSystem.GetDriveInfo(RD).IsReady = False Then
+                Continue For
+            End If
+
 
             Dim elements() As String = System.IO.Directory.GetFileSystemEntries(RD)
 
