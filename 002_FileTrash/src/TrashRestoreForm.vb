@@ -99,7 +99,11 @@ Public Class TrashRestoreForm
 
         For i = 0 To flist.Length - 1
             tx = flist(i)
-            RestoreFromTrash(tx)
+            Try
+                RestoreFromTrash(tx)
+            Catch ex As IO.IOException
+                ' The file stays in the holding folder; the rest are still restored.
+            End Try
         Next
     End Sub
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
