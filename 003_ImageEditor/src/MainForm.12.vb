@@ -157,7 +157,7 @@ Partial Public Class MainForm
         End If
 StartViewer:
 
-        Process.Start(path2, ViewerFilePath)
+        Process.Start(path2, """" & ViewerFilePath & """")
 
     End Sub
 
