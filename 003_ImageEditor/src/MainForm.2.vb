@@ -28,6 +28,7 @@ Partial Public Class MainForm
                 ' If _filterPending is still False after the save call, the save did not complete,
                 ' so closing is cancelled and the program keeps running.
                 If _filterPending = False Then
+                    Fm.Dispose()
                     e.Cancel = True
                     Exit Sub
                 End If
@@ -37,6 +38,7 @@ Partial Public Class MainForm
                 If Fm.NoFlag = True Then
                     GoTo CloseProc
                 Else
+                    Fm.Dispose()
                     e.Cancel = True
                     Exit Sub
                 End If
@@ -62,12 +64,14 @@ CloseProc:
 
             ' Only Yes lets the form close. Both No and any other result cancel.
             If Fm2.YesFlag = True Then
-
+                Fm2.Dispose()
             Else
                 If Fm2.NoFlag = True Then
+                    Fm2.Dispose()
                     e.Cancel = True
                     Exit Sub
                 End If
+                Fm2.Dispose()
                 e.Cancel = True
                 Exit Sub
 
@@ -335,6 +339,7 @@ CloseProc:
         Else
             g.FillRectangle(Brushes.White, 0, 0, _imageWidth, _imageHeight)
         End If
+        g.Dispose()
 
     End Sub
 
