@@ -72,16 +72,17 @@ Partial Public Class MainForm
             Const araw_text As String = "仮画像"
             Dim wrt_clr As System.Drawing.Color = System.Drawing.Color.FromArgb(&H80, 0, 0, 0)
             ' The text size follows both scales. For example, 24 * 1.5 * 1 gives 36 pt.
-            Dim d5 As System.Drawing.Font = New System.Drawing.Font("", 24 * ScaleFactor * FontScale)
+            Using d5 As System.Drawing.Font = New System.Drawing.Font("", 24 * ScaleFactor * FontScale), wrt_br As New SolidBrush(wrt_clr)
             ' MeasureString returns a SizeF. Because it is held in an Object, height and width are
             ' resolved by late binding, which works only with Option Strict Off.
             Dim msz As Object = e.Graphics.MeasureString(araw_text, d5)
             ' The label is stamped in all four corners, pulled in by its measured size so that it
             ' stays fully visible.
-            e.Graphics.DrawString(araw_text, d5, New SolidBrush(wrt_clr), 0, 0)
-            e.Graphics.DrawString(araw_text, d5, New SolidBrush(wrt_clr), 0, (w_H2 - msz.height))
-            e.Graphics.DrawString(araw_text, d5, New SolidBrush(wrt_clr), (w_W2 - msz.width), 0)
-            e.Graphics.DrawString(araw_text, d5, New SolidBrush(wrt_clr), (w_W2 - msz.width), (w_H2 - msz.height))
+            e.Graphics.DrawString(araw_text, d5, wrt_br, 0, 0)
+            e.Graphics.DrawString(araw_text, d5, wrt_br, 0, (w_H2 - msz.height))
+            e.Graphics.DrawString(araw_text, d5, wrt_br, (w_W2 - msz.width), 0)
+            e.Graphics.DrawString(araw_text, d5, wrt_br, (w_W2 - msz.width), (w_H2 - msz.height))
+            End Using
         End If
 
 
@@ -205,6 +206,7 @@ Partial Public Class MainForm
 
             e.Graphics.ResetTransform()
             Dim d1 As Single = 0
+            Dim w_pen As New System.Drawing.Pen(Color.White, 5)
             ' Five spokes are drawn at 22.5 degree steps from -180 to -90 degrees, the upper-left
             ' quarter with y pointing down. They use the unrotated transform, so they stay fixed
             ' while the overlay turns.
@@ -214,7 +216,7 @@ Partial Public Class MainForm
                 Dim w_X10 As Integer = w_X9 * 0.7
                 Dim w_Y10 As Integer = w_Y9 * 0.7
 
-                e.Graphics.DrawLine(New System.Drawing.Pen(Color.White, 5), _centerX + w_X10, _centerY + w_Y10, _centerX + w_X9, _centerY + w_Y9)
+                e.Graphics.DrawLine(w_pen, _centerX + w_X10, _centerY + w_Y10, _centerX + w_X9, _centerY + w_Y9)
                 e.Graphics.DrawLine(Pens.Blue, _centerX, _centerY, _centerX + w_X9, _centerY + w_Y9)
                 d1 = d1 + 22.5
             End While
@@ -225,9 +227,10 @@ Partial Public Class MainForm
                 Dim w_Y9 As Integer = Math.Sin(((d2 - 90) / 360.0# * Math.PI * 2.0#)) * amari_sou
                 Dim w_X10 As Integer = w_X9 * 0.7
                 Dim w_Y10 As Integer = w_Y9 * 0.7
-                e.Graphics.DrawLine(New System.Drawing.Pen(Color.White, 5), _centerX + w_X10, _centerY + w_Y10, _centerX + w_X9, _centerY + w_Y9)
+                e.Graphics.DrawLine(w_pen, _centerX + w_X10, _centerY + w_Y10, _centerX + w_X9, _centerY + w_Y9)
                 e.Graphics.DrawLine(Pens.Red, _centerX, _centerY, _centerX + w_X9, _centerY + w_Y9)
             Next
+            w_pen.Dispose()
 
             e.Graphics.TranslateTransform(_centerX, _centerY)
             e.Graphics.RotateTransform(_rotationAngle)
@@ -387,10 +390,12 @@ Partial Public Class MainForm
 
     Private Sub PromptImageSize(sender As Object, e As EventArgs) Handles ToolStripMenuItem1.Click
 15:     Dim str = InputBox("画像の横サイズ ( 48 - 8000 )", "サイズ入力")
+        If str = "" Then Return
         Dim rt As Integer = Val(str)
         If rt < 48 Or rt > 8000 Then GoTo 15
         _imageWidth = rt
 16:     str = InputBox("画像の縦サイズ ( 48 - 8000 )", "サイズ入力")
+        If str = "" Then Return
         rt = Val(str)
         If rt < 48 Or rt > 8000 Then GoTo 16
         _imageHeight = rt
@@ -621,6 +626,7 @@ Partial Public Class MainForm
 
         End If
 
+        g.Dispose()
         SaveUndoSnapshot()
         ActionButton19.BackColor = DefaultBackColor '選択消し
 
