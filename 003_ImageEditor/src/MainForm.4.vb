@@ -66,6 +66,7 @@ Partial Public Class MainForm
         EditedImage = New Bitmap(loadedImage.Width, loadedImage.Height)
         gfx = Graphics.FromImage(EditedImage)
         gfx.DrawImage(loadedImage, 0, 0, loadedImage.Width, loadedImage.Height)
+        gfx.Dispose()
         loadedImage.Dispose()
 
         SavedSnapshot = DirectCast(EditedImage.Clone, Bitmap)
@@ -267,6 +268,7 @@ Partial Public Class MainForm
 
         '画像設定
         gfx.DrawImage(loadedImage, 0, 0, loadedImage.Width, loadedImage.Height)
+        gfx.Dispose()
         loadedImage.Dispose()
 
         '貼り付け中断
@@ -532,6 +534,7 @@ Partial Public Class MainForm
             ' become white. PNG and TIFF are written from _previewBitmap and keep their alpha.
             gfx.FillRectangle(Brushes.White, 0, 0, _previewBitmap.Width, _previewBitmap.Height)
             gfx.DrawImage(_previewBitmap, 0, 0, _previewBitmap.Width, _previewBitmap.Height)
+            gfx.Dispose()
             ' Only the last four characters are compared, so ".tiff" arrives as "tiff". The case
             ' must match one of the listed spellings exactly. Anything else, such as ".jPg" or
             ' ".jpeg", shows the error and reopens the dialog.
@@ -556,9 +559,11 @@ Partial Public Class MainForm
                         Exit Do
                     Case Else
                         MsgBox("ファイル名が異常です")
+                        flattened.Dispose()
                 End Select
             Catch ex
                 MsgBox("保存に失敗しました")
+                flattened.Dispose()
                 Exit Sub
             End Try
 
