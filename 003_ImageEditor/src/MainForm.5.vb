@@ -9,6 +9,7 @@ Partial Public Class MainForm
 
 	Private Sub OnSizeChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OptionComboBox2.SelectedIndexChanged
 		Static _isFirstRunCached As Boolean = True
+		Static _isRestoringSize As Boolean = False
 
 		Dim i1 As Integer
 		Dim s0, s2 As String
@@ -20,6 +21,7 @@ Partial Public Class MainForm
 			_isFirstRunCached = False
 			Exit Sub
 		End If
+		If _isRestoringSize = True Then Exit Sub
 
 		i1 = OptionComboBox2.SelectedIndex
 		s2 = OptionComboBox2.SelectedItem
@@ -36,8 +38,10 @@ Partial Public Class MainForm
 				Exit Sub
 			Else
 				' Resetting SelectedIndex raises this handler again. That nested call leaves at
-				' the _lastSizeIndex check, so no dialog appears twice.
+				' the _isRestoringSize check, so no dialog appears twice.
+				_isRestoringSize = True
 				OptionComboBox2.SelectedIndex = _lastSizeIndex
+				_isRestoringSize = False
 				Exit Sub
 			End If
 		End If
@@ -78,7 +82,9 @@ Partial Public Class MainForm
 				CreateCanvas()
 				PreviewPictureBox.Image = _previewBitmap
 			Else
+				_isRestoringSize = True
 				OptionComboBox2.SelectedIndex = _lastSizeIndex
+				_isRestoringSize = False
 				Exit Sub
 			End If
 		End If
@@ -395,6 +401,7 @@ a111:
 		EditedImage.UnlockBits(bmpHandleW)
 		_baseImage.UnlockBits(bmpHandleB)
 		mBmp.UnlockBits(bmpHandleM)
+		gW.Dispose()
 		mBmp.Dispose()
 
 		arrW = New Integer(1) {}
@@ -465,6 +472,7 @@ a111:
 		EditedImage.UnlockBits(bmpHandleW)
 		_baseImage.UnlockBits(bmpHandleB)
 		mBmp.UnlockBits(bmpHandleM)
+		gW.Dispose()
 		mBmp.Dispose()
 
 		warray1W = New Integer(1) {}
@@ -616,14 +624,15 @@ a111:
 		Dim prc As Single
 		Dim bmpHandleW, bmpHandleB As System.Drawing.Imaging.BitmapData
 
-		Dim actwx As New Bitmap(EditedImage.Width, EditedImage.Height)
+		Dim actwx As Bitmap
 		actwx = CType(EditedImage.Clone(), Bitmap)
 
 		' The source copy is painted with _backgroundColor over the image, so the colours are read
 		' from that fill rather than from the picture.
 		If _colorPickerOn = True Then
-			Dim g1 As Graphics = Graphics.FromImage(actwx)
-			g1.FillRectangle(New SolidBrush(_backgroundColor), 0, 0, EditedImage.Width, EditedImage.Height)
+			Using g1 As Graphics = Graphics.FromImage(actwx), br As New SolidBrush(_backgroundColor)
+				g1.FillRectangle(br, 0, 0, EditedImage.Width, EditedImage.Height)
+			End Using
 		End If
 
 		Dim r As Integer, alpha As Long, R1 As Long, A1 As Integer
