@@ -80,8 +80,11 @@ Partial Public Class MainForm
         EditedImage.UnlockBits(srcData)
         ' The clone is taken before squareBitmap is disposed, so EditedImage outlives it.
         ' _baseImage also becomes the square, so a later call crops the square again.
+        EditedImage.Dispose()
         EditedImage = CType(squareBitmap.Clone(), Bitmap)
+        Dim oldBase As Image = _baseImage
         _baseImage = CType(EditedImage.Clone(), Bitmap)
+        If oldBase IsNot Nothing Then oldBase.Dispose()
         squareBitmap.Dispose()
     End Sub
 
@@ -111,6 +114,7 @@ Partial Public Class MainForm
         infoDialog.Text = "全体画像情報"
         infoDialog.ShowDialog()
         infoDialog.Close()
+        infoDialog.Dispose()
     End Sub
 
     '画像詳細表示 文字列受取
@@ -136,6 +140,7 @@ Partial Public Class MainForm
         infoDialog.Text = "移動画像情報"
         infoDialog.ShowDialog()
         infoDialog.Close()
+        infoDialog.Dispose()
     End Sub
 
     '説明書ファイル、更新日時、容量
@@ -241,6 +246,7 @@ Partial Public Class MainForm
         versionDialog.Text = "バージョン情報"
         versionDialog.ShowDialog()
         versionDialog.Close()
+        versionDialog.Dispose()
 
     End Sub
 
@@ -315,13 +321,16 @@ Partial Public Class MainForm
         Dim gr As System.Drawing.Graphics
         'アンドゥ
         loaded = Image.FromFile(tempFile)
+        Dim oldPreview As Image = _previewBitmap
         _previewBitmap = New Bitmap(loaded.Width, loaded.Height)
         gr = Graphics.FromImage(_previewBitmap)
         ' Image.FromFile keeps the file open until the image is disposed. Drawing into a fresh
         ' bitmap and disposing loaded frees the snapshot file, so Kill can delete it later.
         gr.DrawImage(loaded, 0, 0, loaded.Width, loaded.Height)
+        gr.Dispose()
         loaded.Dispose()
         PreviewPictureBox.Image = _previewBitmap
+        If oldPreview IsNot Nothing Then oldPreview.Dispose()
         'タスクバーをクリックされた時画面を表示
         Application.DoEvents()
         _isFlipped = False
