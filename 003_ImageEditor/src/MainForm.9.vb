@@ -146,6 +146,7 @@ Partial Public Class MainForm
     ''' Rebuilds the filtered image from the current matrix on every call.
     ''' </summary>
     Private Sub RenderFilteredImage()
+        Dim oldFiltered As Image = _filteredImage
         _filteredImage = New Bitmap(EditedImage.Width, EditedImage.Height)
         Dim g As Graphics = Graphics.FromImage(_filteredImage)
         ' A new ColorMatrix starts as the identity, so only the copied colour rows, the offset row
@@ -179,7 +180,10 @@ Partial Public Class MainForm
         y2 = _halfHeight * 2
         destRect = New Rectangle(0, 0, width, height)
         g.DrawImage(EditedImage, destRect, 0, 0, width, height, GraphicsUnit.Pixel, attr)
+        g.Dispose()
+        attr.Dispose()
         Viewer.Services.AppState.Workspace.AdjustmentDialog.PreviewPictureBox.Image = EditedImage
+        If oldFiltered IsNot Nothing Then oldFiltered.Dispose()
         Viewer.Services.AppState.Workspace.AdjustmentDialog.RefreshPreview()
     End Sub
 
@@ -333,6 +337,8 @@ Partial Public Class MainForm
         destRect = New Rectangle(0, 0, width, height)
         g.DrawImage(_previewBitmap, destRect, 0, 0, width, height, GraphicsUnit.Pixel, attr)
         g.ResetTransform()
+        g.Dispose()
+        attr.Dispose()
         SaveUndoSnapshot()
         UpdateTextPosition()
         PreviewPictureBox.Refresh()
