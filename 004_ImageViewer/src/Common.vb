@@ -493,7 +493,7 @@ jj:
                     currentCorner = 4
                 End If
             Else
-                If X <= moveDistance And ZoomY <= moveDistance Then
+                If X <= moveDistance And Y <= moveDistance Then
                     If X < Xa + moveDistance Then
                         currentCorner = 5
                     ElseIf -1 * moveDistance <= X Then
