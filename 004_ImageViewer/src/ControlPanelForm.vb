@@ -1024,7 +1024,9 @@ Public Class ControlPanelForm
         e.Graphics.DrawImage(ViewerState.IconDelete, 0, 0, Button円.Width, Button円.Height)
         If ViewerState.IsLoopingEnabled = False Then
             ' A dark overlay at alpha 120 is painted while looping is off.
-            e.Graphics.FillRectangle(New SolidBrush(Color.FromArgb(120, 0, 0, 0)), 0, 0, Button円.Width, Button円.Height)
+            Using b As New SolidBrush(Color.FromArgb(120, 0, 0, 0))
+                e.Graphics.FillRectangle(b, 0, 0, Button円.Width, Button円.Height)
+            End Using
         End If
     End Sub
 
@@ -1033,7 +1035,9 @@ Public Class ControlPanelForm
         ' Icons are drawn at Button円's size, so these buttons must keep its 40-unit design size.
         e.Graphics.DrawImage(ViewerState.IconMinimize, 0, 0, Button円.Width, Button円.Height)
         If ViewerState.IsLoopingEnabled = False Then
-            e.Graphics.FillRectangle(New SolidBrush(Color.FromArgb(120, 0, 0, 0)), 0, 0, Button円.Width, Button円.Height)
+            Using b As New SolidBrush(Color.FromArgb(120, 0, 0, 0))
+                e.Graphics.FillRectangle(b, 0, 0, Button円.Width, Button円.Height)
+            End Using
         End If
     End Sub
 
@@ -1098,7 +1102,9 @@ Public Class ControlPanelForm
         If ViewerState.IsStartupShown Then Exit Sub
         e.Graphics.DrawImage(ViewerState.IconInactive, 0, 0, Button円.Width, Button円.Height)
         If F拡大中 Then
-            e.Graphics.DrawRectangle(New Pen(Color.Yellow, 8), 0, 0, Button円.Width, Button円.Height)
+            Using pn As New Pen(Color.Yellow, 8)
+                e.Graphics.DrawRectangle(pn, 0, 0, Button円.Width, Button円.Height)
+            End Using
         End If
     End Sub
 
@@ -1141,7 +1147,9 @@ Public Class ControlPanelForm
         If ViewerState.IsStartupShown Then Exit Sub
         e.Graphics.DrawImage(ViewerState.IconSelected, 0, 0, Button円.Width, Button円.Height)
         If F縮小中 Then
-            e.Graphics.DrawRectangle(New Pen(Color.Yellow, 8), 0, 0, Button円.Width, Button円.Height)
+            Using pn As New Pen(Color.Yellow, 8)
+                e.Graphics.DrawRectangle(pn, 0, 0, Button円.Width, Button円.Height)
+            End Using
         End If
     End Sub
 
@@ -1152,7 +1160,9 @@ Public Class ControlPanelForm
             e.Graphics.FillEllipse(New SolidBrush(Color.Yellow), 0, 0, Button円.Width, Button円.Height)
         End If
         If ViewerState.IsLoopingEnabled = False Then
-            e.Graphics.FillRectangle(New SolidBrush(Color.FromArgb(120, 0, 0, 0)), 0, 0, Button円.Width, Button円.Height)
+            Using b As New SolidBrush(Color.FromArgb(120, 0, 0, 0))
+                e.Graphics.FillRectangle(b, 0, 0, Button円.Width, Button円.Height)
+            End Using
         End If
 
     End Sub
@@ -1164,7 +1174,9 @@ Public Class ControlPanelForm
             e.Graphics.FillEllipse(New SolidBrush(Color.Yellow), 0, 0, Button円.Width, Button円.Height)
         End If
         If ViewerState.IsLoopingEnabled = False Then
-            e.Graphics.FillRectangle(New SolidBrush(Color.FromArgb(120, 0, 0, 0)), 0, 0, Button円.Width, Button円.Height)
+            Using b As New SolidBrush(Color.FromArgb(120, 0, 0, 0))
+                e.Graphics.FillRectangle(b, 0, 0, Button円.Width, Button円.Height)
+            End Using
         End If
 
     End Sub
@@ -1183,7 +1195,7 @@ Public Class ControlPanelForm
         D中心 = Button中心.Width / 2
         ' The sector's inset shrinks from 40° at M円度 0 to 25° at M円度 32, so a farther drag draws a
         ' wider fan. Example for 上: 0 gives 265..275°, 32 gives 250..290°, stepping 2°.
-        D点線の間隔 = 40 - 30 * M円度 / 16 / 2
+        D点線の間隔 = 40 - 15 * M円度 / 16 / 2
         Select Case M八方向
             Case 1
                 s = "上"
@@ -1208,6 +1220,7 @@ Public Class ControlPanelForm
                 e.Graphics.DrawLine(p, D中心, D中心 - Dの線の長さ, D中心, 0)
                 e.Graphics.DrawLine(p, D中心 + Dの線の長さ, D中心, D中心 + D中心, D中心)
                 e.Graphics.DrawLine(p, D中心, D中心 + Dの線の長さ, D中心, D中心 + D中心)
+                p.Dispose()
                 Return
 
         End Select
@@ -1216,6 +1229,7 @@ Public Class ControlPanelForm
             Dim D線の終わりY As Integer = (Math.Sin(rad * D終点の計算式) * D中心) + D中心
             e.Graphics.DrawLine(p, D線の終わりX, D線の終わりY, D中心, D中心)
         Next
+        p.Dispose()
 
     End Sub
 
