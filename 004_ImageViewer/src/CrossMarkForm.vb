@@ -196,7 +196,6 @@ Public Class CrossMarkForm
             Opacity = 1
         End If
 
-        Opacity = 1
     End Sub
 
     ' Markの描画をするだけ
@@ -219,14 +218,16 @@ Public Class CrossMarkForm
         ' Green is also the form's TransparencyKey.
         Mado基色 = Drawing.Color.Green
 
-        REM 左上
-        e.Graphics.DrawRectangle(New Drawing.Pen(Mado基色), 0, 0, 2, 2)
-        REM 右上
-        e.Graphics.DrawRectangle(New Drawing.Pen(Mado基色), Gaikei幅 - 2, 0, 2, 2)
-        REM 左下
-        e.Graphics.DrawRectangle(New Drawing.Pen(Mado基色), 0, Gaikei高さ - 2, 2, 2)
-        REM 右下
-        e.Graphics.DrawRectangle(New Drawing.Pen(Mado基色), Gaikei幅 - 2, Gaikei高さ - 2, 2, 2)
+        Using Mado筆 As New Drawing.Pen(Mado基色)
+            REM 左上
+            e.Graphics.DrawRectangle(Mado筆, 0, 0, 2, 2)
+            REM 右上
+            e.Graphics.DrawRectangle(Mado筆, Gaikei幅 - 2, 0, 2, 2)
+            REM 左下
+            e.Graphics.DrawRectangle(Mado筆, 0, Gaikei高さ - 2, 2, 2)
+            REM 右下
+            e.Graphics.DrawRectangle(Mado筆, Gaikei幅 - 2, Gaikei高さ - 2, 2, 2)
+        End Using
     End Sub
 
 
