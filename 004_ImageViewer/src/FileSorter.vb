@@ -141,7 +141,7 @@ eChk:
             Else
                 ViewerState.PictureEntries(i).hts = 999999
                 ViewerState.PictureEntries(i).htv = 999999
-                ViewerState.PictureEntries(i).htw = w * h + w / 100000.0
+                ViewerState.PictureEntries(i).htw = 999999.0 * 999999.0 + 999999.0 / 100000.0
             End If
         Next
         For i As Integer = 0 To c
