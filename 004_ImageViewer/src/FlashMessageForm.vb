@@ -32,7 +32,9 @@ Public Class FlashMessageForm
     End Sub
 
     Private Sub PictureBoxTest_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles PictureBoxTest.Paint
-        Dim ta As SizeF = e.Graphics.MeasureString(" 3", New Font(" ", 20))
-        _measuredHeight = ta.Height
+        Using measureFont As New Font(" ", 20)
+            Dim ta As SizeF = e.Graphics.MeasureString(" 3", measureFont)
+            _measuredHeight = ta.Height
+        End Using
     End Sub
 End Class
