@@ -203,7 +203,9 @@ Partial Public Class ImageBrowserForm
                         ' And binds tighter than Or here, so the shade is skipped on the cursor
                         ' cell or on the current image's cell.
                         If Not (af_ar = RowIndex And k_jd = PageIndex Or f_gg_ic = CurrentIndex) Then
-                            k_jp.FillRectangle(New SolidBrush(Color.FromArgb(100, 0, 0, 0)), a_hp + 1, k_jj + 1, k_er - 1, k_jb - 1)
+                            Using k_sh As New SolidBrush(Color.FromArgb(100, 0, 0, 0))
+                                k_jp.FillRectangle(k_sh, a_hp + 1, k_jj + 1, k_er - 1, k_jb - 1)
+                            End Using
                         End If
                     End If
 
@@ -292,6 +294,7 @@ Partial Public Class ImageBrowserForm
                                 DrawCenteredTextWithShadowGraphics(k_bj, a_hp, CInt(k_jj + k_jb / 6 * 5 + k_hw * 2), 3, k_fd, Color.Black, k_gs, k_jp)
 
                         End Select
+                        k_fd.Dispose()
 
                     End If
                 Else
@@ -313,7 +316,7 @@ Partial Public Class ImageBrowserForm
                         ' The translucent overlay, and "Wait" for images at least SelectedIndex
                         ' wide and PreviousIndex high, appear only while the viewer window is
                         ' dragging.
-                        If ViewerState.ViewerWindowInstance.IsDragging Then
+                        If ViewerState.ViewerWindowInstance.IsDragging And k_hi <= i_ha And f_gg_ic <= i_ha Then
                             k_ee = False
                             If Captions(f_gg_ic) <> "" Then
                                 k_ee = True
@@ -490,6 +493,7 @@ Partial Public Class ImageBrowserForm
         Else
             SelectedLabel = ""
         End If
+        k_lc.Dispose()
         ' Refresh repaints the label at once after SelectedLabel has changed.
         HintLabelOne.Refresh()
 
@@ -523,6 +527,7 @@ Partial Public Class ImageBrowserForm
         Else
             CursorLabel = ""
         End If
+        k_ld.Dispose()
         HintLabelTwo.Refresh()
 
     End Sub
@@ -698,7 +703,7 @@ Partial Public Class ImageBrowserForm
             Dim f_ha As Boolean = False
             ' From band 4 on, only the one box is drawn. The second box below is reserved for the
             ' first three menus.
-            If MenuY >= af_gm * 4 Then
+            If MenuY > af_gm * 3 Then
                 f_ha = True
             End If
             Dim afh As Font
@@ -761,6 +766,7 @@ fss:
             k_hi = k_hi + 6
             ' The offset stops 24 short of the last index, e.g. 100 files give 99 - 24 = 75.
             If k_hi >= (FilePaths.Length - 1) - 24 Then k_hi = (FilePaths.Length - 1) - 24
+            If k_hi < 0 Then k_hi = 0
         ElseIf f_io < 0 Then
             k_hi = k_hi - 6
             If k_hi <= 0 Then k_hi = 0
