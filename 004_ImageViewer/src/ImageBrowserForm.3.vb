@@ -94,7 +94,10 @@ Partial Public Class ImageBrowserForm
         ' Calls with x at or below -1000 are commands, not pointer positions: y of -1 or 1 steps
         ' the ring one item, -12 or 12 spins it fast, 100 toggles automatic loading, and any other
         ' nonzero y does nothing. They are ignored while IsCapturing is set.
-        If x <= -1000 AndAlso y <> 0 AndAlso Not IsCapturing Then
+        If x <= -1000 AndAlso y <> 0 AndAlso IsCapturing Then
+            Exit Sub
+        End If
+        If x <= -1000 AndAlso y <> 0 Then
             If y = -1 Then
                 direction = 2
 
@@ -692,7 +695,7 @@ SelectItem:
         Dim angle As Single
         angle = ComputeAngleObjects(256, 256, scaledX, scaledY) + 90 + 15
 
-        If angle > 360 Then
+        If angle >= 360 Then
             angle = angle - 360
         End If
         ItemSpacing = Int(angle / 30)
