@@ -21,7 +21,9 @@ Partial Public Class ImageBrowserForm
         g = canvasObject
         Dim qs As SizeF
         ' Measures two lines of CJK text at 9 points to reserve caption height below the wheel.
-        qs = g.MeasureString("漢字" & vbCrLf & "漢字", New Font("", 9))
+        Using measureFont As New Font("", 9)
+            qs = g.MeasureString("漢字" & vbCrLf & "漢字", measureFont)
+        End Using
         textHeight = qs.Height
         Dim ptYr As Integer
         ' Two caption lines plus the 512-pixel wheel plus 2. Example: textHeight 30 gives 544.
@@ -48,6 +50,8 @@ Partial Public Class ImageBrowserForm
             Pen2.DashStyle = Drawing2D.DashStyle.DashDot
             g.DrawRectangle(Pen, 0, 0, _canvasBitmap.Width - 1, _canvasBitmap.Height - 1 - 2)
             g.DrawRectangle(Pen2, 0, 0, _canvasBitmap.Width - 1, _canvasBitmap.Height - 1 - 2)
+            Pen.Dispose()
+            Pen2.Dispose()
         End If
 
         iconRadius = 40 / DisplayScale
@@ -204,6 +208,8 @@ Partial Public Class ImageBrowserForm
                         Pen2.DashStyle = Drawing2D.DashStyle.DashDot
                         g.DrawRectangle(Pen, fnCX - w, fnCY - w, w * 2 - 1, w * 2 - 1)
                         g.DrawRectangle(Pen2, fnCX - w, fnCY - w, w * 2 - 1, w * 2 - 1)
+                        Pen.Dispose()
+                        Pen2.Dispose()
                     End If
 
                     If IsCapturing = False Then
@@ -280,10 +286,12 @@ Partial Public Class ImageBrowserForm
                             ' Four nested outlines: yellow inset by 2, blue inset by 1, yellow on
                             ' the bound, and yellow outset by 1, so the box shows on both light
                             ' and dark images.
-                            g.DrawRectangle(New Pen(c1), fnCX - w + l + 2, fnCY - w + t + 2, r - l - 4, b - t - 4)
-                            g.DrawRectangle(New Pen(c2), fnCX - w + l + 1, fnCY - w + t + 1, r - l - 2, b - t - 2)
-                            g.DrawRectangle(New Pen(c1), fnCX - w + l, fnCY - w + t, r - l, b - t)
-                            g.DrawRectangle(New Pen(c1), fnCX - w + l - 1, fnCY - w + t - 1, r - l + 2, b - t + 2)
+                            Using p1 As New Pen(c1), p2 As New Pen(c2)
+                                g.DrawRectangle(p1, fnCX - w + l + 2, fnCY - w + t + 2, r - l - 4, b - t - 4)
+                                g.DrawRectangle(p2, fnCX - w + l + 1, fnCY - w + t + 1, r - l - 2, b - t - 2)
+                                g.DrawRectangle(p1, fnCX - w + l, fnCY - w + t, r - l, b - t)
+                                g.DrawRectangle(p1, fnCX - w + l - 1, fnCY - w + t - 1, r - l + 2, b - t + 2)
+                            End Using
                         End If
                     End If
                     Dim throF As Integer
@@ -390,7 +398,9 @@ Partial Public Class ImageBrowserForm
             End If
 
             If ViewerState.IsDebugMode Then
-                g.DrawString(qObjNum & " " & qObjNum + 1, New Font(" ", 24 * ViewerState.LabelScale), Brushes.Blue, fnCX - iconRadius, fnCY - iconRadius)
+                Using debugFont As New Font(" ", 24 * ViewerState.LabelScale)
+                    g.DrawString(qObjNum & " " & qObjNum + 1, debugFont, Brushes.Blue, fnCX - iconRadius, fnCY - iconRadius)
+                End Using
             End If
         Next
 
@@ -402,6 +412,7 @@ Partial Public Class ImageBrowserForm
         snowBrush = New System.Drawing.SolidBrush(Color.Snow)
         labelFont = New Font(" ", 24 * ViewerState.LabelScale / DisplayScale)
         If ViewerState.IsDebugMode Then
+            labelFont.Dispose()
             labelFont = New Font(" ", 17 * ViewerState.LabelScale / DisplayScale)
         End If
         Dim iconSize As Integer
@@ -437,7 +448,7 @@ Partial Public Class ImageBrowserForm
 
         sx = canvasSize - iconSize - iconSize
         sy = (0 - iconSize * 0)
-        sx = sx - px / 2
+        sx = sx + px / 2
         sy = sy + px / 2
         g.DrawImage(ViewerState.IconLarge, sx, sy, iconSize - px, iconSize - px)
 
@@ -563,6 +574,8 @@ Partial Public Class ImageBrowserForm
         If ViewerState.IsExportConfirmed Then
             g.FillRectangle(Brushes.Gray, 0, 0, 10000, 10000)
         End If
+        snowBrush.Dispose()
+        labelFont.Dispose()
         ' Cleared only when painting reaches this point.
         IsRecursive = False
     End Sub
