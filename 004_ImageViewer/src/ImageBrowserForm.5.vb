@@ -95,7 +95,7 @@ Partial Public Class ImageBrowserForm
                     ' A linked file name takes precedence and is shown in yellow.
                     If ViewerState.PictureEntries(idx).LinkedFileName <> "" Then
                         フルパス = "c:\aaa\bbb\" & ViewerState.PictureEntries(idx).LinkedFileName
-                        黄色 = New System.Drawing.SolidBrush(Color.Yellow)
+                        黄色.Color = Color.Yellow
                     End If
                     Dim Iファイル名なしパ, Iファイル名, Iパス As String
                     Iファイル名なしパ = IO.Path.GetFileNameWithoutExtension(フルパス)
@@ -121,13 +121,13 @@ Partial Public Class ImageBrowserForm
                     End If
                     ' This compares strings. A zero width or height greys out the name.
                     If ViewerState.PictureEntries(idx).ImageWidth = "0" Or ViewerState.PictureEntries(idx).ImageHeight = "0" Then
-                        黄色 = New System.Drawing.SolidBrush(Color.Gray)
+                        黄色.Color = Color.Gray
                     End If
                 Case 1 '種類
                     A文字 = "種類　"
                     B文字 = ExtensionList(idx)
                     If B文字 = "－ － －" Then
-                        黄色2 = New System.Drawing.SolidBrush(Color.Gray)
+                        黄色2.Color = Color.Gray
                     End If
                 Case 2 'サイズ
                     A文字 = "サイズ      "
@@ -135,7 +135,7 @@ Partial Public Class ImageBrowserForm
                     ' An image measured as 0×0 shows the error text in yellow.
                     If B文字 = "0×0" Then
                         B文字 = "読み込みエラー"
-                        黄色2 = New System.Drawing.SolidBrush(Color.Yellow)
+                        黄色2.Color = Color.Yellow
                     End If
                 Case 3 '作成日時
                     A文字 = "作成日時 "
@@ -147,7 +147,7 @@ Partial Public Class ImageBrowserForm
                     B文字 = ViewerState.PictureEntries(idx).Tags
                     If B文字 = "" Then
                         B文字 = "___"
-                        黄色2 = New System.Drawing.SolidBrush(Color.Gray)
+                        黄色2.Color = Color.Gray
                     Else
                         Dim Ssize As System.Drawing.SizeF
                         Dim gfname, bfname As String
@@ -187,17 +187,20 @@ Partial Public Class ImageBrowserForm
                         For ii = 1 To i
                             B文字 = B文字 + "★"
                         Next ii
-                        黄色2 = New System.Drawing.SolidBrush(Color.Yellow)
+                        黄色2.Color = Color.Yellow
                     Else
                         B文字 = "___"
-                        黄色2 = New System.Drawing.SolidBrush(Color.Gray)
+                        黄色2.Color = Color.Gray
                     End If
                     A文字 = "評価     "
             End Select
             a下 = a下 + a高さ
             gr.DrawString(A文字, f, 黄色, a右 + 0, a下 + 0)
             gr.DrawString(B文字, f, 黄色2, a右 + 0 + a幅, a下 + 0)
+            黄色.Dispose()
+            黄色2.Dispose()
         Next
+        f.Dispose()
 
 
     End Sub
@@ -258,7 +261,7 @@ Partial Public Class ImageBrowserForm
 
         Dim plus行間 As Integer = 0
         Dim f As New Font(ViewerState.LabelFont.Name, 9 * ViewerState.LabelScale / 倍率 + plus行間)
-        If UseLargeLabel Then f = New Font(ViewerState.LabelFont.Name, 8.8 * ViewerState.LabelScale / 倍率 + plus行間)
+        If UseLargeLabel Then f.Dispose() : f = New Font(ViewerState.LabelFont.Name, 8.8 * ViewerState.LabelScale / 倍率 + plus行間)
         ' 文字色ブラシ、文字の影色ブラシ
         Dim 黒ブラシ As Brush = Brushes.Black
         Dim 文字色ブラシ As Brush = Brushes.Snow
@@ -398,8 +401,8 @@ JoinLines:
             ElseIf カット数 > 0 Then
                 dispText = Mid(dispText, 1, 分割数) & vbCrLf & Mid(dispText, 分割数 + 1, 0 - 分割数 + カット数) & "～"
             Else
-                dispText = Mid(dispText, 1, 分割数) & vbCrLf & Mid(dispText, 分割数 + 1, Len(dispText) - 分割数 + 1)
                 Dim 残り As String = Mid(dispText, 分割数 + 1, Len(dispText) - 分割数 + 1)
+                dispText = Mid(dispText, 1, 分割数) & vbCrLf & Mid(dispText, 分割数 + 1, Len(dispText) - 分割数 + 1)
                 If ext = 残り Then GoTo PadExtension
             End If
 
@@ -437,6 +440,8 @@ DrawText:
             strf2 = 描画バッファー.MeasureString(dispText, f)
             描画バッファー.DrawRectangle(a黒枠線, gx - a間隔 - 2, gy + a間隔 - 2, strf2.Width + 4 - 1, strf2.Height + 4 - 1)
             描画バッファー.DrawRectangle(a白枠線, gx - a間隔 - 2, gy + a間隔 - 2, strf2.Width + 4 - 1, strf2.Height + 4 - 1)
+            a黒枠線.Dispose()
+            a白枠線.Dispose()
         End If
 
 
@@ -457,6 +462,7 @@ DrawText:
                 Next
                 描画バッファー.DrawString(dispText, f, 文字色ブラシ, gx - a間隔, gy + a間隔)
 
+                f.Dispose()
                 Exit Sub
 
 
@@ -476,6 +482,7 @@ DrawText:
         描画バッファー.DrawString(dispText, f, 黒ブラシ, gx - a間隔 - 0, gy + a間隔 + 1)
 
         描画バッファー.DrawString(dispText, f, 文字色ブラシ, gx - a間隔, gy + a間隔)
+        f.Dispose()
 
     End Sub
 
@@ -491,7 +498,9 @@ DrawText:
         g.DrawString("_12増分  " & _angleStep, ViewerState.LabelFont, Brushes.Black, 0 + y, 10 + x)
         g.DrawString("All角度  " & AllAngle, ViewerState.LabelFont, Brushes.Black, 0 + y, 20 + x)
 
-        g.DrawString("start番号  " & FrameIndex, New System.Drawing.Font(" ", 9), Brushes.Blue, 0 + y, 40 + x)
+        Using 番号フォント As New System.Drawing.Font(" ", 9)
+            g.DrawString("start番号  " & FrameIndex, 番号フォント, Brushes.Blue, 0 + y, 40 + x)
+        End Using
 
         g.DrawString("_12MouseDownX " & _mouseDownX, ViewerState.LabelFont, Brushes.Black, 0 + y, 60 + x)
         g.DrawString("_12MouseDowny " & _columnCount, ViewerState.LabelFont, Brushes.Black, 0 + y, 70 + x)
@@ -505,6 +514,7 @@ DrawText:
 
 
         g.DrawString("_comm " & _spinMode, ViewerState.LabelFont, Brushes.Black, 0 + y, 110 + x)
+        g.Dispose()
 
 
     End Sub
