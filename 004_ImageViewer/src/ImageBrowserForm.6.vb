@@ -436,7 +436,7 @@ L11:
 
                 SourceWidth = hoverPair.Bounds.Width
                 SourceHeight = hoverPair.Bounds.Height
-                OffsetX = hoverPair.Bounds.X
+                OffsetX = hoverPair.Bounds.X - hoverPair.Origin.X
                 OffsetY = hoverPair.Bounds.Y - hoverPair.Origin.Y
                 OriginX = hoverPair.Origin.X
                 OriginY = hoverPair.Origin.Y
