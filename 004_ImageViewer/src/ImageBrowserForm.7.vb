@@ -84,6 +84,13 @@ Partial Public Class ImageBrowserForm
             App.Settings.Core.Imaging2.CanvasController.OpenButton.Enabled = True
             ViewerState.ShowMessage("画像を格納しているフォルダが見つかりません")
             App.Settings.Core.Imaging2.CanvasController.ResetCanvas()
+            StatusLabel.Visible = False
+            ForceQuitButton2.Visible = False
+            _isDragging2 = False
+            _isLocked = False
+            IsBlank = False
+            MainPictureBox.Enabled = True
+            Exit Sub
         End If
 
         Dim loadedCount As Integer
@@ -314,7 +321,7 @@ Partial Public Class ImageBrowserForm
         ' lifted by 12 only on this small-strip path.
         If _delayMs <= 11 Then
             If FrameIndex < 0 Then FrameIndex = FrameIndex + 12
-            AllAngle = (FilePaths.Length - FrameIndex) * 30
+            AllAngle = (Thumbnails.Length - FrameIndex) * 30
             _angleDegrees = 0
         Else
             _angleDegrees = 0
@@ -773,6 +780,7 @@ Partial Public Class ImageBrowserForm
         ViewerState.ImageHover = New Bitmap(setGraphic.Width, setGraphic.Height)
         Dim pici_g As Graphics = Graphics.FromImage(ViewerState.ImageHover)
         pici_g.DrawImage(setGraphic, 0, 0, setGraphic.Width, setGraphic.Height)
+        pici_g.Dispose()
 
         setGraphic.Dispose()
         App.Settings.Core.Imaging2.CanvasController.LoadImageSettings(pici_filePath)
