@@ -79,6 +79,8 @@ a1281:
         ' The text colour is drawn last so it sits on top of the outline. x, y is the top-left
         ' point DrawString uses, not a centre.
         e.Graphics.DrawString(caption, textFont, br2, x, y)
+        br.Dispose()
+        br2.Dispose()
     End Sub
     Public Sub DrawCenteredTextWithShadowGraphics(caption As String, x As Integer, y As Integer, border As Integer, textFont As Font, outlineColor As Color, textColor As Color, g As Graphics)
         'テキストを文字の回りに縁取りする 
@@ -96,6 +98,8 @@ a1281:
         ' This is the same diamond outline, drawn on a given Graphics instead of a paint event,
         ' with the text colour again drawn last.
         g.DrawString(caption, textFont, br2, x, y)
+        br.Dispose()
+        br2.Dispose()
     End Sub
 
     Public Sub DrawTextWithBackdrop(caption As String, x As Integer, y As Integer, border As Integer, textFont As Font, outlineColor As Color, textColor As Color, g As Graphics)
@@ -121,6 +125,8 @@ a1281:
             Next
         Next
         g.DrawString(caption, textFont, br2, x, y)
+        br.Dispose()
+        br2.Dispose()
     End Sub
     Public Sub ResetFrameCounter()
         If FrameIndex = 6 Then
@@ -475,7 +481,11 @@ b1:
             ' This menu is enlarged to 18 pt, scaled by LabelScale, only when the viewer's
             ' LayerContextMenu uses 9 pt or less.
             If pt <= 9 Then
-                EditContextMenu.Font = New Font(ViewerState.LabelFont.Name, 18 * ViewerState.LabelScale)
+                Static menuFont As Font = Nothing
+                Dim oldMenuFont As Font = menuFont
+                menuFont = New Font(ViewerState.LabelFont.Name, 18 * ViewerState.LabelScale)
+                EditContextMenu.Font = menuFont
+                If oldMenuFont IsNot Nothing Then oldMenuFont.Dispose()
             End If
         End If
 
@@ -858,6 +868,9 @@ t1:
 
         Dim di As Integer = 0
         Dim previousIndex As Integer = CurrentIndex
+        Dim previousAngle As Integer = AllAngle
+        Dim previousFrame As Integer = FrameIndex
+        Dim previousPage As Integer = PendingPage
         Dim cj As Integer
         Do
             IsAnimating = True
@@ -905,9 +918,12 @@ a5:
 
             di += 1
         Loop While di <= FilePaths.Length * 2
-        ' When the target is not found, only CurrentIndex is put back. AllAngle and FrameIndex
-        ' stay at the last position tried.
+        ' When the target is not found, CurrentIndex, AllAngle, FrameIndex and the front slot
+        ' are put back to where they were before the search.
         CurrentIndex = previousIndex
+        AllAngle = previousAngle
+        FrameIndex = previousFrame
+        cj = previousPage
 found:
 
         PendingPage = ResolveFrontIndex(cj)
