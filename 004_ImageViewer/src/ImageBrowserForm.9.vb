@@ -606,7 +606,6 @@ Partial Public Class ImageBrowserForm
          ' Near the bottom the menu is raised to 20 px above TotalCount so it stays on screen.
          If cursorPoint.Y > (ViewerState.TotalCount - 20) Then
             ToolbarContextMenu.Show(System.Windows.Forms.Cursor.Position.X, ViewerState.TotalCount - 20)
-            Return
          Else
             ToolbarContextMenu.Show()
          End If
