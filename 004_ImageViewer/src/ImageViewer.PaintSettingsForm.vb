@@ -451,30 +451,42 @@ Public Class PaintSettingsForm
 
             Col = Color.FromArgb(255, px, 0, 0)
             for_y = 0
-            e.Graphics.FillRectangle(New SolidBrush(Col), for_x, for_y, 16, 16)
+            Using br As New SolidBrush(Col)
+                e.Graphics.FillRectangle(br, for_x, for_y, 16, 16)
+            End Using
 
 
             Col = Color.FromArgb(255, 0, px, 0)
             for_y = 16
-            e.Graphics.FillRectangle(New SolidBrush(Col), for_x, for_y, 16, 16)
+            Using br As New SolidBrush(Col)
+                e.Graphics.FillRectangle(br, for_x, for_y, 16, 16)
+            End Using
 
 
             Col = Color.FromArgb(255, 0, 0, px)
             for_y = 32
-            e.Graphics.FillRectangle(New SolidBrush(Col), for_x, for_y, 16, 16)
+            Using br As New SolidBrush(Col)
+                e.Graphics.FillRectangle(br, for_x, for_y, 16, 16)
+            End Using
 
             Col = Color.FromArgb(255, px, px, px)
 
             for_y = 48
-            e.Graphics.FillRectangle(New SolidBrush(Col), for_x, for_y, 16, 16)
+            Using br As New SolidBrush(Col)
+                e.Graphics.FillRectangle(br, for_x, for_y, 16, 16)
+            End Using
             px = px + 16
             If px > 256 Then Exit Do
         Loop
 
-        e.Graphics.DrawRectangle(New Pen(Color.White, 2), 現在描画色赤, 0, 16, 16)
-        e.Graphics.DrawRectangle(New Pen(Color.White, 2), 現在描画色緑, 16, 16, 16)
-        e.Graphics.DrawRectangle(New Pen(Color.White, 2), 現在描画色青, 32, 16, 16)
-        e.Graphics.DrawRectangle(New Pen(Color.Cyan, 2), 現在描画色透明度, 48, 16, 16)
+        Using p As New Pen(Color.White, 2)
+            e.Graphics.DrawRectangle(p, 現在描画色赤, 0, 16, 16)
+            e.Graphics.DrawRectangle(p, 現在描画色緑, 16, 16, 16)
+            e.Graphics.DrawRectangle(p, 現在描画色青, 32, 16, 16)
+        End Using
+        Using p As New Pen(Color.Cyan, 2)
+            e.Graphics.DrawRectangle(p, 現在描画色透明度, 48, 16, 16)
+        End Using
 
 
         If 色パレットにマウス乗ってる = True Then
@@ -484,8 +496,12 @@ Public Class PaintSettingsForm
                 Col = Color.Cyan
             End If
 
-            e.Graphics.DrawRectangle(New Pen(Col, 3), Mouse座標x + 2, Mouse座標y + 2, 12, 12)
-            e.Graphics.DrawEllipse(New Pen(Col, 2), Mouse座標x + 2, Mouse座標y + 2, 12, 12)
+            Using p As New Pen(Col, 3)
+                e.Graphics.DrawRectangle(p, Mouse座標x + 2, Mouse座標y + 2, 12, 12)
+            End Using
+            Using p As New Pen(Col, 2)
+                e.Graphics.DrawEllipse(p, Mouse座標x + 2, Mouse座標y + 2, 12, 12)
+            End Using
 
         End If
 
@@ -509,20 +525,30 @@ Public Class PaintSettingsForm
 
 
         Dim Col2 As Color = Color.FromArgb(255, 赤, 0, 0)
-        e.Graphics.FillRectangle(New SolidBrush(Col2), 0, 64, 32, 32)
+        Using br As New SolidBrush(Col2)
+            e.Graphics.FillRectangle(br, 0, 64, 32, 32)
+        End Using
 
 
         Col2 = Color.FromArgb(255, 0, 緑, 0)
-        e.Graphics.FillRectangle(New SolidBrush(Col2), 32, 64, 32, 32)
+        Using br As New SolidBrush(Col2)
+            e.Graphics.FillRectangle(br, 32, 64, 32, 32)
+        End Using
 
         Col2 = Color.FromArgb(255, 0, 0, 青)
-        e.Graphics.FillRectangle(New SolidBrush(Col2), 64, 64, 32, 32)
+        Using br As New SolidBrush(Col2)
+            e.Graphics.FillRectangle(br, 64, 64, 32, 32)
+        End Using
 
         Col2 = Color.FromArgb(255, 透明度, 透明度, 透明度)
-        e.Graphics.FillRectangle(New SolidBrush(Col2), 96, 64, 32, 32)
+        Using br As New SolidBrush(Col2)
+            e.Graphics.FillRectangle(br, 96, 64, 32, 32)
+        End Using
 
         Col2 = Color.FromArgb(255, 赤, 緑, 青)
-        e.Graphics.FillRectangle(New SolidBrush(Col2), 128, 64, 32, 32)
+        Using br As New SolidBrush(Col2)
+            e.Graphics.FillRectangle(br, 128, 64, 32, 32)
+        End Using
 
         赤 = 赤 * 透明度 / 255
         If 赤 > 255 Then 赤 = 255
@@ -534,10 +560,14 @@ Public Class PaintSettingsForm
         ' The same brightness scaling as MouseDown, so this swatch matches the colour a click
         ' would set.
         Col2 = Color.FromArgb(255, 赤, 緑, 青)
-        e.Graphics.FillRectangle(New SolidBrush(Col2), 160, 64, 32, 32)
+        Using br As New SolidBrush(Col2)
+            e.Graphics.FillRectangle(br, 160, 64, 32, 32)
+        End Using
 
 
-        e.Graphics.FillRectangle(New SolidBrush(DrawingResources.HighlightColor), 192, 64, 80, 32)
+        Using br As New SolidBrush(DrawingResources.HighlightColor)
+            e.Graphics.FillRectangle(br, 192, 64, 80, 32)
+        End Using
         Dim Font1 As New Font(DefaultFont.Name, 16 * ViewerState.LabelScale)
         Dim size1 As SizeF = e.Graphics.MeasureString("赤", Font1)
 
@@ -566,6 +596,7 @@ Public Class PaintSettingsForm
         e.Graphics.DrawString(kotoba, Font1, Brushes.Gray, 192 + X + 0, 64 + Y + 1)
         e.Graphics.DrawString(kotoba, Font1, Brushes.Gray, 192 + X + 0, 64 + Y - 1)
         e.Graphics.DrawString(kotoba, Font1, Brushes.White, 192 + X, 64 + Y)
+        Font1.Dispose()
 
 
     End Sub
@@ -650,6 +681,8 @@ Public Class PaintSettingsForm
         Width = sz.Width + 2 + 2
         Height = sz.Height + 2 + 2
 
+        グラ.Dispose()
+        DrawingResources.PreviewBitmap.Dispose()
         DrawingResources.PreviewBitmap = New Bitmap(Width, Height)
         グラ = Drawing.Graphics.FromImage(DrawingResources.PreviewBitmap)
 
@@ -669,7 +702,11 @@ Public Class PaintSettingsForm
             グラ.DrawString(DrawingResources.DefaultText, 描画用フォント, Brushes.White, 2 + YY, 2)
             グラ.DrawString(DrawingResources.DefaultText, 描画用フォント, Brushes.White, 2, 2 + YY)
         Next
-        グラ.DrawString(DrawingResources.DefaultText, 描画用フォント, New SolidBrush(DrawingResources.HighlightColor), 2, 2)
+        Using 描画ブラシ As New SolidBrush(DrawingResources.HighlightColor)
+            グラ.DrawString(DrawingResources.DefaultText, 描画用フォント, 描画ブラシ, 2, 2)
+        End Using
+        グラ.Dispose()
+        描画用フォント.Dispose()
 
         Try
             DrawingResources.Canvas.UpdateDisplay()
