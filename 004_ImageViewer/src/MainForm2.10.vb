@@ -158,7 +158,7 @@ Partial Public Class MainForm2
         Dim xxx As Single = ViewerState.PanX - AdjustXxx * 2
         ' The step scales with the current size relative to SelectedIndex (landscape) or
         ' PreviousIndex (portrait): below half ×0.25, below full ×0.5, below triple ×3, else
-        ' ratio^1.5. The last band uses PanX / SelectedIndex in both branches, and the "/ 2 * 2"
+        ' ratio^1.5. The last band uses the same side and reference as its branch, and the "/ 2 * 2"
         ' cancels out. Example: PanX 3000 and SelectedIndex 1000 give 3^1.5 ≈ 5.196, so a 50 px
         ' step becomes about 260.
         If ViewerState.PanX >= ViewerState.PanY Then
@@ -189,7 +189,7 @@ Partial Public Class MainForm2
                 AdjustXxx = AdjustXxx * 3
                 AdjustYyy = AdjustYyy * 3
             Else
-                Dim kkkkk As Single = ViewerState.PanX / ViewerState.SelectedIndex / 2 * 2
+                Dim kkkkk As Single = ViewerState.PanY / ViewerState.PreviousIndex / 2 * 2
                 kkkkk = kkkkk ^ 1.5
                 AdjustXxx = AdjustXxx * kkkkk
                 AdjustYyy = AdjustYyy * kkkkk
@@ -470,8 +470,6 @@ L1:
             Me.Text = "半透明Viewer透過"
             ' Each owner gets its own Clone of the resource icon rather than sharing one Icon
             ' object.
-            Me.Icon = CType(c.IconResources.TransparentIcon.Clone, System.Drawing.Icon)
-
             Me.Icon = CType(c.IconResources.TransparentIcon.Clone, System.Drawing.Icon)
             App.Settings.Core.Imaging2.CanvasController.Icon = CType(c.IconResources.TransparentIcon.Clone, System.Drawing.Icon)
 
