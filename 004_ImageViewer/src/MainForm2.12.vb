@@ -160,9 +160,9 @@ Partial Public Class MainForm2
             ' After that they change only through the assignments below.
             Static _isCacheLabelSet As Boolean = ViewerState.IsCommandRunning
             Static _cacheLabel5 As String = Core.Imaging2.CanvasController.LastLoadedPath
-            ' Captured before LoadList runs, so the comparison with _cacheLabel5 below uses
-            ' the path as it stood before this list was loaded.
-            listPath = Core.Imaging2.CanvasController.LastLoadedPath
+            ' Taken from the list being opened, so the comparison with _cacheLabel5 below uses
+            ' the path of this list.
+            listPath = filePath
             ViewerState.BorderLabel = filePath
             listOpened = ViewerState.ProgressInstance.Open(filePath)
             Core.Imaging2.CanvasController.LoadList(filePath)
@@ -262,10 +262,9 @@ Partial Public Class MainForm2
                             keepList = True
                             ShouldReloadList = False
                             ViewerState.IsSaveFolderCreated = True
-                            ' keepList ends False in this branch, so the folder is still
-                            ' rescanned below. The refusal is recorded only in
+                            ' keepList stays True in this branch, so the folder is not
+                            ' rescanned below. The refusal is also recorded in
                             ' IsSaveFolderCreated.
-                            keepList = False
                         Else
                             ShouldReloadList = True
                         End If
@@ -297,9 +296,8 @@ Partial Public Class MainForm2
             ViewerState.IsExportRecursive = False
         End If
 
-        ' Nothing is loaded unless list mode is on, or the previous export file exists, or the
-        ' chosen file exists.
-        If ViewerState.IsCommandRunning OrElse IO.File.Exists(ViewerState.ExportFolder) OrElse IO.File.Exists(filePath) Then
+        ' Nothing is loaded unless list mode is on, or the chosen file exists.
+        If ViewerState.IsCommandRunning OrElse IO.File.Exists(filePath) Then
             IsDialogShown = False
             If Not ViewerState.IsCommandRunning Then
                 If OpenImageDialog.FileName = filePath Then
