@@ -534,6 +534,7 @@ h1:
                 Dim Graph As Graphics = Graphics.FromImage(zp1)
                 Graph.FillRectangle(Brushes.White, 0, 0, zp1.Width, zp1.Height)
                 Graph.FillEllipse(Brushes.Black, 0, 0, zp1.Width, zp1.Height)
+                Graph.Dispose()
 
                 ViewerState.ConverterInstance.SetMask(zp1, True)
 
@@ -712,6 +713,8 @@ h1:
 
         App.Settings.Core.Imaging2.CanvasController.SaveBitmap(fv, OKyoutuuN)
         App.Settings.Core.Imaging2.CanvasController.SaveBitmap(fv, OKyoutuuD)
+        Graph.Dispose()
+        fv.Dispose()
 
         ' GridValue keeps the subfolder path, not the Desktop copy.
         ViewerState.GridValue = OKyoutuuN
@@ -800,6 +803,10 @@ h1:
 
         App.Settings.Core.Imaging2.CanvasController.SaveBitmap(fv, OKyoutuuN)
         App.Settings.Core.Imaging2.CanvasController.SaveBitmap(fv, OKyoutuuD)
+        Graph.Dispose()
+        pac.Dispose()
+        ia.Dispose()
+        fv.Dispose()
 
         ViewerState.GridValue = OKyoutuuN
         ViewerState.GridSelection += 1
