@@ -14,10 +14,9 @@ Partial Public Class MainForm2
     ''' 開いている画像のパス・ファイル名など
     ''' </summary>
     Public Sub UpdateAboutInfo()
-        ' Everything below, including the enabled and visible states of the menu items, runs only
-        ' when the file path differs from the last call. A change in the flags alone does not
-        ' refresh them.
-        If _lastFilePath = ViewerState.FilePath Then Exit Sub
+        ' The file information below is rebuilt only when the file path differs from the last
+        ' call. The enabled and visible states of the menu items are recomputed on every call.
+        If _lastFilePath = ViewerState.FilePath Then GoTo メニュー状態の更新
         _lastFilePath = ViewerState.FilePath
         Dim 作成日時 As DateTime
         Dim Format作成日時 As DateTime
@@ -121,6 +120,8 @@ Partial Public Class MainForm2
                         int2 = -1
                     End If
                 Next
+                hGraphics.Dispose()
+                hBitmap.Dispose()
             End With
             hOptionsForm.Close()
         End If
@@ -155,6 +156,8 @@ Partial Public Class MainForm2
 
         Me.MenuItem16.Text = "画像名　　   　  " & ファイルの名前と拡張子
         Me.MenuItem17.Text = "格納フォルダ　　 " & ファイルの名前
+
+メニュー状態の更新:
 
         ' The difference items are off while a selection exists, when IsCommandHidden is set, or
         ' when ColorTables.IsInverted is set.
@@ -446,8 +449,8 @@ SanbaiLabel:
         End If
 
         ' When both sides were capped, the first pass keeps the larger ratio and later passes keep
-        ' the smaller. Any pass that capped a side loops back to SanbaiLabel. Only a pass within
-        ' both screen limits reaches 抜け出せ.
+        ' the smaller. Any of the first four passes that capped a side loops back to SanbaiLabel.
+        ' A pass within both screen limits, or any later pass, reaches 抜け出せ.
         If (新しい固定倍率 + 新しい固定倍率2 > 0) Then
             If 新しい固定倍率 = 0 Then
                 Zoom = 新しい固定倍率2
@@ -468,12 +471,13 @@ SanbaiLabel:
                     End If
                 End If
             End If
-            GoTo SanbaiLabel
+            If 試行回数 <= 4 Then GoTo SanbaiLabel
         End If
 
         GoTo 抜け出せ
 
 拡張子がtiffの時:
+        試行回数 = 試行回数 + 1
         横幅数 = ViewerState.ImageDisabled.Width * Zoom
         縦幅数 = ViewerState.ImageDisabled.Height * Zoom
         位置1 = ViewerState.SearchEnd / 2 - 横幅数 / 2 + ViewerState.SearchHits
@@ -489,7 +493,8 @@ SanbaiLabel:
         End If
         ' On the unfitted path, size is ImageDisabled times Zoom. A width of 1000 with
         ' ScreenWidthMax 800 gives Zoom 0.8 and then 800 on the next pass. The minimum check runs
-        ' before the maximum check, and each change of Zoom recomputes from the label.
+        ' before the maximum check. Each change of Zoom recomputes from the label, except a cap
+        ' after the fourth pass.
         If 横幅数 < ViewerState.BlinkRate Then
             Zoom = CDbl(ViewerState.BlinkRate) / ViewerState.ImageDisabled.Width
             If tiffでdpiが96より小さいときに横が足りない時 = False Then
@@ -512,7 +517,7 @@ SanbaiLabel:
             GoTo 抜け出せ
         End If
 
-        GoTo 拡張子がtiffの時
+        If 試行回数 <= 4 Then GoTo 拡張子がtiffの時
 
 抜け出せ:
 
@@ -594,7 +599,7 @@ SanbaiLabel:
                 アルファ値合計 = アルファ値合計 + アルファ値
             Next
         Next
-        白い点数 = (アルファ値合計 / 分割数) / 分割数
+        白い点数 = (アルファ値合計 / (分割数 + 1)) / (分割数 + 1)
         If 白い点数 < 200 Then
             IsMostlyTransparent = True
         Else
