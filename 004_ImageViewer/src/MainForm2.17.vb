@@ -601,6 +601,15 @@ Partial Public Class MainForm2
         Dim startFrame As Integer
         Dim frameMark As Integer
         If ViewerState.ThumbnailInstance.FilePaths.Length <= 11 Then
+            Do While True
+                If baseIndex < 0 Then
+                    baseIndex += ViewerState.ThumbnailInstance.FilePaths.Length
+                ElseIf baseIndex >= ViewerState.ThumbnailInstance.FilePaths.Length Then
+                    baseIndex -= ViewerState.ThumbnailInstance.FilePaths.Length
+                Else
+                    Exit Do
+                End If
+            Loop
             ViewerState.ThumbnailInstance.FrameIndex = baseIndex
 
         Else
@@ -768,6 +777,7 @@ Partial Public Class MainForm2
             Me.IsRefreshing = False
             Call Me.RedrawView()
         End If
+        optionsDialog.Dispose()
         ' Both branches end with NavigateToImage(0) and cleared move, pan and resize flags.
         Call Me.NavigateToImage(0)
         App.Settings.Core.Imaging2.CanvasController.IsMoving = False
