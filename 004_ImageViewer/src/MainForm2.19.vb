@@ -668,12 +668,15 @@ Jump2:
                 backupImage = ApplyImageEffects(ImageHover)
             End If
         End If
+        If backupImage Is Nothing Then Return
 
 
 
         ' The overlay bitmap has the same size as backupImage. Its background colour follows the
         ' same BorderWidth rule used by ApplyImageEffects.
+        Dim oldOverlay = OverlayState.OverlayBitmap
         OverlayState.OverlayBitmap = New Bitmap(backupImage.Width, backupImage.Height)
+        If oldOverlay IsNot Nothing Then oldOverlay.Dispose()
         Dim g = Graphics.FromImage(OverlayState.OverlayBitmap)
         g.FillRectangle(Brushes.White, 0, 0, backupImage.Width, backupImage.Height)
 
@@ -683,17 +686,19 @@ Jump2:
         If IsSettingsLocked = True Then
             Select Case BorderWidth
                 Case 0
-                    g.FillRectangle(New SolidBrush(Color.White), 0, 0, backupImage.Width, backupImage.Height)
+                    g.FillRectangle(Brushes.White, 0, 0, backupImage.Width, backupImage.Height)
                 Case 1
-                    g.FillRectangle(New SolidBrush(Color.Black), 0, 0, backupImage.Width, backupImage.Height)
+                    g.FillRectangle(Brushes.Black, 0, 0, backupImage.Width, backupImage.Height)
                 Case 2
-                    g.FillRectangle(New SolidBrush(Color.LightGray), 0, 0, backupImage.Width, backupImage.Height)
+                    g.FillRectangle(Brushes.LightGray, 0, 0, backupImage.Width, backupImage.Height)
                 Case Else
             End Select
         Else
-            g.FillRectangle(New SolidBrush(Color.White), 0, 0, backupImage.Width, backupImage.Height)
+            g.FillRectangle(Brushes.White, 0, 0, backupImage.Width, backupImage.Height)
         End If
         g.DrawImage(backupImage, 0, 0, backupImage.Width, backupImage.Height)
+        g.Dispose()
+        backupImage.Dispose()
 
         If IsSettingsLocked = True Then
             Select Case BorderWidth
@@ -734,10 +739,13 @@ Jump2:
     Public Function ApplyImageEffects(ByRef hokan As Bitmap) As Bitmap
         ' step1 records the last step reached, and the error message reports it.
         Dim step1 As Integer = -1
+        Dim gazo As Bitmap = Nothing
+        Dim GrajiKakusyor As Graphics = Nothing
+        Dim ia As Imaging.ImageAttributes = Nothing
         Try
-            Dim gazo As New Bitmap(hokan.Width, hokan.Height)
+            gazo = New Bitmap(hokan.Width, hokan.Height)
             Dim IVScambasU As Imaging.ColorMatrix
-            Dim GrajiKakusyor As Graphics = Graphics.FromImage(gazo)
+            GrajiKakusyor = Graphics.FromImage(gazo)
             step1 = 1
             SetInterpolationMode(GrajiKakusyor, ActionPriority)
             IVScambasU = New Imaging.ColorMatrix()
@@ -753,20 +761,20 @@ Jump2:
             If IsSettingsLocked = True Then
                 Select Case BorderWidth
                     Case 0
-                        GrajiKakusyor.FillRectangle(New SolidBrush(Color.White), 0, 0, hokan.Width, hokan.Height)
+                        GrajiKakusyor.FillRectangle(Brushes.White, 0, 0, hokan.Width, hokan.Height)
                     Case 1
-                        GrajiKakusyor.FillRectangle(New SolidBrush(Color.Black), 0, 0, hokan.Width, hokan.Height)
+                        GrajiKakusyor.FillRectangle(Brushes.Black, 0, 0, hokan.Width, hokan.Height)
                     Case 2
-                        GrajiKakusyor.FillRectangle(New SolidBrush(Color.LightGray), 0, 0, hokan.Width, hokan.Height)
+                        GrajiKakusyor.FillRectangle(Brushes.LightGray, 0, 0, hokan.Width, hokan.Height)
                     Case Else
                 End Select
             Else
-                GrajiKakusyor.FillRectangle(New SolidBrush(Color.White), 0, 0, hokan.Width, hokan.Height)
+                GrajiKakusyor.FillRectangle(Brushes.White, 0, 0, hokan.Width, hokan.Height)
 
             End If
 
             step1 = 3
-            Dim ia As New Imaging.ImageAttributes()
+            ia = New Imaging.ImageAttributes()
 
             '描画先()
             Dim Dmat As New Rectangle(0, 0, hokan.Width, hokan.Height)
@@ -782,6 +790,10 @@ Jump2:
             ' Return, so it returns Nothing.
             ShowError("No " & CStr(step1) & "  画像の加工に失敗しました")
             RecoverFromError()
+            If gazo IsNot Nothing Then gazo.Dispose()
+        Finally
+            If GrajiKakusyor IsNot Nothing Then GrajiKakusyor.Dispose()
+            If ia IsNot Nothing Then ia.Dispose()
         End Try
 
     End Function
