@@ -241,7 +241,7 @@ Partial Public Class MainForm2
             ' The smaller side is held at 96 and the other side follows the ratio. With PanX 200
             ' and PanY 100, a shrink that drops the height below 96 gives 192 by 96.
             If newW < minSize Or newH < minSize Then             ' 最小サイズの制限
-                If newW <= newH Then
+                If newW > newH Then
                     If newH < minSize Then
                         newH = minSize / ViewerState.PanY * ViewerState.PanY
                         newW = minSize / ViewerState.PanY * ViewerState.PanX
