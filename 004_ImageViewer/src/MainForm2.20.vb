@@ -265,10 +265,12 @@ Partial Public Class MainForm2
             ' A cached image is drawn at its own size rather than scaled to 320x32.
             grPos.DrawImage(imgPos, 0, 0, imgPos.Width, imgPos.Height)
             imgPos.Dispose()
+            grPos.Dispose()
             imgNeg = ViewerState.LoadBitmap(negPath)
             grPos = Graphics.FromImage(_maskNegative)
             grPos.DrawImage(imgNeg, 0, 0, imgNeg.Width, imgNeg.Height)
             imgNeg.Dispose()
+            grPos.Dispose()
             Exit Sub
         End If
         'なければ↓
@@ -301,6 +303,8 @@ Partial Public Class MainForm2
 
         Next
 
+        grPos.Dispose()
+        grNeg.Dispose()
         ' Only the negative bar goes through rx before both bars are written to the cache.
         CanvasController.rx(_maskNegative)
         _maskPositive.Save(posPath)
