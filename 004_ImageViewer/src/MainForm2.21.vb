@@ -487,6 +487,7 @@ Inherits System.Windows.Forms.Form
         canvasHeight = BoundsBottom - BoundsTop
 
         previewImage = ViewerState.CanvasInstance.MainPicture.Image.Clone
+        previewImage.Dispose()
 
         ' stepNo is the last step reached and is shown in the failure message; -1 means the canvas
         ' or its Graphics could not be created, for instance when a bounds side is 0.
@@ -564,6 +565,7 @@ Inherits System.Windows.Forms.Form
 
             previewImage = New Bitmap(thumbWidth, thumbHeight)
 
+            ppGraphics.Dispose()
             ppGraphics = Graphics.FromImage(previewImage)
 
             SetInterpolationMode(ppGraphics, 4)
@@ -572,6 +574,7 @@ Inherits System.Windows.Forms.Form
             ' The transparency matrix applies only to the thumbnail; the returned canvas keeps
             ' full alpha.
             ppGraphics.DrawImage(ppCanvas, sourceRect, 0, 0, ppCanvas.Width, ppCanvas.Height, GraphicsUnit.Pixel, ppImageAttributes)
+            ppGraphics.Dispose()
 
 
             ThumbnailImage = previewImage.Clone
@@ -616,6 +619,7 @@ Inherits System.Windows.Forms.Form
         canvasHeight = BoundsBottom - BoundsTop
 
         previewImage = ViewerState.CanvasInstance.MainPicture.Image.Clone
+        previewImage.Dispose()
 
         Dim stepNo As Integer = -1
         Try
@@ -677,6 +681,7 @@ Inherits System.Windows.Forms.Form
             thumbWidth = CInt(200 / ppCanvas.Width * ppCanvas.Width) : thumbHeight = CInt(200 / ppCanvas.Width * ppCanvas.Height)
             sourceRect = New Rectangle(0, 0, thumbWidth, thumbHeight)
             previewImage = New Bitmap(thumbWidth, thumbHeight)
+            ppGraphics.Dispose()
             ppGraphics = Graphics.FromImage(previewImage)
 
 
@@ -684,6 +689,7 @@ Inherits System.Windows.Forms.Form
 
             stepNo = 7
             ppGraphics.DrawImage(ppCanvas, sourceRect, 0, 0, ppCanvas.Width, ppCanvas.Height, GraphicsUnit.Pixel, ppImageAttributes)
+            ppGraphics.Dispose()
 
             ThumbnailImage = previewImage.Clone
             result = ppCanvas
@@ -755,7 +761,7 @@ Inherits System.Windows.Forms.Form
         ' ImageHover is swapped for a blank bitmap of the same size during the redraw and restored
         ' afterwards; an exception from RedrawImage leaves the blank image and the flags as they
         ' are.
-        savedImage = ViewerState.ImageHover.Clone
+        savedImage = ViewerState.ImageHover
 
         ViewerState.ImageHover = New Bitmap(ViewerState.ImageHover.Width, ViewerState.ImageHover.Height)
 
@@ -773,7 +779,8 @@ Inherits System.Windows.Forms.Form
 
         End If
 
-        ViewerState.ImageHover = savedImage.Clone
+        ViewerState.ImageHover.Dispose()
+        ViewerState.ImageHover = savedImage
         ViewerState.IsCommandCancelled = False
 
 
