@@ -37,7 +37,7 @@ Partial Public Class MainForm2
                     If App.Settings.Core.SystemInfo.Keyboard.ShiftKeyDown Then
                         stepSize = 1
                     End If
-                    If delta > stepSize And BrightnessLevel < 100 - stepSize Then
+                    If delta > stepSize And BrightnessLevel <= 100 - stepSize Then
                         BrightnessLevel = BrightnessLevel + stepSize
                         changed = True
                         _cacheSlot = mouseX
@@ -93,16 +93,25 @@ Partial Public Class MainForm2
                             IsRefreshing2 = False
                             RedrawImage()
                             IsRefreshing2 = True
+                            _isCacheDirty2 = False
                             Return True
                         End Try
                     End If
                 End If
             End If
             If changed Then
+                Dim previousHover As Bitmap = ViewerState.ImageHover
                 ViewerState.ImageHover = CType(ViewerState.IconHelp.Clone(), Bitmap)
+                If previousHover IsNot Nothing AndAlso previousHover IsNot ViewerState.IconHelp Then
+                    previousHover.Dispose()
+                End If
                 Try
                     App.Settings.Core.Imaging2.CanvasController.ApplyHighlight(ViewerState.ImageHover, ViewerState.HighlightColor, BrightnessLevel)
                 Catch ex As Exception
+                    IsRefreshing2 = False
+                    RedrawImage()
+                    IsRefreshing2 = True
+                    _isCacheDirty2 = False
                     Return True
                 End Try
                 IsImageLoaded = False
@@ -224,12 +233,16 @@ Partial Public Class MainForm2
             iconImage = New Bitmap(ViewerState.ImageHover.Width, ViewerState.ImageHover.Height)
             g = Graphics.FromImage(iconImage)
             g.DrawImage(ViewerState.ImageHover, New Rectangle(0, 0, ViewerState.ImageHover.Width, ViewerState.ImageHover.Height), 0, 0, ViewerState.ImageHover.Width, ViewerState.ImageHover.Height, GraphicsUnit.Pixel, attributes)
+            g.Dispose()
         Else
             rendered = RenderPair(ViewerState.ImageHover, ViewerState.ImageDisabled)
             iconImage = New Bitmap(rendered.Width, rendered.Height)
             g = Graphics.FromImage(iconImage)
             g.DrawImage(rendered, New Rectangle(0, 0, rendered.Width, rendered.Height), 0, 0, rendered.Width, rendered.Height, GraphicsUnit.Pixel, attributes)
+            g.Dispose()
+            rendered.Dispose()
         End If
+        attributes.Dispose()
         baseName = Path.GetFileNameWithoutExtension(ViewerState.FilePath)
         viewerFolder = Environment.GetFolderPath(Environment.SpecialFolder.MyPictures)
         desktopPath = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
@@ -260,6 +273,7 @@ Partial Public Class MainForm2
         ' The icon is written once and then copied, so all three files are identical. The Desktop
         ' folder is not created here.
         builder.Save(iconImage, viewerFile, "BMLVF951537=7<")
+        iconImage.Dispose()
         FileCopy(viewerFile, desktopFile)
         FileCopy(viewerFile, iconFile)
     End Sub
@@ -422,6 +436,8 @@ Partial Public Class MainForm2
                 g.DrawLine(darkPen, 0, ly, ViewerState.SelectedIndex, ly)
             Next
         End If
+        lightPen.Dispose()
+        darkPen.Dispose()
     End Sub
 
     Public Enum PageSide
