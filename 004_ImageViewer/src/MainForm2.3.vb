@@ -722,7 +722,7 @@ CheckNearBox:
                 '上側
                 Dim topMargin As Integer = 11
                 If ViewerState.SelectStartX - topMargin <= topX And topX <= ViewerState.SelectStartX + ViewerState.DragEndX + topMargin Then
-                    If ViewerState.MouseY - topMargin <= topY And topY <= ViewerState.SelectStartY + ViewerState.DragEndY + topMargin Then
+                    If ViewerState.SelectStartY - topMargin <= topY And topY <= ViewerState.SelectStartY + ViewerState.DragEndY + topMargin Then
                         If ViewerState.SelectStartX - topMargin <= topX And topX <= ViewerState.SelectStartX Then
                             _dragCounter = 3
                         ElseIf ViewerState.SelectStartX + ViewerState.DragEndX <= topX And topX <= ViewerState.SelectStartX + ViewerState.DragEndX + topMargin Then
@@ -760,7 +760,7 @@ CheckNearBox:
                     ' The grip grows with the selection height: 400 high gives a 50-pixel corner,
                     ' plus 22 pixels of margin.
                     cornerSize = ViewerState.DragEndY / 8
-                    If MinY - cornerMargin * 2 - cornerSize <= cornerY And cornerY <= MaxY + cornerMargin Then
+                    If MaxY - cornerSize - cornerMargin * 2 <= cornerY And cornerY <= MaxY + cornerMargin Then
                         If MaxX - cornerSize - cornerMargin * 2 <= cornerX And cornerX <= MaxX + cornerMargin Then
                             ViewerState.IsSmoothed = True
                         End If
@@ -915,10 +915,11 @@ UpdateHitState:
 
                 If _isCircleMode Then
 
-                    ' This is the same scale rule as iconScale further down, but without the floor
+                    ' This is the same scale rule as iconScale further down, including the floor
                     ' on a small _lastOrangeEdge.
                     setupScale = CInt((ViewHeight / ViewerState.IconOpen.Height) / 8 * 2)
                     If ViewHeight >= ViewerState.PreviousIndex Then
+                        If _lastOrangeEdge < 10 Then _lastOrangeEdge = ViewerState.IconOpen.Height
                         setupScale = CInt((ViewerState.PreviousIndex / _lastOrangeEdge / 8) / 2)
                     End If
                 End If
@@ -1296,10 +1297,10 @@ UpdateHitState:
 
         ' The close box is a strip at the frame's right edge, 8 pixels plus IconNormal.Width times
         ' iconScale wide, and IconNormal.Height times iconScale tall from the top. With the frame
-        ' at left 100, width 800, a 16-pixel icon and scale 2, it takes x above 860. Presses under
-        ' a second after the last auto advance, during loading, or left of the strip go straight
-        ' to the arrow test.
-        If DateDiff(DateInterval.Second, ViewerState.ViewerWindowInstance.LastAutoAdvanceTime, Now) < 1 OrElse _isLoading OrElse Not (downX > _anchorLeft + _anchorWidth - 8 - ViewerState.IconNormal.Width * 2 / 2 * iconScale) Then GoTo ArrowCheck
+        ' at left 100, width 800, a 16-pixel icon and scale 2, it takes x above 860; the resize
+        ' corner takes the icon width left of it. Presses under a second after the last auto
+        ' advance, during loading, or left of both go straight to the arrow test.
+        If DateDiff(DateInterval.Second, ViewerState.ViewerWindowInstance.LastAutoAdvanceTime, Now) < 1 OrElse _isLoading OrElse Not (downX > _anchorLeft + _anchorWidth - 8 - ViewerState.IconNormal.Width * 2 * iconScale) Then GoTo ArrowCheck
         If downY >= _anchorTop + ViewerState.IconNormal.Height * iconScale Then GoTo RightEdgeLowerCheck
         If downX <= _anchorLeft + _anchorWidth - 8 - ViewerState.IconNormal.Width * iconScale Then GoTo ResizeCornerClick
 
