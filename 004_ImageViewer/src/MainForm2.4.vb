@@ -166,7 +166,7 @@ Partial Public Class MainForm2
             _isBlueHit = False
         End If
 
-        If mouseX > _anchorLeft + _anchorWidth - 8 - ViewerState.IconNormal.Width * 2 / 2 * iconScale Then
+        If mouseX > _anchorLeft + _anchorWidth - 8 - ViewerState.IconNormal.Width * 2 * iconScale Then
             If mouseY < _anchorTop + ViewerState.IconNormal.Height * iconScale Then
                 If mouseX > _anchorLeft + _anchorWidth - 8 - ViewerState.IconNormal.Width * iconScale Then
 lb03_5:
