@@ -321,7 +321,7 @@ jump5:
             If _isRotating = True Then _previousAngle = angle
             quarter = 90
             If angle > (360 - quarter) And _previousAngle < quarter Then
-                _gridScaleY = _gridScaleY - (angle - _previousAngle - 360)
+                _gridScaleY = _gridScaleY + (angle - _previousAngle - 360)
             ElseIf angle < quarter And _previousAngle > (360 - quarter) Then
                 _gridScaleY += angle - _previousAngle + 360
             Else
