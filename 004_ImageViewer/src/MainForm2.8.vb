@@ -79,6 +79,7 @@ Partial Public Class MainForm2
         ' The blue text is drawn last so it sits on top of the four white copies. Those copies,
         ' shifted 2 px sideways and 1 px up and down, form its outline.
         g.DrawString(label, labelFont, Brushes.Blue, centerX - halfWidth, centerY - halfHeight)
+        labelFont.Dispose()
 
     End Sub
     Private Sub DrawPixelBlock(ByRef g As Graphics, ByRef maskGraphics As Graphics, ByRef blockColor As Color, ByRef bmp As Bitmap, ByVal x As Integer, ByVal y As Integer, ByVal width As Integer, ByVal height As Integer)
@@ -112,8 +113,8 @@ Partial Public Class MainForm2
 
         If blockColor.R = 0 And blockColor.G = 0 And blockColor.B > 250 Then
 
-            sx += 1
-            sy += 3
+            sx -= 1
+            sy -= 1
             sw += 2
             sh += 2
 
@@ -128,7 +129,9 @@ Partial Public Class MainForm2
 
         End If
 
-        maskGraphics.FillRectangle(New SolidBrush(blockColor), sx, sy, sw, sh)
+        Using blockBrush As New SolidBrush(blockColor)
+            maskGraphics.FillRectangle(blockBrush, sx, sy, sw, sh)
+        End Using
 
     End Sub
     Private Sub DrawPixelBlockPlain(ByRef g As Graphics, ByRef maskGraphics As Graphics, ByRef blockColor As Color, ByRef bmp As Bitmap, ByVal x As Integer, ByVal y As Integer, ByVal width As Integer, ByVal height As Integer)
