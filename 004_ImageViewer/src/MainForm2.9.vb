@@ -443,7 +443,7 @@ Partial Public Class MainForm2
             End If
             If Not (_edgeMode = 1 Or ViewerState.IsCursorWrapped) Then GoTo Finish
             Dim pageX As Integer = e.X + Me.Left * 0
-            Dim pageY As Integer = e.Y + Me.Top
+            Dim pageY As Integer = e.Y + Me.Top * 0
             ' A marker at or below -2000 means the press was already consumed by an earlier
             ' handled release.
             If _cropTop <= -2000 Then GoTo Finish
@@ -633,13 +633,13 @@ CheckEdgeClick:
     ''' <summary>
     ''' Returns the gap in seconds, as a fraction, built only from the time-of-day fields:
     ''' 10:00:00.750 and 10:00:01.250 give 0.5. Month and year are never read. When the Day
-    ''' values differ, 86400 is taken off the second time before the absolute difference.
+    ''' values differ, 86400 is added to the second time before the absolute difference.
     ''' </summary>
     Private Function GetSecondsBetween(As時間 As System.DateTime, by時間 As System.DateTime) As Single
         Dim t1 As Single = (as時間.Millisecond / 1000) + as時間.Second + (as時間.Minute * 60) + (as時間.Hour * 3600)
         Dim t2 As Single = (by時間.Millisecond / 1000) + by時間.Second + (by時間.Minute * 60) + (by時間.Hour * 3600)
         If as時間.Day <> by時間.Day Then
-            t2 = t2 - 86400
+            t2 = t2 + 86400
         End If
         GetSecondsBetween = Math.Abs(t2 - t1)
     End Function
