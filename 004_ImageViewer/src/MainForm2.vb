@@ -998,7 +998,7 @@ Partial Class MainForm2
     ''' given, the remaining arguments default to 0, so no movement is added and button events
     ''' happen where the cursor already is.
     ''' </summary>
-    Public Declare Sub mouse_event Lib "user32" (ByVal dwFlags As Long, Optional ByVal dx As Long = 0L, Optional ByVal dy As Long = 0L, Optional ByVal cButtons As Long = 0L, Optional ByVal dwExtraInfo As Long = 0L)
+    Public Declare Sub mouse_event Lib "user32" (ByVal dwFlags As Integer, Optional ByVal dx As Integer = 0, Optional ByVal dy As Integer = 0, Optional ByVal cButtons As Integer = 0, Optional ByVal dwExtraInfo As Integer = 0)
     ''' <summary>
     ''' Passing IntPtr.Zero returns a DC for the whole screen, which can serve as hdcDst for
     ''' UpdateLayeredWindow. Cleanup runs in reverse order: reselect the old object, then
