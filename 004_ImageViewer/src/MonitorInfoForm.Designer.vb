@@ -81,7 +81,7 @@ Partial Class MonitorInfoForm
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.None
         Me.Name = "Formモニタ識別"
         Me.Opacity = 1.0E-02
-        Me.StartPosition = System.Windows.Forms.FormStartPosition.WindowsDefaultBounds
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.Manual
         Me.Text = "モニタ識別"
         Me.TopMost = True
         CType(Me.PreviewBox, System.ComponentModel.ISupportInitialize).EndInit()
