@@ -42,6 +42,8 @@ Partial Public Class OptionsDialog
     Private _fontKey As New Label
     Private _defaultFont As Font = Control.DefaultFont
     Private _isApplyingLayout As Boolean = False
+    Private _closedOnLoad As Boolean = False
+    Private _fontCache As New System.Collections.Generic.Dictionary(Of String, Font)
 
     Public Sub New()
         MyBase.New()
@@ -55,6 +57,7 @@ Partial Public Class OptionsDialog
     ''' undoes the value set in Load.
     ''' </summary>
     Private Sub OptionsDialog_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
+        If _closedOnLoad Then Exit Sub
         ViewerState.IsActionDone = False
         ViewerState.ViewerWindowInstance._isLoaded = False
         ViewerState.ViewerWindowInstance._isArmed = True
@@ -67,7 +70,7 @@ Partial Public Class OptionsDialog
     ''' </summary>
     Private Sub OptionsDialog_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
-        If ViewerState.IsActionDone Then Me.Close() : Exit Sub
+        If ViewerState.IsActionDone Then _closedOnLoad = True : Me.Close() : Exit Sub
 
         ViewerState.IsActionDone = True
 
@@ -740,7 +743,7 @@ Partial Public Class OptionsDialog
         If IO.File.Exists(ViewerState.PasteToolExeName) Then
             ViewerState.ViewerWindowInstance.Hide()
             Me.Hide()
-            System.Diagnostics.Process.Start(ViewerState.PasteToolExeName, ViewerState.ExportFolder)
+            System.Diagnostics.Process.Start(ViewerState.PasteToolExeName, """" & ViewerState.ExportFolder & """")
             ViewerState.ViewerWindowInstance.CloseWindow()
         End If
 
@@ -1120,13 +1123,15 @@ Partial Public Class OptionsDialog
         e.Graphics.DrawImage(ViewerState.IconRotateLeft, 0, 0, NextButton.Width, NextButton.Height)
         If _isNavigating Then
 
-            e.Graphics.FillEllipse(New SolidBrush(Color.Yellow), 0, 0, NextButton.Width, NextButton.Height)
+            e.Graphics.FillEllipse(Brushes.Yellow, 0, 0, NextButton.Width, NextButton.Height)
         End If
 
         ' When IsLoopingEnabled is cleared, a black overlay with alpha 120 dims the button.
         If Not ViewerState.IsLoopingEnabled Then
 
-            e.Graphics.FillRectangle(New SolidBrush(Color.FromArgb(120, 0, 0, 0)), 0, 0, NextButton.Width, NextButton.Height)
+            Using dim1 As New SolidBrush(Color.FromArgb(120, 0, 0, 0))
+                e.Graphics.FillRectangle(dim1, 0, 0, NextButton.Width, NextButton.Height)
+            End Using
         End If
 
     End Sub
@@ -1137,13 +1142,15 @@ Partial Public Class OptionsDialog
 
         If _isNavigating Then
 
-            e.Graphics.FillEllipse(New SolidBrush(Color.Yellow), 0, 0, PrevButton.Width, PrevButton.Height)
+            e.Graphics.FillEllipse(Brushes.Yellow, 0, 0, PrevButton.Width, PrevButton.Height)
 
         End If
 
         If Not ViewerState.IsLoopingEnabled Then
 
-            e.Graphics.FillRectangle(New SolidBrush(Color.FromArgb(120, 0, 0, 0)), 0, 0, PrevButton.Width, PrevButton.Height)
+            Using dim1 As New SolidBrush(Color.FromArgb(120, 0, 0, 0))
+                e.Graphics.FillRectangle(dim1, 0, 0, PrevButton.Width, PrevButton.Height)
+            End Using
 
         End If
 
@@ -1304,7 +1311,12 @@ Partial Public Class OptionsDialog
         If fontSize = "-" Then emSize = lastEmSize
         If styleCode = "-" Then style = lastStyle
 
-        Dim result As New Font(fontName, emSize, style)
+        Dim key As String = fontName & "|" & CStr(emSize) & "|" & CStr(CInt(style))
+        Dim result As Font = Nothing
+        If Not _fontCache.TryGetValue(key, result) Then
+            result = New Font(fontName, emSize, style)
+            _fontCache(key) = result
+        End If
         If remember Then
             lastName = fontName
             lastEmSize = emSize
