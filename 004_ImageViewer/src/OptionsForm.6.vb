@@ -35,6 +35,7 @@ Partial Public Class OptionsForm
         unit = firstW
         cellW = CInt(Int(PreviewPictureBox.Width / 5))
         cellH = CInt(Int(PreviewPictureBox.Height / 4))
+        If _cachedBitmap IsNot Nothing Then _cachedBitmap.Dispose()
         _cachedBitmap = New Bitmap(PreviewPictureBox.Width, PreviewPictureBox.Height)
         Dim folder As String
         Dim gr As Graphics = Graphics.FromImage(_cachedBitmap)
@@ -55,10 +56,11 @@ Partial Public Class OptionsForm
             Catch ex As Exception
             End Try
         Next
+        gr.Dispose()
         fillW = unit * 5
         fillH = unit * 2
         fillW = PreviewPictureBox.Width
-        fillH = CInt(PreviewPictureBox.Height / 2)
+        fillH = CInt(Int(PreviewPictureBox.Height / 2))
         For x As Integer = 0 To fillW - 1
             For y As Integer = 0 To Math.Min(fillH, _cachedBitmap.Height - fillH) - 1
                 ' Rows 0 and 1 hold the ten pattern images, and this pass copies that top half
@@ -70,7 +72,9 @@ Partial Public Class OptionsForm
                 _cachedBitmap.SetPixel(x, y + fillH, c)
             Next
         Next
+        Dim oldImage As Image = PreviewPictureBox.Image
         PreviewPictureBox.Image = CType(_cachedBitmap.Clone(), Image)
+        If oldImage IsNot Nothing Then oldImage.Dispose()
     End Sub
 
     Private Sub OnPreviewMouseUp(sender As Object, e As MouseEventArgs) Handles PreviewPictureBox.MouseDown
@@ -132,6 +136,7 @@ Partial Public Class OptionsForm
         If ViewerState.IsFadeEnabled Then
             Dim fadeBrush As New SolidBrush(Color.FromArgb(200, 255, 255, 255))
             e.Graphics.FillRectangle(fadeBrush, 0, 0, PreviewPictureBox.Width, PreviewPictureBox.Height)
+            fadeBrush.Dispose()
         End If
         If _isHovering = False Then Exit Sub
         ' The cell is one pixel smaller than its slot so the nested outlines stay inside it.
@@ -141,6 +146,7 @@ Partial Public Class OptionsForm
         h = CInt(Int(PreviewPictureBox.Height / 4) - 1)
         brush = New SolidBrush(Color.FromArgb(50, 255, 0, 0))
         e.Graphics.FillRectangle(brush, x, y, w, h)
+        brush.Dispose()
         e.Graphics.DrawRectangle(Pens.Gray, x, y, w, h)
         e.Graphics.DrawRectangle(Pens.Black, x + 1, y + 1, w - 2, h - 2)
         e.Graphics.DrawRectangle(Pens.White, x + 2, y + 2, w - 4, h - 4)
@@ -161,6 +167,7 @@ Partial Public Class OptionsForm
         w = IconPictureBox.Width
         h = IconPictureBox.Height
         e.Graphics.DrawRectangle(pen, x - 1, y - 1, w + 1, h + 1)
+        pen.Dispose()
     End Sub
 
     Private Sub OnEmptyPaint(sender As Object, e As PaintEventArgs) Handles BlankPanel.Paint
@@ -320,6 +327,7 @@ Partial Public Class OptionsForm
                     e.Graphics.FillRectangle(fadeBrush, x2 + 1, 0, boxW, boxH)
                 End If
             End If
+            fadeBrush.Dispose()
         End If
         ' The image is drawn only when it is not both wider than CurrentIndex and taller than
         ' TotalCount.
@@ -369,11 +377,13 @@ Partial Public Class OptionsForm
             End If
             attributes.SetColorMatrix(matrix)
             e.Graphics.DrawImage(ViewerState.ImageHover, destRect, 0, 0, ViewerState.ImageHover.Width, ViewerState.ImageHover.Height, GraphicsUnit.Pixel, attributes)
+            attributes.Dispose()
         End If
         ' A white overlay at alpha 200 dims the whole preview.
         If ViewerState.IsFadeEnabled Or ViewerState.IsCursorCustom Then
             overlayBrush = New SolidBrush(Color.FromArgb(200, 255, 255, 255))
             e.Graphics.FillRectangle(overlayBrush, 0, 0, IconPictureBox.Width, IconPictureBox.Height)
+            overlayBrush.Dispose()
         End If
     End Sub
 
@@ -428,9 +438,11 @@ Partial Public Class OptionsForm
     End Sub
 
     Private Sub BuildCheckerBackdrop()
+        If _backdropImage IsNot Nothing Then _backdropImage.Dispose()
         _backdropImage = New Bitmap(IconPictureBox.Width, IconPictureBox.Height)
         Dim gr As Graphics = Graphics.FromImage(_backdropImage)
         gr.FillRectangle(Brushes.White, 0, 0, _backdropImage.Width, _backdropImage.Height)
+        gr.Dispose()
         For x As Integer = 0 To _backdropImage.Width - 1
             For y As Integer = 0 To _backdropImage.Height - 1
                 ' These are two diagonal stripe sets with a period of 40, offset by 20. A pixel
@@ -507,6 +519,7 @@ Partial Public Class OptionsForm
         ' call.
         If ShowBorderCheck.Checked = False Then Exit Sub
 
+        Dim wasShown As Boolean = ViewerState.ViewerWindowInstance.Visible
         ViewerState.ViewerWindowInstance.Hide()
 
         If ViewerState.ConfirmBox("画面に落書きしますか", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
@@ -527,6 +540,7 @@ Partial Public Class OptionsForm
 
         Else
 
+            If wasShown Then ViewerState.ViewerWindowInstance.Show()
             ShowBorderCheck.Checked = False
             Exit Sub
 
