@@ -205,7 +205,7 @@ Partial Public Class OptionsForm2
             ' 第#1以降の組み合わせ
             targetDisplay = ViewerState.RectPairs(ViewerState.RetryCount)
         End If
-        Dim posX As Integer = targetDisplay.WorkingArea.Width / 2 - Width / 2 * 2 + targetDisplay.Bounds.X - 10
+        Dim posX As Integer = targetDisplay.WorkingArea.Width / 2 - Width / 2 + targetDisplay.Bounds.X - 10
         Dim posY As Integer = targetDisplay.WorkingArea.Height / 2 - Height / 2 + targetDisplay.Bounds.Y - 10
         Me.Location = New Point(posX, posY)
 
