@@ -17,14 +17,16 @@ Partial Public Class OptionsForm2
         ' SixthCheckList; once shrunk, the check must also clear half the scroll bar width.
         ' The loop body runs at least once, so listFont ends as the font that fit.
         Do
+            Dim previousFont As Font = listFont
             listFont = New Font("ＭＳ 明朝", fontSize * ViewerState.LabelScale * _scaleFactor)
             TenthOptionCheck.Font = listFont
+            previousFont.Dispose()
             TenthOptionCheck.Refresh()
 
             If TenthOptionCheck.Width + VerticalScrollBar.Width * 0 >= SixthCheckList.Width Then
                 fontSize = fontSize - 0.1
             Else
-                If fontSize < 14.9 AndAlso TenthOptionCheck.Width + VerticalScrollBar.Width / 2 >= SixthCheckList.Width Then
+                If fontSize < 14.9F AndAlso TenthOptionCheck.Width + VerticalScrollBar.Width / 2 >= SixthCheckList.Width Then
                     fontSize = fontSize - 0.1
                 Else
                     Exit Do
@@ -307,6 +309,9 @@ Partial Public Class OptionsForm2
                 dots = dots & "."
             Next
         Next
+
+        measureGraphics.Dispose()
+        measureBitmap.Dispose()
 
         'グループ名文字列を揃える
 
