@@ -550,20 +550,20 @@ Partial Public Class OptionsForm2
         Next
         For i = 0 To SecondCheckList.Items.Count - 1
             bln = SecondCheckList.GetItemChecked(i)
-            ' Item 0 sets TileFlags(0), and items 1 to 5 set TileFlags 5 down to 1.
+            ' Item i lists the pictures rated i stars (see RefreshStatistics), so it sets TileFlags(i).
             Select Case i
                 Case 0
                     ViewFlags.TileFlags(0) = bln
                 Case 1
-                    ViewFlags.TileFlags(5) = bln
+                    ViewFlags.TileFlags(1) = bln
                 Case 2
-                    ViewFlags.TileFlags(4) = bln
+                    ViewFlags.TileFlags(2) = bln
                 Case 3
                     ViewFlags.TileFlags(3) = bln
                 Case 4
-                    ViewFlags.TileFlags(2) = bln
+                    ViewFlags.TileFlags(4) = bln
                 Case 5
-                    ViewFlags.TileFlags(1) = bln
+                    ViewFlags.TileFlags(5) = bln
             End Select
         Next
     End Sub
