@@ -36,6 +36,7 @@ Partial Public Class OptionsForm2
                 i = 100000
             End If
         Next
+        If ls0 < 0 Then Exit Sub
         Dim vbk As Integer = 0
         Dim fn As Integer = -1
         For li As Integer = ls0 To Len(ls) - 1
@@ -48,6 +49,7 @@ Partial Public Class OptionsForm2
                 End If
             End If
         Next
+        If fn < 0 Then Exit Sub
         Dim lf As String = Mid(ls, fn, Len(ls) - fn + 1)
         Dim ix As Integer = -1
         ' A trailing ">" marks a numbered duplicate name such as "a.jpg<2>". It is looked up in
@@ -77,7 +79,11 @@ Partial Public Class OptionsForm2
         If ix < 0 Then Exit Sub
 
         ViewerState.CropText = ViewerState.ThumbnailInstance.FilePaths(ix)
-        Picture.Image = CType(LoadThumbnail(ViewerState.CropText).Clone, Image)
+        Dim thumb As Bitmap = LoadThumbnail(ViewerState.CropText)
+        Dim oldImage As Image = Picture.Image
+        Picture.Image = CType(thumb.Clone, Image)
+        thumb.Dispose()
+        If oldImage IsNot Nothing Then oldImage.Dispose()
         Dim df As String = Path.GetDirectoryName(ViewerState.CropText)
         TwelfthCaption.Text = "フォルダ ： " & df
         Picture.Visible = True
@@ -126,12 +132,14 @@ Partial Public Class OptionsForm2
             ViewerState.ThumbnailInstance.CalculateCenteredPositionCopy(0, 0, dx, dy, wd, wd, pcx.Width, pcx.Height)
             ViewerState.ThumbnailInstance.CalculateCenteredPositionCopy(pcx.Width, pcx.Height, sx, sy, wd, wd, pcx.Width, pcx.Height)
             gf.DrawImage(pcx, dx, dy, sx - dx - 1, sy - dy - 1)
+            gf.Dispose()
             pcx.Dispose()
             Return bm
         End If
 Q1:
         Dim g As Graphics = Graphics.FromImage(bm)
         g.DrawImage(ViewerState.IconLarge, 0, 0, wd, wd)
+        g.Dispose()
         Return bm
     End Function
 
