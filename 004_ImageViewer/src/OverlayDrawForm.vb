@@ -180,7 +180,7 @@ Public Class OverlayDrawForm
             oldBitmap = SelectObject(memDc, hBitmap)
             Dim blend As BlendFunction = New BlendFunction()
             blend.BlendOp = 0
-            blend.BlendFlags = &H2
+            blend.BlendFlags = 0
             ' Always 255, so the whole window is never dimmed here; the fading comes from the
             ' colour matrix in RenderOverlay.
             blend.SourceConstantAlpha = Opacity * 0 + 255 '透過の適用率
@@ -277,7 +277,6 @@ Public Class OverlayDrawForm
             Dim pair As ViewerState.RectPair
             Call ViewerState.ShowWaitCursor()
 
-            paintSettings.ShowDialog()
             If lastX < 0 Then lastX = 0
             If lastY < 0 Then lastY = 0
             ' Clamps the point so the dialog's top-left corner keeps the whole dialog inside the
@@ -286,6 +285,7 @@ Public Class OverlayDrawForm
             If lastY > area.Height - paintSettings.Height Then lastY = Canvas.Height - paintSettings.Height
             pair = ViewerState.RectPairs(ViewerState.ClickCount)
             paintSettings.Location = New Point(lastX + pair.Bounds.X, lastY + pair.Bounds.Y)
+            paintSettings.ShowDialog()
             Call ViewerState.ShowNormalCursor()
         Else
             '最後のマウス描画受信日時を更新する
@@ -326,10 +326,15 @@ Public Class OverlayDrawForm
                 Dim g As Graphics
                 g = Graphics.FromImage(DrawingResources.PrimaryBitmap)
                 '←② |描画する、元(Graphics)を指定する
-                g.DrawLine(New Pen(DrawingResources.HighlightColor, DrawingResources.FontSize + DrawingResources.FontSize), lastX, lastY, x, y) '線を書く
+                Using strokePen As New Pen(DrawingResources.HighlightColor, DrawingResources.FontSize + DrawingResources.FontSize)
+                    g.DrawLine(strokePen, lastX, lastY, x, y) '線を書く
+                End Using
                 ' Pen width is 2*FontSize; the filled circle rounds each segment end so joints
                 ' between segments have no gaps.
-                g.FillEllipse(New SolidBrush(DrawingResources.HighlightColor), x - DrawingResources.FontSize, y - DrawingResources.FontSize, DrawingResources.FontSize * 2, DrawingResources.FontSize * 2) 'マウスポインター辺りに〇を描く。
+                Using dotBrush As New SolidBrush(DrawingResources.HighlightColor)
+                    g.FillEllipse(dotBrush, x - DrawingResources.FontSize, y - DrawingResources.FontSize, DrawingResources.FontSize * 2, DrawingResources.FontSize * 2) 'マウスポインター辺りに〇を描く。
+                End Using
+                g.Dispose()
                 Call RenderOverlay()
                 lastX = x 'lastX = X
                 lastY = y 'lastY = Y
@@ -369,6 +374,7 @@ Public Class OverlayDrawForm
     Public Sub RenderOverlay()
         Dim textSize As SizeF
         '描画
+        If DrawingResources.SecondaryBitmap IsNot Nothing Then DrawingResources.SecondaryBitmap.Dispose()
         DrawingResources.SecondaryBitmap = New Bitmap(DrawingResources.PrimaryBitmap.Width, DrawingResources.PrimaryBitmap.Height)
         Dim g As Graphics
         g = Graphics.FromImage(DrawingResources.SecondaryBitmap)
@@ -380,6 +386,7 @@ Public Class OverlayDrawForm
         ImgAttr.SetColorMatrix(ColorMatrix1)
         Dim rect As New Rectangle(0, 0, DrawingResources.PrimaryBitmap.Width, DrawingResources.PrimaryBitmap.Height)
         g.DrawImage(DrawingResources.PrimaryBitmap, rect, 0, 0, DrawingResources.PrimaryBitmap.Width, DrawingResources.PrimaryBitmap.Height, GraphicsUnit.Pixel, ImgAttr)
+        ImgAttr.Dispose()
         ' Cycles 0 to 3 every four seconds: hidden at 0, white at 1, red at 2, yellow at 3; for
         ' example second 13 gives 1, a white label.
         Dim phase As Integer = Now.Second And 3
@@ -393,8 +400,10 @@ Public Class OverlayDrawForm
             Dim margin As Integer = 15
             Dim labelBrush As New SolidBrush(Color.FromArgb(150, 255, 255, 255))
             If phase = 2 Then
+                labelBrush.Dispose()
                 labelBrush = New SolidBrush(Color.FromArgb(150, 255, 0, 0))
             ElseIf phase = 3 Then
+                labelBrush.Dispose()
                 labelBrush = New SolidBrush(Color.FromArgb(150, 255, 255, 0))
             End If
             g.DrawString(label, labelFont, labelBrush, 0 + margin, 0 + margin) '左上
@@ -403,6 +412,8 @@ Public Class OverlayDrawForm
             g.DrawString(label, labelFont, labelBrush, ViewerState.SelectedIndex - textSize.Width - margin, ViewerState.PreviousIndex - textSize.Height - margin) '右下
             g.DrawString(label, labelFont, labelBrush, 0 + margin, ViewerState.PreviousIndex - textSize.Height - margin) '左下
             g.DrawString(label, labelFont, labelBrush, ViewerState.SelectedIndex - textSize.Width - margin, 0 + margin) '右上
+            labelBrush.Dispose()
+            labelFont.Dispose()
         End If
 
         '----落書き開始10秒以内なら落書き真ん中に表示-----
@@ -412,23 +423,32 @@ Public Class OverlayDrawForm
             Dim area As Rectangle = ViewerState.RectPairs(ViewerState.ClickCount).Bounds
             Dim bannerBrush As New SolidBrush(Color.FromArgb(100, 255, 0, 0))
             Dim bannerPen As New Pen(Color.FromArgb(100, 255, 0, 0), 20)
-            Dim bannerSize As SizeF = g.MeasureString("落書き", New Font(Control.DefaultFont.Name, bannerFontSize))
-            g.DrawString("落書き", New Font(Control.DefaultFont.Name, bannerFontSize), bannerBrush, area.Width / 2 - bannerSize.Width / 2, area.Height / 2 - bannerSize.Height / 2)
+            Dim bannerFont As New Font(Control.DefaultFont.Name, bannerFontSize)
+            Dim bannerSize As SizeF = g.MeasureString("落書き", bannerFont)
+            g.DrawString("落書き", bannerFont, bannerBrush, area.Width / 2 - bannerSize.Width / 2, area.Height / 2 - bannerSize.Height / 2)
             g.DrawRectangle(bannerPen, 0, 0, DrawingResources.PrimaryBitmap.Width, DrawingResources.PrimaryBitmap.Height)
+            bannerFont.Dispose()
+            bannerBrush.Dispose()
+            bannerPen.Dispose()
         End If
         '------筆跡表示、消しゴム範囲を表示する-----
         If DrawingResources.ActiveTool = 0 Then '筆先を表示する
-            g.DrawEllipse(New Pen(Color.Black, 4), cursorX - DrawingResources.FontSize, cursorY - DrawingResources.FontSize, DrawingResources.FontSize * 2, DrawingResources.FontSize * 2)
-            g.DrawEllipse(New Pen(Color.White, 2), cursorX - DrawingResources.FontSize, cursorY - DrawingResources.FontSize, DrawingResources.FontSize * 2, DrawingResources.FontSize * 2)
+            Using outlinePen As New Pen(Color.Black, 4), innerPen As New Pen(Color.White, 2)
+                g.DrawEllipse(outlinePen, cursorX - DrawingResources.FontSize, cursorY - DrawingResources.FontSize, DrawingResources.FontSize * 2, DrawingResources.FontSize * 2)
+                g.DrawEllipse(innerPen, cursorX - DrawingResources.FontSize, cursorY - DrawingResources.FontSize, DrawingResources.FontSize * 2, DrawingResources.FontSize * 2)
+            End Using
         ElseIf DrawingResources.ActiveTool = 1 Then ' 消しゴム範囲を表示する
-            g.DrawRectangle(New Pen(Color.Black, 4), cursorX - DrawingResources.FontSize * 2, cursorY - DrawingResources.FontSize * 2, DrawingResources.FontSize * 4, DrawingResources.FontSize * 4)
-            g.DrawRectangle(New Pen(Color.White, 2), cursorX - DrawingResources.FontSize * 2, cursorY - DrawingResources.FontSize * 2, DrawingResources.FontSize * 4, DrawingResources.FontSize * 4)
+            Using outlinePen As New Pen(Color.Black, 4), innerPen As New Pen(Color.White, 2)
+                g.DrawRectangle(outlinePen, cursorX - DrawingResources.FontSize * 2, cursorY - DrawingResources.FontSize * 2, DrawingResources.FontSize * 4, DrawingResources.FontSize * 4)
+                g.DrawRectangle(innerPen, cursorX - DrawingResources.FontSize * 2, cursorY - DrawingResources.FontSize * 2, DrawingResources.FontSize * 4, DrawingResources.FontSize * 4)
+            End Using
         ElseIf DrawingResources.ActiveTool = 2 Then
             g.DrawImage(DrawingResources.PreviewBitmap, cursorX, cursorY)
         End If
 
         '画面の更新
         g.DrawImage(OverlayBitmap, 0, 0, DrawingResources.PrimaryBitmap.Width, DrawingResources.PrimaryBitmap.Height)
+        g.Dispose()
 
         '描画する。
         Call ShowLayeredBitmap(DrawingResources.SecondaryBitmap)
