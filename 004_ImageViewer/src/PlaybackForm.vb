@@ -221,8 +221,8 @@ Public Class PlaybackForm
                         AppState.ShowLabels = True
                         H = 1
                     End Try
-                    A = SpriteData.CellTable(AppState.SelectedIndex).Left * (1 - H) + SpriteData.CellTable(AppState.SelectedIndex + 1).Left * H
-                    B = SpriteData.CellTable(AppState.SelectedIndex).Top * (1 - H) + SpriteData.CellTable(AppState.SelectedIndex + 1).Top * H
+                    A = SpriteData.CellTable(規定ｲﾝﾃﾞｯｸｽ).Left * (1 - H) + SpriteData.CellTable(AppState.SelectedIndex + 1).Left * H
+                    B = SpriteData.CellTable(規定ｲﾝﾃﾞｯｸｽ).Top * (1 - H) + SpriteData.CellTable(AppState.SelectedIndex + 1).Top * H
                     AppState.OffsetX = _scaleX * A + _offsetX
                     AppState.OffsetY = _scaleY * B + _offsetY
                     AppState.Speed = _scaleX * (100 - A) + _offsetX
@@ -658,8 +658,13 @@ Public Class PlaybackForm
 
     Public Sub StartPlayback()
 
-        ' Waits for a running worker loop to finish before the shared state is reset.
-        Do While スプライト処理中
+        ' Stops a running worker loop and waits for it to finish before the shared state is reset.
+        If Worker.IsBusy Then
+            Worker.WorkerSupportsCancellation = True
+            Worker.CancelAsync()
+        End If
+        Do While スプライト処理中 OrElse Worker.IsBusy
+            Application.DoEvents()
             System.Threading.Thread.Sleep(30)
         Loop
 
@@ -736,6 +741,8 @@ Public Class PlaybackForm
         Do
 
             System.Threading.Thread.Sleep(10)
+
+            If Worker.CancellationPending Then Exit Do
 
             AdvanceAnimation()
             CaptureFrameRect()
@@ -1268,6 +1275,7 @@ Public Class PlaybackForm
 
         Dim x As Integer = FreeFile()
         FileOpen(x, filePath, OpenMode.Input)
+        Try
 
         Dim line1 As String = ""
 
@@ -1340,7 +1348,9 @@ Public Class PlaybackForm
             SpriteData.FrameTable(m).FrameIndex *= AppState.DefaultScale
         Next
 
-        FileClose(x)
+        Finally
+            FileClose(x)
+        End Try
 
         ' The cumulative fields and tags are derived data and must be rebuilt after every
         ' load.
@@ -1427,6 +1437,7 @@ Public Class PlaybackForm
         Dim line1 As String = ""
 
         FileOpen(x, restorationデータ, OpenMode.Input)
+        Try
 
         ' Records start after the line "*順番情報". Each record is a pair: a key, then a base name
         ' of a .dat file in the data folder.
@@ -1464,7 +1475,10 @@ Public Class PlaybackForm
             End If
         Loop
 
-        FileClose(x)
+        Catch ex As EndOfStreamException
+        Finally
+            FileClose(x)
+        End Try
 
     End Sub
 
