@@ -114,8 +114,8 @@ Partial Public Class ViewerForm
         aa &= Strings.Right("00000" & Conversion.Hex(ViewerState.AlphaMax), 2)
 
         aa &= Strings.Right("00000" & Conversion.Hex(ViewerState.HistoryCursor), 3)
-        ' Written as decimal text but parsed back as one hex character, so only 0 to 9 round-trip.
-        aa &= ViewerState.ClickCount
+        ' Written and parsed back as one hex character, so only 0 to 15 round-trip.
+        aa &= Strings.Right("00000" & Conversion.Hex(ViewerState.ClickCount), 1)
         ' Boolean.ToString gives "True" or "False", so this writes T or F, which the parser
         ' compares in lower case.
         aa &= Strings.Left(ViewerState.IsLoopingEnabled.ToString, 1)
@@ -135,9 +135,9 @@ Partial Public Class ViewerForm
             ParseIniCommand(koro)
         Catch ex As Exception
             ' Any exception from parsing ends the application after this message. The message
-            ' shows _caption, the last string built by BuildIniCommand, not koro.
+            ' shows koro, the text that failed to parse.
             RefreshTimer.Enabled = True
-            ViewerState.ShowMessage("INI" & _caption & vbNewLine & vbNewLine & "短切コマンドラインオプションの" & vbNewLine & "保存位置情報が解析できません")
+            ViewerState.ShowMessage("INI" & koro & vbNewLine & vbNewLine & "短切コマンドラインオプションの" & vbNewLine & "保存位置情報が解析できません")
 
             ShutdownApp()
         End Try
