@@ -46,9 +46,8 @@ Public Class SettingsManager
 
             '日付が一致するなら何もしない
             Dim d As Date = IO.File.GetLastWriteTime(sizex)
-            ' Only the day of month is compared, so a file written on the same day number of an
-            ' earlier month also counts as today.
-            If d.Day = Now.Day Then
+            ' The whole calendar date is compared, so only a file written today counts as today.
+            If d.Date = Now.Date Then
                 Exit Sub
             End If
         End If
@@ -98,7 +97,7 @@ Public Class SettingsManager
 
         '日付が一致するなら何もしない
         Dim d As Date = IO.File.GetLastWriteTime(vcz)
-        If d.Day = Now.Day Then
+        If d.Date = Now.Date Then
             Exit Sub
         End If
 
@@ -169,10 +168,14 @@ Public Class SettingsManager
             PrintLine(fexe, date0)
             Dim pgnai As Integer
 
-            ' Needs at least maketimeSpan exe files; with fewer, indexing fails, the Catch shows
-            ' "error" and the decoder and encoder lines are never written.
+            ' With fewer than maketimeSpan exe files, empty lines stand in so the decoder and
+            ' encoder lines keep their place.
             For pgnai = 1 To pgnasizehi
-                PrintLine(fexe, pgnarr(pgnai))
+                If pgnai < pgnarr.Length Then
+                    PrintLine(fexe, pgnarr(pgnai))
+                Else
+                    PrintLine(fexe, "")
+                End If
 
             Next
             PrintLine(fexe, exed)
@@ -202,22 +205,26 @@ Public Class SettingsManager
         linez0 = ""
         exesaved = CanvasController.vz(ViewerState.EncoderFullPath, linez, linez0)
         Dim fexe As Integer = FreeFile()
-        ' The file needs at least maketimeSpan + 3 lines; a shorter one makes LineInput throw
-        ' before FileClose.
+        ' The file needs at least maketimeSpan + 3 lines; a shorter one makes LineInput throw.
+        Dim pathexex As String = ""
+        Dim pathhtmlx As String = ""
         FileOpen(fexe, fe, OpenMode.Input)
-        Dim date1 As String = LineInput(fexe)
+        Try
+            Dim date1 As String = LineInput(fexe)
 
-        Dim pgnasizehi As Integer = Me.maketimeSpan
-        Dim pgnai As Integer
-        Dim pgna As String
-        For pgnai = 1 To pgnasizehi
-            pgna = LineInput(fexe)
-        Next
+            Dim pgnasizehi As Integer = Me.maketimeSpan
+            Dim pgnai As Integer
+            Dim pgna As String
+            For pgnai = 1 To pgnasizehi
+                pgna = LineInput(fexe)
+            Next
 
-        '次にcopyxの記録されているexeパスとWEBPのパスを読み込む
-        Dim pathexex As String = LineInput(fexe)
-        Dim pathhtmlx As String = LineInput(fexe)
-        FileClose(fexe)
+            '次にcopyxの記録されているexeパスとWEBPのパスを読み込む
+            pathexex = LineInput(fexe)
+            pathhtmlx = LineInput(fexe)
+        Finally
+            FileClose(fexe)
+        End Try
         'データが一致した場合のみ正常
         If exed = pathexex And exesaved = pathhtmlx Then
             wyb = True
