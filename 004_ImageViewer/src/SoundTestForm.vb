@@ -95,9 +95,8 @@ table1:
         If StartSoundA Then Exit Sub
         Static nowUse As Boolean = False
         If nowUse Then Exit Sub
-        ' Only the Second field is compared: last at 5.9 s and now 6.1 s passes, but a request a
-        ' whole minute later in the same second is refused.
-        If SoundATimef.Second = Now.Second Then Exit Sub
+        ' Only a request within the same clock second is refused: last at 5.9 s and now 6.1 s passes.
+        If SoundATimef.Ticks \ TimeSpan.TicksPerSecond = Now.Ticks \ TimeSpan.TicksPerSecond Then Exit Sub
         SoundASlotNumber = Number
         Dim before As Single = SoundATimef.Minute * 60 + SoundATimef.Second + SoundATimef.Millisecond / 1000
         Dim nowtime As DateTime = Now
