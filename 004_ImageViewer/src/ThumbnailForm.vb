@@ -48,6 +48,12 @@ Public Class ThumbnailForm
 
     Private _lastText As String = ""
 
+    Private _renderedImage As Image
+
+    Private _captionFont As Font
+
+    Private _trayIcon As Icon
+
     Private Sub SumWindow_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
         ViewerState.NotYetText = "サムネイルClose"
         CanvasController.SumW_Close()
@@ -1250,13 +1256,27 @@ Public Class ThumbnailForm
             thumbWidth = CInt(ViewerState.ImageHover.Width / ViewerState.ImageHover.Height * 192)
             thumbHeight = CInt(ViewerState.ImageHover.Height / ViewerState.ImageHover.Height * 192)
         End If
+        Dim oldChecked As Image = ViewerState.ImageChecked
         ViewerState.ImageChecked = New Bitmap(thumbWidth, thumbHeight)
         g = Graphics.FromImage(ViewerState.ImageChecked)
         g.DrawImage(ViewerState.ImageHover, 0, 0, thumbWidth, thumbHeight)
+        g.Dispose()
+        If oldChecked IsNot Nothing Then
+            oldChecked.Dispose()
+        End If
         ' _isCapturing is True during RenderThumbnail and False when this method returns.
         _isCapturing = True
         RenderThumbnail()
         _isCapturing = False
+    End Sub
+
+    Private Sub SetRenderedImage(ByVal newImage As Image)
+        Dim oldImage As Image = _renderedImage
+        ViewerState.CanvasInstance.ThumbnailBox.Image = newImage
+        _renderedImage = newImage
+        If oldImage IsNot Nothing Then
+            oldImage.Dispose()
+        End If
     End Sub
 
     Public Sub RenderThumbnail()
@@ -1277,6 +1297,7 @@ Public Class ThumbnailForm
         renderBusy = True
         bmp = New Bitmap(4, 4)
         With ViewerState.ImageChecked
+            bmp.Dispose()
             bmp = New Bitmap(.Width, .Height)
             g = Graphics.FromImage(bmp)
             attributes = New ImageAttributes()
@@ -1289,15 +1310,18 @@ Public Class ThumbnailForm
             srcHeight = .Height
             rect = New Rectangle(0, 0, .Width, .Height)
             g.DrawImage(ViewerState.ImageChecked, rect, 0, 0, srcWidth, srcHeight, GraphicsUnit.Pixel, attributes)
-            ViewerState.CanvasInstance.ThumbnailBox.Image = CType(bmp.Clone(), Image)
+            g.Dispose()
+            attributes.Dispose()
+            SetRenderedImage(CType(bmp.Clone(), Image))
             ViewerState.CanvasInstance.ThumbnailBox.Refresh()
         End With
-        ViewerState.CanvasInstance.ThumbnailBox.Image = CType(bmp.Clone(), Image)
+        SetRenderedImage(CType(bmp.Clone(), Image))
         ' Until SumWindow_Load has finished, only the image is set. The show-and-minimize below
         ' starts after that.
         If 開始済 Then
             renderBusy = False
             ViewerState.CanvasInstance.Opacity = 0.01
+            bmp.Dispose()
             Return
         End If
         ViewerState.CanvasInstance.SlideTimer.Enabled = False
@@ -1308,7 +1332,7 @@ Public Class ThumbnailForm
         ViewerState.CanvasInstance.Opacity = 0.01
         ViewerState.CanvasInstance.Show()
         ViewerState.CanvasInstance.ThumbnailBox.BackColor = Color.White
-        ViewerState.CanvasInstance.ThumbnailBox.Image = CType(bmp.Clone(), Image)
+        SetRenderedImage(CType(bmp.Clone(), Image))
         ViewerState.CanvasInstance.Enabled = True
         ViewerState.CanvasInstance.ThumbnailBox.Refresh()
         ViewerState.CanvasInstance.Refresh()
@@ -1462,6 +1486,10 @@ Public Class ThumbnailForm
         Do
             Dim captionFont As Font = New Font(Control.DefaultFont.Name, 12.0F * ViewerState.LabelScale)
             TitleLabel.Font = captionFont
+            If _captionFont IsNot Nothing Then
+                _captionFont.Dispose()
+            End If
+            _captionFont = captionFont
             Dim ext As String = Path.GetExtension(fileName)
             Dim baseName As String = Path.GetFileNameWithoutExtension(fileName)
             If fileName = "" Then
@@ -1486,6 +1514,8 @@ Public Class ThumbnailForm
                 Loop
                 baseName &= "～"
             End If
+            g.Dispose()
+            measureBitmap.Dispose()
             TitleLabel.Text = baseName & ext
             TitleLabel.Refresh()
             ' During startup the caption is set once and the method returns.
@@ -1539,15 +1569,24 @@ Public Class ThumbnailForm
             If Me.Text <> _lastText Then
                 _lastText = Me.Text
                 If _lastText = "View" Or _lastText = "View " Then
-                    CanvasController.TrayIcon.Icon = CType(My.Resources.IconView.Clone(), Icon)
+                    SetTrayIcon(CType(My.Resources.IconView.Clone(), Icon))
                 ElseIf _lastText = "透過" Then
-                    CanvasController.TrayIcon.Icon = CType(My.Resources.IconTransparent.Clone(), Icon)
+                    SetTrayIcon(CType(My.Resources.IconTransparent.Clone(), Icon))
                 ElseIf _lastText = "非表示 " Then
-                    CanvasController.TrayIcon.Icon = CType(My.Resources.IconHidden.Clone(), Icon)
+                    SetTrayIcon(CType(My.Resources.IconHidden.Clone(), Icon))
                 End If
             End If
         Catch ex As Exception
         End Try
+    End Sub
+
+    Private Sub SetTrayIcon(ByVal newIcon As Icon)
+        Dim oldIcon As Icon = _trayIcon
+        CanvasController.TrayIcon.Icon = newIcon
+        _trayIcon = newIcon
+        If oldIcon IsNot Nothing Then
+            oldIcon.Dispose()
+        End If
     End Sub
 
     Private Sub SumWindow_Resize(sender As Object, e As EventArgs) Handles Me.Resize
