@@ -76,6 +76,8 @@ Partial Public Class TimeSignalForm
 			App.Settings.Core.Imaging2.CanvasController.f状態初期化()
 			ViewerState.NotYetText = "時報終了"
 			App.Settings.Core.Imaging2.CanvasController.f状態表示()
+			Me.i終了処理_済 = False
+			Me.i開始処理_済 = False
 		End If
 		ViewerState.ViewerWindowInstance.Hide()
 		ViewerState.SecondViewerInstance.Show()
