@@ -279,7 +279,7 @@ Partial Public Class ViewerForm
                     ' One double quote is removed from each end, so "Arial" in quotes becomes
                     ' Arial.
                     Case "文字フォント", "MF"
-                        If Microsoft.VisualBasic.Mid(En, Microsoft.VisualBasic.Len(En), 1) = T Then
+                        If Microsoft.VisualBasic.Right(En, 1) = T Then
                             En = Mid(En, 1, Microsoft.VisualBasic.Len(En) - 1)
                         End If
                         If Microsoft.VisualBasic.Mid(En, 1, 1) = T Then
@@ -620,7 +620,7 @@ Partial Public Class ViewerForm
                         _caption = En
                         ' Keeps the whole value as the caption, then uses its second-to-last
                         ' character as the display number. "cfg21" gives "2", stored as 1.
-                        En = Microsoft.VisualBasic.Mid(En, Microsoft.VisualBasic.Len(En) - 1, 1)
+                        If Microsoft.VisualBasic.Len(En) >= 2 Then En = Microsoft.VisualBasic.Mid(En, Microsoft.VisualBasic.Len(En) - 1, 1) Else En = ""
                         GoTo 共通項目
 
                     Case "縦長時常横", "OBLONG"
