@@ -274,9 +274,9 @@ Partial Public Class ViewerForm
         ElseIf ViewerState.IsLayerGrouped Then
             fullWidth = ViewerState.ImageHover.Width
             fullHeight = ViewerState.ImageHover.Height
-            ' The diameter is GridCellSize percent of the longer side, so a 1000x600 image with
-            ' size 50 gets radius 250. The centre is then shifted off the left or top edge, then
-            ' off the right or bottom edge, and the second shift wins.
+            ' The diameter is GridCellSize percent of the longer side, but no more than the shorter
+            ' side, so a 1000x600 image with size 50 gets radius 250. The centre is then shifted
+            ' off the left or top edge, then off the right or bottom edge, and the second shift wins.
             radius = ViewerState.GridCellSize / 2
             centerX = fullWidth * ViewerState.GridColumns / 100
             centerY = fullHeight * ViewerState.GridRows / 100
@@ -285,6 +285,7 @@ Partial Public Class ViewerForm
             Else
                 radius = fullWidth * radius / 100
             End If
+            If radius * 2 > Math.Min(fullWidth, fullHeight) Then radius = Math.Min(fullWidth, fullHeight) / 2
             If centerX - radius < 0 Then
                 centerX = radius
             End If
@@ -512,6 +513,8 @@ Partial Public Class ViewerForm
             ' _overlayImage is read from its top-left corner at that size.
             canvas.DrawImage(_overlayImage, area, 0, 0, .Width, .Height, GraphicsUnit.Pixel, attributes)
         End With
+        attributes.Dispose()
+        canvas.Dispose()
     End Sub
     '加工境界透過追加
 
@@ -615,7 +618,7 @@ Partial Public Class ViewerForm
             For column = 0 To edgeX
                 ' The factor ramps from 0 on the outermost pixel to 1 at the inner edge of the
                 ' band. Corner pixels pass through two bands, so both factors multiply.
-                factor = column / edgeX
+                If edgeX > 0 Then factor = column / edgeX Else factor = 1
                 If factor > 1 Then factor = 1
                 For row = 0 To image.Height - 1
                     offset = column * 4 + (row * 4 * image.Width)
@@ -625,7 +628,7 @@ Partial Public Class ViewerForm
                 Next row
             Next column
             For column = innerRight To image.Width - 1
-                factor = (image.Width - 1 - column) / edgeX
+                If edgeX > 0 Then factor = (image.Width - 1 - column) / edgeX Else factor = 1
                 ' Capping the factor at 1 keeps alpha from ever rising.
                 If factor > 1 Then factor = 1
                 For row = 0 To image.Height - 1
@@ -637,7 +640,7 @@ Partial Public Class ViewerForm
                 Next row
             Next column
             For row = 0 To edgeY
-                factor = row / edgeY
+                If edgeY > 0 Then factor = row / edgeY Else factor = 1
                 If factor > 1 Then factor = 1
                 For column = 0 To image.Width - 1
 
@@ -648,7 +651,7 @@ Partial Public Class ViewerForm
                 Next column
             Next row
             For row = innerBottom To image.Height - 1
-                factor = (image.Height - 1 - row) / edgeY
+                If edgeY > 0 Then factor = (image.Height - 1 - row) / edgeY Else factor = 1
                 If factor > 1 Then factor = 1
                 For column = 0 To image.Width - 1
 
