@@ -71,9 +71,13 @@ Partial Public Class ViewerForm
                 ElseIf cc = -1 Then
                     gr.FillRectangle(Brushes.Black, 0, 0, bn.Width, bn.Height)
                 Else
+                    gr.Dispose()
+                    bn.Dispose()
                     bn = Image.FromFile(fn)
+                    gr = Nothing
                 End If
             End If
+            If gr IsNot Nothing Then gr.Dispose()
             ViewerState.ConverterInstance.SetFaceImage(bn, ViewerState.IsToolLocked)
             IsBusy = True
             bn.Dispose()
@@ -94,13 +98,15 @@ Partial Public Class ViewerForm
         Dim s As Bitmap = s1.Clone
         If ViewerState.IsPasteAnimated = True Then
         ElseIf ViewerState.IsCursorTrapped = True Then
+            s.Dispose()
             s = ViewerState.IconHelp.Clone
         Else
+            s.Dispose()
             s = ViewerState.ImagePressed.Clone
         End If
         Dim fn11 As String = ViewerState.AppDataFolder + "\cg00" + (cc).ToString + ".png"
         ' Without the mask file s1 is returned unchanged.
-        If Not File.Exists(fn11) Then Exit Sub
+        If Not File.Exists(fn11) Then s.Dispose() : IsBusy = False : Exit Sub
         Dim b11 As Bitmap = ViewerState.LoadBitmap(fn11)
         Dim s10 As New Bitmap(s.Width, s.Height)
         Dim g10 As Graphics = Graphics.FromImage(s10)   '描写エリアの設定
@@ -122,6 +128,7 @@ Partial Public Class ViewerForm
         ' into values.
         g10.DrawImage(b11, 0, 0, s.Width, s.Height)
         b11.Dispose()
+        g10.Dispose()
 
         'アルファ画像の生成と合成
         Dim ta1 As Integer = (255 - ViewerState.ActionCount)
@@ -224,6 +231,8 @@ lb10:
             Dim bs As Bitmap = s
             Dim bsr As Rectangle = New Rectangle(0, 0, bs.Width, bs.Height)
             g10.DrawImage(_overlayImage, bsr, 0, 0, bs.Width, bs.Height, GraphicsUnit.Pixel, ia)
+            g10.Dispose()
+            ia.Dispose()
             bs = Nothing
         End If  '===================================
 
@@ -334,6 +343,7 @@ lb20:
                 sz = 1200
             End If
             sz += 1
+            If sz <= 1200 Then fo.Dispose()
         Loop Until sz > 1200
 
         Dim u As Integer
@@ -344,8 +354,12 @@ lb20:
         DrawOutlinedText(jikan, u, v, 7, fo, Color.Black, Color.Blue, g)
         ' Drawn after the call above, so it lies on top.
         DrawOutlinedText(jikan, u, v, 5, fo, Color.White, Color.Blue, g)
+        fo.Dispose()
+        g.Dispose()
 
+        Dim oldPic As Image = PictureBox.Image
         PictureBox.Image = bm.Clone
+        If oldPic IsNot Nothing Then oldPic.Dispose()
         ViewerState.ImageHover = bm.Clone
 
         bm.Dispose()
