@@ -279,9 +279,9 @@ Partial Public Class ViewerForm
                     imageHeight = imageHeight / ViewerState.ImageHover.Width * maxWidth
                 End If
 
-                If ViewerState.ImageHover.Height > maxHeight Then
-                    imageHeight = imageHeight / ViewerState.ImageHover.Height * maxHeight
-                    imageWidth = imageWidth / ViewerState.ImageHover.Height * maxHeight
+                If imageHeight > maxHeight Then
+                    imageWidth = imageWidth / imageHeight * maxHeight
+                    imageHeight = maxHeight
                 End If
             End If
 
@@ -320,6 +320,7 @@ Partial Public Class ViewerForm
 
             '文字列が入る最大のFontサイズを求める
             For fontSize = 5 To 6000
+                If fontSize > 5 Then textFont.Dispose()
                 textFont = New Font(fontName, fontSize, style)
                 measured = canvas.MeasureString(displayText, textFont)
                 If measured.Width > areaWidth * 0.8 Then
@@ -339,6 +340,9 @@ Partial Public Class ViewerForm
 
 
             Next
+
+            measureGraphics.Dispose()
+            measureImage.Dispose()
 
             '描画位置とフォントの決定
             Dim posX As Int32
@@ -368,6 +372,7 @@ Partial Public Class ViewerForm
                 ViewerState.IconSearch = CType(_overlayImage.Clone(), Bitmap)
             Else
                 '透過化処理
+                canvas.Dispose()
                 canvas = Graphics.FromImage(ViewerState.ImageHover)
 
 
@@ -379,9 +384,11 @@ Partial Public Class ViewerForm
                 attributes.SetColorMatrix(matrix)
 
                 Dim destRect As New Rectangle(0, 0, ViewerState.ImageHover.Width, ViewerState.ImageHover.Height)
-                canvas.DrawImage(_overlayImage, destRect, 0, 0, ViewerState.ImageHover.Width, ViewerState.ImageHover.Height, GraphicsUnit.Pixel, attributes)
+                canvas.DrawImage(_overlayImage, destRect, 0, 0, _overlayImage.Width, _overlayImage.Height, GraphicsUnit.Pixel, attributes)
                 ViewerState.IsCursorTrapped = True
             End If
+            canvas.Dispose()
+            textFont.Dispose()
             ViewerState.ImagePressed = CType(ViewerState.ImageHover.Clone, Bitmap)
 
         Catch ex As Exception
@@ -444,7 +451,9 @@ Partial Public Class ViewerForm
             green = (Math.Cos(2 * Math.PI * frequency * (radiusX + centerX / 3) / centerX) + 1) * 255 / 2
             blue = (Math.Cos(2 * Math.PI * frequency * (radiusX + centerX / 3 * 2) / centerX) + 1) * 255 / 2
             ringColor = Color.FromArgb(255, red, green, blue)
-            g.DrawEllipse(New Pen(ringColor), centerX - radiusX, centerY - radiusY, radiusX + radiusX, radiusY + radiusY)
+            Using ringPen As New Pen(ringColor)
+                g.DrawEllipse(ringPen, centerX - radiusX, centerY - radiusY, radiusX + radiusX, radiusY + radiusY)
+            End Using
 
         Next
 
@@ -484,6 +493,7 @@ Partial Public Class ViewerForm
         ' Separate clones give each property its own bitmap before the canvas is disposed.
         ViewerState.ImageHover = CType(canvas.Clone(), Bitmap)
         ViewerState.ImageDisabled = CType(canvas.Clone(), Bitmap)
+        g.Dispose()
         canvas.Dispose() '破棄する
     End Sub
 
@@ -511,6 +521,8 @@ Partial Public Class ViewerForm
         Next
 
         g.DrawString(text, textFont, textBrush, x, y)
+        outlineBrush.Dispose()
+        textBrush.Dispose()
 
     End Sub
 
@@ -544,6 +556,7 @@ Partial Public Class ViewerForm
                 maskGraphics.DrawString(text, textFont, Brushes.White, x + dx, y + dy)
             Next
         Next
+        maskGraphics.Dispose()
 
         clearColor = Color.FromArgb(0, 0, 0, 0)
 
@@ -568,6 +581,7 @@ Partial Public Class ViewerForm
                 End If
             Next
         Next
+        mask.Dispose()
     End Sub
 
 
