@@ -56,6 +56,9 @@ Partial Public Class ViewerForm
             Next
         Next
 
+        canvas.Dispose()
+        redBrush.Dispose()
+
         '------------------------------------------------
         targetRect = New Rectangle(0, 0, target.Width, target.Height)
         targetData = target.LockBits(targetRect, System.Drawing.Imaging.ImageLockMode.ReadWrite, target.PixelFormat)
@@ -96,6 +99,7 @@ Partial Public Class ViewerForm
         Next
         System.Runtime.InteropServices.Marshal.Copy(overlayBytes, 0, targetPtr, targetLength)
         overlay.UnlockBits(overlayData)
+        overlay.Dispose()
 
         System.Runtime.InteropServices.Marshal.Copy(targetBytes, 0, targetPtr, targetLength)
         target.UnlockBits(targetData)
@@ -202,9 +206,9 @@ Partial Public Class ViewerForm
 
         osVersion = Core.SystemInfo.Info.OSVersion
 
-        ' Only single characters are read. "6.1.7601" gives major 6 and minor 1.
-        major = CInt(Mid(osVersion, 1, 1))
-        minor = CInt(Mid(osVersion, 3, 1))
+        ' The parts before and after the first dot are read. "6.1.7601" gives major 6 and minor 1.
+        major = CInt(osVersion.Split("."c)(0))
+        minor = CInt(osVersion.Split("."c)(1))
         osName = "不明"
         If major = 5 Then osName = "XP"
         If major = 6 And minor = 0 Then osName = "Vista"
@@ -231,8 +235,8 @@ Partial Public Class ViewerForm
 
         osVersion = Core.SystemInfo.Info.OSVersion
 
-        major = CInt(Mid(osVersion, 1, 1))
-        minor = CInt(Mid(osVersion, 3, 1))
+        major = CInt(osVersion.Split("."c)(0))
+        minor = CInt(osVersion.Split("."c)(1))
 
         osName = "不明"
         If major = 5 Then osName = "XP"
@@ -550,6 +554,7 @@ Partial Public Class ViewerForm
 
             Catch ex As Exception
 
+                FileClose(fileNumber)
                 Threading.Thread.Sleep(500)
                 retryCount += 1
 
