@@ -57,12 +57,13 @@ Partial Public Class ViewerForm
         ' The base disk is red, or blue when settings are not auto-loaded. The second group
         ' below always uses blue for play and red for pause.
         If blueBase = True Then
-            br1 = New SolidBrush(Color.Blue)
+            br1.Dispose() : br1 = New SolidBrush(Color.Blue)
         End If
         ViewerState.IconRotateLeft = New Bitmap(vt, vt) : g = Graphics.FromImage(ViewerState.IconRotateLeft)
         sz = g.MeasureString(txt, fon1)
         Dim cx As Integer = 0
         Dim cy As Integer = 0
+        g.Dispose() : ViewerState.IconRotateLeft.Dispose()
         ViewerState.IconRotateLeft = New Bitmap(vt, vt) : g = Graphics.FromImage(ViewerState.IconRotateLeft)
         g.FillEllipse(br1, cx + 1, cy + 1, vt - 2, vt - 2)
         g.DrawEllipse(pn2, cx + 1, cy + 1, vt - 2, vt - 2)
@@ -72,7 +73,7 @@ Partial Public Class ViewerForm
         ViewerState.IconZoomIn = ViewerState.IconRotateLeft.Clone()
         ViewerState.IconRotateRight = ViewerState.IconRotateLeft.Clone()
         ViewerState.IconZoomOut = ViewerState.IconRotateLeft.Clone()
-        g = Graphics.FromImage(ViewerState.IconZoomOut)
+        g.Dispose() : g = Graphics.FromImage(ViewerState.IconZoomOut)
         txt = "<<" : sz = g.MeasureString(txt, fon1)
         ' Centers the text, then drops it 2 px. For a width of 30, cx = CInt(24 − 15) = 9.
         cx = CInt(vt / 2 - sz.Width / 2)
@@ -83,7 +84,7 @@ Partial Public Class ViewerForm
         g.DrawString(txt, fon1, br11, cx - 0, cy - 1)
         g.DrawString(txt, fon1, br11, cx - 0, cy + 1)
         g.DrawString(txt, fon1, br12, cx, cy)
-        g = Graphics.FromImage(ViewerState.IconZoomIn)
+        g.Dispose() : g = Graphics.FromImage(ViewerState.IconZoomIn)
         txt = ">>" : sz = g.MeasureString(txt, fon1)
         cx = CInt(vt / 2 - sz.Width / 2)
         cy = CInt(vt / 2 - sz.Height / 2 + 2)
@@ -92,7 +93,7 @@ Partial Public Class ViewerForm
         ' half a turn, so its arrows point the other way.
         g.RotateTransform(180)
         g.DrawImage(ViewerState.IconZoomOut, 0 - vt, 0 - vt, vt, vt)
-        g = Graphics.FromImage(ViewerState.IconRotateRight)
+        g.Dispose() : g = Graphics.FromImage(ViewerState.IconRotateRight)
         txt = "<" : sz = g.MeasureString(txt, fon1)
         txt = "＜" : sz = g.MeasureString(txt, fon1)
         cx = CInt(vt / 2 - sz.Width / 2)
@@ -104,17 +105,17 @@ Partial Public Class ViewerForm
         g.DrawString(txt, fon1, br13, cx, cy)
         ' IconRotateLeft already holds the bare disk, and the disk is symmetric, so the
         ' rotated copy of IconRotateRight lines up exactly over it.
-        g = Graphics.FromImage(ViewerState.IconRotateLeft)
+        g.Dispose() : g = Graphics.FromImage(ViewerState.IconRotateLeft)
         txt = ">>" : sz = g.MeasureString(txt, fon1)
         cx = CInt(vt / 2 - sz.Width / 2)
         cy = CInt(vt / 2 - sz.Height / 2 + 2)
         g.RotateTransform(180)
         g.DrawImage(ViewerState.IconRotateRight, 0 - vt, 0 - vt, vt, vt)
 
-        br11 = New SolidBrush(Color.Black)
-        fon1 = New Font(ViewerState.LabelFont.Name, 22 * ViewerState.LabelScale)
-        br1 = New SolidBrush(Color.Blue)
-        ViewerState.IconPlay = New Bitmap(vt, vt) : g = Graphics.FromImage(ViewerState.IconPlay)
+        br11.Dispose() : br11 = New SolidBrush(Color.Black)
+        fon1.Dispose() : fon1 = New Font(ViewerState.LabelFont.Name, 22 * ViewerState.LabelScale)
+        br1.Dispose() : br1 = New SolidBrush(Color.Blue)
+        g.Dispose() : ViewerState.IconPlay = New Bitmap(vt, vt) : g = Graphics.FromImage(ViewerState.IconPlay)
         txt = "速" : sz = g.MeasureString(txt, fon1)
         cx = 0 : cy = 0
         g.FillEllipse(br1, cx + 1, cy + 1, vt - 2, vt - 2)
@@ -127,8 +128,8 @@ Partial Public Class ViewerForm
         g.DrawString(txt, fon1, br11, cx - 0, cy - 1)
         g.DrawString(txt, fon1, br11, cx - 0, cy + 1)
         g.DrawString(txt, fon1, br13, cx, cy)
-        br1 = New SolidBrush(Color.Red)
-        ViewerState.IconPause = New Bitmap(vt, vt) : g = Graphics.FromImage(ViewerState.IconPause)
+        br1.Dispose() : br1 = New SolidBrush(Color.Red)
+        g.Dispose() : ViewerState.IconPause = New Bitmap(vt, vt) : g = Graphics.FromImage(ViewerState.IconPause)
         txt = "滑" : sz = g.MeasureString(txt, fon1)
         cx = 0 : cy = 0
         g.FillEllipse(br1, cx + 1, cy + 1, vt - 2, vt - 2)
@@ -141,6 +142,8 @@ Partial Public Class ViewerForm
         g.DrawString(txt, fon1, br11, cx - 0, cy - 1)
         g.DrawString(txt, fon1, br11, cx - 0, cy + 1)
         g.DrawString(txt, fon1, br13, cx, cy)
+        g.Dispose() : fon1.Dispose() : br1.Dispose()
+        br11.Dispose() : br12.Dispose() : br13.Dispose() : pn1.Dispose() : pn2.Dispose()
     End Sub
 
     Private Sub ResolveViewerPaths()
@@ -298,8 +301,11 @@ labelDraw:
         dot = New Bitmap(32, 32)
         g = Graphics.FromImage(dot)
         g.FillEllipse(Brushes.Black, 0, 0, 31, 31)
-        g.DrawEllipse(New Pen(Color.White, 2), 1, 1, 29, 29)
+        Using pnD As New Pen(Color.White, 2)
+            g.DrawEllipse(pnD, 1, 1, 29, 29)
+        End Using
         g.FillRectangle(Brushes.White, 15, 15, 2, 2)
+        g.Dispose()
         g = Graphics.FromImage(ViewerState.IconAbout)
         penW = CSng(5 / 96 * cs / 2)
         thinW = CSng(3 / 96 * cs / 2)
@@ -314,12 +320,12 @@ labelDraw:
                 y1 = CSng(Math.Sin(2 * Math.PI * k / 12) * 46 / 96 * cs)
                 x2 = CSng(x1 * 0.78)
                 y2 = CSng(y1 * 0.78)
-                g.DrawLine(New Pen(Color.FromArgb(255, 250, 250, 250), penW), x1 + cr, y1 + cr, x2 + cr, y2 + cr)
+                DrawLineWithPen(g, Color.FromArgb(255, 250, 250, 250), penW, x1 + cr, y1 + cr, x2 + cr, y2 + cr)
                 x3 = x1 * 46 / 47
                 y3 = y1 * 46 / 47
                 x2 = CSng(x1 * 0.8)
                 y2 = CSng(y1 * 0.8)
-                g.DrawLine(New Pen(Color.Black, thinW), x3 + cr, y3 + cr, x2 + cr, y2 + cr)
+                DrawLineWithPen(g, Color.Black, thinW, x3 + cr, y3 + cr, x2 + cr, y2 + cr)
             Next
         End If
         dtm = Now
@@ -342,6 +348,7 @@ labelDraw:
             g.DrawString(txt, fon1, br1, x3, y3 - 1)
             g.DrawString(txt, fon1, br1, x3, y3 + 1)
             g.DrawString(txt, fon1, Brushes.Black, x3, y3)
+            fon1.Dispose()
         End If
         sc = CSng(cs / 96)
         ' The hands and the time text both use Now plus one second, not Now.
@@ -377,10 +384,11 @@ labelDraw:
         ' The hands are drawn in three passes: a black core, then a wider translucent white
         ' halo, then a thinner black line on top. Together these give a dark hand with a light
         ' fringe.
-        g.DrawLine(New Pen(Color.Black, 3), x1 + cr, y1 + cr, x2 + cr, y2 + cr)
+        DrawLineWithPen(g, Color.Black, 3, x1 + cr, y1 + cr, x2 + cr, y2 + cr)
         pnH = New Pen(Color.FromArgb(100, 255, 255, 255), penW + 2)
         g.DrawLine(pnH, hx1 + cr, hy1 + cr, hx2 + cr, hy2 + cr)
-        g.DrawLine(New Pen(Color.Black, thinW + 2), x1 + cr, y1 + cr, x2 + cr, y2 + cr)
+        pnH.Dispose()
+        DrawLineWithPen(g, Color.Black, thinW + 2, x1 + cr, y1 + cr, x2 + cr, y2 + cr)
         ln = 40
         ln *= sc
         x1 = CSng(Math.Sin(2 * Math.PI * mm / 60) * ln)
@@ -391,13 +399,15 @@ labelDraw:
         hy1 = CSng(-Math.Cos(2 * Math.PI * mm / 60) * (ln + 1))
         hx2 = CSng(-hx1 * 0.1 * (ln + 9) / ln)
         hy2 = CSng(-hy1 * 0.1 * (ln + 9) / ln)
-        g.DrawLine(New Pen(Color.Black, 3), x1 + cr, y1 + cr, x2 + cr, y2 + cr)
+        DrawLineWithPen(g, Color.Black, 3, x1 + cr, y1 + cr, x2 + cr, y2 + cr)
         pnM = New Pen(Color.FromArgb(100, 255, 255, 255), penW)
         g.DrawLine(pnM, hx1 + cr, hy1 + cr, hx2 + cr, hy2 + cr)
-        g.DrawLine(New Pen(Color.Black, thinW), x1 + cr, y1 + cr, x2 + cr, y2 + cr)
+        pnM.Dispose()
+        DrawLineWithPen(g, Color.Black, thinW, x1 + cr, y1 + cr, x2 + cr, y2 + cr)
         dw = CSng(2 * sc)
         ' The 32×32 dot bitmap is scaled down to a square 4·sc wide, centered on the hub.
         g.DrawImage(dot, cr - dw, cr - dw, dw + dw, dw + dw)
+        dot.Dispose()
         ' The second hand is drawn only when pinned and not moving. Its tail is 20% of its
         ' length.
         If Not ViewerState.ViewerWindowInstance.IsMoving AndAlso ViewerState.IsPinned Then
@@ -411,10 +421,11 @@ labelDraw:
             hy1 = CSng(-Math.Cos(2 * Math.PI * ss / 60) * (ln + 1))
             hx2 = CSng(-hx1 * 0.2)
             hy2 = CSng(-hy1 * 0.2)
-            g.DrawLine(New Pen(Color.Red, 1), x1 + cr, y1 + cr, x2 + cr, y2 + cr)
+            DrawLineWithPen(g, Color.Red, 1, x1 + cr, y1 + cr, x2 + cr, y2 + cr)
             pnS = New Pen(Color.FromArgb(100, 255, 255, 255), 3)
             g.DrawLine(pnS, hx1 + cr, hy1 + cr, hx2 + cr, hy2 + cr)
-            g.DrawLine(New Pen(Color.Red, 1), x1 + cr, y1 + cr, x2 + cr, y2 + cr)
+            pnS.Dispose()
+            DrawLineWithPen(g, Color.Red, 1, x1 + cr, y1 + cr, x2 + cr, y2 + cr)
         End If
         ty = CInt(55 / 96 * cs)
         If ViewerState.IsAnchored And showTime Then
@@ -446,12 +457,20 @@ labelDraw:
             g.DrawString(txt2, fon2, br1, x3, y3 - 1)
             g.DrawString(txt2, fon2, br1, x3, y3 + 1)
             g.DrawString(txt2, fon2, Brushes.Black, x3, y3)
+            fon2.Dispose()
         End If
+        g.Dispose() : br1.Dispose()
         ViewerState.IsLegacyMode = legacy
         ViewerState.IsPrecise = precise
         ViewerState.IsAnchored = anchored
         ViewerState.IsPinned = pinned
         ViewerState.IsStretched = stretched
+    End Sub
+
+    Private Shared Sub DrawLineWithPen(ByVal g As Graphics, ByVal c As Color, ByVal w As Single, ByVal x1 As Single, ByVal y1 As Single, ByVal x2 As Single, ByVal y2 As Single)
+        Using pn As New Pen(c, w)
+            g.DrawLine(pn, x1, y1, x2, y2)
+        End Using
     End Sub
 
     Public Sub LoadFontNames()
@@ -494,8 +513,10 @@ labelDraw:
                 Catch ex
                     ok = False
                 End Try
+                fon1.Dispose()
             End If
         Next
+        g.Dispose() : bmp.Dispose()
         ViewerState.CommandLabel = ViewerState.LabelFont.Name
     End Sub
 
