@@ -217,8 +217,8 @@ PPP:
 
         ' These two values fill the third and fourth fields, which CheckCacheFreshness compares
         ' with the screen width and height.
-        rct.Width = ViewerState.CurrentIndex
-        rct.Height = ViewerState.TotalCount
+        rct.Width = My.Computer.Screen.Bounds.Width
+        rct.Height = My.Computer.Screen.Bounds.Height
 
         Dim pathT As String
 
