@@ -444,7 +444,7 @@ UseDefaults:
         Return
 UseDefaults:
         ViewerState.WatcherInstance.ResetPalette()
-        SaveSettings2()
+        SaveGrid()
     End Sub
 
     Public Sub SaveGrid()
