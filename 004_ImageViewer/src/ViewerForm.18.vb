@@ -21,7 +21,7 @@ Partial Public Class ViewerForm
         Dim Wd As String
         ' Weekday with vbSunday counts Sunday as 1 through Saturday as 7.
         Wd = Weekday(T1, vbSunday) '１（日曜日）から７（土曜日）の整数値を返す
-        Youbi = WeekdayName(CInt(Wd), True, FirstDayOfWeek.System)
+        Youbi = WeekdayName(CInt(Wd), True, FirstDayOfWeek.Sunday)
         Dim ans$
         ans = Y & "/" & M & "/" & d & "(" & Youbi & ") " & H & ":" & Min & ":" & S
 
@@ -214,7 +214,7 @@ Partial Public Class ViewerForm
             Catch ex As Exception
             End Try
 
-            If check1 = ViewerState.FilterName And check2 = ViewerState.PresetName And check2 = "" Then
+            If check1 = ViewerState.FilterName And check2 = ViewerState.PresetName Then
                 ViewerState.ThumbnailInstance.StartIndex = ViewerState.ThumbnailInstance.StartIndex
                 ViewerState.ThumbnailInstance.CurrentIndex = i
                 ViewerState.ThumbnailInstance.MatchIndex = i
@@ -346,6 +346,9 @@ Partial Public Class ViewerForm
                 ViewerState.ThumbnailInstance.FileKinds(L4) = fileKind1
                 ' IsGridShaded stays True only while every file read so far has kind 0.
                 If fileKind1 <> 0 Then ViewerState.IsGridShaded = False
+                If L4 > ViewerState.ThumbnailInstance.FilePaths.Length - 10 And fileKind1 >= 0 And fileKind1 <= 5 Then
+                    ViewerState.ThumbnailInstance.KindCounts(fileKind1) += 1
+                End If
                 Dim iSecFim As Integer
                 iSecFim = Now.Second()
                 If _lastLoadSecond <> iSecFim Then
@@ -377,6 +380,9 @@ Partial Public Class ViewerForm
                 path2 = ViewerState.ThumbnailInstance.FilePaths(任意の)
                 fileKind2 = ViewerState.ZoomInstance.ReadFileInfo(path2)
                 If fileKind2 <> 0 Then ViewerState.IsGridShaded = False
+                If 任意の < 10 And fileKind2 >= 0 And fileKind2 <= 5 Then
+                    ViewerState.ThumbnailInstance.KindCounts(fileKind2) += 1
+                End If
                 ViewerState.ThumbnailInstance.FileKinds(任意の) = fileKind2
                 Dim iSecFim As Integer
                 iSecFim = Now.Second()
