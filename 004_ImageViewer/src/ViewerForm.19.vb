@@ -165,6 +165,8 @@ step1:
         Dim newb As New System.Drawing.Bitmap(v.Height, v.Width)
         Dim g As Graphics
         g = Graphics.FromImage(newb)
+        g.Dispose()
+        newb.Dispose()
 
         kks = 0
 
@@ -404,11 +406,11 @@ step1:
             Select Case ViewerState.BorderWidth
 
                 Case 0
-                    grp.FillRectangle(New SolidBrush(Color.White), 0, 0, im.Width, im.Height)
+                    grp.FillRectangle(Brushes.White, 0, 0, im.Width, im.Height)
                 Case 1
-                    grp.FillRectangle(New SolidBrush(Color.Black), 0, 0, im.Width, im.Height)
+                    grp.FillRectangle(Brushes.Black, 0, 0, im.Width, im.Height)
                 Case 2
-                    grp.FillRectangle(New SolidBrush(Color.LightGray), 0, 0, im.Width, im.Height)
+                    grp.FillRectangle(Brushes.LightGray, 0, 0, im.Width, im.Height)
             End Select
 
         End If
@@ -430,6 +432,8 @@ step1:
 
         Dim rct3 As New Rectangle(0, 0, im.Width, im.Height)
         grp.DrawImage(im, rct3, 0, 0, im.Width, im.Height, GraphicsUnit.Pixel, ia)
+        grp.Dispose()
+        ia.Dispose()
 
         Dim fnm As String = System.IO.Path.GetFileName(z)
 
@@ -460,6 +464,7 @@ step1:
 
             Exit Do
         Loop
+        bl4.Dispose()
 
         ' Reached only after six failures; a successful save leaves wk below 6.
         If wk >= 6 Then
@@ -796,9 +801,12 @@ step1:
         Dim cm As New ColorMatrix()
 
         grp.DrawImage(ise, rct1, 0, 0, ise.Width, ise.Height, GraphicsUnit.Pixel, ia)
+        grp.Dispose()
+        ia.Dispose()
 
         ' ise is ByRef, so the caller's variable now refers to the new bitmap.
         ise = odm.Clone
+        odm.Dispose()
 
 
         _isApplyingColorKey = False
