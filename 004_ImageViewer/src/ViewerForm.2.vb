@@ -291,6 +291,8 @@ Partial Public Class ViewerForm
 
         ' On XP, startup stops here, before the layout, transparency and window-style steps.
         If ViewerState.LabelText = "XP" Then
+            ViewerState.ViewerWindowInstance.Suspended = False
+            ViewerState.SecondViewerInstance.Suspended = False
             Exit Sub
         End If
 
@@ -567,6 +569,8 @@ Partial Public Class ViewerForm
 
         ' A dirty state hands over to the drawing prompt, and every later startup step is skipped.
         If _isDirty Then
+            ViewerState.ViewerWindowInstance.Suspended = False
+            ViewerState.SecondViewerInstance.Suspended = False
             ShowDrawPrompt(sender, e)
             Exit Sub
         End If
