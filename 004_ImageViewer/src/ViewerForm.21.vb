@@ -85,9 +85,9 @@ RetryRead:
             FileOpen(fileNumber, stateFile, OpenMode.Input)
             stage = 1
             ' Two values in the order WriteStateFile prints them: the folder, then the flag.
-            Input(fileNumber, savedFolder)
+            savedFolder = LineInput(fileNumber)
             stage = 2
-            Input(fileNumber, savedFlag)
+            savedFlag = LineInput(fileNumber)
             stage = 3
             FileClose(fileNumber)
             stage = 4
@@ -177,7 +177,8 @@ RetryWrite:
             Dim seconds As Long = currentTime.Second - _startTime.Second
             Dim minutes As Long = currentTime.Minute - _startTime.Minute
             Dim hours As Long = currentTime.Hour - _startTime.Hour
-            Dim totalMilliseconds As Long = milliseconds + seconds * 1000 + minutes * 60 * 1000 + hours * 3600 * 1000
+            Dim days As Long = (currentTime.Date - _startTime.Date).Days
+            Dim totalMilliseconds As Long = milliseconds + seconds * 1000 + minutes * 60 * 1000 + hours * 3600 * 1000 + days * 86400 * 1000
             If showMessage = True Then
                 ViewerState.ShowMessage("差 = " & totalMilliseconds & " ミリ秒")
             End If
@@ -214,7 +215,10 @@ RetryWrite:
                 Dim offset As Integer = (size - drawWidth) / 2
                 canvas.DrawImage(ViewerState.ImageHover, offset, 0, drawWidth, drawHeight)
             End If
+            canvas.Dispose()
         Catch ex As Exception
+            canvas.Dispose()
+            _thumbnail.Dispose()
             _thumbnail = ViewerState.IconNormal.Clone
         End Try
     End Sub
@@ -226,7 +230,9 @@ RetryWrite:
         Dim size As Integer = TranslucentIconMenuItem.Height - 1
         e.Graphics.FillRectangle(Brushes.White, 0, 0, size, size)
         e.Graphics.DrawImage(_thumbnail, 0, 0, size, size)
-        e.Graphics.DrawRectangle(New Pen(Color.FromArgb(50, 0, 0, 0)), 0, 0, size, size)
+        Using borderPen As New Pen(Color.FromArgb(50, 0, 0, 0))
+            e.Graphics.DrawRectangle(borderPen, 0, 0, size, size)
+        End Using
     End Sub
     ''' <summary>
     ''' Seeds the save folder with mask templates once, only while the destination folder is absent.
@@ -673,7 +679,10 @@ ShowAndRestart:
             Dim offset As Integer = (source.Width - source.Height) / 2
             Try
                 canvas.DrawImage(source, -offset, 0, source.Width, source.Height)
+                canvas.Dispose()
             Catch ex As Exception
+                canvas.Dispose()
+                image.Dispose()
                 image = ViewerState.IconNormal.Clone
             End Try
         Else
@@ -684,10 +693,14 @@ ShowAndRestart:
             ViewerState.LayoutRows = source.Width
             Try
                 canvas.DrawImage(source, 0, -offset, source.Width, source.Height)
+                canvas.Dispose()
             Catch ex As Exception
+                canvas.Dispose()
+                image.Dispose()
                 image = ViewerState.IconNormal.Clone
             End Try
         End If
+        source.Dispose()
     End Sub
     Private Sub HandleMenuDisable(ByVal sender As Object, ByVal e As EventArgs) Handles StartUnlockedMenuItem.Click
         ViewerState.CanvasInstance.StartCanvas()
