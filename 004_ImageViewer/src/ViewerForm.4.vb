@@ -27,31 +27,40 @@ Partial Public Class ViewerForm
         ' Two extra pixels make room for the text drawn at offset (1,1). Width and height come
         ' from rounding the measured Single to Integer.
         IconFocus = New Bitmap(txt_w + 2, txt_h + 2)
+        g.Dispose()
         g = Graphics.FromImage(IconFocus)
         g.FillRectangle(Brushes.White, 0, 0, txt_w, txt_h)
         g.DrawString(txt, FONT_FONT, Brushes.Blue, 1, 1)
 
         ' The second notice is measured with the same font on a graphics object from the new
         ' IconFocus. Only its size matters, so drawing with it would change nothing.
+        g.Dispose()
         g = Graphics.FromImage(IconFocus)
         txt = "画像を非透過にしました" & vbCrLf & "透過はタスクバークリック"
         oTextSize = g.MeasureString(txt, FONT_FONT)
         txt_w = oTextSize.Width
         txt_h = oTextSize.Height
         IconWarning = New Bitmap(txt_w + 2, txt_h + 2)
+        g.Dispose()
         g = Graphics.FromImage(IconWarning)
         g.FillRectangle(Brushes.White, 0, 0, txt_w, txt_h)
         g.DrawString(txt, FONT_FONT, Brushes.Red, 1, 1)
+        g.Dispose()
+        FONT_FONT.Dispose()
         g = Graphics.FromImage(IconWarning)
 
         ' The inset becomes 6, so the cross runs from (6,6) to (42,42) on the 48-pixel icon.
         Dim sentou As Integer = 3
         sentou *= 2
         IconLarge = New Bitmap(48, 48)
+        g.Dispose()
         g = Graphics.FromImage(IconLarge)
         g.FillRectangle(Brushes.Blue, 0, 0, 100, 100)
-        g.DrawLine(New Pen(Color.Yellow, 6), 0 + sentou, 0 + sentou, 48 - sentou, 48 - sentou)
-        g.DrawLine(New Pen(Color.Yellow, 6), 48 - sentou, 0 + sentou, 0 + sentou, 48 - sentou)
+        Dim sentouPen As New Pen(Color.Yellow, 6)
+        g.DrawLine(sentouPen, 0 + sentou, 0 + sentou, 48 - sentou, 48 - sentou)
+        g.DrawLine(sentouPen, 48 - sentou, 0 + sentou, 0 + sentou, 48 - sentou)
+        sentouPen.Dispose()
+        g.Dispose()
 
         ' When a saved file exists at LayoutText, the saved button images are loaded instead and
         ' nothing below is drawn. Only IconFocus, IconWarning and IconLarge are always redrawn.
@@ -328,7 +337,7 @@ Partial Public Class ViewerForm
         g.FillRectangle(New SolidBrush(Color.White), 0, 0, 48, 48)
         g.FillEllipse(New SolidBrush(Color.Blue), 0, 0, 48, 48)
         g.FillRectangle(New SolidBrush(Color.Blue), 0, 0, 48, 48)
-        g.DrawRectangle(New Pen(Color.White), 0, 0, 47, 48)
+        g.DrawRectangle(New Pen(Color.White), 0, 0, 47, 47)
         For dai = 0 To 3
             rang = 90 / 180 * Math.PI * (dai + 0.5)
             Dim p1x As Integer = 24 + Math.Cos(rang) * 5
@@ -662,6 +671,7 @@ Partial Public Class ViewerForm
 
         ' Composing and saving the button images runs only on the full draw path: no file at
         ' LayoutText and the first call for this form.
+        g.Dispose()
         DrawButtonImages()
         SaveButtonImage()
 
