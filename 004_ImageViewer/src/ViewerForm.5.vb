@@ -399,7 +399,7 @@ Partial Public Class ViewerForm
             ViewerState.PaddingRight = CInt((fullWidth - ViewerState.MarginLeft) / 2 + ViewerState.UndoDepth)
         Else
             ViewerState.PaddingRight = 0 + ViewerState.UndoDepth
-            ViewerState.PaddingBottom = CInt((screenHeight - ViewerState.MarginTop) / 2 + ViewerState.RedoDepth)
+            ViewerState.PaddingBottom = CInt((fullHeight - ViewerState.MarginTop) / 2 + ViewerState.RedoDepth)
         End If
 
 
@@ -684,6 +684,7 @@ Partial Public Class ViewerForm
 
         tempgra3.DrawImage(ViewerState.IconMaximize, 0 + (16 * 3) * 6 + 16, 16 * 3 * 3)
         tempgra3.DrawImage(ViewerState.IconRestore, 0 + (16 * 3) * 7 + 16, 16 * 3 * 3)
+        tempgra3.Dispose()
 
         ' CreateDirectory also creates any missing parent folders.
         Dim pathname As String = Path.GetDirectoryName(ViewerState.LayoutText)
@@ -715,6 +716,7 @@ Partial Public Class ViewerForm
             Exit While
 
         End While
+        tempbitmap.Dispose()
     End Sub
 
 #End Region
