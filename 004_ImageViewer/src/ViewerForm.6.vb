@@ -60,7 +60,7 @@ Partial Public Class ViewerForm
         Static 処理中 As Boolean = False
         ' This flag is a Static local that is set here and never cleared. Only the first call that
         ' passes validation cuts the icons; later calls stop here.
-        If 処理中 = True Then Exit Sub
+        If 処理中 = True Then bp.Dispose() : Exit Sub
         処理中 = True
 
         Dim st As Integer = Now.Second * 1000 + Now.Millisecond
@@ -105,8 +105,11 @@ Partial Public Class ViewerForm
         If System.IO.File.Exists(ViewerState.ManualTxtName) = True Then
             ViewerState.IconUndo = New Bitmap(48, 48)
             Dim gr = Graphics.FromImage(ViewerState.IconUndo) : gr.FillRectangle(System.Drawing.Brushes.Lime, 0, 0, 48, 48)
-            Dim g As Bitmap = Icon.ExtractAssociatedIcon(ViewerState.ManualTxtName).ToBitmap
+            Dim ico As System.Drawing.Icon = System.Drawing.Icon.ExtractAssociatedIcon(ViewerState.ManualTxtName)
+            Dim g As Bitmap = ico.ToBitmap
+            ico.Dispose()
             gr.DrawImage(g, 0, 0, 48, 48)
+            g.Dispose() : gr.Dispose()
         End If
 
         ' The size is 9 points times LabelScale, so a scale of 1.5 gives 13.5.
@@ -131,8 +134,10 @@ Partial Public Class ViewerForm
         gfx.DrawString(s1, fnt, poyb, ix - 0, iy + 1)
         gfx.DrawString(s1, fnt, poyw, ix, iy)
 
+        gfx.Dispose()
         gfx = Graphics.FromImage(ViewerState.IconFolder)
         gfx.DrawString(s1, fnt, poyw, ix, iy)
+        gfx.Dispose() : fnt.Dispose() : poyb.Dispose() : poyw.Dispose()
 
         '============================================================================
         '=============================================================================
@@ -164,11 +169,14 @@ Partial Public Class ViewerForm
         Dim rectg As New Rectangle(0, 0, aaa, bbb)
         Dim graph As Graphics = Graphics.FromImage(ViewerState.IconPrevious)
         graph.DrawImage(ViewerState.IconRotateLeft, rectg, 0, 0, aaa, bbb, GraphicsUnit.Pixel, ia)
+        graph.Dispose()
         graph = Graphics.FromImage(ViewerState.IconNext)
         graph.DrawImage(ViewerState.IconRotateRight, rectg, 0, 0, aaa, bbb, GraphicsUnit.Pixel, ia)
+        graph.Dispose() : ia.Dispose()
         '============================================================================
         '=============================================================================
         Dim et As Integer = Now.Second * 1000 + Now.Millisecond
+        bp.Dispose()
         Exit Sub
 
 ボタン画像作り直し:
@@ -206,23 +214,29 @@ Partial Public Class ViewerForm
             pte = Rnd() * 250
             pte = Rnd() * 250
             ' st is never assigned, so the blue channel is always 0.
-            gfx.FillRectangle(New SolidBrush(Color.FromArgb(255, ivx, pte, st)), 0, 0, 400, 300)
+            Dim bgb As New SolidBrush(Color.FromArgb(255, ivx, pte, st))
+            gfx.FillRectangle(bgb, 0, 0, 400, 300)
+            bgb.Dispose()
 
             ivx = Rnd() * 100 + 150
             pte = Rnd() * 250
             pte = Rnd() * 250
             ' Pads to four digits, so 7 gives "0007".
             Dim ct As String = Microsoft.VisualBasic.Right("0000" & i, 4)
-            Dim si As SizeF = gfx.MeasureString(ct, New Font(" ", 99, FontStyle.Bold))
+            Dim fnt As New Font(" ", 99, FontStyle.Bold)
+            Dim wb As New SolidBrush(Color.FromArgb(255, 255, 255, 255))
+            Dim cb As New SolidBrush(Color.FromArgb(255, ivx, pte, st))
+            Dim si As SizeF = gfx.MeasureString(ct, fnt)
             gfx.FillRectangle(System.Drawing.Brushes.White, 0, 0, si.Width, si.Height)
-            gfx.DrawString(ct, New Font(" ", 99, FontStyle.Bold), New SolidBrush(Color.FromArgb(255, 255, 255, 255)), 2, 1)
-            gfx.DrawString(ct, New Font(" ", 99, FontStyle.Bold), New SolidBrush(Color.FromArgb(255, 255, 255, 255)), 0, 1)
-            gfx.DrawString(ct, New Font(" ", 99, FontStyle.Bold), New SolidBrush(Color.FromArgb(255, 255, 255, 255)), 1, 2)
-            gfx.DrawString(ct, New Font(" ", 99, FontStyle.Bold), New SolidBrush(Color.FromArgb(255, 255, 255, 255)), 1, 0)
-            gfx.DrawString(ct, New Font(" ", 99, FontStyle.Bold), New SolidBrush(Color.FromArgb(255, ivx, pte, st)), 1, 1)
+            gfx.DrawString(ct, fnt, wb, 2, 1)
+            gfx.DrawString(ct, fnt, wb, 0, 1)
+            gfx.DrawString(ct, fnt, wb, 1, 2)
+            gfx.DrawString(ct, fnt, wb, 1, 0)
+            gfx.DrawString(ct, fnt, cb, 1, 1)
 
             Dim fl As String = fld & "\" & ct & ".png"
             cv.Save(fl)
+            wb.Dispose() : cb.Dispose() : fnt.Dispose() : gfx.Dispose() : cv.Dispose()
         Next
         '===============================================================================
     End Sub
@@ -371,6 +385,7 @@ Partial Public Class ViewerForm
         Dim gra As Graphics
         gra = Graphics.FromImage(New_b)
         gra.DrawImage(ban, 0, 0, New_b.Width, New_b.Height)
+        gra.Dispose()
         ban = New_b.Clone
         New_b.Dispose()
         ViewerState.IconHelp = ban.Clone
