@@ -332,6 +332,7 @@ nexx:
                 UsingFallbackImage = True
                 ViewerState.IsCursorCustom = False
                 ViewerState.IsLoadFailed = True
+                _isLoading = False
             End Try
 
         End If
@@ -567,6 +568,7 @@ jump9990:
             End Try
         End If
 
+        g1.Dispose()
         bmp.Dispose()
 
         Dim ho As String
