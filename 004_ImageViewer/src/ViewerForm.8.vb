@@ -171,6 +171,7 @@ Partial Public Class ViewerForm
 
         ' ImageHover now holds a drawn copy, so P2 is no longer needed.
         P2.Dispose()
+        gr.Dispose()
 
         '　初期表示じゃない場合
         If UsingFallbackImage = True Then
