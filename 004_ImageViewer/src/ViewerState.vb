@@ -832,6 +832,7 @@ Module ViewerState
         StatusLogInstance.QueueMessage(message, style)
         Dim timerForm As New ExitTimerForm
         timerForm.ShowDialog()
+        timerForm.Dispose()
         Dim result As MsgBoxResult = StatusLogInstance.Result
         Return result
     End Function
@@ -841,6 +842,7 @@ Module ViewerState
         StatusLogInstance.QueueMessageWithPrompt(message, style, prompt)
         Dim timerForm As New ExitTimerForm
         timerForm.ShowDialog()
+        timerForm.Dispose()
         Dim result As MsgBoxResult = StatusLogInstance.Result
         Return result
     End Function
@@ -853,6 +855,7 @@ Module ViewerState
         StatusLogInstance.QueueInfoMessage(message)
         Dim timerForm As New ExitTimerForm
         timerForm.ShowDialog()
+        timerForm.Dispose()
     End Sub
 
     ''' <summary>
@@ -865,6 +868,7 @@ Module ViewerState
         StatusLogInstance.QueueMessage(message, style)
         Dim timerForm As New ExitTimerForm
         timerForm.ShowDialog()
+        timerForm.Dispose()
         Dim result As MsgBoxResult = StatusLogInstance.Result
         Return result
     End Function
@@ -875,6 +879,7 @@ Module ViewerState
         StatusLogInstance.QueueMessageWithPrompt(message, style, prompt)
         Dim timerForm As New ExitTimerForm
         timerForm.ShowDialog()
+        timerForm.Dispose()
         Dim result As MsgBoxResult = StatusLogInstance.Result
         Return result
     End Function
@@ -885,6 +890,7 @@ Module ViewerState
         StatusLogInstance.QueueInfoMessage(message)
         Dim timerForm As New ExitTimerForm
         timerForm.ShowDialog()
+        timerForm.Dispose()
     End Sub
 
     ''' <summary>
@@ -896,6 +902,7 @@ Module ViewerState
         StatusLogInstance.QueueMessage(message, style)
         Dim timerForm As New ExitTimerForm
         timerForm.ShowDialog()
+        timerForm.Dispose()
         Dim result As MsgBoxResult = StatusLogInstance.Result
         Return result
     End Function
@@ -905,6 +912,7 @@ Module ViewerState
         StatusLogInstance.QueueMessageWithPrompt(message, style, prompt)
         Dim timerForm As New ExitTimerForm
         timerForm.ShowDialog()
+        timerForm.Dispose()
         Dim result As MsgBoxResult = StatusLogInstance.Result
         Return result
     End Function
@@ -914,6 +922,7 @@ Module ViewerState
         StatusLogInstance.QueueInfoMessage(message)
         Dim timerForm As New ExitTimerForm
         timerForm.ShowDialog()
+        timerForm.Dispose()
     End Sub
 
     Public Sub CheckTimeAlarm()
@@ -970,8 +979,15 @@ Module ViewerState
                 ' With Wait set to True, Shell blocks until the decoder exits, with no timeout, so
                 ' the existence check below sees finished output. Every WebP load writes the same
                 ' OutWebp.png in WebpFolder.
+                Try
+                    If System.IO.File.Exists(一旦回避するファイルのフルパス) Then
+                        System.IO.File.Delete(一旦回避するファイルのフルパス)
+                    End If
+                Catch ex As Exception
+                    IsLoadFailed = True
+                End Try
                 Shell(CmdL, AppWinStyle.MinimizedNoFocus, True)
-                If System.IO.File.Exists(一旦回避するファイルのフルパス) Then
+                If IsLoadFailed = False AndAlso System.IO.File.Exists(一旦回避するファイルのフルパス) Then
                     Try
                         作成時使用ロード用画像 = System.Drawing.Image.FromFile(一旦回避するファイルのフルパス)
                         IsLoadFailed = False
@@ -1023,6 +1039,7 @@ Module ViewerState
         ' image's DPI.
         Dim 作成時不可視処理 As Graphics = Graphics.FromImage(作成時不可視ビット)
         作成時不可視処理.DrawImage(作成時使用ロード用画像, 0, 0, 作成時使用ロード用画像.Width, 作成時使用ロード用画像.Height)
+        作成時不可視処理.Dispose()
         作成時使用ロード用画像.Dispose()
         Return 作成時不可視ビット
 
@@ -1098,7 +1115,7 @@ Module ViewerState
         生成時オプション = " -q " & EncoderQuality.ToString & " -o "
         Try
             ' Old output is removed first so the existence check after encoding refers to this
-            ' run. A failed delete is ignored.
+            ' run. A failed delete ends the method with False.
             Try
                 If System.IO.File.Exists(配置画像のフルパス) Then
                     System.IO.File.Delete(配置画像のフルパス)
@@ -1107,6 +1124,7 @@ Module ViewerState
                 If Webp生成初期に無視指示フラグ Then
                     MsgBox("WebPファイルの初期削除で失敗しました")
                 End If
+                Return False
             End Try
             変換する画像.Save(作成するファイルのフルパス, Imaging.ImageFormat.Png)
 
@@ -1195,6 +1213,7 @@ Module ViewerState
                 If Webp生成初期に無視指示フラグ Then
                     MsgBox("WebPファイルの初期削除で失敗しました")
                 End If
+                Return False
             End Try
             Try
                 ' The source file is copied byte for byte under the .png work name, not
@@ -1204,6 +1223,7 @@ Module ViewerState
                 If Webp生成初期に無視指示フラグ Then
                     MsgBox("WebPファイルの初期コピーに失敗しました")
                 End If
+                Return False
             End Try
 
             Dim ダブル引用符 As String = Chr(34)
