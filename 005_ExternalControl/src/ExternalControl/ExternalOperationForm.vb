@@ -79,7 +79,7 @@ Public Class ExternalOperationForm
 
         Dim 初期設定確認 As Boolean = True
         If 初期設定確認 Then
-            Dim 初期設定ファイル As String = 外部操作設定用の文字列 & "\" & "初期設定" & 外部操作拡張子
+            Dim 初期設定ファイル As String = 外部操作設定用の文字列 & "\" & "0初期設定" & 外部操作拡張子
             ' When the file is missing, the sample scripts are written. WriteAllText replaces any
             ' file of the same name.
             If Not System.IO.File.Exists(初期設定ファイル) Then
@@ -257,6 +257,7 @@ Public Class ExternalOperationForm
             ' value everything after it. Keys not listed below, such as touka, clock, color and
             ' commented lines like "//x" or "'touka", fall through and are ignored.
             Dim 位置 As Integer = InStr(行, "=", CompareMethod.Text)
+            If 位置 < 1 Then Continue For
             Dim キー As String = Mid(行, 1, 位置 - 1)
             Dim 値 = Mid(行, 位置 + 1, Len(行) - 位置)
             Select Case キー
@@ -321,8 +322,8 @@ Public Class ExternalOperationForm
             _tiled = False
             _rotated = False
             _flipped = False
-            表示幅 = 画像.Width * 初期値サイズ
-            表示高さ = 画像.Height * 初期値サイズ
+            表示幅 = 画像.Width * 初期値サイズ / 100
+            表示高さ = 画像.Height * 初期値サイズ / 100
 
         ElseIf 0 <= 初期値デスクトップサイズ Then
             _stretchFixedX = False
@@ -334,7 +335,7 @@ Public Class ExternalOperationForm
             現在の変数デスクトップ幅 = _screenWidth
             現在の変数デスクトップ高さ = _screenHeight
 
-            表示幅 = 現在の変数デスクトップ幅 - ((16 + 8)) '少し小さくする
+            表示幅 = (現在の変数デスクトップ幅 - ((16 + 8))) * 初期値デスクトップサイズ / 100 '少し小さくする
             表示高さ = 画像.Height / 画像.Width * 表示幅
 
         End If
@@ -549,6 +550,7 @@ Public Class ExternalOperationForm
         If ファイル一覧.Length <= 0 Then
             FileComboBox.Enabled = False
         Else
+            FileComboBox.Enabled = True
             For i As Integer = 0 To ファイル一覧.Length - 1 Step 1
                 Dim パス As String
                 Dim 名前 As String
@@ -569,6 +571,7 @@ Public Class ExternalOperationForm
         名前 = FileComboBox.SelectedItem.ToString
         パス = 外部操作設定用の文字列 & "\" & 名前
         If System.IO.File.Exists(パス) Then '存在する時
+            DeleteButton.Enabled = True
             TextBoxEdit.Text = System.IO.File.ReadAllText(パス)
             '即フラグチェック
             If InstantCheckBox.Checked Then
@@ -788,7 +791,7 @@ Public Class ExternalOperationForm
             Dim 拡張子 As String
             拡張子 = System.IO.Path.GetExtension(ファイル一覧(j))
             If Not 拡張子 = "" Then
-                If 拡張子 = ".dat" Then
+                If 拡張子.ToLower = ".dat" Then
                     Dim 番号文字 As String = ""
                     Dim 番号 As Integer = 1
                     Dim 基本名 As String
