@@ -72,8 +72,9 @@ Public Class ReadWriteForm
                     _listWriter.WriteLine(元URL入)
                     書込数 = 書込数 + 1
                 Catch ex As Exception
-                    ' A failed write ends the loop, and the remaining entries are not written.
-                    Exit For
+                    ' A failed write closes the file and passes the error on to the caller.
+                    _listWriter.Close()
+                    Throw
                 End Try
 
                 ProgressLabel.Text = "+" & 書込数 & "/" & 全体数 & vbCrLf & 元URL入
@@ -102,6 +103,7 @@ Public Class ReadWriteForm
                 ' on a multiple of 20.
                 If カウント Mod 20 = 0 Then
                     System.Windows.Forms.Application.DoEvents()
+                    If _quitRequested Then Exit For
                 End If
             End If
         Next
