@@ -267,13 +267,14 @@ EXITLOADQA:
         Dim tmstart As System.DateTime = Now
         StatusLabel.Text = "一覧保存"
         Dim cntSave As Integer = AppState.EntryCount
+        Dim itmp As Integer = 0
         _listWriter = My.Computer.FileSystem.OpenTextFileWriter(_listFilePath, True, System.Text.Encoding.Unicode)
+        Try
         _listWriter.WriteLine(strHeaderText)
         _listWriter.WriteLine(strHeaderText2)
         ' The reader skips this line and takes the next one as the number of path lines.
         _listWriter.WriteLine(cntSave)
         _listWriter.WriteLine(cntchecked)
-        Dim itmp As Integer = 0
         Dim i1 As Integer
         For i1 = 1 To cntSave
             Dim s1 = AppState.Entries(i1).FileName
@@ -319,7 +320,9 @@ EXITLOADQA:
         ' The reader stops at "END" even if fewer lines than the count were written.
         _listWriter.WriteLine("END")
 
-        _listWriter.Close()
+        Finally
+            _listWriter.Close()
+        End Try
         ' A mismatch means checked files were missing or a write failed.
         If cntchecked <> itmp Then
             MsgBox("保存が正常にできませんでした")
