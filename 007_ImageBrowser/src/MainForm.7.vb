@@ -15,6 +15,7 @@ Partial Public Class MainForm
         Dim destfilename As String = ""
         Dim num As Integer = 0
         Dim num_cp As Integer = 0
+        Dim copyerror As String = ""
         For i As Integer = 1 To AppState.EntryCount
             Dim fn As String = AppState.Entries(i).FilePath
             If IO.File.Exists(fn) Then
@@ -23,12 +24,13 @@ Partial Public Class MainForm
                     Dim contdir As String = GetUniqueDestinationPath(AppState.Entries(i).FilePath)
                     If contdir <> "" Then
                         Try
-                            ' Copy errors are swallowed. num_cp counts only copies that succeeded,
+                            ' The last copy error is kept in copyerror. num_cp counts only copies that succeeded,
                             ' and destfilename keeps the last one for Explorer to select.
                             IO.File.Copy(fn, contdir)
                             destfilename = contdir
                             num_cp += 1
                         Catch ex As Exception
+                            copyerror = ex.Message
                         End Try
                         ' Timestamps are applied even when the copy failed. CopyFileTimestamps
                         ' ignores its own errors.
@@ -64,6 +66,10 @@ Partial Public Class MainForm
         Next
         conf.Close()
         ' num_cp is 0 both when every selected file was a duplicate and when every copy failed.
+        If num_cp = 0 AndAlso copyerror <> "" Then
+            MsgBox(copyerror)
+            Exit Sub
+        End If
         If num_cp = 0 Then
             MsgBox("全てのファイルがすでにコピーされていたので、今回はコピーできませんでした")
             Exit Sub
@@ -194,7 +200,7 @@ Partial Public Class MainForm
         '変更前の位置
         SecondRow = _scrollOffset
         Dim ty As Integer = e.Y
-        If ty <= panelheight * 3 Or panelh - panelheight * 3 <= ty Then
+        If ty < panelheight * 3 Or panelh - panelheight * 3 < ty Then
             Dim y As Integer = _scrollOffset
             ' Outer bands move by a tenth of the whole range, the next bands jump to the next run
             ' of a different initial letter, and the inner bands move by one 120-pixel row.
@@ -337,6 +343,7 @@ Partial Public Class MainForm
             End Select
             Dim br As New SolidBrush(Color.FromArgb(255, 255, 180, 0))
             e.Graphics.FillRectangle(br, 0, y, panelw, panelheight)
+            br.Dispose()
         End If
         Dim basex As Integer = panelw / 2
         Dim brush As New SolidBrush(Color.Gray)
@@ -385,6 +392,7 @@ Partial Public Class MainForm
         px = basex - siz.width / 2
         py = ypos - panelheight / 2 * 0 - siz.height / 2
         e.Graphics.DrawString(str, AppState.DisplayFont, brush, px, py)
+        brush.Dispose()
     End Sub
 
     Private Sub OnRefreshClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ExitMenuItem.Click
