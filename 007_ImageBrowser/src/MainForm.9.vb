@@ -17,9 +17,10 @@ Partial Public Class MainForm
         Dim _font As New Font(System.Windows.Forms.Control.DefaultFont.Name, 9 * AppState.FontScale * AppState.UnitScale)
 
         ' CornerLabel is read here before it is resized further down, so this uses its height from
-        ' before this run. With a height of 560 and UnitScale 1, the panel top is 560 - 520 = 40.
+        ' before the first run. With a height of 560 and UnitScale 1, the panel top is 560 - 520 = 40.
         ' Moving the CornerLabel sizing above this line would change where the panel lands.
-        Dim PanelHeight As Integer = CInt(CornerLabel.Height - 520 * AppState.UnitScale)
+        Static CornerHeight As Integer = CornerLabel.Height
+        Dim PanelHeight As Integer = CInt(CornerHeight - 520 * AppState.UnitScale)
 
         ' A Static local in an instance method is set once per form instance, on the first call.
         ' Every later call reuses that first Left value, even if the panel has been moved in
@@ -43,6 +44,7 @@ Partial Public Class MainForm
         ' From here on, _font is the panel's font object itself. Every control given _font shares
         ' that one instance. This line must stay after the panel's font is set, or those controls
         ' get the old panel font.
+        _font.Dispose()
         _font = SettingsPanel.Font
 
         ' CInt rounds halves to the even integer. At UnitScale 1.5, 47 becomes 70 (from 70.5) and
