@@ -612,19 +612,20 @@ JumpOut_垂直方向の解像度評価:
         Dim item1 As Shell32.FolderItem
         Dim ry As String
 
-        ' An unknown rating column gives rating 0 without opening the shell item.
+        FolderPath = System.IO.Path.GetDirectoryName(ファイル名)
+        FileName = System.IO.Path.GetFileName(ファイル名)
+
+        ' The folder, item and mark set here are reused by the tag, resolution and size reads
+        ' below.
+        capinfo = sh.NameSpace(FolderPath)
+        item1 = capinfo.ParseName(FileName)
+
+        記号 = ChrW(&H200E)
+
+        ' An unknown rating column gives rating 0 without reading the rating column.
         If RatingIndex < 0 Then
             Rating = 0
         Else
-            FolderPath = System.IO.Path.GetDirectoryName(ファイル名)
-            FileName = System.IO.Path.GetFileName(ファイル名)
-
-            ' The folder, item and mark set here are reused by the tag, resolution and size reads
-            ' below.
-            capinfo = sh.NameSpace(FolderPath)
-            item1 = capinfo.ParseName(FileName)
-
-            記号 = ChrW(&H200E)
             rx = capinfo.GetDetailsOf(item1, RatingIndex).ToString
 
             ' After removing the mark, only the first character is kept, so only ratings 0 to 9
@@ -739,6 +740,7 @@ JumpOut_垂直方向の解像度評価:
                     t1 = System.Drawing.Image.FromFile(ファイル名)
                     PixelWidth = t1.Width
                     PixelHeight = t1.Height
+                    t1.Dispose()
                 Catch ex As Exception
                     PixelWidth = 0
                     PixelHeight = 0
