@@ -135,7 +135,12 @@ Public Class TrashForm
 
             baseIndex = folderCount
 
-            Dim subFolders() As String = Directory.GetDirectories(currentFolder)
+            Dim subFolders() As String
+            Try
+                subFolders = Directory.GetDirectories(currentFolder)
+            Catch ex As UnauthorizedAccessException
+                subFolders = New String() {}
+            End Try
 
             foundCount = subFolders.Length
 
@@ -211,7 +216,11 @@ NextFolder:
                 GoTo NextDir
             End If
 
-            foundFiles = System.IO.Directory.GetFiles(currentFolder)
+            Try
+                foundFiles = System.IO.Directory.GetFiles(currentFolder)
+            Catch ex As UnauthorizedAccessException
+                foundFiles = New String() {}
+            End Try
 
             If foundFiles.Length = 0 Then GoTo NextDir
 
@@ -484,6 +493,7 @@ WaitLoop:
         ' The trailing "_" means the stored name no longer ends in the original extension.
         ' RestoreFromTrash strips it again.
         hfg = sh & "\" & hfg & "_"
+        If File.Exists(hfg) Then File.Delete(hfg)
         System.IO.File.Move(ets, hfg)
 
     End Sub
