@@ -73,9 +73,13 @@ Public Class TrayForm
                 ' Setting 0 here makes the decrement below give -1, so the loop ends after the
                 ' first fit.
                 fsize = 0
+            Else
+                Font_Setting.Dispose()
             End If
             fsize = fsize - 1
         Loop Until fsize < 1
+        g.Dispose()
+        p.Dispose()
 
         Thumbnail.Refresh()
 
@@ -230,10 +234,14 @@ Public Class TrayForm
 
         Dim Fbm As New Bitmap(16, 16)  ' 作成する画像の幅と高さ
         ' Blank image first, so an earlier thumbnail does not stay after a failed load.
+        Dim oldThumb As Image = Thumbnail.Image
         Thumbnail.Image = Fbm.Clone ' 描画先とするImageオブジェクトを作成する
+        Fbm.Dispose()
+        If oldThumb IsNot Nothing Then oldThumb.Dispose()
         'フォームにドラッグされていればイベント内容
         Dim filenames As String
         Dim strArray() As String = CType(e.Data.GetData(DataFormats.FileDrop), String())
+        If strArray Is Nothing OrElse strArray.Length = 0 Then Exit Sub
         filenames = strArray(0) + ControlChars.CrLf
         '↓右から２文字カットする
         Dim filenames2 As String
@@ -366,15 +374,22 @@ Public Class TrayForm
         _bmp1 = New Bitmap(bmp.Width, bmp.Height)
         g = Graphics.FromImage(_bmp1)
         g.DrawImage(bmp, 0, 0, bmp.Width, bmp.Height)
+        g.Dispose()
 
         Dim ikol As Integer = AppState.Metadata.ReadAngle(CStr(imgPath))
 
         ' RotateBitmap replaces _bmp1 with the rotated copy. Values other than 90, 180 or 270
         ' leave it unrotated.
-        If ikol <> 0 Then RotateBitmap(_bmp1, CStr(ikol))
+        If ikol <> 0 Then
+            Dim unrotated As Bitmap = _bmp1
+            RotateBitmap(_bmp1, CStr(ikol))
+            If _bmp1 IsNot unrotated Then unrotated.Dispose()
+        End If
 
         bmp.Dispose()
+        Dim oldThumb As Image = Thumbnail.Image
         Thumbnail.Image = _bmp1
+        If oldThumb IsNot Nothing Then oldThumb.Dispose()
 
     End Sub
 
@@ -502,7 +517,9 @@ Public Class TrayForm
 
         '引っ付けて、サイズを変えるので一度自身の描写が必要
         Buffer.DrawImage(bmp, ArrayPointP)
+        Buffer.Dispose()
         bmp = CType(Bitmap2.Clone, Bitmap)
+        Bitmap2.Dispose()
 
     End Sub
 
@@ -526,6 +543,8 @@ Public Class TrayForm
         ' White outer frame with a black frame just inside it.
         e.Graphics.DrawRectangle(pnW, 0, 0, cntlW, cntlH)
         e.Graphics.DrawRectangle(pnB, 1, 1, cntlW - 2, cntlH - 2)
+        pnW.Dispose()
+        pnB.Dispose()
 
         If Me.Enabled = False Then
             Dim Sizea As SizeF
@@ -552,6 +571,7 @@ Public Class TrayForm
             e.Graphics.DrawString(guideText, guideFont, Brushes.White, cntlW - 0, cntlH - 1)
             e.Graphics.DrawString(guideText, guideFont, Brushes.White, cntlW - 0, cntlH + 1)
             e.Graphics.DrawString(guideText, guideFont, Brushes.Black, cntlW, cntlH)
+            guideFont.Dispose()
         End If
 
     End Sub
