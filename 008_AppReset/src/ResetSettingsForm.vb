@@ -122,7 +122,7 @@ Public Class ResetSettingsForm
         Dim filename As String = System.Environment.GetFolderPath(System.Environment.SpecialFolder.ApplicationData)
         filename = filename & "\Galrero\半透明Viewer_"
         Dim Folder As String
-        For Each Folder In System.IO.Directory.GetDirectories(filename)
+        For Each Folder In If(System.IO.Directory.Exists(filename), System.IO.Directory.GetDirectories(filename), New String() {})
             Dim FolderName As String = System.IO.Path.GetFileName(Folder)
             ' The prefix is 7 characters, so this matches only folders named with the prefix plus
             ' at least two more characters. The bare prefix folder is handled separately just
@@ -143,7 +143,7 @@ Public Class ResetSettingsForm
         End If
 
         TempFlagが残るときに消去()
-        Viewer保存folda消去()
+        If SettingsFolderCheck.Checked = True Then Viewer保存folda消去()
 
         If SendToFolderCheck.Checked = True Then
             SendToFlag消去()
@@ -542,6 +542,7 @@ Public Class ResetSettingsForm
         'Exe名
         Input(i, ExeName)
         Input(i, SKName)
+        FileClose(i)
 
         ExeName = Mid(ExeName, 1, Len(ExeName) - 4)
         SKName = Mid(SKName, 1, Len(SKName) - 4)
