@@ -24,15 +24,15 @@ Partial Public Class CurveEditorForm
     End Sub
 
     Private Sub DrawOutlinedText(ByRef gr As Graphics, ByVal text As String, ByVal font As Font, ByVal brush As Brush, ByVal x As Integer, ByVal y As Integer)
-        ' White copies are drawn 1 and 2 pixels out in four directions, and black is drawn last so
-        ' it sits on top of that halo.
+        ' White copies are drawn 1 and 2 pixels out in four directions, and the given brush is drawn
+        ' last so it sits on top of that halo.
         For offset As Integer = 1 To 2
             gr.DrawString(text, font, Brushes.White, x + offset, y + 0)
             gr.DrawString(text, font, Brushes.White, x - offset, y + 0)
             gr.DrawString(text, font, Brushes.White, x + 0, y + offset)
             gr.DrawString(text, font, Brushes.White, x + 0, y - offset)
         Next
-        gr.DrawString(text, font, Brushes.Black, x, y)
+        gr.DrawString(text, font, brush, x, y)
     End Sub
 
     Private Sub ShowPreviewForm(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem122.Click
@@ -70,14 +70,19 @@ Partial Public Class CurveEditorForm
         Dim ex As Exception
 
         Try
-            ' On any failure the image falls back to PositionIcon, and LastPath is not updated.
-            AppState.StopIcon = Bitmap.FromFile(画像指定ファイル名)
+            ' On any failure the image falls back to PositionIcon, and LastPath is cleared.
+            Dim 読込画像 As Image = Bitmap.FromFile(画像指定ファイル名)
+            If AppState.StopIcon IsNot Nothing AndAlso AppState.StopIcon IsNot AppState.PositionIcon Then
+                AppState.StopIcon.Dispose()
+            End If
+            AppState.StopIcon = 読込画像
 
 
             LastPath = 画像指定ファイル名
 
         Catch ex
             AppState.StopIcon = AppState.PositionIcon
+            LastPath = ""
 
 
         End Try
@@ -441,6 +446,7 @@ Partial Public Class CurveEditorForm
         dlg.Text = "ＵＳＢコピー"
         dlg.MainTabControl.SelectedTab = dlg.UsbTab
         dlg.ShowDialog()
+        dlg.Dispose()
         SelectedIndex = 0
         ' The canvas is rebuilt at the current box size, and the selection returns to 0 after the
         ' dialog closes.
@@ -460,6 +466,7 @@ Partial Public Class CurveEditorForm
 
         dlg.MainTabControl.SelectedTab = dlg.FileEditTab
         dlg.ShowDialog()
+        dlg.Dispose()
 
         SelectedIndex = 0
         Canvas = New Bitmap(CanvasBox.Width, CanvasBox.Height)
@@ -482,6 +489,7 @@ Partial Public Class CurveEditorForm
             .DeleteFileButton.Enabled = False
         End With
         dlg.ShowDialog()
+        dlg.Dispose()
 
         With MotionData.Tracker
             ' These copy this form's offset and scale fields as they stand when the dialog closes.
@@ -516,6 +524,7 @@ Partial Public Class CurveEditorForm
 
 
         dlg.ShowDialog()
+        dlg.Dispose()
     End Sub
 
     ''' <summary>
