@@ -250,12 +250,15 @@ Partial Public Class CurveEditorForm
         'STARTボタンを幅に合わせる
         Dim tFontSize As Integer = 30
         Dim tFontName As String = MainMenuStrip.Font.Name
+        Dim tFontPrev As System.Drawing.Font = Nothing
         ' The menu font starts at 30 points and drops one point at a time until the measured item
         ' widths fit the form width. MenuItem21 is counted twice.
         Do
             Dim tFont1 As New System.Drawing.Font(tFontName, tFontSize)
 
             MainMenuStrip.Font = tFont1
+            If tFontPrev IsNot Nothing Then tFontPrev.Dispose()
+            tFontPrev = tFont1
             Dim tWidth As Integer = 0
             tWidth = MenuItem9.Width + MenuItem04.Width + MenuItem10.Width + MenuItem11.Width + MenuItem19.Width + MenuItem20.Width + MenuItem21.Width * 2
 
@@ -321,11 +324,13 @@ Partial Public Class CurveEditorForm
 
 
         AppState.ScaleIcon = New Bitmap(48, 48)
+        g0.Dispose()
         g0 = Graphics.FromImage(AppState.ScaleIcon)
         g0.FillRectangle(Brushes.Blue, 0, 0, 100, 100)
 
 
         AppState.AlphaIcon = New Bitmap(48, 48)
+        g0.Dispose()
         g0 = Graphics.FromImage(AppState.AlphaIcon)
         g0.FillRectangle(Brushes.White, 0, 0, 100, 100)
         sizeS = g0.MeasureString("透", tFont0)
@@ -333,6 +338,7 @@ Partial Public Class CurveEditorForm
                       , 24 - sizeS.Width / 2, 24 - sizeS.Height / 2)
 
         AppState.RotateIcon = CType(AppState.AlphaIcon.Clone(), Bitmap)
+        g0.Dispose()
         g0 = Graphics.FromImage(AppState.RotateIcon)
         g0.FillRectangle(Brushes.Green, 0, 0, 48, 48)
         g0.DrawString("透", tFont0, Brushes.Orange _
@@ -368,11 +374,14 @@ Partial Public Class CurveEditorForm
 
 
         AppState.PlayIcon = New Bitmap(48, 48)
+        g0.Dispose()
         g0 = Graphics.FromImage(AppState.PlayIcon)
         g0.FillRectangle(Brushes.White, 0, 0, 100, 100)
         sizeS = g0.MeasureString("拡", tFont0)
         g0.DrawString("拡", tFont0, Brushes.Yellow _
                       , 24 - sizeS.Width / 2, 24 - sizeS.Height / 2)
+        g0.Dispose()
+        tFont0.Dispose()
 
 
         ' The white background turns translucent red, while the glyph stays opaque.
@@ -506,6 +515,8 @@ Partial Public Class CurveEditorForm
             CursorX = MotionData.PositionKeys(SelectedIndex).StartFrame * ScaleX + OffsetX
             CursorY = MotionData.PositionKeys(SelectedIndex).EndFrame * ScaleY + OffsetY
 
+        Else
+            GoTo 移動先Indexセット終了
         End If
         ' Every key array is resized to the same upper bound. With 4 entries (0 to 3), a left
         ' click makes ActiveIndex 4, so each array gains one slot; a right click makes it 2, so
@@ -519,7 +530,7 @@ Partial Public Class CurveEditorForm
 
         位置状態削除ずみ:
 
-        If SelectedIndex = 0 Then Exit Sub
+        If SelectedIndex <= 0 Then Exit Sub
 
         ' Slot 0 is never deleted, so two entries mean only one real waypoint is left. That
         ' waypoint is kept, and the tool falls back to moving.
