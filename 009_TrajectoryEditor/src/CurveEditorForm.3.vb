@@ -252,7 +252,7 @@ Partial Public Class CurveEditorForm
         If posX < -50 Then posX = -50
         If posX > 150 Then posX = 150
         If posY < -50 Then posY = -50
-        If posY > 160 Then posY = 150
+        If posY > 150 Then posY = 150
 
 
         If ActiveGroup = 1 Then
@@ -298,6 +298,7 @@ Partial Public Class CurveEditorForm
             'Bitmap作り直し
             w = Canvas.Width : h = Canvas.Height
             ' Replaces the bitmap with a blank one of the same size.
+            Canvas.Dispose()
             Canvas = New Bitmap(w, h)
 
             ActiveIndex = -1
