@@ -70,8 +70,8 @@ Partial Public Class CurveEditorForm
             pointX = startX * ratioStart + nextX * ratioNext
             pointY = startY * ratioStart + nextY * ratioNext
         End If
-        startX = pointX * rateX + baseX
-        startY = pointY * rateY + baseY
+        pointX = pointX * rateX + baseX
+        pointY = pointY * rateY + baseY
     End Sub
 
     ''' <summary>
@@ -123,8 +123,8 @@ Partial Public Class CurveEditorForm
             pointX = startX * ratioStart + nextX * ratioNext
             pointY = startY * ratioStart + nextY * ratioNext
         End If
-        startX = pointX * rateX + baseX
-        startY = pointY * rateY + baseY
+        pointX = pointX * rateX + baseX
+        pointY = pointY * rateY + baseY
     End Sub
 
     ''' <summary>
@@ -172,6 +172,7 @@ Partial Public Class CurveEditorForm
         RefreshData()
         ' A new Bitmap sized to CanvasBox starts blank, so earlier drawing is dropped before the
         ' refresh.
+        If Me.Canvas IsNot Nothing Then Me.Canvas.Dispose()
         Me.Canvas = New Bitmap(CanvasBox.Width, CanvasBox.Height)
         CanvasBox.Refresh()
         Host.PositionPictureBox.Refresh()
@@ -188,7 +189,8 @@ Partial Public Class CurveEditorForm
             MotionData.PositionKeys(i).StartFrame = 100 - MotionData.PositionKeys(i).StartFrame
         Next
         RefreshData()
-        Host.RotationPictureBox.Refresh()
+        Host.PositionPictureBox.Refresh()
+        If Me.Canvas IsNot Nothing Then Me.Canvas.Dispose()
         Me.Canvas = New Bitmap(CanvasBox.Width, CanvasBox.Height)
 
         ' After mirroring, the cursor goes to the first key, not to the last key as in
@@ -207,7 +209,8 @@ Partial Public Class CurveEditorForm
             MotionData.PositionKeys(i).EndFrame = 100 - MotionData.PositionKeys(i).EndFrame
         Next
         RefreshData()
-        Host.RotationPictureBox.Refresh()
+        Host.PositionPictureBox.Refresh()
+        If Me.Canvas IsNot Nothing Then Me.Canvas.Dispose()
         Me.Canvas = New Bitmap(CanvasBox.Width, CanvasBox.Height)
         CursorX = OffsetX + MotionData.PositionKeys(0).StartFrame * ScaleX
         CursorY = OffsetY + MotionData.PositionKeys(0).EndFrame * ScaleY
@@ -288,6 +291,7 @@ Partial Public Class CurveEditorForm
 
         RefreshData()
         Host.RotationPictureBox.Refresh()
+        If Me.Canvas IsNot Nothing Then Me.Canvas.Dispose()
         Me.Canvas = New Bitmap(CanvasBox.Width, CanvasBox.Height)
         CanvasBox.Refresh()
     End Sub
@@ -432,6 +436,7 @@ Partial Public Class CurveEditorForm
         Dim fileNum As Integer
         fileNum = FreeFile()
         FileOpen(fileNum, AppState.PosSaveFilePath, OpenMode.Input)
+        Try
 
 
         Dim line As String
@@ -502,11 +507,14 @@ SkipToAlpha:
             Input(fileNum, MotionData.AlphaKeys(alphaIndex).ValueY)
         Next
 
-        FileClose(fileNum)
+        Finally
+            FileClose(fileNum)
+        End Try
 
         ' Recreated at the current Canvas size, not the CanvasBox size used by the other handlers.
         canvasWidth = Canvas.Width
         canvasHeight = Canvas.Height
+        Canvas.Dispose()
         Canvas = New Bitmap(canvasWidth, canvasHeight)
         RefreshData()
 
@@ -678,6 +686,7 @@ SkipToAlpha:
         Dim canvasHeight As Integer
         canvasWidth = Canvas.Width
         canvasHeight = Canvas.Height
+        Canvas.Dispose()
         Canvas = New Bitmap(canvasWidth, canvasHeight)
         ActiveGroup = 2
         CanvasBox.Refresh()
