@@ -27,6 +27,7 @@ Partial Public Class CurveEditorForm
         Dim imn_h As Integer = Canvas.Height
         ' Replaces the canvas with a blank bitmap of the same size, discarding everything
         ' drawn on it.
+        Canvas.Dispose()
         Canvas = New Bitmap(imn_w, imn_h)
         ActiveGroup = 1
         CanvasBox.Refresh()
@@ -48,6 +49,7 @@ Partial Public Class CurveEditorForm
         CanvasBox.Refresh()
         Dim imn_w As Integer = Canvas.Width
         Dim imn_h As Integer = Canvas.Height
+        Canvas.Dispose()
         Canvas = New Bitmap(imn_w, imn_h)
         ActiveGroup = 3
         CanvasBox.Refresh()
@@ -74,6 +76,7 @@ Partial Public Class CurveEditorForm
         CanvasBox.Refresh()
         Dim imn_w As Integer = Canvas.Width
         Dim imn_h As Integer = Canvas.Height
+        Canvas.Dispose()
         Canvas = New Bitmap(imn_w, imn_h)
         ActiveGroup = 4
         CanvasBox.Refresh()
@@ -90,10 +93,10 @@ Partial Public Class CurveEditorForm
 
     '点(x1,y1)と点(x2,y2)を結ぶ直線上に点(x,y)を射影した点(x0,y0)を求める
     Public Sub ProjectOntoLine(ByVal x1 As Single, ByVal y1 As Single, ByVal x2 As Single, ByVal y2 As Single, ByVal x As Single, ByVal y As Single, ByRef x0 As Single, ByRef y0 As Single)
-        ' Both differences are rounded to Integer with CInt, so a segment shorter than 0.5 in
-        ' both axes counts as a single point and returns (x1,y1).
-        Dim dx As Integer = CInt(x2 - x1)
-        Dim dy As Integer = CInt(y2 - y1)
+        ' When both differences are zero the segment is a single point and (x1,y1) is
+        ' returned.
+        Dim dx As Single = x2 - x1
+        Dim dy As Single = y2 - y1
         If dx = 0 And dy = 0 Then
             '(x0,y0)はそのまま(x1,y1)となる
             x0 = x1
@@ -142,6 +145,7 @@ Partial Public Class CurveEditorForm
         '画像上書き
         Dim imn_w As Integer = Canvas.Width
         Dim imn_h As Integer = Canvas.Height
+        Canvas.Dispose()
         Canvas = New Bitmap(imn_w, imn_h)
 
         If SelectedIndex >= MotionData.ScaleKeys.Length - 1 Then
@@ -190,6 +194,7 @@ Partial Public Class CurveEditorForm
         '画像上書き
         Dim imn_w As Integer = Canvas.Width
         Dim imn_h As Integer = Canvas.Height
+        Canvas.Dispose()
         Canvas = New Bitmap(imn_w, imn_h)
 
         ' Clamps the selection to the new last index.
@@ -235,6 +240,7 @@ Partial Public Class CurveEditorForm
         '画像上書き
         Dim imn_w As Integer = Canvas.Width
         Dim imn_h As Integer = Canvas.Height
+        Canvas.Dispose()
         Canvas = New Bitmap(imn_w, imn_h)
 
         CanvasBox.Refresh()
@@ -292,6 +298,7 @@ Partial Public Class CurveEditorForm
         '画像上書き
         Dim imn_w As Integer = Canvas.Width
         Dim imn_h As Integer = Canvas.Height
+        Canvas.Dispose()
         Canvas = New Bitmap(imn_w, imn_h)
 
         CanvasBox.Refresh()
