@@ -98,9 +98,11 @@ Partial Public Class CurveEditorForm
 
 
             If (DisplaySettings.IsTrailVisible = False) Then
-                backCanvas.FillEllipse(New SolidBrush(c1), os - 5, od - 5, 10, 10)
+                Using keyBrush As New SolidBrush(c1)
+                    backCanvas.FillEllipse(keyBrush, os - 5, od - 5, 10, 10)
 
-                canvas.FillEllipse(New SolidBrush(c1), os - 5, od - 5, 10, 10)
+                    canvas.FillEllipse(keyBrush, os - 5, od - 5, 10, 10)
+                End Using
             End If
 
 
@@ -181,7 +183,7 @@ Partial Public Class CurveEditorForm
                     Dim wa As Single
                     wa = r * 1.414 / 2
 
-                    Dim im As System.Drawing.Imaging.ImageAttributes = New System.Drawing.Imaging.ImageAttributes()
+                    Using im As New System.Drawing.Imaging.ImageAttributes()
                     ' A new ColorMatrix is the identity, and Matrix33 scales only alpha: Step 150
                     ' draws the icon opaque, Step 75 at half opacity.
                     Dim cm As System.Drawing.Imaging.ColorMatrix = New System.Drawing.Imaging.ColorMatrix()
@@ -193,6 +195,7 @@ Partial Public Class CurveEditorForm
 
                     canvas.DrawImage(AppState.AlphaIcon, destRect, 0, 0, AppState.AlphaIcon.Width, AppState.AlphaIcon.Height, GraphicsUnit.Pixel, im)
                     canvas.DrawRectangle(Pens.Red, destRect)
+                    End Using
                 End If
 
 
