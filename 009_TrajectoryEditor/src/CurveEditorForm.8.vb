@@ -31,7 +31,7 @@ Partial Public Class CurveEditorForm
             '選択されているMUのノットを削除して書き直す
 
             If FirstGroupTool = 1 Or FirstGroupTool = 8 Then
-                If 0 <= SelectedIndex And SelectedIndex <= MotionData.ScaleKeys.Length - 1 Then
+                If 0 <= SelectedIndex And SelectedIndex <= MotionData.ScaleKeys.Length - 1 And AnimStart >= 0 Then
 
                     'クリック位置での時間を算出
                     Dim mDisX, mDisY, mDisX2, mDisY2 As Integer
@@ -72,7 +72,9 @@ Partial Public Class CurveEditorForm
                             End With
 
                             'クリック位置の時間(秒)
-                            If (Math.Abs((mDisX2) - (mDisX))) >= (Math.Abs(((mDisY2) - (mDisY)))) Then
+                            If (Math.Abs((mDisX2) - (mDisX))) = 0 And (Math.Abs(((mDisY2) - (mDisY))) = 0) Then
+                                ClickTime = 0
+                            ElseIf (Math.Abs((mDisX2) - (mDisX))) >= (Math.Abs(((mDisY2) - (mDisY)))) Then
                                 ' ClickTime is measured back from the AnimStep point, so it is
                                 ' 1 at the AnimStart point and 0 at the AnimStep point. The
                                 ' axis with the larger screen extent is used so the divisor is
@@ -542,7 +544,7 @@ Partial Public Class CurveEditorForm
                         ' end-marker scan.
                         If FirstMUPos < 10 Then
                             'ムーブノットがクリック位置の近辺にあれば
-                            If ActiveGroup = 2 And FirstGroupTool = 4 Then
+                            If ActiveGroup = 2 And FirstGroupTool = 7 Then
                                 hitIndex = AreaMUPos
                                 IsDirty = False
                                 GoTo SelectionDone
@@ -668,7 +670,7 @@ Partial Public Class CurveEditorForm
                                         IsDirty = True
                                     End If
                                 End If
-                            ElseIf FirstMUPos > SecondMUPos Then
+                            ElseIf FirstMUPos < SecondMUPos Then
                                 hitIndex = AreaMUPos
                                 IsDirty = False
                             Else
