@@ -110,7 +110,7 @@ Partial Class MainForm2
     Private Sub OnOpenPasteToolClick(ByVal sender As Object, ByVal e As EventArgs) Handles ExportItem.Click
         If Not IO.File.Exists(ViewerState.PasteToolExeName) Then Exit Sub
         Hide()
-        Process.Start(ViewerState.PasteToolExeName, ViewerState.ExportFolder)
+        Process.Start(ViewerState.PasteToolExeName, """" & ViewerState.ExportFolder & """")
         CloseWindow()
     End Sub
 

@@ -16,7 +16,7 @@ Partial Public Class OptionsForm
 
             ' Process.Start does not wait for the tool, so the main window is restored straight
             ' after launch while this dialog stays hidden.
-            System.Diagnostics.Process.Start(ViewerState.PasteToolExeName, ViewerState.ExportFolder)
+            System.Diagnostics.Process.Start(ViewerState.PasteToolExeName, """" & ViewerState.ExportFolder & """")
 
             'メイン画面再表示
             ViewerState.ViewerWindowInstance.RestoreWindow()

@@ -261,7 +261,7 @@ Partial Class MainForm
         AppState.ImageListWindow.SaveListFile()
         AppState.ImageListWindow.Hide()
         IsRunning = True
-        System.Diagnostics.Process.Start(AppState.ViewerExePath, CurrentPath)
+        System.Diagnostics.Process.Start(AppState.ViewerExePath, """" & CurrentPath & """")
         ExitApplication()
     End Sub
     Private Sub FindViewerExecutable()

@@ -506,7 +506,7 @@ skp:
             If 実行ファイル = "" Then
                 Process.Start(s)
             Else
-                Process.Start(実行ファイル, s)
+                Process.Start(実行ファイル, """" & s & """")
             End If
             System.Threading.Thread.Sleep(4000)
         End If

@@ -104,7 +104,7 @@ Partial Public Class MainForm
 
         ' The viewer receives the file path followed by the current option string, then this tool
         ' exits.
-        System.Diagnostics.Process.Start(_viewerPath, sArg1 & " " & _commandArgument)
+        System.Diagnostics.Process.Start(_viewerPath, """" & sArg1 & """ " & _commandArgument)
         End
     End Sub
 
