@@ -541,6 +541,7 @@ ritn:
         Else
             radius = (frameWidth * radius) / 100
         End If
+        If radius * 2 > Math.Min(frameWidth, frameHeight) Then radius = Math.Min(frameWidth, frameHeight) / 2
         ' The centre is pushed inward so the whole square stays inside the frame; centre x 10 with
         ' radius 40 becomes 40.
         If centerX - (radius) < 0 Then
