@@ -632,6 +632,7 @@ ShowSaveDialog:
         ' Only the first dropped file is used. The CrLf appended next is stripped again by Mid, so
         ' dropped equals files(0).
         files = e.Data.GetData(DataFormats.FileDrop)
+        If files Is Nothing Then Exit Sub
 
         line = files(0) & vbCrLf
         Dim dropped As String = Mid(line, 1, Len(line) - 2)

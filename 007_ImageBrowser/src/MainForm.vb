@@ -499,6 +499,7 @@ Partial Public Class MainForm
 
         Dim _fname() As String
         _fname = e.Data.GetData(DataFormats.FileDrop)
+        If _fname Is Nothing Then Exit Sub
         Dim b, _p0 As String
         b = _fname(0) & vbCrLf
         _p0 = Mid(b, 1, Len(b) - 2)
