@@ -55,7 +55,8 @@ Friend Module Session
         _timer = New Timer With {.Interval = 100}
         AddHandler _timer.Tick,
             Sub()
-                Dim top As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Modal AndAlso f.Visible)
+                ' The start check (StartupForm) closes itself in its Load and may stay listed as shown; it is not answered.
+                Dim top As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Modal AndAlso f.Visible AndAlso TypeOf f IsNot StartupForm)
                 If top Is Nothing OrElse top Is busy OrElse _pending.Count = 0 Then Exit Sub
                 busy = top
                 AddHandler top.VisibleChanged, Sub() If Not top.Visible Then busy = Nothing
