@@ -250,6 +250,13 @@ Public Class FileTrashTests
         form.MoveToTrash(folder & "\two.txt")
         form.RestoreAllFiles()
         Assert.Equal("2", File.ReadAllText(Drive & "/two.txt"))
+        ' Restoring all goes on past a file whose place is taken again; that one stays kept.
+        form.MoveToTrash(folder & "\one.txt")
+        form.MoveToTrash(folder & "\two.txt")
+        File.WriteAllText(Drive & "/one.txt", "new")
+        form.RestoreAllFiles()
+        Assert.Equal("2", File.ReadAllText(Drive & "/two.txt"))
+        File.Delete(kept)
         form.Close()
         Directory.Delete(Path.GetDirectoryName(kept))
     End Sub
