@@ -139,6 +139,14 @@ Public Class MainFormTests
     End Sub
 
     <Fact>
+    Public Sub SizeBoxTypedSizeCancelledKeepsTheSize()
+        Dim form = LoadBackground(Color.Blue)
+        Answer(Yes, Sub(f) CType(f.CancelButton, Button).PerformClick(), Yes)
+        form.OptionComboBox2.SelectedIndex = 11
+        Assert.Equal(New Size(400, 300), Background().Size)
+    End Sub
+
+    <Fact>
     Public Sub DraggingMovesAndScalesTheOverlay()
         Dim form = LoadBackground(Color.White)
         LoadOverlay(SolidImage(Dir & "/r.png", 40, 40, Color.Red))
