@@ -97,6 +97,21 @@ Public Class OtherWindowsTests
         Assert.True(File.Exists(Pictures & "/b.png"))
     End Sub
 
+    <Fact>
+    Public Sub AFolderMovedAwayIsReportedAndTheListStaysUsable()
+        ' The picture's folder is moved away while the viewer shows it; then 一覧円陣表示.
+        Dim run As New ViewerRun(Q(FourPictures()), "wait;read:FilePath;sleep:4;answer:Ok;do:ViewerWindowInstance.MenuItem33;sleep:4;read:ThumbnailInstance.MainPictureBox.Enabled" & Quit, wait:=False)
+        Dim deadline = Now.AddSeconds(60)
+        Do While Values(run, "FilePath").Count = 0 AndAlso Now < deadline
+            Threading.Thread.Sleep(200)
+        Loop
+        Directory.Move(Pictures, Pictures & ".moved")
+        run.WaitForEnd()
+        Assert.Equal("画像を格納しているフォルダが見つかりません", Values(run, "message").First())
+        Assert.Equal("True", Value(run, "ThumbnailInstance.MainPictureBox.Enabled"))
+        Assert.True(run.ExitedByItself)
+    End Sub
+
     ''' <summary>
     ''' The colours of the strip's seven cells on the screen shot (the strip is drawn in the picture
     ''' window at the place of ImagePanel, whose bounds are given); an empty cell stays dark.

@@ -209,6 +209,15 @@ Public Class ViewTests
         ' 極端時補正 starts on and the click turns it off.
         Assert.Equal("False", R.At("quality")("ViewerState.IsActionEnabled"))
     End Sub
+
+    <Fact>
+    Public Sub AVeryTallPictureAt25PercentIsShownAtTheMinimumWidth()
+        ' 25 % raises the width to the 100 px minimum, which makes the height pass the 7800 px
+        ' limit: the size is settled after a few passes and the viewer goes on.
+        Dim run As New ViewerRun(Q(Folder.Picture(Folder.Make() & "/tall.png", 120, 10000, Color.Red, Color.Blue)), "wait;open;down:Layer.MenuItem642;mark:tall;get:ViewerState.PanX;click:Layer.RotateRightItem", PictureRun.WithDesktop())
+        Assert.True(run.ExitedByItself)
+        Assert.Equal("100", run.Reports().Single(Function(r) r.ContainsKey("mark"))("ViewerState.PanX"))
+    End Sub
 End Class
 
 #End Region

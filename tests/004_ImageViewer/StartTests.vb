@@ -90,4 +90,13 @@ Public Class StartTests
         Assert.Equal("「" & missing & "」 が見つかりません", run.Report()("message"))
     End Sub
 
+    <Fact>
+    Public Sub ACircleCutWiderThanTheShortSideIsKeptInsideThePicture()
+        ' 012 writes the cut as /切取幅<size>横<x>縦<y>: 90% of 320 is more than the height 240.
+        Dim shown = New ViewerRun(Q(A()) & " /切取幅90横50縦50", ShowAndQuit).Report()
+        Dim side = shown("picture").Split("x"c)
+        Assert.Equal(side(0), side(1))
+        Assert.InRange(CInt(side(0)), 1, 240)
+    End Sub
+
 End Class

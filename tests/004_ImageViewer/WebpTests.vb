@@ -20,4 +20,22 @@ Public Class WebpTests
         Assert.Equal("半透明Viewer w.webp", shown("title"))
         Assert.Equal("120x90", shown("picture"))
     End Sub
+
+    <Fact>
+    Public Sub ADamagedWebpAfterAGoodOneDoesNotShowTheGoodOne()
+        Dim home = Folder.Make()
+        Dim tools = home & "/.config/Galrero/Webp設定"
+        Directory.CreateDirectory(tools)
+        For Each tool In {"dwebp", "cwebp"}
+            Process.Start("cp", "-L /usr/bin/" & tool & " " & Q(tools & "/" & tool & ".exe")).WaitForExit()
+        Next
+        Dim png = Folder.Picture(Folder.Make() & "/w.png", 120, 90, Color.Red, Color.Blue)
+        Dim webp = Path.ChangeExtension(png, ".webp")
+        Process.Start("cwebp", "-quiet " & Q(png) & " -o " & Q(webp)).WaitForExit()
+        Assert.Equal("120x90", New ViewerRun(Q(webp), "wait;report;click:ExitMenuItem", home).Report()("picture"))
+        ' A cut-off download: the decoder reads no picture from it.
+        Dim damaged = Folder.Make() & "/d.webp"
+        File.WriteAllBytes(damaged, File.ReadAllBytes(webp).Take(20).ToArray())
+        Assert.NotEqual("120x90", New ViewerRun(Q(damaged), "wait;report;click:ExitMenuItem", home).Report()("picture"))
+    End Sub
 End Class
