@@ -38,6 +38,26 @@ Public Class ExternalOperationFormTests
     End Sub
 
     <Fact>
+    Public Sub AnotherStartKeepsTheUsersEditOfASampleScript()
+        StartForm().Dispose()
+        File.WriteAllText(ScriptFolder & "\2透過.outope", "Touka=30" & vbCrLf & "END")
+        Using form = StartForm()
+            Assert.Equal("Touka=30" & vbCrLf & "END", File.ReadAllText(ScriptFolder & "\2透過.outope"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RunReadsACommandFileWithABlankLine()
+        Using form = StartForm()
+            ' The set button starts an empty box with a blank line.
+            Dim script = vbCrLf & "file=AllFile" & vbCrLf & "CGsize=100" & vbCrLf & "END"
+            File.WriteAllText(CommandFile, script)
+            form.ParseLoadButton.PerformClick()
+            Assert.Equal(script, form.TextBoxEdit.Text)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub PickingAScriptLoadsItAndWithInstantSendsIt()
         Using form = StartForm()
             form.FileComboBox.SelectedItem = "4時計.outope"
