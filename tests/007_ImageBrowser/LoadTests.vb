@@ -118,6 +118,12 @@ Public Class LoadTests
         Raise(Main.TrayOpenButton, "DragDrop", Drop(Picture(folder, "c.png", 30, 30, Color.Green)))
         Assert.Equal("a.jpg,b.jpg,c.png", Names())
         Assert.True(Main.Visible)
+        ' Text (no file) dropped on any of them changes nothing.
+        For Each target In New Control() {Main.AllPictureBox, Main, Main.TrayOpenButton}
+            Raise(target, "DragDrop", New DragEventArgs(New DataObject(DataFormats.Text, "a.jpg"), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
+        Next
+        Assert.Equal("a.jpg,b.jpg,c.png", Names())
+        Assert.True(Main.Visible)
         Main.HasDroppedPath = False
     End Sub
 
