@@ -15,11 +15,11 @@ Public Class ResetTests
         "Pictures/Viewer保存/型マスク/mask.png", "Pictures/Gif調べない.txt",
         "Desktop/短切色々/半オプション通常の短切.lnk", "Desktop/短切色々/球状/半オプション軌跡の短切.lnk",
         "Desktop/半透明ViewerIcons/落書き作成の短切.lnk", "Desktop/半透明Viewer2の短切.lnk",
-        "Desktop/Viewerメニューの短切.lnk", "Desktop/半透明Viewer_.lnk"}
-    ' Gone whatever is ticked: the cache folder, the drag-drop Gif folder, 透け紙Changer's files, the reset's own link.
+        "Desktop/Viewerメニューの短切.lnk", "Desktop/半透明Viewer_.lnk",
+        ".config/Galrero/半透明Viewer_/半透明ViewerSize.dat", ".config/Galrero/半透明Viewer_/軌跡作成中.dat"}
+    ' Gone whatever is ticked: the cache's thumbnail and flag folders, the drag-drop Gif folder, 透け紙Changer's files, the reset's own link.
     Private Shared ReadOnly Always As String() = {
         ".config/Galrero/半透明Viewer_/CGサムネイル12/t.png", ".config/Galrero/半透明Viewer_/ViewerFlagTemp/1.flag",
-        ".config/Galrero/半透明Viewer_/半透明ViewerSize.dat", ".config/Galrero/半透明Viewer_/軌跡作成中.dat",
         ".config/Galrero/DragDrop/Gif/a.gif", ".config/Galrero/透け紙Changer/透け紙Changer.dat",
         "Desktop/設定_リセットの短切.lnk"}
     Private Shared ReadOnly Kept As String() = {
@@ -75,9 +75,9 @@ Public Class ResetTests
     End Sub
 
     ''' <summary>Makes the files in a new HOME, runs Run there and returns the files still there.</summary>
-    Private Shared Function RunReset(mode As String) As List(Of String)
+    Private Shared Function RunReset(mode As String, Optional viewerRan As Boolean = True) As List(Of String)
         Dim home = Path.Combine(Path.GetTempPath(), "appreset-" & Guid.NewGuid().ToString("N"))
-        For Each f In Ticked.Concat(Always).Concat(Kept)
+        For Each f In Ticked.Concat(Always).Concat(Kept).Where(Function(x) viewerRan OrElse Not x.Contains("半透明Viewer_/"))
             Directory.CreateDirectory(Path.GetDirectoryName(Path.Combine(home, f)))
             Dim target = Bin & If(Targets.ContainsKey(f), Targets(f), "半透明Viewer2.exe")
             File.WriteAllText(Path.Combine(home, f), If(f.EndsWith(".lnk"), "[WScript.Shell shortcut]" & vbLf & "TargetPath=" & target & vbLf, "x"))
@@ -99,7 +99,7 @@ Public Class ResetTests
             Assert.DoesNotContain("SUMMARY", output)
         End Using
         Dim left = Ticked.Concat(Always).Concat(Kept).Where(Function(f) File.Exists(Path.Combine(home, f))).ToList()
-        Assert.False(Directory.Exists(home & "/.config/Galrero/半透明Viewer_") AndAlso mode <> "exit")
+        Assert.False(Directory.Exists(home & "/.config/Galrero/半透明Viewer_") AndAlso mode = "all")
         Directory.Delete(home, True)
         Return left
     End Function
@@ -112,6 +112,11 @@ Public Class ResetTests
     <Fact>
     Public Sub ResetWithNoneTicked_DeletesOnlyTheAlwaysRunSteps()
         Assert.Equal(Ticked.Concat(Kept), RunReset("none"))
+    End Sub
+
+    <Fact>
+    Public Sub ResetWhereTheViewerNeverRan_DeletesEachStepsFiles()
+        Assert.Equal(Kept, RunReset("all", viewerRan:=False))
     End Sub
 
     <Fact>
