@@ -8,7 +8,7 @@ Public Class FormTests
     ''' Types a file name into the open dialog and presses Open, once the dialog has drawn its file
     ''' view (Mono's dialog locks up when Open is pressed while it still makes thumbnails).
     ''' </summary>
-    Private Function Pick(file As String) As Action(Of Form)
+    Friend Shared Function Pick(file As String) As Action(Of Form)
         Return Sub(f)
                    Pump(1000)
                    f.Controls.OfType(Of ComboBox).Last(Function(c) c.GetType() Is GetType(ComboBox)).Text = file
@@ -74,6 +74,15 @@ Public Class FormTests
         F.MenuItem142.PerformClick()
         Assert.Same(AppState.PositionIcon, AppState.StopIcon)
         Assert.Equal("48 × 48Pixel", F.Host.ImageSizeLabel.Text)
+        ' The viewer is then not started with the earlier a.png: the launch asks for a picture.
+        File.Delete(ArgsFile)
+        Modal(Sub(dialog)
+                  Pump(1000)
+                  dialog.Close()
+              End Sub)
+        F.MenuItem312.PerformClick()
+        Assert.True(Answered())
+        Assert.False(File.Exists(ArgsFile))
     End Sub
 
     <Fact>

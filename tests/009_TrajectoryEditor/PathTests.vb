@@ -42,6 +42,19 @@ Public Class PathTests
     End Sub
 
     <Fact>
+    Public Sub ContinuousInput_RightClickAfterTheLibraryWasOpenedKeepsThePath()
+        PathOf(10, 10, 90, 90)
+        Modal(Yes, Yes)
+        F.MenuItem07.PerformClick()
+        Dim spot As Point = Px(0) + New Size(50, 50)
+        Drag(MouseButtons.Left, spot, spot)
+        Modal(Loaded(Sub(list) list.Close()))
+        F.MenuItem33.PerformClick()
+        Click(New Point(100, 100), MouseButtons.Right)
+        Assert.Equal(2, PositionKeys.Length)
+    End Sub
+
+    <Fact>
     Public Sub Points_AreMovedInsertedAndDeletedOnTheCanvas()
         PathOf(20, 20, 50, 50, 80, 20)
         F.MenuItem16.PerformClick()
@@ -53,6 +66,9 @@ Public Class PathTests
         Assert.Equal("20,20 60,70 60,70 80,20", Pos())
         F.MenuItem18.PerformClick()
         Drag(MouseButtons.Left, Hover(2), Px(2))
+        Assert.Equal("20,20 60,70 80,20", Pos())
+        ' A second click, with the selection cleared by the deletion, deletes nothing.
+        Click(Px(2))
         Assert.Equal("20,20 60,70 80,20", Pos())
     End Sub
 

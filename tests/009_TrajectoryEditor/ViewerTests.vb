@@ -25,6 +25,13 @@ Public Class ViewerTests
     <Fact>
     Public Sub Viewer_RunsOnceInALoopAndWithTheCommandPrefixOfTheItemUnderThePointer()
         PathOf(10, 10, 90, 90)
+        ' The viewer is started with the picture last loaded.
+        Dim image As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.MyPictures), "a.png")
+        Using b As New Bitmap(64, 32)
+            b.Save(image)
+        End Using
+        Modal(FormTests.Pick(image))
+        F.MenuItem142.PerformClick()
         Dim tail As String = "/S" & DisplaySettings.ImageDesktopRatio & "/軌跡時間比100"
         Assert.Equal(" /軌跡0" & tail, Launch(F.MenuItem312))
         Assert.Equal(" /軌跡0" & tail & "/軌跡繰返", Launch(F.MenuItem352))
