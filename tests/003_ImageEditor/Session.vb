@@ -98,8 +98,10 @@ Friend Module Session
     Friend Function PickFile(ByVal path As String) As Action(Of Form)
         Return Sub(f)
                    Dim box = AllControls(f).OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown)
-                   box.Text = path
-                   CType(f.AcceptButton, Button).PerformClick()
+                   AnswerWithThumbnailsHeld(f, Sub()
+                                                   box.Text = path
+                                                   CType(f.AcceptButton, Button).PerformClick()
+                                               End Sub)
                End Sub
     End Function
 

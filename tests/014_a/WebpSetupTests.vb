@@ -50,8 +50,11 @@ Public Class WebpSetupTests
                 Messages.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
                 f.DialogResult = DialogResult.OK
             ElseIf f.GetType().Name = "DialogForm" Then
-                f.Controls.OfType(Of ComboBox)().First(Function(c) c.Text.StartsWith("OpenFileDialog") OrElse c.Text = "dwebp.exe").Text = Typed
-                CType(f.AcceptButton, Button).PerformClick()
+                Dim dialog = f
+                AnswerWithThumbnailsHeld(f, Sub()
+                                                dialog.Controls.OfType(Of ComboBox)().First(Function(c) c.Text.StartsWith("OpenFileDialog") OrElse c.Text = "dwebp.exe").Text = Typed
+                                                CType(dialog.AcceptButton, Button).PerformClick()
+                                            End Sub)
             End If
         Next
     End Sub
