@@ -4,9 +4,12 @@
 ''' </summary>
 Public Class WebpTests
 
-    <Fact>
-    Public Sub AWebpPictureIsShownThroughThePlacedDecoder()
-        Dim home = Folder.Make()
+    ''' <summary>
+    ''' A HOME with the decoder placed as 014 places it, and a 120 × 90 picture written as .webp,
+    ''' whose path is returned.
+    ''' </summary>
+    Private Shared Function PlacedDecoderAndWebp(ByRef home As String) As String
+        home = Folder.Make()
         Dim tools = home & "/.config/Galrero/Webp設定"
         Directory.CreateDirectory(tools)
         ' cp -L copies the programs themselves (File.Copy through the links once emptied one).
@@ -16,6 +19,13 @@ Public Class WebpTests
         Dim png = Folder.Picture(Folder.Make() & "/w.png", 120, 90, Color.Red, Color.Blue)
         Dim webp = Path.ChangeExtension(png, ".webp")
         Process.Start("cwebp", "-quiet " & Q(png) & " -o " & Q(webp)).WaitForExit()
+        Return webp
+    End Function
+
+    <Fact>
+    Public Sub AWebpPictureIsShownThroughThePlacedDecoder()
+        Dim home As String = Nothing
+        Dim webp = PlacedDecoderAndWebp(home)
         Dim shown = New ViewerRun(Q(webp), "wait;report;click:ExitMenuItem", home).Report()
         Assert.Equal("半透明Viewer w.webp", shown("title"))
         Assert.Equal("120x90", shown("picture"))
@@ -23,15 +33,8 @@ Public Class WebpTests
 
     <Fact>
     Public Sub ADamagedWebpAfterAGoodOneDoesNotShowTheGoodOne()
-        Dim home = Folder.Make()
-        Dim tools = home & "/.config/Galrero/Webp設定"
-        Directory.CreateDirectory(tools)
-        For Each tool In {"dwebp", "cwebp"}
-            Process.Start("cp", "-L /usr/bin/" & tool & " " & Q(tools & "/" & tool & ".exe")).WaitForExit()
-        Next
-        Dim png = Folder.Picture(Folder.Make() & "/w.png", 120, 90, Color.Red, Color.Blue)
-        Dim webp = Path.ChangeExtension(png, ".webp")
-        Process.Start("cwebp", "-quiet " & Q(png) & " -o " & Q(webp)).WaitForExit()
+        Dim home As String = Nothing
+        Dim webp = PlacedDecoderAndWebp(home)
         Assert.Equal("120x90", New ViewerRun(Q(webp), "wait;report;click:ExitMenuItem", home).Report()("picture"))
         ' A cut-off download: the decoder reads no picture from it.
         Dim damaged = Folder.Make() & "/d.webp"
