@@ -209,6 +209,7 @@ Partial Public Class CurveEditorForm
             ' faded by the matrix, then PositionIcon on top at full opacity.
             canvasGraphics.DrawImage(AppState.ScaleIcon, mx_三点, mx図, GraphicsUnit.Pixel, mx_新しいものが必要なわけは)
             canvasGraphics.DrawImage(AppState.PositionIcon, mx_三点, mx図, GraphicsUnit.Pixel)
+            mx_新しいものが必要なわけは.Dispose()
 
             centerX = baseX
             centerY = baseY
@@ -350,30 +351,31 @@ Partial Public Class CurveEditorForm
 
         ' Modes 1 to 4 mark the top, bottom, left and right edge in red, and 5 to 8 mark the same
         ' edges in gray.
+        Using redPen As New Pen(Color.Red, 3), grayPen As New Pen(Color.Gray, 5)
         Select Case Mode
             Case 3
-                軌跡表示.DrawLine(New Pen(Color.Red, 3),
+                軌跡表示.DrawLine(redPen,
                                       xLeft, yTop, xLeft, yBottom)
             Case 7
-                軌跡表示.DrawLine(New Pen(Color.Gray, 5),
+                軌跡表示.DrawLine(grayPen,
                                       xLeft, yTop, xLeft, yBottom)
             Case 4
-                軌跡表示.DrawLine(New Pen(Color.Red, 3),
+                軌跡表示.DrawLine(redPen,
                                       xRight, yTop, xRight, yBottom)
             Case 8
-                軌跡表示.DrawLine(New Pen(Color.Gray, 5),
+                軌跡表示.DrawLine(grayPen,
                                       xRight, yTop, xRight, yBottom)
             Case 1
-                軌跡表示.DrawLine(New Pen(Color.Red, 3),
+                軌跡表示.DrawLine(redPen,
                                       xLeft, yTop, xRight, yTop)
             Case 5
-                軌跡表示.DrawLine(New Pen(Color.Gray, 5),
+                軌跡表示.DrawLine(grayPen,
                                       xLeft, yTop, xRight, yTop)
             Case 2
-                軌跡表示.DrawLine(New Pen(Color.Red, 3),
+                軌跡表示.DrawLine(redPen,
                                       xLeft, yBottom, xRight, yBottom)
             Case 6
-                軌跡表示.DrawLine(New Pen(Color.Gray, 5),
+                軌跡表示.DrawLine(grayPen,
                                       xLeft, yBottom, xRight, yBottom)
         End Select
 
@@ -384,7 +386,7 @@ Partial Public Class CurveEditorForm
                 Case 1, 2
                     yBottom = CInt(OffsetY + Interval * ScaleY)
 
-                    軌跡表示.DrawLine(New Pen(Color.Red, 3),
+                    軌跡表示.DrawLine(redPen,
                                           xLeft, yBottom, xRight, yBottom)
 
                     If Mode = 1 Then
@@ -397,7 +399,7 @@ Partial Public Class CurveEditorForm
 
                     xLeft = CInt(OffsetX + Interval * ScaleX)
 
-                    軌跡表示.DrawLine(New Pen(Color.Red, 3),
+                    軌跡表示.DrawLine(redPen,
                                           xLeft, yTop, xLeft, yBottom)
                     If Mode = 3 Then
                         SelectionStart = CInt(xLeft - OffsetX)
@@ -407,6 +409,7 @@ Partial Public Class CurveEditorForm
 
             End Select
         End If
+        End Using
     End Sub
     Private Sub DrawGrid(ByRef 軌跡表示 As Graphics)
 
@@ -528,7 +531,7 @@ Partial Public Class CurveEditorForm
             For columnIndex = 0 To CInt(lineCount) Step 1
                 ' Spreads the lines evenly between the left and right bounds; with lineCount 10
                 ' they are a tenth of the width apart.
-                x1 = (SelectionEnd * columnIndex + SelectionStart * (lineCount - columnIndex)) / lineCount + OffsetX + nearestX * 1
+                x1 = (SelectionEnd * columnIndex + SelectionStart * (lineCount - columnIndex)) / lineCount + OffsetX
                 x2 = x1
                 y1 = Column + OffsetY
                 y2 = Row + OffsetY
@@ -637,6 +640,8 @@ Partial Public Class CurveEditorForm
             動的軌跡.FillEllipse(濃い色, x1 - 5, y1 - 5, 10, 10)
             動的軌跡.DrawEllipse(線, x1 - 5, y1 - 5, 10, 10)
         Next
+        濃い色.Dispose()
+        線.Dispose()
     End Sub
     Private Sub MoveTrajectory()
         ' Each drag end is floored to whole units before subtracting, so the shift counts units
