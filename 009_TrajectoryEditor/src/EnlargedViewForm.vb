@@ -22,12 +22,14 @@ Partial Public Class EnlargedViewForm
                                      "拡大率   " & Int(DisplaySettings.PlayScale * 100) / 100 & vbCrLf & _
                                      "透明度   " & DisplaySettings.IconAlpha & vbCrLf & _
                                      "位置     (" & Int(DisplaySettings.OffsetX) & "," & Int(DisplaySettings.OffsetY) & ")"
-            Dim SL文字 As SizeF = .MeasureString(s表示文字, New Font("ＭＳ 明朝", 15))
+            Using f文字 As New Font("ＭＳ 明朝", 15)
+            Dim SL文字 As SizeF = .MeasureString(s表示文字, f文字)
             Dim x文字 As Integer = 32
             ' Text sits 32 px from the left, with its bottom 32 px above the screen working area
             ' height. Example: height 1040 and text height 100 give y = 908.
             Dim y文字 As Integer = CInt(My.Computer.Screen.WorkingArea.Height - 32 - SL文字.Height)
-            .DrawString(s表示文字, New Font("ＭＳ 明朝", 15), Brushes.Black, x文字, y文字)
+            .DrawString(s表示文字, f文字, Brushes.Black, x文字, y文字)
+            End Using
             If DisplaySettings.IsTrailVisible = True Then
                 For I色 = 1 To 1
                     ' Half-extents of the outline. Example: EnlargedScale 100, ImageDesktopRatio 100 and
@@ -104,6 +106,7 @@ Partial Public Class EnlargedViewForm
                     .DrawLine(Pens.Red, x中 - x1, y中 - y1, x中 - x2, y中 - y2)
                     .DrawLine(Pens.Red, x中 - x2, y中 - y2, x中 + x1, y中 + y1)
                     .DrawImage(AppState.StopIcon, p, D, GraphicsUnit.Pixel, ia)
+                    ia.Dispose()
                     ' Drawn again after the image so the outline stays on top of it.
                     .DrawLine(Pens.Red, x中 + x1, y中 + y1, x中 + x2, y中 + y2)
                     .DrawLine(Pens.Red, x中 + x2, y中 + y2, x中 - x1, y中 - y1)
