@@ -270,7 +270,7 @@ k0:
             Me.UsbDriveComboBox.SelectedIndex = 0
             Dim 軌跡infoのdrivename As String _
                 = CStr(Me.UsbDriveComboBox.Items(0))
-            If Len(軌跡infoのdrivename) > 7 Then
+            If Len(軌跡infoのdrivename) >= 7 Then
                 Me.UsbLoadButton.Enabled = True
                 Me.UsbSaveButton.Enabled = True
             Else
@@ -279,6 +279,9 @@ k0:
             End If
         End If
         Comboload = False
+        If USBファイル選択 > Me.UsbDriveComboBox.Items.Count - 1 Then
+            USBファイル選択 = 0
+        End If
         Me.UsbDriveComboBox.SelectedIndex = USBファイル選択
         リスト更新()
     End Sub
@@ -645,6 +648,7 @@ k0:
         ' mode all disable new save.
         If Not ファイル名が有効(putFname) Then
             Me.NewSaveButton.Enabled = False
+            Me.NewSaveMenuItem.Enabled = False
             Exit Sub
         End If
 
@@ -867,6 +871,7 @@ k0:
         If 最大順序index = -1 Then
             AppState.CurrentScale = 0
             最大順序index = 0
+            ReDim Preserve wLst(最大順序index)
         ElseIf AppState.CurrentScale >= 最大順序index + 1 Then
             '最下部の左クリックなので新規追加
             最大順序index = 最大順序index + 1
@@ -907,7 +912,7 @@ k0:
                 Continue For
 存在あり:
                 j = wLst(i).FileIndex
-                If Not (0 <= j And j <= putpath.Length - 1) Then
+                If Not (0 <= j And j <= 最大軌跡index) Then
                     GoTo 存在なし
                 End If
                 mojiputFname = 全軌跡(j).Name
