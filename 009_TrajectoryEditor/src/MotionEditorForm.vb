@@ -475,6 +475,7 @@ Public Class MotionEditorForm
                 Call drawline(myGraphics, x1)
             End If
         Next
+        mihon.Dispose()
 
     End Sub
 
@@ -527,6 +528,7 @@ Public Class MotionEditorForm
                 If X >= 1 Then
                     If MsgBox("最下部を1行削除しますか", MsgBoxStyle.YesNo) = MsgBoxResult.No Then Exit Sub
                     ReDim Preserve MotionData.PositionKeys(X)
+                    If 位置クリック上 > X Then 位置クリック上 = X
                 End If
             End If
             ' MainForm is pointed at the new last row after any add or remove, even when no row
@@ -829,7 +831,7 @@ Public Class MotionEditorForm
                         .IsLinear = False
                     ElseIf X1index < running Then
                         .KeyCount = MotionData.PositionKeys.Length - 1
-                        .KeyCount = i3 + 1
+                        .IsEnabled = True
                         .IsLinear = True
                     End If
                     If start = 0 Then
@@ -1100,8 +1102,8 @@ Public Class MotionEditorForm
         Next
 
         For i3 = 0 To MotionData.AlphaKeys.Length - 1
-            My.Forms.MainForm.UnprojectPointForMode(2, i3, 透明開始値, 透明終了値)
-            My.Forms.MainForm.MapPointForMode(2, i3, 透明速度, 透明重み)
+            My.Forms.MainForm.UnprojectPointForMode(4, i3, 透明開始値, 透明終了値)
+            My.Forms.MainForm.MapPointForMode(4, i3, 透明速度, 透明重み)
             With MotionData.AlphaKeys(i3)
                 .StartValue = 透明開始値
                 .EndValue = 透明終了値
@@ -1207,6 +1209,7 @@ Public Class MotionEditorForm
                 If X >= 1 Then
                     If MsgBox("最下部を1行削除しますか", MsgBoxStyle.YesNo) = MsgBoxResult.No Then Exit Sub
                     ReDim Preserve MotionData.ScaleKeys(X)
+                    If 拡大クリック上 > X Then 拡大クリック上 = X
                 End If
             End If
             My.Forms.MainForm.SelectedIndex = MotionData.ScaleKeys.Length - 1
@@ -1349,6 +1352,7 @@ Public Class MotionEditorForm
                 Call drawline(myGraphics, x1)
             End If
         Next i11
+        mihon.Dispose()
 
 
     End Sub
@@ -1398,6 +1402,7 @@ Public Class MotionEditorForm
                 If X >= 1 Then
                     If MsgBox("最下部を1行削除しますか", MsgBoxStyle.YesNo) = MsgBoxResult.No Then Exit Sub
                     ReDim Preserve MotionData.RotateKeys(X)
+                    If 回転クリック上 > X Then 回転クリック上 = X
                 End If
             End If
             My.Forms.MainForm.SelectedIndex = MotionData.RotateKeys.Length - 1
@@ -1566,6 +1571,7 @@ Public Class MotionEditorForm
                 Call drawline(myGraphics, x1)
             End If
         Next
+        mihon.Dispose()
     End Sub
 
     Private Sub RotationTimeInput_ValueChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles RotationTimeInput.ValueChanged
@@ -1640,6 +1646,7 @@ Public Class MotionEditorForm
                 If X >= 1 Then
                     If MsgBox("最下部を1行削除しますか", MsgBoxStyle.YesNo) = MsgBoxResult.No Then Exit Sub
                     ReDim Preserve MotionData.AlphaKeys(X)
+                    If 透明クリック上 > X Then 透明クリック上 = X
                 End If
             End If
             My.Forms.MainForm.SelectedIndex = MotionData.AlphaKeys.Length - 1
@@ -1780,6 +1787,7 @@ Public Class MotionEditorForm
                 Call drawline(myGraphics, x1)
             End If
         Next
+        mihon.Dispose()
     End Sub
 
     Private Sub TransparencyTimeInput_ValueChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles TransparencyTimeInput.ValueChanged
