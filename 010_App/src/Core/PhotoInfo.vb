@@ -330,7 +330,7 @@ Public Class PhotoInfo
 
     ''' <summary>
     ''' LocateColumns must have run first, and columns below 1 are skipped. Tags and dimensions
-    ''' reuse the Folder and Item opened in the rating branch. Returns RatingValue and also fills
+    ''' reuse the Folder and Item opened in either rating branch. Returns RatingValue and also fills
     ''' TagsText, Width, Height, ModifiedText and CreatedText.
     ''' </summary>
     Public Function ReadFileDetails(ByVal AtoCheck As String) As Integer
@@ -339,6 +339,8 @@ Public Class PhotoInfo
         Dim PPP As String = Nothing
         If Me.RatingColumn < 0 Then
             Me.RatingValue = 0
+            Folder = Me.ShellApp.NameSpace(System.IO.Path.GetDirectoryName(AtoCheck))
+            Item = Folder.ParseName(System.IO.Path.GetFileName(AtoCheck))
         Else
             Dim GGG As String = ""
             Dim Path As String = System.IO.Path.GetDirectoryName(AtoCheck)
@@ -376,7 +378,7 @@ Public Class PhotoInfo
         If Me.DimensionsColumn > 0 Then
             Dim A1 As String = Folder.GetDetailsOf(Item, Me.DimensionsColumn).ToString
             If Mid(A1, 1, 1) = PPP Then
-                A1 = Mid(A1, 2, 1)
+                A1 = Mid(A1, 2)
             End If
             ' P2 collects digits up to the first non-digit that follows a digit. P3 collects every
             ' digit from that point to the end. For example, "1920 x 1080" gives P2 = 1920 and P3
@@ -566,7 +568,9 @@ CCC:
         End If
         AAA = Drawing.Graphics.FromImage(NewBmp)
         AAA.DrawImage(Bmp, HHH)
-        Bmp = NewBmp.Clone
+        AAA.Dispose()
+        Bmp.Dispose()
+        Bmp = NewBmp
     End Sub
 
     ''' <summary>
@@ -594,6 +598,7 @@ CCC:
         DDD = New Drawing.Bitmap(BBB.Width, BBB.Height)
         EEE = Drawing.Graphics.FromImage(DDD)
         EEE.DrawImage(BBB, 0, 0, BBB.Width, BBB.Height)
+        EEE.Dispose()
         BBB.Dispose()
         Dim DegreeRotate As Integer
         Try
@@ -609,9 +614,12 @@ CCC:
 ErrorPicture:
         DDD = New Drawing.Bitmap(64, 48)
         EEE = Drawing.Graphics.FromImage(DDD)
-        EEE.DrawRectangle(New Drawing.Pen(Drawing.Color.Red, 8), 0, 0, DDD.Width, DDD.Height)
-        EEE.DrawLine(New Drawing.Pen(Drawing.Color.Red, 4), 0, 0, DDD.Width, DDD.Height)
-        EEE.DrawLine(New Drawing.Pen(Drawing.Color.Red, 4), DDD.Width, 0, 0, DDD.Height)
+        Using P8 As New Drawing.Pen(Drawing.Color.Red, 8), P4 As New Drawing.Pen(Drawing.Color.Red, 4)
+            EEE.DrawRectangle(P8, 0, 0, DDD.Width, DDD.Height)
+            EEE.DrawLine(P4, 0, 0, DDD.Width, DDD.Height)
+            EEE.DrawLine(P4, DDD.Width, 0, 0, DDD.Height)
+        End Using
+        EEE.Dispose()
         Return DDD
     End Function
 
