@@ -54,7 +54,7 @@ Public Class TransparentForm
 
             Dim blend As New BlendFunction()
             blend.BlendOp = 0
-            blend.BlendFlags = 2
+            blend.BlendFlags = 0
             ' Strength over the bitmap's own alpha; CByte throws outside 0 to 255, and the default
             ' 128 is about half.
             blend.SourceConstantAlpha = CByte(AppGlobals._overlayOpacity)
