@@ -102,6 +102,7 @@ Public Class GifScanForm
         _timerStart = DateAndTime.Now
 
         CollectFolders(CStr(targetPath))
+        If _isAborted = True Then Exit Sub
 
         ' BuildSortOrder reads _sortItems(1) and (2), so sorting needs index 0 plus at least two
         ' folders.
@@ -110,6 +111,7 @@ Public Class GifScanForm
         End If
 
         CollectFiles()
+        If _isAborted = True Then Exit Sub
 
         ' A single animated GIF is handled the same as none: the note is written and no list is
         ' saved.
@@ -172,6 +174,7 @@ Public Class GifScanForm
         addedCount = 0
 
         Do
+            If _isAborted = True Then Exit Sub
             depth = CountBackslashes(currentDir)
 
             If currentDir = "C:\Windows\winsxs" Then
@@ -276,6 +279,7 @@ NextFolder:
         Dim isGif As Boolean
 
         For folderIndex As Integer = 1 To _folders.Length - 1
+            If _isAborted = True Then GoTo ListDone
             folderPath = _folders(folderIndex).Path
 
             If folderPath = "C:\Windows\winsxs" Then
@@ -646,6 +650,7 @@ InsertItem:
     End Sub
 
     Private Sub StopButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles StopButton.Click
+        _isAborted = True
         Me.Close()
     End Sub
 
@@ -712,7 +717,9 @@ InsertItem:
         gifImage = New System.Drawing.Bitmap(1, 1)
 
         Try
-            gifImage = CType(System.Drawing.Image.FromFile(filePath), System.Drawing.Bitmap)
+            Dim loadedImage As System.Drawing.Bitmap = CType(System.Drawing.Image.FromFile(filePath), System.Drawing.Bitmap)
+            gifImage.Dispose()
+            gifImage = loadedImage
         Catch ex As Exception
             gifImage.Dispose()
             Return False
