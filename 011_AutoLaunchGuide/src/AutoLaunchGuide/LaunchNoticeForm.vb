@@ -75,6 +75,9 @@ Public Class LaunchNoticeForm
             Dim BMP As New Bitmap(100, 100)
             Dim Graphicsprite As Graphics = Graphics.FromImage(BMP)
             Dim G_font1 As SizeF = Graphicsprite.MeasureString("あ", Label1Font)
+            Graphicsprite.Dispose()
+            BMP.Dispose()
+            Label1Font.Dispose()
             Me.Height = Me.Height + Int(G_font1.Height * (hang_neko - 2))
 
             MessageLabel.Height = MessageLabel.Height + Int(G_font1.Height * (hang_neko - 2))
