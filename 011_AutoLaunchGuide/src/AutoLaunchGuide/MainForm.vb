@@ -96,6 +96,7 @@ Public Class MainForm
 
         StepLabel.Text = "手順 " & _手順(Steps)
 
+        Dim oldImage As Image = MainPicture.Image
         If Steps = 0 Then
             MainPicture.Image = ImageResources.AutoSetupStep0.Clone
         ElseIf Steps = 1 Then
@@ -105,6 +106,7 @@ Public Class MainForm
         ElseIf Steps = 6 Then
             MainPicture.Image = ImageResources.AutoSetupStep0.Clone
         End If
+        If oldImage IsNot Nothing AndAlso oldImage IsNot MainPicture.Image Then oldImage.Dispose()
     End Sub
 
     Private Sub Button_Click_Win10()
@@ -113,6 +115,7 @@ Public Class MainForm
 
         StepLabel.Text = "手順 " & _手順Win10(Steps)
 
+        Dim oldImage As Image = MainPicture.Image
         If Steps = 0 Then
             MainPicture.Image = ImageResources.AutoSetupStep0.Clone
         ElseIf Steps = 1 Then
@@ -129,6 +132,7 @@ Public Class MainForm
             MainPicture.Image = ImageResources.AutoSetupStep0.Clone
 
         End If
+        If oldImage IsNot Nothing AndAlso oldImage IsNot MainPicture.Image Then oldImage.Dispose()
     End Sub
 
     Private Sub Button_Click_Win11()
@@ -140,6 +144,8 @@ Public Class MainForm
         AltPicture.Visible = False
         ' True when AltPicture, which zooms its image into the panel height, shows the step.
         Dim w2 As Boolean = False
+        Dim oldImage As Image = MainPicture.Image
+        Dim oldAlt As Image = AltPicture.Image
         If Steps = 0 Then
             MainPicture.Image = ImageResources.AutoSetupStep0.Clone
         ElseIf Steps = 1 Then
@@ -161,6 +167,8 @@ Public Class MainForm
         ElseIf Steps = 9 Then
             MainPicture.Image = ImageResources.AutoSetupStep0.Clone
         End If
+        If oldImage IsNot Nothing AndAlso oldImage IsNot MainPicture.Image Then oldImage.Dispose()
+        If oldAlt IsNot Nothing AndAlso oldAlt IsNot AltPicture.Image Then oldAlt.Dispose()
 
         ' Only one picture is visible, since both overlap in the panel. Indices 8 and 10 have no
         ' branch and keep MainPicture's previous image.
@@ -204,6 +212,7 @@ Public Class MainForm
         Dim n As Integer = 1
         Do Until n > 9
 
+            B.Dispose()
             Select Case n
                 Case 1 : B = ImageResources.AutoSetupStep0.Clone
                 Case 2 : B = ImageResources.AutoSetupStep1.Clone
@@ -221,6 +230,7 @@ Public Class MainForm
             If h < B.Height Then h = B.Height
             n = n + 1
         Loop
+        B.Dispose()
 
         MainPicture.Width = w
         MainPicture.Height = h
@@ -244,8 +254,11 @@ Public Class MainForm
         FontSizeHead = FontSizeHead + 5
         If FontSizeHead >= 30 Then FontSizeHead = 12
 
+        Static prevFont As Font = Nothing
         size = New Font(Windows.Forms.Control.DefaultFont.Name, FontSizeHead)
         StepLabel.Font = size
+        If prevFont IsNot Nothing Then prevFont.Dispose()
+        prevFont = size
 
     End Sub
 
