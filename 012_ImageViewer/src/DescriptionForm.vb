@@ -35,8 +35,9 @@ Public Class DescriptionForm
     End Sub
     '
     Private Sub DescriptionForm_FormClosing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
-        ' The window is only hidden, never closed, so the one instance keeps its text, font and
+        ' A close by the user only hides the window, so the one instance keeps its text, font and
         ' position and can be shown again.
+        If e.CloseReason <> CloseReason.UserClosing Then Exit Sub
         Me.Hide()
         ' Cancelling the close stops the form from being disposed.
         e.Cancel = True
@@ -79,7 +80,6 @@ try_again_文字置き換え:
         Me.Left -= 32
         Me.Top -= 32
         If My.Forms.MainForm.Top <= 8 Then Me.Top = 0
-        Me.Location = My.Forms.MainForm.Location
         'フォームの位置を記憶
         フォーム左 = Me.Left
         フォーム上 = Me.Top
@@ -292,7 +292,7 @@ try_again_文字置き換え:
     End Sub
     Private Sub DragSizeLabel_MouseUp(sender As Object, e As MouseEventArgs) Handles DragSizeLabel.MouseUp
         ' Applies the text box size from the last resize step of the drag.
-        Me.DescriptionBox.Size = New System.Drawing.Size(説明欄w, 説明欄h)
+        If 説明欄w > 0 AndAlso 説明欄h > 0 Then Me.DescriptionBox.Size = New System.Drawing.Size(説明欄w, 説明欄h)
         ドラッグ有効 = False
     End Sub
     '
