@@ -6,8 +6,8 @@ Imports System
 Public Class IconBuilder
 
     ''' <summary>
-    ''' Created once per IconBuilder and never cleared here, so each SaveIcon draws over whatever an
-    ''' earlier call left in the bands.
+    ''' Created once per IconBuilder and cleared by each SaveIcon before the picture is drawn, so the
+    ''' bands hold nothing from an earlier call.
     ''' </summary>
     Public Icon96 As Bitmap = New Bitmap(96, 96)
     Public Icon48 As Bitmap = New Bitmap(48, 48)
@@ -21,6 +21,7 @@ Public Class IconBuilder
         Dim dstImage As Bitmap = New Bitmap(srcImage.Width, srcImage.Height)
         gh = Graphics.FromImage(dstImage)
         gh.DrawImage(srcImage, 0, 0, srcImage.Width, srcImage.Height)
+        gh.Dispose()
         ' The pixels are copied first, so disposing the source releases the file Image.FromFile
         ' holds open.
         srcImage.Dispose()
@@ -120,6 +121,7 @@ Public Class IconBuilder
     ''' </summary>
     Private Sub IconResize(ByRef bmp As Bitmap)
         Dim g96 As Graphics = Graphics.FromImage(Icon96)
+        g96.Clear(Color.Transparent)
         Dim dx1L As Integer
         Dim dx1Y As Integer
         Dim dx1R As Integer
@@ -127,20 +129,27 @@ Public Class IconBuilder
         ComputeCropPosition(0, 0, dx1L, dx1Y, 96, 96, bmp.Width, bmp.Height)
         ComputeCropPosition(bmp.Width, bmp.Height, dx1R, dx1B, 96, 96, bmp.Width, bmp.Height)
         g96.DrawImage(bmp, dx1L, dx1Y, dx1R - dx1L, dx1B - dx1Y)
+        g96.Dispose()
         Dim g48 As Graphics = Graphics.FromImage(Icon48)
+        g48.Clear(Color.Transparent)
         ComputeCropPosition(0, 0, dx1L, dx1Y, 48, 48, bmp.Width, bmp.Height)
         ComputeCropPosition(bmp.Width, bmp.Height, dx1R, dx1B, 48, 48, bmp.Width, bmp.Height)
         g48.DrawImage(bmp, dx1L, dx1Y, dx1R - dx1L, dx1B - dx1Y)
+        g48.Dispose()
         Dim g32 As Graphics = Graphics.FromImage(Icon32)
+        g32.Clear(Color.Transparent)
         ComputeCropPosition(0, 0, dx1L, dx1Y, 32, 32, bmp.Width, bmp.Height)
         ComputeCropPosition(bmp.Width, bmp.Height, dx1R, dx1B, 32, 32, bmp.Width, bmp.Height)
         g32.DrawImage(bmp, dx1L, dx1Y, dx1R - dx1L, dx1B - dx1Y)
+        g32.Dispose()
 
         Dim g16 As Graphics = Graphics.FromImage(Icon16)
+        g16.Clear(Color.Transparent)
         ComputeCropPosition(0, 0, dx1L, dx1Y, 16, 16, bmp.Width, bmp.Height)
         ComputeCropPosition(bmp.Width, bmp.Height, dx1R, dx1B, 16, 16, bmp.Width, bmp.Height)
 
         g16.DrawImage(bmp, dx1L, dx1Y, dx1R - dx1L, dx1B - dx1Y)
+        g16.Dispose()
     End Sub
     Private IconHeaderN As Integer = 2238
     Private IconIndex(11500) As Byte
