@@ -571,7 +571,11 @@ L_99:
         Const imageSize As Integer = 96
         Dim canvas As New Bitmap(imageSize, imageSize)
         Dim gr As Graphics = Graphics.FromImage(canvas)
-        Dim measured As SizeF = gr.MeasureString("■", New Font(" ", 80))
+        Dim measureFont As New Font(" ", 80)
+        Dim measured As SizeF = gr.MeasureString("■", measureFont)
+        measureFont.Dispose()
+        gr.Dispose()
+        canvas.Dispose()
         Dim targetWidth As Single = 156.3542F
         Dim measuredWidth As Single = measured.Width
         Dim precision As Single = 1000000
@@ -615,11 +619,15 @@ L_2:
             If xText = "-" And yText = "-" Then GoTo L_4
             Dim newX As Integer = CInt(Val(xText) * AppSettings.DpiScale)
             Dim newY As Integer = CInt(Val(yText) * AppSettings.DpiScale)
+            If xText = "-" Then newX = .Location.X
+            If yText = "-" Then newY = .Location.Y
             .Location = New Point(newX, newY)
 L_4:
             If widthText = "-" And heightText = "-" Then GoTo L_6
             newX = CInt(Val(widthText) * AppSettings.DpiScale)
             newY = CInt(Val(heightText) * AppSettings.DpiScale)
+            If widthText = "-" Then newX = .Size.Width
+            If heightText = "-" Then newY = .Size.Height
             .Size = New Point(newX, newY)
 L_6:
             If fontNameText = "-" And fontSizeText = "-" And fontStyleText = "-" Then GoTo L_8
