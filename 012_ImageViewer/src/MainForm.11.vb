@@ -45,11 +45,11 @@ Partial Public Class MainForm
         If IO.File.Exists(filecopy) = False Then
             copyQ1 = True
         Else                                        'ファイルが存在した場合
-            Dim versionA As String                      'WystartVersion
-            Dim versionB As String                      '元ファイルのVersion
-            versionA = FileVersionInfo.GetVersionInfo(filename).FileVersion
-            versionB = FileVersionInfo.GetVersionInfo(filecopy).FileVersion
-            ' Only a strictly greater version string in the startup folder replaces the installed
+            Dim versionA As Version                     'WystartVersion
+            Dim versionB As Version                     '元ファイルのVersion
+            versionA = FileVersionOf(filename)
+            versionB = FileVersionOf(filecopy)
+            ' Only a strictly greater file version in the startup folder replaces the installed
             ' copy; equal or lower versions leave it alone.
             If versionA > versionB Then
                 copyQ1 = True
@@ -102,6 +102,11 @@ Partial Public Class MainForm
         MsgBox(message)
 
     End Sub
+
+    Private Function FileVersionOf(ByVal path As String) As Version
+        Dim info As FileVersionInfo = FileVersionInfo.GetVersionInfo(path)
+        Return New Version(info.FileMajorPart, info.FileMinorPart, info.FileBuildPart, info.FilePrivatePart)
+    End Function
 
 #End Region
 
@@ -225,10 +230,12 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub PaintPreviewPanel(ByVal sender As Object, ByVal e As PaintEventArgs) Handles PictureBox51.Paint
-        Dim bgBrush As New SolidBrush(Color.LightGray)
-        e.Graphics.FillRectangle(bgBrush, 0, 0, PictureBox51.Width, PictureBox51.Height)
-        Dim thumb As Bitmap = CreatePreviewBitmap()
-        e.Graphics.DrawImage(thumb, 0, 0)
+        Using bgBrush As New SolidBrush(Color.LightGray)
+            e.Graphics.FillRectangle(bgBrush, 0, 0, PictureBox51.Width, PictureBox51.Height)
+        End Using
+        Using thumb As Bitmap = CreatePreviewBitmap()
+            e.Graphics.DrawImage(thumb, 0, 0)
+        End Using
     End Sub
 
     Private Function CreatePreviewBitmap() As Bitmap
@@ -264,6 +271,9 @@ Partial Public Class MainForm
             End If
         End If
 
+        Dim edgeBrush As New SolidBrush(EdgeColor)
+        Dim shadowBrush As New SolidBrush(ShdowColor)
+        Dim baseBrush As New SolidBrush(BaseColor)
         '上下左右に影項目分ずらして描画
         Dim wc As Integer
         Dim hc As Integer
@@ -271,7 +281,7 @@ Partial Public Class MainForm
         ' shadow, then the text, are drawn over it, so this order sets which colour shows.
         For wc = -4 To 4
             For hc = -4 To 4
-                m.DrawString(txt, textFont, New SolidBrush(EdgeColor), sw + wc, sy + hc)
+                m.DrawString(txt, textFont, edgeBrush, sw + wc, sy + hc)
             Next
         Next
 
@@ -280,14 +290,20 @@ Partial Public Class MainForm
         For wc = -2 To 2
             ' The 5x5 shadow pass covers the inner 2 pixels of the edge outline.
             For hc = -2 To 2
-                m.DrawString(txt, textFont, New SolidBrush(ShdowColor), sw + wc, sy + hc)
+                m.DrawString(txt, textFont, shadowBrush, sw + wc, sy + hc)
             Next
         Next
 
         ' Drawn at sy and sy+1 to thicken the text by one pixel vertically.
-        m.DrawString(txt, textFont, New SolidBrush(BaseColor), sw, sy)
-        m.DrawString(txt, textFont, New SolidBrush(BaseColor), sw, sy + 1)
+        m.DrawString(txt, textFont, baseBrush, sw, sy)
+        m.DrawString(txt, textFont, baseBrush, sw, sy + 1)
 
+        m.Dispose()
+        edgeBrush.Dispose()
+        shadowBrush.Dispose()
+        baseBrush.Dispose()
+        textFont.Dispose()
+        PicB.Dispose()
         Return Pic
     End Function
 
