@@ -14,6 +14,8 @@ Partial Public Class MainForm
 
     '前のサイズ
 
+    Private _noticeBoldFont As Font
+
 #Region "上段"
 
     Private Sub HideNotice(ByVal sender As Object, ByVal e As System.EventArgs) Handles WhatToDoLabel.MouseEnter
@@ -381,7 +383,10 @@ Partial Public Class MainForm
             .Font = Me.ActionComboBox.Font
             ' Keeps the name and size copied from ActionComboBox but makes it bold. The label
             ' covers the combo box exactly.
-            .Font = New Font(.Font.Name, .Font.Size, FontStyle.Bold)
+            Dim oldBoldFont As Font = _noticeBoldFont
+            _noticeBoldFont = New Font(.Font.Name, .Font.Size, FontStyle.Bold)
+            .Font = _noticeBoldFont
+            If oldBoldFont IsNot Nothing Then oldBoldFont.Dispose()
         End With
     End Sub
 
