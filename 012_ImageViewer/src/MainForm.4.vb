@@ -103,9 +103,13 @@ Partial Public Class MainForm
                 End With
                 Me.ComboBox19.SelectedIndex = 0
             End If
-            ' SubScreenIndex has to be within the list just built. Unlike
-            ' LoadOptionsFromSettings, there is no Try around this assignment.
-            Me.ComboBox19.SelectedIndex = AppSettings.SubScreenIndex
+            ' As in LoadOptionsFromSettings, a SubScreenIndex outside the list just built
+            ' falls back to the first entry.
+            Try
+                Me.ComboBox19.SelectedIndex = AppSettings.SubScreenIndex
+            Catch exS As Exception
+                Me.ComboBox19.SelectedIndex = 0
+            End Try
         End If
 
         ' The scale is taken from the shorter side of the primary working area. Example: a
@@ -341,6 +345,7 @@ LabReStart_1:
         G画像Ex = Graphics.FromImage(_currentBitmap)
 
         G画像Ex.DrawImage(otoBuff, 0, 0, otoBuff.Width, otoBuff.Height)
+        G画像Ex.Dispose()
 
         otoBuff.Dispose()
 
@@ -749,6 +754,9 @@ LabReStart_1:
     Private Sub OnFileDrop(sender As Object, e As DragEventArgs) Handles ImagePreview.DragDrop
         Dim 読込Path As String
         Dim files As String() = CType(e.Data.GetData(DataFormats.FileDrop), String())
+        If files Is Nothing OrElse files.Length = 0 Then
+            Exit Sub
+        End If
         ' Appending vbCrLf and then cutting the last two characters leaves dropPath equal to
         ' files(0). Only the first dropped file is used and any others are ignored.
         Dim 改行付 As String = files(0) & vbCrLf
