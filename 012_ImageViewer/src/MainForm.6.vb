@@ -112,7 +112,7 @@ Partial Public Class MainForm
                 '----------拡張テロップの処理------------
                 Dim ts As String = ""
                 ' Extended form: "@P<colour><A index><B index>". Colour 2 with A index 3 and B
-                ' empty gives "@P230". Colour 2 with B filled but no B index, while A is set,
+                ' empty gives "@P231" (the viewer's default black fill). Colour 2 with B filled but no B index, while A is set,
                 ' gives "@P231".
                 If AppSettings.ExtraTextA <> "" Or AppSettings.ExtraTextB <> "" Then
                     ts = "@P" & AppSettings.TextColorIndex
@@ -617,7 +617,7 @@ Partial Public Class MainForm
             If ts = vbCrLf Then
                 k += 1
                 rtn &= "@\n"
-            ElseIf ts = vbCr Then
+            ElseIf tc = vbCr Then
             ElseIf tc = """" Then
             ElseIf tc = "@" Then
                 ' "@p" followed by a digit or "a" is kept as a five-character token. This needs
