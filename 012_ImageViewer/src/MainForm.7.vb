@@ -435,17 +435,20 @@ Partial Public Class MainForm
                         Me.IsLaunched = True
                         Exit Sub
                     End Try
-                    s1 = LineInput(i2)
-                    s1 = LineInput(i2)
                     Dim i3 As Integer
                     Dim i4 As Date
                     Dim i5 As Integer
-                    i3 = CInt(Val(s1))
-                    s1 = LineInput(i2)
-                    i4 = CDate(s1)
-                    s1 = LineInput(i2)
-                    i5 = CInt(Val(s1))
-                    FileClose(i2)
+                    Try
+                        s1 = LineInput(i2)
+                        s1 = LineInput(i2)
+                        i3 = CInt(Val(s1))
+                        s1 = LineInput(i2)
+                        i4 = CDate(s1)
+                        s1 = LineInput(i2)
+                        i5 = CInt(Val(s1))
+                    Finally
+                        FileClose(i2)
+                    End Try
                     Dim timeS1 As Integer = ComputeElapsedMilliseconds(Me._startTime, i4, i5)
                     MsgBox("内部の計算と表示の時間　" & i3 & "ミリ秒" & vbCrLf & "起動から表示までの時間　" & timeS1 & "ミリ秒でした")
                 End If
@@ -490,6 +493,9 @@ Partial Public Class MainForm
                 Next
             Next
             e.Graphics.DrawString(s1, oFont1, bshADD2, ix3, iy3)
+            bshADD1.Dispose()
+            bshADD2.Dispose()
+            oFont1.Dispose()
         End If
 
         Dim left1, top1, right1, bottom1 As Integer
@@ -564,6 +570,7 @@ Partial Public Class MainForm
 
                 e.Graphics.FillRectangle(bsh1, 0, top1, left1, bottom1 - top1)
                 e.Graphics.FillRectangle(bsh1, right1, top1, ImagePreview.Width, bottom1 - top1)
+                bsh1.Dispose()
                 e.Graphics.DrawRectangle(Pens.White, left1, top1, right1 - left1, bottom1 - top1)
                 e.Graphics.DrawRectangle(Pens.Black, left1 + 1, top1 + 1, right1 - left1 - 2, bottom1 - top1 - 2)
             End If
@@ -647,7 +654,11 @@ Partial Public Class MainForm
         For i1 As Integer = 40 To 1 Step -1
             Dim bmp3 = New Bitmap(300, 150)
             Dim grp3 As Graphics = Graphics.FromImage(bmp3)
-            Dim iMarg1 As SizeF = grp3.MeasureString(s取得テキスト, New Font(" ", i1))
+            Dim fMeasure3 As Font = New Font(" ", i1)
+            Dim iMarg1 As SizeF = grp3.MeasureString(s取得テキスト, fMeasure3)
+            fMeasure3.Dispose()
+            grp3.Dispose()
+            bmp3.Dispose()
             If iMarg1.Height < StatusLabel.Height AndAlso iMarg1.Width < StatusLabel.Width Then
                 StatusLabel.Font = New Font(" ", i1 - 1)
                 StatusLabel.Text = s取得テキスト
