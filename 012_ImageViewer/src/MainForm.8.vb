@@ -48,6 +48,7 @@ Partial Public Class MainForm
                 If Not File.Exists(iconPath) Then
                     MsgBox("実行に必要なファイルがありません b")
                     _iconSetting = "iconなし"
+                    CommandLog.Close()
                     Exit Sub
                 End If
             End If
@@ -534,12 +535,16 @@ Partial Public Class MainForm
                 sImage = New Bitmap(96, 96)
                 Dim g As Graphics = Graphics.FromImage(sImage)
                 g.FillRectangle(Brushes.Blue, 0, 0, 96, 96)
+                g.Dispose()
             End Try
 
             'iconをコピーしておく
+            If _currentBitmap IsNot Nothing Then _currentBitmap.Dispose()
             _currentBitmap = New Bitmap(sImage.Width, sImage.Height)
             Dim g1 As Graphics = Graphics.FromImage(_currentBitmap)
             g1.DrawImage(sImage, 0, 0, sImage.Width, sImage.Height)
+            g1.Dispose()
+            sImage.Dispose()
 
 
             Dim com1 As String = Chr(34)
@@ -634,13 +639,13 @@ Partial Public Class MainForm
         _commandArgument = options
         ' Matched on the name before the empty-path test. Here imagePath is the PicList file, used
         ' as the icon. The shortcut is written only when Viewer保存\クリスタル exists, and it goes to
-        ' 半透明ViewerIcons itself rather than the 短切色々 folder.
+        ' the desktop itself rather than the 短切色々 folder.
         If itemName = "クリスタル" Then
             Dim crystalIcon As String = imagePath
             Dim crystalDir As String = Environment.GetFolderPath(Environment.SpecialFolder.MyPictures) & "\Viewer保存\クリスタル"
             If Directory.Exists(crystalDir) Then
-                fName = dirH & "\" & itemName & "の短切.lnk"
                 Dim desktopRoot As String = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
+                fName = desktopRoot & "\" & itemName & "の短切.lnk"
                 WriteShortcut(desktopRoot, desktop3, fName, _commandArgument, crystalIcon)
             End If
         ElseIf imagePath = "" Then
@@ -714,12 +719,16 @@ Partial Public Class MainForm
                 sImage = New Bitmap(96, 96)
                 Dim g As Graphics = Graphics.FromImage(sImage)
                 g.FillRectangle(Brushes.Blue, 0, 0, 96, 96)
+                g.Dispose()
             End Try
 
             'iconをコピーしておく
+            If _currentBitmap IsNot Nothing Then _currentBitmap.Dispose()
             _currentBitmap = New Bitmap(sImage.Width, sImage.Height)
             Dim g1 As Graphics = Graphics.FromImage(_currentBitmap)
             g1.DrawImage(sImage, 0, 0, sImage.Width, sImage.Height)
+            g1.Dispose()
+            sImage.Dispose()
 
 
             Dim com1 As String = Chr(34)
