@@ -280,7 +280,9 @@ Partial Public Class MainForm
                 Dim br1 As Brush = New SolidBrush(Color.FromArgb(255, r, G1, B))
 
                 g.FillEllipse(br1, s3 - s5, s4 - s5, s5 + s5, s5 + s5)
+                br1.Dispose()
             Next
+            g.Dispose()
 
             ImagePreview.Image = bm.Clone
             Dim str2 As String
@@ -365,6 +367,7 @@ Partial Public Class MainForm
             Dim g As Graphics = Graphics.FromImage(bm2)
 
             g.DrawImage(bm, 0, 0, bm.Width, bm.Height)
+            g.Dispose()
             bm.Dispose()
             Dim ikisou As Integer
             Try
@@ -375,6 +378,7 @@ Partial Public Class MainForm
                 End If
 
             Catch ex As Exception
+                bm2.Dispose()
                 GoTo Fallback
             End Try
 
@@ -503,6 +507,7 @@ Fallback:
                 Next
 
 
+                If s7 = 0 Then Continue For
                 strl2 = Mid(s6, 1, s7 - 1)
                 str4 = Mid(s6, s7 + 1, Len(s6) - s7 + 1 - 1)
                 ' Only 認識拡張子 is acted on. Each such line replaces the whole list, so the last one
@@ -514,9 +519,9 @@ Fallback:
                     Case "保存限界サイズY"
                     Case "表示ERROR時間"
                     Case "認識拡張子"
-                        ' The value must end with ";" or its last entry runs into "*.piclist" and
-                        ' its slot is left unset. Example: "*.png;*.jpg;" becomes
+                        ' A missing final ";" is added before the list is extended. Example: "*.png;*.jpg;" becomes
                         ' "*.png;*.jpg;*.piclist;*.giflist;".
+                        If Strings.Right(str4, 1) <> ";" Then str4 = str4 + ";"
                         str4 = str4 + "*.piclist;*.giflist;"
 
                         Call ParseExtensionFilter(str4)
@@ -741,6 +746,7 @@ Fallback:
         Dim str1 As String
 
 
+        If _gridBitmap IsNot Nothing Then _gridBitmap.Dispose()
         _gridBitmap = New Bitmap(320, 256)
         Dim g As Graphics = Graphics.FromImage(_gridBitmap)
 
@@ -767,6 +773,7 @@ Fallback:
 
             End Try
         Next
+        g.Dispose()
 
         Dim c As Color
         Dim i1 As Integer
@@ -853,6 +860,7 @@ Fallback:
         Dim sb As SolidBrush
         sb = New SolidBrush(Color.FromArgb(50, 255, 0, 0))
         e.Graphics.FillRectangle(sb, s1, s2, s3, s3)
+        sb.Dispose()
         e.Graphics.DrawRectangle(Pens.White, s1 + 1, s2 + 1, s3 - 3, s3 - 3)
         e.Graphics.DrawRectangle(Pens.Black, s1, s2, s3 - 1, s3 - 1)
 
