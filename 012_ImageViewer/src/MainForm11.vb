@@ -24,7 +24,7 @@ Partial Public Class MainForm
         addr = System.IO.Path.GetFileNameWithoutExtension((_imagePath))
         Dim i As Integer = 1
         iii = ""
-        Dim ext As String
+        Dim ext As String = Chr(&H22)
         Dim val1 As String
         ' This finds the first unused name. If "photoの短切.lnk" exists, it tries "photo(2)の短切.lnk",
         ' then "(3)". "(1)" is never produced.
@@ -172,8 +172,10 @@ Partial Public Class MainForm
         WshShell = CreateObject("WScript.Shell")
 
         Dim LnkPath As String
-        ' The link goes into us_line, and only the base name of fold0 is kept.
-        LnkPath = fol & "\" & short_cut_file_name & ".lnk"
+        ' The link goes into the folder of fold0 (us_line if it has none), under its base name.
+        Dim lnkFolder As String = IO.Path.GetDirectoryName(fold0)
+        If lnkFolder = "" Then lnkFolder = fol
+        LnkPath = IO.Path.Combine(lnkFolder, short_cut_file_name & ".lnk")
 
         Dim fi As Object
         fi = WshShell.createshortcut(LnkPath)
@@ -259,7 +261,7 @@ Partial Public Class MainForm
         Catch ex As Exception
         End Try
         Try
-            shortcut.windowstyle = FormWindowState.Normal
+            shortcut.windowstyle = 1
         Catch ex As Exception
         End Try
         With shortcut
