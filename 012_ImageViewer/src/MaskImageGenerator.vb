@@ -53,7 +53,9 @@ Public Class MaskImageGenerator
         'サイズ自動計測
         For i = 5 To 900
             Dim size As SizeF
-            size = g.MeasureString("■", New System.Drawing.Font(font.Name, i))
+            Using f As New System.Drawing.Font(font.Name, i)
+                size = g.MeasureString("■", f)
+            End Using
 
             If size.Width > cbmp_ori.Width Or size.Height > cbmp_ori.Height Then
                 ext_kazu = i - 1
@@ -164,6 +166,8 @@ Public Class MaskImageGenerator
         Dim g2 As Graphics = Graphics.FromImage(cbmp_out)
         ' The crop is stretched to 511 by 511 at ag 512, whatever its aspect ratio.
         g2.DrawImage(clip_bmp, 0, 0, cbmp_out.Width - 1, cbmp_out.Height - 1)
+        g2.Dispose()
+        clip_bmp.Dispose()
     End Sub
 
     Private Sub cr_bw()
@@ -314,7 +318,9 @@ Public Class MaskImageGenerator
                 For k_ = 0 To 1 Step 0.01
                     Dim r_ As Integer = r_3 * k_ + r_4 * (1 - k_)
                     Dim r2_ As Integer = r_5 * k_ + r_6 * (1 - k_)
-                    g.DrawLine(New Pen(myc), r_, r2_, r, r2)
+                    Using p As New Pen(myc)
+                        g.DrawLine(p, r_, r2_, r, r2)
+                    End Using
                 Next
             Next
         Next
@@ -391,6 +397,8 @@ Public Class MaskImageGenerator
         g.DrawEllipse(New Pen(System.Drawing.Color.Gray, 10), 5, 5, 502, 502)
 
         cr_hw(cbmp)
+        g.Dispose()
+        cbmp.Dispose()
     End Sub
 
     Private Sub jyu_gh()
@@ -437,6 +445,8 @@ Public Class MaskImageGenerator
         cbmp.SetPixel(0, 0, System.Drawing.Color.White)
 
         cr_hw(cbmp)
+        g.Dispose()
+        cbmp.Dispose()
     End Sub
 
     Private Sub jyu_ghg()
@@ -544,6 +554,8 @@ Public Class MaskImageGenerator
         g.DrawEllipse(New Pen(System.Drawing.Color.Black, 5), 2, 2, 508, 508)
         g.DrawEllipse(New Pen(System.Drawing.Color.FromArgb(128, 255, 255, 255), 5), 2, 2, 508, 508)
         cr_hw(cbmp)
+        g.Dispose()
+        cbmp.Dispose()
     End Sub
     Private Sub jyu_gor()
         Dim cbmp As New Bitmap(512, 512)
@@ -565,6 +577,8 @@ Public Class MaskImageGenerator
         g.DrawEllipse(New Pen(System.Drawing.Color.Gray, 10), 5, 5, 502, 502)
 
         cr_hw(cbmp)
+        g.Dispose()
+        cbmp.Dispose()
     End Sub
 
     Private Sub jyu_ghgcg()
@@ -634,6 +648,8 @@ Public Class MaskImageGenerator
         g.DrawArc(New Pen(System.Drawing.Color.Gray, 7), 0 + 4, ((ext_hf * 0) - ri) + 3, kati + 12, kati, 180 - 13, 115)
 
         cr_hw(cbmp)
+        g.Dispose()
+        cbmp.Dispose()
     End Sub
 
 
@@ -687,6 +703,8 @@ jump:
             g2.DrawImage(bmp_def00, 0, 0, bmp_def00.Width, bmp_def00.Height)
             bmp_def00.Dispose()
             cr_hw(cbmp_out)
+            g2.Dispose()
+            cbmp_out.Dispose()
         Next
     End Sub
 
