@@ -59,6 +59,7 @@ Public Class NotificationForm
         '表示後の処理2
 
         Dim NIT As Integer = CloseTimer.Interval
+        CloseTimer.Start()
 
         Me.Enabled = True
     End Sub
@@ -94,6 +95,9 @@ Public Class NotificationForm
 
             Dim lsize As SizeF
             lsize = g.MeasureString("あ", from)
+            g.Dispose()
+            bt.Dispose()
+            from.Dispose()
 
             Me.Height += Int(lsize.Height * (eG - 2))
             Me.MessageLabel.Height += Int(lsize.Height * (eG - 2))
