@@ -472,8 +472,12 @@ OUTOF_Orientation:
         '
         If RatingColumn < 0 Then
             Rating = 0
+            tPath = System.IO.Path.GetDirectoryName(FileName)
+            tName = System.IO.Path.GetFileName(FileName)
+            tShell32Folder = GetInfo.NameSpace(tPath)
+            tShell32FolderItem = tShell32Folder.ParseName(tName)
         Else
-            ' The Shell folder and item are resolved only in this branch. The tags and dimensions
+            ' The Shell folder and item are resolved in both branches. The tags and dimensions
             ' reads below reuse them.
             tPath = System.IO.Path.GetDirectoryName(FileName)
             tName = System.IO.Path.GetFileName(FileName)
@@ -803,11 +807,13 @@ ERROR_EXIT_:
         Dim g As Graphics
         g = Graphics.FromImage(rot_image)
         g.DrawImage(image, points)
+        g.Dispose()
 
 
         ' The caller's variable is replaced, so the bitmap passed in is no longer referenced
         ' through it.
         image = rot_image.Clone
+        rot_image.Dispose()
     End Sub
 
     ''''
@@ -850,6 +856,7 @@ ERROR_EXIT_:
         ' Drawing into a fresh bitmap of the same size lets the loaded one be disposed right away.
         g = Graphics.FromImage(画情報)
         g.DrawImage(画情報オリジナル, 0, 0, 画情報オリジナル.Width, 画情報オリジナル.Height)
+        g.Dispose()
         画情報オリジナル.Dispose()
 
         '
@@ -859,7 +866,9 @@ ERROR_EXIT_:
             私の向き = ReadRotation(TargetFileName)
             If 私の向き <> 0 Then
                 ' The Integer converts to text such as "90", which RotateBitmap matches.
+                Dim 回転前 As Bitmap = 画情報
                 RotateBitmap(画情報, 私の向き)
+                If 回転前 IsNot 画情報 Then 回転前.Dispose()
             End If
 
         Catch ex As Exception
@@ -879,9 +888,12 @@ QUIT_Get_Orientation_Detail_Value:
         画情報 = New Bitmap(64, 48)
         ' The error image is 64x48 with a red border and a red cross.
         g = Graphics.FromImage(画情報)
-        g.DrawRectangle(New Pen(Color.Red, 8), 0, 0, 画情報.Width, 画情報.Height)
-        g.DrawLine(New Pen(Color.Red, 4), 0, 0, 画情報.Width, 画情報.Height)
-        g.DrawLine(New Pen(Color.Red, 4), 画情報.Width, 0, 0, 画情報.Height)
+        Using tPen8 As New Pen(Color.Red, 8), tPen4 As New Pen(Color.Red, 4)
+            g.DrawRectangle(tPen8, 0, 0, 画情報.Width, 画情報.Height)
+            g.DrawLine(tPen4, 0, 0, 画情報.Width, 画情報.Height)
+            g.DrawLine(tPen4, 画情報.Width, 0, 0, 画情報.Height)
+        End Using
+        g.Dispose()
         Return 画情報
 
     End Function
