@@ -28,8 +28,12 @@ Public Class TrayForm
                 ButtonClose.Font = f
                 next_size = x
                 x = 0
+            Else
+                f.Dispose()
             End If
         Next x
+        g2.Dispose()
+        bmp2.Dispose()
 
         Me.Hide()
     End Sub
@@ -76,6 +80,7 @@ Public Class TrayForm
     Dim ボタンに注目 As Boolean = False
     Dim 印刷中初期化中 As Boolean = False
     Dim ふくすうきゃくたい As Single = 1
+    Dim メニューの文字 As Font
 
     Private Sub PictureBox1_DragDrop(sender As Object, e As System.Windows.Forms.DragEventArgs) Handles PictureBox1.DragDrop, ButtonClose.DragDrop
         ドラッグドロップ(sender, e)
@@ -176,6 +181,8 @@ Public Class TrayForm
         End If
         アイコン場所 = sc.Iconlocation.ToString()
         場所 = sc.Iconlocation.ToString()
+        If System.Runtime.InteropServices.Marshal.IsComObject(sc) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(sc)
+        If System.Runtime.InteropServices.Marshal.IsComObject(WS) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(WS)
         区切り位置 = Len(場所)
         Dim cnt As Integer
         For cnt = Len(場所) To 1 Step -1
@@ -290,6 +297,8 @@ Public Class TrayForm
         Dim w大きさ As Integer = PictureBox1.Width / 4 * 2
         e.Graphics.DrawRectangle(MyPen2, 0, 0, iw, ih)
         e.Graphics.DrawRectangle(MyPen, 1, 1, iw - 2, ih - 2)
+        MyPen.Dispose()
+        MyPen2.Dispose()
 
 
         Dim w左座標 As Integer = (PictureBox1.Width - w大きさ) / 2
@@ -326,6 +335,7 @@ Public Class TrayForm
                 w左座標 = 0
                 Exit Do
             Else
+                f.Dispose()
                 siz = siz - 0.0026041666666666665 * PictureBox1.Width
             End If
         Loop
@@ -337,6 +347,7 @@ Public Class TrayForm
         e.Graphics.DrawString(w描く文字, f, Brushes.White, w左座標 - 0, w上座標 - 1)
         e.Graphics.DrawString(w描く文字, f, Brushes.White, w左座標 - 0, w上座標 + 1)
         e.Graphics.DrawString(w描く文字, f, Brushes.Black, w左座標, w上座標)
+        f.Dispose()
 
     End Sub
 
@@ -376,7 +387,9 @@ Public Class TrayForm
 
 
         s = New Font(Control.DefaultFont.Name, 9 * ViewerOptions.TextScale)
-        ContextMenuStrip1.Font = ViewerOptions.DefaultFont
+        ContextMenuStrip1.Font = s
+        If メニューの文字 IsNot Nothing Then メニューの文字.Dispose()
+        メニューの文字 = s
 
 
     End Sub
