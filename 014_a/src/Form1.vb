@@ -275,6 +275,7 @@ EndOfProgram:
 
         Try
 
+            If System.IO.File.Exists(OutputPngFile) Then System.IO.File.Delete(OutputPngFile)
             ' Wait True blocks this form until dwebp exits. Shell raises when the program cannot
             ' be started.
             Shell(scmd, AppWinStyle.MinimizedNoFocus, True)
@@ -305,6 +306,8 @@ EndOfProgram:
             newbackImg.Dispose()
 
             PictureBox1.Image = DirectCast(backImg.Clone(), Image)
+            g1.Dispose()
+            backImg.Dispose()
 
         Catch ex As Exception
 
@@ -411,6 +414,10 @@ EndOfProgram:
     End Sub
 
     Private Sub buttonShowReadme_Click(sender As Object, e As EventArgs) Handles Button設定方法を見る.Click
+        If System.IO.File.Exists(readmeHtmlFileName) = False Then
+            MsgBox("「" & System.IO.Path.GetFileName(readmeHtmlFileName) & "」 が見つかりません")
+            Exit Sub
+        End If
         Process.Start(readmeHtmlFileName)
     End Sub
 
@@ -426,6 +433,7 @@ EndOfProgram:
     Private Sub PictureBox1_DragDrop(sender As Object, e As DragEventArgs) Handles PictureBox1.DragDrop
         'ファイルのパスを取得
         Dim fileName As String() = DirectCast(e.Data.GetData(DataFormats.FileDrop), String())
+        If fileName Is Nothing OrElse fileName.Length = 0 Then Exit Sub
         Dim i_plus As String
         Dim extension As String = ""
         ' vbNewLine is two characters, so cutting two off the end returns fileName(0) unchanged.
@@ -451,11 +459,13 @@ EndOfProgram:
                 Exit Sub
             Else
                 If extension.ToLower = ".exe" Then
-                    If dirName2 = "dwebp.exe" Or dirName2 = "cwebp.exe""" Then
+                    If dirName2 = "dwebp.exe" Or dirName2 = "cwebp.exe" Then
                     Else
                         MsgBox("EXEファイルが違います")
                         Exit Sub
                     End If
+                    ' A dropped cwebp.exe stands for the dwebp.exe beside it, as in the file dialog.
+                    If dirName2 = "cwebp.exe" Then fullpath = System.IO.Path.GetDirectoryName(fullpath) & "\" & dwebpexeFileName
                     ' The copy kept in dataFolder cannot be chosen as its own source.
                     If fullpath = fullInstallExeName Then
                         MsgBox("このフォルダのＥＸＥファイルは設定できません")
@@ -488,6 +498,7 @@ EndOfProgram:
 
         Try
 
+            If System.IO.File.Exists(OutputPngFile) Then System.IO.File.Delete(OutputPngFile)
             Shell(scmd, AppWinStyle.MinimizedNoFocus, True)
 
         Catch ex As Exception
@@ -516,6 +527,8 @@ EndOfProgram:
             newbackImg.Dispose()
 
             PictureBox1.Image = DirectCast(backImg.Clone(), Image)
+            g1.Dispose()
+            backImg.Dispose()
 
         Catch ex As Exception
 
@@ -532,6 +545,7 @@ EndOfProgram:
     Private Sub PictureBox1_Paint(sender As Object, e As PaintEventArgs) Handles PictureBox1.Paint
 
         Dim f1 As Font = Control.DefaultFont
+        Dim baseFont As Font = f1
         Dim f1Size As SizeF
         Dim f1message As String
 
@@ -603,6 +617,8 @@ EndOfProgram:
 
 
         e.Graphics.DrawString(f1message, f1, brushFontColor, y_Yoko, y_Tate)
+
+        If f1 IsNot baseFont Then f1.Dispose()
 
 
     End Sub
@@ -777,15 +793,19 @@ EndOfProgram:
         ' The layout is: the time, the first setumeisyo_version program entries, the dwebp and
         ' cwebp lines, then the remaining entries. With 4 exe files and version 2 this gives time,
         ' exe1, exe2, dwebp, cwebp, exe3, exe4. With fewer exe files than the version number,
-        ' SSI(i) is out of range, the Catch shows "error", and the file keeps only what was
-        ' already written.
+        ' empty lines stand in, as 004's CreateCopyData writes them, so the dwebp and cwebp lines
+        ' keep their place.
         Dim sn As Integer = setumeisyo_version
         Try
             ' Now is turned into text in the current culture's date format.
             Dim orsw As String = Now()
             PrintLine(SaveFn, orsw)
             For i As Integer = 1 To sn
-                PrintLine(SaveFn, SSI(i))
+                If i < SSI.Length Then
+                    PrintLine(SaveFn, SSI(i))
+                Else
+                    PrintLine(SaveFn, "")
+                End If
             Next
             PrintLine(SaveFn, myPath)
             PrintLine(SaveFn, sDD)
