@@ -192,7 +192,8 @@ Partial Public Class CurveEditorForm
             u10 = u10 & vbCrLf & "透明度   " & DisplaySettings.PlayAlpha
             u10 = u10 & vbCrLf & "位置     " & "(" & Int(DisplaySettings.OffsetX) & "," & Int(DisplaySettings.OffsetY) & ")"
 
-            Dim sz0406 As SizeF = gr.MeasureString(u10, New Font("ＭＳ 明朝", 15))
+            Dim u10Font As New Font("ＭＳ 明朝", 15)
+            Dim sz0406 As SizeF = gr.MeasureString(u10, u10Font)
 
             Dim u10x, u10y As Integer
             u10x = OffsetX
@@ -200,7 +201,8 @@ Partial Public Class CurveEditorForm
             ' above the canvas bottom.
             u10y = CanvasBox.Height - OffsetY - sz0406.Height
 
-            gr.DrawString(u10, New Font("ＭＳ 明朝", 15), Brushes.Black, u10x, u10y)
+            gr.DrawString(u10, u10Font, Brushes.Black, u10x, u10y)
+            u10Font.Dispose()
 
         Else
 
