@@ -486,6 +486,8 @@ Public Class FileInfoReader
         Dim nmFi As Shell32.FolderItem
         If RatingColumn < 0 Then
             Rating = 0
+            objFldr = mlod.NameSpace(System.IO.Path.GetDirectoryName(s))
+            nmFi = objFldr.ParseName(System.IO.Path.GetFileName(s))
         Else
             If System.IO.File.Exists(s) = False Then
                 mlodstr = "fileなし"
@@ -558,7 +560,7 @@ Public Class FileInfoReader
         If DimensionsColumn > 0 Then
             Dim sz1 As String = objFldr.GetDetailsOf(nmFi, DimensionsColumn).ToString
             If Mid(sz1, 1, 1) = mae Then
-                sz1 = Mid(sz1, 2, 1)
+                sz1 = Mid(sz1, 2)
             End If
             Dim csz01 As String
             Dim imgw As Integer
