@@ -1371,6 +1371,7 @@ CheckFolder:
             Dim files As String
 
             Dim files1() As String = CType(e.Data.GetData(DataFormats.FileDrop), String())
+            If files1 Is Nothing OrElse files1.Length = 0 Then Exit Sub
             files = ""
             myItem = files1(0) & vbCrLf
             Dim myIniPath As String

@@ -278,6 +278,7 @@ Partial Public Class TrayOptionsForm
 
         Dim aFiles As String()
         aFiles = sw.Data.GetData(DataFormats.FileDrop)
+        If aFiles Is Nothing OrElse aFiles.Length = 0 Then Exit Sub
         表示対象パス2 = aFiles(0) & vbCrLf
         Dim mojitugaso As String
         mojitugaso = Mid(表示対象パス2, 1, Len(表示対象パス2) - 2)
