@@ -56,6 +56,8 @@ Partial Public Class ViewerForm
         ' A pattern of three characters or fewer leaves SupportedExtensions and LastFolder
         ' unchanged.
         If Len(ja) <= 3 Then Exit Sub
+        ' A missing final ";" is added, or the last extension would not be stored.
+        If Strings.Right(ja, 1) <> ";" Then ja = ja & ";"
         Dim iLineCount As Integer = 0, i6 As Integer
         Dim ch2 As String
         Dim iStar As Integer = 1
