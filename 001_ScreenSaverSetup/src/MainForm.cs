@@ -847,6 +847,12 @@ namespace ScreenSaverSetup
 			}
 		}
 
+		private static Version FileVersionOf(string path)
+		{
+			FileVersionInfo info = FileVersionInfo.GetVersionInfo(path);
+			return new Version(info.FileMajorPart, info.FileMinorPart, info.FileBuildPart, info.FilePrivatePart);
+		}
+
 		private void SaveButton_Click(object sender, EventArgs e)
 		{
 			if (!this.HasValidSettings())
@@ -857,8 +863,7 @@ namespace ScreenSaverSetup
 			{
 				this.SaveSettings();
 				// The .scr is copied only when it sits beside this program. The copy happens when
-				// the system folder lacks it, or when this copy's FileVersion sorts higher as a
-				// string, not as a number.
+				// the system folder lacks it, or when this copy's file version is higher.
 				string sourceScrPath = Application.StartupPath + this.scrFileName;
 				if (File.Exists(sourceScrPath))
 				{
@@ -872,9 +877,9 @@ namespace ScreenSaverSetup
 					}
 					else
 					{
-						string sourceVersion = FileVersionInfo.GetVersionInfo(sourceScrPath).FileVersion;
-						string systemVersion = FileVersionInfo.GetVersionInfo(systemScrPath).FileVersion;
-						if (Operators.CompareString(sourceVersion, systemVersion, false) > 0)
+						Version sourceVersion = FileVersionOf(sourceScrPath);
+						Version systemVersion = FileVersionOf(systemScrPath);
+						if (sourceVersion > systemVersion)
 						{
 							shouldCopy = true;
 							isNewer = true;
