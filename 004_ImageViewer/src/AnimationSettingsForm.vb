@@ -56,6 +56,7 @@ Public Class AnimationSettingsForm
     End Sub
 
     Private Sub AnimationSettingsForm_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+        If e.CloseReason <> CloseReason.UserClosing Then Exit Sub
         ViewerState.SavedTopMost = ViewerState.ViewerWindowInstance.TopMostEnabled
         ViewerState.ViewerWindowInstance.TopMost = ViewerState.SavedTopMost
 

@@ -59,6 +59,7 @@ Partial Public Class ColorSettingsForm
 #Region "色変更系"
 
     Private Sub ColorSettingsForm_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+        If e.CloseReason <> CloseReason.UserClosing Then Exit Sub
         ViewerState.IsTopMost = ViewerState.ViewerWindowInstance.TopMostSetting
         ViewerState.ViewerWindowInstance.TopMost = ViewerState.IsTopMost
         ColorTables.IsInverted = False

@@ -56,6 +56,7 @@ Public Class ControlPanelForm
     ''' top for the next show.
     ''' </summary>
     Private Sub Form操作ボタン_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+        If e.CloseReason <> CloseReason.UserClosing Then Exit Sub
         e.Cancel = True
         Panel3数値入力.SendToBack()
         Panel普通.BringToFront()

@@ -34,6 +34,7 @@ Public Class PrintForm
 
     End Sub
     Private Sub Form印刷_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+        If e.CloseReason <> CloseReason.UserClosing Then Exit Sub
         If ViewerState.IsPasteUndone Then
             ViewerState.ViewerWindowInstance._isDialogActive = True
         End If

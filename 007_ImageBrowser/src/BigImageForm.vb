@@ -64,6 +64,7 @@ Public Class BigImageForm
     ''' stays alive to be shown again.
     ''' </summary>
     Private Sub BigImageForm_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+        If e.CloseReason <> CloseReason.UserClosing Then Exit Sub
         FadeOut()
 
         Me.Hide()
