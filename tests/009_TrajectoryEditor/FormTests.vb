@@ -60,6 +60,28 @@ Public Class FormTests
     End Sub
 
     <Fact>
+    Public Sub NumericEditor_RemovingTheSelectedBottomRowKeepsTheInputsWorking()
+        PathOf(20, 20, 50, 50, 80, 20)
+        Dim host As MotionEditorForm = F.Host
+        host.MainTabControl.SelectedTab = host.PositionTab
+        ClickRow(host.PositionPictureBox, 2)
+        ' The right half of the end row's time cell (columns 3..15 of a quarter "0000") removes.
+        Dim w As Single
+        Using g As Graphics = host.PositionPictureBox.CreateGraphics(), f As New Font("ＭＳ 明朝", 12)
+            w = g.MeasureString("0000", f).Width / 4 + 1
+        End Using
+        Dim at As New Point(CInt(w * 13), 4 * 18 + 8)
+        Modal(Yes)
+        Mouse(host.PositionPictureBox, "MouseDown", MouseButtons.Left, at)
+        Mouse(host.PositionPictureBox, "MouseUp", MouseButtons.Left, at)
+        Assert.True(Answered())
+        Assert.Equal(2, PositionKeys.Length)
+        host.PositionTimeInput.Value = 700
+        Assert.Equal(700, PositionKeys(1).PositionX)
+        Assert.Equal(700, PositionKeys(1).Length)
+    End Sub
+
+    <Fact>
     Public Sub Image_IsLoadedFromTheDialogAndAFileThatIsNoImageLeavesTheGlyph()
         Dim folder As String = Environment.GetFolderPath(Environment.SpecialFolder.MyPictures)
         Using image As New Bitmap(64, 32)

@@ -34,8 +34,12 @@ Public Class LibraryTests
         PathOf(10, 10, 90, 90)
         Dim list As LoadSaveForm = Open()
         For Each wrong In {"a,b", "#x", "x.y"}
+            list.NewFileNameTextBox.Text = "trip"
             list.NewFileNameTextBox.Text = wrong
             Assert.False(list.NewSaveButton.Enabled, wrong)
+            ' The list's context menu saves too, and follows the name like the button.
+            list.NewSaveMenuItem.PerformClick()
+            Assert.False(File.Exists(Library & "/" & wrong & ".dat"), wrong)
         Next
         SaveNew(list, "trip")
         Assert.True(File.Exists(Library & "/trip.dat"))
@@ -99,6 +103,32 @@ Public Class LibraryTests
         Assert.Equal(File.ReadAllText(Library & "/o2.dat"), File.ReadAllText(Transfer & "/軌跡2.dat"))
         list.Close()
         Assert.Equal({"0 ,o1", "1 ,o2", "END,END"}, File.ReadAllLines(Library & "/順番情報.dat2").Skip(3).ToArray())
+        File.Delete(Library & "/順番情報.dat2")
+    End Sub
+
+    <Fact>
+    Public Sub OrderList_TheOnlyRowRemovedCanBeAddedAgain()
+        PathOf(10, 10, 90, 90)
+        File.Delete(Library & "/順番情報.dat2")
+        Dim list As LoadSaveForm = Open()
+        SaveNew(list, "p1")
+        list.MainTabControl.SelectedTab = list.FileEditTab
+        Dim rows As TextBox = list.OrderTextBox
+        Pick(list, "p1")
+        Modal(Yes)
+        ClickLine(rows, rows.Lines.Length - 1, MouseButtons.Left)
+        ' Declining to overwrite the row leaves it chosen, and it is then removed.
+        Modal(No)
+        ClickLine(rows, 0, MouseButtons.Left)
+        Modal(Yes)
+        list.DeleteRowButton.PerformClick()
+        Pick(list, "p1")
+        Modal(Yes)
+        ClickLine(rows, rows.Lines.Length - 1, MouseButtons.Left)
+        Assert.True(Answered())
+        Assert.Contains("p1", rows.Lines(0))
+        list.Close()
+        Assert.Equal({"0 ,p1", "END,END"}, File.ReadAllLines(Library & "/順番情報.dat2").Skip(3).ToArray())
         File.Delete(Library & "/順番情報.dat2")
     End Sub
 
