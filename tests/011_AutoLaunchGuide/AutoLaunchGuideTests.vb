@@ -159,11 +159,25 @@ Public Class AutoLaunchGuideTests
     End Sub
 
     <Fact>
-    Public Sub GifScanStopButtonClosesTheForm()
-        Dim form = NewScan(NewDir(), 0)
+    Public Sub GifScanStopButtonClosesTheFormAndTheScanWritesNothing()
+        Dim dir = NewDir()
+        Dim form = NewScan(dir, 0)
+        ' Held at scan\sub, as a pause does, so the stop comes while the scan runs.
+        Dim paused = GetType(GifScanForm).GetField("_isPaused", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        paused.SetValue(form, True)
         form.Show()
         form.StopButton.PerformClick()
         Assert.True(form.IsDisposed)
+        paused.SetValue(form, False)
+        ' The worker sets _scanEnd as it ends, stopped or not.
+        Dim started = Now
+        Do While form._scanEnd = Nothing AndAlso (Now - started).TotalSeconds < 10
+            Threading.Thread.Sleep(20)
+        Loop
+        Assert.NotEqual(Nothing, form._scanEnd)
+        Assert.False(File.Exists(dir & "\Pictures\Gif調べない.txt"))
+        Assert.False(File.Exists(dir & "\appdata\Gif調べない.txt"))
+        Assert.False(File.Exists(dir & "\Pictures\PicList\Gif少し.GifList"))
     End Sub
 
     <Fact>
