@@ -25,11 +25,14 @@ Public Class MainFormTests
     End Sub
 
     <Fact>
-    Public Sub DroppingAFolderIsRefusedAndKeepsTheImage()
+    Public Sub DroppingAFolderOrTextKeepsTheImage()
         DropFile(SolidImage(WorkFolder() & "/a.png", 20, 10))
         Answer(Ok)
         DropFile(WorkFolder())
         Done()
+        Assert.Equal(New Size(20, 10), Main.ImagePreview.Image.Size)
+        ' Text (no file list) is ignored without a message.
+        Raise(Main.ImagePreview, "OnDragDrop", New DragEventArgs(New DataObject(DataFormats.Text, "a.png"), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
         Assert.Equal(New Size(20, 10), Main.ImagePreview.Image.Size)
     End Sub
 
@@ -52,6 +55,9 @@ Public Class MainFormTests
         Main.ThirteenthOptionCheckBox.Checked = True
         Main.SearchTextBox.Text = "a@b"
         Assert.Contains("/MSG""@" & Main.ThirdSelectionComboBox.SelectedIndex & "a@@b""", Options)
+        ' A line break becomes "@\n"; a lone CR is dropped.
+        Main.SearchTextBox.Text = "a" & vbCr & "b" & vbCrLf & "c"
+        Assert.Contains("/MSG""@" & Main.ThirdSelectionComboBox.SelectedIndex & "ab@\nc""", Options)
         Main.CreateDoodleCheckBox.Checked = True
         Assert.StartsWith("/DWM", Options)
         Main.CreateDoodleCheckBox.Checked = False
@@ -112,6 +118,13 @@ Public Class MainFormTests
         Dim link = New WScript.Shell().CreateShortcut(Desktop & "/opt.lnk")
         Assert.Equal(Field(Of String)("_viewerPath"), link.TargetPath)
         Assert.Equal(Options, link.Arguments)
+        ' A folder other than the desktop, picked in the dialog, is where the shortcut goes.
+        Dim folder = WorkFolder()
+        Answer(Yes, PickFile(folder & "/opt2.lnk"))
+        Main.ExportButton.PerformClick()
+        Done()
+        Assert.False(File.Exists(Desktop & "/opt2.lnk"))
+        Assert.Equal(Options, New WScript.Shell().CreateShortcut(folder & "/opt2.lnk").Arguments)
     End Sub
 
     <Fact>
