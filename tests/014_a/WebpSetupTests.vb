@@ -95,6 +95,16 @@ Public Class WebpSetupTests
     End Sub
 
     <Fact>
+    Public Sub DroppingCwebpSetsUpTheDwebpBesideIt()
+        Drop(Work & "/libwebp/bin/cwebp.exe")
+        Assert.Empty(Messages)
+        Assert.Equal(Form1.表示状態.設定済み, State())
+        ' The decoder is the real dwebp, not the dropped encoder.
+        Assert.Equal(File.ReadAllBytes("/usr/bin/dwebp"), File.ReadAllBytes(Tools & "/dwebp.exe"))
+        Assert.Equal(File.ReadAllBytes("/usr/bin/cwebp"), File.ReadAllBytes(Tools & "/cwebp.exe"))
+    End Sub
+
+    <Fact>
     Public Sub SetUpFindsDwebpBesideAnotherPickedFile()
         Typed = Work & "/libwebp/bin/cwebp.exe"
         Form.Buttonフォルダ開く.PerformClick()
@@ -123,6 +133,21 @@ Public Class WebpSetupTests
         Assert.True(File.Exists(Tools & "/OutWebp.png"))
         Assert.Equal(New Size(64, 48), Form.PictureBox1.Image.Size)
         Assert.Equal(Form1.表示状態.読み込み試験済み, State())
+    End Sub
+
+    <Fact>
+    Public Sub ABrokenWebpDroppedAfterAGoodOneIsReportedAndNoOldPictureIsLeft()
+        SetUpTools()
+        Using picture As New Bitmap(64, 48)
+            picture.Save(Work & "/sample.png")
+        End Using
+        Process.Start("cwebp", "-quiet " & Work & "/sample.png -o " & Work & "/sample.webp").WaitForExit()
+        Drop(Work & "/sample.webp")
+        Assert.Equal(Form1.表示状態.読み込み試験済み, State())
+        File.WriteAllText(Work & "/broken.webp", "not a webp")
+        Drop(Work & "/broken.webp")
+        Assert.Equal({"読み込みに失敗しました"}, Messages)
+        Assert.False(File.Exists(Tools & "/OutWebp.png"))
     End Sub
 
     <Fact>
