@@ -112,8 +112,8 @@ Partial Public Class MainForm
                 '----------拡張テロップの処理------------
                 Dim ts As String = ""
                 ' Extended form: "@P<colour><A index><B index>". Colour 2 with A index 3 and B
-                ' empty gives "@P231" (the viewer's default black fill). Colour 2 with B filled but no B index, while A is set,
-                ' gives "@P231".
+                ' empty gives "@P231" (the viewer's default black fill). Colour 2 with B filled but no
+                ' B index, while A is set, gives "@P231".
                 If AppSettings.ExtraTextA <> "" Or AppSettings.ExtraTextB <> "" Then
                     ts = "@P" & AppSettings.TextColorIndex
                     If AppSettings.ExtraTextA <> "" And Not AppSettings.ExtraIndexA = -1 Then

@@ -519,8 +519,8 @@ Fallback:
                     Case "保存限界サイズY"
                     Case "表示ERROR時間"
                     Case "認識拡張子"
-                        ' A missing final ";" is added before the list is extended. Example: "*.png;*.jpg;" becomes
-                        ' "*.png;*.jpg;*.piclist;*.giflist;".
+                        ' A missing final ";" is added before the list is extended. Example:
+                        ' "*.png;*.jpg;" becomes "*.png;*.jpg;*.piclist;*.giflist;".
                         If Strings.Right(str4, 1) <> ";" Then str4 = str4 + ";"
                         str4 = str4 + "*.piclist;*.giflist;"
 
