@@ -22,11 +22,11 @@ Public Class ResetSettingsForm
     Dim IfFlag As Boolean = False
 
     ''' <summary>
-    ''' The info dialog is modal, so the form appears only after it is closed. TestFile.Flag in the
+    ''' The start check is modal, so the form appears only after it is closed. TestFile.Flag in the
     ''' application-data root is then removed.
     ''' </summary>
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim gf1 As New InfoDialog
+        Dim gf1 As New StartupForm
         gf1.ShowDialog()
         PictureGroup消去()
     End Sub

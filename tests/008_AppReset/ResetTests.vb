@@ -31,7 +31,7 @@ Public Class ResetTests
         {"Desktop/半透明Viewer_.lnk", "半透明Viewer_.exe"}, {"Desktop/半透明Viewer3a.lnk", "半透明Viewer3a.exe"}, {"Desktop/画像集め.lnk", "ImageBrowser.exe"}}
 
     Private Shared Function StartForm() As ResetSettingsForm
-        ' The start check (InfoDialog) closes at once when there is no test flag.
+        ' The start check (StartupForm) closes at once when there is no test flag.
         File.Delete(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TestFile.Flag")
         Dim form As New ResetSettingsForm()
         form.Show()
