@@ -28,7 +28,7 @@ Public Class ResetSettingsForm
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim gf1 As New StartupForm
         gf1.ShowDialog()
-        PictureGroup消去()
+        TestFileFlag消去()
     End Sub
 
     ''' <summary>
@@ -1150,7 +1150,7 @@ Loading:
         Loop
     End Sub
 
-    Private Sub PictureGroup消去()
+    Private Sub TestFileFlag消去()
         Dim strpicture As String
         strpicture = System.Environment.GetFolderPath(System.Environment.SpecialFolder.ApplicationData)
         Dim FlagFile As String = strpicture & "\TestFile.Flag"
