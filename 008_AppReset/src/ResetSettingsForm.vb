@@ -1151,9 +1151,9 @@ Loading:
     End Sub
 
     Private Sub TestFileFlag消去()
-        Dim strpicture As String
-        strpicture = System.Environment.GetFolderPath(System.Environment.SpecialFolder.ApplicationData)
-        Dim FlagFile As String = strpicture & "\TestFile.Flag"
+        Dim appDataFolder As String
+        appDataFolder = System.Environment.GetFolderPath(System.Environment.SpecialFolder.ApplicationData)
+        Dim FlagFile As String = appDataFolder & "\TestFile.Flag"
         If System.IO.File.Exists(FlagFile) = True Then
             System.IO.File.Delete(FlagFile)
         End If
