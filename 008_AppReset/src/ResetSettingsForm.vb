@@ -19,7 +19,7 @@ Public Class ResetSettingsForm
 
     Public ViewerCacheFolder As String = System.Environment.GetFolderPath(System.Environment.SpecialFolder.ApplicationData) & "\Galrero\半透明Viewer_"
 
-    Dim IfFlag As Boolean = False
+    Dim TickingAll As Boolean = False
 
     ''' <summary>
     ''' The start check is modal, so the form appears only after it is closed. TestFile.Flag in the
@@ -1165,10 +1165,10 @@ Loading:
 
     Private Sub CheckBox全部削除_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DeleteAllCheck.CheckedChanged
         If DeleteAllCheck.Checked = True Then
-            ' IfFlag holds off CheckBox_All_Check while the boxes are ticked one by one. Without
+            ' TickingAll holds off CheckBox_All_Check while the boxes are ticked one by one. Without
             ' it, the first CheckedChanged would find the other boxes still clear and untick
             ' DeleteAllCheck partway through.
-            IfFlag = True
+            TickingAll = True
             SemiTransparentShortcutCheck.Checked = True
             SampleShortcutCheck.Checked = True
             OptionRemoveCheck.Checked = True
@@ -1182,7 +1182,7 @@ Loading:
             VerifyInfoCheck.Checked = True
             SettingsFileCheck.Checked = True
             SettingsFolderCheck.Checked = True
-            IfFlag = False
+            TickingAll = False
         End If
     End Sub
 
@@ -1203,7 +1203,7 @@ Loading:
     ''' </summary>
     Private Sub CheckBox_All_Check()
 
-        If IfFlag = True Then Exit Sub
+        If TickingAll = True Then Exit Sub
         Dim allChecked As Boolean = True
         If SemiTransparentShortcutCheck.Checked = False Then
             allChecked = False
