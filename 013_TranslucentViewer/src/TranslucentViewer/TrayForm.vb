@@ -204,10 +204,10 @@ Public Class TrayForm
         Dim w拡張子 As String = System.IO.Path.GetExtension(_droppedPath).ToLower()
 
         If w拡張子 = ".lnk" Then
-            Dim kuubaku As Boolean, s5 As String, s6 As String
+            Dim kuubaku As Boolean, Link参照先 As String, Linkアイコン場所 As String
 
-            Call ResolveShortcut(_droppedPath, s5, s6, kuubaku)
-            _droppedPath = s5
+            Call ResolveShortcut(_droppedPath, Link参照先, Linkアイコン場所, kuubaku)
+            _droppedPath = Link参照先
         End If
 
         If System.IO.Directory.Exists(_droppedPath) Then
