@@ -199,8 +199,7 @@ Public Class TrayForm
         Dim s() As String = e.Data.GetData(DataFormats.FileDrop)
         If s Is Nothing OrElse s.Length = 0 Then Exit Sub
         Dim s十 As String = s(0) & Chr(13) & Chr(10)
-        Dim wwww As String = Mid(s十, 1, Len(s十) - 2)
-        _droppedPath = wwww
+        _droppedPath = Mid(s十, 1, Len(s十) - 2)
         Dim w拡張子 As String = System.IO.Path.GetExtension(_droppedPath).ToLower()
 
         If w拡張子 = ".lnk" Then
