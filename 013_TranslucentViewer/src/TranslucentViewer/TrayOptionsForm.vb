@@ -111,14 +111,12 @@ Partial Public Class TrayOptionsForm
             x = ((i - 1) Mod 4) * 130 + 16 : y = Int((i - 1) / 4) * 130 + 16
             Dim WWW As New TrayForm()
             WWW.Show()
-            Dim w = WWW
             WWW._selectedMenuIndex = i
             WWW._viewerCaption = "トレイ_" & i
 
-            w.Location = New Point(x, y)
-            w.ButtonClose.Visible = False
+            WWW.Location = New Point(x, y)
+            WWW.ButtonClose.Visible = False
             WWW.Hide()
-            w = Nothing
             各トレイ(i) = WWW
         Next
 
