@@ -109,15 +109,15 @@ Partial Public Class TrayOptionsForm
         For i As Integer = 1 To 8
             Dim x%, y%
             x = ((i - 1) Mod 4) * 130 + 16 : y = Int((i - 1) / 4) * 130 + 16
-            Dim WWW As New TrayForm()
-            WWW.Show()
-            WWW._selectedMenuIndex = i
-            WWW._viewerCaption = "トレイ_" & i
+            Dim tray As New TrayForm()
+            tray.Show()
+            tray._selectedMenuIndex = i
+            tray._viewerCaption = "トレイ_" & i
 
-            WWW.Location = New Point(x, y)
-            WWW.ButtonClose.Visible = False
-            WWW.Hide()
-            各トレイ(i) = WWW
+            tray.Location = New Point(x, y)
+            tray.ButtonClose.Visible = False
+            tray.Hide()
+            各トレイ(i) = tray
         Next
 
 #Region "オプション初期化設定保存"
