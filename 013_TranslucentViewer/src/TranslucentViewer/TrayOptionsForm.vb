@@ -1074,14 +1074,14 @@ Partial Public Class TrayOptionsForm
 
         Dim ff, lpTo As String
         Dim nn As Integer
-        Dim Analysis, 短切 As Object
+        Dim oShell, 短切 As Object
         Dim shellスタートアップ As String = System.Environment.GetFolderPath(System.Environment.SpecialFolder.Startup)
         nn = Len(Cx) - Len(System.Windows.Forms.Application.StartupPath)
         ff = Mid(Cx, Len(System.Windows.Forms.Application.StartupPath) + 2, nn - 1)
 
         ff = System.IO.Path.GetFileNameWithoutExtension(Cx)
 
-        Analysis = CreateObject("WScript.Shell")
+        oShell = CreateObject("WScript.Shell")
         Dim 短切保存先 As String = shellスタートアップ
 
         lpTo = 短切保存先 & "\" & ff & "の短切.lnk"
@@ -1089,7 +1089,7 @@ Partial Public Class TrayOptionsForm
         If System.IO.File.Exists(lpTo) Then
             '既存の短切
         Else
-            短切 = Analysis.createshortcut(lpTo)
+            短切 = oShell.createshortcut(lpTo)
             With 短切
                 .targetpath = Cx
                 .windowstyle = 7
