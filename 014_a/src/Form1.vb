@@ -36,8 +36,8 @@ Public Class Form1
     Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
         'メッセージ表示
-        Dim f1 As New Form2()
-        ' Form2 is modal, so loading continues only after it is closed.
+        Dim f1 As New StartupForm()
+        ' StartupForm is modal, so loading continues only after it is closed.
         f1.ShowDialog()
 
         Dim showMsgFlag As Boolean = False

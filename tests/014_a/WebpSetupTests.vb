@@ -21,7 +21,7 @@ Public Class WebpSetupTests
     Private WithEvents Answerer As New Timer With {.Interval = 100}
 
     Public Sub New()
-        ' The start check (Form2) closes at once when there is no test flag.
+        ' The start check (StartupForm) closes at once when there is no test flag.
         File.Delete(AppData & "/TestFile.Flag")
         ' Not yet set up.
         If Directory.Exists(Tools) Then Directory.Delete(Tools, True)
