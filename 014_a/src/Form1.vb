@@ -126,7 +126,7 @@ Public Class Form1
         Dim fdir As String
         fdir = System.IO.Path.GetDirectoryName(selectFn)
 
-        Dim dirName2 As String
+        Dim foundFileName As String
         Dim fo2() As String
         Dim final1 As String
 
@@ -144,8 +144,8 @@ Public Class Form1
                 ' A subfolder that cannot be listed is skipped by the empty Catch.
                 fo2 = System.IO.Directory.GetFiles(f1) '同じフォルダの全てのファイルを取得
                 For Each final1 In fo2
-                    dirName2 = System.IO.Path.GetFileName(final1) 'ファイル名だけ取り出し
-                    If dirName2.ToLower = dwebpexeFileName Then
+                    foundFileName = System.IO.Path.GetFileName(final1) 'ファイル名だけ取り出し
+                    If foundFileName.ToLower = dwebpexeFileName Then
                         dwebpExeFn = final1
                         GoTo EndOfProgram
                     End If
@@ -164,8 +164,8 @@ Public Class Form1
                 Try
                     fo22 = System.IO.Directory.GetFiles(fdir3) '同じフォルダの全てのファイルを取得
                     For Each final2 In fo22
-                        dirName2 = System.IO.Path.GetFileName(final2) 'ファイル名だけ取り出し
-                        If dirName2.ToLower = dwebpexeFileName Then
+                        foundFileName = System.IO.Path.GetFileName(final2) 'ファイル名だけ取り出し
+                        If foundFileName.ToLower = dwebpexeFileName Then
                             dwebpExeFn = final2
                             GoTo EndOfProgram
                         End If
@@ -442,11 +442,11 @@ EndOfProgram:
         i_plus = fileName(0) & vbNewLine
         Dim outputFn As String = Mid(i_plus, 1, Len(i_plus) - 2)
         Dim fullpath As String
-        Dim dirName2 As String
+        Dim droppedFileName As String
 
         fullpath = outputFn
         Dim fullInstallExeName As String = dataFolder & "\" & dwebpexeFileName
-        dirName2 = System.IO.Path.GetFileName(fullpath)
+        droppedFileName = System.IO.Path.GetFileName(fullpath)
         ' GetExtension returns "" for a folder and also for a file without an extension, so both
         ' get the folder message.
         extension = System.IO.Path.GetExtension(fullpath) '拡張子
@@ -459,13 +459,13 @@ EndOfProgram:
                 Exit Sub
             Else
                 If extension.ToLower = ".exe" Then
-                    If dirName2 = "dwebp.exe" Or dirName2 = "cwebp.exe" Then
+                    If droppedFileName = "dwebp.exe" Or droppedFileName = "cwebp.exe" Then
                     Else
                         MsgBox("EXEファイルが違います")
                         Exit Sub
                     End If
                     ' A dropped cwebp.exe stands for the dwebp.exe beside it, as in the file dialog.
-                    If dirName2 = "cwebp.exe" Then fullpath = System.IO.Path.GetDirectoryName(fullpath) & "\" & dwebpexeFileName
+                    If droppedFileName = "cwebp.exe" Then fullpath = System.IO.Path.GetDirectoryName(fullpath) & "\" & dwebpexeFileName
                     ' The copy kept in dataFolder cannot be chosen as its own source.
                     If fullpath = fullInstallExeName Then
                         MsgBox("このフォルダのＥＸＥファイルは設定できません")
