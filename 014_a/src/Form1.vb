@@ -30,7 +30,7 @@ Public Class Form1
     Public dwebpExeFn As String = dataFolder & "\" & dwebpexeFileName  '専用ファイル
     Public cwebpExeFn As String = dataFolder & "\" & cwebpexeFileName
 
-    Private ifShowWebpViewer As Integer = 0
+    Private ifShowWebpViewer As Integer = 表示状態.接続待ち
     Private msgShowFlag As Boolean = False
 
     Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
