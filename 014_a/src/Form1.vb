@@ -268,10 +268,10 @@ EndOfProgram:
 
         Dim scmd As String
 
-        Dim c2 As String = """"
+        Dim quote As String = """"
 
         'dwebp.exe　と webp　の間にスペースが必要
-        scmd = c2 & exeFileName & c2 & " " & c2 & InputWebp & c2 & " -o " & c2 & OutputPngFile & c2
+        scmd = quote & exeFileName & quote & " " & quote & InputWebp & quote & " -o " & quote & OutputPngFile & quote
 
         Try
 
@@ -491,10 +491,10 @@ EndOfProgram:
 
         Dim scmd As String
 
-        Dim c2 As String = """"
+        Dim quote As String = """"
 
         'dwebp.exe　と webp　の間にスペースが必要
-        scmd = c2 & fullInstallExeName & c2 & " " & c2 & InputWebp & c2 & " -o " & c2 & OutputPngFile & c2
+        scmd = quote & fullInstallExeName & quote & " " & quote & InputWebp & quote & " -o " & quote & OutputPngFile & quote
 
         Try
 
@@ -556,14 +556,14 @@ EndOfProgram:
         Dim brushColor As Brush = Brushes.Yellow
         Dim brushFontColor As Brush = Brushes.Red
 
-        Dim c2 As String = """"
+        Dim quote As String = """"
 
         Select Case ifShowWebpViewer
 
             Case 表示状態.接続待ち
                 y_Yoko = 1
                 y_Tate = 25 * 60 / 100
-                f1message = "ここにファイル" & vbNewLine & vbNewLine & c2 & "dwebp.exe" & c2 & " を" & vbNewLine & vbNewLine & "ドラッグドロップ"
+                f1message = "ここにファイル" & vbNewLine & vbNewLine & quote & "dwebp.exe" & quote & " を" & vbNewLine & vbNewLine & "ドラッグドロップ"
                 f1 = New Font(Control.DefaultFont.Name, 14, FontStyle.Bold)
                 ' The 1000 x 1000 fill covers the whole 160 x 160 box, hiding any image in this
                 ' state.
