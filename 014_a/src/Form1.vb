@@ -440,11 +440,10 @@ EndOfProgram:
         ' For example, "C:\a.webp" is 9 characters, 11 with the line break, and Mid keeps the
         ' first 9.
         i_plus = fileName(0) & vbNewLine
-        Dim outputFn As String = Mid(i_plus, 1, Len(i_plus) - 2)
         Dim fullpath As String
         Dim droppedFileName As String
 
-        fullpath = outputFn
+        fullpath = Mid(i_plus, 1, Len(i_plus) - 2)
         Dim fullInstallExeName As String = dataFolder & "\" & dwebpexeFileName
         droppedFileName = System.IO.Path.GetFileName(fullpath)
         ' GetExtension returns "" for a folder and also for a file without an extension, so both
