@@ -278,10 +278,8 @@ Partial Public Class TrayOptionsForm
         aFiles = sw.Data.GetData(DataFormats.FileDrop)
         If aFiles Is Nothing OrElse aFiles.Length = 0 Then Exit Sub
         表示対象パス2 = aFiles(0) & vbCrLf
-        Dim mojitugaso As String
-        mojitugaso = Mid(表示対象パス2, 1, Len(表示対象パス2) - 2)
 
-        元表示対象パス = mojitugaso
+        元表示対象パス = Mid(表示対象パス2, 1, Len(表示対象パス2) - 2)
         kakutyousi = System.IO.Path.GetExtension(元表示対象パス).ToLower()
         If kakutyousi = ".lnk" Then
             Dim Linkアイコン場所 As String
