@@ -25,7 +25,7 @@ Partial Public Class CurveEditorForm
     Friend WithEvents ParallelMoveMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents UsbCopyMenuItem As System.Windows.Forms.ToolStripMenuItem
     ''' <summary>
-    ''' Tab icons that no designer creates, so their MouseUp handlers (CurveEditorForm.10.vb) stay
+    ''' Tab icons that no designer creates, so their MouseUp handlers (CurveEditorForm.ViewerAndFiles.vb) stay
     ''' idle; the numeric form's own tabs select the same pages.
     ''' </summary>
     Friend WithEvents PictureBox1 As System.Windows.Forms.PictureBox
