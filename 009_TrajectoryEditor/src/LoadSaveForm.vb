@@ -1088,7 +1088,7 @@ error_line:
         If AppState.CurrentScale > wLst.Length - 1 Then
             Exit Sub
         End If
-        Dim bbb As Boolean
+        Dim canEdit As Boolean
         Dim putFname As String = wLst(AppState.CurrentScale).FileIndex & _
                         wLst(AppState.CurrentScale).SlotNumber & "番 " & _
                         wLst(AppState.CurrentScale).Name
@@ -1123,18 +1123,18 @@ error_line:
         Me.TransferButton.Enabled = True
 
         ' After a deletion, editing stays enabled only while the selection is above the last row.
-        bbb = False
+        canEdit = False
         If AppState.CurrentScale >= wLst.Length - 1 Then
-            bbb = False
+            canEdit = False
         Else
-            bbb = True
+            canEdit = True
         End If
-        Me.InsertButton.Enabled = bbb
-        Me.OrderInsertMenuItem.Enabled = bbb
-        Me.DeleteRowButton.Enabled = bbb
-        Me.OrderDeleteRowMenuItem.Enabled = bbb
-        Me.ClearButton.Enabled = bbb
-        Me.OrderClearNameMenuItem.Enabled = bbb
+        Me.InsertButton.Enabled = canEdit
+        Me.OrderInsertMenuItem.Enabled = canEdit
+        Me.DeleteRowButton.Enabled = canEdit
+        Me.OrderDeleteRowMenuItem.Enabled = canEdit
+        Me.ClearButton.Enabled = canEdit
+        Me.OrderClearNameMenuItem.Enabled = canEdit
 
     End Sub
 
@@ -1605,15 +1605,15 @@ k1:
     Private Sub CheckBoxSharp_CheckedChanged(
         sender As System.Object, e As System.EventArgs) _
         Handles SharpCheckBox.CheckedChanged
-        Dim bbb As Boolean
-        bbb = Me.SharpCheckBox.Checked
-        Me.InsertButton.Enabled = bbb
-        Me.OrderInsertMenuItem.Enabled = bbb
-        Me.DeleteRowButton.Enabled = bbb
-        Me.OrderDeleteRowMenuItem.Enabled = bbb
-        Me.ClearButton.Enabled = bbb
-        Me.OrderClearNameMenuItem.Enabled = bbb
-        Me.OverwriteButton.Enabled = bbb
+        Dim canEdit As Boolean
+        canEdit = Me.SharpCheckBox.Checked
+        Me.InsertButton.Enabled = canEdit
+        Me.OrderInsertMenuItem.Enabled = canEdit
+        Me.DeleteRowButton.Enabled = canEdit
+        Me.OrderDeleteRowMenuItem.Enabled = canEdit
+        Me.ClearButton.Enabled = canEdit
+        Me.OrderClearNameMenuItem.Enabled = canEdit
+        Me.OverwriteButton.Enabled = canEdit
     End Sub
 
     Private Sub LoadSaveForm_Shown(
