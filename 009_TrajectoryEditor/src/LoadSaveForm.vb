@@ -1910,17 +1910,17 @@ k1:
             mojiputFname = Path.GetFileName(psFnames(i))
             USBfile(i).Name = mojiputFname
 
-            Dim hhh As String = ""
-            Dim nbbb As String = ""
+            Dim expectedHead As String = ""
+            Dim headHex As String = ""
             ' USBfile is rebuilt in the same order as the lines added to UsbTextBox. The line
             ' number from a click is then used directly as the USBfile index.
-            Dim jj As String = ComputeFileHash(putpath, hhh, nbbb)
-            USBfile(i).Hash = jj
+            Dim fileHash As String = ComputeFileHash(putpath, expectedHead, headHex)
+            USBfile(i).Hash = fileHash
             Dim bmaster内に在る As Boolean = False
             For lll = 0 To 最大軌跡index
                 ' 有 means some master entry has the same content hash, whatever its name. USB load
                 ' is only enabled for 無 files.
-                If 全軌跡(lll).Hash = jj Then
+                If 全軌跡(lll).Hash = fileHash Then
                     bmaster内に在る = True
                 End If
             Next
