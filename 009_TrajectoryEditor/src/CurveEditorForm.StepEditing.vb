@@ -308,7 +308,7 @@ Partial Public Class CurveEditorForm
         '軌跡描画処理
         If ActiveGroup = 1 Then
             Dim gmnb As Single '座標x
-            Dim aaab2 As Single
+            Dim nextKeyX As Single
             Dim gmni As Single '座標y
 
             If SelectedIndex >= 0 Then
@@ -351,10 +351,10 @@ Partial Public Class CurveEditorForm
             ElseIf ToolMode = 3 AndAlso (SelectedIndex <= MotionData.PositionKeys.Length - 1 - 1 And SelectedIndex >= 1) Then
                 gmnb = MotionData.PositionKeys(SelectedIndex - 1).X * ScaleX + OffsetX
                 gmni = MotionData.PositionKeys(SelectedIndex - 1).Y * ScaleY + OffsetY
-                aaab2 = MotionData.PositionKeys(SelectedIndex + 1).X * ScaleX + OffsetX
-                Dim aaai2 As Single = MotionData.PositionKeys(SelectedIndex + 1).Y * ScaleY + OffsetY
+                nextKeyX = MotionData.PositionKeys(SelectedIndex + 1).X * ScaleX + OffsetX
+                Dim nextKeyY As Single = MotionData.PositionKeys(SelectedIndex + 1).Y * ScaleY + OffsetY
 
-                gmn.DrawLine(Pens.Red, gmnb, gmni, aaab2, aaai2)
+                gmn.DrawLine(Pens.Red, gmnb, gmni, nextKeyX, nextKeyY)
             End If
 
             If _showHandles = True Then
