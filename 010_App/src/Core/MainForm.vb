@@ -1033,7 +1033,7 @@ CheckFolder:
             Dim r2 As Integer
             Dim r3 As Integer
             Dim r4 As Integer
-            Dim ijs As Integer
+            Dim lastIndex As Integer
             Dim rj As Integer
             Dim rk As Integer
 
@@ -1053,7 +1053,7 @@ CheckFolder:
             r2 = RanSeed(AppGlobals._shuffleSeed)
             r4 = RanSeed(AppGlobals._shuffleSeed + 1)
 
-            ijs = myFiles0.Length - 1
+            lastIndex = myFiles0.Length - 1
             For i2 = 1 To 1000
                 r1 = RanSeed(r2)
                 r3 = RanSeed(r4)
@@ -1061,11 +1061,11 @@ CheckFolder:
                 ' Entry 100 is never read here.
                 r2 = (r2 + 1) Mod 100
                 r4 = (r4 + 1) Mod 100
-                ' Table values read here are 0 to 99, so the result lies between 0 and ijs and is
-                ' inside the array. Example: with 5 files ijs = 4, and a value of 62 gives
+                ' Table values read here are 0 to 99, so the result lies between 0 and lastIndex and is
+                ' inside the array. Example: with 5 files lastIndex = 4, and a value of 62 gives
                 ' Int(0.62 * 4) = 2.
-                r1 = Int(RanSeed(r2) / 100 * ijs)
-                r3 = Int(RanSeed(r4) / 100 * ijs)
+                r1 = Int(RanSeed(r2) / 100 * lastIndex)
+                r3 = Int(RanSeed(r4) / 100 * lastIndex)
 
                 If r1 <> r3 Then
                     rj = myFilesRandom(r1)
