@@ -900,11 +900,11 @@ Namespace Core
 
         Private Sub SearchFolder(ByVal mySender As String, ByVal MyDroped As String)
             Dim myFlag As Boolean
-            Dim fl As String
+            Dim chosenFolder As String
 
             If mySender = "DragDrop" Then
                 AppGlobals._choosingFolder = True
-                fl = MyDroped
+                chosenFolder = MyDroped
                 GoTo CheckFolder
             End If
 SearchLoop:
@@ -915,12 +915,12 @@ SearchLoop:
                 AppGlobals._choosingFolder = False
                 Exit Sub
             End If
-            fl = FolderDialog.SelectedPath
+            chosenFolder = FolderDialog.SelectedPath
 
 CheckFolder:
             'ファイルが許可の型式で存在するかチェック
             myFlag = False
-            Dim files() As String = System.IO.Directory.GetFiles(fl)
+            Dim files() As String = System.IO.Directory.GetFiles(chosenFolder)
             If files.Length <> 0 Then
                 Dim i As Integer
                 For i = 0 To files.Length - 1
@@ -946,7 +946,7 @@ CheckFolder:
 
             MyNoImageFolder = False
             AppGlobals._choosingFolder = False
-            AppGlobals._dataFolder = fl
+            AppGlobals._dataFolder = chosenFolder
             Call ReadFolder()
             ' Setting the index to the last slot makes ChangeImage step past the end, wrap to 0
             ' and reshuffle. A new folder therefore starts with its first file and a fresh order.
