@@ -330,7 +330,7 @@ Namespace Core
         ''' Runs once a second. Idle handling and the work-area check come before the countdown, so
         ''' the overlay bitmap already has the current size when a new image is drawn into it.
         ''' </summary>
-        Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SlideTimer.Tick
+        Private Sub SlideTimer_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SlideTimer.Tick
 
             ChangeFolderButton.BackColor = Control.DefaultBackColor
 
@@ -1589,7 +1589,7 @@ CheckFolder:
             End If
         End Sub
 
-        Private Sub Timer4_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExitTimer.Tick
+        Private Sub ExitTimer_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExitTimer.Tick
             End
         End Sub
 
@@ -1684,7 +1684,7 @@ CheckFolder:
         ''' sleep or a blocked UI thread. After such a gap the viewer is hidden 15 ticks later and
         ''' redrawn and shown 20 ticks later. It is hidden again if the overlay is off.
         ''' </summary>
-        Private Sub Timer2_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RestTimer.Tick
+        Private Sub RestTimer_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RestTimer.Tick
 
             ' 休止からの復帰を検出して表示を更新する
 
