@@ -87,7 +87,7 @@ Public Class LaunchNoticeForm
 
     End Sub
 
-    Private Sub Timer1_Tick(sender As System.Object, e As System.EventArgs) Handles DelayTimer.Tick
+    Private Sub DelayTimer_Tick(sender As System.Object, e As System.EventArgs) Handles DelayTimer.Tick
 
         ' Set before Close, so it is already true during FormClosing.
         CloseRequested = True
