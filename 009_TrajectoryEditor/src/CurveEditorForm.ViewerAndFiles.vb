@@ -653,7 +653,7 @@ Found:
 
     End Sub
 
-    Private Sub SelectTabBrp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox1.MouseUp
+    Private Sub SelectPositionTab(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox1.MouseUp
         ' The flag is set before the tab switch, so it is already True when the switch raises the
         ' tab-change event. ExecuteTab is selected without setting it.
         Host._skipNextTabChange = True
@@ -661,25 +661,25 @@ Found:
         Host.MainTabControl.SelectedTab = Host.PositionTab
     End Sub
 
-    Private Sub SelectTabDefault(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox2.MouseUp
+    Private Sub SelectScaleTab(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox2.MouseUp
         Host._skipNextTabChange = True
 
         Host.MainTabControl.SelectedTab = Host.ScaleTab
     End Sub
 
-    Private Sub SelectTabBrr(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox3.MouseUp
+    Private Sub SelectRotationTab(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox3.MouseUp
         Host._skipNextTabChange = True
 
         Host.MainTabControl.SelectedTab = Host.RotationTab
     End Sub
 
-    Private Sub SelectTabBrt(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox4.MouseUp
+    Private Sub SelectTransparencyTab(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox4.MouseUp
         Host._skipNextTabChange = True
 
         Host.MainTabControl.SelectedTab = Host.TransparencyTab
     End Sub
 
-    Private Sub SelectTabBsl(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox5.MouseUp
+    Private Sub SelectExecuteTab(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox5.MouseUp
 
         Host.MainTabControl.SelectedTab = Host.ExecuteTab
     End Sub
