@@ -398,7 +398,7 @@ Partial Public Class CurveEditorForm
     End Sub
 
 
-    Private Sub OnIdleTick(ByVal sender As Object, ByVal e As EventArgs) Handles CanvasBox.Click
+    Private Sub OnCanvasClickNoop(ByVal sender As Object, ByVal e As EventArgs) Handles CanvasBox.Click
 
     End Sub
 

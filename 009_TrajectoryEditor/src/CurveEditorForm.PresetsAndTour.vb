@@ -693,9 +693,9 @@ Blink:
     End Function
 
     '---------------------
-    Private Sub HandleNoOpClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem9.MouseEnter
+    Private Sub HandleNoOpMouseEnter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem9.MouseEnter
     End Sub
-    Private Sub HandleNoOpLoad(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem9.DropDownClosed
+    Private Sub HandleNoOpDropDownClosed(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem9.DropDownClosed
     End Sub
 
     Private Sub HandleNoOpPaint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles MenuItem07.Paint

@@ -698,7 +698,7 @@ Found:
         Dim A = 0
     End Sub
 
-    Private Sub OnLoadNoop(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Shown
+    Private Sub OnShownNoop(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Shown
 
         Dim A = 0
     End Sub
@@ -714,7 +714,7 @@ Found:
 
     End Sub
 
-    Private Sub OnTrailIdle(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SearchTextBox.Click
+    Private Sub OnSearchTextBoxClickNoop(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SearchTextBox.Click
 
     End Sub
 
