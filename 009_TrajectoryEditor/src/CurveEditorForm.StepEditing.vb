@@ -4,7 +4,7 @@ Partial Public Class CurveEditorForm
     ''' <summary>
     ''' Runs on MouseEnter, so merely hovering the item switches the mode.
     ''' </summary>
-    Private Sub ModeOneClicked(sender As Object, e As EventArgs) Handles MenuItem10.MouseEnter
+    Private Sub OnPositionMenuEnter(sender As Object, e As EventArgs) Handles MenuItem10.MouseEnter
         SelectedIndex = 0
         AnimStart = 0
         AnimStep = 1
@@ -37,7 +37,7 @@ Partial Public Class CurveEditorForm
         MenuItem10.BackColor = Color.Khaki
     End Sub
 
-    Private Sub ModeThreeClicked(sender As Object, e As EventArgs) Handles MenuItem19.MouseEnter
+    Private Sub OnRotationMenuEnter(sender As Object, e As EventArgs) Handles MenuItem19.MouseEnter
         ' IsLocked stays True only while the pointer is over this item; MouseLeave clears it.
         IsLocked = True
         SelectedIndex = 0
@@ -59,12 +59,12 @@ Partial Public Class CurveEditorForm
         MenuItem19.BackColor = Color.PaleTurquoise
     End Sub
 
-    Private Sub ModeThreeReleased(sender As Object, e As EventArgs) Handles MenuItem19.MouseLeave
+    Private Sub OnRotationMenuLeave(sender As Object, e As EventArgs) Handles MenuItem19.MouseLeave
         IsLocked = False
         Call CanvasBox.Refresh()
     End Sub
 
-    Private Sub ModeFourClicked(sender As Object, e As EventArgs) Handles MenuItem20.MouseEnter
+    Private Sub OnTranslucentMenuEnter(sender As Object, e As EventArgs) Handles MenuItem20.MouseEnter
         ' IsGridVisible lasts only while hovering; MouseLeave clears it.
         IsGridVisible = True
         SelectedIndex = 0
@@ -86,7 +86,7 @@ Partial Public Class CurveEditorForm
         MenuItem20.BackColor = Color.PaleGreen
     End Sub
 
-    Private Sub ModeFourReleased(sender As Object, e As EventArgs) Handles MenuItem20.MouseLeave
+    Private Sub OnTranslucentMenuLeave(sender As Object, e As EventArgs) Handles MenuItem20.MouseLeave
         IsGridVisible = False
         Call CanvasBox.Refresh()
     End Sub
