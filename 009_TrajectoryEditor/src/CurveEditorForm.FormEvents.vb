@@ -217,7 +217,7 @@ Partial Public Class CurveEditorForm
         ' single waypoint is placed there.
         If MotionData.PositionKeys.Length <= 1 Then
             ReDim Preserve MotionData.PositionKeys(1)
-            SetWaypoint(1, 50, 60, 0, 10)
+            SetPositionKey(1, 50, 60, 0, 10)
         End If
 
         ActiveIndex = 1

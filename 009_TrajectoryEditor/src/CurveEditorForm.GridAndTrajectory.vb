@@ -840,14 +840,14 @@ L1:
         ReDim Preserve MotionData.AlphaKeys(1)
 
         ' The default path is a vertical line from (50, 40) to (50, 60) in plot units.
-        SetWaypoint(0, 50, 40, 0, 100)
-        SetWaypoint(1, 50, 60, 100, 100)
-        SetSegment(0, 50, 0, 100)
-        SetSegment(1, 60, 100, 100)
-        SetTimingV(0, 0, 0, 100)
-        SetTimingV(1, 0, 100, 100)
-        SetTimingW(0, 80, 0, 100)
-        SetTimingW(1, 100, 100, 100)
+        SetPositionKey(0, 50, 40, 0, 100)
+        SetPositionKey(1, 50, 60, 100, 100)
+        SetScaleKey(0, 50, 0, 100)
+        SetScaleKey(1, 60, 100, 100)
+        SetRotateKey(0, 0, 0, 100)
+        SetRotateKey(1, 0, 100, 100)
+        SetAlphaKey(0, 80, 0, 100)
+        SetAlphaKey(1, 100, 100, 100)
 
         CursorX = CInt(OffsetX + MotionData.PositionKeys(0).StartFrame * ScaleX)
         CursorY = CInt(OffsetY + MotionData.PositionKeys(0).EndFrame * ScaleY)
@@ -865,7 +865,7 @@ L1:
             ToolMode = 0
             ActiveGroup = 1
 
-            SetWaypoint(0, 50, 50, 0, 10)
+            SetPositionKey(0, 50, 50, 0, 10)
             CursorX = CInt(OffsetX + MotionData.PositionKeys(0).StartFrame * ScaleX)
             CursorY = CInt(OffsetY + MotionData.PositionKeys(0).EndFrame * ScaleY)
             MotionData.PositionKeys(0).PositionX = 0
@@ -890,7 +890,7 @@ L1:
     ''' Parameters are Object, so each value is converted on assignment at run time, which requires
     ''' Option Strict Off.
     ''' </summary>
-    Private Sub SetWaypoint(ByVal index As Object, ByVal startFrame As Object, ByVal endFrame As Object, ByVal positionX As Object, ByVal positionY As Object)
+    Private Sub SetPositionKey(ByVal index As Object, ByVal startFrame As Object, ByVal endFrame As Object, ByVal positionX As Object, ByVal positionY As Object)
         With MotionData.PositionKeys(index)
             .StartFrame = startFrame
             .EndFrame = endFrame
@@ -898,7 +898,7 @@ L1:
             .PositionY = positionY
         End With
     End Sub
-    Private Sub SetSegment(ByVal index As Object, ByVal keyStart As Object, ByVal valueX As Object, ByVal valueY As Object)
+    Private Sub SetScaleKey(ByVal index As Object, ByVal keyStart As Object, ByVal valueX As Object, ByVal valueY As Object)
         With MotionData.ScaleKeys(index)
             .KeyStart = keyStart
             .ValueX = valueX

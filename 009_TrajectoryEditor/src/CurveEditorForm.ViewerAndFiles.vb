@@ -7,7 +7,7 @@ Partial Public Class CurveEditorForm
     ''' CInt rounds to the nearest even number, so 2.5 becomes 2. A non-numeric value throws
     ''' InvalidCastException.
     ''' </summary>
-    Private Sub SetTimingV(ByVal index As Object, ByVal keyEnd As Object, ByVal x As Object, ByVal y As Object)
+    Private Sub SetRotateKey(ByVal index As Object, ByVal keyEnd As Object, ByVal x As Object, ByVal y As Object)
         With MotionData.RotateKeys(CInt(index))
             .KeyEnd = CInt(keyEnd)
             .ValueX = CInt(x)
@@ -15,7 +15,7 @@ Partial Public Class CurveEditorForm
         End With
     End Sub
 
-    Private Sub SetTimingW(ByVal index As Object, ByVal stepValue As Object, ByVal x As Object, ByVal y As Object)
+    Private Sub SetAlphaKey(ByVal index As Object, ByVal stepValue As Object, ByVal x As Object, ByVal y As Object)
         With MotionData.AlphaKeys(CInt(index))
             .Step = CInt(stepValue)
             .ValueX = CInt(x)
