@@ -32,75 +32,75 @@ Public Class PhotoInfo
     ''' names from the data file or the built-in Japanese and English names. If nothing matches, the
     ''' column is -1.
     ''' </summary>
-    Public Sub LocateColumns(ByVal PPP As String)
+    Public Sub LocateColumns(ByVal samplePath As String)
         Call LoadPssFile()                                  'filesディレクトリのPssファイルの読み込み
-        PPP = Application.StartupPath & "\計測.jpg"
-        If System.IO.File.Exists(PPP) = False Then
-            PPP = Application.StartupPath & "\Data\計測.jpg"
-            If System.IO.File.Exists(PPP) = False Then
-                PPP = System.IO.Path.GetDirectoryName(Application.StartupPath) & "\Data\計測.jpg"
+        samplePath = Application.StartupPath & "\計測.jpg"
+        If System.IO.File.Exists(samplePath) = False Then
+            samplePath = Application.StartupPath & "\Data\計測.jpg"
+            If System.IO.File.Exists(samplePath) = False Then
+                samplePath = System.IO.Path.GetDirectoryName(Application.StartupPath) & "\Data\計測.jpg"
             End If
         End If
-        If System.IO.File.Exists(PPP) = False Then
+        If System.IO.File.Exists(samplePath) = False Then
             ErrorMessage = "実行に必要なファイルが見つかりません"
             MsgBox(ErrorMessage)
             Call Terminate()
         End If
-        Dim Path As String = System.IO.Path.GetDirectoryName(PPP)
-        Dim Name As String = System.IO.Path.GetFileName(PPP)
+        Dim Path As String = System.IO.Path.GetDirectoryName(samplePath)
+        Dim Name As String = System.IO.Path.GetFileName(samplePath)
         Dim Folder As Shell32.Folder = Me.ShellApp.NameSpace(Path)
         Dim Item As Shell32.FolderItem = Folder.ParseName(Name)
-        Dim FFF As Integer = 0
+        Dim foundCount As Integer = 0
         '*****************************************************************************************フレ19(評価)を取得
-        Dim GGG As Object = Folder.GetDetailsOf(Folder.Items, 19).ToString
-        If GGG = RatingNameJa Then
+        Dim header As Object = Folder.GetDetailsOf(Folder.Items, 19).ToString
+        If header = RatingNameJa Then
             Me.RatingColumn = 19
-        ElseIf GGG = RatingNameEn Then
+        ElseIf header = RatingNameEn Then
             Me.RatingColumn = 19
-        ElseIf GGG = "評価" Then
+        ElseIf header = "評価" Then
             Me.RatingColumn = 19
-        ElseIf GGG = "Rating" Then
+        ElseIf header = "Rating" Then
             Me.RatingColumn = 19
         Else
-            FFF = 0
+            foundCount = 0
             For i = 16 To 30
                 Dim H = Folder.GetDetailsOf(Folder.Items, i)
                 If H.ToString = RatingNameJa Then
                     Me.RatingColumn = i
-                    FFF += 1
+                    foundCount += 1
                     Exit For
                 ElseIf H.ToString = RatingNameEn Then
                     Me.RatingColumn = i
-                    FFF += 1
+                    foundCount += 1
                     Exit For
                 ElseIf H.ToString = "評価" Then
                     Me.RatingColumn = i
-                    FFF += 1
+                    foundCount += 1
                     Exit For
                 ElseIf H.ToString = "Rating" Then
                     Me.RatingColumn = i
-                    FFF += 1
+                    foundCount += 1
                     Exit For
                 End If
             Next
-            If FFF = 0 Then
+            If foundCount = 0 Then
                 For i = 0 To 600
                     Dim H = Folder.GetDetailsOf(Folder.Items, i)
                     If H.ToString = RatingNameJa Then
                         Me.RatingColumn = i
-                        FFF += 1
+                        foundCount += 1
                         Exit For
                     ElseIf H.ToString = RatingNameEn Then
                         Me.RatingColumn = i
-                        FFF += 1
+                        foundCount += 1
                         Exit For
                     ElseIf H.ToString = "評価" Then
                         Me.RatingColumn = i
-                        FFF += 1
+                        foundCount += 1
                         Exit For
                     ElseIf H.ToString = "Rating" Then
                         Me.RatingColumn = i
-                        FFF += 1
+                        foundCount += 1
                         Exit For
                     End If
                 Next
@@ -111,55 +111,55 @@ Public Class PhotoInfo
             Me.RatingColumn = -1
         End If
         '*****************************************************************************************フレ31(大きさ)を取得
-        GGG = Folder.GetDetailsOf(Folder.Items, 31).ToString
-        If GGG = DimensionsNameJa Then
+        header = Folder.GetDetailsOf(Folder.Items, 31).ToString
+        If header = DimensionsNameJa Then
             Me.DimensionsColumn = 31
-        ElseIf GGG = DimensionsNameEn Then
+        ElseIf header = DimensionsNameEn Then
             Me.DimensionsColumn = 31
-        ElseIf GGG = "大きさ" Then
+        ElseIf header = "大きさ" Then
             Me.DimensionsColumn = 31
-        ElseIf GGG = "Dimensions" Then
+        ElseIf header = "Dimensions" Then
             Me.DimensionsColumn = 31
         Else
-            FFF = 0
+            foundCount = 0
             For i = 16 To 32
                 Dim H = Folder.GetDetailsOf(Folder.Items, i)
                 If H.ToString = DimensionsNameJa Then
                     Me.DimensionsColumn = i
-                    FFF += 1
+                    foundCount += 1
                     Exit For
                 ElseIf H.ToString = DimensionsNameEn Then
                     Me.DimensionsColumn = i
-                    FFF += 1
+                    foundCount += 1
                     Exit For
                 ElseIf H.ToString = "大きさ" Then
                     Me.DimensionsColumn = i
-                    FFF += 1
+                    foundCount += 1
                     Exit For
                 ElseIf H.ToString = "Dimensions" Then
                     Me.DimensionsColumn = i
-                    FFF += 1
+                    foundCount += 1
                     Exit For
                 End If
             Next
-            If FFF = 0 Then
+            If foundCount = 0 Then
                 For i = 0 To 600
                     Dim H = Folder.GetDetailsOf(Folder.Items, i)
                     If H.ToString = DimensionsNameJa Then
                         Me.DimensionsColumn = i
-                        FFF += 1
+                        foundCount += 1
                         Exit For
                     ElseIf H.ToString = DimensionsNameEn Then
                         Me.DimensionsColumn = i
-                        FFF += 1
+                        foundCount += 1
                         Exit For
                     ElseIf H.ToString = "大きさ" Then
                         Me.DimensionsColumn = i
-                        FFF += 1
+                        foundCount += 1
                         Exit For
                     ElseIf H.ToString = "Dimensions" Then
                         Me.DimensionsColumn = i
-                        FFF += 1
+                        foundCount += 1
                         Exit For
                     End If
                 Next
@@ -169,55 +169,55 @@ Public Class PhotoInfo
             Me.DimensionsColumn = -1
         End If
         '*****************************************************************************************フレ18(タグ)を取得
-        GGG = Folder.GetDetailsOf(Folder.Items, 18).ToString
-        If GGG = TagsNameJa Then
+        header = Folder.GetDetailsOf(Folder.Items, 18).ToString
+        If header = TagsNameJa Then
             Me.TagsColumn = 18
-        ElseIf GGG = TagsNameEn Then
+        ElseIf header = TagsNameEn Then
             Me.TagsColumn = 18
-        ElseIf GGG = "タグ" Then
+        ElseIf header = "タグ" Then
             Me.TagsColumn = 18
-        ElseIf GGG = "Tags" Then
+        ElseIf header = "Tags" Then
             Me.TagsColumn = 18
         Else
-            FFF = 0
+            foundCount = 0
             For i = 16 To 30
                 Dim H = Folder.GetDetailsOf(Folder.Items, i)
                 If H.ToString = TagsNameJa Then
                     Me.TagsColumn = i
-                    FFF += 1
+                    foundCount += 1
                     Exit For
                 ElseIf H.ToString = TagsNameEn Then
                     Me.TagsColumn = i
-                    FFF += 1
+                    foundCount += 1
                     Exit For
                 ElseIf H.ToString = "タグ" Then
                     Me.TagsColumn = i
-                    FFF += 1
+                    foundCount += 1
                     Exit For
                 ElseIf H.ToString = "Tags" Then
                     Me.TagsColumn = i
-                    FFF += 1
+                    foundCount += 1
                     Exit For
                 End If
             Next
-            If FFF = 0 Then
+            If foundCount = 0 Then
                 For i = 0 To 600
                     Dim H = Folder.GetDetailsOf(Folder.Items, i)
                     If H.ToString = TagsNameJa Then
                         Me.TagsColumn = i
-                        FFF += 1
+                        foundCount += 1
                         Exit For
                     ElseIf H.ToString = TagsNameEn Then
                         Me.TagsColumn = i
-                        FFF += 1
+                        foundCount += 1
                         Exit For
                     ElseIf H.ToString = "タグ" Then
                         Me.TagsColumn = i
-                        FFF += 1
+                        foundCount += 1
                         Exit For
                     ElseIf H.ToString = "Tags" Then
                         Me.TagsColumn = i
-                        FFF += 1
+                        foundCount += 1
                         Exit For
                     End If
                 Next
@@ -227,55 +227,55 @@ Public Class PhotoInfo
             Me.TagsColumn = -1
         End If
         '*****************************************************************************************フレ241(方角)を取得
-        GGG = Folder.GetDetailsOf(Folder.Items, 241).ToString
-        If GGG = OrientationNameJa Then
+        header = Folder.GetDetailsOf(Folder.Items, 241).ToString
+        If header = OrientationNameJa Then
             Me.OrientationColumn = 241
-        ElseIf GGG = OrientationNameEn Then
+        ElseIf header = OrientationNameEn Then
             Me.OrientationColumn = 241
-        ElseIf GGG = "向き" Then
+        ElseIf header = "向き" Then
             Me.OrientationColumn = 241
-        ElseIf GGG = "Orientation" Then
+        ElseIf header = "Orientation" Then
             Me.OrientationColumn = 241
         Else
-            FFF = 0
+            foundCount = 0
             For i = 238 To 250
                 Dim H = Folder.GetDetailsOf(Folder.Items, i)
                 If H.ToString = OrientationNameJa Then
                     Me.OrientationColumn = i
-                    FFF += 1
+                    foundCount += 1
                     Exit For
                 ElseIf H.ToString = OrientationNameEn Then
                     Me.OrientationColumn = i
-                    FFF += 1
+                    foundCount += 1
                     Exit For
                 ElseIf H.ToString = "向き" Then
                     Me.OrientationColumn = i
-                    FFF += 1
+                    foundCount += 1
                     Exit For
                 ElseIf H.ToString = "Orientation" Then
                     Me.OrientationColumn = i
-                    FFF += 1
+                    foundCount += 1
                     Exit For
                 End If
             Next
-            If FFF = 0 Then
+            If foundCount = 0 Then
                 For i = 0 To 600
                     Dim H = Folder.GetDetailsOf(Folder.Items, i)
                     If H.ToString = OrientationNameJa Then
                         Me.OrientationColumn = i
-                        FFF += 1
+                        foundCount += 1
                         Exit For
                     ElseIf H.ToString = OrientationNameEn Then
                         Me.OrientationColumn = i
-                        FFF += 1
+                        foundCount += 1
                         Exit For
                     ElseIf H.ToString = "向き" Then
                         Me.OrientationColumn = i
-                        FFF += 1
+                        foundCount += 1
                         Exit For
                     ElseIf H.ToString = "Orientation" Then
                         Me.OrientationColumn = i
-                        FFF += 1
+                        foundCount += 1
                         Exit For
                     End If
                 Next
