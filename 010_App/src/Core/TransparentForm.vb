@@ -53,12 +53,12 @@ Public Class TransparentForm
             hOldBitmap = SelectObject(hMemDC, hBitmap)
 
             Dim blend As New BlendFunction()
-            blend.BlendOp = 0
+            blend.BlendOp = AcSrcOver
             blend.BlendFlags = 0
             ' Strength over the bitmap's own alpha; CByte throws outside 0 to 255, and the default
             ' 128 is about half.
             blend.SourceConstantAlpha = CByte(AppGlobals._overlayOpacity)
-            blend.AlphaFormat = 1
+            blend.AlphaFormat = AcSrcAlpha
 
             ' Size first: psize below is read from the form.
             Me.Size = New Size(src.Width, src.Height)
@@ -70,7 +70,7 @@ Public Class TransparentForm
 
             Dim psize As New Size(Me.Width, Me.Height)
             Dim ptSrc As New Point(0, 0)
-            Dim err As Integer = UpdateLayeredWindow(Me.Handle, hScrDC, ptDst, psize, hMemDC, ptSrc, 0, blend, 2)
+            Dim err As Integer = UpdateLayeredWindow(Me.Handle, hScrDC, ptDst, psize, hMemDC, ptSrc, 0, blend, UlwAlpha)
         Finally
             If hScrDC <> IntPtr.Zero Then
                 ReleaseDC(IntPtr.Zero, hScrDC)
