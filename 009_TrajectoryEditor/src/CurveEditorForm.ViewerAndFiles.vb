@@ -649,7 +649,7 @@ Found:
 
     End Sub
 
-    Private Sub OnPreviewMouseEmpty(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox1.MouseDown
+    Private Sub OnTabIconMouseDownNoop(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox1.MouseDown
 
     End Sub
 
@@ -758,7 +758,7 @@ Found:
 
     End Sub
 
-    Private Sub OnTrailTextIdle(ByVal sender As Object, ByVal e As System.EventArgs) Handles SearchTextBox.OwnerChanged
+    Private Sub OnSearchTextBoxOwnerChangedNoop(ByVal sender As Object, ByVal e As System.EventArgs) Handles SearchTextBox.OwnerChanged
 
     End Sub
 
