@@ -269,8 +269,8 @@ Partial Public Class CurveEditorForm
                     Dim 左s As String
                     Dim shortcutfilename As String
                     shortcutfilename = Org半透明Viewer
-                    Dim xxxIconLocation As String = ""
-                    ResolveShortcutTarget(shortcutfilename, Org半透明Viewer, xxxIconLocation, b1)
+                    Dim iconLocation As String = ""
+                    ResolveShortcutTarget(shortcutfilename, Org半透明Viewer, iconLocation, b1)
                     If System.IO.File.Exists(Org半透明Viewer) = True Then
                         対象s = System.IO.Path.GetExtension(Org半透明Viewer).ToLower
                         左s = System.IO.Path.GetFileNameWithoutExtension(Org半透明Viewer).ToLower
@@ -359,10 +359,10 @@ Partial Public Class CurveEditorForm
                 Org半透明Viewer = System.Windows.Forms.Application.StartupPath & "\半透明Viewer2.exe - ショートカット.lnk"
                 If System.IO.File.Exists(Org半透明Viewer) = True And アプリ終端名.ToLower = "debug" Then
                     Dim リンク先存在 As Boolean
-                    Dim xxxIconLocation As String
+                    Dim iconLocation As String
                     Dim shortcutfilename As String = Org半透明Viewer
-                    xxxIconLocation = ""
-                    ResolveShortcutTarget(shortcutfilename, Org半透明Viewer, xxxIconLocation, リンク先存在)
+                    iconLocation = ""
+                    ResolveShortcutTarget(shortcutfilename, Org半透明Viewer, iconLocation, リンク先存在)
                     If System.IO.File.Exists(Org半透明Viewer) = True Then
                         Dim 対象s, 左s As String
                         対象s = System.IO.Path.GetExtension(Org半透明Viewer).ToLower
@@ -407,7 +407,7 @@ Partial Public Class CurveEditorForm
     ''' This uses WScript.Shell through late binding. Besides the ByRef results, it also overwrites
     ''' the form's Arguments field with the shortcut's arguments.
     ''' </summary>
-    Public Sub ResolveShortcutTarget(ByVal shortcutfilename As String, ByRef targetfilename As String, ByRef xxxIconLocation As String, ByRef fileExists As Boolean)
+    Public Sub ResolveShortcutTarget(ByVal shortcutfilename As String, ByRef targetfilename As String, ByRef iconLocation As String, ByRef fileExists As Boolean)
         Dim ico As String
         Dim NamePos As Integer
         Dim ftell As Integer
@@ -424,7 +424,7 @@ Partial Public Class CurveEditorForm
         ElseIf System.IO.Directory.Exists(targetfilename) Then
             fileExists = True
         End If
-        xxxIconLocation = shortcut.Iconlocation.ToString
+        iconLocation = shortcut.Iconlocation.ToString
         ico = shortcut.Iconlocation.ToString
         NamePos = Len(ico)
         ' This removes the ",index" tail from the icon location by cutting at the last comma. For
@@ -437,7 +437,7 @@ Partial Public Class CurveEditorForm
             End If
         Next ftell
         ico = Mid(ico, 1, NamePos)
-        xxxIconLocation = ico
+        iconLocation = ico
     End Sub
 
 
