@@ -330,7 +330,7 @@ Namespace Core
         ''' Runs once a second. Idle handling and the work-area check come before the countdown, so
         ''' the overlay bitmap already has the current size when a new image is drawn into it.
         ''' </summary>
-        Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SlideTimer.Tick
+        Private Sub SlideTimer_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SlideTimer.Tick
 
             ChangeFolderButton.BackColor = Control.DefaultBackColor
 
@@ -900,11 +900,11 @@ Namespace Core
 
         Private Sub SearchFolder(ByVal mySender As String, ByVal MyDroped As String)
             Dim myFlag As Boolean
-            Dim fl As String
+            Dim chosenFolder As String
 
             If mySender = "DragDrop" Then
                 AppGlobals._choosingFolder = True
-                fl = MyDroped
+                chosenFolder = MyDroped
                 GoTo CheckFolder
             End If
 SearchLoop:
@@ -915,12 +915,12 @@ SearchLoop:
                 AppGlobals._choosingFolder = False
                 Exit Sub
             End If
-            fl = FolderDialog.SelectedPath
+            chosenFolder = FolderDialog.SelectedPath
 
 CheckFolder:
             'ファイルが許可の型式で存在するかチェック
             myFlag = False
-            Dim files() As String = System.IO.Directory.GetFiles(fl)
+            Dim files() As String = System.IO.Directory.GetFiles(chosenFolder)
             If files.Length <> 0 Then
                 Dim i As Integer
                 For i = 0 To files.Length - 1
@@ -946,7 +946,7 @@ CheckFolder:
 
             MyNoImageFolder = False
             AppGlobals._choosingFolder = False
-            AppGlobals._dataFolder = fl
+            AppGlobals._dataFolder = chosenFolder
             Call ReadFolder()
             ' Setting the index to the last slot makes ChangeImage step past the end, wrap to 0
             ' and reshuffle. A new folder therefore starts with its first file and a fresh order.
@@ -1033,7 +1033,7 @@ CheckFolder:
             Dim r2 As Integer
             Dim r3 As Integer
             Dim r4 As Integer
-            Dim ijs As Integer
+            Dim lastIndex As Integer
             Dim rj As Integer
             Dim rk As Integer
 
@@ -1053,7 +1053,7 @@ CheckFolder:
             r2 = RanSeed(AppGlobals._shuffleSeed)
             r4 = RanSeed(AppGlobals._shuffleSeed + 1)
 
-            ijs = myFiles0.Length - 1
+            lastIndex = myFiles0.Length - 1
             For i2 = 1 To 1000
                 r1 = RanSeed(r2)
                 r3 = RanSeed(r4)
@@ -1061,11 +1061,11 @@ CheckFolder:
                 ' Entry 100 is never read here.
                 r2 = (r2 + 1) Mod 100
                 r4 = (r4 + 1) Mod 100
-                ' Table values read here are 0 to 99, so the result lies between 0 and ijs and is
-                ' inside the array. Example: with 5 files ijs = 4, and a value of 62 gives
+                ' Table values read here are 0 to 99, so the result lies between 0 and lastIndex and is
+                ' inside the array. Example: with 5 files lastIndex = 4, and a value of 62 gives
                 ' Int(0.62 * 4) = 2.
-                r1 = Int(RanSeed(r2) / 100 * ijs)
-                r3 = Int(RanSeed(r4) / 100 * ijs)
+                r1 = Int(RanSeed(r2) / 100 * lastIndex)
+                r3 = Int(RanSeed(r4) / 100 * lastIndex)
 
                 If r1 <> r3 Then
                     rj = myFilesRandom(r1)
@@ -1589,7 +1589,7 @@ CheckFolder:
             End If
         End Sub
 
-        Private Sub Timer4_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExitTimer.Tick
+        Private Sub ExitTimer_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExitTimer.Tick
             End
         End Sub
 
@@ -1684,7 +1684,7 @@ CheckFolder:
         ''' sleep or a blocked UI thread. After such a gap the viewer is hidden 15 ticks later and
         ''' redrawn and shown 20 ticks later. It is hidden again if the overlay is off.
         ''' </summary>
-        Private Sub Timer2_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RestTimer.Tick
+        Private Sub RestTimer_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RestTimer.Tick
 
             ' 休止からの復帰を検出して表示を更新する
 

@@ -25,7 +25,7 @@ Partial Public Class CurveEditorForm
     Friend WithEvents ParallelMoveMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents UsbCopyMenuItem As System.Windows.Forms.ToolStripMenuItem
     ''' <summary>
-    ''' Tab icons that no designer creates, so their MouseUp handlers (CurveEditorForm.10.vb) stay
+    ''' Tab icons that no designer creates, so their MouseUp handlers (CurveEditorForm.ViewerAndFiles.vb) stay
     ''' idle; the numeric form's own tabs select the same pages.
     ''' </summary>
     Friend WithEvents PictureBox1 As System.Windows.Forms.PictureBox
@@ -217,7 +217,7 @@ Partial Public Class CurveEditorForm
         ' single waypoint is placed there.
         If MotionData.PositionKeys.Length <= 1 Then
             ReDim Preserve MotionData.PositionKeys(1)
-            SetWaypoint(1, 50, 60, 0, 10)
+            SetPositionKey(1, 50, 60, 0, 10)
         End If
 
         ActiveIndex = 1
@@ -398,7 +398,7 @@ Partial Public Class CurveEditorForm
     End Sub
 
 
-    Private Sub OnIdleTick(ByVal sender As Object, ByVal e As EventArgs) Handles CanvasBox.Click
+    Private Sub OnCanvasClickNoop(ByVal sender As Object, ByVal e As EventArgs) Handles CanvasBox.Click
 
     End Sub
 

@@ -7,7 +7,7 @@ Partial Public Class CurveEditorForm
     ''' CInt rounds to the nearest even number, so 2.5 becomes 2. A non-numeric value throws
     ''' InvalidCastException.
     ''' </summary>
-    Private Sub SetTimingV(ByVal index As Object, ByVal keyEnd As Object, ByVal x As Object, ByVal y As Object)
+    Private Sub SetRotateKey(ByVal index As Object, ByVal keyEnd As Object, ByVal x As Object, ByVal y As Object)
         With MotionData.RotateKeys(CInt(index))
             .KeyEnd = CInt(keyEnd)
             .ValueX = CInt(x)
@@ -15,7 +15,7 @@ Partial Public Class CurveEditorForm
         End With
     End Sub
 
-    Private Sub SetTimingW(ByVal index As Object, ByVal stepValue As Object, ByVal x As Object, ByVal y As Object)
+    Private Sub SetAlphaKey(ByVal index As Object, ByVal stepValue As Object, ByVal x As Object, ByVal y As Object)
         With MotionData.AlphaKeys(CInt(index))
             .Step = CInt(stepValue)
             .ValueX = CInt(x)
@@ -269,8 +269,8 @@ Partial Public Class CurveEditorForm
                     Dim 左s As String
                     Dim shortcutfilename As String
                     shortcutfilename = Org半透明Viewer
-                    Dim xxxIconLocation As String = ""
-                    ResolveShortcutTarget(shortcutfilename, Org半透明Viewer, xxxIconLocation, b1)
+                    Dim iconLocation As String = ""
+                    ResolveShortcutTarget(shortcutfilename, Org半透明Viewer, iconLocation, b1)
                     If System.IO.File.Exists(Org半透明Viewer) = True Then
                         対象s = System.IO.Path.GetExtension(Org半透明Viewer).ToLower
                         左s = System.IO.Path.GetFileNameWithoutExtension(Org半透明Viewer).ToLower
@@ -359,10 +359,10 @@ Partial Public Class CurveEditorForm
                 Org半透明Viewer = System.Windows.Forms.Application.StartupPath & "\半透明Viewer2.exe - ショートカット.lnk"
                 If System.IO.File.Exists(Org半透明Viewer) = True And アプリ終端名.ToLower = "debug" Then
                     Dim リンク先存在 As Boolean
-                    Dim xxxIconLocation As String
+                    Dim iconLocation As String
                     Dim shortcutfilename As String = Org半透明Viewer
-                    xxxIconLocation = ""
-                    ResolveShortcutTarget(shortcutfilename, Org半透明Viewer, xxxIconLocation, リンク先存在)
+                    iconLocation = ""
+                    ResolveShortcutTarget(shortcutfilename, Org半透明Viewer, iconLocation, リンク先存在)
                     If System.IO.File.Exists(Org半透明Viewer) = True Then
                         Dim 対象s, 左s As String
                         対象s = System.IO.Path.GetExtension(Org半透明Viewer).ToLower
@@ -407,7 +407,7 @@ Partial Public Class CurveEditorForm
     ''' This uses WScript.Shell through late binding. Besides the ByRef results, it also overwrites
     ''' the form's Arguments field with the shortcut's arguments.
     ''' </summary>
-    Public Sub ResolveShortcutTarget(ByVal shortcutfilename As String, ByRef targetfilename As String, ByRef xxxIconLocation As String, ByRef fileExists As Boolean)
+    Public Sub ResolveShortcutTarget(ByVal shortcutfilename As String, ByRef targetfilename As String, ByRef iconLocation As String, ByRef fileExists As Boolean)
         Dim ico As String
         Dim NamePos As Integer
         Dim ftell As Integer
@@ -424,7 +424,7 @@ Partial Public Class CurveEditorForm
         ElseIf System.IO.Directory.Exists(targetfilename) Then
             fileExists = True
         End If
-        xxxIconLocation = shortcut.Iconlocation.ToString
+        iconLocation = shortcut.Iconlocation.ToString
         ico = shortcut.Iconlocation.ToString
         NamePos = Len(ico)
         ' This removes the ",index" tail from the icon location by cutting at the last comma. For
@@ -437,7 +437,7 @@ Partial Public Class CurveEditorForm
             End If
         Next ftell
         ico = Mid(ico, 1, NamePos)
-        xxxIconLocation = ico
+        iconLocation = ico
     End Sub
 
 
@@ -649,11 +649,11 @@ Found:
 
     End Sub
 
-    Private Sub OnPreviewMouseEmpty(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox1.MouseDown
+    Private Sub OnTabIconMouseDownNoop(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox1.MouseDown
 
     End Sub
 
-    Private Sub SelectTabBrp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox1.MouseUp
+    Private Sub SelectPositionTab(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox1.MouseUp
         ' The flag is set before the tab switch, so it is already True when the switch raises the
         ' tab-change event. ExecuteTab is selected without setting it.
         Host._skipNextTabChange = True
@@ -661,25 +661,25 @@ Found:
         Host.MainTabControl.SelectedTab = Host.PositionTab
     End Sub
 
-    Private Sub SelectTabDefault(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox2.MouseUp
+    Private Sub SelectScaleTab(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox2.MouseUp
         Host._skipNextTabChange = True
 
         Host.MainTabControl.SelectedTab = Host.ScaleTab
     End Sub
 
-    Private Sub SelectTabBrr(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox3.MouseUp
+    Private Sub SelectRotationTab(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox3.MouseUp
         Host._skipNextTabChange = True
 
         Host.MainTabControl.SelectedTab = Host.RotationTab
     End Sub
 
-    Private Sub SelectTabBrt(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox4.MouseUp
+    Private Sub SelectTransparencyTab(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox4.MouseUp
         Host._skipNextTabChange = True
 
         Host.MainTabControl.SelectedTab = Host.TransparencyTab
     End Sub
 
-    Private Sub SelectTabBsl(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox5.MouseUp
+    Private Sub SelectExecuteTab(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox5.MouseUp
 
         Host.MainTabControl.SelectedTab = Host.ExecuteTab
     End Sub
@@ -698,7 +698,7 @@ Found:
         Dim A = 0
     End Sub
 
-    Private Sub OnLoadNoop(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Shown
+    Private Sub OnShownNoop(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Shown
 
         Dim A = 0
     End Sub
@@ -714,7 +714,7 @@ Found:
 
     End Sub
 
-    Private Sub OnTrailIdle(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SearchTextBox.Click
+    Private Sub OnSearchTextBoxClickNoop(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SearchTextBox.Click
 
     End Sub
 
@@ -758,7 +758,7 @@ Found:
 
     End Sub
 
-    Private Sub OnTrailTextIdle(ByVal sender As Object, ByVal e As System.EventArgs) Handles SearchTextBox.OwnerChanged
+    Private Sub OnSearchTextBoxOwnerChangedNoop(ByVal sender As Object, ByVal e As System.EventArgs) Handles SearchTextBox.OwnerChanged
 
     End Sub
 

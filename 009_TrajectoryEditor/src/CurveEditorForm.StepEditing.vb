@@ -4,7 +4,7 @@ Partial Public Class CurveEditorForm
     ''' <summary>
     ''' Runs on MouseEnter, so merely hovering the item switches the mode.
     ''' </summary>
-    Private Sub ModeOneClicked(sender As Object, e As EventArgs) Handles MenuItem10.MouseEnter
+    Private Sub OnPositionMenuEnter(sender As Object, e As EventArgs) Handles MenuItem10.MouseEnter
         SelectedIndex = 0
         AnimStart = 0
         AnimStep = 1
@@ -37,7 +37,7 @@ Partial Public Class CurveEditorForm
         MenuItem10.BackColor = Color.Khaki
     End Sub
 
-    Private Sub ModeThreeClicked(sender As Object, e As EventArgs) Handles MenuItem19.MouseEnter
+    Private Sub OnRotationMenuEnter(sender As Object, e As EventArgs) Handles MenuItem19.MouseEnter
         ' IsLocked stays True only while the pointer is over this item; MouseLeave clears it.
         IsLocked = True
         SelectedIndex = 0
@@ -59,12 +59,12 @@ Partial Public Class CurveEditorForm
         MenuItem19.BackColor = Color.PaleTurquoise
     End Sub
 
-    Private Sub ModeThreeReleased(sender As Object, e As EventArgs) Handles MenuItem19.MouseLeave
+    Private Sub OnRotationMenuLeave(sender As Object, e As EventArgs) Handles MenuItem19.MouseLeave
         IsLocked = False
         Call CanvasBox.Refresh()
     End Sub
 
-    Private Sub ModeFourClicked(sender As Object, e As EventArgs) Handles MenuItem20.MouseEnter
+    Private Sub OnTranslucentMenuEnter(sender As Object, e As EventArgs) Handles MenuItem20.MouseEnter
         ' IsGridVisible lasts only while hovering; MouseLeave clears it.
         IsGridVisible = True
         SelectedIndex = 0
@@ -86,7 +86,7 @@ Partial Public Class CurveEditorForm
         MenuItem20.BackColor = Color.PaleGreen
     End Sub
 
-    Private Sub ModeFourReleased(sender As Object, e As EventArgs) Handles MenuItem20.MouseLeave
+    Private Sub OnTranslucentMenuLeave(sender As Object, e As EventArgs) Handles MenuItem20.MouseLeave
         IsGridVisible = False
         Call CanvasBox.Refresh()
     End Sub
@@ -308,7 +308,7 @@ Partial Public Class CurveEditorForm
         '軌跡描画処理
         If ActiveGroup = 1 Then
             Dim gmnb As Single '座標x
-            Dim aaab2 As Single
+            Dim nextKeyX As Single
             Dim gmni As Single '座標y
 
             If SelectedIndex >= 0 Then
@@ -351,10 +351,10 @@ Partial Public Class CurveEditorForm
             ElseIf ToolMode = 3 AndAlso (SelectedIndex <= MotionData.PositionKeys.Length - 1 - 1 And SelectedIndex >= 1) Then
                 gmnb = MotionData.PositionKeys(SelectedIndex - 1).X * ScaleX + OffsetX
                 gmni = MotionData.PositionKeys(SelectedIndex - 1).Y * ScaleY + OffsetY
-                aaab2 = MotionData.PositionKeys(SelectedIndex + 1).X * ScaleX + OffsetX
-                Dim aaai2 As Single = MotionData.PositionKeys(SelectedIndex + 1).Y * ScaleY + OffsetY
+                nextKeyX = MotionData.PositionKeys(SelectedIndex + 1).X * ScaleX + OffsetX
+                Dim nextKeyY As Single = MotionData.PositionKeys(SelectedIndex + 1).Y * ScaleY + OffsetY
 
-                gmn.DrawLine(Pens.Red, gmnb, gmni, aaab2, aaai2)
+                gmn.DrawLine(Pens.Red, gmnb, gmni, nextKeyX, nextKeyY)
             End If
 
             If _showHandles = True Then
