@@ -682,9 +682,9 @@ namespace ScreenSaverSetup
 			{
 				TargetFile = Conversions.ToString(NewLateBinding.LateGet(shortcut, null, "targetpath", new object[0], null, null, null));
 			}
-			catch (Exception ex2)
+			catch (Exception ex)
 			{
-				ProjectData.SetProjectError(ex2);
+				ProjectData.SetProjectError(ex);
 				ProjectData.ClearProjectError();
 				TargetFile = "";
 				this.ShortcutArguments = "";
@@ -700,9 +700,9 @@ namespace ScreenSaverSetup
 			{
 				this.ShortcutArguments = Conversions.ToString(NewLateBinding.LateGet(shortcut, null, "arguments", new object[0], null, null, null));
 			}
-			catch (Exception ex3)
+			catch (Exception ex)
 			{
-				ProjectData.SetProjectError(ex3);
+				ProjectData.SetProjectError(ex);
 				ProjectData.ClearProjectError();
 				this.ShortcutArguments = "";
 			}
@@ -710,9 +710,9 @@ namespace ScreenSaverSetup
 			{
 				this.ShortcutDescription = Conversions.ToString(NewLateBinding.LateGet(shortcut, null, "Description", new object[0], null, null, null));
 			}
-			catch (Exception ex4)
+			catch (Exception ex)
 			{
-				ProjectData.SetProjectError(ex4);
+				ProjectData.SetProjectError(ex);
 				ProjectData.ClearProjectError();
 				this.ShortcutDescription = "";
 			}
@@ -720,9 +720,9 @@ namespace ScreenSaverSetup
 			{
 				this.ShortcutHotkey = Conversions.ToString(NewLateBinding.LateGet(shortcut, null, "Hotkey", new object[0], null, null, null));
 			}
-			catch (Exception ex5)
+			catch (Exception ex)
 			{
-				ProjectData.SetProjectError(ex5);
+				ProjectData.SetProjectError(ex);
 				ProjectData.ClearProjectError();
 				this.ShortcutHotkey = "";
 			}
@@ -730,9 +730,9 @@ namespace ScreenSaverSetup
 			{
 				this.ShortcutWindowStyle = Conversions.ToInteger(NewLateBinding.LateGet(shortcut, null, "windowstyle", new object[0], null, null, null));
 			}
-			catch (Exception ex6)
+			catch (Exception ex)
 			{
-				ProjectData.SetProjectError(ex6);
+				ProjectData.SetProjectError(ex);
 				ProjectData.ClearProjectError();
 				this.ShortcutWindowStyle = 1;
 			}
@@ -740,9 +740,9 @@ namespace ScreenSaverSetup
 			{
 				this.ShortcutWorkingDirectory = Conversions.ToString(NewLateBinding.LateGet(shortcut, null, "WorkingDirectory", new object[0], null, null, null));
 			}
-			catch (Exception ex7)
+			catch (Exception ex)
 			{
-				ProjectData.SetProjectError(ex7);
+				ProjectData.SetProjectError(ex);
 				ProjectData.ClearProjectError();
 				// When the working directory cannot be read, it falls back to the target's folder.
 				this.ShortcutWorkingDirectory = Path.GetDirectoryName(TargetFile);
@@ -1236,9 +1236,9 @@ namespace ScreenSaverSetup
 									{
 										picture = (Bitmap)Image.FromFile(this.fileName);
 									}
-									catch (Exception ex2)
+									catch (Exception ex)
 									{
-										ProjectData.SetProjectError(ex2);
+										ProjectData.SetProjectError(ex);
 										// An unreadable image falls back to a blank 48x48 picture.
 										picture = new Bitmap(48, 48);
 										ProjectData.ClearProjectError();
@@ -1272,9 +1272,9 @@ namespace ScreenSaverSetup
 												Icon icon = Icon.ExtractAssociatedIcon(this.fileName);
 												this.FilePictureBox.Image = (Bitmap)icon.ToBitmap().Clone();
 											}
-											catch (Exception ex3)
+											catch (Exception ex)
 											{
-												ProjectData.SetProjectError(ex3);
+												ProjectData.SetProjectError(ex);
 												this.FilePictureBox.Image = new Bitmap(48, 48);
 												ProjectData.ClearProjectError();
 											}
