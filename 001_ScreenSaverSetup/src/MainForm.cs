@@ -1294,18 +1294,18 @@ namespace ScreenSaverSetup
 		/// True for the common raster extensions, compared case-insensitively. Both list flags are
 		/// reset on every call, so they reflect only the latest path.
 		/// </summary>
-		private bool IsImageFile(object dif)
+		private bool IsImageFile(object path)
 		{
 			this.isPicList = false;
 			this.isGifList = false;
 			bool result;
-			if (Operators.ConditionalCompareObjectEqual(dif, "", false))
+			if (Operators.ConditionalCompareObjectEqual(path, "", false))
 			{
 				result = false;
 			}
 			else
 			{
-				string extension = Path.GetExtension(Conversions.ToString(dif));
+				string extension = Path.GetExtension(Conversions.ToString(path));
 				if (Operators.CompareString(extension, "", false).Equals(0))
 				{
 					result = false;
