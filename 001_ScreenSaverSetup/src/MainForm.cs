@@ -790,21 +790,21 @@ namespace ScreenSaverSetup
 		/// Strips leading and then trailing spaces. For example, "  ab  " becomes "ab". A string of
 		/// only spaces is left as it is, because neither scan finds a non-space character.
 		/// </summary>
-		private void TrimSpaces(ref string sa)
+		private void TrimSpaces(ref string text)
 		{
-			if (!Operators.CompareString(sa, "", false).Equals(0))
+			if (!Operators.CompareString(text, "", false).Equals(0))
 			{
-				string a = Strings.Mid(sa, 1, 1);
-				if (Operators.CompareString(a, " ", false).Equals(0))
+				string character = Strings.Mid(text, 1, 1);
+				if (Operators.CompareString(character, " ", false).Equals(0))
 				{
-					int length = Strings.Len(sa);
+					int length = Strings.Len(text);
 					int index = 1;
 					while (index <= length)
 					{
-						a = Strings.Mid(sa, index, 1);
-						if (!Operators.CompareString(a, " ", false).Equals(0))
+						character = Strings.Mid(text, index, 1);
+						if (!Operators.CompareString(character, " ", false).Equals(0))
 						{
-							sa = Strings.Right(sa, Strings.Len(sa) - index + 1);
+							text = Strings.Right(text, Strings.Len(text) - index + 1);
 							// 10000 pushes the index past the length so the loop stops after the
 							// first cut.
 							index = 10000;
@@ -812,15 +812,15 @@ namespace ScreenSaverSetup
 						index++;
 					}
 				}
-				a = Strings.Mid(sa, Strings.Len(sa), 1);
-				if (Operators.CompareString(a, " ", false).Equals(0))
+				character = Strings.Mid(text, Strings.Len(text), 1);
+				if (Operators.CompareString(character, " ", false).Equals(0))
 				{
-					for (int i = Strings.Len(sa); i >= 1; i += -1)
+					for (int i = Strings.Len(text); i >= 1; i += -1)
 					{
-						string a2 = Strings.Mid(sa, i, 1);
-						if (!Operators.CompareString(a2, " ", false).Equals(0))
+						character = Strings.Mid(text, i, 1);
+						if (!Operators.CompareString(character, " ", false).Equals(0))
 						{
-							sa = Strings.Left(sa, i);
+							text = Strings.Left(text, i);
 							// Setting i to 0 ends the backward loop after the first non-space
 							// character.
 							i = 0;
@@ -834,15 +834,15 @@ namespace ScreenSaverSetup
 		/// Removes one pair of enclosing double quotes, and only when the first and last characters
 		/// are both quotes. For example, "\"C:\a b\"" becomes "C:\a b".
 		/// </summary>
-		private void RemoveQuotes(ref string sa)
+		private void RemoveQuotes(ref string text)
 		{
-			if (!Operators.CompareString(sa, "", false).Equals(0))
+			if (!Operators.CompareString(text, "", false).Equals(0))
 			{
-				string a = Strings.Mid(sa, 1, 1);
-				string b = Strings.Mid(sa, Strings.Len(sa), 1);
-				if (Operators.CompareString(a, b, false).Equals(0) & Operators.CompareString(a, "\"", false).Equals(0))
+				string first = Strings.Mid(text, 1, 1);
+				string last = Strings.Mid(text, Strings.Len(text), 1);
+				if (Operators.CompareString(first, last, false).Equals(0) & Operators.CompareString(first, "\"", false).Equals(0))
 				{
-					sa = Strings.Mid(sa, 2, Strings.Len(sa) - 2);
+					text = Strings.Mid(text, 2, Strings.Len(text) - 2);
 				}
 			}
 		}
