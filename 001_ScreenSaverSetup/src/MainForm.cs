@@ -1186,11 +1186,6 @@ namespace ScreenSaverSetup
 				{
 					if (!this.hasFileIcon)
 					{
-						string a = this.fileName;
-						if (Strings.Len(a) > 4 && Operators.CompareString(Strings.Mid(a, Strings.Len(a), 1), "\\", false).Equals(0))
-						{
-							a = Strings.Mid(a, 1, Strings.Len(a) - 1);
-						}
 						try
 						{
 							this.FilePictureBox.Image = (Bitmap)Resources.folder.Clone();
@@ -1225,7 +1220,6 @@ namespace ScreenSaverSetup
 							// if an icon is already shown.
 							if (!this.hasFileIcon | this.isReloadingShortcut)
 							{
-								string extension = Path.GetExtension(this.fileName);
 								// IsImageFile also sets isPicList and isGifList, which the
 								// branches below read. Those two extensions return false, so they
 								// fall through to the stock list icons.
