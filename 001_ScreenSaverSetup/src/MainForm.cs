@@ -649,7 +649,7 @@ namespace ScreenSaverSetup
 
 		public void ReadShortcut(string fileName, ref string TargetFile, ref string IconFile, ref bool blnInstalled)
 		{
-			object shell = RuntimeHelpers.GetObjectValue(Interaction.CreateObject("WScript.Shell", ""));
+			object shell = Interaction.CreateObject("WScript.Shell", "");
 			object shortcut = null;
 			try
 			{
@@ -666,9 +666,9 @@ namespace ScreenSaverSetup
 				object created = NewLateBinding.LateGet(shell, null, "createshortcut", arguments, null, null, copyBack);
 				if (copyBack[0])
 				{
-					fileName = (string)Conversions.ChangeType(RuntimeHelpers.GetObjectValue(arguments[0]), typeof(string));
+					fileName = (string)Conversions.ChangeType(arguments[0], typeof(string));
 				}
-				shortcut = RuntimeHelpers.GetObjectValue(created);
+				shortcut = created;
 			}
 			catch (Exception ex)
 			{
@@ -1419,7 +1419,7 @@ namespace ScreenSaverSetup
 		[MethodImpl(MethodImplOptions.NoInlining | MethodImplOptions.NoOptimization)]
 		private void TextBox_DragDrop(object sender, DragEventArgs e)
 		{
-			string droppedPath = this.GetDroppedPath(RuntimeHelpers.GetObjectValue(sender), e);
+			string droppedPath = this.GetDroppedPath(sender, e);
 			if (!Operators.CompareString(droppedPath, "", false).Equals(0))
 			{
 				// Clearing both flags makes the resulting TextChanged redraw the icons even if the
