@@ -107,7 +107,7 @@ Public Class FileListForm
         FilePictureBox.Focus()
         RefreshTimer.Interval = 32
         RefreshTimer.Enabled = True
-        FormArrange.Hide()
+        My.Forms.DriveSelectForm.Hide()
 
         Me.Show()
         Application.DoEvents()

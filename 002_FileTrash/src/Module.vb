@@ -31,15 +31,6 @@ Module SharedState
             Return Tracker
         End Get
     End Property
-
-    ''' <summary>
-    ''' The drive chooser (the start form), hidden once the file list is shown.
-    ''' </summary>
-    Public ReadOnly Property FormArrange As DriveSelectForm
-        Get
-            Return My.Forms.DriveSelectForm
-        End Get
-    End Property
 End Module
 
 Module DisplayState
