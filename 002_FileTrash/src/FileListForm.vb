@@ -705,11 +705,11 @@ Public Class FileListForm
             ' ファイルが存在する follows the copy at フォルダー込みパス inside the bin folder. フォルダー込みファイルが存在する
             ' follows a file at the decoded original path フルパス. The scan and the delete and
             ' restore routines use the same pairing.
-            Dim flag2 As Boolean = File.Exists(DisplayState.Items(i).フォルダー込みパス)
-            Dim flag As Boolean = File.Exists(DisplayState.Items(i).フルパス)
-            DisplayState.Items(i).フォルダー込みファイルが存在する = flag
+            Dim copyExists As Boolean = File.Exists(DisplayState.Items(i).フォルダー込みパス)
+            Dim originalExists As Boolean = File.Exists(DisplayState.Items(i).フルパス)
+            DisplayState.Items(i).フォルダー込みファイルが存在する = originalExists
 
-            DisplayState.Items(i).ファイルが存在する = flag2
+            DisplayState.Items(i).ファイルが存在する = copyExists
 
         Next i
         FilePictureBox.Refresh()
