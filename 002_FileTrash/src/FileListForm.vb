@@ -1071,25 +1071,26 @@ Public Class FileListForm
         DisplayState.TrashIcon = CType(bm.Clone(), Bitmap)
     End Sub
 
-    Public Sub DrawGlyph(ByVal s As String, ByVal x As Integer, ByVal y As Integer, ByVal kt As Integer, ByVal fnt As Font, ByVal frc As Color, ByVal rmc As Color, ByRef bm As Bitmap)
+    Public Sub DrawGlyph(ByVal s As String, ByVal x As Integer, ByVal y As Integer, ByVal outlineWidth As Integer, ByVal fnt As Font, ByVal outlineColor As Color, ByVal textColor As Color, ByRef bm As Bitmap)
         Dim g As Graphics
 
         g = Graphics.FromImage(bm)
 
-        DrawGlyph(s, x, y, kt, fnt, frc, rmc, g)
+        DrawGlyph(s, x, y, outlineWidth, fnt, outlineColor, textColor, g)
     End Sub
 
     ''' <summary>
-    ''' Draws outlined text. s is drawn in frc at every offset within a diamond of radius kt (|dx| +
-    ''' |dy| &lt;= kt), then once in rmc at the centre. kt = 3 gives 25 outline draws.
+    ''' Draws outlined text. s is drawn in outlineColor at every offset within a diamond of radius
+    ''' outlineWidth (|dx| + |dy| &lt;= outlineWidth), then once in textColor at the centre.
+    ''' outlineWidth = 3 gives 25 outline draws.
     ''' </summary>
-    Private Sub DrawGlyph(ByVal s As String, ByVal x As Integer, ByVal y As Integer, ByVal kt As Integer, ByVal fnt As Font, ByVal frc As Color, ByVal rmc As Color, ByVal g As Graphics)
+    Private Sub DrawGlyph(ByVal s As String, ByVal x As Integer, ByVal y As Integer, ByVal outlineWidth As Integer, ByVal fnt As Font, ByVal outlineColor As Color, ByVal textColor As Color, ByVal g As Graphics)
         Dim brush2nd As SolidBrush
-        Dim brush1st As New SolidBrush(frc)
-        brush2nd = New SolidBrush(rmc)
+        Dim brush1st As New SolidBrush(outlineColor)
+        brush2nd = New SolidBrush(textColor)
 
-        For i As Integer = -kt To kt
-            Dim min As Integer = kt - Math.Abs(i)
+        For i As Integer = -outlineWidth To outlineWidth
+            Dim min As Integer = outlineWidth - Math.Abs(i)
             For f As Integer = -min To min
                 g.DrawString(s, fnt, brush1st, CSng(x + i), CSng(y + f))
             Next
