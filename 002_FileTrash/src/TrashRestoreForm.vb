@@ -79,9 +79,9 @@ Public Class TrashRestoreForm
         Next i
         IO.File.Move(path, StrPath) 'ファイルを移動させる（リネームの場合は別名）
     End Sub
-    Sub TrashFolderContents(ByVal nt As String)
+    Sub TrashFolderContents(ByVal folderPath As String)
         ' Only files directly in the folder are moved; subfolders are not walked.
-        Dim flist As String() = IO.Directory.GetFiles(nt) 'ファイルのリスト設定
+        Dim flist As String() = IO.Directory.GetFiles(folderPath) 'ファイルのリスト設定
         Dim i As Integer
         Dim tx As String
 
