@@ -12,14 +12,12 @@ Public Class StartupCheckForm
 
     End Sub
     Private Sub 経歴(ByVal Ｓ As Object, ByVal e As EventArgs) Handles MyBase.Load
-        Dim ないフラッグ As Boolean = Not System.IO.File.Exists(ファイルパス)
-        If ないフラッグ Then
+        If Not System.IO.File.Exists(ファイルパス) Then
             ' Without a flag file, the form closes before ever showing.
             Me.Close()
         Else
             Dim ファイル中身 As String = File.ReadAllText(ファイルパス)
-            ないフラッグ = ファイル中身 = "速い"
-            If ないフラッグ Then
+            If ファイル中身 = "速い" Then
                 速いフラッグ = True
             End If
             ' The designer sets opacity to 0.01, so the form stays nearly invisible unless the
@@ -33,8 +31,7 @@ Public Class StartupCheckForm
             Application.DoEvents()
             My.Computer.Audio.PlaySystemSound(System.Media.SystemSounds.Asterisk)
 
-            ないフラッグ = 速いフラッグ
-            If ないフラッグ Then
+            If 速いフラッグ Then
                 Threading.Thread.Sleep(100)
             Else
                 Threading.Thread.Sleep(3000)
