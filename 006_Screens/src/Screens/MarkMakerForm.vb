@@ -35,7 +35,7 @@ Public Class MarkMakerForm
     ''' </summary>
     Private _samples() As Object = {"壱黒黒白白", "弐水青赤白", "参白水青白", "四黒黒緑白", "伍桃桃紫白", "鮨青黒白白", "鯛橙桃白白", "鯵黒黒白白", "鮭黒黒橙白", "鮪黒黒桃白", "肉黒黒橙白", "飯黒黒桃白", "例白黒黄青", "茶茶茶橙白", "鏡灰灰黄白", "陸水水白青", "海青黒水白", "試赤橙黄白", "俺黒黒黄白", "僕青緑橙白", "私赤桃黄白", "我白白黒赤", "誰白白水赤", "寿黒青水白", "亀黒黒緑白", "鶴白白赤黒", "金橙黒白白", "銀灰黒白白", "銅茶黒白白"}
     Private co() As Color = {Color.White, Color.Red, Color.Black}
-    Private cp() As Object = {
+    Private _presetFonts() As Object = {
                  "HG行書体",
                  "HG明朝E",
                  "HG創英ﾌﾟﾚｾﾞﾝｽEB",
@@ -43,11 +43,11 @@ Public Class MarkMakerForm
                  "HGS明朝B",
                  "HGP明朝E",
                  "HGS創英ﾌﾟﾚｾﾞﾝｽEB"}
-    Private cq() As Object = {
+    Private _presetScriptFonts() As Object = {
                 "HG正楷書体",
                 "HGP祥南行書体",
                 "HGP教科書体"}
-    Private cr() As Object = {}
+    Private _presetOtherFonts() As Object = {}
 
     Private Sub Form1_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
 
@@ -611,7 +611,8 @@ Public Class MarkMakerForm
 
     ''' <summary>
     ''' Lists the installed font families that can draw the badge character, puts those named in
-    ''' cp, cq and cr into the used list as well, and lists the families that fail in ErrorList.
+    ''' _presetFonts, _presetScriptFonts and _presetOtherFonts into the used list as well, and
+    ''' lists the families that fail in ErrorList.
     ''' </summary>
     Private Sub FillFontLists()
         Dim g As Graphics = Graphics.FromImage(New Bitmap(10, 10))
@@ -619,7 +620,7 @@ Public Class MarkMakerForm
             Try
                 g.DrawString(_character, New Font(ff.Name, 20), Brushes.Black, 0, 0)
                 FontList.Items.Add(ff.Name)
-                If cp.Contains(ff.Name) OrElse cq.Contains(ff.Name) OrElse cr.Contains(ff.Name) Then
+                If _presetFonts.Contains(ff.Name) OrElse _presetScriptFonts.Contains(ff.Name) OrElse _presetOtherFonts.Contains(ff.Name) Then
                     UsedFontList.Items.Add(ff.Name)
                 End If
             Catch ex As Exception
