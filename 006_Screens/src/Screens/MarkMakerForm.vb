@@ -146,8 +146,6 @@ Public Class MarkMakerForm
         gra.DrawEllipse(New Pen(_outlineColor, offs * 2 + 0), 0 + offs - hokan - 0, 0 + offs - hokan - 0, _badge.Width - offs - offs + 0, _badge.Height - offs - offs + 0)
         gra.DrawEllipse(New Pen(col2, offs * 2 - 4), 0 + offs - hokan - 0, 0 + offs - hokan - 0, _badge.Width - offs - offs + 0, _badge.Height - offs - offs + 0)
 
-        Dim tmpmozi As String = _character
-
         DrawGlyph()
 
         Dim ixs As Integer = _badge.Width
