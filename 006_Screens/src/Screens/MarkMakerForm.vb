@@ -270,7 +270,7 @@ Public Class MarkMakerForm
         Catch ex As Exception
         End Try
 
-        Dim sa As Integer
+        Dim side As Integer
         '余白部分を消去
         Dim a As Color
 
@@ -332,42 +332,42 @@ Public Class MarkMakerForm
         '画像から一部を切り出す
         Dim bmp2 As Bitmap = _glyph.Clone(tr, System.Drawing.Imaging.PixelFormat.Format32bppArgb)
 
-        Dim in2, in1 As Integer
-        in2 = x2 - x1
-        in1 = y2 - y1
-        Dim hh As Integer
-        ' Centre the glyph in a square of side sa, the larger span. Example: x span 199, y span
-        ' 149 gives sa = 199 and hh = 25, so the crop is drawn at (0, 25). CInt rounds half to
-        ' even, so a gap of 51 gives 26.
-        If in2 >= in1 Then
-            sa = in2
+        Dim spanX, spanY As Integer
+        spanX = x2 - x1
+        spanY = y2 - y1
+        Dim halfGap As Integer
+        ' Centre the glyph in a square whose side is the larger span. Example: x span 199, y span
+        ' 149 gives side = 199 and halfGap = 25, so the crop is drawn at (0, 25). CInt rounds half
+        ' to even, so a gap of 51 gives 26.
+        If spanX >= spanY Then
+            side = spanX
 
-            hh = CInt((in2 - in1) / 2)
-            y1 = y1 * 0 + hh
-            y2 = y2 + hh
+            halfGap = CInt((spanX - spanY) / 2)
+            y1 = y1 * 0 + halfGap
+            y2 = y2 + halfGap
             x1 = 0
         Else
-            sa = in1
-            hh = CInt((in1 - in2) / 2)
-            x1 = x1 * 0 + hh
-            x2 = x2 - hh
+            side = spanY
+            halfGap = CInt((spanY - spanX) / 2)
+            x1 = x1 * 0 + halfGap
+            x2 = x2 - halfGap
             y1 = 0
-            y1 = y1 - hh / 2 * 0
+            y1 = y1 - halfGap / 2 * 0
         End If
 
-        _glyph = New Bitmap(sa, sa)
+        _glyph = New Bitmap(side, side)
         g = Graphics.FromImage(_glyph)
         g.DrawImage(bmp2, x1, y1)
 
         ' _guide is a guide overlay of the same square size as the glyph. It is drawn into the same
         ' rectangle, so its diagonals cross at the glyph centre.
-        _guide = New Bitmap(sa, sa)
+        _guide = New Bitmap(side, side)
         g = Graphics.FromImage(_guide)
         Dim col9 As Color = System.Drawing.Color.FromArgb(100, 100, 100, 100)
 
-        g.DrawRectangle(New Pen(col9, 8), 0, 0, sa, sa)
-        g.DrawLine(New Pen(col9, 8), 0, 0, sa, sa)
-        g.DrawLine(New Pen(col9, 8), sa, 0, 0, sa)
+        g.DrawRectangle(New Pen(col9, 8), 0, 0, side, side)
+        g.DrawLine(New Pen(col9, 8), 0, 0, side, side)
+        g.DrawLine(New Pen(col9, 8), side, 0, 0, side)
     End Sub
 
     Private Sub NumericUpDownSize_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SizeInput.ValueChanged
