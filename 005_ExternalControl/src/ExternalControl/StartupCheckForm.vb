@@ -11,7 +11,7 @@ Public Class StartupCheckForm
         InitializeComponent()
 
     End Sub
-    Private Sub 経歴(ByVal Ｓ As Object, ByVal e As EventArgs) Handles MyBase.Load
+    Private Sub StartupCheckForm_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
         If Not System.IO.File.Exists(ファイルパス) Then
             ' Without a flag file, the form closes before ever showing.
             Me.Close()
