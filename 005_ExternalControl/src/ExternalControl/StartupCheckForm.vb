@@ -52,8 +52,8 @@ Public Class StartupCheckForm
 
     Private Sub 試験()
         If Not File.Exists(ファイルパス) Then
-            Dim 分かる As String = "試験"
-            File.WriteAllText(ファイルパス, 分かる)
+            Dim 書込み文字列 As String = "試験"
+            File.WriteAllText(ファイルパス, 書込み文字列)
         End If
     End Sub
     Private Sub 試験を消す()
