@@ -81,8 +81,8 @@ Public Class MarkMakerForm
     End Sub
 
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim mw As New StartupCheckForm()
-        mw.ShowDialog()
+        Dim startupCheck As New StartupCheckForm()
+        startupCheck.ShowDialog()
 
         Icon = System.Drawing.Icon.ExtractAssociatedIcon(Application.ExecutablePath) 'アイコン
         WindowState = FormWindowState.Minimized
