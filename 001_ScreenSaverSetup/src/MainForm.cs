@@ -649,7 +649,7 @@ namespace ScreenSaverSetup
 
 		public void ReadShortcut(string fileName, ref string TargetFile, ref string IconFile, ref bool blnInstalled)
 		{
-			object shell = RuntimeHelpers.GetObjectValue(Interaction.CreateObject("WScript.Shell", ""));
+			object shell = Interaction.CreateObject("WScript.Shell", "");
 			object shortcut = null;
 			try
 			{
@@ -666,9 +666,9 @@ namespace ScreenSaverSetup
 				object created = NewLateBinding.LateGet(shell, null, "createshortcut", arguments, null, null, copyBack);
 				if (copyBack[0])
 				{
-					fileName = (string)Conversions.ChangeType(RuntimeHelpers.GetObjectValue(arguments[0]), typeof(string));
+					fileName = (string)Conversions.ChangeType(arguments[0], typeof(string));
 				}
-				shortcut = RuntimeHelpers.GetObjectValue(created);
+				shortcut = created;
 			}
 			catch (Exception ex)
 			{
@@ -682,9 +682,9 @@ namespace ScreenSaverSetup
 			{
 				TargetFile = Conversions.ToString(NewLateBinding.LateGet(shortcut, null, "targetpath", new object[0], null, null, null));
 			}
-			catch (Exception ex2)
+			catch (Exception ex)
 			{
-				ProjectData.SetProjectError(ex2);
+				ProjectData.SetProjectError(ex);
 				ProjectData.ClearProjectError();
 				TargetFile = "";
 				this.ShortcutArguments = "";
@@ -700,9 +700,9 @@ namespace ScreenSaverSetup
 			{
 				this.ShortcutArguments = Conversions.ToString(NewLateBinding.LateGet(shortcut, null, "arguments", new object[0], null, null, null));
 			}
-			catch (Exception ex3)
+			catch (Exception ex)
 			{
-				ProjectData.SetProjectError(ex3);
+				ProjectData.SetProjectError(ex);
 				ProjectData.ClearProjectError();
 				this.ShortcutArguments = "";
 			}
@@ -710,9 +710,9 @@ namespace ScreenSaverSetup
 			{
 				this.ShortcutDescription = Conversions.ToString(NewLateBinding.LateGet(shortcut, null, "Description", new object[0], null, null, null));
 			}
-			catch (Exception ex4)
+			catch (Exception ex)
 			{
-				ProjectData.SetProjectError(ex4);
+				ProjectData.SetProjectError(ex);
 				ProjectData.ClearProjectError();
 				this.ShortcutDescription = "";
 			}
@@ -720,9 +720,9 @@ namespace ScreenSaverSetup
 			{
 				this.ShortcutHotkey = Conversions.ToString(NewLateBinding.LateGet(shortcut, null, "Hotkey", new object[0], null, null, null));
 			}
-			catch (Exception ex5)
+			catch (Exception ex)
 			{
-				ProjectData.SetProjectError(ex5);
+				ProjectData.SetProjectError(ex);
 				ProjectData.ClearProjectError();
 				this.ShortcutHotkey = "";
 			}
@@ -730,9 +730,9 @@ namespace ScreenSaverSetup
 			{
 				this.ShortcutWindowStyle = Conversions.ToInteger(NewLateBinding.LateGet(shortcut, null, "windowstyle", new object[0], null, null, null));
 			}
-			catch (Exception ex6)
+			catch (Exception ex)
 			{
-				ProjectData.SetProjectError(ex6);
+				ProjectData.SetProjectError(ex);
 				ProjectData.ClearProjectError();
 				this.ShortcutWindowStyle = 1;
 			}
@@ -740,9 +740,9 @@ namespace ScreenSaverSetup
 			{
 				this.ShortcutWorkingDirectory = Conversions.ToString(NewLateBinding.LateGet(shortcut, null, "WorkingDirectory", new object[0], null, null, null));
 			}
-			catch (Exception ex7)
+			catch (Exception ex)
 			{
-				ProjectData.SetProjectError(ex7);
+				ProjectData.SetProjectError(ex);
 				ProjectData.ClearProjectError();
 				// When the working directory cannot be read, it falls back to the target's folder.
 				this.ShortcutWorkingDirectory = Path.GetDirectoryName(TargetFile);
@@ -790,21 +790,21 @@ namespace ScreenSaverSetup
 		/// Strips leading and then trailing spaces. For example, "  ab  " becomes "ab". A string of
 		/// only spaces is left as it is, because neither scan finds a non-space character.
 		/// </summary>
-		private void TrimSpaces(ref string sa)
+		private void TrimSpaces(ref string text)
 		{
-			if (!Operators.CompareString(sa, "", false).Equals(0))
+			if (!Operators.CompareString(text, "", false).Equals(0))
 			{
-				string a = Strings.Mid(sa, 1, 1);
-				if (Operators.CompareString(a, " ", false).Equals(0))
+				string character = Strings.Mid(text, 1, 1);
+				if (Operators.CompareString(character, " ", false).Equals(0))
 				{
-					int length = Strings.Len(sa);
+					int length = Strings.Len(text);
 					int index = 1;
 					while (index <= length)
 					{
-						a = Strings.Mid(sa, index, 1);
-						if (!Operators.CompareString(a, " ", false).Equals(0))
+						character = Strings.Mid(text, index, 1);
+						if (!Operators.CompareString(character, " ", false).Equals(0))
 						{
-							sa = Strings.Right(sa, Strings.Len(sa) - index + 1);
+							text = Strings.Right(text, Strings.Len(text) - index + 1);
 							// 10000 pushes the index past the length so the loop stops after the
 							// first cut.
 							index = 10000;
@@ -812,15 +812,15 @@ namespace ScreenSaverSetup
 						index++;
 					}
 				}
-				a = Strings.Mid(sa, Strings.Len(sa), 1);
-				if (Operators.CompareString(a, " ", false).Equals(0))
+				character = Strings.Mid(text, Strings.Len(text), 1);
+				if (Operators.CompareString(character, " ", false).Equals(0))
 				{
-					for (int i = Strings.Len(sa); i >= 1; i += -1)
+					for (int i = Strings.Len(text); i >= 1; i += -1)
 					{
-						string a2 = Strings.Mid(sa, i, 1);
-						if (!Operators.CompareString(a2, " ", false).Equals(0))
+						character = Strings.Mid(text, i, 1);
+						if (!Operators.CompareString(character, " ", false).Equals(0))
 						{
-							sa = Strings.Left(sa, i);
+							text = Strings.Left(text, i);
 							// Setting i to 0 ends the backward loop after the first non-space
 							// character.
 							i = 0;
@@ -834,15 +834,15 @@ namespace ScreenSaverSetup
 		/// Removes one pair of enclosing double quotes, and only when the first and last characters
 		/// are both quotes. For example, "\"C:\a b\"" becomes "C:\a b".
 		/// </summary>
-		private void RemoveQuotes(ref string sa)
+		private void RemoveQuotes(ref string text)
 		{
-			if (!Operators.CompareString(sa, "", false).Equals(0))
+			if (!Operators.CompareString(text, "", false).Equals(0))
 			{
-				string a = Strings.Mid(sa, 1, 1);
-				string b = Strings.Mid(sa, Strings.Len(sa), 1);
-				if (Operators.CompareString(a, b, false).Equals(0) & Operators.CompareString(a, "\"", false).Equals(0))
+				string first = Strings.Mid(text, 1, 1);
+				string last = Strings.Mid(text, Strings.Len(text), 1);
+				if (Operators.CompareString(first, last, false).Equals(0) & Operators.CompareString(first, "\"", false).Equals(0))
 				{
-					sa = Strings.Mid(sa, 2, Strings.Len(sa) - 2);
+					text = Strings.Mid(text, 2, Strings.Len(text) - 2);
 				}
 			}
 		}
@@ -1186,11 +1186,6 @@ namespace ScreenSaverSetup
 				{
 					if (!this.hasFileIcon)
 					{
-						string a = this.fileName;
-						if (Strings.Len(a) > 4 && Operators.CompareString(Strings.Mid(a, Strings.Len(a), 1), "\\", false).Equals(0))
-						{
-							a = Strings.Mid(a, 1, Strings.Len(a) - 1);
-						}
 						try
 						{
 							this.FilePictureBox.Image = (Bitmap)Resources.folder.Clone();
@@ -1225,7 +1220,6 @@ namespace ScreenSaverSetup
 							// if an icon is already shown.
 							if (!this.hasFileIcon | this.isReloadingShortcut)
 							{
-								string extension = Path.GetExtension(this.fileName);
 								// IsImageFile also sets isPicList and isGifList, which the
 								// branches below read. Those two extensions return false, so they
 								// fall through to the stock list icons.
@@ -1236,9 +1230,9 @@ namespace ScreenSaverSetup
 									{
 										picture = (Bitmap)Image.FromFile(this.fileName);
 									}
-									catch (Exception ex2)
+									catch (Exception ex)
 									{
-										ProjectData.SetProjectError(ex2);
+										ProjectData.SetProjectError(ex);
 										// An unreadable image falls back to a blank 48x48 picture.
 										picture = new Bitmap(48, 48);
 										ProjectData.ClearProjectError();
@@ -1272,9 +1266,9 @@ namespace ScreenSaverSetup
 												Icon icon = Icon.ExtractAssociatedIcon(this.fileName);
 												this.FilePictureBox.Image = (Bitmap)icon.ToBitmap().Clone();
 											}
-											catch (Exception ex3)
+											catch (Exception ex)
 											{
-												ProjectData.SetProjectError(ex3);
+												ProjectData.SetProjectError(ex);
 												this.FilePictureBox.Image = new Bitmap(48, 48);
 												ProjectData.ClearProjectError();
 											}
@@ -1294,18 +1288,18 @@ namespace ScreenSaverSetup
 		/// True for the common raster extensions, compared case-insensitively. Both list flags are
 		/// reset on every call, so they reflect only the latest path.
 		/// </summary>
-		private bool IsImageFile(object dif)
+		private bool IsImageFile(object path)
 		{
 			this.isPicList = false;
 			this.isGifList = false;
 			bool result;
-			if (Operators.ConditionalCompareObjectEqual(dif, "", false))
+			if (Operators.ConditionalCompareObjectEqual(path, "", false))
 			{
 				result = false;
 			}
 			else
 			{
-				string extension = Path.GetExtension(Conversions.ToString(dif));
+				string extension = Path.GetExtension(Conversions.ToString(path));
 				if (Operators.CompareString(extension, "", false).Equals(0))
 				{
 					result = false;
@@ -1425,7 +1419,7 @@ namespace ScreenSaverSetup
 		[MethodImpl(MethodImplOptions.NoInlining | MethodImplOptions.NoOptimization)]
 		private void TextBox_DragDrop(object sender, DragEventArgs e)
 		{
-			string droppedPath = this.GetDroppedPath(RuntimeHelpers.GetObjectValue(sender), e);
+			string droppedPath = this.GetDroppedPath(sender, e);
 			if (!Operators.CompareString(droppedPath, "", false).Equals(0))
 			{
 				// Clearing both flags makes the resulting TextChanged redraw the icons even if the

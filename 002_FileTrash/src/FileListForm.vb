@@ -107,7 +107,7 @@ Public Class FileListForm
         FilePictureBox.Focus()
         RefreshTimer.Interval = 32
         RefreshTimer.Enabled = True
-        FormArrange.Hide()
+        My.Forms.DriveSelectForm.Hide()
 
         Me.Show()
         Application.DoEvents()
@@ -705,11 +705,11 @@ Public Class FileListForm
             ' ファイルが存在する follows the copy at フォルダー込みパス inside the bin folder. フォルダー込みファイルが存在する
             ' follows a file at the decoded original path フルパス. The scan and the delete and
             ' restore routines use the same pairing.
-            Dim flag2 As Boolean = File.Exists(DisplayState.Items(i).フォルダー込みパス)
-            Dim flag As Boolean = File.Exists(DisplayState.Items(i).フルパス)
-            DisplayState.Items(i).フォルダー込みファイルが存在する = flag
+            Dim copyExists As Boolean = File.Exists(DisplayState.Items(i).フォルダー込みパス)
+            Dim originalExists As Boolean = File.Exists(DisplayState.Items(i).フルパス)
+            DisplayState.Items(i).フォルダー込みファイルが存在する = originalExists
 
-            DisplayState.Items(i).ファイルが存在する = flag2
+            DisplayState.Items(i).ファイルが存在する = copyExists
 
         Next i
         FilePictureBox.Refresh()
@@ -1071,25 +1071,26 @@ Public Class FileListForm
         DisplayState.TrashIcon = CType(bm.Clone(), Bitmap)
     End Sub
 
-    Public Sub DrawGlyph(ByVal s As String, ByVal x As Integer, ByVal y As Integer, ByVal kt As Integer, ByVal fnt As Font, ByVal frc As Color, ByVal rmc As Color, ByRef bm As Bitmap)
+    Public Sub DrawGlyph(ByVal s As String, ByVal x As Integer, ByVal y As Integer, ByVal outlineWidth As Integer, ByVal fnt As Font, ByVal outlineColor As Color, ByVal textColor As Color, ByRef bm As Bitmap)
         Dim g As Graphics
 
         g = Graphics.FromImage(bm)
 
-        DrawGlyph(s, x, y, kt, fnt, frc, rmc, g)
+        DrawGlyph(s, x, y, outlineWidth, fnt, outlineColor, textColor, g)
     End Sub
 
     ''' <summary>
-    ''' Draws outlined text. s is drawn in frc at every offset within a diamond of radius kt (|dx| +
-    ''' |dy| &lt;= kt), then once in rmc at the centre. kt = 3 gives 25 outline draws.
+    ''' Draws outlined text. s is drawn in outlineColor at every offset within a diamond of radius
+    ''' outlineWidth (|dx| + |dy| &lt;= outlineWidth), then once in textColor at the centre.
+    ''' outlineWidth = 3 gives 25 outline draws.
     ''' </summary>
-    Private Sub DrawGlyph(ByVal s As String, ByVal x As Integer, ByVal y As Integer, ByVal kt As Integer, ByVal fnt As Font, ByVal frc As Color, ByVal rmc As Color, ByVal g As Graphics)
+    Private Sub DrawGlyph(ByVal s As String, ByVal x As Integer, ByVal y As Integer, ByVal outlineWidth As Integer, ByVal fnt As Font, ByVal outlineColor As Color, ByVal textColor As Color, ByVal g As Graphics)
         Dim brush2nd As SolidBrush
-        Dim brush1st As New SolidBrush(frc)
-        brush2nd = New SolidBrush(rmc)
+        Dim brush1st As New SolidBrush(outlineColor)
+        brush2nd = New SolidBrush(textColor)
 
-        For i As Integer = -kt To kt
-            Dim min As Integer = kt - Math.Abs(i)
+        For i As Integer = -outlineWidth To outlineWidth
+            Dim min As Integer = outlineWidth - Math.Abs(i)
             For f As Integer = -min To min
                 g.DrawString(s, fnt, brush1st, CSng(x + i), CSng(y + f))
             Next

@@ -11,15 +11,13 @@ Public Class StartupCheckForm
         InitializeComponent()
 
     End Sub
-    Private Sub 経歴(ByVal Ｓ As Object, ByVal e As EventArgs) Handles MyBase.Load
-        Dim ないフラッグ As Boolean = Not System.IO.File.Exists(ファイルパス)
-        If ないフラッグ Then
+    Private Sub StartupCheckForm_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
+        If Not System.IO.File.Exists(ファイルパス) Then
             ' Without a flag file, the form closes before ever showing.
             Me.Close()
         Else
             Dim ファイル中身 As String = File.ReadAllText(ファイルパス)
-            ないフラッグ = ファイル中身 = "速い"
-            If ないフラッグ Then
+            If ファイル中身 = "速い" Then
                 速いフラッグ = True
             End If
             ' The designer sets opacity to 0.01, so the form stays nearly invisible unless the
@@ -33,8 +31,7 @@ Public Class StartupCheckForm
             Application.DoEvents()
             My.Computer.Audio.PlaySystemSound(System.Media.SystemSounds.Asterisk)
 
-            ないフラッグ = 速いフラッグ
-            If ないフラッグ Then
+            If 速いフラッグ Then
                 Threading.Thread.Sleep(100)
             Else
                 Threading.Thread.Sleep(3000)
@@ -55,8 +52,8 @@ Public Class StartupCheckForm
 
     Private Sub 試験()
         If Not File.Exists(ファイルパス) Then
-            Dim 分かる As String = "試験"
-            File.WriteAllText(ファイルパス, 分かる)
+            Dim 書込み文字列 As String = "試験"
+            File.WriteAllText(ファイルパス, 書込み文字列)
         End If
     End Sub
     Private Sub 試験を消す()

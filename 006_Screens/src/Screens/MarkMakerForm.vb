@@ -35,7 +35,7 @@ Public Class MarkMakerForm
     ''' </summary>
     Private _samples() As Object = {"壱黒黒白白", "弐水青赤白", "参白水青白", "四黒黒緑白", "伍桃桃紫白", "鮨青黒白白", "鯛橙桃白白", "鯵黒黒白白", "鮭黒黒橙白", "鮪黒黒桃白", "肉黒黒橙白", "飯黒黒桃白", "例白黒黄青", "茶茶茶橙白", "鏡灰灰黄白", "陸水水白青", "海青黒水白", "試赤橙黄白", "俺黒黒黄白", "僕青緑橙白", "私赤桃黄白", "我白白黒赤", "誰白白水赤", "寿黒青水白", "亀黒黒緑白", "鶴白白赤黒", "金橙黒白白", "銀灰黒白白", "銅茶黒白白"}
     Private co() As Color = {Color.White, Color.Red, Color.Black}
-    Private cp() As Object = {
+    Private _presetFonts() As Object = {
                  "HG行書体",
                  "HG明朝E",
                  "HG創英ﾌﾟﾚｾﾞﾝｽEB",
@@ -43,11 +43,11 @@ Public Class MarkMakerForm
                  "HGS明朝B",
                  "HGP明朝E",
                  "HGS創英ﾌﾟﾚｾﾞﾝｽEB"}
-    Private cq() As Object = {
+    Private _presetScriptFonts() As Object = {
                 "HG正楷書体",
                 "HGP祥南行書体",
                 "HGP教科書体"}
-    Private cr() As Object = {}
+    Private _presetOtherFonts() As Object = {}
 
     Private Sub Form1_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
 
@@ -81,8 +81,8 @@ Public Class MarkMakerForm
     End Sub
 
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim mw As New StartupCheckForm()
-        mw.ShowDialog()
+        Dim startupCheck As New StartupCheckForm()
+        startupCheck.ShowDialog()
 
         Icon = System.Drawing.Icon.ExtractAssociatedIcon(Application.ExecutablePath) 'アイコン
         WindowState = FormWindowState.Minimized
@@ -145,8 +145,6 @@ Public Class MarkMakerForm
         ' px pen in the circle colour. This leaves a 2 px outline rim on each side.
         gra.DrawEllipse(New Pen(_outlineColor, offs * 2 + 0), 0 + offs - hokan - 0, 0 + offs - hokan - 0, _badge.Width - offs - offs + 0, _badge.Height - offs - offs + 0)
         gra.DrawEllipse(New Pen(col2, offs * 2 - 4), 0 + offs - hokan - 0, 0 + offs - hokan - 0, _badge.Width - offs - offs + 0, _badge.Height - offs - offs + 0)
-
-        Dim tmpmozi As String = _character
 
         DrawGlyph()
 
@@ -272,7 +270,7 @@ Public Class MarkMakerForm
         Catch ex As Exception
         End Try
 
-        Dim sa As Integer
+        Dim side As Integer
         '余白部分を消去
         Dim a As Color
 
@@ -334,42 +332,42 @@ Public Class MarkMakerForm
         '画像から一部を切り出す
         Dim bmp2 As Bitmap = _glyph.Clone(tr, System.Drawing.Imaging.PixelFormat.Format32bppArgb)
 
-        Dim in2, in1 As Integer
-        in2 = x2 - x1
-        in1 = y2 - y1
-        Dim hh As Integer
-        ' Centre the glyph in a square of side sa, the larger span. Example: x span 199, y span
-        ' 149 gives sa = 199 and hh = 25, so the crop is drawn at (0, 25). CInt rounds half to
-        ' even, so a gap of 51 gives 26.
-        If in2 >= in1 Then
-            sa = in2
+        Dim spanX, spanY As Integer
+        spanX = x2 - x1
+        spanY = y2 - y1
+        Dim halfGap As Integer
+        ' Centre the glyph in a square whose side is the larger span. Example: x span 199, y span
+        ' 149 gives side = 199 and halfGap = 25, so the crop is drawn at (0, 25). CInt rounds half
+        ' to even, so a gap of 51 gives 26.
+        If spanX >= spanY Then
+            side = spanX
 
-            hh = CInt((in2 - in1) / 2)
-            y1 = y1 * 0 + hh
-            y2 = y2 + hh
+            halfGap = CInt((spanX - spanY) / 2)
+            y1 = y1 * 0 + halfGap
+            y2 = y2 + halfGap
             x1 = 0
         Else
-            sa = in1
-            hh = CInt((in1 - in2) / 2)
-            x1 = x1 * 0 + hh
-            x2 = x2 - hh
+            side = spanY
+            halfGap = CInt((spanY - spanX) / 2)
+            x1 = x1 * 0 + halfGap
+            x2 = x2 - halfGap
             y1 = 0
-            y1 = y1 - hh / 2 * 0
+            y1 = y1 - halfGap / 2 * 0
         End If
 
-        _glyph = New Bitmap(sa, sa)
+        _glyph = New Bitmap(side, side)
         g = Graphics.FromImage(_glyph)
         g.DrawImage(bmp2, x1, y1)
 
         ' _guide is a guide overlay of the same square size as the glyph. It is drawn into the same
         ' rectangle, so its diagonals cross at the glyph centre.
-        _guide = New Bitmap(sa, sa)
+        _guide = New Bitmap(side, side)
         g = Graphics.FromImage(_guide)
         Dim col9 As Color = System.Drawing.Color.FromArgb(100, 100, 100, 100)
 
-        g.DrawRectangle(New Pen(col9, 8), 0, 0, sa, sa)
-        g.DrawLine(New Pen(col9, 8), 0, 0, sa, sa)
-        g.DrawLine(New Pen(col9, 8), sa, 0, 0, sa)
+        g.DrawRectangle(New Pen(col9, 8), 0, 0, side, side)
+        g.DrawLine(New Pen(col9, 8), 0, 0, side, side)
+        g.DrawLine(New Pen(col9, 8), side, 0, 0, side)
     End Sub
 
     Private Sub NumericUpDownSize_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SizeInput.ValueChanged
@@ -611,7 +609,8 @@ Public Class MarkMakerForm
 
     ''' <summary>
     ''' Lists the installed font families that can draw the badge character, puts those named in
-    ''' cp, cq and cr into the used list as well, and lists the families that fail in ErrorList.
+    ''' _presetFonts, _presetScriptFonts and _presetOtherFonts into the used list as well, and
+    ''' lists the families that fail in ErrorList.
     ''' </summary>
     Private Sub FillFontLists()
         Dim g As Graphics = Graphics.FromImage(New Bitmap(10, 10))
@@ -619,7 +618,7 @@ Public Class MarkMakerForm
             Try
                 g.DrawString(_character, New Font(ff.Name, 20), Brushes.Black, 0, 0)
                 FontList.Items.Add(ff.Name)
-                If cp.Contains(ff.Name) OrElse cq.Contains(ff.Name) OrElse cr.Contains(ff.Name) Then
+                If _presetFonts.Contains(ff.Name) OrElse _presetScriptFonts.Contains(ff.Name) OrElse _presetOtherFonts.Contains(ff.Name) Then
                     UsedFontList.Items.Add(ff.Name)
                 End If
             Catch ex As Exception
