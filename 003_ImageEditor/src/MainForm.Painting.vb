@@ -45,14 +45,14 @@ Partial Public Class MainForm
             Dim w_Y4 As Integer
             Dim w_X1 As Integer
             Dim w_Y41 As Integer
-            For cdg = 0 To 800 Step 100
+            For gridOffset = 0 To 800 Step 100
                 w_X = 0
                 w_X1 = 800 * ScaleFactor
-                w_Y4 = cdg * ScaleFactor
-                w_Y41 = cdg * ScaleFactor
+                w_Y4 = gridOffset * ScaleFactor
+                w_Y41 = gridOffset * ScaleFactor
                 e.Graphics.DrawLine(Pens.Gray, w_X, w_Y4, w_X1, w_Y41)
-                w_X = cdg * ScaleFactor
-                w_X1 = cdg * ScaleFactor
+                w_X = gridOffset * ScaleFactor
+                w_X1 = gridOffset * ScaleFactor
                 w_Y4 = 0
                 w_Y41 = 600 * ScaleFactor
                 e.Graphics.DrawLine(Pens.Gray, w_X, w_Y4, w_X1, w_Y41)
@@ -190,14 +190,14 @@ Partial Public Class MainForm
                 Dim w_gY As Integer
                 Dim w_gX1 As Integer
                 Dim w_gY1 As Integer
-                For cdg = 0 To 800 Step 100
+                For gridOffset = 0 To 800 Step 100
                     w_gX = 0
                     w_gX1 = 800 * ScaleFactor
-                    w_gY = cdg * ScaleFactor
-                    w_gY1 = cdg * ScaleFactor
+                    w_gY = gridOffset * ScaleFactor
+                    w_gY1 = gridOffset * ScaleFactor
                     e.Graphics.DrawLine(Pens.Gray, w_gX, w_gY, w_gX1, w_gY1)
-                    w_gX = cdg * ScaleFactor
-                    w_gX1 = cdg * ScaleFactor
+                    w_gX = gridOffset * ScaleFactor
+                    w_gX1 = gridOffset * ScaleFactor
                     w_gY = 0
                     w_gY1 = 600 * ScaleFactor
                     e.Graphics.DrawLine(Pens.Gray, w_gX, w_gY, w_gX1, w_gY1)
@@ -252,14 +252,14 @@ Partial Public Class MainForm
             Dim w_dline_Y As Integer
             Dim w_dline_X1 As Integer
             Dim w_dline_Y1 As Integer
-            For cdg = 0 To 800 Step 100
+            For gridOffset = 0 To 800 Step 100
                 w_dline_X = 0
                 w_dline_X1 = 800 * ScaleFactor
-                w_dline_Y = cdg * ScaleFactor
-                w_dline_Y1 = cdg * ScaleFactor
+                w_dline_Y = gridOffset * ScaleFactor
+                w_dline_Y1 = gridOffset * ScaleFactor
                 e.Graphics.DrawLine(Pens.Gray, w_dline_X, w_dline_Y, w_dline_X1, w_dline_Y1)
-                w_dline_X = cdg * ScaleFactor
-                w_dline_X1 = cdg * ScaleFactor
+                w_dline_X = gridOffset * ScaleFactor
+                w_dline_X1 = gridOffset * ScaleFactor
                 w_dline_Y = 0
                 w_dline_Y1 = 600 * ScaleFactor
                 e.Graphics.DrawLine(Pens.Gray, w_dline_X, w_dline_Y, w_dline_X1, w_dline_Y1)
