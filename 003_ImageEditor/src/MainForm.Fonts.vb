@@ -37,7 +37,7 @@ Partial Public Class MainForm
         If fontStyle = "-" Then st = fstl
 
         'フォント作成
-        Dim avf As Object = New Font(fontName, at, st)
+        Dim newFont As Object = New Font(fontName, at, st)
 
         'フォント記録
         If remember Then
@@ -45,10 +45,10 @@ Partial Public Class MainForm
             ' This stores the scaled size: "10" with ScaleFactor 1.25 and FontScale 1.2 gives 15.
             fsiz = at
             fstl = st
-            fdef = CType(avf, Font)
+            fdef = CType(newFont, Font)
         End If
 
-        Return CType(avf, Font)
+        Return CType(newFont, Font)
     End Function
 
     Private Sub RefreshFont()
