@@ -624,13 +624,13 @@ a111:
 		Dim prc As Single
 		Dim bmpHandleW, bmpHandleB As System.Drawing.Imaging.BitmapData
 
-		Dim actwx As Bitmap
-		actwx = CType(EditedImage.Clone(), Bitmap)
+		Dim sourceCopy As Bitmap
+		sourceCopy = CType(EditedImage.Clone(), Bitmap)
 
 		' The source copy is painted with _backgroundColor over the image, so the colours are read
 		' from that fill rather than from the picture.
 		If _colorPickerOn = True Then
-			Using g1 As Graphics = Graphics.FromImage(actwx), br As New SolidBrush(_backgroundColor)
+			Using g1 As Graphics = Graphics.FromImage(sourceCopy), br As New SolidBrush(_backgroundColor)
 				g1.FillRectangle(br, 0, 0, EditedImage.Width, EditedImage.Height)
 			End Using
 		End If
@@ -648,7 +648,7 @@ a111:
 		Bmpa = New Rectangle(0, 0, EditedImage.Width, EditedImage.Height)
 		bmpHandleW = EditedImage.LockBits(Bmpa, ImageLockMode.ReadWrite, EditedImage.PixelFormat)
 		ptrW = bmpHandleW.Scan0()
-		bmpHandleB = actwx.LockBits(Bmpa, ImageLockMode.ReadWrite, actwx.PixelFormat)
+		bmpHandleB = sourceCopy.LockBits(Bmpa, ImageLockMode.ReadWrite, sourceCopy.PixelFormat)
 		ptrB = bmpHandleB.Scan0()
 
 		Dim size As Integer
@@ -718,9 +718,9 @@ a111:
 		Marshal.Copy(arrW2, 0, ptrW, size)
 		Marshal.Copy(arrW2, 0, ptrW, size)
 		EditedImage.UnlockBits(bmpHandleW)
-		actwx.UnlockBits(bmpHandleB)
+		sourceCopy.UnlockBits(bmpHandleB)
 		PreviewPictureBox.Refresh()
-		actwx.Dispose()
+		sourceCopy.Dispose()
 
 		arrW2 = New Integer(1) {}
 		arrB2 = New Integer(1) {}
