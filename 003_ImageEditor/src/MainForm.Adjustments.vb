@@ -661,10 +661,10 @@ Partial Public Class MainForm
             ' so that dimension becomes zero.
             If widthText = "-" And heightText = "-" Then
             Else
-                Dim blb2, blb3 As Integer
-                blb2 = Val(widthText) * ScaleFactor
-                blb3 = Val(heightText) * ScaleFactor
-                Me.ClientSize = New Size(blb2, blb3)
+                Dim clientWidth, clientHeight As Integer
+                clientWidth = Val(widthText) * ScaleFactor
+                clientHeight = Val(heightText) * ScaleFactor
+                Me.ClientSize = New Size(clientWidth, clientHeight)
             End If
             Me.Refresh()
             Exit Sub
@@ -675,18 +675,18 @@ Partial Public Class MainForm
         With target
             If leftText = "-" And topText = "-" Then
             Else
-                Dim blb4, blb5 As Integer
+                Dim scaledLeft, scaledTop As Integer
                 ' Values are scaled before use, e.g. "120" with ScaleFactor 1.5 gives 180.
-                blb4 = Val(leftText) * ScaleFactor
-                blb5 = Val(topText) * ScaleFactor
-                .Location = New Point(blb4, blb5)
+                scaledLeft = Val(leftText) * ScaleFactor
+                scaledTop = Val(topText) * ScaleFactor
+                .Location = New Point(scaledLeft, scaledTop)
             End If
             If widthText = "-" And heightText = "-" Then
             Else
-                Dim blb6, blb7 As Integer
-                blb6 = Val(widthText) * ScaleFactor
-                blb7 = Val(heightText) * ScaleFactor
-                .Size = New Point(blb6, blb7)
+                Dim scaledWidth, scaledHeight As Integer
+                scaledWidth = Val(widthText) * ScaleFactor
+                scaledHeight = Val(heightText) * ScaleFactor
+                .Size = New Point(scaledWidth, scaledHeight)
             End If
             If fontText1 = "-" And fontText2 = "-" And fontText3 = "-" Then
             Else
