@@ -202,7 +202,7 @@ Partial Public Class MainForm
         ' Rotation is reset and the image recentred before the fitted size is worked out.
         OnRotationResetClick(sender, e)
         OnCanvasSizeChanged(sender, e)
-        Dim bx, by2 As Single, bz, bx2 As Boolean
+        Dim bx, by2 As Single, savedIsLoaded, savedFitToWindow As Boolean
         Dim imgRatio, boxRatio As Single
         bx = _previewBitmap.Width / PreviewPictureBox.Width
         by2 = _previewBitmap.Height / PreviewPictureBox.Height
@@ -223,15 +223,15 @@ Partial Public Class MainForm
         End If
         ' Both flags are saved, forced for the fitted layout while extents, repaint and text
         ' position are updated, then restored.
-        bz = _isLoaded
-        bx2 = _fitToWindow
+        savedIsLoaded = _isLoaded
+        savedFitToWindow = _fitToWindow
         _isLoaded = False
         _fitToWindow = True                 '左セット
         UpdateHalfExtents()
         PreviewPictureBox.Refresh()             '下2行右回転用
         UpdateTextPosition()                      '文字移動
-        _isLoaded = bz
-        _fitToWindow = bx2
+        _isLoaded = savedIsLoaded
+        _fitToWindow = savedFitToWindow
     End Sub
 
     ''' <summary>
