@@ -311,22 +311,22 @@ WaitLoop:
         e.Effect = DragDropEffects.Copy
     End Sub
 
-    Private Function StripQuotes(ByVal ets As String) As String
+    Private Function StripQuotes(ByVal value As String) As String
 
         Dim chs As String
 
         chs = Chr(&H22)
 
-        If Mid(ets, 1, 1) = chs Then
-            ets = Mid(ets, 2, Len(ets) - 1)
+        If Mid(value, 1, 1) = chs Then
+            value = Mid(value, 2, Len(value) - 1)
         End If
 
         ' The length check covers an input that was only a single quote and became empty.
-        If Len(ets) > 0 AndAlso Mid(ets, Len(ets), 1) = chs Then
-            ets = Mid(ets, 1, Len(ets) - 1)
+        If Len(value) > 0 AndAlso Mid(value, Len(value), 1) = chs Then
+            value = Mid(value, 1, Len(value) - 1)
         End If
 
-        Return ets
+        Return value
 
     End Function
 
@@ -401,7 +401,7 @@ WaitLoop:
     ''' <summary>
     ''' Same encoding as MoveToTrashFolder, but the target folder is AppGlobals.TrashBinPath.
     ''' </summary>
-    Public Sub MoveToStaging(ByVal ets As String)
+    Public Sub MoveToStaging(ByVal filePath As String)
 
         Dim chs As String
 
@@ -412,8 +412,8 @@ WaitLoop:
 
         Dim i As Integer
 
-        For i = 1 To Len(ets)
-            chr = Mid(ets, i, 1)
+        For i = 1 To Len(filePath)
+            chr = Mid(filePath, i, 1)
 
             If chr = "\" Then
                 chr = "￥"
@@ -433,13 +433,13 @@ WaitLoop:
         Next
 
         chs = AppGlobals.TrashBinPath & "\" & chs & "_"
-        File.Move(ets, chs)
+        File.Move(filePath, chs)
 
 
     End Sub
 
 
-    Public Sub MoveToTrashFolder(ByVal ets As String)
+    Public Sub MoveToTrashFolder(ByVal filePath As String)
 
         '送付先フォルダ設定
         'ゴミ箱もどき
@@ -447,7 +447,7 @@ WaitLoop:
         Dim sh As String
         ' The first three characters are the drive root, so "E:\x.txt" is moved into "E:\ゴミ箱もどき".
         ' This assumes a drive-letter path.
-        sh = Mid(ets, 1, 3) & "ゴミ箱もどき"
+        sh = Mid(filePath, 1, 3) & "ゴミ箱もどき"
 
 
         Dim hfg As String
@@ -457,9 +457,9 @@ WaitLoop:
         chr = ""
 
         Dim i As Integer
-        For i = 1 To Len(ets)
+        For i = 1 To Len(filePath)
 
-            chr = Mid(ets, i, 1)
+            chr = Mid(filePath, i, 1)
 
             ' Encodes the full source path into one file name: "\" becomes "￥", ":" becomes "：",
             ' and an existing "￥" or "：" is doubled. For example, "E:\a\b.txt" becomes
@@ -494,17 +494,17 @@ WaitLoop:
         ' RestoreFromTrash strips it again.
         hfg = sh & "\" & hfg & "_"
         If File.Exists(hfg) Then File.Delete(hfg)
-        System.IO.File.Move(ets, hfg)
+        System.IO.File.Move(filePath, hfg)
 
     End Sub
 
     ''' <summary>
     ''' Decodes the encoded file name back into the original absolute path and moves the file there.
     ''' </summary>
-    Public Sub RestoreFromTrash(ByVal ets As String)
+    Public Sub RestoreFromTrash(ByVal filePath As String)
         Dim hde As String
 
-        Dim fit As String : fit = System.IO.Path.GetFileName(ets)
+        Dim fit As String : fit = System.IO.Path.GetFileName(filePath)
 
         If Strings.Right(fit, 1) = "_" Then
             fit = Mid(fit, 1, Len(fit) - 1)
@@ -552,23 +552,23 @@ WaitLoop:
 
             hde = hde & chr
         Next
-        System.IO.File.Move(ets, hde)
+        System.IO.File.Move(filePath, hde)
     End Sub
 
-    Public Sub DeleteOrTrash(ByVal ets As String)
+    Public Sub DeleteOrTrash(ByVal filePath As String)
 
         'もし、フォルダだったたら終了
-        If ets = "" Then
+        If filePath = "" Then
             Exit Sub
 
         End If
 
-        If Directory.Exists(ets) Then
+        If Directory.Exists(filePath) Then
             Exit Sub
 
         End If
 
-        If File.Exists(ets) = False Then Exit Sub
+        If File.Exists(filePath) = False Then Exit Sub
 
         ' drives is declared with one empty entry, and VB compares a Nothing string as equal to
         ' "". This reloads the drives when LoadDrives has not yet filled them.
@@ -580,7 +580,7 @@ WaitLoop:
         'もし、フォーカスが調査ドライブなら…
         Dim ief As Boolean : ief = False
 
-        Dim hif As String = Mid(ets, 1, 3)
+        Dim hif As String = Mid(filePath, 1, 3)
 
         Dim ik As Integer
 
@@ -588,7 +588,7 @@ WaitLoop:
 
             ' Drive names have the form "E:\", so the first three characters of the path are
             ' compared case-insensitively.
-            If Mid(ets, 1, 3).ToLower = drives(ik).DriveName.ToLower Then
+            If Mid(filePath, 1, 3).ToLower = drives(ik).DriveName.ToLower Then
                 If drives(ik).IsCdRom = False Then
                     If drives(ik).IsRemovable = True Then
 
@@ -607,13 +607,13 @@ WaitLoop:
         'リムーバブルディスク以外なら、
         'ファイルが残らないようにする。
         If ief = False Then
-            RecycleBin.DeleteFile(ets, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
+            RecycleBin.DeleteFile(filePath, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
             Exit Sub
         End If
 
 
         'リムーバルディスク用の動き
-        MoveToTrashFolder(ets)
+        MoveToTrashFolder(filePath)
 
     End Sub
 
