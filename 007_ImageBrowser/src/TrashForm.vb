@@ -450,8 +450,8 @@ WaitLoop:
         sh = Mid(filePath, 1, 3) & "ゴミ箱もどき"
 
 
-        Dim hfg As String
-        hfg = ""
+        Dim encodedPath As String
+        encodedPath = ""
 
         Dim chr As String
         chr = ""
@@ -481,7 +481,7 @@ WaitLoop:
 
             End If
 
-            hfg = hfg & chr
+            encodedPath = encodedPath & chr
 
         Next
 
@@ -492,9 +492,9 @@ WaitLoop:
 
         ' The trailing "_" means the stored name no longer ends in the original extension.
         ' RestoreFromTrash strips it again.
-        hfg = sh & "\" & hfg & "_"
-        If File.Exists(hfg) Then File.Delete(hfg)
-        System.IO.File.Move(filePath, hfg)
+        encodedPath = sh & "\" & encodedPath & "_"
+        If File.Exists(encodedPath) Then File.Delete(encodedPath)
+        System.IO.File.Move(filePath, encodedPath)
 
     End Sub
 
