@@ -502,7 +502,7 @@ WaitLoop:
     ''' Decodes the encoded file name back into the original absolute path and moves the file there.
     ''' </summary>
     Public Sub RestoreFromTrash(ByVal filePath As String)
-        Dim hde As String
+        Dim restoredPath As String
 
         Dim fit As String : fit = System.IO.Path.GetFileName(filePath)
 
@@ -510,11 +510,11 @@ WaitLoop:
             fit = Mid(fit, 1, Len(fit) - 1)
         End If
 
-        hde = ""
+        restoredPath = ""
 
         Dim chr As String : chr = ""
 
-        Dim hoi As String : hoi = ""
+        Dim pair As String : pair = ""
 
         Dim i As Integer
 
@@ -526,9 +526,9 @@ WaitLoop:
 
                 ' The padding space keeps the two-character read defined when "￥" is the last
                 ' character.
-                hoi = Mid(fit + " ", i, 2)
+                pair = Mid(fit + " ", i, 2)
 
-                If hoi = "￥￥" Then
+                If pair = "￥￥" Then
                     chr = "￥"
                     ' This skips the second character of a doubled pair, so the pair yields one
                     ' literal character.
@@ -539,9 +539,9 @@ WaitLoop:
 
             ElseIf chr = "：" Then
 
-                hoi = Mid(fit + " ", i, 2)
+                pair = Mid(fit + " ", i, 2)
 
-                If hoi = "：：" Then
+                If pair = "：：" Then
                     chr = "："
                     i = i + 1
                 Else
@@ -550,9 +550,9 @@ WaitLoop:
 
             End If
 
-            hde = hde & chr
+            restoredPath = restoredPath & chr
         Next
-        System.IO.File.Move(filePath, hde)
+        System.IO.File.Move(filePath, restoredPath)
     End Sub
 
     Public Sub DeleteOrTrash(ByVal filePath As String)
