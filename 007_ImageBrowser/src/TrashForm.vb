@@ -504,10 +504,10 @@ WaitLoop:
     Public Sub RestoreFromTrash(ByVal filePath As String)
         Dim restoredPath As String
 
-        Dim fit As String : fit = System.IO.Path.GetFileName(filePath)
+        Dim storedName As String : storedName = System.IO.Path.GetFileName(filePath)
 
-        If Strings.Right(fit, 1) = "_" Then
-            fit = Mid(fit, 1, Len(fit) - 1)
+        If Strings.Right(storedName, 1) = "_" Then
+            storedName = Mid(storedName, 1, Len(storedName) - 1)
         End If
 
         restoredPath = ""
@@ -518,15 +518,15 @@ WaitLoop:
 
         Dim i As Integer
 
-        For i = 1 To Len(fit)
+        For i = 1 To Len(storedName)
 
-            chr = Mid(fit, i, 1)
+            chr = Mid(storedName, i, 1)
 
             If chr = "￥" Then
 
                 ' The padding space keeps the two-character read defined when "￥" is the last
                 ' character.
-                pair = Mid(fit + " ", i, 2)
+                pair = Mid(storedName + " ", i, 2)
 
                 If pair = "￥￥" Then
                     chr = "￥"
@@ -539,7 +539,7 @@ WaitLoop:
 
             ElseIf chr = "：" Then
 
-                pair = Mid(fit + " ", i, 2)
+                pair = Mid(storedName + " ", i, 2)
 
                 If pair = "：：" Then
                     chr = "："
