@@ -578,7 +578,7 @@ WaitLoop:
 
 
         'もし、フォーカスが調査ドライブなら…
-        Dim ief As Boolean : ief = False
+        Dim onRemovableDrive As Boolean : onRemovableDrive = False
 
         Dim hif As String = Mid(filePath, 1, 3)
 
@@ -592,7 +592,7 @@ WaitLoop:
                 If drives(ik).IsCdRom = False Then
                     If drives(ik).IsRemovable = True Then
 
-                        ief = True
+                        onRemovableDrive = True
                         ' Setting the index past the bound ends the loop at the first match.
                         ik = 10000
 
@@ -606,7 +606,7 @@ WaitLoop:
 
         'リムーバブルディスク以外なら、
         'ファイルが残らないようにする。
-        If ief = False Then
+        If onRemovableDrive = False Then
             RecycleBin.DeleteFile(filePath, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
             Exit Sub
         End If
