@@ -307,7 +307,7 @@ WaitLoop:
 
     End Function
 
-    Private Sub UindowEnter(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles FolderButton.DragEnter
+    Private Sub OnFolderButtonDragEnter(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles FolderButton.DragEnter
         e.Effect = DragDropEffects.Copy
     End Sub
 
