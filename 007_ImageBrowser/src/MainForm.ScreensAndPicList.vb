@@ -321,18 +321,18 @@ Partial Class MainForm
 
         ' This is True once at least one digit has been seen since the last ")" in the scan. A "("
         ' with no digits after it, as in "ab()", ends the scan with nothing removed.
-        Dim flag As Boolean = False
+        Dim sawDigit As Boolean = False
         For pos As Integer = length - 1 To 2 Step -1
             Dim ch As String
             ch = Mid(cell, pos, 1)
 
             If ch = "(" Then
-                If flag Then
+                If sawDigit Then
                     ' When a ")" sits just before this "(", another group may precede it. The text
                     ' is cut, and pos steps onto that ")" so the scan carries on leftward.
                     If Mid(cell, pos - 1, 1) = ")" Then
                         cell = Mid(cell, 1, pos - 1)
-                        flag = False
+                        sawDigit = False
                         pos = pos - 1
                     Else
                         cell = Mid(cell, 1, pos - 1)
@@ -342,7 +342,7 @@ Partial Class MainForm
                     Exit Sub
                 End If
             ElseIf "0" <= ch And ch <= "9" Then
-                flag = True
+                sawDigit = True
             Else
                 ' Any other character, as in "photo(a)", stops the scan and keeps whatever has
                 ' been cut so far.
