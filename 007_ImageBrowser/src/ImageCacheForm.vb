@@ -159,9 +159,9 @@ Public Class ImageCacheForm
             Dim mae As Integer = 0
             Dim strmaJ As String
             Dim strNaKs As String
-            Dim tttd As String
-            Dim iintp As Integer
-            Dim iinto As Integer
+            Dim entryName As String
+            Dim entrySize As Integer
+            Dim entryIndex As Integer
             ' The order is case-insensitive and based on Name, which holds the file name
             ' without the folder.
             strNaKs = strNameHitu.ToLower
@@ -180,26 +180,26 @@ Public Class ImageCacheForm
 
                     Dim jjj As Integer = s
 
-                    For iinto = s To AppState.EntryCount
+                    For entryIndex = s To AppState.EntryCount
 
-                        tttd = AppState.Entries(iinto).Name.ToLower
-                        If tttd = strmaJ Then
+                        entryName = AppState.Entries(entryIndex).Name.ToLower
+                        If entryName = strmaJ Then
                             '同じファイル名のファイルのサイズ
-                            iintp = AppState.Entries(iinto).FileSize
+                            entrySize = AppState.Entries(entryIndex).FileSize
 
-                            If iintp <= ichos Then
-                                jjj = iinto + 1
-                                mae = iinto + 1
+                            If entrySize <= ichos Then
+                                jjj = entryIndex + 1
+                                mae = entryIndex + 1
                             Else
                                 '同じファイル名　同じかより大きい場合 上書き 追加
-                                jjj = iinto
-                                mae = iinto
+                                jjj = entryIndex
+                                mae = entryIndex
                                 s = AppState.EntryCount
-                                iinto = AppState.EntryCount
+                                entryIndex = AppState.EntryCount
                             End If
                         Else
                             s = AppState.EntryCount
-                            iinto = AppState.EntryCount
+                            entryIndex = AppState.EntryCount
                         End If
                     Next
 
