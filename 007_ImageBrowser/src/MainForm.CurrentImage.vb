@@ -343,7 +343,7 @@ skp:
         StaticNameA = StaticNameB
         StaticNameB = sFileName
         AppState.BigImageWindow.Icon = System.Drawing.Icon.ExtractAssociatedIcon(Application.ExecutablePath)
-        CType(AppState.BigImageWindow, Form).Text = "画像" + CStr(_currentIndex) + "番 : " + AppState.Entries(_currentIndex).Name
+        AppState.BigImageWindow.Text = "画像" + CStr(_currentIndex) + "番 : " + AppState.Entries(_currentIndex).Name
         AppState.BigImageWindow.BaseText = "画像" + CStr(_currentIndex) + "番 : " + AppState.Entries(_currentIndex).Name
         AppState.BigImageWindow.OriginalWidth = AppState.ViewerBitmap.Width
         AppState.BigImageWindow.OriginalHeight = AppState.ViewerBitmap.Height
