@@ -376,13 +376,13 @@ Public Class TrayForm
         g.DrawImage(bmp, 0, 0, bmp.Width, bmp.Height)
         g.Dispose()
 
-        Dim ikol As Integer = AppState.Metadata.ReadAngle(CStr(imgPath))
+        Dim angle As Integer = AppState.Metadata.ReadAngle(CStr(imgPath))
 
         ' RotateBitmap replaces _bmp1 with the rotated copy. Values other than 90, 180 or 270
         ' leave it unrotated.
-        If ikol <> 0 Then
+        If angle <> 0 Then
             Dim unrotated As Bitmap = _bmp1
-            RotateBitmap(_bmp1, CStr(ikol))
+            RotateBitmap(_bmp1, CStr(angle))
             If _bmp1 IsNot unrotated Then unrotated.Dispose()
         End If
 
