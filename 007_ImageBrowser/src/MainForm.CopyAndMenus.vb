@@ -395,7 +395,7 @@ Partial Public Class MainForm
         brush.Dispose()
     End Sub
 
-    Private Sub OnRefreshClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ExitMenuItem.Click
+    Private Sub OnExitMenuItemClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ExitMenuItem.Click
         ExitApplication()
     End Sub
 
