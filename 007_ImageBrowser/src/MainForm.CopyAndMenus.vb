@@ -399,7 +399,7 @@ Partial Public Class MainForm
         ExitApplication()
     End Sub
 
-    Private Sub OnDeleteCancelClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ExcludeImageMenuItem.Click
+    Private Sub OnExcludeImageClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ExcludeImageMenuItem.Click
         DeleteCurrentImage(False)
     End Sub
 
