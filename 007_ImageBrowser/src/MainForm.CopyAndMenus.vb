@@ -452,7 +452,7 @@ Partial Public Class MainForm
         MsgBox("ファイル名 " & filename & " と内容が一致する画像 " & vbCrLf & dupli & "個を新たに選択し" & vbCrLf & cc & "個を選択状態しました")
     End Sub
 
-    Private Sub OnRefreshItemClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ExcludeAllSelectedMenuItem.Click
+    Private Sub OnExcludeAllSelectedClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ExcludeAllSelectedMenuItem.Click
         ExcludeCheckedImages()
     End Sub
 #Region "フォルダの同じファイル全て選択状態にする"
