@@ -88,7 +88,7 @@ Partial Class MainForm
         cb_重複.Checked = False
         cb_重複.Refresh()
     End Sub
-    Private Sub OnResetClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles ExcludeExactMatchMenuItem.Click
+    Private Sub OnExcludeExactMatchClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ExcludeExactMatchMenuItem.Click
 
         RemoveDuplicates()
     End Sub
