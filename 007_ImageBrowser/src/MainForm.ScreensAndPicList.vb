@@ -92,7 +92,7 @@ Partial Class MainForm
 
         RemoveDuplicates()
     End Sub
-    Private Sub OnRefreshClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles KeepDuplicatesMenuItem.Click
+    Private Sub OnKeepDuplicatesClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles KeepDuplicatesMenuItem.Click
 
         RemoveNonDuplicates()
     End Sub
