@@ -79,7 +79,7 @@ Partial Class MainForm
         IsInitialized = False
     End Sub
 
-    Private Sub OnCheckboxChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ExcludeDuplicatesCheckBox.CheckedChanged
+    Private Sub OnExcludeDuplicatesChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ExcludeDuplicatesCheckBox.CheckedChanged
         ' The checkbox works as a one-shot trigger. Unchecking it below raises this event again,
         ' which returns here.
         If Not cb_重複.Checked Then Exit Sub
