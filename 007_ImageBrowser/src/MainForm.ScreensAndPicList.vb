@@ -353,7 +353,7 @@ Partial Class MainForm
 
     Private Sub Placeholder2()
     End Sub
-    Private Sub OnPlaceholderClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
+    Private Sub OnPlaceholderShown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
 
         Dim count As Integer = 0
     End Sub
