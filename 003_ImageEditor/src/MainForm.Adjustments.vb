@@ -187,7 +187,7 @@ Partial Public Class MainForm
         Viewer.Services.AppState.Workspace.AdjustmentDialog.RefreshPreview()
     End Sub
 
-    Private Sub OnCanvasSizeChanged(ByVal sender As Object, ByVal e As EventArgs) Handles ButtonOne.Click                '100（260210）
+    Private Sub OnRecenterClick(ByVal sender As Object, ByVal e As EventArgs) Handles ButtonOne.Click                '100（260210）
         ' These hold the box centre, e.g. 320 for a box 640 wide.
         _quarterWidth = PreviewPictureBox.Width / 2
         _quarterHeight = PreviewPictureBox.Height / 2
@@ -201,7 +201,7 @@ Partial Public Class MainForm
     Private Sub OnFitImageToCanvas(ByVal sender As Object, ByVal e As EventArgs) Handles ButtonTwo.Click
         ' Rotation is reset and the image recentred before the fitted size is worked out.
         OnRotationResetClick(sender, e)
-        OnCanvasSizeChanged(sender, e)
+        OnRecenterClick(sender, e)
         Dim bx, by2 As Single, savedIsLoaded, savedFitToWindow As Boolean
         Dim imgRatio, boxRatio As Single
         bx = _previewBitmap.Width / PreviewPictureBox.Width
