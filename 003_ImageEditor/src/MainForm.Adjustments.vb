@@ -563,7 +563,7 @@ Partial Public Class MainForm
         WorkingCopy = CType(EditedImage.Clone, Bitmap)
     End Sub
 
-    Private Sub OnRefreshClick(ByVal sender As Object, ByVal e As EventArgs) Handles FinishTextButton.Click 'フォント編集終了ボタン
+    Private Sub OnFinishTextClick(ByVal sender As Object, ByVal e As EventArgs) Handles FinishTextButton.Click 'フォント編集終了ボタン
         AdvanceStep()
         RefreshGuide()
     End Sub

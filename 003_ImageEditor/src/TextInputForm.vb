@@ -101,7 +101,7 @@ Public Class TextInputForm
         RenderText()
     End Sub
 
-    ' The main form also handles this click (OnRefreshClick), which moves its guide on.
+    ' The main form also handles this click (OnFinishTextClick), which moves its guide on.
     Private Sub FinishTextButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FinishTextButton.Click
         Me.Close()
     End Sub
