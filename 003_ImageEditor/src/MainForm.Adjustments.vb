@@ -571,7 +571,7 @@ Partial Public Class MainForm
     ''' Advances the guide from tool 4 to 5 only in menu 1 and only after the transparency has
     ''' changed.
     ''' </summary>
-    Private Sub OnDelayElapsed(ByVal sender As Object, ByVal e As EventArgs) Handles ValueScrollBar1.MouseLeave    'ファイル位置描画  起動中
+    Private Sub OnAlphaScrollLeave(ByVal sender As Object, ByVal e As EventArgs) Handles ValueScrollBar1.MouseLeave    'ファイル位置描画  起動中
         If MenuSelection = 1 Then
             If _alphaChanged = True Then
                 If ActiveTool = 4 Then
