@@ -251,7 +251,7 @@ Partial Public Class MainForm
         IsDragging = False
     End Sub
 
-    Private Sub OnFirstFilterToggled(ByVal thisform As System.Object, ByVal e As System.EventArgs) Handles UpdatedTimeCheckBox.CheckedChanged
+    Private Sub OnUpdatedTimeToggled(ByVal thisform As System.Object, ByVal e As System.EventArgs) Handles UpdatedTimeCheckBox.CheckedChanged
         ' RefreshFilterControls sets IsDragging while it runs. Returning here keeps events raised
         ' during that refresh from recursing into it.
         If IsDragging Then Exit Sub
@@ -262,49 +262,49 @@ Partial Public Class MainForm
         If Not IsEnabled Then IsPaused = True
     End Sub
 
-    Private Sub OnSecondFilterToggled(ByVal thisform As System.Object, ByVal e As System.EventArgs) Handles DateCheckBox.CheckedChanged
+    Private Sub OnDateToggled(ByVal thisform As System.Object, ByVal e As System.EventArgs) Handles DateCheckBox.CheckedChanged
         If IsDragging Then Exit Sub
         RefreshFilterControls()
         If Not IsEnabled Then IsPaused = True
     End Sub
 
-    Private Sub OnDateFilterToggledA(ByVal thisform As System.Object, ByVal e As System.EventArgs) Handles CreatedTimeCheckBox.CheckedChanged
+    Private Sub OnCreatedTimeToggled(ByVal thisform As System.Object, ByVal e As System.EventArgs) Handles CreatedTimeCheckBox.CheckedChanged
         If IsDragging Then Exit Sub
         RefreshFilterControls()
         If Not IsEnabled Then IsDirty = True
     End Sub
 
-    Private Sub OnCheckFilterToggled1(ByVal thisform As System.Object, ByVal e As System.EventArgs) Handles XRangeCheckBox.CheckedChanged
+    Private Sub OnXRangeToggled(ByVal thisform As System.Object, ByVal e As System.EventArgs) Handles XRangeCheckBox.CheckedChanged
         If IsDragging Then Exit Sub
         RefreshFilterControls()
         If Not IsEnabled Then IsLoading = True
     End Sub
 
-    Private Sub OnCheckFilterToggled2(ByVal thisform As System.Object, ByVal e As System.EventArgs) Handles XMinCheckBox.CheckedChanged
+    Private Sub OnXMinToggled(ByVal thisform As System.Object, ByVal e As System.EventArgs) Handles XMinCheckBox.CheckedChanged
         If IsDragging Then Exit Sub
         RefreshFilterControls()
         If Not IsEnabled Then IsLoading = True
     End Sub
 
-    Private Sub OnCheckFilterToggled3(ByVal thisform As System.Object, ByVal e As System.EventArgs) Handles XMaxCheckBox.CheckedChanged
+    Private Sub OnXMaxToggled(ByVal thisform As System.Object, ByVal e As System.EventArgs) Handles XMaxCheckBox.CheckedChanged
         If IsDragging Then Exit Sub
         RefreshFilterControls()
         If Not IsEnabled Then IsLoading = True
     End Sub
 
-    Private Sub OnRangeFilterToggled1(ByVal thisform As System.Object, ByVal e As System.EventArgs) Handles YRangeCheckBox.CheckedChanged
+    Private Sub OnYRangeToggled(ByVal thisform As System.Object, ByVal e As System.EventArgs) Handles YRangeCheckBox.CheckedChanged
         If IsDragging Then Exit Sub
         RefreshFilterControls()
         If Not IsEnabled Then IsSelecting = True
     End Sub
 
-    Private Sub OnRangeFilterToggled2(ByVal thisform As System.Object, ByVal e As System.EventArgs) Handles YMinCheckBox.CheckedChanged
+    Private Sub OnYMinToggled(ByVal thisform As System.Object, ByVal e As System.EventArgs) Handles YMinCheckBox.CheckedChanged
         If IsDragging Then Exit Sub
         RefreshFilterControls()
         If Not IsEnabled Then IsSelecting = True
     End Sub
 
-    Private Sub OnRangeFilterToggled3(ByVal thisform As System.Object, ByVal e As System.EventArgs) Handles YMaxCheckBox.CheckedChanged
+    Private Sub OnYMaxToggled(ByVal thisform As System.Object, ByVal e As System.EventArgs) Handles YMaxCheckBox.CheckedChanged
         If IsDragging Then Exit Sub
         RefreshFilterControls()
         If Not IsEnabled Then IsSelecting = True
@@ -357,49 +357,49 @@ Partial Public Class MainForm
         If Not IsEnabled Then IsSelecting = True
     End Sub
 
-    Private Sub OnCheckFilterToggled4(ByVal thisform As System.Object, ByVal e As System.EventArgs) Handles RatingCheckBox.CheckedChanged
+    Private Sub OnRatingToggled(ByVal thisform As System.Object, ByVal e As System.EventArgs) Handles RatingCheckBox.CheckedChanged
         If IsDragging Then Exit Sub
         RefreshFilterControls()
         If Not IsEnabled Then IsLoading = True
     End Sub
 
-    Private Sub OnCheckFilterToggled5(ByVal thisform As System.Object, ByVal e As System.EventArgs) Handles NoRatingCheckBox.CheckedChanged
+    Private Sub OnNoRatingToggled(ByVal thisform As System.Object, ByVal e As System.EventArgs) Handles NoRatingCheckBox.CheckedChanged
         If IsDragging Then Exit Sub
         RefreshFilterControls()
         If Not IsEnabled Then IsLoading = True
     End Sub
 
-    Private Sub OnCheckFilterToggled6(ByVal thisform As System.Object, ByVal e As System.EventArgs) Handles Rating1CheckBox.CheckedChanged
+    Private Sub OnRating1Toggled(ByVal thisform As System.Object, ByVal e As System.EventArgs) Handles Rating1CheckBox.CheckedChanged
         If IsDragging Then Exit Sub
         RefreshFilterControls()
         If Not IsEnabled Then IsLoading = True
     End Sub
 
-    Private Sub OnCheckFilterToggled7(ByVal thisform As System.Object, ByVal e As System.EventArgs) Handles Rating2CheckBox.CheckedChanged
+    Private Sub OnRating2Toggled(ByVal thisform As System.Object, ByVal e As System.EventArgs) Handles Rating2CheckBox.CheckedChanged
         If IsDragging Then Exit Sub
         RefreshFilterControls()
         If Not IsEnabled Then IsLoading = True
     End Sub
 
-    Private Sub OnCheckFilterToggled8(ByVal thisform As System.Object, ByVal e As System.EventArgs) Handles Rating3CheckBox.CheckedChanged
+    Private Sub OnRating3Toggled(ByVal thisform As System.Object, ByVal e As System.EventArgs) Handles Rating3CheckBox.CheckedChanged
         If IsDragging Then Exit Sub
         RefreshFilterControls()
         If Not IsEnabled Then IsLoading = True
     End Sub
 
-    Private Sub OnCheckFilterToggled9(ByVal thisform As System.Object, ByVal e As System.EventArgs) Handles Rating4CheckBox.CheckedChanged
+    Private Sub OnRating4Toggled(ByVal thisform As System.Object, ByVal e As System.EventArgs) Handles Rating4CheckBox.CheckedChanged
         If IsDragging Then Exit Sub
         RefreshFilterControls()
         If Not IsEnabled Then IsLoading = True
     End Sub
 
-    Private Sub OnCheckFilterToggled10(ByVal thisform As System.Object, ByVal e As System.EventArgs) Handles Rating5CheckBox.CheckedChanged
+    Private Sub OnRating5Toggled(ByVal thisform As System.Object, ByVal e As System.EventArgs) Handles Rating5CheckBox.CheckedChanged
         If IsDragging Then Exit Sub
         RefreshFilterControls()
         If Not IsEnabled Then IsLoading = True
     End Sub
 
-    Private Sub OnCheckFilterToggled11(ByVal thisform As System.Object, ByVal e As System.EventArgs) Handles GifAnimationCheckBox.CheckedChanged
+    Private Sub OnGifAnimationToggled(ByVal thisform As System.Object, ByVal e As System.EventArgs) Handles GifAnimationCheckBox.CheckedChanged
         If IsDragging Then Exit Sub
         RefreshFilterControls()
         If Not IsEnabled Then IsLoading = True
