@@ -187,7 +187,7 @@ Partial Public Class MainForm
         Viewer.Services.AppState.Workspace.AdjustmentDialog.RefreshPreview()
     End Sub
 
-    Private Sub OnCanvasSizeChanged(ByVal sender As Object, ByVal e As EventArgs) Handles ButtonOne.Click                '100（260210）
+    Private Sub OnRecenterClick(ByVal sender As Object, ByVal e As EventArgs) Handles ButtonOne.Click                '100（260210）
         ' These hold the box centre, e.g. 320 for a box 640 wide.
         _quarterWidth = PreviewPictureBox.Width / 2
         _quarterHeight = PreviewPictureBox.Height / 2
@@ -201,8 +201,8 @@ Partial Public Class MainForm
     Private Sub OnFitImageToCanvas(ByVal sender As Object, ByVal e As EventArgs) Handles ButtonTwo.Click
         ' Rotation is reset and the image recentred before the fitted size is worked out.
         OnRotationResetClick(sender, e)
-        OnCanvasSizeChanged(sender, e)
-        Dim bx, by2 As Single, bz, bx2 As Boolean
+        OnRecenterClick(sender, e)
+        Dim bx, by2 As Single, savedIsLoaded, savedFitToWindow As Boolean
         Dim imgRatio, boxRatio As Single
         bx = _previewBitmap.Width / PreviewPictureBox.Width
         by2 = _previewBitmap.Height / PreviewPictureBox.Height
@@ -223,15 +223,15 @@ Partial Public Class MainForm
         End If
         ' Both flags are saved, forced for the fitted layout while extents, repaint and text
         ' position are updated, then restored.
-        bz = _isLoaded
-        bx2 = _fitToWindow
+        savedIsLoaded = _isLoaded
+        savedFitToWindow = _fitToWindow
         _isLoaded = False
         _fitToWindow = True                 '左セット
         UpdateHalfExtents()
         PreviewPictureBox.Refresh()             '下2行右回転用
         UpdateTextPosition()                      '文字移動
-        _isLoaded = bz
-        _fitToWindow = bx2
+        _isLoaded = savedIsLoaded
+        _fitToWindow = savedFitToWindow
     End Sub
 
     ''' <summary>
@@ -563,7 +563,7 @@ Partial Public Class MainForm
         WorkingCopy = CType(EditedImage.Clone, Bitmap)
     End Sub
 
-    Private Sub OnRefreshClick(ByVal sender As Object, ByVal e As EventArgs) Handles FinishTextButton.Click 'フォント編集終了ボタン
+    Private Sub OnFinishTextClick(ByVal sender As Object, ByVal e As EventArgs) Handles FinishTextButton.Click 'フォント編集終了ボタン
         AdvanceStep()
         RefreshGuide()
     End Sub
@@ -571,7 +571,7 @@ Partial Public Class MainForm
     ''' Advances the guide from tool 4 to 5 only in menu 1 and only after the transparency has
     ''' changed.
     ''' </summary>
-    Private Sub OnDelayElapsed(ByVal sender As Object, ByVal e As EventArgs) Handles ValueScrollBar1.MouseLeave    'ファイル位置描画  起動中
+    Private Sub OnAlphaScrollLeave(ByVal sender As Object, ByVal e As EventArgs) Handles ValueScrollBar1.MouseLeave    'ファイル位置描画  起動中
         If MenuSelection = 1 Then
             If _alphaChanged = True Then
                 If ActiveTool = 4 Then
@@ -661,10 +661,10 @@ Partial Public Class MainForm
             ' so that dimension becomes zero.
             If widthText = "-" And heightText = "-" Then
             Else
-                Dim blb2, blb3 As Integer
-                blb2 = Val(widthText) * ScaleFactor
-                blb3 = Val(heightText) * ScaleFactor
-                Me.ClientSize = New Size(blb2, blb3)
+                Dim clientWidth, clientHeight As Integer
+                clientWidth = Val(widthText) * ScaleFactor
+                clientHeight = Val(heightText) * ScaleFactor
+                Me.ClientSize = New Size(clientWidth, clientHeight)
             End If
             Me.Refresh()
             Exit Sub
@@ -675,18 +675,18 @@ Partial Public Class MainForm
         With target
             If leftText = "-" And topText = "-" Then
             Else
-                Dim blb4, blb5 As Integer
+                Dim scaledLeft, scaledTop As Integer
                 ' Values are scaled before use, e.g. "120" with ScaleFactor 1.5 gives 180.
-                blb4 = Val(leftText) * ScaleFactor
-                blb5 = Val(topText) * ScaleFactor
-                .Location = New Point(blb4, blb5)
+                scaledLeft = Val(leftText) * ScaleFactor
+                scaledTop = Val(topText) * ScaleFactor
+                .Location = New Point(scaledLeft, scaledTop)
             End If
             If widthText = "-" And heightText = "-" Then
             Else
-                Dim blb6, blb7 As Integer
-                blb6 = Val(widthText) * ScaleFactor
-                blb7 = Val(heightText) * ScaleFactor
-                .Size = New Point(blb6, blb7)
+                Dim scaledWidth, scaledHeight As Integer
+                scaledWidth = Val(widthText) * ScaleFactor
+                scaledHeight = Val(heightText) * ScaleFactor
+                .Size = New Point(scaledWidth, scaledHeight)
             End If
             If fontText1 = "-" And fontText2 = "-" And fontText3 = "-" Then
             Else
