@@ -84,7 +84,7 @@ Partial Public Class MainForm
 
     Dim _columnCount As Integer = 1
 
-    Dim _isDrawing As Boolean = False
+    Dim _isLayingOut As Boolean = False
 
     Dim _lastFormWidth As Integer = 0
 

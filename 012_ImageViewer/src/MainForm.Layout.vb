@@ -1,11 +1,11 @@
 Partial Class MainForm
     Inherits System.Windows.Forms.Form
 
-    Private Sub InitializeComponent2()
-        If _isDrawing Then
+    Private Sub LayOutControls()
+        If _isLayingOut Then
             Return
         End If
-        _isDrawing = True
+        _isLayingOut = True
         ApplyLayoutSettings(_fontLabel2, "-", "-", "-", "-", "MS UI Gothic", "9", "R")
         ApplyLayoutSettings(_sampleLabel, "-", "-", "766", "607", "-", "-", "-")
         ApplyLayoutSettings(ImagePreview, "16", "64", "248", "144", "-", "-", "-")
@@ -208,7 +208,7 @@ Partial Class MainForm
             .Font = ActionComboBox.Font
             .Font = New Font(.Font.Name, .Font.Size, FontStyle.Bold)
         End With
-        _isDrawing = False
+        _isLayingOut = False
     End Sub
 
 End Class

@@ -70,7 +70,7 @@ Partial Public Class MainForm
         End With
 
         Dim y As Integer
-        ' ComboBox18.Top goes up by 500 here and again after each InitializeComponent2 call
+        ' ComboBox18.Top goes up by 500 here and again after each LayOutControls call
         ' below, and each move is relative to the current Top.
         y = ComboBox18.Top - 500
         ComboBox18.Top = y
@@ -123,7 +123,7 @@ Partial Public Class MainForm
             AppSettings.ScreenScale = 画面幅 / 800
         End If
 
-        Call Me.InitializeComponent2()
+        Call Me.LayOutControls()
         y = ComboBox18.Top - 500
         ComboBox18.Top = y
         AppSettings.DescriptionWindow.LoadHelpList()
@@ -163,7 +163,7 @@ Partial Public Class MainForm
         End If
         OnFormLoad2(sender, e)
 
-        Call Me.InitializeComponent2()
+        Call Me.LayOutControls()
         Crop4EdgeCheckBox.Location = Panel72.Location
         CropCenterCheckBox.Location = Panel71.Location
         ScalePanel.Top = Panel72.Top

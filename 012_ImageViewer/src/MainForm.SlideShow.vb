@@ -368,7 +368,7 @@ Partial Public Class MainForm
 
     Private Sub UpdateNoticeLayout()
         UpdateScale()
-        InitializeComponent2()
+        LayOutControls()
         ' The checkboxes sit over Panel72 and Panel71. ScalePanel is aligned to Panel72's
         ' top-right corner and raised above it.
         Me.Crop4EdgeCheckBox.Location = Me.Panel72.Location
