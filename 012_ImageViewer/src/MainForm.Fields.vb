@@ -52,9 +52,9 @@ Partial Public Class MainForm
     ''' </summary>
     Public ExtensionPatterns As String() = New String(5) {}
 
-    Dim _sampleLabel As New System.Windows.Forms.Label
+    Dim _formSizeTarget As New System.Windows.Forms.Label
 
-    Dim _fontLabel2 As New System.Windows.Forms.Label
+    Dim _defaultFontTarget As New System.Windows.Forms.Label
 
     Dim _labelFont As Drawing.Font = System.Windows.Forms.Control.DefaultFont
 

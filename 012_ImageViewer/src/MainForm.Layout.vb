@@ -6,8 +6,8 @@ Partial Class MainForm
             Return
         End If
         _isLayingOut = True
-        ApplyLayoutSettings(_fontLabel2, "-", "-", "-", "-", "MS UI Gothic", "9", "R")
-        ApplyLayoutSettings(_sampleLabel, "-", "-", "766", "607", "-", "-", "-")
+        ApplyLayoutSettings(_defaultFontTarget, "-", "-", "-", "-", "MS UI Gothic", "9", "R")
+        ApplyLayoutSettings(_formSizeTarget, "-", "-", "766", "607", "-", "-", "-")
         ApplyLayoutSettings(ImagePreview, "16", "64", "248", "144", "-", "-", "-")
         ApplyLayoutSettings(ActionButton, "528", "106", "112", "48", "MS UI Gothic", "18", "-")
         ApplyLayoutSettings(SelectionComboBox, "120", "320", "120", "28", "MS UI Gothic", "15", "R")

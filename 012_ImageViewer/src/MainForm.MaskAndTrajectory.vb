@@ -589,7 +589,7 @@ L_99:
     ''' Font.
     ''' </summary>
     Public Sub ApplyLayoutSettings(ByVal target As Object, ByVal xText As String, ByVal yText As String, ByVal widthText As String, ByVal heightText As String, ByVal fontNameText As String, ByVal fontSizeText As String, ByVal fontStyleText As String)
-        If target.Equals(_sampleLabel) Then
+        If target.Equals(_formSizeTarget) Then
             If widthText = "-" And heightText = "-" Then GoTo L_2
             Dim newWidth As Integer = CInt(Val(widthText) * AppSettings.DpiScale)
             Dim newHeight As Integer = CInt(Val(heightText) * AppSettings.DpiScale)
@@ -610,7 +610,7 @@ L_2:
 
         ' This target only stores a font. It is remembered as the new default for later "-"
         ' fields and used as the fallback font below.
-        If target.Equals(_fontLabel2) Then
+        If target.Equals(_defaultFontTarget) Then
             _labelFont = CreateFontFromSettings(fontNameText, fontSizeText, fontStyleText, True)
             Exit Sub
         End If
