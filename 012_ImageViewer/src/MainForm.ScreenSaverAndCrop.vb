@@ -358,9 +358,7 @@ Partial Public Class MainForm
     End Function
 
     Private Sub OnColorCheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles CheckBox52.CheckedChanged
-        Dim flag As Boolean = CheckBox52.Checked
-
-        If flag = False Then
+        If CheckBox52.Checked = False Then
             FourthSelectionComboBox.Enabled = False
             FifthSelectionComboBox.Enabled = False
             AppSettings.ShadowColorName = ""
