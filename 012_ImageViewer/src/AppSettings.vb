@@ -2349,7 +2349,7 @@ Public Module AppSettings
 #Region "画面の一覧と共有の窓"
 
     ' 画像を向きを補正して読む (PhotoInfo)
-    Public MaskRegistry As New PhotoInfo
+    Public PhotoReader As New PhotoInfo
 
     ' 画面ごとの矩形の一覧。Notices が読み込み、ScreenFinder と Overlay が同じ一覧から番号を返す
     Public Notices As New ScreenList

@@ -811,7 +811,7 @@ LabReStart_1:
                 _currentFilePath = "画像File　Error"
             End If
         End If
-        _currentBitmap = AppSettings.MaskRegistry.LoadImage(読込Path)
+        _currentBitmap = AppSettings.PhotoReader.LoadImage(読込Path)
         ImagePreview.Image = _currentBitmap.Clone
         EighthInfoLabel.Text = _currentFilePath
         ActionButton.Enabled = True

@@ -170,7 +170,7 @@ Partial Public Class MainForm
                 _imagePath = "画像File　Error"
             End If
         End If
-        _currentBitmap = AppSettings.MaskRegistry.s画像描画読み込み(sPict1)
+        _currentBitmap = AppSettings.PhotoReader.s画像描画読み込み(sPict1)
         ImagePreview.Image = _currentBitmap.Clone
         _currentFilePath = _imagePath
         EighthInfoLabel.Text = _currentFilePath

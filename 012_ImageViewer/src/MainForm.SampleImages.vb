@@ -332,7 +332,7 @@ Partial Public Class MainForm
 
 
         Dim bm As Bitmap
-        bm = AppSettings.MaskRegistry.LoadBitmap(strTxt)
+        bm = AppSettings.PhotoReader.LoadBitmap(strTxt)
 
         ImagePreview.Image = bm.Clone
 
@@ -341,9 +341,9 @@ Partial Public Class MainForm
     Private Function LoadImageOrPlaceholder(ByVal strtxt As String) As Bitmap
         '   回転まで行ってから表示バグ対策
         Static hantei As Boolean = True
-        ' MaskRegistry is initialised only on the first call.
+        ' PhotoReader is initialised only on the first call.
         If hantei = True Then
-            AppSettings.MaskRegistry.Initialize(Application.ExecutablePath)
+            AppSettings.PhotoReader.Initialize(Application.ExecutablePath)
             hantei = False
         End If
 
@@ -371,10 +371,10 @@ Partial Public Class MainForm
             bm.Dispose()
             Dim ikisou As Integer
             Try
-                ikisou = AppSettings.MaskRegistry.GetRotation(strtxt)
+                ikisou = AppSettings.PhotoReader.GetRotation(strtxt)
                 ' For an Integer, Nothing is 0, so a rotation of 0 skips ApplyRotation.
                 If ikisou <> Nothing Then
-                    Call AppSettings.MaskRegistry.ApplyRotation(bm2, ikisou)
+                    Call AppSettings.PhotoReader.ApplyRotation(bm2, ikisou)
                 End If
 
             Catch ex As Exception

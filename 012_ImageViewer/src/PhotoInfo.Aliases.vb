@@ -1,5 +1,5 @@
 ''' <summary>
-''' The names under which the forms call PhotoInfo (through AppSettings.MaskRegistry).
+''' The names under which the forms call PhotoInfo (through AppSettings.PhotoReader).
 ''' </summary>
 Partial Public Class PhotoInfo
 
