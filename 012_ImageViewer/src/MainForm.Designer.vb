@@ -42,7 +42,7 @@ Partial Class MainForm
         Me.ThirteenthOptionCheckBox = New System.Windows.Forms.CheckBox()
         Me.NinthInfoLabel = New System.Windows.Forms.Label()
         Me.ThirdSelectionComboBox = New System.Windows.Forms.ComboBox()
-        Me.RefreshTimer = New System.Windows.Forms.Timer(Me._components)
+        Me.ExitTimer = New System.Windows.Forms.Timer(Me._components)
         Me.PathTextBox = New System.Windows.Forms.TextBox()
         Me.BrowseButton = New System.Windows.Forms.Button()
         Me.PreviewButton = New System.Windows.Forms.Button()
@@ -618,9 +618,9 @@ Partial Class MainForm
         Me.ThirdSelectionComboBox.Size = New System.Drawing.Size(56, 28)
         Me.ThirdSelectionComboBox.TabIndex = 34
         '
-        'RefreshTimer
+        'ExitTimer
         '
-        Me.RefreshTimer.Interval = 5000
+        Me.ExitTimer.Interval = 5000
         '
         'PathTextBox
         '

@@ -497,7 +497,7 @@ Partial Public Class MainForm
 
         ' On a missing file with showError True, the timer is enabled, a message is shown and
         ' ExitApplication is called before the path is returned.
-        RefreshTimer.Enabled = True
+        ExitTimer.Enabled = True
         Dim message As String
         message = "「" & fileName & "」 が見つかりません"
         MsgBox(message)

@@ -75,14 +75,14 @@ Partial Public Class MainForm
             sArg1 = sLinkPath1
         End If
         If System.IO.Directory.Exists(sArg1) Then
-            ' RefreshTimer's Tick handler calls End, so the program quits even if this message box
+            ' ExitTimer's Tick handler calls End, so the program quits even if this message box
             ' is never closed.
-            Me.RefreshTimer.Enabled = True
+            Me.ExitTimer.Enabled = True
             MsgBox("このプログラムにフォルダは指定できません")
             End
         End If
         If System.IO.File.Exists(sArg1) = False Then
-            Me.RefreshTimer.Enabled = True
+            Me.ExitTimer.Enabled = True
             MsgBox("このﾌｧｲﾙは読み込めません")
             End
         End If
@@ -96,7 +96,7 @@ Partial Public Class MainForm
                 Dim bm As Bitmap
                 bm = Bitmap.FromFile(sArg1)
             Catch ex As Exception
-                Me.RefreshTimer.Enabled = True
+                Me.ExitTimer.Enabled = True
                 MsgBox("このﾌｧｲﾙは画像として認識できませんでした")
                 End
             End Try
@@ -108,7 +108,7 @@ Partial Public Class MainForm
         End
     End Sub
 
-    Private Sub OnExitClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles RefreshTimer.Tick
+    Private Sub OnExitTimerTick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ExitTimer.Tick
         End
     End Sub
     Private Sub CopyOptionsToClipboard(ByVal sender As Object, ByVal e As System.EventArgs) Handles PathTextBox.DoubleClick

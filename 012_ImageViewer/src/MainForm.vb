@@ -59,7 +59,7 @@ Partial Public Class MainForm
     ''' A Windows Forms Timer raises Tick on the UI thread, so handlers may touch controls directly.
     ''' Ticks queue behind any long work on that thread and are not delivered meanwhile.
     ''' </summary>
-    Friend WithEvents RefreshTimer As System.Windows.Forms.Timer
+    Friend WithEvents ExitTimer As System.Windows.Forms.Timer
     Friend WithEvents PathTextBox As System.Windows.Forms.TextBox
     Friend WithEvents BrowseButton As System.Windows.Forms.Button
     Friend WithEvents PreviewButton As System.Windows.Forms.Button
