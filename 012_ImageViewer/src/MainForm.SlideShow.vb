@@ -361,7 +361,7 @@ Partial Public Class MainForm
 
 #End Region
 
-    Private Sub OnTodayClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.DoubleClick
+    Private Sub OnFormDoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.DoubleClick
         AppSettings.ScreenIndex = AppSettings.ScreenFinder.GetScreenIndex("今")
         UpdateNoticeLayout()
     End Sub
