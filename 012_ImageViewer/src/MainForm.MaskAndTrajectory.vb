@@ -120,12 +120,12 @@ Partial Public Class MainForm
     ''' Setting NumericUpDown11.Value raises its ValueChanged, which updates the label. Setting
     ''' the scrollbar's Value in code does not raise Scroll, so the two handlers do not loop.
     ''' </summary>
-    Private Sub OnOpacityScroll2(ByVal sender As Object, ByVal e As ScrollEventArgs) Handles HScrollBar12.Scroll
+    Private Sub OnLowOpacityScroll(ByVal sender As Object, ByVal e As ScrollEventArgs) Handles HScrollBar12.Scroll
         AppSettings.LowOpacity = HScrollBar12.Value
         NumericUpDown11.Value = AppSettings.LowOpacity
         BuildOptionString()
     End Sub
-    Private Sub OnOpacityValueChanged2(ByVal sender As Object, ByVal e As EventArgs) Handles NumericUpDown11.ValueChanged
+    Private Sub OnLowOpacityValueChanged(ByVal sender As Object, ByVal e As EventArgs) Handles NumericUpDown11.ValueChanged
         AppSettings.LowOpacity = CInt(NumericUpDown11.Value)
         HScrollBar12.Value = AppSettings.LowOpacity
         Label13.Text = "低透 " & AppSettings.LowOpacity & "%"
