@@ -293,7 +293,7 @@ Partial Public Class MainForm
         AlwaysCheckBox.Enabled = AppSettings.DefaultSelectionEnabled
         BuildOptionString()
     End Sub
-    Private Sub OnSelectedIndexChanged2(ByVal sender As Object, ByVal e As EventArgs) Handles ComboBox19.SelectedIndexChanged
+    Private Sub OnDefaultSelectionChanged(ByVal sender As Object, ByVal e As EventArgs) Handles ComboBox19.SelectedIndexChanged
         ' Selection changes are ignored while _isLoading is set.
         If _isLoading Then Exit Sub
         AppSettings.DefaultSelectionIndex = ComboBox19.SelectedIndex

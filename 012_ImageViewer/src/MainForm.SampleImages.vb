@@ -306,7 +306,7 @@ Partial Public Class MainForm
         BuildOptionString()
     End Sub
 
-    Private Sub OnSelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBox02.SelectedIndexChanged
+    Private Sub OnSubOptionSelected(sender As Object, e As EventArgs) Handles ComboBox02.SelectedIndexChanged
         AppSettings.SubOptionIndex = ComboBox02.SelectedIndex
         BuildOptionString()
 
