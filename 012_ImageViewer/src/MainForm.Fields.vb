@@ -62,7 +62,7 @@ Partial Public Class MainForm
 
     Dim _lastMouseTime As Date = Now
 
-    Dim _clickCount As Integer = 0
+    Dim _mouseDownX As Integer = 0
 
     Dim _mouseDownY As Integer = 0
 

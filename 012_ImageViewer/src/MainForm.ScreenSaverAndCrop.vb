@@ -444,7 +444,7 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub RecordMouseDownPosition(ByVal sender As Object, ByVal e As MouseEventArgs) Handles PictureBox73.MouseDown
-        _clickCount = e.X
+        _mouseDownX = e.X
         _mouseDownY = e.Y
     End Sub
 
@@ -584,7 +584,7 @@ Partial Public Class MainForm
 
         '移動しなかった場合（クリックだけだった場合）
 
-        If e.X = _clickCount And e.Y = _mouseDownY Then
+        If e.X = _mouseDownX And e.Y = _mouseDownY Then
             ' A release at the exact press point counts as a click and does not rebuild the option
             ' string.
             Exit Sub
