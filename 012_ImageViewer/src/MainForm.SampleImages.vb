@@ -795,7 +795,7 @@ Fallback:
     End Sub
 
 
-    Private Sub OnPreviewClick(sender As Object, e As MouseEventArgs) Handles PictureBox07.MouseDown
+    Private Sub OnGridMouseDown(sender As Object, e As MouseEventArgs) Handles PictureBox07.MouseDown
         'クリック
         Dim s1 As Integer
         Dim s2 As Integer
@@ -828,7 +828,7 @@ Fallback:
         BuildOptionString()
     End Sub
 
-    Private Sub OnPreviewMouseMove2(sender As Object, e As MouseEventArgs) Handles PictureBox07.MouseMove
+    Private Sub OnGridMouseMove(sender As Object, e As MouseEventArgs) Handles PictureBox07.MouseMove
         If e.Button = MouseButtons.None Then
             If CheckBox45.Enabled = False Then
 
@@ -837,7 +837,7 @@ Fallback:
         End If
     End Sub
 
-    Private Sub OnPreviewPaint2(sender As Object, e As PaintEventArgs) Handles PictureBox07.Paint
+    Private Sub OnGridPaint(sender As Object, e As PaintEventArgs) Handles PictureBox07.Paint
 
         If AppSettings.GridEnabled = False Then Exit Sub
 
