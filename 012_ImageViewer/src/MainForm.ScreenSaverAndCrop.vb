@@ -453,7 +453,7 @@ Partial Public Class MainForm
         PictureBox73.Refresh()
     End Sub
 
-    Private Sub OnPreviewMouseMove3(ByVal sender As Object, ByVal e As MouseEventArgs) Handles PictureBox73.MouseMove
+    Private Sub OnCropPreviewMouseMove(ByVal sender As Object, ByVal e As MouseEventArgs) Handles PictureBox73.MouseMove
         ' Pointer position as a percentage of the box. Example: width 200, X 50 gives 25.
         Dim nW As Single = CSng(e.X / PictureBox73.Width * 100)
         Dim nH As Single = CSng(e.Y / PictureBox73.Height * 100)
@@ -593,7 +593,7 @@ Partial Public Class MainForm
         BuildOptionString()
     End Sub
 
-    Private Sub OnPreviewPaint3(ByVal sender As Object, ByVal e As PaintEventArgs) Handles PictureBox73.Paint
+    Private Sub OnCropPreviewPaint(ByVal sender As Object, ByVal e As PaintEventArgs) Handles PictureBox73.Paint
         Dim gra As Graphics = e.Graphics
         e.Graphics.FillRectangle(Brushes.LightGray, 0, 0, PictureBox73.Width - 1, PictureBox73.Height - 1)
         e.Graphics.DrawRectangle(Pens.Gray, 0, 0, PictureBox73.Width - 1, PictureBox73.Height - 1)
