@@ -665,11 +665,11 @@ Fallback:
         If MsgBox(str, MsgBoxStyle.YesNo) = MsgBoxResult.No Then
             Exit Sub
         End If
-        ' File.Move below needs _lastFileName to name an existing file once CreateShortcut2
+        ' File.Move below needs _lastFileName to name an existing file once CreateImageShortcut
         ' returns.
         _lastFileName = "あべし"
 
-        CreateShortcut2(sender, e)
+        CreateImageShortcut(sender, e)
 
         Dim str2 As String
         Dim strb As String

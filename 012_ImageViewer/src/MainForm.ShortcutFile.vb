@@ -5,7 +5,7 @@ Imports VB = Microsoft.VisualBasic
 Partial Public Class MainForm
     Inherits System.Windows.Forms.Form
 
-    Private Sub CreateShortcut2(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CancelButton.Click
+    Private Sub CreateImageShortcut(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CancelButton.Click
         ' The prompt is skipped once a shortcut was made, and later clicks reuse _lastFileName
         ' without a dialog.
         If _lastFileName <> "" Then
