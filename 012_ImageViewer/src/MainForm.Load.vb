@@ -161,7 +161,7 @@ Partial Public Class MainForm
         If File.Exists(軌跡設定ファイル) Then
             _displayText = 軌跡設定ファイル
         End If
-        OnFormLoad2(sender, e)
+        HandleCommandLine(sender, e)
 
         Call Me.LayOutControls()
         Crop4EdgeCheckBox.Location = Panel72.Location

@@ -36,7 +36,7 @@ Partial Public Class MainForm
         PictureBox51.Refresh()
     End Sub
 
-    Private Sub OnFormLoad2(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub HandleCommandLine(ByVal sender As Object, ByVal e As System.EventArgs)
 
         Dim sArg1 As String = Microsoft.VisualBasic.Command()
         If sArg1 = "" Then
