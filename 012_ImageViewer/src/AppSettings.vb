@@ -551,14 +551,6 @@ Public Module AppSettings
 
     ' 文字透明度 NumericUpDown10
     Public TextOpacity As Integer
-    Public Property NumberValue10 As Integer
-        Get
-            Return TextOpacity
-        End Get
-        Set(ByVal value As Integer)
-            TextOpacity = value
-        End Set
-    End Property
 
     ' 文字色 ThirdSelectionComboBox
     Public TextColorName As String = ""
@@ -993,14 +985,6 @@ Public Module AppSettings
 
     ' 色合い CheckBox01
     Public ColorEnabled As Boolean
-    Public Property CheckValue01 As Boolean
-        Get
-            Return ColorEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            ColorEnabled = value
-        End Set
-    End Property
     Public Property UseColorFilter As Boolean
         Get
             Return ColorEnabled
@@ -1028,14 +1012,6 @@ Public Module AppSettings
 
     ' 0 通常色, 1 白黒, 2 セピア, 3～7 パレット1～5
     Public ColorMode As Integer
-    Public Property ComboIndex02 As Integer
-        Get
-            Return ColorMode
-        End Get
-        Set(ByVal value As Integer)
-            ColorMode = value
-        End Set
-    End Property
     Public Property ColorFilterIndex As Integer
         Get
             Return ColorMode
@@ -1135,14 +1111,6 @@ Public Module AppSettings
 
     ' 型 CheckBox04
     Public FormModeEnabled As Boolean
-    Public Property CheckValue04 As Boolean
-        Get
-            Return FormModeEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            FormModeEnabled = value
-        End Set
-    End Property
     Public Property UseClockType As Boolean
         Get
             Return FormModeEnabled
@@ -1170,14 +1138,6 @@ Public Module AppSettings
 
     ' 型反転 CheckBox06
     Public FormModeExtra As Boolean
-    Public Property CheckValue06 As Boolean
-        Get
-            Return FormModeExtra
-        End Get
-        Set(ByVal value As Boolean)
-            FormModeExtra = value
-        End Set
-    End Property
     Public Property ClockTypeAlternate As Boolean
         Get
             Return FormModeExtra
@@ -1197,14 +1157,6 @@ Public Module AppSettings
 
     ' 型番号 NumericUpDown05
     Public FormModeValue As Integer
-    Public Property NumberValue05 As Integer
-        Get
-            Return FormModeValue
-        End Get
-        Set(ByVal value As Integer)
-            FormModeValue = value
-        End Set
-    End Property
     Public Property ClockType As Integer
         Get
             Return FormModeValue
@@ -1232,14 +1184,6 @@ Public Module AppSettings
 
     ' 型最低透明度 CheckBox09
     Public FormMinEnabled As Boolean
-    Public Property CheckValue09 As Boolean
-        Get
-            Return FormMinEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            FormMinEnabled = value
-        End Set
-    End Property
     Public Property UseClockLowType As Boolean
         Get
             Return FormMinEnabled
@@ -1267,14 +1211,6 @@ Public Module AppSettings
 
     ' 型最低透明度 NumericUpDown11
     Public FormMinValue As Integer
-    Public Property NumberValue11 As Integer
-        Get
-            Return FormMinValue
-        End Get
-        Set(ByVal value As Integer)
-            FormMinValue = value
-        End Set
-    End Property
     Public Property ClockLowType As Integer
         Get
             Return FormMinValue
@@ -1294,14 +1230,6 @@ Public Module AppSettings
 
     ' 正方形 CheckBox44
     Public SquareEnabled As Boolean
-    Public Property CheckValue44 As Boolean
-        Get
-            Return SquareEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            SquareEnabled = value
-        End Set
-    End Property
     Public Property UseSquare As Boolean
         Get
             Return SquareEnabled
@@ -1324,14 +1252,6 @@ Public Module AppSettings
 
     ' 軌跡 CheckBox21
     Public LineEnabled As Boolean
-    Public Property CheckValue21 As Boolean
-        Get
-            Return LineEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            LineEnabled = value
-        End Set
-    End Property
     Public Property UseTrajectory As Boolean
         Get
             Return LineEnabled
@@ -1359,14 +1279,6 @@ Public Module AppSettings
 
     ' 軌跡番号 NumericUpDown20
     Public TrajectoryNumber As Integer
-    Public Property NumberValue20 As Integer
-        Get
-            Return TrajectoryNumber
-        End Get
-        Set(ByVal value As Integer)
-            TrajectoryNumber = value
-        End Set
-    End Property
 
     ' 対称 ComboBox47
     Public LineMode As Integer
@@ -1389,14 +1301,6 @@ Public Module AppSettings
 
     ' 時間比 NumericUpDown23
     Public LineTimeRatio As Integer
-    Public Property NumberValue23 As Integer
-        Get
-            Return LineTimeRatio
-        End Get
-        Set(ByVal value As Integer)
-            LineTimeRatio = value
-        End Set
-    End Property
     Public Property TrajectoryTimeRatio As Integer
         Get
             Return LineTimeRatio
@@ -1416,14 +1320,6 @@ Public Module AppSettings
 
     ' 繰り返し CheckBox26
     Public LineLoopEnabled As Boolean
-    Public Property CheckValue26 As Boolean
-        Get
-            Return LineLoopEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            LineLoopEnabled = value
-        End Set
-    End Property
     Public Property UseTrajectoryRepeat As Boolean
         Get
             Return LineLoopEnabled
@@ -1443,14 +1339,6 @@ Public Module AppSettings
 
     ' 回 CheckBox35
     Public LineLoopCountEnabled As Boolean
-    Public Property CheckValue35 As Boolean
-        Get
-            Return LineLoopCountEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            LineLoopCountEnabled = value
-        End Set
-    End Property
     Public Property TrajectoryRepeatByCount As Boolean
         Get
             Return LineLoopCountEnabled
@@ -1470,14 +1358,6 @@ Public Module AppSettings
 
     ' 繰り返し回数 NumericUpDown33
     Public LineLoopCount As Integer
-    Public Property NumberValue33 As Integer
-        Get
-            Return LineLoopCount
-        End Get
-        Set(ByVal value As Integer)
-            LineLoopCount = value
-        End Set
-    End Property
     Public Property TrajectoryRepeatCount As Integer
         Get
             Return LineLoopCount
@@ -1497,14 +1377,6 @@ Public Module AppSettings
 
     ' 秒 CheckBox34
     Public LineLoopSecondsEnabled As Boolean
-    Public Property CheckValue34 As Boolean
-        Get
-            Return LineLoopSecondsEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            LineLoopSecondsEnabled = value
-        End Set
-    End Property
     Public Property TrajectoryRepeatBySeconds As Boolean
         Get
             Return LineLoopSecondsEnabled
@@ -1524,14 +1396,6 @@ Public Module AppSettings
 
     ' 繰り返し秒 NumericUpDown36
     Public LineLoopSeconds As Integer
-    Public Property NumberValue36 As Integer
-        Get
-            Return LineLoopSeconds
-        End Get
-        Set(ByVal value As Integer)
-            LineLoopSeconds = value
-        End Set
-    End Property
     Public Property TrajectoryRepeatSeconds As Integer
         Get
             Return LineLoopSeconds
@@ -1543,14 +1407,6 @@ Public Module AppSettings
 
     ' 角度 CheckBox27
     Public KakuEnabled As Boolean
-    Public Property CheckValue27 As Boolean
-        Get
-            Return KakuEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            KakuEnabled = value
-        End Set
-    End Property
     Public Property UseAngle As Boolean
         Get
             Return KakuEnabled
@@ -1570,14 +1426,6 @@ Public Module AppSettings
 
     ' 角度 NumericUpDown28
     Public KakuValue As Integer
-    Public Property NumberValue28 As Integer
-        Get
-            Return KakuValue
-        End Get
-        Set(ByVal value As Integer)
-            KakuValue = value
-        End Set
-    End Property
     Public Property Angle As Integer
         Get
             Return KakuValue
@@ -1600,14 +1448,6 @@ Public Module AppSettings
 
     ' スライドショー CheckBox48
     Public SlideShowEnabled As Boolean
-    Public Property CheckValue48 As Boolean
-        Get
-            Return SlideShowEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            SlideShowEnabled = value
-        End Set
-    End Property
     Public Property UseSlideshow As Boolean
         Get
             Return SlideShowEnabled
@@ -1627,14 +1467,6 @@ Public Module AppSettings
 
     ' スライド毎 NumericUpDown57
     Public SlideSeconds As Integer
-    Public Property NumberValue57 As Integer
-        Get
-            Return SlideSeconds
-        End Get
-        Set(ByVal value As Integer)
-            SlideSeconds = value
-        End Set
-    End Property
     Public Property SlideshowInterval As Integer
         Get
             Return SlideSeconds
@@ -1797,14 +1629,6 @@ Public Module AppSettings
 
     ' 上端 NumericUpDown66
     Public SnipUp As Integer
-    Public Property NumberValue66 As Integer
-        Get
-            Return SnipUp
-        End Get
-        Set(ByVal value As Integer)
-            SnipUp = value
-        End Set
-    End Property
     Public Property CropTop As Integer
         Get
             Return SnipUp
@@ -1832,14 +1656,6 @@ Public Module AppSettings
 
     ' 下端 NumericUpDown65
     Public SnipDown As Integer
-    Public Property NumberValue65 As Integer
-        Get
-            Return SnipDown
-        End Get
-        Set(ByVal value As Integer)
-            SnipDown = value
-        End Set
-    End Property
     Public Property CropBottom As Integer
         Get
             Return SnipDown
@@ -1867,14 +1683,6 @@ Public Module AppSettings
 
     ' 左端 NumericUpDown63
     Public SnipLeft As Integer
-    Public Property NumberValue63 As Integer
-        Get
-            Return SnipLeft
-        End Get
-        Set(ByVal value As Integer)
-            SnipLeft = value
-        End Set
-    End Property
     Public Property CropLeft As Integer
         Get
             Return SnipLeft
@@ -1902,14 +1710,6 @@ Public Module AppSettings
 
     ' 右端 NumericUpDown64
     Public SnipRight As Integer
-    Public Property NumberValue64 As Integer
-        Get
-            Return SnipRight
-        End Get
-        Set(ByVal value As Integer)
-            SnipRight = value
-        End Set
-    End Property
     Public Property CropRight As Integer
         Get
             Return SnipRight
@@ -1937,14 +1737,6 @@ Public Module AppSettings
 
     ' 幅 NumericUpDown60
     Public SnipSize As Integer
-    Public Property NumberValue60 As Integer
-        Get
-            Return SnipSize
-        End Get
-        Set(ByVal value As Integer)
-            SnipSize = value
-        End Set
-    End Property
     Public Property CropWidth As Integer
         Get
             Return SnipSize
@@ -1972,14 +1764,6 @@ Public Module AppSettings
 
     ' 中心X NumericUpDown61
     Public SnipX As Integer
-    Public Property NumberValue61 As Integer
-        Get
-            Return SnipX
-        End Get
-        Set(ByVal value As Integer)
-            SnipX = value
-        End Set
-    End Property
     Public Property CropHorizontal As Integer
         Get
             Return SnipX
@@ -2007,14 +1791,6 @@ Public Module AppSettings
 
     ' 中心Y NumericUpDown62
     Public SnipY As Integer
-    Public Property NumberValue62 As Integer
-        Get
-            Return SnipY
-        End Get
-        Set(ByVal value As Integer)
-            SnipY = value
-        End Set
-    End Property
     Public Property CropVertical As Integer
         Get
             Return SnipY

@@ -601,7 +601,7 @@ LabReStart_1:
         FourthValueSpinner.Value = AppSettings.FourthValue
         SixthValueSpinner.Value = AppSettings.SixthValue
         FifthValueSpinner.Value = AppSettings.FifthValue
-        NumericUpDown10.Value = AppSettings.NumberValue10
+        NumericUpDown10.Value = AppSettings.TextOpacity
         ThirdSelectionComboBox.Text = AppSettings.ThirdSelectionText
 
         FirstOptionCheckBox.Checked = AppSettings.FirstOption
@@ -637,36 +637,36 @@ LabReStart_1:
             ComboBox19.Enabled = False
         End Try
 
-        CheckBox01.Checked = AppSettings.CheckValue01
-        ComboBox02.SelectedIndex = AppSettings.ComboIndex02
+        CheckBox01.Checked = AppSettings.ColorEnabled
+        ComboBox02.SelectedIndex = AppSettings.ColorMode
         ' Only 1 and 2 check a box. A stored 0 leaves both TwentyFifth and TwentySixth as they
         ' were.
-        If AppSettings.ComboIndex02 = 2 Then
+        If AppSettings.ColorMode = 2 Then
             TwentyFifthOptionCheckBox.Checked = True
-        ElseIf AppSettings.ComboIndex02 = 1 Then
+        ElseIf AppSettings.ColorMode = 1 Then
             TwentySixthOptionCheckBox.Checked = True
         End If
 
-        CheckBox04.Checked = AppSettings.CheckValue04
-        CheckBox06.Checked = AppSettings.CheckValue06
-        NumericUpDown05.Value = AppSettings.NumberValue05
-        CheckBox09.Checked = AppSettings.CheckValue09
-        NumericUpDown11.Value = AppSettings.NumberValue11
+        CheckBox04.Checked = AppSettings.FormModeEnabled
+        CheckBox06.Checked = AppSettings.FormModeExtra
+        NumericUpDown05.Value = AppSettings.FormModeValue
+        CheckBox09.Checked = AppSettings.FormMinEnabled
+        NumericUpDown11.Value = AppSettings.FormMinValue
         ' The label shows the stored value followed by a percent sign. Example: 40 gives "低透
         ' 40%".
-        Label13.Text = "低透 " & AppSettings.NumberValue11 & "%"
+        Label13.Text = "低透 " & AppSettings.FormMinValue & "%"
 
         PathTextBox.Text = ""
-        CheckBox21.Checked = AppSettings.CheckValue21
-        CheckBox26.Checked = AppSettings.CheckValue26
-        NumericUpDown20.Value = AppSettings.NumberValue20
-        NumericUpDown23.Value = AppSettings.NumberValue23
-        NumericUpDown28.Value = AppSettings.NumberValue28
-        CheckBox27.Checked = AppSettings.CheckValue27
-        CheckBox35.Checked = AppSettings.CheckValue35
-        NumericUpDown33.Value = AppSettings.NumberValue33
-        CheckBox34.Checked = AppSettings.CheckValue34
-        NumericUpDown36.Value = AppSettings.NumberValue36
+        CheckBox21.Checked = AppSettings.LineEnabled
+        CheckBox26.Checked = AppSettings.LineLoopEnabled
+        NumericUpDown20.Value = AppSettings.TrajectoryNumber
+        NumericUpDown23.Value = AppSettings.LineTimeRatio
+        NumericUpDown28.Value = AppSettings.KakuValue
+        CheckBox27.Checked = AppSettings.KakuEnabled
+        CheckBox35.Checked = AppSettings.LineLoopCountEnabled
+        NumericUpDown33.Value = AppSettings.LineLoopCount
+        CheckBox34.Checked = AppSettings.LineLoopSecondsEnabled
+        NumericUpDown36.Value = AppSettings.LineLoopSeconds
 
         ' The fourth and fifth selection texts are assigned while CheckBox52 is checked. The
         ' box then ends unchecked whatever the defaults set.
@@ -685,9 +685,9 @@ LabReStart_1:
             ComboBox19.Enabled = False
         End Try
 
-        CheckBox44.Checked = AppSettings.CheckValue44
-        NumericUpDown57.Value = AppSettings.NumberValue57
-        CheckBox48.Checked = AppSettings.CheckValue48
+        CheckBox44.Checked = AppSettings.SquareEnabled
+        NumericUpDown57.Value = AppSettings.SlideSeconds
+        CheckBox48.Checked = AppSettings.SlideShowEnabled
 
         ' Items are matched by their text, not their position, so the list order can change. A
         ' SymmetryMode outside 0 to 4 leaves the selection as it was.
@@ -711,13 +711,13 @@ LabReStart_1:
         Next
         Crop4EdgeCheckBox.Checked = AppSettings.Crop4Edge
         CropCenterCheckBox.Checked = AppSettings.CropCenter
-        NumericUpDown66.Value = AppSettings.NumberValue66
-        NumericUpDown65.Value = AppSettings.NumberValue65
-        NumericUpDown63.Value = AppSettings.NumberValue63
-        NumericUpDown64.Value = AppSettings.NumberValue64
-        NumericUpDown61.Value = AppSettings.NumberValue61
-        NumericUpDown62.Value = AppSettings.NumberValue62
-        NumericUpDown60.Value = AppSettings.NumberValue60
+        NumericUpDown66.Value = AppSettings.SnipUp
+        NumericUpDown65.Value = AppSettings.SnipDown
+        NumericUpDown63.Value = AppSettings.SnipLeft
+        NumericUpDown64.Value = AppSettings.SnipRight
+        NumericUpDown61.Value = AppSettings.SnipX
+        NumericUpDown62.Value = AppSettings.SnipY
+        NumericUpDown60.Value = AppSettings.SnipSize
 
         Crop4EdgeCheckBox.BringToFront()
         CropCenterCheckBox.BringToFront()

@@ -372,7 +372,7 @@ Partial Public Class MainForm
         BuildOptionString()
     End Sub
     Private Sub OnSecondValueChanged(ByVal sender As Object, ByVal e As EventArgs) Handles NumericUpDown36.ValueChanged
-        AppSettings.NumberValue36 = CInt(NumericUpDown36.Value)
+        AppSettings.LineLoopSeconds = CInt(NumericUpDown36.Value)
         BuildOptionString()
     End Sub
     Private Sub OnModeCheckChanged(ByVal sender As Object, ByVal e As EventArgs) Handles CheckBox27.CheckedChanged
