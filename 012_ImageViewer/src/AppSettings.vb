@@ -11,14 +11,6 @@ Public Module AppSettings
 
     ' 透過 FirstOptionCheckBox
     Public TransparentEnabled As Boolean
-    Public Property FirstOption As Boolean
-        Get
-            Return TransparentEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            TransparentEnabled = value
-        End Set
-    End Property
     Public Property UseTransparent As Boolean
         Get
             Return TransparentEnabled
@@ -38,14 +30,6 @@ Public Module AppSettings
 
     ' 画面全体 SecondOptionCheckBox
     Public AutoFitEnabled As Boolean
-    Public Property SecondOption As Boolean
-        Get
-            Return AutoFitEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            AutoFitEnabled = value
-        End Set
-    End Property
     Public Property UseFullScreen As Boolean
         Get
             Return AutoFitEnabled
@@ -57,14 +41,6 @@ Public Module AppSettings
 
     ' 時報 ThirdOptionCheckBox
     Public TimeSignalEnabled As Boolean
-    Public Property ThirdOption As Boolean
-        Get
-            Return TimeSignalEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            TimeSignalEnabled = value
-        End Set
-    End Property
     Public Property UseTimeSignal As Boolean
         Get
             Return TimeSignalEnabled
@@ -76,14 +52,6 @@ Public Module AppSettings
 
     ' フェードインアウト FourthOptionCheckBox
     Public FadeInOutEnabled As Boolean
-    Public Property FourthOption As Boolean
-        Get
-            Return FadeInOutEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            FadeInOutEnabled = value
-        End Set
-    End Property
     Public Property UseFadeInOut As Boolean
         Get
             Return FadeInOutEnabled
@@ -95,14 +63,6 @@ Public Module AppSettings
 
     ' 端位置 FifthOptionCheckBox
     Public PositionEnabled As Boolean
-    Public Property FifthOption As Boolean
-        Get
-            Return PositionEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            PositionEnabled = value
-        End Set
-    End Property
     Public Property UseWindowMode As Boolean
         Get
             Return PositionEnabled
@@ -114,14 +74,6 @@ Public Module AppSettings
 
     ' 端位置 SelectionComboBox
     Public PositionName As String = ""
-    Public Property SelectionText As String
-        Get
-            Return PositionName
-        End Get
-        Set(ByVal value As String)
-            PositionName = value
-        End Set
-    End Property
     Public Property WindowMode As String
         Get
             Return PositionName
@@ -141,14 +93,6 @@ Public Module AppSettings
 
     ' 拡大率 SixthOptionCheckBox
     Public ZoomEnabled As Boolean
-    Public Property SixthOption As Boolean
-        Get
-            Return ZoomEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            ZoomEnabled = value
-        End Set
-    End Property
     Public Property UseZoom As Boolean
         Get
             Return ZoomEnabled
@@ -160,14 +104,6 @@ Public Module AppSettings
 
     ' 拡大率 ValueSpinner
     Public ZoomPercent As Integer
-    Public Property FirstValue As Integer
-        Get
-            Return ZoomPercent
-        End Get
-        Set(ByVal value As Integer)
-            ZoomPercent = value
-        End Set
-    End Property
     Public Property ZoomRate As Integer
         Get
             Return ZoomPercent
@@ -179,14 +115,6 @@ Public Module AppSettings
 
     ' 表示時間 SeventhOptionCheckBox
     Public DisplayTimeEnabled As Boolean
-    Public Property SeventhOption As Boolean
-        Get
-            Return DisplayTimeEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            DisplayTimeEnabled = value
-        End Set
-    End Property
     Public Property UseDisplayTime As Boolean
         Get
             Return DisplayTimeEnabled
@@ -198,14 +126,6 @@ Public Module AppSettings
 
     ' 表示時間 SecondValueSpinner
     Public DisplayTimeSeconds As Integer
-    Public Property SecondValue As Integer
-        Get
-            Return DisplayTimeSeconds
-        End Get
-        Set(ByVal value As Integer)
-            DisplayTimeSeconds = value
-        End Set
-    End Property
     Public Property DisplayTime As Integer
         Get
             Return DisplayTimeSeconds
@@ -217,14 +137,6 @@ Public Module AppSettings
 
     ' 透明度 EighthOptionCheckBox
     Public OpacityEnabled As Boolean
-    Public Property EighthOption As Boolean
-        Get
-            Return OpacityEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            OpacityEnabled = value
-        End Set
-    End Property
     Public Property UseOpacity As Boolean
         Get
             Return OpacityEnabled
@@ -244,14 +156,6 @@ Public Module AppSettings
 
     ' 透明度 ThirdValueSpinner
     Public OpacityPercent As Integer
-    Public Property ThirdValue As Integer
-        Get
-            Return OpacityPercent
-        End Get
-        Set(ByVal value As Integer)
-            OpacityPercent = value
-        End Set
-    End Property
     Public Property Opacity As Integer
         Get
             Return OpacityPercent
@@ -271,14 +175,6 @@ Public Module AppSettings
 
     ' 形状 NinthOptionCheckBox
     Public ShapeEnabled As Boolean
-    Public Property NinthOption As Boolean
-        Get
-            Return ShapeEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            ShapeEnabled = value
-        End Set
-    End Property
     Public Property UseClipShape As Boolean
         Get
             Return ShapeEnabled
@@ -298,14 +194,6 @@ Public Module AppSettings
 
     ' 形状 SecondSelectionComboBox
     Public ShapeName As String = ""
-    Public Property SecondSelectionText As String
-        Get
-            Return ShapeName
-        End Get
-        Set(ByVal value As String)
-            ShapeName = value
-        End Set
-    End Property
     Public Property ClipShape As String
         Get
             Return ShapeName
@@ -325,14 +213,6 @@ Public Module AppSettings
 
     ' 大きさ TenthOptionCheckBox
     Public SizeEnabled As Boolean
-    Public Property TenthOption As Boolean
-        Get
-            Return SizeEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            SizeEnabled = value
-        End Set
-    End Property
     Public Property UseSize As Boolean
         Get
             Return SizeEnabled
@@ -344,14 +224,6 @@ Public Module AppSettings
 
     ' 大きさ FourthValueSpinner
     Public SizePercent As Integer
-    Public Property FourthValue As Integer
-        Get
-            Return SizePercent
-        End Get
-        Set(ByVal value As Integer)
-            SizePercent = value
-        End Set
-    End Property
     Public Property SizeValue As Integer
         Get
             Return SizePercent
@@ -363,14 +235,6 @@ Public Module AppSettings
 
     ' 中心位置 EleventhOptionCheckBox
     Public OffsetEnabled As Boolean
-    Public Property EleventhOption As Boolean
-        Get
-            Return OffsetEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            OffsetEnabled = value
-        End Set
-    End Property
     Public Property UsePosition As Boolean
         Get
             Return OffsetEnabled
@@ -382,14 +246,6 @@ Public Module AppSettings
 
     ' 中心位置 X SixthValueSpinner
     Public OffsetX As Integer
-    Public Property SixthValue As Integer
-        Get
-            Return OffsetX
-        End Get
-        Set(ByVal value As Integer)
-            OffsetX = value
-        End Set
-    End Property
     Public Property PositionX As Integer
         Get
             Return OffsetX
@@ -409,14 +265,6 @@ Public Module AppSettings
 
     ' 中心位置 Y FifthValueSpinner
     Public OffsetY As Integer
-    Public Property FifthValue As Integer
-        Get
-            Return OffsetY
-        End Get
-        Set(ByVal value As Integer)
-            OffsetY = value
-        End Set
-    End Property
     Public Property PositionY As Integer
         Get
             Return OffsetY
@@ -436,14 +284,6 @@ Public Module AppSettings
 
     ' 日本語 TwelfthOptionCheckBox
     Public JapaneseStyleLabels As Boolean = True
-    Public Property TwelfthOption As Boolean
-        Get
-            Return JapaneseStyleLabels
-        End Get
-        Set(ByVal value As Boolean)
-            JapaneseStyleLabels = value
-        End Set
-    End Property
 
     ' 時間計測 TwentyFourthOptionCheckBox
     Public MjOptionEnabled As Boolean
@@ -466,14 +306,6 @@ Public Module AppSettings
 
     ' 即保存終了 TwentyThirdOptionCheckBox
     Public SaveEnabled As Boolean
-    Public Property TwentyThirdOption As Boolean
-        Get
-            Return SaveEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            SaveEnabled = value
-        End Set
-    End Property
     Public Property UseSave As Boolean
         Get
             Return SaveEnabled
@@ -497,14 +329,6 @@ Public Module AppSettings
 
     ' 文字 ThirteenthOptionCheckBox
     Public TextEnabled As Boolean
-    Public Property ThirteenthOption As Boolean
-        Get
-            Return TextEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            TextEnabled = value
-        End Set
-    End Property
     Public Property UseText As Boolean
         Get
             Return TextEnabled
@@ -554,28 +378,12 @@ Public Module AppSettings
 
     ' 文字色 ThirdSelectionComboBox
     Public TextColorName As String = ""
-    Public Property ThirdSelectionText As String
-        Get
-            Return TextColorName
-        End Get
-        Set(ByVal value As String)
-            TextColorName = value
-        End Set
-    End Property
 
     ' その番号
     Public TextColorIndex As Integer
 
     ' 色2 FourthSelectionComboBox
     Public ExtraTextA As String = ""
-    Public Property FourthSelectionText As String
-        Get
-            Return ExtraTextA
-        End Get
-        Set(ByVal value As String)
-            ExtraTextA = value
-        End Set
-    End Property
     Public Property TextForeColorName As String
         Get
             Return ExtraTextA
@@ -630,14 +438,6 @@ Public Module AppSettings
 
     ' 色3 FifthSelectionComboBox
     Public ExtraTextB As String = ""
-    Public Property FifthSelectionText As String
-        Get
-            Return ExtraTextB
-        End Get
-        Set(ByVal value As String)
-            ExtraTextB = value
-        End Set
-    End Property
     Public Property TextBackColorName As String
         Get
             Return ExtraTextB
@@ -692,14 +492,6 @@ Public Module AppSettings
 
     ' フォント FifteenthOptionCheckBox
     Public FontEnabled As Boolean
-    Public Property FifteenthOption As Boolean
-        Get
-            Return FontEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            FontEnabled = value
-        End Set
-    End Property
     Public Property UseTextFont As Boolean
         Get
             Return FontEnabled
@@ -757,14 +549,6 @@ Public Module AppSettings
 
     ' 太 SixteenthOptionCheckBox
     Public FontBold As Boolean
-    Public Property SixteenthOption As Boolean
-        Get
-            Return FontBold
-        End Get
-        Set(ByVal value As Boolean)
-            FontBold = value
-        End Set
-    End Property
     Public Property TextBold As Boolean
         Get
             Return FontBold
@@ -784,14 +568,6 @@ Public Module AppSettings
 
     ' 斜 SeventeenthOptionCheckBox
     Public FontItalic As Boolean
-    Public Property SeventeenthOption As Boolean
-        Get
-            Return FontItalic
-        End Get
-        Set(ByVal value As Boolean)
-            FontItalic = value
-        End Set
-    End Property
     Public Property TextItalic As Boolean
         Get
             Return FontItalic
@@ -811,14 +587,6 @@ Public Module AppSettings
 
     ' 線 EighteenthOptionCheckBox
     Public FontUnderline As Boolean
-    Public Property EighteenthOption As Boolean
-        Get
-            Return FontUnderline
-        End Get
-        Set(ByVal value As Boolean)
-            FontUnderline = value
-        End Set
-    End Property
     Public Property TextUnderline As Boolean
         Get
             Return FontUnderline
@@ -841,14 +609,6 @@ Public Module AppSettings
 
     ' 時計 NineteenthOptionCheckBox
     Public ClockEnabled As Boolean
-    Public Property NineteenthOption As Boolean
-        Get
-            Return ClockEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            ClockEnabled = value
-        End Set
-    End Property
     Public Property UseClock As Boolean
         Get
             Return ClockEnabled
@@ -876,14 +636,6 @@ Public Module AppSettings
 
     ' 目盛 TwentiethOptionCheckBox
     Public ClockShowM As Boolean
-    Public Property TwentiethOption As Boolean
-        Get
-            Return ClockShowM
-        End Get
-        Set(ByVal value As Boolean)
-            ClockShowM = value
-        End Set
-    End Property
     Public Property ClockScale As Boolean
         Get
             Return ClockShowM
@@ -911,14 +663,6 @@ Public Module AppSettings
 
     ' 数字 TwentyFirstOptionCheckBox
     Public ClockShowD As Boolean
-    Public Property TwentyFirstOption As Boolean
-        Get
-            Return ClockShowD
-        End Get
-        Set(ByVal value As Boolean)
-            ClockShowD = value
-        End Set
-    End Property
     Public Property ClockDigital As Boolean
         Get
             Return ClockShowD
@@ -946,14 +690,6 @@ Public Module AppSettings
 
     ' 秒 TwentySecondOptionCheckBox
     Public ClockShowB As Boolean
-    Public Property TwentySecondOption As Boolean
-        Get
-            Return ClockShowB
-        End Get
-        Set(ByVal value As Boolean)
-            ClockShowB = value
-        End Set
-    End Property
     Public Property ClockSecondHand As Boolean
         Get
             Return ClockShowB

@@ -583,50 +583,50 @@ LabReStart_1:
     Private Sub LoadOptionsFromSettings()
         Dim ii As Integer
         PathTextBox.Text = " "
-        TwelfthOptionCheckBox.Checked = AppSettings.TwelfthOption
+        TwelfthOptionCheckBox.Checked = AppSettings.JapaneseStyleLabels
         FourteenthOptionCheckBox.Checked = False
-        ' An empty stored SelectionText is written back as "なし", so AppSettings changes even
+        ' An empty stored PositionName is written back as "なし", so AppSettings changes even
         ' though nothing is saved here.
-        If AppSettings.SelectionText = "" Then
-            AppSettings.SelectionText = "なし"
+        If AppSettings.PositionName = "" Then
+            AppSettings.PositionName = "なし"
         End If
 
-        SelectionComboBox.Text = AppSettings.SelectionText
+        SelectionComboBox.Text = AppSettings.PositionName
         ' NumericUpDown.Value raises ArgumentOutOfRangeException for a stored value outside
         ' the control's Minimum to Maximum, and load stops here.
-        ValueSpinner.Value = AppSettings.FirstValue
-        SecondValueSpinner.Value = AppSettings.SecondValue
-        ThirdValueSpinner.Value = AppSettings.ThirdValue
-        SecondSelectionComboBox.Text = AppSettings.SecondSelectionText
-        FourthValueSpinner.Value = AppSettings.FourthValue
-        SixthValueSpinner.Value = AppSettings.SixthValue
-        FifthValueSpinner.Value = AppSettings.FifthValue
+        ValueSpinner.Value = AppSettings.ZoomPercent
+        SecondValueSpinner.Value = AppSettings.DisplayTimeSeconds
+        ThirdValueSpinner.Value = AppSettings.OpacityPercent
+        SecondSelectionComboBox.Text = AppSettings.ShapeName
+        FourthValueSpinner.Value = AppSettings.SizePercent
+        SixthValueSpinner.Value = AppSettings.OffsetX
+        FifthValueSpinner.Value = AppSettings.OffsetY
         NumericUpDown10.Value = AppSettings.TextOpacity
-        ThirdSelectionComboBox.Text = AppSettings.ThirdSelectionText
+        ThirdSelectionComboBox.Text = AppSettings.TextColorName
 
-        FirstOptionCheckBox.Checked = AppSettings.FirstOption
-        SecondOptionCheckBox.Checked = AppSettings.SecondOption
-        ThirdOptionCheckBox.Checked = AppSettings.ThirdOption
-        FourthOptionCheckBox.Checked = AppSettings.FourthOption
-        FifthOptionCheckBox.Checked = AppSettings.FifthOption
-        SixthOptionCheckBox.Checked = AppSettings.SixthOption
-        SeventhOptionCheckBox.Checked = AppSettings.SeventhOption
-        EighthOptionCheckBox.Checked = AppSettings.EighthOption
-        NinthOptionCheckBox.Checked = AppSettings.NinthOption
-        TenthOptionCheckBox.Checked = AppSettings.TenthOption
-        EleventhOptionCheckBox.Checked = AppSettings.EleventhOption
-        ThirteenthOptionCheckBox.Checked = AppSettings.ThirteenthOption
-        FifteenthOptionCheckBox.Checked = AppSettings.FifteenthOption
-        SixteenthOptionCheckBox.Checked = AppSettings.SixteenthOption
-        SeventeenthOptionCheckBox.Checked = AppSettings.SeventeenthOption
-        EighteenthOptionCheckBox.Checked = AppSettings.EighteenthOption
+        FirstOptionCheckBox.Checked = AppSettings.TransparentEnabled
+        SecondOptionCheckBox.Checked = AppSettings.AutoFitEnabled
+        ThirdOptionCheckBox.Checked = AppSettings.TimeSignalEnabled
+        FourthOptionCheckBox.Checked = AppSettings.FadeInOutEnabled
+        FifthOptionCheckBox.Checked = AppSettings.PositionEnabled
+        SixthOptionCheckBox.Checked = AppSettings.ZoomEnabled
+        SeventhOptionCheckBox.Checked = AppSettings.DisplayTimeEnabled
+        EighthOptionCheckBox.Checked = AppSettings.OpacityEnabled
+        NinthOptionCheckBox.Checked = AppSettings.ShapeEnabled
+        TenthOptionCheckBox.Checked = AppSettings.SizeEnabled
+        EleventhOptionCheckBox.Checked = AppSettings.OffsetEnabled
+        ThirteenthOptionCheckBox.Checked = AppSettings.TextEnabled
+        FifteenthOptionCheckBox.Checked = AppSettings.FontEnabled
+        SixteenthOptionCheckBox.Checked = AppSettings.FontBold
+        SeventeenthOptionCheckBox.Checked = AppSettings.FontItalic
+        EighteenthOptionCheckBox.Checked = AppSettings.FontUnderline
 
         StatusLabel.Text = AppSettings.SelectedFontName
-        NineteenthOptionCheckBox.Checked = AppSettings.NineteenthOption
-        TwentySecondOptionCheckBox.Checked = AppSettings.TwentySecondOption
-        TwentiethOptionCheckBox.Checked = AppSettings.TwentiethOption
-        TwentyFirstOptionCheckBox.Checked = AppSettings.TwentyFirstOption
-        TwentyThirdOptionCheckBox.Checked = AppSettings.TwentyThirdOption
+        NineteenthOptionCheckBox.Checked = AppSettings.ClockEnabled
+        TwentySecondOptionCheckBox.Checked = AppSettings.ClockShowB
+        TwentiethOptionCheckBox.Checked = AppSettings.ClockShowM
+        TwentyFirstOptionCheckBox.Checked = AppSettings.ClockShowD
+        TwentyThirdOptionCheckBox.Checked = AppSettings.SaveEnabled
         CheckBox17.Checked = AppSettings.UseSubScreen
         ' An invalid stored sub-screen index falls back to the first entry and disables the
         ' list.
@@ -671,8 +671,8 @@ LabReStart_1:
         ' The fourth and fifth selection texts are assigned while CheckBox52 is checked. The
         ' box then ends unchecked whatever the defaults set.
         CheckBox52.Checked = True
-        FourthSelectionComboBox.Text = AppSettings.FourthSelectionText
-        FifthSelectionComboBox.Text = AppSettings.FifthSelectionText
+        FourthSelectionComboBox.Text = AppSettings.ExtraTextA
+        FifthSelectionComboBox.Text = AppSettings.ExtraTextB
         CheckBox52.Checked = False
         ' The sub-screen list is enabled only when using a sub-screen is stored as on.
         CheckBox17.Checked = AppSettings.UseSubScreen
