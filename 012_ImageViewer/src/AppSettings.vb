@@ -1102,14 +1102,6 @@ Public Module AppSettings
             LineLoopCount = value
         End Set
     End Property
-    Public Property GroupValue As Integer
-        Get
-            Return LineLoopCount
-        End Get
-        Set(ByVal value As Integer)
-            LineLoopCount = value
-        End Set
-    End Property
 
     ' 秒 CheckBox34
     Public LineLoopSecondsEnabled As Boolean

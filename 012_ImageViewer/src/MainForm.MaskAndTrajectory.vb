@@ -368,7 +368,7 @@ Partial Public Class MainForm
         BuildOptionString()
     End Sub
     Private Sub OnGroupValueChanged(ByVal sender As Object, ByVal e As EventArgs) Handles NumericUpDown33.ValueChanged
-        AppSettings.GroupValue = CInt(NumericUpDown33.Value)
+        AppSettings.LineLoopCount = CInt(NumericUpDown33.Value)
         BuildOptionString()
     End Sub
     Private Sub OnSecondValueChanged(ByVal sender As Object, ByVal e As EventArgs) Handles NumericUpDown36.ValueChanged
