@@ -1045,14 +1045,6 @@ Public Module AppSettings
             LineTimeRatio = value
         End Set
     End Property
-    Public Property RepeatCount As Integer
-        Get
-            Return LineTimeRatio
-        End Get
-        Set(ByVal value As Integer)
-            LineTimeRatio = value
-        End Set
-    End Property
 
     ' 繰り返し CheckBox26
     Public LineLoopEnabled As Boolean
@@ -1083,14 +1075,6 @@ Public Module AppSettings
             LineLoopCountEnabled = value
         End Set
     End Property
-    Public Property OneWay As Boolean
-        Get
-            Return LineLoopCountEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            LineLoopCountEnabled = value
-        End Set
-    End Property
 
     ' 繰り返し回数 NumericUpDown33
     Public LineLoopCount As Integer
@@ -1106,14 +1090,6 @@ Public Module AppSettings
     ' 秒 CheckBox34
     Public LineLoopSecondsEnabled As Boolean
     Public Property TrajectoryRepeatBySeconds As Boolean
-        Get
-            Return LineLoopSecondsEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            LineLoopSecondsEnabled = value
-        End Set
-    End Property
-    Public Property RoundTrip As Boolean
         Get
             Return LineLoopSecondsEnabled
         End Get

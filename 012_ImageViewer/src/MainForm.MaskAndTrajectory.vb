@@ -344,14 +344,14 @@ Partial Public Class MainForm
         BuildOptionString()
     End Sub
     Private Sub OnCountValueChanged(ByVal sender As Object, ByVal e As EventArgs) Handles NumericUpDown23.ValueChanged
-        AppSettings.RepeatCount = CInt(NumericUpDown23.Value)
+        AppSettings.LineTimeRatio = CInt(NumericUpDown23.Value)
         BuildOptionString()
     End Sub
     Private Sub OnInfiniteCheckChanged(ByVal sender As Object, ByVal e As EventArgs) Handles CheckBox35.CheckedChanged
-        AppSettings.OneWay = CheckBox35.Checked
-        Panel39.Enabled = AppSettings.OneWay
-        If AppSettings.OneWay Then
-            ' OneWay and RoundTrip exclude each other. Clearing the other box runs its own
+        AppSettings.LineLoopCountEnabled = CheckBox35.Checked
+        Panel39.Enabled = AppSettings.LineLoopCountEnabled
+        If AppSettings.LineLoopCountEnabled Then
+            ' The count and seconds limits exclude each other. Clearing the other box runs its own
             ' handler, which updates its panel and the button text.
             CheckBox34.Checked = False
         End If
@@ -359,9 +359,9 @@ Partial Public Class MainForm
         BuildOptionString()
     End Sub
     Private Sub OnLimitCheckChanged(ByVal sender As Object, ByVal e As EventArgs) Handles CheckBox34.CheckedChanged
-        AppSettings.RoundTrip = CheckBox34.Checked
-        Panel40.Enabled = AppSettings.RoundTrip
-        If AppSettings.RoundTrip Then
+        AppSettings.LineLoopSecondsEnabled = CheckBox34.Checked
+        Panel40.Enabled = AppSettings.LineLoopSecondsEnabled
+        If AppSettings.LineLoopSecondsEnabled Then
             CheckBox35.Checked = False
         End If
         UpdateRepeatButtonText()
@@ -553,7 +553,7 @@ L_99:
         If Not CheckBox26.Checked Then
             CheckBox26.Text = "繰り返し"
         Else
-            ' "無限" is shown only when repeat is on and neither OneWay nor RoundTrip is
+            ' "無限" is shown only when repeat is on and neither the 回 nor the 秒 box is
             ' checked.
             If Not CheckBox35.Checked And Not CheckBox34.Checked Then
                 CheckBox26.Text = "繰り返し　無限"
