@@ -343,11 +343,11 @@ Partial Public Class MainForm
         UpdateRepeatButtonText()
         BuildOptionString()
     End Sub
-    Private Sub OnCountValueChanged(ByVal sender As Object, ByVal e As EventArgs) Handles NumericUpDown23.ValueChanged
+    Private Sub OnTimeRatioChanged(ByVal sender As Object, ByVal e As EventArgs) Handles NumericUpDown23.ValueChanged
         AppSettings.LineTimeRatio = CInt(NumericUpDown23.Value)
         BuildOptionString()
     End Sub
-    Private Sub OnInfiniteCheckChanged(ByVal sender As Object, ByVal e As EventArgs) Handles CheckBox35.CheckedChanged
+    Private Sub OnLoopCountCheckChanged(ByVal sender As Object, ByVal e As EventArgs) Handles CheckBox35.CheckedChanged
         AppSettings.LineLoopCountEnabled = CheckBox35.Checked
         Panel39.Enabled = AppSettings.LineLoopCountEnabled
         If AppSettings.LineLoopCountEnabled Then
@@ -358,7 +358,7 @@ Partial Public Class MainForm
         UpdateRepeatButtonText()
         BuildOptionString()
     End Sub
-    Private Sub OnLimitCheckChanged(ByVal sender As Object, ByVal e As EventArgs) Handles CheckBox34.CheckedChanged
+    Private Sub OnLoopSecondsCheckChanged(ByVal sender As Object, ByVal e As EventArgs) Handles CheckBox34.CheckedChanged
         AppSettings.LineLoopSecondsEnabled = CheckBox34.Checked
         Panel40.Enabled = AppSettings.LineLoopSecondsEnabled
         If AppSettings.LineLoopSecondsEnabled Then
@@ -367,11 +367,11 @@ Partial Public Class MainForm
         UpdateRepeatButtonText()
         BuildOptionString()
     End Sub
-    Private Sub OnGroupValueChanged(ByVal sender As Object, ByVal e As EventArgs) Handles NumericUpDown33.ValueChanged
+    Private Sub OnLoopCountChanged(ByVal sender As Object, ByVal e As EventArgs) Handles NumericUpDown33.ValueChanged
         AppSettings.LineLoopCount = CInt(NumericUpDown33.Value)
         BuildOptionString()
     End Sub
-    Private Sub OnSecondValueChanged(ByVal sender As Object, ByVal e As EventArgs) Handles NumericUpDown36.ValueChanged
+    Private Sub OnLoopSecondsChanged(ByVal sender As Object, ByVal e As EventArgs) Handles NumericUpDown36.ValueChanged
         AppSettings.LineLoopSeconds = CInt(NumericUpDown36.Value)
         BuildOptionString()
     End Sub
