@@ -63,16 +63,16 @@ Partial Public Class MainForm
 
 
     'ショートカット短切を作る
-    Private Sub WriteShortcut(ByVal us_line As String, ByVal hf_line As String, _
-    ByVal fold0 As String, ByVal mode0 As String, ByVal title As String)
+    Private Sub WriteShortcut(ByVal workingFolder As String, ByVal targetPath As String, _
+    ByVal linkName As String, ByVal arguments As String, ByVal title As String)
 
-        Dim sk_line As String
+        Dim description As String
 
         ' Some branches below overwrite _imagePath, so the original is kept here and restored on
         ' every exit after this point.
-        Dim msg_line As String = _imagePath
+        Dim savedImagePath As String = _imagePath
 
-        sk_line = "ここに画像ファイルを" & vbCrLf & "ドラッグドロップ"
+        description = "ここに画像ファイルを" & vbCrLf & "ドラッグドロップ"
         OpenCount += 1
         CommandLog.ShowProgress()
 
@@ -95,25 +95,25 @@ Partial Public Class MainForm
 
 
         Dim fol As String
-        fol = us_line
+        fol = workingFolder
         Dim shortcut_file_name As String
         shortcut_file_name = IO.Path.GetFileName(title)
 
         If shortcut_file_name = "クリスタル.PicList" Then
             ICO = Application.StartupPath & "\アクリル1.ico"
 
-            sk_line = ""
+            description = ""
 
             Dim i As Integer
-            ' The title is prefixed only when mode0 contains no backslash.
-            i = InStr(mode0, "\")
+            ' The title is prefixed only when arguments contains no backslash.
+            i = InStr(arguments, "\")
             If i <= 0 Then
-                mode0 = title & " " & mode0
+                arguments = title & " " & arguments
             End If
 
         ElseIf title = "画像も" Then
             ICO = CStr(CreateIconFile())
-            sk_line = "この画像を" & vbCrLf & "加工して表示"
+            description = "この画像を" & vbCrLf & "加工して表示"
 
 
         ElseIf title <> "" Then
@@ -132,12 +132,12 @@ Partial Public Class MainForm
                     End If
                 ElseIf ext.ToLower = ".giflist" Or ext.ToLower = ".piclist" Then
                     ICO = IO.Path.GetDirectoryName(ICO) & "\gif4.ico"
-                    sk_line = ""
+                    description = ""
 
                 Else
                     _imagePath = title
                     ICO = CStr(CreateIconFile())
-                    sk_line = "この画像を" & vbCrLf & "加工して表示"
+                    description = "この画像を" & vbCrLf & "加工して表示"
                 End If
             ElseIf System.IO.Directory.Exists(title) = True Then
                 _imagePath = title
@@ -150,30 +150,31 @@ Partial Public Class MainForm
         If IO.File.Exists(ICO) = False AndAlso System.IO.Directory.Exists(title) = False Then
             MsgBox("実行に必要なファイルがありません a")
             _iconSetting = "iconなし"
-            _imagePath = msg_line
+            _imagePath = savedImagePath
             Exit Sub
         End If
         ' These modes always use the viewer's own first icon (",0" is the icon index) and no
         ' description, overriding the choices above.
-        If Mid(mode0, 1, 4) = "/落書き" Then
+        If Mid(arguments, 1, 4) = "/落書き" Then
             ICO = _viewerPath & ",0"
-            sk_line = ""
+            description = ""
 
         End If
-        If Mid(mode0, 1, 3) = "/AD" Then
+        If Mid(arguments, 1, 3) = "/AD" Then
             ICO = _viewerPath & ",0"
-            sk_line = ""
+            description = ""
 
         End If
 
         Dim short_cut_file_name As String
-        short_cut_file_name = IO.Path.GetFileNameWithoutExtension(fold0)
+        short_cut_file_name = IO.Path.GetFileNameWithoutExtension(linkName)
         Dim WshShell As Object
         WshShell = CreateObject("WScript.Shell")
 
         Dim LnkPath As String
-        ' The link goes into the folder of fold0 (us_line if it has none), under its base name.
-        Dim lnkFolder As String = IO.Path.GetDirectoryName(fold0)
+        ' The link goes into the folder of linkName (workingFolder if it has none), under its base
+        ' name.
+        Dim lnkFolder As String = IO.Path.GetDirectoryName(linkName)
         If lnkFolder = "" Then lnkFolder = fol
         LnkPath = IO.Path.Combine(lnkFolder, short_cut_file_name & ".lnk")
 
@@ -181,12 +182,12 @@ Partial Public Class MainForm
         fi = WshShell.createshortcut(LnkPath)
         Try
             With fi
-                .targetpath = hf_line
-                .arguments = mode0
+                .targetpath = targetPath
+                .arguments = arguments
                 ' 1 is the normal window state.
                 .windowstyle = 1
                 .Iconlocation = ICO
-                .description = sk_line
+                .description = description
                 .WorkingDirectory = fol
                 .save()
             End With
@@ -196,20 +197,20 @@ Partial Public Class MainForm
         Catch ex As Exception
             _iconSetting = "失敗"
         End Try
-        _imagePath = msg_line
+        _imagePath = savedImagePath
 
     End Sub
 
 
-    Private Sub PlayResultSound(ByVal us_line As String, ByVal hf_line As String)
+    Private Sub PlayResultSound(ByVal expectedTarget As String, ByVal expectedArguments As String)
 
         Dim period As String
         Dim path As String
         Dim Hiduke As Boolean
         Dim sounddone As Boolean = False
 
-        ' sounddone marks failure. Success needs the read-back target to equal us_line and
-        ' PendingCommand to equal the argument string hf_line.
+        ' sounddone marks failure. Success needs the read-back target to equal expectedTarget and
+        ' PendingCommand to equal the argument string expectedArguments.
         If _iconSetting = "失敗" Then
             sounddone = True
         ElseIf _iconSetting = "iconなし" Then
@@ -218,11 +219,11 @@ Partial Public Class MainForm
             Call ReadShortcut(_iconSetting, path, period, Hiduke)
         End If
 
-        If path <> us_line Then
+        If path <> expectedTarget Then
             sounddone = True
         End If
 
-        If PendingCommand <> hf_line Then
+        If PendingCommand <> expectedArguments Then
             sounddone = True
         End If
         If sounddone = True Then
