@@ -717,7 +717,7 @@ Partial Public Class MainForm
         strLink1 = SaveFileDialog.FileName
         WriteShortcut(sDesktop1, sオプションPlayer1, strLink1, _commandArgument, "画像なし")
         ' With "iconなし" the shortcut is still written, but the final call is skipped.
-        If _iconSetting = "iconなし" Then
+        If _shortcutResult = "iconなし" Then
             Exit Sub
         End If
         Call PlayResultSound(sオプションPlayer1, _commandArgument)

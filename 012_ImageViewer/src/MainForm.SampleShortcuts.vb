@@ -47,7 +47,7 @@ Partial Public Class MainForm
                 iconPath = System.IO.Path.GetDirectoryName(Application.StartupPath) & "\Data\" & piclistIcon2
                 If Not File.Exists(iconPath) Then
                     MsgBox("実行に必要なファイルがありません b")
-                    _iconSetting = "iconなし"
+                    _shortcutResult = "iconなし"
                     CommandLog.Close()
                     Exit Sub
                 End If
@@ -630,7 +630,7 @@ Partial Public Class MainForm
                 visibleDir = System.IO.Path.GetDirectoryName(Application.StartupPath) & "\Data\" & piclistIcon
                 If Not File.Exists(visibleDir) Then
                     MsgBox("実行に必要なファイルがありません c")
-                    _iconSetting = "iconなし"
+                    _shortcutResult = "iconなし"
                     Exit Sub
                 End If
             End If

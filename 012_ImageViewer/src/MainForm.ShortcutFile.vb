@@ -87,7 +87,7 @@ Partial Public Class MainForm
                 ICO = IO.Path.GetDirectoryName(Application.StartupPath) & "\Data\半透明Option.ico"
                 If IO.File.Exists(ICO) <> True Then
                     MsgBox("実行に必要なファイルがありません")
-                    _iconSetting = "iconなし"
+                    _shortcutResult = "iconなし"
                     Exit Sub
                 End If
             End If
@@ -149,7 +149,7 @@ Partial Public Class MainForm
         ' icon.
         If IO.File.Exists(ICO) = False AndAlso System.IO.Directory.Exists(title) = False Then
             MsgBox("実行に必要なファイルがありません a")
-            _iconSetting = "iconなし"
+            _shortcutResult = "iconなし"
             _imagePath = savedImagePath
             Exit Sub
         End If
@@ -191,11 +191,11 @@ Partial Public Class MainForm
                 .WorkingDirectory = fol
                 .save()
             End With
-            ' _iconSetting carries the outcome to PlayResultSound: the link path on success, "失敗"
-            ' on failure.
-            _iconSetting = LnkPath
+            ' _shortcutResult carries the outcome to PlayResultSound: the link path on success,
+            ' "失敗" on failure.
+            _shortcutResult = LnkPath
         Catch ex As Exception
-            _iconSetting = "失敗"
+            _shortcutResult = "失敗"
         End Try
         _imagePath = savedImagePath
 
@@ -211,12 +211,12 @@ Partial Public Class MainForm
 
         ' sounddone marks failure. Success needs the read-back target to equal expectedTarget and
         ' PendingCommand to equal the argument string expectedArguments.
-        If _iconSetting = "失敗" Then
+        If _shortcutResult = "失敗" Then
             sounddone = True
-        ElseIf _iconSetting = "iconなし" Then
+        ElseIf _shortcutResult = "iconなし" Then
             sounddone = True
         Else
-            Call ReadShortcut(_iconSetting, path, period, Hiduke)
+            Call ReadShortcut(_shortcutResult, path, period, Hiduke)
         End If
 
         If path <> expectedTarget Then

@@ -209,7 +209,7 @@ Partial Public Class MainForm
     ''' </summary>
     Private _currentFilePath As String
     Private _viewerPath As String
-    Public _iconSetting As String
+    Public _shortcutResult As String
     Public PendingCommand As String
     Public _imagePath As String
     ''' <summary>
