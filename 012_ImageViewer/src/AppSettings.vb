@@ -11,14 +11,6 @@ Public Module AppSettings
 
     ' 透過 FirstOptionCheckBox
     Public TransparentEnabled As Boolean
-    Public Property FirstOption As Boolean
-        Get
-            Return TransparentEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            TransparentEnabled = value
-        End Set
-    End Property
     Public Property UseTransparent As Boolean
         Get
             Return TransparentEnabled
@@ -38,14 +30,6 @@ Public Module AppSettings
 
     ' 画面全体 SecondOptionCheckBox
     Public AutoFitEnabled As Boolean
-    Public Property SecondOption As Boolean
-        Get
-            Return AutoFitEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            AutoFitEnabled = value
-        End Set
-    End Property
     Public Property UseFullScreen As Boolean
         Get
             Return AutoFitEnabled
@@ -57,14 +41,6 @@ Public Module AppSettings
 
     ' 時報 ThirdOptionCheckBox
     Public TimeSignalEnabled As Boolean
-    Public Property ThirdOption As Boolean
-        Get
-            Return TimeSignalEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            TimeSignalEnabled = value
-        End Set
-    End Property
     Public Property UseTimeSignal As Boolean
         Get
             Return TimeSignalEnabled
@@ -76,14 +52,6 @@ Public Module AppSettings
 
     ' フェードインアウト FourthOptionCheckBox
     Public FadeInOutEnabled As Boolean
-    Public Property FourthOption As Boolean
-        Get
-            Return FadeInOutEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            FadeInOutEnabled = value
-        End Set
-    End Property
     Public Property UseFadeInOut As Boolean
         Get
             Return FadeInOutEnabled
@@ -95,14 +63,6 @@ Public Module AppSettings
 
     ' 端位置 FifthOptionCheckBox
     Public PositionEnabled As Boolean
-    Public Property FifthOption As Boolean
-        Get
-            Return PositionEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            PositionEnabled = value
-        End Set
-    End Property
     Public Property UseWindowMode As Boolean
         Get
             Return PositionEnabled
@@ -114,14 +74,6 @@ Public Module AppSettings
 
     ' 端位置 SelectionComboBox
     Public PositionName As String = ""
-    Public Property SelectionText As String
-        Get
-            Return PositionName
-        End Get
-        Set(ByVal value As String)
-            PositionName = value
-        End Set
-    End Property
     Public Property WindowMode As String
         Get
             Return PositionName
@@ -141,14 +93,6 @@ Public Module AppSettings
 
     ' 拡大率 SixthOptionCheckBox
     Public ZoomEnabled As Boolean
-    Public Property SixthOption As Boolean
-        Get
-            Return ZoomEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            ZoomEnabled = value
-        End Set
-    End Property
     Public Property UseZoom As Boolean
         Get
             Return ZoomEnabled
@@ -160,14 +104,6 @@ Public Module AppSettings
 
     ' 拡大率 ValueSpinner
     Public ZoomPercent As Integer
-    Public Property FirstValue As Integer
-        Get
-            Return ZoomPercent
-        End Get
-        Set(ByVal value As Integer)
-            ZoomPercent = value
-        End Set
-    End Property
     Public Property ZoomRate As Integer
         Get
             Return ZoomPercent
@@ -179,14 +115,6 @@ Public Module AppSettings
 
     ' 表示時間 SeventhOptionCheckBox
     Public DisplayTimeEnabled As Boolean
-    Public Property SeventhOption As Boolean
-        Get
-            Return DisplayTimeEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            DisplayTimeEnabled = value
-        End Set
-    End Property
     Public Property UseDisplayTime As Boolean
         Get
             Return DisplayTimeEnabled
@@ -198,14 +126,6 @@ Public Module AppSettings
 
     ' 表示時間 SecondValueSpinner
     Public DisplayTimeSeconds As Integer
-    Public Property SecondValue As Integer
-        Get
-            Return DisplayTimeSeconds
-        End Get
-        Set(ByVal value As Integer)
-            DisplayTimeSeconds = value
-        End Set
-    End Property
     Public Property DisplayTime As Integer
         Get
             Return DisplayTimeSeconds
@@ -217,14 +137,6 @@ Public Module AppSettings
 
     ' 透明度 EighthOptionCheckBox
     Public OpacityEnabled As Boolean
-    Public Property EighthOption As Boolean
-        Get
-            Return OpacityEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            OpacityEnabled = value
-        End Set
-    End Property
     Public Property UseOpacity As Boolean
         Get
             Return OpacityEnabled
@@ -244,14 +156,6 @@ Public Module AppSettings
 
     ' 透明度 ThirdValueSpinner
     Public OpacityPercent As Integer
-    Public Property ThirdValue As Integer
-        Get
-            Return OpacityPercent
-        End Get
-        Set(ByVal value As Integer)
-            OpacityPercent = value
-        End Set
-    End Property
     Public Property Opacity As Integer
         Get
             Return OpacityPercent
@@ -271,14 +175,6 @@ Public Module AppSettings
 
     ' 形状 NinthOptionCheckBox
     Public ShapeEnabled As Boolean
-    Public Property NinthOption As Boolean
-        Get
-            Return ShapeEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            ShapeEnabled = value
-        End Set
-    End Property
     Public Property UseClipShape As Boolean
         Get
             Return ShapeEnabled
@@ -298,14 +194,6 @@ Public Module AppSettings
 
     ' 形状 SecondSelectionComboBox
     Public ShapeName As String = ""
-    Public Property SecondSelectionText As String
-        Get
-            Return ShapeName
-        End Get
-        Set(ByVal value As String)
-            ShapeName = value
-        End Set
-    End Property
     Public Property ClipShape As String
         Get
             Return ShapeName
@@ -325,14 +213,6 @@ Public Module AppSettings
 
     ' 大きさ TenthOptionCheckBox
     Public SizeEnabled As Boolean
-    Public Property TenthOption As Boolean
-        Get
-            Return SizeEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            SizeEnabled = value
-        End Set
-    End Property
     Public Property UseSize As Boolean
         Get
             Return SizeEnabled
@@ -344,14 +224,6 @@ Public Module AppSettings
 
     ' 大きさ FourthValueSpinner
     Public SizePercent As Integer
-    Public Property FourthValue As Integer
-        Get
-            Return SizePercent
-        End Get
-        Set(ByVal value As Integer)
-            SizePercent = value
-        End Set
-    End Property
     Public Property SizeValue As Integer
         Get
             Return SizePercent
@@ -363,14 +235,6 @@ Public Module AppSettings
 
     ' 中心位置 EleventhOptionCheckBox
     Public OffsetEnabled As Boolean
-    Public Property EleventhOption As Boolean
-        Get
-            Return OffsetEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            OffsetEnabled = value
-        End Set
-    End Property
     Public Property UsePosition As Boolean
         Get
             Return OffsetEnabled
@@ -382,14 +246,6 @@ Public Module AppSettings
 
     ' 中心位置 X SixthValueSpinner
     Public OffsetX As Integer
-    Public Property SixthValue As Integer
-        Get
-            Return OffsetX
-        End Get
-        Set(ByVal value As Integer)
-            OffsetX = value
-        End Set
-    End Property
     Public Property PositionX As Integer
         Get
             Return OffsetX
@@ -409,14 +265,6 @@ Public Module AppSettings
 
     ' 中心位置 Y FifthValueSpinner
     Public OffsetY As Integer
-    Public Property FifthValue As Integer
-        Get
-            Return OffsetY
-        End Get
-        Set(ByVal value As Integer)
-            OffsetY = value
-        End Set
-    End Property
     Public Property PositionY As Integer
         Get
             Return OffsetY
@@ -436,14 +284,6 @@ Public Module AppSettings
 
     ' 日本語 TwelfthOptionCheckBox
     Public JapaneseStyleLabels As Boolean = True
-    Public Property TwelfthOption As Boolean
-        Get
-            Return JapaneseStyleLabels
-        End Get
-        Set(ByVal value As Boolean)
-            JapaneseStyleLabels = value
-        End Set
-    End Property
 
     ' 時間計測 TwentyFourthOptionCheckBox
     Public MjOptionEnabled As Boolean
@@ -466,14 +306,6 @@ Public Module AppSettings
 
     ' 即保存終了 TwentyThirdOptionCheckBox
     Public SaveEnabled As Boolean
-    Public Property TwentyThirdOption As Boolean
-        Get
-            Return SaveEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            SaveEnabled = value
-        End Set
-    End Property
     Public Property UseSave As Boolean
         Get
             Return SaveEnabled
@@ -497,14 +329,6 @@ Public Module AppSettings
 
     ' 文字 ThirteenthOptionCheckBox
     Public TextEnabled As Boolean
-    Public Property ThirteenthOption As Boolean
-        Get
-            Return TextEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            TextEnabled = value
-        End Set
-    End Property
     Public Property UseText As Boolean
         Get
             Return TextEnabled
@@ -551,39 +375,15 @@ Public Module AppSettings
 
     ' 文字透明度 NumericUpDown10
     Public TextOpacity As Integer
-    Public Property NumberValue10 As Integer
-        Get
-            Return TextOpacity
-        End Get
-        Set(ByVal value As Integer)
-            TextOpacity = value
-        End Set
-    End Property
 
     ' 文字色 ThirdSelectionComboBox
     Public TextColorName As String = ""
-    Public Property ThirdSelectionText As String
-        Get
-            Return TextColorName
-        End Get
-        Set(ByVal value As String)
-            TextColorName = value
-        End Set
-    End Property
 
     ' その番号
     Public TextColorIndex As Integer
 
     ' 色2 FourthSelectionComboBox
     Public ExtraTextA As String = ""
-    Public Property FourthSelectionText As String
-        Get
-            Return ExtraTextA
-        End Get
-        Set(ByVal value As String)
-            ExtraTextA = value
-        End Set
-    End Property
     Public Property TextForeColorName As String
         Get
             Return ExtraTextA
@@ -638,14 +438,6 @@ Public Module AppSettings
 
     ' 色3 FifthSelectionComboBox
     Public ExtraTextB As String = ""
-    Public Property FifthSelectionText As String
-        Get
-            Return ExtraTextB
-        End Get
-        Set(ByVal value As String)
-            ExtraTextB = value
-        End Set
-    End Property
     Public Property TextBackColorName As String
         Get
             Return ExtraTextB
@@ -700,14 +492,6 @@ Public Module AppSettings
 
     ' フォント FifteenthOptionCheckBox
     Public FontEnabled As Boolean
-    Public Property FifteenthOption As Boolean
-        Get
-            Return FontEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            FontEnabled = value
-        End Set
-    End Property
     Public Property UseTextFont As Boolean
         Get
             Return FontEnabled
@@ -765,14 +549,6 @@ Public Module AppSettings
 
     ' 太 SixteenthOptionCheckBox
     Public FontBold As Boolean
-    Public Property SixteenthOption As Boolean
-        Get
-            Return FontBold
-        End Get
-        Set(ByVal value As Boolean)
-            FontBold = value
-        End Set
-    End Property
     Public Property TextBold As Boolean
         Get
             Return FontBold
@@ -792,14 +568,6 @@ Public Module AppSettings
 
     ' 斜 SeventeenthOptionCheckBox
     Public FontItalic As Boolean
-    Public Property SeventeenthOption As Boolean
-        Get
-            Return FontItalic
-        End Get
-        Set(ByVal value As Boolean)
-            FontItalic = value
-        End Set
-    End Property
     Public Property TextItalic As Boolean
         Get
             Return FontItalic
@@ -819,14 +587,6 @@ Public Module AppSettings
 
     ' 線 EighteenthOptionCheckBox
     Public FontUnderline As Boolean
-    Public Property EighteenthOption As Boolean
-        Get
-            Return FontUnderline
-        End Get
-        Set(ByVal value As Boolean)
-            FontUnderline = value
-        End Set
-    End Property
     Public Property TextUnderline As Boolean
         Get
             Return FontUnderline
@@ -849,14 +609,6 @@ Public Module AppSettings
 
     ' 時計 NineteenthOptionCheckBox
     Public ClockEnabled As Boolean
-    Public Property NineteenthOption As Boolean
-        Get
-            Return ClockEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            ClockEnabled = value
-        End Set
-    End Property
     Public Property UseClock As Boolean
         Get
             Return ClockEnabled
@@ -884,14 +636,6 @@ Public Module AppSettings
 
     ' 目盛 TwentiethOptionCheckBox
     Public ClockShowM As Boolean
-    Public Property TwentiethOption As Boolean
-        Get
-            Return ClockShowM
-        End Get
-        Set(ByVal value As Boolean)
-            ClockShowM = value
-        End Set
-    End Property
     Public Property ClockScale As Boolean
         Get
             Return ClockShowM
@@ -919,14 +663,6 @@ Public Module AppSettings
 
     ' 数字 TwentyFirstOptionCheckBox
     Public ClockShowD As Boolean
-    Public Property TwentyFirstOption As Boolean
-        Get
-            Return ClockShowD
-        End Get
-        Set(ByVal value As Boolean)
-            ClockShowD = value
-        End Set
-    End Property
     Public Property ClockDigital As Boolean
         Get
             Return ClockShowD
@@ -954,14 +690,6 @@ Public Module AppSettings
 
     ' 秒 TwentySecondOptionCheckBox
     Public ClockShowB As Boolean
-    Public Property TwentySecondOption As Boolean
-        Get
-            Return ClockShowB
-        End Get
-        Set(ByVal value As Boolean)
-            ClockShowB = value
-        End Set
-    End Property
     Public Property ClockSecondHand As Boolean
         Get
             Return ClockShowB
@@ -993,14 +721,6 @@ Public Module AppSettings
 
     ' 色合い CheckBox01
     Public ColorEnabled As Boolean
-    Public Property CheckValue01 As Boolean
-        Get
-            Return ColorEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            ColorEnabled = value
-        End Set
-    End Property
     Public Property UseColorFilter As Boolean
         Get
             Return ColorEnabled
@@ -1028,14 +748,6 @@ Public Module AppSettings
 
     ' 0 通常色, 1 白黒, 2 セピア, 3～7 パレット1～5
     Public ColorMode As Integer
-    Public Property ComboIndex02 As Integer
-        Get
-            Return ColorMode
-        End Get
-        Set(ByVal value As Integer)
-            ColorMode = value
-        End Set
-    End Property
     Public Property ColorFilterIndex As Integer
         Get
             Return ColorMode
@@ -1135,14 +847,6 @@ Public Module AppSettings
 
     ' 型 CheckBox04
     Public FormModeEnabled As Boolean
-    Public Property CheckValue04 As Boolean
-        Get
-            Return FormModeEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            FormModeEnabled = value
-        End Set
-    End Property
     Public Property UseClockType As Boolean
         Get
             Return FormModeEnabled
@@ -1170,14 +874,6 @@ Public Module AppSettings
 
     ' 型反転 CheckBox06
     Public FormModeExtra As Boolean
-    Public Property CheckValue06 As Boolean
-        Get
-            Return FormModeExtra
-        End Get
-        Set(ByVal value As Boolean)
-            FormModeExtra = value
-        End Set
-    End Property
     Public Property ClockTypeAlternate As Boolean
         Get
             Return FormModeExtra
@@ -1197,14 +893,6 @@ Public Module AppSettings
 
     ' 型番号 NumericUpDown05
     Public FormModeValue As Integer
-    Public Property NumberValue05 As Integer
-        Get
-            Return FormModeValue
-        End Get
-        Set(ByVal value As Integer)
-            FormModeValue = value
-        End Set
-    End Property
     Public Property ClockType As Integer
         Get
             Return FormModeValue
@@ -1232,14 +920,6 @@ Public Module AppSettings
 
     ' 型最低透明度 CheckBox09
     Public FormMinEnabled As Boolean
-    Public Property CheckValue09 As Boolean
-        Get
-            Return FormMinEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            FormMinEnabled = value
-        End Set
-    End Property
     Public Property UseClockLowType As Boolean
         Get
             Return FormMinEnabled
@@ -1267,14 +947,6 @@ Public Module AppSettings
 
     ' 型最低透明度 NumericUpDown11
     Public FormMinValue As Integer
-    Public Property NumberValue11 As Integer
-        Get
-            Return FormMinValue
-        End Get
-        Set(ByVal value As Integer)
-            FormMinValue = value
-        End Set
-    End Property
     Public Property ClockLowType As Integer
         Get
             Return FormMinValue
@@ -1294,14 +966,6 @@ Public Module AppSettings
 
     ' 正方形 CheckBox44
     Public SquareEnabled As Boolean
-    Public Property CheckValue44 As Boolean
-        Get
-            Return SquareEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            SquareEnabled = value
-        End Set
-    End Property
     Public Property UseSquare As Boolean
         Get
             Return SquareEnabled
@@ -1324,14 +988,6 @@ Public Module AppSettings
 
     ' 軌跡 CheckBox21
     Public LineEnabled As Boolean
-    Public Property CheckValue21 As Boolean
-        Get
-            Return LineEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            LineEnabled = value
-        End Set
-    End Property
     Public Property UseTrajectory As Boolean
         Get
             Return LineEnabled
@@ -1359,14 +1015,6 @@ Public Module AppSettings
 
     ' 軌跡番号 NumericUpDown20
     Public TrajectoryNumber As Integer
-    Public Property NumberValue20 As Integer
-        Get
-            Return TrajectoryNumber
-        End Get
-        Set(ByVal value As Integer)
-            TrajectoryNumber = value
-        End Set
-    End Property
 
     ' 対称 ComboBox47
     Public LineMode As Integer
@@ -1389,23 +1037,7 @@ Public Module AppSettings
 
     ' 時間比 NumericUpDown23
     Public LineTimeRatio As Integer
-    Public Property NumberValue23 As Integer
-        Get
-            Return LineTimeRatio
-        End Get
-        Set(ByVal value As Integer)
-            LineTimeRatio = value
-        End Set
-    End Property
     Public Property TrajectoryTimeRatio As Integer
-        Get
-            Return LineTimeRatio
-        End Get
-        Set(ByVal value As Integer)
-            LineTimeRatio = value
-        End Set
-    End Property
-    Public Property RepeatCount As Integer
         Get
             Return LineTimeRatio
         End Get
@@ -1416,14 +1048,6 @@ Public Module AppSettings
 
     ' 繰り返し CheckBox26
     Public LineLoopEnabled As Boolean
-    Public Property CheckValue26 As Boolean
-        Get
-            Return LineLoopEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            LineLoopEnabled = value
-        End Set
-    End Property
     Public Property UseTrajectoryRepeat As Boolean
         Get
             Return LineLoopEnabled
@@ -1443,23 +1067,7 @@ Public Module AppSettings
 
     ' 回 CheckBox35
     Public LineLoopCountEnabled As Boolean
-    Public Property CheckValue35 As Boolean
-        Get
-            Return LineLoopCountEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            LineLoopCountEnabled = value
-        End Set
-    End Property
     Public Property TrajectoryRepeatByCount As Boolean
-        Get
-            Return LineLoopCountEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            LineLoopCountEnabled = value
-        End Set
-    End Property
-    Public Property OneWay As Boolean
         Get
             Return LineLoopCountEnabled
         End Get
@@ -1470,23 +1078,7 @@ Public Module AppSettings
 
     ' 繰り返し回数 NumericUpDown33
     Public LineLoopCount As Integer
-    Public Property NumberValue33 As Integer
-        Get
-            Return LineLoopCount
-        End Get
-        Set(ByVal value As Integer)
-            LineLoopCount = value
-        End Set
-    End Property
     Public Property TrajectoryRepeatCount As Integer
-        Get
-            Return LineLoopCount
-        End Get
-        Set(ByVal value As Integer)
-            LineLoopCount = value
-        End Set
-    End Property
-    Public Property GroupValue As Integer
         Get
             Return LineLoopCount
         End Get
@@ -1497,23 +1089,7 @@ Public Module AppSettings
 
     ' 秒 CheckBox34
     Public LineLoopSecondsEnabled As Boolean
-    Public Property CheckValue34 As Boolean
-        Get
-            Return LineLoopSecondsEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            LineLoopSecondsEnabled = value
-        End Set
-    End Property
     Public Property TrajectoryRepeatBySeconds As Boolean
-        Get
-            Return LineLoopSecondsEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            LineLoopSecondsEnabled = value
-        End Set
-    End Property
-    Public Property RoundTrip As Boolean
         Get
             Return LineLoopSecondsEnabled
         End Get
@@ -1524,14 +1100,6 @@ Public Module AppSettings
 
     ' 繰り返し秒 NumericUpDown36
     Public LineLoopSeconds As Integer
-    Public Property NumberValue36 As Integer
-        Get
-            Return LineLoopSeconds
-        End Get
-        Set(ByVal value As Integer)
-            LineLoopSeconds = value
-        End Set
-    End Property
     Public Property TrajectoryRepeatSeconds As Integer
         Get
             Return LineLoopSeconds
@@ -1543,14 +1111,6 @@ Public Module AppSettings
 
     ' 角度 CheckBox27
     Public KakuEnabled As Boolean
-    Public Property CheckValue27 As Boolean
-        Get
-            Return KakuEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            KakuEnabled = value
-        End Set
-    End Property
     Public Property UseAngle As Boolean
         Get
             Return KakuEnabled
@@ -1570,14 +1130,6 @@ Public Module AppSettings
 
     ' 角度 NumericUpDown28
     Public KakuValue As Integer
-    Public Property NumberValue28 As Integer
-        Get
-            Return KakuValue
-        End Get
-        Set(ByVal value As Integer)
-            KakuValue = value
-        End Set
-    End Property
     Public Property Angle As Integer
         Get
             Return KakuValue
@@ -1600,14 +1152,6 @@ Public Module AppSettings
 
     ' スライドショー CheckBox48
     Public SlideShowEnabled As Boolean
-    Public Property CheckValue48 As Boolean
-        Get
-            Return SlideShowEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            SlideShowEnabled = value
-        End Set
-    End Property
     Public Property UseSlideshow As Boolean
         Get
             Return SlideShowEnabled
@@ -1627,14 +1171,6 @@ Public Module AppSettings
 
     ' スライド毎 NumericUpDown57
     Public SlideSeconds As Integer
-    Public Property NumberValue57 As Integer
-        Get
-            Return SlideSeconds
-        End Get
-        Set(ByVal value As Integer)
-            SlideSeconds = value
-        End Set
-    End Property
     Public Property SlideshowInterval As Integer
         Get
             Return SlideSeconds
@@ -1797,14 +1333,6 @@ Public Module AppSettings
 
     ' 上端 NumericUpDown66
     Public SnipUp As Integer
-    Public Property NumberValue66 As Integer
-        Get
-            Return SnipUp
-        End Get
-        Set(ByVal value As Integer)
-            SnipUp = value
-        End Set
-    End Property
     Public Property CropTop As Integer
         Get
             Return SnipUp
@@ -1832,14 +1360,6 @@ Public Module AppSettings
 
     ' 下端 NumericUpDown65
     Public SnipDown As Integer
-    Public Property NumberValue65 As Integer
-        Get
-            Return SnipDown
-        End Get
-        Set(ByVal value As Integer)
-            SnipDown = value
-        End Set
-    End Property
     Public Property CropBottom As Integer
         Get
             Return SnipDown
@@ -1867,14 +1387,6 @@ Public Module AppSettings
 
     ' 左端 NumericUpDown63
     Public SnipLeft As Integer
-    Public Property NumberValue63 As Integer
-        Get
-            Return SnipLeft
-        End Get
-        Set(ByVal value As Integer)
-            SnipLeft = value
-        End Set
-    End Property
     Public Property CropLeft As Integer
         Get
             Return SnipLeft
@@ -1902,14 +1414,6 @@ Public Module AppSettings
 
     ' 右端 NumericUpDown64
     Public SnipRight As Integer
-    Public Property NumberValue64 As Integer
-        Get
-            Return SnipRight
-        End Get
-        Set(ByVal value As Integer)
-            SnipRight = value
-        End Set
-    End Property
     Public Property CropRight As Integer
         Get
             Return SnipRight
@@ -1937,14 +1441,6 @@ Public Module AppSettings
 
     ' 幅 NumericUpDown60
     Public SnipSize As Integer
-    Public Property NumberValue60 As Integer
-        Get
-            Return SnipSize
-        End Get
-        Set(ByVal value As Integer)
-            SnipSize = value
-        End Set
-    End Property
     Public Property CropWidth As Integer
         Get
             Return SnipSize
@@ -1972,14 +1468,6 @@ Public Module AppSettings
 
     ' 中心X NumericUpDown61
     Public SnipX As Integer
-    Public Property NumberValue61 As Integer
-        Get
-            Return SnipX
-        End Get
-        Set(ByVal value As Integer)
-            SnipX = value
-        End Set
-    End Property
     Public Property CropHorizontal As Integer
         Get
             Return SnipX
@@ -2007,14 +1495,6 @@ Public Module AppSettings
 
     ' 中心Y NumericUpDown62
     Public SnipY As Integer
-    Public Property NumberValue62 As Integer
-        Get
-            Return SnipY
-        End Get
-        Set(ByVal value As Integer)
-            SnipY = value
-        End Set
-    End Property
     Public Property CropVertical As Integer
         Get
             Return SnipY
@@ -2349,7 +1829,7 @@ Public Module AppSettings
 #Region "画面の一覧と共有の窓"
 
     ' 画像を向きを補正して読む (PhotoInfo)
-    Public MaskRegistry As New PhotoInfo
+    Public PhotoReader As New PhotoInfo
 
     ' 画面ごとの矩形の一覧。Notices が読み込み、ScreenFinder と Overlay が同じ一覧から番号を返す
     Public Notices As New ScreenList

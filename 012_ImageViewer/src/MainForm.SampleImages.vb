@@ -306,7 +306,7 @@ Partial Public Class MainForm
         BuildOptionString()
     End Sub
 
-    Private Sub OnSelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBox02.SelectedIndexChanged
+    Private Sub OnSubOptionSelected(sender As Object, e As EventArgs) Handles ComboBox02.SelectedIndexChanged
         AppSettings.SubOptionIndex = ComboBox02.SelectedIndex
         BuildOptionString()
 
@@ -332,7 +332,7 @@ Partial Public Class MainForm
 
 
         Dim bm As Bitmap
-        bm = AppSettings.MaskRegistry.LoadBitmap(strTxt)
+        bm = AppSettings.PhotoReader.LoadBitmap(strTxt)
 
         ImagePreview.Image = bm.Clone
 
@@ -341,9 +341,9 @@ Partial Public Class MainForm
     Private Function LoadImageOrPlaceholder(ByVal strtxt As String) As Bitmap
         '   回転まで行ってから表示バグ対策
         Static hantei As Boolean = True
-        ' MaskRegistry is initialised only on the first call.
+        ' PhotoReader is initialised only on the first call.
         If hantei = True Then
-            AppSettings.MaskRegistry.Initialize(Application.ExecutablePath)
+            AppSettings.PhotoReader.Initialize(Application.ExecutablePath)
             hantei = False
         End If
 
@@ -371,10 +371,10 @@ Partial Public Class MainForm
             bm.Dispose()
             Dim ikisou As Integer
             Try
-                ikisou = AppSettings.MaskRegistry.GetRotation(strtxt)
+                ikisou = AppSettings.PhotoReader.GetRotation(strtxt)
                 ' For an Integer, Nothing is 0, so a rotation of 0 skips ApplyRotation.
                 If ikisou <> Nothing Then
-                    Call AppSettings.MaskRegistry.ApplyRotation(bm2, ikisou)
+                    Call AppSettings.PhotoReader.ApplyRotation(bm2, ikisou)
                 End If
 
             Catch ex As Exception
@@ -665,11 +665,11 @@ Fallback:
         If MsgBox(str, MsgBoxStyle.YesNo) = MsgBoxResult.No Then
             Exit Sub
         End If
-        ' File.Move below needs _lastFileName to name an existing file once CreateShortcut2
+        ' File.Move below needs _lastFileName to name an existing file once CreateImageShortcut
         ' returns.
         _lastFileName = "あべし"
 
-        CreateShortcut2(sender, e)
+        CreateImageShortcut(sender, e)
 
         Dim str2 As String
         Dim strb As String
@@ -795,7 +795,7 @@ Fallback:
     End Sub
 
 
-    Private Sub OnPreviewClick(sender As Object, e As MouseEventArgs) Handles PictureBox07.MouseDown
+    Private Sub OnGridMouseDown(sender As Object, e As MouseEventArgs) Handles PictureBox07.MouseDown
         'クリック
         Dim s1 As Integer
         Dim s2 As Integer
@@ -828,7 +828,7 @@ Fallback:
         BuildOptionString()
     End Sub
 
-    Private Sub OnPreviewMouseMove2(sender As Object, e As MouseEventArgs) Handles PictureBox07.MouseMove
+    Private Sub OnGridMouseMove(sender As Object, e As MouseEventArgs) Handles PictureBox07.MouseMove
         If e.Button = MouseButtons.None Then
             If CheckBox45.Enabled = False Then
 
@@ -837,7 +837,7 @@ Fallback:
         End If
     End Sub
 
-    Private Sub OnPreviewPaint2(sender As Object, e As PaintEventArgs) Handles PictureBox07.Paint
+    Private Sub OnGridPaint(sender As Object, e As PaintEventArgs) Handles PictureBox07.Paint
 
         If AppSettings.GridEnabled = False Then Exit Sub
 

@@ -52,9 +52,9 @@ Partial Public Class MainForm
     ''' </summary>
     Public ExtensionPatterns As String() = New String(5) {}
 
-    Dim _sampleLabel As New System.Windows.Forms.Label
+    Dim _formSizeTarget As New System.Windows.Forms.Label
 
-    Dim _fontLabel2 As New System.Windows.Forms.Label
+    Dim _defaultFontTarget As New System.Windows.Forms.Label
 
     Dim _labelFont As Drawing.Font = System.Windows.Forms.Control.DefaultFont
 
@@ -62,7 +62,7 @@ Partial Public Class MainForm
 
     Dim _lastMouseTime As Date = Now
 
-    Dim _clickCount As Integer = 0
+    Dim _mouseDownX As Integer = 0
 
     Dim _mouseDownY As Integer = 0
 
@@ -84,7 +84,7 @@ Partial Public Class MainForm
 
     Dim _columnCount As Integer = 1
 
-    Dim _isDrawing As Boolean = False
+    Dim _isLayingOut As Boolean = False
 
     Dim _lastFormWidth As Integer = 0
 

@@ -36,7 +36,7 @@ Partial Public Class MainForm
         PictureBox51.Refresh()
     End Sub
 
-    Private Sub OnFormLoad2(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub HandleCommandLine(ByVal sender As Object, ByVal e As System.EventArgs)
 
         Dim sArg1 As String = Microsoft.VisualBasic.Command()
         If sArg1 = "" Then
@@ -75,14 +75,14 @@ Partial Public Class MainForm
             sArg1 = sLinkPath1
         End If
         If System.IO.Directory.Exists(sArg1) Then
-            ' RefreshTimer's Tick handler calls End, so the program quits even if this message box
+            ' ExitTimer's Tick handler calls End, so the program quits even if this message box
             ' is never closed.
-            Me.RefreshTimer.Enabled = True
+            Me.ExitTimer.Enabled = True
             MsgBox("このプログラムにフォルダは指定できません")
             End
         End If
         If System.IO.File.Exists(sArg1) = False Then
-            Me.RefreshTimer.Enabled = True
+            Me.ExitTimer.Enabled = True
             MsgBox("このﾌｧｲﾙは読み込めません")
             End
         End If
@@ -96,7 +96,7 @@ Partial Public Class MainForm
                 Dim bm As Bitmap
                 bm = Bitmap.FromFile(sArg1)
             Catch ex As Exception
-                Me.RefreshTimer.Enabled = True
+                Me.ExitTimer.Enabled = True
                 MsgBox("このﾌｧｲﾙは画像として認識できませんでした")
                 End
             End Try
@@ -108,7 +108,7 @@ Partial Public Class MainForm
         End
     End Sub
 
-    Private Sub OnExitClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles RefreshTimer.Tick
+    Private Sub OnExitTimerTick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ExitTimer.Tick
         End
     End Sub
     Private Sub CopyOptionsToClipboard(ByVal sender As Object, ByVal e As System.EventArgs) Handles PathTextBox.DoubleClick
@@ -170,7 +170,7 @@ Partial Public Class MainForm
                 _imagePath = "画像File　Error"
             End If
         End If
-        _currentBitmap = AppSettings.MaskRegistry.s画像描画読み込み(sPict1)
+        _currentBitmap = AppSettings.PhotoReader.s画像描画読み込み(sPict1)
         ImagePreview.Image = _currentBitmap.Clone
         _currentFilePath = _imagePath
         EighthInfoLabel.Text = _currentFilePath
@@ -717,7 +717,7 @@ Partial Public Class MainForm
         strLink1 = SaveFileDialog.FileName
         WriteShortcut(sDesktop1, sオプションPlayer1, strLink1, _commandArgument, "画像なし")
         ' With "iconなし" the shortcut is still written, but the final call is skipped.
-        If _iconSetting = "iconなし" Then
+        If _shortcutResult = "iconなし" Then
             Exit Sub
         End If
         Call PlayResultSound(sオプションPlayer1, _commandArgument)

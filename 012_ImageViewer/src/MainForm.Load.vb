@@ -70,7 +70,7 @@ Partial Public Class MainForm
         End With
 
         Dim y As Integer
-        ' ComboBox18.Top goes up by 500 here and again after each InitializeComponent2 call
+        ' ComboBox18.Top goes up by 500 here and again after each LayOutControls call
         ' below, and each move is relative to the current Top.
         y = ComboBox18.Top - 500
         ComboBox18.Top = y
@@ -123,7 +123,7 @@ Partial Public Class MainForm
             AppSettings.ScreenScale = 画面幅 / 800
         End If
 
-        Call Me.InitializeComponent2()
+        Call Me.LayOutControls()
         y = ComboBox18.Top - 500
         ComboBox18.Top = y
         AppSettings.DescriptionWindow.LoadHelpList()
@@ -161,9 +161,9 @@ Partial Public Class MainForm
         If File.Exists(軌跡設定ファイル) Then
             _displayText = 軌跡設定ファイル
         End If
-        OnFormLoad2(sender, e)
+        HandleCommandLine(sender, e)
 
-        Call Me.InitializeComponent2()
+        Call Me.LayOutControls()
         Crop4EdgeCheckBox.Location = Panel72.Location
         CropCenterCheckBox.Location = Panel71.Location
         ScalePanel.Top = Panel72.Top
@@ -583,50 +583,50 @@ LabReStart_1:
     Private Sub LoadOptionsFromSettings()
         Dim ii As Integer
         PathTextBox.Text = " "
-        TwelfthOptionCheckBox.Checked = AppSettings.TwelfthOption
+        TwelfthOptionCheckBox.Checked = AppSettings.JapaneseStyleLabels
         FourteenthOptionCheckBox.Checked = False
-        ' An empty stored SelectionText is written back as "なし", so AppSettings changes even
+        ' An empty stored PositionName is written back as "なし", so AppSettings changes even
         ' though nothing is saved here.
-        If AppSettings.SelectionText = "" Then
-            AppSettings.SelectionText = "なし"
+        If AppSettings.PositionName = "" Then
+            AppSettings.PositionName = "なし"
         End If
 
-        SelectionComboBox.Text = AppSettings.SelectionText
+        SelectionComboBox.Text = AppSettings.PositionName
         ' NumericUpDown.Value raises ArgumentOutOfRangeException for a stored value outside
         ' the control's Minimum to Maximum, and load stops here.
-        ValueSpinner.Value = AppSettings.FirstValue
-        SecondValueSpinner.Value = AppSettings.SecondValue
-        ThirdValueSpinner.Value = AppSettings.ThirdValue
-        SecondSelectionComboBox.Text = AppSettings.SecondSelectionText
-        FourthValueSpinner.Value = AppSettings.FourthValue
-        SixthValueSpinner.Value = AppSettings.SixthValue
-        FifthValueSpinner.Value = AppSettings.FifthValue
-        NumericUpDown10.Value = AppSettings.NumberValue10
-        ThirdSelectionComboBox.Text = AppSettings.ThirdSelectionText
+        ValueSpinner.Value = AppSettings.ZoomPercent
+        SecondValueSpinner.Value = AppSettings.DisplayTimeSeconds
+        ThirdValueSpinner.Value = AppSettings.OpacityPercent
+        SecondSelectionComboBox.Text = AppSettings.ShapeName
+        FourthValueSpinner.Value = AppSettings.SizePercent
+        SixthValueSpinner.Value = AppSettings.OffsetX
+        FifthValueSpinner.Value = AppSettings.OffsetY
+        NumericUpDown10.Value = AppSettings.TextOpacity
+        ThirdSelectionComboBox.Text = AppSettings.TextColorName
 
-        FirstOptionCheckBox.Checked = AppSettings.FirstOption
-        SecondOptionCheckBox.Checked = AppSettings.SecondOption
-        ThirdOptionCheckBox.Checked = AppSettings.ThirdOption
-        FourthOptionCheckBox.Checked = AppSettings.FourthOption
-        FifthOptionCheckBox.Checked = AppSettings.FifthOption
-        SixthOptionCheckBox.Checked = AppSettings.SixthOption
-        SeventhOptionCheckBox.Checked = AppSettings.SeventhOption
-        EighthOptionCheckBox.Checked = AppSettings.EighthOption
-        NinthOptionCheckBox.Checked = AppSettings.NinthOption
-        TenthOptionCheckBox.Checked = AppSettings.TenthOption
-        EleventhOptionCheckBox.Checked = AppSettings.EleventhOption
-        ThirteenthOptionCheckBox.Checked = AppSettings.ThirteenthOption
-        FifteenthOptionCheckBox.Checked = AppSettings.FifteenthOption
-        SixteenthOptionCheckBox.Checked = AppSettings.SixteenthOption
-        SeventeenthOptionCheckBox.Checked = AppSettings.SeventeenthOption
-        EighteenthOptionCheckBox.Checked = AppSettings.EighteenthOption
+        FirstOptionCheckBox.Checked = AppSettings.TransparentEnabled
+        SecondOptionCheckBox.Checked = AppSettings.AutoFitEnabled
+        ThirdOptionCheckBox.Checked = AppSettings.TimeSignalEnabled
+        FourthOptionCheckBox.Checked = AppSettings.FadeInOutEnabled
+        FifthOptionCheckBox.Checked = AppSettings.PositionEnabled
+        SixthOptionCheckBox.Checked = AppSettings.ZoomEnabled
+        SeventhOptionCheckBox.Checked = AppSettings.DisplayTimeEnabled
+        EighthOptionCheckBox.Checked = AppSettings.OpacityEnabled
+        NinthOptionCheckBox.Checked = AppSettings.ShapeEnabled
+        TenthOptionCheckBox.Checked = AppSettings.SizeEnabled
+        EleventhOptionCheckBox.Checked = AppSettings.OffsetEnabled
+        ThirteenthOptionCheckBox.Checked = AppSettings.TextEnabled
+        FifteenthOptionCheckBox.Checked = AppSettings.FontEnabled
+        SixteenthOptionCheckBox.Checked = AppSettings.FontBold
+        SeventeenthOptionCheckBox.Checked = AppSettings.FontItalic
+        EighteenthOptionCheckBox.Checked = AppSettings.FontUnderline
 
         StatusLabel.Text = AppSettings.SelectedFontName
-        NineteenthOptionCheckBox.Checked = AppSettings.NineteenthOption
-        TwentySecondOptionCheckBox.Checked = AppSettings.TwentySecondOption
-        TwentiethOptionCheckBox.Checked = AppSettings.TwentiethOption
-        TwentyFirstOptionCheckBox.Checked = AppSettings.TwentyFirstOption
-        TwentyThirdOptionCheckBox.Checked = AppSettings.TwentyThirdOption
+        NineteenthOptionCheckBox.Checked = AppSettings.ClockEnabled
+        TwentySecondOptionCheckBox.Checked = AppSettings.ClockShowB
+        TwentiethOptionCheckBox.Checked = AppSettings.ClockShowM
+        TwentyFirstOptionCheckBox.Checked = AppSettings.ClockShowD
+        TwentyThirdOptionCheckBox.Checked = AppSettings.SaveEnabled
         CheckBox17.Checked = AppSettings.UseSubScreen
         ' An invalid stored sub-screen index falls back to the first entry and disables the
         ' list.
@@ -637,42 +637,42 @@ LabReStart_1:
             ComboBox19.Enabled = False
         End Try
 
-        CheckBox01.Checked = AppSettings.CheckValue01
-        ComboBox02.SelectedIndex = AppSettings.ComboIndex02
+        CheckBox01.Checked = AppSettings.ColorEnabled
+        ComboBox02.SelectedIndex = AppSettings.ColorMode
         ' Only 1 and 2 check a box. A stored 0 leaves both TwentyFifth and TwentySixth as they
         ' were.
-        If AppSettings.ComboIndex02 = 2 Then
+        If AppSettings.ColorMode = 2 Then
             TwentyFifthOptionCheckBox.Checked = True
-        ElseIf AppSettings.ComboIndex02 = 1 Then
+        ElseIf AppSettings.ColorMode = 1 Then
             TwentySixthOptionCheckBox.Checked = True
         End If
 
-        CheckBox04.Checked = AppSettings.CheckValue04
-        CheckBox06.Checked = AppSettings.CheckValue06
-        NumericUpDown05.Value = AppSettings.NumberValue05
-        CheckBox09.Checked = AppSettings.CheckValue09
-        NumericUpDown11.Value = AppSettings.NumberValue11
+        CheckBox04.Checked = AppSettings.FormModeEnabled
+        CheckBox06.Checked = AppSettings.FormModeExtra
+        NumericUpDown05.Value = AppSettings.FormModeValue
+        CheckBox09.Checked = AppSettings.FormMinEnabled
+        NumericUpDown11.Value = AppSettings.FormMinValue
         ' The label shows the stored value followed by a percent sign. Example: 40 gives "低透
         ' 40%".
-        Label13.Text = "低透 " & AppSettings.NumberValue11 & "%"
+        Label13.Text = "低透 " & AppSettings.FormMinValue & "%"
 
         PathTextBox.Text = ""
-        CheckBox21.Checked = AppSettings.CheckValue21
-        CheckBox26.Checked = AppSettings.CheckValue26
-        NumericUpDown20.Value = AppSettings.NumberValue20
-        NumericUpDown23.Value = AppSettings.NumberValue23
-        NumericUpDown28.Value = AppSettings.NumberValue28
-        CheckBox27.Checked = AppSettings.CheckValue27
-        CheckBox35.Checked = AppSettings.CheckValue35
-        NumericUpDown33.Value = AppSettings.NumberValue33
-        CheckBox34.Checked = AppSettings.CheckValue34
-        NumericUpDown36.Value = AppSettings.NumberValue36
+        CheckBox21.Checked = AppSettings.LineEnabled
+        CheckBox26.Checked = AppSettings.LineLoopEnabled
+        NumericUpDown20.Value = AppSettings.TrajectoryNumber
+        NumericUpDown23.Value = AppSettings.LineTimeRatio
+        NumericUpDown28.Value = AppSettings.KakuValue
+        CheckBox27.Checked = AppSettings.KakuEnabled
+        CheckBox35.Checked = AppSettings.LineLoopCountEnabled
+        NumericUpDown33.Value = AppSettings.LineLoopCount
+        CheckBox34.Checked = AppSettings.LineLoopSecondsEnabled
+        NumericUpDown36.Value = AppSettings.LineLoopSeconds
 
         ' The fourth and fifth selection texts are assigned while CheckBox52 is checked. The
         ' box then ends unchecked whatever the defaults set.
         CheckBox52.Checked = True
-        FourthSelectionComboBox.Text = AppSettings.FourthSelectionText
-        FifthSelectionComboBox.Text = AppSettings.FifthSelectionText
+        FourthSelectionComboBox.Text = AppSettings.ExtraTextA
+        FifthSelectionComboBox.Text = AppSettings.ExtraTextB
         CheckBox52.Checked = False
         ' The sub-screen list is enabled only when using a sub-screen is stored as on.
         CheckBox17.Checked = AppSettings.UseSubScreen
@@ -685,9 +685,9 @@ LabReStart_1:
             ComboBox19.Enabled = False
         End Try
 
-        CheckBox44.Checked = AppSettings.CheckValue44
-        NumericUpDown57.Value = AppSettings.NumberValue57
-        CheckBox48.Checked = AppSettings.CheckValue48
+        CheckBox44.Checked = AppSettings.SquareEnabled
+        NumericUpDown57.Value = AppSettings.SlideSeconds
+        CheckBox48.Checked = AppSettings.SlideShowEnabled
 
         ' Items are matched by their text, not their position, so the list order can change. A
         ' SymmetryMode outside 0 to 4 leaves the selection as it was.
@@ -711,13 +711,13 @@ LabReStart_1:
         Next
         Crop4EdgeCheckBox.Checked = AppSettings.Crop4Edge
         CropCenterCheckBox.Checked = AppSettings.CropCenter
-        NumericUpDown66.Value = AppSettings.NumberValue66
-        NumericUpDown65.Value = AppSettings.NumberValue65
-        NumericUpDown63.Value = AppSettings.NumberValue63
-        NumericUpDown64.Value = AppSettings.NumberValue64
-        NumericUpDown61.Value = AppSettings.NumberValue61
-        NumericUpDown62.Value = AppSettings.NumberValue62
-        NumericUpDown60.Value = AppSettings.NumberValue60
+        NumericUpDown66.Value = AppSettings.SnipUp
+        NumericUpDown65.Value = AppSettings.SnipDown
+        NumericUpDown63.Value = AppSettings.SnipLeft
+        NumericUpDown64.Value = AppSettings.SnipRight
+        NumericUpDown61.Value = AppSettings.SnipX
+        NumericUpDown62.Value = AppSettings.SnipY
+        NumericUpDown60.Value = AppSettings.SnipSize
 
         Crop4EdgeCheckBox.BringToFront()
         CropCenterCheckBox.BringToFront()
@@ -811,7 +811,7 @@ LabReStart_1:
                 _currentFilePath = "画像File　Error"
             End If
         End If
-        _currentBitmap = AppSettings.MaskRegistry.LoadImage(読込Path)
+        _currentBitmap = AppSettings.PhotoReader.LoadImage(読込Path)
         ImagePreview.Image = _currentBitmap.Clone
         EighthInfoLabel.Text = _currentFilePath
         ActionButton.Enabled = True

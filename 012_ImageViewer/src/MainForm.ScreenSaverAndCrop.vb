@@ -358,9 +358,7 @@ Partial Public Class MainForm
     End Function
 
     Private Sub OnColorCheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles CheckBox52.CheckedChanged
-        Dim flag As Boolean = CheckBox52.Checked
-
-        If flag = False Then
+        If CheckBox52.Checked = False Then
             FourthSelectionComboBox.Enabled = False
             FifthSelectionComboBox.Enabled = False
             AppSettings.ShadowColorName = ""
@@ -446,7 +444,7 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub RecordMouseDownPosition(ByVal sender As Object, ByVal e As MouseEventArgs) Handles PictureBox73.MouseDown
-        _clickCount = e.X
+        _mouseDownX = e.X
         _mouseDownY = e.Y
     End Sub
 
@@ -455,7 +453,7 @@ Partial Public Class MainForm
         PictureBox73.Refresh()
     End Sub
 
-    Private Sub OnPreviewMouseMove3(ByVal sender As Object, ByVal e As MouseEventArgs) Handles PictureBox73.MouseMove
+    Private Sub OnCropPreviewMouseMove(ByVal sender As Object, ByVal e As MouseEventArgs) Handles PictureBox73.MouseMove
         ' Pointer position as a percentage of the box. Example: width 200, X 50 gives 25.
         Dim nW As Single = CSng(e.X / PictureBox73.Width * 100)
         Dim nH As Single = CSng(e.Y / PictureBox73.Height * 100)
@@ -586,7 +584,7 @@ Partial Public Class MainForm
 
         '移動しなかった場合（クリックだけだった場合）
 
-        If e.X = _clickCount And e.Y = _mouseDownY Then
+        If e.X = _mouseDownX And e.Y = _mouseDownY Then
             ' A release at the exact press point counts as a click and does not rebuild the option
             ' string.
             Exit Sub
@@ -595,7 +593,7 @@ Partial Public Class MainForm
         BuildOptionString()
     End Sub
 
-    Private Sub OnPreviewPaint3(ByVal sender As Object, ByVal e As PaintEventArgs) Handles PictureBox73.Paint
+    Private Sub OnCropPreviewPaint(ByVal sender As Object, ByVal e As PaintEventArgs) Handles PictureBox73.Paint
         Dim gra As Graphics = e.Graphics
         e.Graphics.FillRectangle(Brushes.LightGray, 0, 0, PictureBox73.Width - 1, PictureBox73.Height - 1)
         e.Graphics.DrawRectangle(Pens.Gray, 0, 0, PictureBox73.Width - 1, PictureBox73.Height - 1)

@@ -120,12 +120,12 @@ Partial Public Class MainForm
     ''' Setting NumericUpDown11.Value raises its ValueChanged, which updates the label. Setting
     ''' the scrollbar's Value in code does not raise Scroll, so the two handlers do not loop.
     ''' </summary>
-    Private Sub OnOpacityScroll2(ByVal sender As Object, ByVal e As ScrollEventArgs) Handles HScrollBar12.Scroll
+    Private Sub OnLowOpacityScroll(ByVal sender As Object, ByVal e As ScrollEventArgs) Handles HScrollBar12.Scroll
         AppSettings.LowOpacity = HScrollBar12.Value
         NumericUpDown11.Value = AppSettings.LowOpacity
         BuildOptionString()
     End Sub
-    Private Sub OnOpacityValueChanged2(ByVal sender As Object, ByVal e As EventArgs) Handles NumericUpDown11.ValueChanged
+    Private Sub OnLowOpacityValueChanged(ByVal sender As Object, ByVal e As EventArgs) Handles NumericUpDown11.ValueChanged
         AppSettings.LowOpacity = CInt(NumericUpDown11.Value)
         HScrollBar12.Value = AppSettings.LowOpacity
         Label13.Text = "低透 " & AppSettings.LowOpacity & "%"
@@ -293,7 +293,7 @@ Partial Public Class MainForm
         AlwaysCheckBox.Enabled = AppSettings.DefaultSelectionEnabled
         BuildOptionString()
     End Sub
-    Private Sub OnSelectedIndexChanged2(ByVal sender As Object, ByVal e As EventArgs) Handles ComboBox19.SelectedIndexChanged
+    Private Sub OnDefaultSelectionChanged(ByVal sender As Object, ByVal e As EventArgs) Handles ComboBox19.SelectedIndexChanged
         ' Selection changes are ignored while _isLoading is set.
         If _isLoading Then Exit Sub
         AppSettings.DefaultSelectionIndex = ComboBox19.SelectedIndex
@@ -343,36 +343,36 @@ Partial Public Class MainForm
         UpdateRepeatButtonText()
         BuildOptionString()
     End Sub
-    Private Sub OnCountValueChanged(ByVal sender As Object, ByVal e As EventArgs) Handles NumericUpDown23.ValueChanged
-        AppSettings.RepeatCount = CInt(NumericUpDown23.Value)
+    Private Sub OnTimeRatioChanged(ByVal sender As Object, ByVal e As EventArgs) Handles NumericUpDown23.ValueChanged
+        AppSettings.LineTimeRatio = CInt(NumericUpDown23.Value)
         BuildOptionString()
     End Sub
-    Private Sub OnInfiniteCheckChanged(ByVal sender As Object, ByVal e As EventArgs) Handles CheckBox35.CheckedChanged
-        AppSettings.OneWay = CheckBox35.Checked
-        Panel39.Enabled = AppSettings.OneWay
-        If AppSettings.OneWay Then
-            ' OneWay and RoundTrip exclude each other. Clearing the other box runs its own
+    Private Sub OnLoopCountCheckChanged(ByVal sender As Object, ByVal e As EventArgs) Handles CheckBox35.CheckedChanged
+        AppSettings.LineLoopCountEnabled = CheckBox35.Checked
+        Panel39.Enabled = AppSettings.LineLoopCountEnabled
+        If AppSettings.LineLoopCountEnabled Then
+            ' The count and seconds limits exclude each other. Clearing the other box runs its own
             ' handler, which updates its panel and the button text.
             CheckBox34.Checked = False
         End If
         UpdateRepeatButtonText()
         BuildOptionString()
     End Sub
-    Private Sub OnLimitCheckChanged(ByVal sender As Object, ByVal e As EventArgs) Handles CheckBox34.CheckedChanged
-        AppSettings.RoundTrip = CheckBox34.Checked
-        Panel40.Enabled = AppSettings.RoundTrip
-        If AppSettings.RoundTrip Then
+    Private Sub OnLoopSecondsCheckChanged(ByVal sender As Object, ByVal e As EventArgs) Handles CheckBox34.CheckedChanged
+        AppSettings.LineLoopSecondsEnabled = CheckBox34.Checked
+        Panel40.Enabled = AppSettings.LineLoopSecondsEnabled
+        If AppSettings.LineLoopSecondsEnabled Then
             CheckBox35.Checked = False
         End If
         UpdateRepeatButtonText()
         BuildOptionString()
     End Sub
-    Private Sub OnGroupValueChanged(ByVal sender As Object, ByVal e As EventArgs) Handles NumericUpDown33.ValueChanged
-        AppSettings.GroupValue = CInt(NumericUpDown33.Value)
+    Private Sub OnLoopCountChanged(ByVal sender As Object, ByVal e As EventArgs) Handles NumericUpDown33.ValueChanged
+        AppSettings.LineLoopCount = CInt(NumericUpDown33.Value)
         BuildOptionString()
     End Sub
-    Private Sub OnSecondValueChanged(ByVal sender As Object, ByVal e As EventArgs) Handles NumericUpDown36.ValueChanged
-        AppSettings.NumberValue36 = CInt(NumericUpDown36.Value)
+    Private Sub OnLoopSecondsChanged(ByVal sender As Object, ByVal e As EventArgs) Handles NumericUpDown36.ValueChanged
+        AppSettings.LineLoopSeconds = CInt(NumericUpDown36.Value)
         BuildOptionString()
     End Sub
     Private Sub OnModeCheckChanged(ByVal sender As Object, ByVal e As EventArgs) Handles CheckBox27.CheckedChanged
@@ -497,7 +497,7 @@ Partial Public Class MainForm
 
         ' On a missing file with showError True, the timer is enabled, a message is shown and
         ' ExitApplication is called before the path is returned.
-        RefreshTimer.Enabled = True
+        ExitTimer.Enabled = True
         Dim message As String
         message = "「" & fileName & "」 が見つかりません"
         MsgBox(message)
@@ -553,7 +553,7 @@ L_99:
         If Not CheckBox26.Checked Then
             CheckBox26.Text = "繰り返し"
         Else
-            ' "無限" is shown only when repeat is on and neither OneWay nor RoundTrip is
+            ' "無限" is shown only when repeat is on and neither the 回 nor the 秒 box is
             ' checked.
             If Not CheckBox35.Checked And Not CheckBox34.Checked Then
                 CheckBox26.Text = "繰り返し　無限"
@@ -589,7 +589,7 @@ L_99:
     ''' Font.
     ''' </summary>
     Public Sub ApplyLayoutSettings(ByVal target As Object, ByVal xText As String, ByVal yText As String, ByVal widthText As String, ByVal heightText As String, ByVal fontNameText As String, ByVal fontSizeText As String, ByVal fontStyleText As String)
-        If target.Equals(_sampleLabel) Then
+        If target.Equals(_formSizeTarget) Then
             If widthText = "-" And heightText = "-" Then GoTo L_2
             Dim newWidth As Integer = CInt(Val(widthText) * AppSettings.DpiScale)
             Dim newHeight As Integer = CInt(Val(heightText) * AppSettings.DpiScale)
@@ -610,7 +610,7 @@ L_2:
 
         ' This target only stores a font. It is remembered as the new default for later "-"
         ' fields and used as the fallback font below.
-        If target.Equals(_fontLabel2) Then
+        If target.Equals(_defaultFontTarget) Then
             _labelFont = CreateFontFromSettings(fontNameText, fontSizeText, fontStyleText, True)
             Exit Sub
         End If

@@ -361,14 +361,14 @@ Partial Public Class MainForm
 
 #End Region
 
-    Private Sub OnTodayClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.DoubleClick
+    Private Sub OnFormDoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.DoubleClick
         AppSettings.ScreenIndex = AppSettings.ScreenFinder.GetScreenIndex("今")
         UpdateNoticeLayout()
     End Sub
 
     Private Sub UpdateNoticeLayout()
         UpdateScale()
-        InitializeComponent2()
+        LayOutControls()
         ' The checkboxes sit over Panel72 and Panel71. ScalePanel is aligned to Panel72's
         ' top-right corner and raised above it.
         Me.Crop4EdgeCheckBox.Location = Me.Panel72.Location
