@@ -4,7 +4,7 @@
 ''' </summary>
 Partial Public Class MainForm
 
-    ' Designer names (MainForm.2.Designer.vb)
+    ' Designer names (MainForm.InitializeComponent.Designer.vb)
     Friend Buttonトレイ開く, ButtonSort3, Button選択のみ, Button除外のみ, Button追加のみ, Button条件で選択, Buttonリスト読込 As Button
     Friend Buttonリスト保存, Buttonフォルダ読込, Buttonファイル読込, Button削除 As Button
     Friend PictureBoxAll, PictureBoxCG, PictureBoxVbar As PictureBox

@@ -7,7 +7,7 @@
 Public Module AppSettings
 
 #Region "主なオプション"
-    ' 主なオプション (MainForm.6 の各ハンドラが書き、BuildCommandLine / BuildOptionString が読み、LoadOptionsFromSettings が戻し、ConfigStore が保存する)
+    ' 主なオプション (MainForm.CommandLine の各ハンドラが書き、BuildCommandLine / BuildOptionString が読み、LoadOptionsFromSettings が戻し、ConfigStore が保存する)
 
     ' 透過 FirstOptionCheckBox
     Public TransparentEnabled As Boolean
