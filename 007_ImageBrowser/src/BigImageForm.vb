@@ -71,7 +71,7 @@ Public Class BigImageForm
         Shown = False
 
         BigTimer.Enabled = False
-        MainForm.元型サイズ表示Menu_BigCG.Checked = False
+        MainForm.LaunchViewerCheckBox.Checked = False
 
         e.Cancel = True
     End Sub
@@ -668,7 +668,7 @@ Public Class BigImageForm
 
     Private Sub OriginalSizeMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles OriginalSizeMenuItem.Click
 
-        MainForm.元型サイズ表示ToolStripMenuItem.Checked = True
+        MainForm.ShowOriginalSizeCheckBox.Checked = True
 
         OriginalSizeMenuItem.Checked = True
         BigDisplayItem.Checked = False
@@ -706,7 +706,7 @@ Public Class BigImageForm
             ダブルクリック中 = True
         End If
 
-        スクリーン = CType(MainForm.ComboBoxWindowTypeCG.Items(AppState.SelectedIndex), Screen)
+        スクリーン = CType(MainForm.MultiDisplayComboBox.Items(AppState.SelectedIndex), Screen)
 
         ダブルクリック前 = スクリーン.WorkingArea ' ★Screenのクラス情報から、スクリーン範囲を収得。
         '' 新しい既定のスクリーンサイズに合わせて開くウインドウのサイズも変える。
@@ -833,7 +833,7 @@ Public Class BigImageForm
 
     Private Sub BigDisplayItem_Click(sender As System.Object, e As System.EventArgs) Handles BigDisplayItem.Click
 
-        MainForm.元型サイズ表示ToolStripMenuItem.Checked = False
+        MainForm.ShowOriginalSizeCheckBox.Checked = False
 
         OriginalSizeMenuItem.Checked = False
         BigDisplayItem.Checked = True

@@ -214,11 +214,11 @@ Public Class ImageCacheForm
                 With UserSettings.DisplayHelper.AppContext.MainForm
                     If AppState.EntryCount <= 1 Then
                         'タブの中のデータが１個になった場合
-                        .TabPageEx1.Enabled = True
-                        .TabPageEx2.Enabled = False
+                        .LoadListButton.Enabled = True
+                        .SaveListButton.Enabled = False
                     Else
-                        .TabPageEx2.Enabled = True
-                        .PictureBox54.Enabled = True
+                        .SaveListButton.Enabled = True
+                        .MainContextMenu.Enabled = True
                     End If
                 End With
             End If
@@ -259,17 +259,17 @@ Public Class ImageCacheForm
         If AppState.IsReadingSubfolders = False Then
             With UserSettings.DisplayHelper.AppContext.MainForm
                 If AppState.ShowHidden = False Then
-                    .subFvIkaPicture.Image = bmprFv.Clone
+                    .CgPictureBox.Image = bmprFv.Clone
                 End If
                 'ラベルに文字列をセット
-                .subFvIkaImageLab.Text = System.IO.Path.GetDirectoryName(strFilePath)
-                .subFvIkaFileNameLab.Text = strNameHitu
-                .subFvIkaBigLab.Text = initx
+                .FolderLabel.Text = System.IO.Path.GetDirectoryName(strFilePath)
+                .FileNameLabel.Text = strNameHitu
+                .SizeLabel.Text = initx
 
-                .subFvIkaLastWrite.Text = "更新日時 " & dttKos
-                .subFvIkaCreate.Text = "作成日時 " & dttKc
-                .subFvHyokaLab.Text = "評価 " & AppState.RatingLabels(inthyka)
-                .subFvHyokaLabo.Checked = True
+                .UpdatedTimeLabel.Text = "更新日時 " & dttKos
+                .CreatedTimeLabel.Text = "作成日時 " & dttKc
+                .RatingLabel.Text = "評価 " & AppState.RatingLabels(inthyka)
+                .ShowDummySelectedCheckBox.Checked = True
 
                 Dim cIro As Color
 
@@ -278,7 +278,7 @@ Public Class ImageCacheForm
                 If inthyka = 0 Then
                     cIro = System.Windows.Forms.Control.DefaultForeColor
                 End If
-                .subFvHyokaLab.ForeColor = cIro
+                .RatingLabel.ForeColor = cIro
             End With
         End If
 
@@ -324,7 +324,7 @@ Public Class ImageCacheForm
 
         If AppState.IsReadingSubfolders = False Then
             With UserSettings.DisplayHelper.AppContext.MainForm
-                If AppState.IsGridHidden = False Then .dttFvPanel.Refresh()
+                If AppState.IsGridHidden = False Then .AllPictureBox.Refresh()
             End With
         End If
 

@@ -195,8 +195,8 @@ Partial Public Class MainForm
         ' The strip is split into sixteenths. The top three and bottom three bands are buttons,
         ' and the rest is the track. VB "/" rounds the result to Integer, so a height of 330 gives
         ' bands of 21.
-        Dim panelheight As Integer = ScrollPanel.Height / 16 * 1
-        Dim panelh As Integer = ScrollPanel.Height
+        Dim panelheight As Integer = VerticalBarPictureBox.Height / 16 * 1
+        Dim panelh As Integer = VerticalBarPictureBox.Height
         '変更前の位置
         SecondRow = _scrollOffset
         Dim ty As Integer = e.Y
@@ -238,8 +238,8 @@ Partial Public Class MainForm
             If _currentIndex <= 0 Then _currentIndex = 1
             FolderLabel.Text = IO.Path.GetDirectoryName(AppState.Entries(_currentIndex).FilePath)
             FileNameLabel.Text = AppState.Entries(_currentIndex).Name
-            DetailLabel.Text = AppState.Entries(_currentIndex).SizeText
-            ModifiedLabel.Text = "更新日時 " & AppState.Entries(_currentIndex).ModifiedAt
+            SizeLabel.Text = AppState.Entries(_currentIndex).SizeText
+            UpdatedTimeLabel.Text = "更新日時 " & AppState.Entries(_currentIndex).ModifiedAt
             CreatedLabel.Text = "作成日時 " & AppState.Entries(_currentIndex).CreatedAt
             CgPictureBox.Image = AppState.Entries(_currentIndex).Thumbnail
             UpdateSelectionCount()
@@ -248,8 +248,8 @@ Partial Public Class MainForm
             If line2 AndAlso AppState.BigImageWindow.Shown Then
                 RequestImageRefresh()
             End If
-            ScrollPanel.Refresh()
-            ThumbnailPanel.Refresh()
+            VerticalBarPictureBox.Refresh()
+            AllPictureBox.Refresh()
             Exit Sub
         End If
         ' A press within half a band of the thumb centre starts a relative drag. Anywhere else on
@@ -276,15 +276,15 @@ Partial Public Class MainForm
         ' Clearing the flag removes the band highlight on the next paint and lets drags work
         ' again.
         IsAscending = False
-        ScrollPanel.Refresh()
+        VerticalBarPictureBox.Refresh()
     End Sub
 
     Private Sub OnImagePanelMouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles VerticalBarPictureBox.MouseMove
         If e.Button = Windows.Forms.MouseButtons.None Then Exit Sub
         If IsAscending Then Exit Sub
         CurrentItemIndex = ItemCount
-        Dim panelheight As Integer = ScrollPanel.Height / 16 * 1
-        Dim panelh As Integer = ScrollPanel.Height
+        Dim panelheight As Integer = VerticalBarPictureBox.Height / 16 * 1
+        Dim panelh As Integer = VerticalBarPictureBox.Height
         Dim t As Integer = (e.Y - panelheight * 3.5) * (AppState.ScrollRange + IntervalMs * 0) / (panelh - panelheight * 7)
         If IsPlaying Then
             ' While the thumb is being dragged, the offset moves by the pointer's travel since the
@@ -299,16 +299,16 @@ Partial Public Class MainForm
         If 0 <= t And t <= AppState.ScrollRange - IntervalMs * 0 Then
             _scrollOffset = t
             ScrollPosition = _scrollOffset
-            ScrollPanel.Refresh()
-            ThumbnailPanel.Refresh()
+            VerticalBarPictureBox.Refresh()
+            AllPictureBox.Refresh()
         End If
     End Sub
 
     Private Sub OnImagePanelPaint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles VerticalBarPictureBox.Paint
-        Dim panelheight As Integer = ScrollPanel.Height / 16 * 1
-        Dim underpos As Integer = ScrollPanel.Height / 16 * 15
-        Dim panelw As Integer = ScrollPanel.Width
-        Dim panelh As Integer = ScrollPanel.Height
+        Dim panelheight As Integer = VerticalBarPictureBox.Height / 16 * 1
+        Dim underpos As Integer = VerticalBarPictureBox.Height / 16 * 15
+        Dim panelw As Integer = VerticalBarPictureBox.Width
+        Dim panelh As Integer = VerticalBarPictureBox.Height
         e.Graphics.DrawRectangle(Pens.DarkGray, 0, 0, panelw - 1 + 1, panelh)
         e.Graphics.FillRectangle(Brushes.DarkGray, 0, 0, panelw, panelheight)
         e.Graphics.FillRectangle(Brushes.DarkGray, 0, underpos, panelw, panelh - underpos)
@@ -424,7 +424,7 @@ Partial Public Class MainForm
         Dim dupli As Integer = 0
         Dim co As Integer = SetFolderSelection(True, dupli)
         ApplyFilters()
-        ThumbnailPanel.Refresh()
+        AllPictureBox.Refresh()
         MsgBox(CurrentPath2 & " 内のフォルダ" & vbCrLf & dupli & "個の画像を新たに選択し" & vbCrLf & "このフォルダ内の" & vbCrLf & co & "個の画像を選択状態にしました")
     End Sub
 
@@ -432,7 +432,7 @@ Partial Public Class MainForm
         Dim dupli As Integer = 0
         Dim co As Integer = SetFolderSelection(False, dupli)
         ApplyFilters()
-        ThumbnailPanel.Refresh()
+        AllPictureBox.Refresh()
         MsgBox(CurrentPath2 & " 内のフォルダ" & vbCrLf & dupli & "個の画像を新たに非選択にし" & vbCrLf & "このフォルダ内の" & vbCrLf & co & "個の画像を非選択状態にしました")
     End Sub
 
@@ -492,8 +492,8 @@ Partial Public Class MainForm
                 End If
             End If
         Next
-        ThumbnailPanel.Refresh()
-        ScrollPanel.Refresh()
+        AllPictureBox.Refresh()
+        VerticalBarPictureBox.Refresh()
         UpdateSelectionCount()
         IsLoading = True
     End Function

@@ -8,11 +8,11 @@ Partial Public Class MainForm
         For i As Integer = 1 To AppState.EntryCount
             If AppState.Entries(i).IsChecked Then v += 1
         Next
-        Lbl_選択数.Text = "選択 " & v & "/" & AppState.EntryCount
+        SelectedCountLabel.Text = "選択 " & v & "/" & AppState.EntryCount
     End Sub
 
     Private Sub ApplyWindowState()
-        If Chk_最大化.Checked Then
+        If MultiDisplayCheckBox.Checked Then
             AppState.IsLoading = True
             AppState.SelectedIndex = 1
         Else
@@ -40,7 +40,7 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub OnLayoutModeChanged(ByVal thisform As System.Object, ByVal e As System.EventArgs) Handles ShowOriginalSizeCheckBox.CheckedChanged
-        IsCompactLayout = Chk_原寸表示.Checked
+        IsCompactLayout = ShowOriginalSizeCheckBox.Checked
         ' Exceptions from the BigImageWindow menu items are ignored, so ApplyWindowState below still
         ' runs.
         Try
@@ -62,10 +62,10 @@ Partial Public Class MainForm
     Private Sub AnimatePanelSlide(ByVal thisform As System.Object, ByVal e As System.EventArgs) Handles VerticalLabel.Click
         ' The label stays disabled for the whole animation, so a click during a slide returns here
         ' instead of starting a second loop.
-        If Not Lbl_絞込開閉.Enabled Then Exit Sub
+        If Not VerticalLabel.Enabled Then Exit Sub
         AppState.BigImageWindow.FadeOut()
         AppState.BigImageWindow.Hide()
-        Lbl_絞込開閉.Enabled = False
+        VerticalLabel.Enabled = False
         Dim vNum As Integer
         Dim vY As Integer
         Dim vYf As Single
@@ -73,21 +73,21 @@ Partial Public Class MainForm
         Dim i As Integer
         Dim vCount As Integer
         Dim vFromHeight As Integer
-        vFromHeight = Pnl_絞込.Height - Lbl_絞込開閉.Height
-        vToY = Lbl_絞込開閉.Height
+        vFromHeight = ContentPanel.Height - VerticalLabel.Height
+        vToY = VerticalLabel.Height
         Dim vTime As Integer = 4
         vNum = 8
 
-        If Pnl_絞込.Top < 0 Then
+        If ContentPanel.Top < 0 Then
             vCount = 1
             ' Step 0 leaves the movement to the body, which adds vCount to vY on each pass; the
             ' loop runs while vY <= 0. With vTime 4 the steps grow 5, 9, 13 and so on until
             ' halfway, then shrink back toward 2, so the panel eases in and out.
             For vY = -vFromHeight To vToY * 0 Step 0
-                Pnl_絞込.Top = vY
+                ContentPanel.Top = vY
                 ' Refresh paints at once; the loop holds the UI thread, so without it nothing
                 ' would appear until the slide had finished.
-                Pnl_絞込.Refresh()
+                ContentPanel.Refresh()
                 If vY < -vFromHeight / 2 Then
                     vCount += (1 * vTime)
                 Else
@@ -97,8 +97,8 @@ Partial Public Class MainForm
                 vY += vCount
             Next
             ' The last step usually overshoots 0, so Top is snapped to exactly 0 after the loop.
-            Pnl_絞込.Top = 0
-            Pnl_絞込.Refresh()
+            ContentPanel.Top = 0
+            ContentPanel.Refresh()
             Me.Refresh()
             Dim vFormFromWidth As Integer
             Dim vFormToWidth As Integer
@@ -106,7 +106,7 @@ Partial Public Class MainForm
             Dim vWidth As Integer
             Dim vRight As Integer
             vFormFromWidth = Me.Width
-            vFormToWidth = Pnl_絞込.Left + Pnl_絞込.Width + Pic_スクロール.Width + 32
+            vFormToWidth = ContentPanel.Left + ContentPanel.Width + VerticalBarPictureBox.Width + 32
             vScreenWidth = UserSettings.DisplayHelper.ComputerHost.Screen.WorkingArea.Width
             vWidth = (vFormToWidth - vFormFromWidth)
             If vFormFromWidth < vFormToWidth Then
@@ -144,9 +144,9 @@ Partial Public Class MainForm
             ' whole pixels before Top is set.
             For vYf = 0 To -vFromHeight Step -0.0001!
                 vYf = Int(vYf)
-                Pnl_絞込.Top = CInt(vYf)
+                ContentPanel.Top = CInt(vYf)
                 Me.Refresh()
-                Pnl_絞込.Refresh()
+                ContentPanel.Refresh()
                 If vYf > -vFromHeight / 2 Then
                     vCount += (1 * vNum)
                 Else
@@ -155,14 +155,14 @@ Partial Public Class MainForm
                 End If
                 vYf -= vCount
             Next
-            ' The closed position leaves the bottom Lbl_絞込開閉.Height pixels of the panel visible,
+            ' The closed position leaves the bottom VerticalLabel.Height pixels of the panel visible,
             ' so the toggle label stays on screen. Example: panel 300 high, label 24 high, Top
             ' ends at -276.
-            Pnl_絞込.Top = -vFromHeight
-            Pnl_絞込.Refresh()
+            ContentPanel.Top = -vFromHeight
+            ContentPanel.Refresh()
             Me.Refresh()
         End If
-        Lbl_絞込開閉.Enabled = True
+        VerticalLabel.Enabled = True
     End Sub
 
     Private Sub OnPanelPaint(ByVal thisform As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles ContentPanel.Paint
@@ -175,79 +175,79 @@ Partial Public Class MainForm
     ''' </summary>
     Private Sub RefreshFilterControls()
         IsDragging = True
-        Chk_鍵時刻.Enabled = True
-        Chk_時刻.Enabled = True
-        Dim vCheck As Boolean = Chk_鍵時刻.Checked
-        Dtp_鍵時刻From.Enabled = vCheck
-        Dtp_鍵時刻To.Enabled = vCheck
-        Lbl_鍵時刻該当.Enabled = vCheck
-        Lbl_鍵時刻区切.Enabled = vCheck
-        vCheck = Chk_時刻.Checked
-        Dtp_時刻From.Enabled = vCheck
-        Dtp_時刻To.Enabled = vCheck
-        Lbl_時刻区切.Enabled = vCheck
-        Lbl_時刻該当.Enabled = vCheck
-        vCheck = Chk_日付絞込.Checked
+        CreatedTimeCheckBox.Enabled = True
+        UpdatedTimeCheckBox.Enabled = True
+        Dim vCheck As Boolean = CreatedTimeCheckBox.Checked
+        CreatedBeforePicker.Enabled = vCheck
+        CreatedAfterPicker.Enabled = vCheck
+        MatchCreatedLabel.Enabled = vCheck
+        Label作成_.Enabled = vCheck
+        vCheck = UpdatedTimeCheckBox.Checked
+        UpdatedBeforePicker.Enabled = vCheck
+        UpdatedAfterPicker.Enabled = vCheck
+        UpdatedLabel.Enabled = vCheck
+        MatchUpdatedLabel.Enabled = vCheck
+        vCheck = DateCheckBox.Checked
         If Not vCheck Then
-            Chk_鍵時刻.Enabled = vCheck
-            Chk_時刻.Enabled = vCheck
-            Dtp_鍵時刻From.Enabled = vCheck
-            Dtp_鍵時刻To.Enabled = vCheck
-            Lbl_鍵時刻区切.Enabled = vCheck
-            Lbl_鍵時刻該当.Enabled = vCheck
-            Dtp_時刻From.Enabled = vCheck
-            Dtp_時刻To.Enabled = vCheck
-            Lbl_時刻区切.Enabled = vCheck
-            Lbl_時刻該当.Enabled = vCheck
+            CreatedTimeCheckBox.Enabled = vCheck
+            UpdatedTimeCheckBox.Enabled = vCheck
+            CreatedBeforePicker.Enabled = vCheck
+            CreatedAfterPicker.Enabled = vCheck
+            Label作成_.Enabled = vCheck
+            MatchCreatedLabel.Enabled = vCheck
+            UpdatedBeforePicker.Enabled = vCheck
+            UpdatedAfterPicker.Enabled = vCheck
+            UpdatedLabel.Enabled = vCheck
+            MatchUpdatedLabel.Enabled = vCheck
         End If
-        Chk_範囲A最小.Enabled = True
-        Chk_範囲A最大.Enabled = True
-        Lbl_範囲A区切.Enabled = True
-        Dim vCheckA As Boolean = Chk_範囲A最小.Checked
-        Nud_範囲A最小.Enabled = vCheckA
-        vCheckA = Chk_範囲A最大.Checked
-        Nud_範囲A最大.Enabled = vCheckA
+        XMinCheckBox.Enabled = True
+        XMaxCheckBox.Enabled = True
+        XRangeLabel.Enabled = True
+        Dim vCheckA As Boolean = XMinCheckBox.Checked
+        XMinNumeric.Enabled = vCheckA
+        vCheckA = XMaxCheckBox.Checked
+        XMaxNumeric.Enabled = vCheckA
         ' The separator between the two bounds is enabled only when at least one bound is in use.
-        If Not Chk_範囲A最小.Checked And Not Chk_範囲A最大.Checked Then
-            Lbl_範囲A区切.Enabled = False
+        If Not XMinCheckBox.Checked And Not XMaxCheckBox.Checked Then
+            XRangeLabel.Enabled = False
         End If
-        vCheckA = Chk_範囲A.Checked
-        Lbl_範囲A該当.Enabled = vCheckA
+        vCheckA = XRangeCheckBox.Checked
+        MatchXLabel.Enabled = vCheckA
         If Not vCheckA Then
-            Chk_範囲A最小.Enabled = vCheckA
-            Nud_範囲A最小.Enabled = vCheckA
-            Chk_範囲A最大.Enabled = vCheckA
-            Nud_範囲A最大.Enabled = vCheckA
-            Lbl_範囲A区切.Enabled = vCheckA
+            XMinCheckBox.Enabled = vCheckA
+            XMinNumeric.Enabled = vCheckA
+            XMaxCheckBox.Enabled = vCheckA
+            XMaxNumeric.Enabled = vCheckA
+            XRangeLabel.Enabled = vCheckA
         End If
-        Chk_範囲B最小.Enabled = True
-        Chk_範囲B最大.Enabled = True
-        Lbl_範囲B区切.Enabled = True
-        Dim vCheckB As Boolean = Chk_範囲B最小.Checked
-        Nud_範囲B最小.Enabled = vCheckB
-        vCheckB = Chk_範囲B最大.Checked
-        Nud_範囲B最大.Enabled = vCheckB
-        If Not Chk_範囲B最小.Checked And Not Chk_範囲B最大.Checked Then
-            Lbl_範囲B区切.Enabled = False
+        YMinCheckBox.Enabled = True
+        YMaxCheckBox.Enabled = True
+        YRangeLabel.Enabled = True
+        Dim vCheckB As Boolean = YMinCheckBox.Checked
+        YMinNumeric.Enabled = vCheckB
+        vCheckB = YMaxCheckBox.Checked
+        YMaxNumeric.Enabled = vCheckB
+        If Not YMinCheckBox.Checked And Not YMaxCheckBox.Checked Then
+            YRangeLabel.Enabled = False
         End If
-        vCheckB = Chk_範囲B.Checked
-        Lbl_範囲B該当.Enabled = vCheckB
+        vCheckB = YRangeCheckBox.Checked
+        MatchYLabel.Enabled = vCheckB
         If Not vCheckB Then
-            Chk_範囲B最小.Enabled = vCheckB
-            Nud_範囲B最小.Enabled = vCheckB
-            Chk_範囲B最大.Enabled = vCheckB
-            Nud_範囲B最大.Enabled = vCheckB
-            Lbl_範囲B区切.Enabled = vCheckB
+            YMinCheckBox.Enabled = vCheckB
+            YMinNumeric.Enabled = vCheckB
+            YMaxCheckBox.Enabled = vCheckB
+            YMaxNumeric.Enabled = vCheckB
+            YRangeLabel.Enabled = vCheckB
         End If
-        Dim vCheckRoom As Boolean = Chk_部屋絞込.Checked
-        Chk_部屋0.Enabled = vCheckRoom
-        Chk_部屋1.Enabled = vCheckRoom
-        Chk_部屋2.Enabled = vCheckRoom
-        Chk_部屋3.Enabled = vCheckRoom
-        Chk_部屋4.Enabled = vCheckRoom
-        Chk_部屋5.Enabled = vCheckRoom
-        Lbl_部屋該当.Enabled = vCheckRoom
-        Lbl_連番該当.Enabled = Chk_連番.Checked
+        Dim vCheckRoom As Boolean = RatingCheckBox.Checked
+        NoRatingCheckBox.Enabled = vCheckRoom
+        Rating1CheckBox.Enabled = vCheckRoom
+        Rating2CheckBox.Enabled = vCheckRoom
+        Rating3CheckBox.Enabled = vCheckRoom
+        Rating4CheckBox.Enabled = vCheckRoom
+        Rating5CheckBox.Enabled = vCheckRoom
+        MatchRatingLabel.Enabled = vCheckRoom
+        MatchGifLabel.Enabled = GifAnimationCheckBox.Checked
         IsDragging = False
     End Sub
 
@@ -311,12 +311,12 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub OnRangeAMinChanged(ByVal thisform As System.Object, ByVal e As System.EventArgs) Handles XMinNumeric.ValueChanged
-        Dim v As Integer = Nud_範囲A最小.Value
+        Dim v As Integer = XMinNumeric.Value
         ' A minimum above the maximum is clamped to the stored maximum. Setting Value raises
         ' ValueChanged again, and that nested call stores the clamped value in Columns. Example:
         ' with the maximum at 10, entering 12 leaves the minimum at 10.
-        If v > Nud_範囲A最大.Value Then
-            Nud_範囲A最小.Value = FirstRangeMax
+        If v > XMaxNumeric.Value Then
+            XMinNumeric.Value = FirstRangeMax
             Exit Sub
         End If
         Columns = v
@@ -324,11 +324,11 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub OnRangeAMaxChanged(ByVal thisform As System.Object, ByVal e As System.EventArgs) Handles XMaxNumeric.ValueChanged
-        Dim v As Integer = Nud_範囲A最大.Value
+        Dim v As Integer = XMaxNumeric.Value
         ' Mirror of the minimum check: a maximum below the minimum is raised to Columns, and the
         ' nested ValueChanged stores it.
-        If v < Nud_範囲A最小.Value Then
-            Nud_範囲A最大.Value = Columns
+        If v < XMinNumeric.Value Then
+            XMaxNumeric.Value = Columns
             Exit Sub
         End If
         FirstRangeMax = v
@@ -336,11 +336,11 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub OnRangeBMinChanged(ByVal thisform As System.Object, ByVal e As System.EventArgs) Handles YMinNumeric.ValueChanged
-        Dim v As Integer = Nud_範囲B最小.Value
+        Dim v As Integer = YMinNumeric.Value
         ' Same clamp for range B, with MaxHeight as the stored maximum and Rows as the stored
         ' minimum.
-        If v > Nud_範囲B最大.Value Then
-            Nud_範囲B最小.Value = MaxHeight
+        If v > YMaxNumeric.Value Then
+            YMinNumeric.Value = MaxHeight
             Exit Sub
         End If
         Rows = v
@@ -348,9 +348,9 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub OnRangeBMaxChanged(ByVal thisform As System.Object, ByVal e As System.EventArgs) Handles YMaxNumeric.ValueChanged
-        Dim v As Integer = Nud_範囲B最大.Value
-        If v < Nud_範囲B最小.Value Then
-            Nud_範囲B最大.Value = Rows
+        Dim v As Integer = YMaxNumeric.Value
+        If v < YMinNumeric.Value Then
+            YMaxNumeric.Value = Rows
             Exit Sub
         End If
         MaxHeight = v
@@ -406,11 +406,11 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub OnDateFromBChanged(ByVal thisform As System.Object, ByVal e As System.EventArgs) Handles UpdatedBeforePicker.ValueChanged
-        Dim v0 As DateTime = Dtp_時刻From.Value
+        Dim v0 As DateTime = UpdatedBeforePicker.Value
         ' This compares the full DateTime, unlike the day-level test in ApplyFilters. A From later
         ' than the stored To is clamped to that To.
         If LastRefreshTime < v0 Then
-            Dtp_時刻From.Value = LastRefreshTime
+            UpdatedBeforePicker.Value = LastRefreshTime
             Exit Sub
         End If
         LastCheckTime = v0
@@ -418,9 +418,9 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub OnDateToBChanged(ByVal thisform As System.Object, ByVal e As System.EventArgs) Handles UpdatedAfterPicker.ValueChanged
-        Dim v0 As DateTime = Dtp_時刻To.Value
+        Dim v0 As DateTime = UpdatedAfterPicker.Value
         If LastCheckTime > v0 Then
-            Dtp_時刻To.Value = LastCheckTime
+            UpdatedAfterPicker.Value = LastCheckTime
             Exit Sub
         End If
         LastRefreshTime = v0
@@ -428,11 +428,11 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub OnDateFromAChanged(ByVal thisform As System.Object, ByVal e As System.EventArgs) Handles CreatedBeforePicker.ValueChanged
-        Dim v0 As DateTime = Dtp_鍵時刻From.Value
+        Dim v0 As DateTime = CreatedBeforePicker.Value
         ' Here an out-of-order From is reverted to the last accepted From rather than clamped to
         ' the To.
         If LastSaveTime < v0 Then
-            Dtp_鍵時刻From.Value = LastLoadTime
+            CreatedBeforePicker.Value = LastLoadTime
             Exit Sub
         End If
         LastLoadTime = v0
@@ -440,10 +440,10 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub OnDateToAChanged(ByVal thisform As System.Object, ByVal e As System.EventArgs) Handles CreatedAfterPicker.ValueChanged
-        Dim v0 As DateTime = Dtp_鍵時刻To.Value
+        Dim v0 As DateTime = CreatedAfterPicker.Value
         ' An out-of-order To is reverted to the last accepted To.
         If LastLoadTime > v0 Then
-            Dtp_鍵時刻To.Value = LastSaveTime
+            CreatedAfterPicker.Value = LastSaveTime
             Exit Sub
         End If
         LastSaveTime = v0
@@ -480,7 +480,7 @@ Partial Public Class MainForm
 
     ''' <summary>
     ''' Scrolls the list from a drag gesture. IsGrouped latches the drag start; IsChecked with a
-    ''' latched start turns the finished drag into _scrollVelocity, measured in pixels per Clk_Move
+    ''' latched start turns the finished drag into _scrollVelocity, measured in pixels per RefreshTimer
     ''' tick.
     ''' </summary>
     Private Sub UpdateFlickScroll() Handles RefreshTimer.Tick
@@ -518,7 +518,7 @@ Partial Public Class MainForm
                 If Math.Abs(gMoveDy) >= 0 Then
                     ' The 0.001 keeps a zero-length drag from dividing by zero. Example: 60 pixels
                     ' in 200 ms with a 20 ms interval gives 6 pixels per tick.
-                    _scrollVelocity = gMoveDy / (MoveDt + 0.001) * Clk_Move.Interval
+                    _scrollVelocity = gMoveDy / (MoveDt + 0.001) * RefreshTimer.Interval
                 End If
                 If IsResized Then
                     ' Example: 500 entries give 500 / 100 * 120 / 5 = 120 pixels per tick in the
@@ -561,8 +561,8 @@ Partial Public Class MainForm
                 ScaleX = SimulationMoveY
                 ScrollPosition = CInt(SimulationMoveY)
                 _scrollOffset = ScrollPosition
-                Pic_一覧.Refresh()
-                Pic_スクロール.Refresh()
+                AllPictureBox.Refresh()
+                VerticalBarPictureBox.Refresh()
             Else
                 If SimulationMoveY <= 0! Then
                     SimulationMoveY = 0!
@@ -573,8 +573,8 @@ Partial Public Class MainForm
                 ScrollPosition = CInt(SimulationMoveY)
                 _scrollOffset = ScrollPosition
                 ScaleX = SimulationMoveY
-                Pic_一覧.Refresh()
-                Pic_スクロール.Refresh()
+                AllPictureBox.Refresh()
+                VerticalBarPictureBox.Refresh()
                 Exit Sub
             End If
 
@@ -596,7 +596,7 @@ Partial Public Class MainForm
         Dim bFreshButtons() As Boolean
         Dim lbLv As String = "該当 なし"
         Static StaticChecked As Boolean = False
-        ' While a pass is running, a nested call, such as one raised by changing Chk_連番 below,
+        ' While a pass is running, a nested call, such as one raised by changing GifAnimationCheckBox below,
         ' returns without doing anything.
         If StaticChecked Then Exit Sub
         StaticChecked = True
@@ -616,9 +616,9 @@ Partial Public Class MainForm
         If IsLoading Then
             Dim MinButton As Boolean = False
             Dim MaxButton As Boolean = False
-            Dim IsCheckedButton As Boolean = Chk_範囲A.Checked
-            If Chk_範囲A最小.Checked Then MinButton = True
-            If Chk_範囲A最大.Checked Then MaxButton = True
+            Dim IsCheckedButton As Boolean = XRangeCheckBox.Checked
+            If XMinCheckBox.Checked Then MinButton = True
+            If XMaxCheckBox.Checked Then MaxButton = True
             Dim CounterFromDateOrID As Integer = 0
             For i As Integer = 1 To AppState.EntryCount
                 Dim AddsForSlide As Boolean = True
@@ -643,19 +643,19 @@ Partial Public Class MainForm
                 End If
             Next
             If CounterFromDateOrID = 0 Then
-                Lbl_範囲A該当.Text = lbLv
+                MatchXLabel.Text = lbLv
             Else
-                Lbl_範囲A該当.Text = "該当 " & CounterFromDateOrID
+                MatchXLabel.Text = "該当 " & CounterFromDateOrID
             End If
         End If
 
         If IsSelecting Then
             Dim MinButton As Boolean = False
             Dim MaxButton As Boolean = False
-            Dim IsCheckedButton As Boolean = Chk_範囲B.Checked
+            Dim IsCheckedButton As Boolean = YRangeCheckBox.Checked
 
-            If Chk_範囲B最小.Checked Then MinButton = True
-            If Chk_範囲B最大.Checked Then MaxButton = True
+            If YMinCheckBox.Checked Then MinButton = True
+            If YMaxCheckBox.Checked Then MaxButton = True
             Dim CounterFromDateOrID As Integer = 0
             For i As Integer = 1 To AppState.EntryCount
                 Dim AddsForSlide As Boolean = True
@@ -675,18 +675,18 @@ Partial Public Class MainForm
                 End If
             Next
             If CounterFromDateOrID = 0 Then
-                Lbl_範囲B該当.Text = lbLv
+                MatchYLabel.Text = lbLv
             Else
-                Lbl_範囲B該当.Text = "該当 " & CounterFromDateOrID
+                MatchYLabel.Text = "該当 " & CounterFromDateOrID
             End If
         End If
 
         If IsDirty Then
             Dim IsCheckedButton As Boolean
-            IsCheckedButton = Chk_鍵時刻.Checked
-            ' The date filters hide entries only while Chk_日付絞込 is also checked; their counts are
+            IsCheckedButton = CreatedTimeCheckBox.Checked
+            ' The date filters hide entries only while DateCheckBox is also checked; their counts are
             ' still computed when it is off.
-            If Not Chk_日付絞込.Checked Then IsCheckedButton = False
+            If Not DateCheckBox.Checked Then IsCheckedButton = False
 
             Dim CounterFromDateOrID As Integer = 0
             For i As Integer = 1 To AppState.EntryCount
@@ -709,16 +709,16 @@ Partial Public Class MainForm
                 End If
             Next
             If CounterFromDateOrID = 0 Then
-                Lbl_鍵時刻該当.Text = lbLv
+                MatchCreatedLabel.Text = lbLv
             Else
-                Lbl_鍵時刻該当.Text = "該当 " & CounterFromDateOrID
+                MatchCreatedLabel.Text = "該当 " & CounterFromDateOrID
             End If
         End If
 
 
         If IsPaused Then
-            Dim IsCheckedButton As Boolean = Chk_時刻.Checked
-            If Not Chk_日付絞込.Checked Then IsCheckedButton = False
+            Dim IsCheckedButton As Boolean = UpdatedTimeCheckBox.Checked
+            If Not DateCheckBox.Checked Then IsCheckedButton = False
             Dim CounterFromDateOrID As Integer = 0
             For i As Integer = 1 To AppState.EntryCount
                 Dim AddsForSlide As Boolean = True
@@ -738,22 +738,22 @@ Partial Public Class MainForm
 
             Next
             If CounterFromDateOrID = 0 Then
-                Lbl_時刻該当.Text = lbLv
+                MatchUpdatedLabel.Text = lbLv
             Else
-                Lbl_時刻該当.Text = "該当 " & CounterFromDateOrID
+                MatchUpdatedLabel.Text = "該当 " & CounterFromDateOrID
             End If
         End If
 
         Dim Cnt3 As Integer = 0
         Dim MichiRooms(5) As Boolean
-        If Chk_部屋0.Checked Then MichiRooms(0) = True
-        If Chk_部屋1.Checked Then MichiRooms(1) = True
-        If Chk_部屋2.Checked Then MichiRooms(2) = True
-        If Chk_部屋3.Checked Then MichiRooms(3) = True
-        If Chk_部屋4.Checked Then MichiRooms(4) = True
-        If Chk_部屋5.Checked Then MichiRooms(5) = True
+        If NoRatingCheckBox.Checked Then MichiRooms(0) = True
+        If Rating1CheckBox.Checked Then MichiRooms(1) = True
+        If Rating2CheckBox.Checked Then MichiRooms(2) = True
+        If Rating3CheckBox.Checked Then MichiRooms(3) = True
+        If Rating4CheckBox.Checked Then MichiRooms(4) = True
+        If Rating5CheckBox.Checked Then MichiRooms(5) = True
 
-        Dim Checkd As Boolean = Chk_部屋絞込.Checked
+        Dim Checkd As Boolean = RatingCheckBox.Checked
         For i As Integer = 1 To AppState.EntryCount
             Dim fk As Integer = AppState.Entries(i).Rating
             ' 所属部屋 is used as an index into MichiRooms, so it has to lie between 0 and 5.
@@ -764,12 +764,12 @@ Partial Public Class MainForm
             End If
         Next
         If Cnt3 = 0 Then
-            Lbl_部屋該当.Text = lbLv
+            MatchRatingLabel.Text = lbLv
         Else
-            Lbl_部屋該当.Text = "該当 " & Cnt3
+            MatchRatingLabel.Text = "該当 " & Cnt3
         End If
 
-        Dim Checkd3 As Boolean = Chk_連番.Checked
+        Dim Checkd3 As Boolean = GifAnimationCheckBox.Checked
         Dim Cnt4 As Integer = 0
         For i As Integer = 1 To AppState.EntryCount
             If AppState.Entries(i).IsAnimated Then
@@ -779,22 +779,22 @@ Partial Public Class MainForm
             End If
         Next
         If Cnt4 = 0 Then
-            Lbl_連番該当.Text = lbLv
+            MatchGifLabel.Text = lbLv
         Else
-            Lbl_連番該当.Text = "該当 " & Cnt4
+            MatchGifLabel.Text = "該当 " & Cnt4
         End If
 
         ' With no matching entries, the sequence filter would hide everything, so it is unchecked
         ' and disabled. When every entry matches it would hide nothing, so only the checkbox is
         ' disabled.
         If Cnt4 = 0 Then
-            Chk_連番.Checked = False
-            Chk_連番.Enabled = False
-            Lbl_連番該当.Enabled = False
+            GifAnimationCheckBox.Checked = False
+            GifAnimationCheckBox.Enabled = False
+            MatchGifLabel.Enabled = False
         ElseIf Cnt4 = AppState.EntryCount Then
-            Chk_連番.Enabled = False
+            GifAnimationCheckBox.Enabled = False
         Else
-            Chk_連番.Enabled = True
+            GifAnimationCheckBox.Enabled = True
         End If
 
         IsLoading = False
@@ -807,9 +807,9 @@ Partial Public Class MainForm
             If AppState.Entries(q).表示対象 Then CounterFromAddress += 1
         Next
         If CounterFromAddress = 0 Then
-            Lbl_絞込結果.Text = lbLv
+            PlannedSelectionLabel.Text = lbLv
         Else
-            Lbl_絞込結果.Text = CounterFromAddress & " / " & AppState.EntryCount
+            PlannedSelectionLabel.Text = CounterFromAddress & " / " & AppState.EntryCount
         End If
 
         IsSaved = True
@@ -819,17 +819,17 @@ Partial Public Class MainForm
     Private Sub OnResize(ByVal thisform As System.Object, ByVal e As System.EventArgs) Handles Me.ResizeEnd, Me.Resize
         ' No relayout happens while IsEnabled is set.
         If IsEnabled Then Exit Sub
-        Pic_一覧.Width = ClientSize.Width - StepX
-        Pic_一覧.Height = ClientSize.Height - (Pic_一覧.Top)
-        Pic_一覧.Refresh()
-        StepY = Pic_一覧.Width
-        Pic_スクロール.Left = StepY
-        Pnl_スクロール枠.Height = Pic_一覧.Height
-        Pic_スクロール.Height = Pic_一覧.Height
+        AllPictureBox.Width = ClientSize.Width - StepX
+        AllPictureBox.Height = ClientSize.Height - (AllPictureBox.Top)
+        AllPictureBox.Refresh()
+        StepY = AllPictureBox.Width
+        VerticalBarPictureBox.Left = StepY
+        VerticalScrollBar.Height = AllPictureBox.Height
+        VerticalBarPictureBox.Height = AllPictureBox.Height
 
         ' The layout treats 120 pixels as one cell, so the count per row is the width divided by
         ' 120, with a floor of 4.
-        AppState.ThumbnailsPerRow = CInt(Int(Pic_一覧.Width / 120))
+        AppState.ThumbnailsPerRow = CInt(Int(AllPictureBox.Width / 120))
         If AppState.ThumbnailsPerRow < 4 Then AppState.ThumbnailsPerRow = 4
         ' The constants cancel, leaving whole rows times 120. Example: 50 entries at a 610-pixel
         ' width give ThumbnailsPerRow 5, vTem 1200 and ScrollRange 1201.
@@ -843,10 +843,10 @@ Partial Public Class MainForm
         If 0 <= vTem2 And vTem2 <= AppState.ScrollRange Then
             _scrollOffset = vTem2
             ScrollPosition = _scrollOffset
-            Pic_一覧.Refresh()
+            AllPictureBox.Refresh()
         End If
-        Pic_スクロール.Refresh()
-        Pic_一覧.Refresh()
+        VerticalBarPictureBox.Refresh()
+        AllPictureBox.Refresh()
     End Sub
 
 End Class

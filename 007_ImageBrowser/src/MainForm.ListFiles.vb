@@ -169,7 +169,7 @@ Partial Public Class MainForm
                 End If
             End With
         Next
-        ThumbnailGrid.Refresh()
+        AllPictureBox.Refresh()
         UpdateSelectionCount()
     End Sub
 
@@ -188,14 +188,14 @@ Partial Public Class MainForm
                 End If
             End With
         Next
-        ThumbnailGrid.Refresh()
+        AllPictureBox.Refresh()
         UpdateSelectionCount()
     End Sub
 
     Private Sub OnViewToggleClick(ByVal sender As Object, ByVal e As EventArgs) Handles EnlargeCheckBox.CheckedChanged
-        If ViewToggleButton.Enabled = False Then Exit Sub
+        If EnlargeCheckBox.Enabled = False Then Exit Sub
         Call AnimatePanelSlide(sender, e)
-        If CompactViewItem.Checked = True Then
+        If EnlargeCheckBox.Checked = True Then
             Call ApplyLayout()
         Else
             Call InitializeControls()
@@ -624,7 +624,7 @@ ShowSaveDialog:
             AppState.BigImageWindow.Hide()
             IsBusy = False
 
-            ShowSelectionItem.Checked = False
+            LaunchViewerCheckBox.Checked = False
         End If
 
         Dim extension As String
@@ -706,7 +706,7 @@ ShowSaveDialog:
         AppState.ImageListWindow.Hide()
         Me.Show()
         If AppState.EntryCount = 0 Then Exit Sub
-        SlideTimer.Enabled = True
+        SecondTimer.Enabled = True
 
         Dim columns As Int32
         ' The -3 + 1 + 2 cancel out, so this is Int(EntryCount / ThumbnailsPerRow) * 120. With 250
@@ -720,21 +720,21 @@ ShowSaveDialog:
         If _currentIndex <= 0 Then _currentIndex = 1
         FolderLabel.Text = System.IO.Path.GetDirectoryName(AppState.Entries(_currentIndex).FilePath)
         FileNameLabel.Text = AppState.Entries(_currentIndex).Name
-        SizeInfoLabel.Text = AppState.Entries(_currentIndex).SizeText
+        SizeLabel.Text = AppState.Entries(_currentIndex).SizeText
 
-        ModifiedLabel.Text = "更新日時 " & AppState.Entries(_currentIndex).ModifiedAt
+        UpdatedTimeLabel.Text = "更新日時 " & AppState.Entries(_currentIndex).ModifiedAt
         CreatedLabel.Text = "作成日時 " & AppState.Entries(_currentIndex).CreatedAt
         ' Rating is used as an index into RatingLabels, so it must lie within that array.
         RatingLabel.Text = "評価 " & AppState.RatingLabels(AppState.Entries(_currentIndex).Rating)
 
-        CurrentCheckBox.Checked = AppState.Entries(_currentIndex).IsChecked
+        ShowDummySelectedCheckBox.Checked = AppState.Entries(_currentIndex).IsChecked
         '評価0の場合は、色を戻す
         Dim ratingColor As Color = Color.Orange
         If AppState.Entries(_currentIndex).Rating = 0 Then ratingColor = DefaultForeColor
         RatingLabel.ForeColor = ratingColor
         CgPictureBox.Image = AppState.Entries(_currentIndex).Thumbnail
         UpdateSelectionCount()
-        GridContextMenu.Enabled = True
+        MainContextMenu.Enabled = True
         IsLoading = True
 
         ' HasDroppedPath is cleared only here, so it stays set when loading stops at an earlier
@@ -743,7 +743,7 @@ ShowSaveDialog:
 
 
         If AppState.EntryCount >= 1 Then
-            ThumbnailGrid.ContextMenuStrip = GridContextMenu
+            AllPictureBox.ContextMenuStrip = MainContextMenu
             SaveListButton.Enabled = True
 
         End If
@@ -762,7 +762,7 @@ ShowSaveDialog:
             If AutoSelectItem.Checked = False Then GoTo BringFront
 
         End If
-        ShowSelectionItem.Checked = True
+        LaunchViewerCheckBox.Checked = True
         If AppState.EntryCount >= 1 Then
             _currentIndex = 1
             Call RequestImageRefresh()

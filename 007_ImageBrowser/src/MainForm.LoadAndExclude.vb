@@ -12,12 +12,12 @@ Partial Public Class MainForm
 
         ' A dropped path is used as it is, and the folder dialog is not shown.
         If HasDroppedPath Then
-            FolderBrowserDialog1.SelectedPath = DroppedPath
+            FolderBrowser.SelectedPath = DroppedPath
         Else
-            FolderBrowserDialog1.SelectedPath = Environment.GetFolderPath(Environment.SpecialFolder.MyPictures)
+            FolderBrowser.SelectedPath = Environment.GetFolderPath(Environment.SpecialFolder.MyPictures)
 
             ' フォルダを選択するダイアログを表示
-            If FolderBrowserDialog1.ShowDialog() = Windows.Forms.DialogResult.Cancel Then
+            If FolderBrowser.ShowDialog() = Windows.Forms.DialogResult.Cancel Then
                 Exit Sub
             End If
         End If
@@ -35,7 +35,7 @@ Partial Public Class MainForm
 
             Dim form11 As FolderOptionsDialog = New FolderOptionsDialog
 
-            form11.FolderPath = Me.FolderBrowserDialog1.SelectedPath
+            form11.FolderPath = Me.FolderBrowser.SelectedPath
 
             Me.Hide()
 
@@ -56,8 +56,8 @@ Partial Public Class MainForm
 
             AppState.ShowHidden = False
 
-            anivews.Refresh()
-            ThumbnailView.Refresh()
+            AllPictureBox.Refresh()
+            VerticalBarPictureBox.Refresh()
 
             Me.Show()
 
@@ -65,7 +65,7 @@ Partial Public Class MainForm
 
             AppState.IsGridHidden = True
 
-            Call OpenPath(FolderBrowserDialog1.SelectedPath)
+            Call OpenPath(FolderBrowser.SelectedPath)
 
             AppState.IsGridHidden = False
 
@@ -77,42 +77,42 @@ Partial Public Class MainForm
             _currentIndex = 0 : Exit Sub
         End If
 
-        TextBox11.Text = Path.GetDirectoryName(AppState.Entries(_currentIndex).FileName)
-        TextBox12.Text = AppState.Entries(_currentIndex).Name
-        TextBox13.Text = AppState.Entries(_currentIndex).SizeText
+        FolderLabel.Text = Path.GetDirectoryName(AppState.Entries(_currentIndex).FileName)
+        FileNameLabel.Text = AppState.Entries(_currentIndex).Name
+        SizeLabel.Text = AppState.Entries(_currentIndex).SizeText
 
-        Label8.Text = "更新日時 " & AppState.Entries(_currentIndex).ModifiedAt
-        Label7.Text = "作成日時 " & AppState.Entries(_currentIndex).CreatedAt
-        Label35.Text = "評価 " & AppState.RatingLabels(AppState.Entries(_currentIndex).Rating)
-        CheckBox11.Checked = AppState.Entries(_currentIndex).IsChecked
+        UpdatedTimeLabel.Text = "更新日時 " & AppState.Entries(_currentIndex).ModifiedAt
+        CreatedTimeLabel.Text = "作成日時 " & AppState.Entries(_currentIndex).CreatedAt
+        RatingLabel.Text = "評価 " & AppState.RatingLabels(AppState.Entries(_currentIndex).Rating)
+        ShowDummySelectedCheckBox.Checked = AppState.Entries(_currentIndex).IsChecked
 
         Dim labelColor As Color = Color.Orange
         ' A rating of 0 keeps the default colour. Any other rating is shown in orange.
         If (AppState.Entries(_currentIndex).Rating = 0) Then
             labelColor = DefaultForeColor
         End If
-        Label35.ForeColor = labelColor
+        RatingLabel.ForeColor = labelColor
 
-        PictureBox1.Image = AppState.Entries(_currentIndex).Thumbnail
+        CgPictureBox.Image = AppState.Entries(_currentIndex).Thumbnail
 
         Call UpdateSelectionCount()
 
         IsLoading = True
 
-        doviewb.Enabled = True : amlist.Enabled = True
+        SaveListButton.Enabled = True : MainContextMenu.Enabled = True
 
         Call PlayAlertSound()
 
         ' The list context menu and its delete item are enabled only when at least one entry is
         ' loaded.
         If AppState.EntryCount >= 1 Then
-            anivews.ContextMenuStrip = amlist
-            削除ToolStripMenuItem.Enabled = True
+            AllPictureBox.ContextMenuStrip = MainContextMenu
+            SendImageToTrashMenuItem.Enabled = True
 
         End If
         ' Being Static, this block runs only on the first open that gets past the empty-list
         ' check. The job window is nearly transparent while the first entry is selected and
-        ' LinkLabel36 is checked, and is then restored.
+        ' LaunchViewerCheckBox is checked, and is then restored.
         Static StaticFlagThree As Boolean = True
         If StaticFlagThree Then
             StaticFlagThree = False
@@ -121,7 +121,7 @@ Partial Public Class MainForm
                 _currentIndex = 1
                 Call RequestImageRefresh()
             End If
-            LinkLabel36.Checked = True
+            LaunchViewerCheckBox.Checked = True
 
             AppState.BigImageWindow.Opacity = 1
 
@@ -160,7 +160,7 @@ Partial Public Class MainForm
             CurrentPath = DroppedPath
             AppState.ImageCache.TryAddImage(DroppedPath)
 
-            OpenFileDialog1.InitialDirectory = Path.GetDirectoryName(DroppedPath)
+            OpenFileDialog.InitialDirectory = Path.GetDirectoryName(DroppedPath)
         Else
             Dim patterns As String
             patterns = "*.jpg" & ";" & "*.jpeg" & ";" & "*.jpe" & ";" & "*.jfif" & ";" & "*.png" & ";" & "*.bmp" & ";" & "*.dib" & ";" & "*.tiff" & ";" & "*.tif" & ";" & "*.gif" & ";"
@@ -173,32 +173,32 @@ Partial Public Class MainForm
 
             ' Filter entries are description|pattern pairs. The first entry combines every
             ' pattern, and the list-file extension is added at its end.
-            OpenFileDialog1.Filter = "イメージ|" & patterns & "*" & PlistExtension & ";|JPEG形式|*.jpg;*.jpeg;*.jpe;*.jfif;|PNG形式|*.png;|BMP形式|*.bmp;*.dib;|TIFF形式|*.tiff;*.tif;|GIF形式|*.gif;|PicList形式|*" & PlistExtension
+            OpenFileDialog.Filter = "イメージ|" & patterns & "*" & PlistExtension & ";|JPEG形式|*.jpg;*.jpeg;*.jpe;*.jfif;|PNG形式|*.png;|BMP形式|*.bmp;*.dib;|TIFF形式|*.tiff;*.tif;|GIF形式|*.gif;|PicList形式|*" & PlistExtension
 
             If AppState.WebpInstalled Then
-                OpenFileDialog1.Filter = OpenFileDialog1.Filter & ";|Webp形式|*.webp"
+                OpenFileDialog.Filter = OpenFileDialog.Filter & ";|Webp形式|*.webp"
             End If
 
-            If OpenFileDialog1.ShowDialog() = Windows.Forms.DialogResult.Cancel Then
+            If OpenFileDialog.ShowDialog() = Windows.Forms.DialogResult.Cancel Then
                 Exit Sub
             End If
 
             Dim extension As String
-            extension = Path.GetExtension(OpenFileDialog1.FileName).ToLower
+            extension = Path.GetExtension(OpenFileDialog.FileName).ToLower
             ' Path.GetExtension includes the leading dot, so PlistExtension must carry it too. The
             ' same value forms "*" & PlistExtension in the filter.
             If extension = PlistExtension.ToLower Then
                 ' A list file is handed to OnOpenClick through the dropped-path fields instead of
                 ' being added as a picture.
                 HasDroppedPath = True
-                DroppedPath = OpenFileDialog1.FileName
+                DroppedPath = OpenFileDialog.FileName
                 Call OnOpenClick(sender, e)
                 Exit Sub
             Else
-                AppState.ImageCache.TryAddImage(OpenFileDialog1.FileName)
+                AppState.ImageCache.TryAddImage(OpenFileDialog.FileName)
 
                 ' The next file dialog opens in the folder of the chosen file.
-                OpenFileDialog1.InitialDirectory = Path.GetDirectoryName(OpenFileDialog1.FileName)
+                OpenFileDialog.InitialDirectory = Path.GetDirectoryName(OpenFileDialog.FileName)
             End If
 
         End If
@@ -210,8 +210,8 @@ Partial Public Class MainForm
         IsLoading = True
 
         If AppState.EntryCount >= 1 Then
-            anivews.ContextMenuStrip = amlist
-            削除ToolStripMenuItem.Enabled = True
+            AllPictureBox.ContextMenuStrip = MainContextMenu
+            SendImageToTrashMenuItem.Enabled = True
 
         End If
 
@@ -230,10 +230,10 @@ Partial Public Class MainForm
 
         CurrentImage2.Dispose()
 
-        ' LinkLabel27 acts as the delete-prohibit switch. While it is checked nothing is deleted,
+        ' DeleteLockCheckBox acts as the delete-prohibit switch. While it is checked nothing is deleted,
         ' and its text turns red.
-        If LinkLabel27.Checked Then
-            LinkLabel27.ForeColor = Color.Red
+        If DeleteLockCheckBox.Checked Then
+            DeleteLockCheckBox.ForeColor = Color.Red
 
             MsgBox("安全のため、画像そのものの削除は許可されていません。" & vbNewLine & _
                    "画像の削除を本当に行うためには" & vbNewLine & _
@@ -385,8 +385,8 @@ Partial Public Class MainForm
         _scrollOffset = 0
         ScrollPosition = 0
 
-        anivews.Refresh()
-        ThumbnailView.Refresh()
+        AllPictureBox.Refresh()
+        VerticalBarPictureBox.Refresh()
 
         ' Deleting every loaded picture ends the application here.
         If AppState.EntryCount = 0 Then
@@ -403,11 +403,11 @@ Partial Public Class MainForm
         AppState.ScrollRange = areaHeight
 
         If MsgBox("削除完了しました" & vbNewLine & vbNewLine & "残った画像全部にチェックを入れますか", vbYesNo) = vbYes Then
-            LinkLabel45.Checked = True
+            SelectAllCheckBox.Checked = True
         End If
 
-        anivews.Refresh()
-        ThumbnailView.Refresh()
+        AllPictureBox.Refresh()
+        VerticalBarPictureBox.Refresh()
 
         Call UpdateSelectionCount()
 
@@ -495,8 +495,8 @@ Partial Public Class MainForm
 
         ScrollPosition = 0
 
-        anivews.Refresh()
-        ThumbnailView.Refresh()
+        AllPictureBox.Refresh()
+        VerticalBarPictureBox.Refresh()
 
         If AppState.EntryCount = 0 Then
             StartPanel.Enabled = True
@@ -511,11 +511,11 @@ Partial Public Class MainForm
         AppState.ScrollRange = areaHeight
 
         If MsgBox("除外完了しました" & vbNewLine & vbNewLine & "残った画像全部にチェックを入れますか", vbYesNo) = vbYes Then
-            LinkLabel45.Checked = True
+            SelectAllCheckBox.Checked = True
         End If
 
-        anivews.Refresh()
-        ThumbnailView.Refresh()
+        AllPictureBox.Refresh()
+        VerticalBarPictureBox.Refresh()
 
         Call UpdateSelectionCount()
 
@@ -604,8 +604,8 @@ Partial Public Class MainForm
 
         ScrollPosition = 0
 
-        anivews.Refresh()
-        ThumbnailView.Refresh()
+        AllPictureBox.Refresh()
+        VerticalBarPictureBox.Refresh()
 
         If AppState.EntryCount = 0 Then
             StartPanel.Enabled = True
@@ -621,11 +621,11 @@ Partial Public Class MainForm
         AppState.ScrollRange = areaHeight
 
         If MsgBox("除外完了しました" & vbNewLine & vbNewLine & "残った画像全部にチェックを入れますか", vbYesNo) = vbYes Then
-            LinkLabel45.Checked = True
+            SelectAllCheckBox.Checked = True
         End If
 
-        anivews.Refresh()
-        ThumbnailView.Refresh()
+        AllPictureBox.Refresh()
+        VerticalBarPictureBox.Refresh()
 
         Call UpdateSelectionCount()
 
@@ -711,8 +711,8 @@ Partial Public Class MainForm
 
         ScrollPosition = 0
 
-        anivews.Refresh()
-        ThumbnailView.Refresh()
+        AllPictureBox.Refresh()
+        VerticalBarPictureBox.Refresh()
 
         If AppState.EntryCount = 0 Then
             StartPanel.Enabled = True
@@ -727,11 +727,11 @@ Partial Public Class MainForm
         AppState.ScrollRange = areaHeight
 
         If MsgBox("除外完了しました" & vbNewLine & vbNewLine & "残った画像全部にチェックを入れますか", vbYesNo) = vbYes Then
-            LinkLabel45.Checked = True
+            SelectAllCheckBox.Checked = True
         End If
 
-        anivews.Refresh()
-        ThumbnailView.Refresh()
+        AllPictureBox.Refresh()
+        VerticalBarPictureBox.Refresh()
 
         Call UpdateSelectionCount()
 
@@ -822,8 +822,8 @@ Partial Public Class MainForm
 
         ScrollPosition = 0
 
-        anivews.Refresh()
-        ThumbnailView.Refresh()
+        AllPictureBox.Refresh()
+        VerticalBarPictureBox.Refresh()
 
         If AppState.EntryCount = 0 Then
             StartPanel.Enabled = True
@@ -838,11 +838,11 @@ Partial Public Class MainForm
         AppState.ScrollRange = areaHeight
 
         If MsgBox("除外完了しました" & vbNewLine & vbNewLine & "残った画像全部にチェックを入れますか", vbYesNo) = vbYes Then
-            LinkLabel45.Checked = True
+            SelectAllCheckBox.Checked = True
         End If
 
-        anivews.Refresh()
-        ThumbnailView.Refresh()
+        AllPictureBox.Refresh()
+        VerticalBarPictureBox.Refresh()
 
         Call UpdateSelectionCount()
 

@@ -9,72 +9,72 @@ Partial Class MainForm
         IsFontSet = True
 
         ApplyLayout(TempLabel2, "-", "-", "-", "-", "MS UI Gothic", 15, "R")
-        ApplyLayout(p_履歴, "-", "-", 640, 296, "MS UI Gothic", 15.0, "R")
-        ApplyLayout(tbr_キー, "-", "-", 166, 34, "-", "-", "-")
-        ApplyLayout(tb_キー, "-", "-", 427, 572, "メイリオ", 15.0F, "-")
-        ApplyLayout(lb_柱1, "-", "-", 426, 34, "-", "-", "-")
-        ApplyLayout(lb_柱2, "-", "-", 426, 34, "-", "-", "-")
-        ApplyLayout(lb_柱3, "-", "-", 426, 34, "-", "-", "-")
-        ApplyLayout(lb_柱4, "-", "-", 426, 34, "-", "-", "-")
-        ApplyLayout(lb_履歴のヘッター, "-", "-", 423, 6, "-", "-", "-")
-        ApplyLayout(pb_履歴左, "-", "-", 426, 34, "-", "-", "-")
-        ApplyLayout(pb_履歴右, "-", "-", 426, 34, "-", "-", "-")
-        ApplyLayout(tbr_履歴左, "-", "-", 423, 6, "-", "-", "-")
-        ApplyLayout(tb_履歴左, "-", "-", 426, 34, "-", "-", "-")
-        ApplyLayout(tb_履歴右, "-", "-", 426, 34, "-", "-", "-")
-        ApplyLayout(lb_履歴左, "-", "-", 426, 34, "-", "-", "-")
-        ApplyLayout(lb_履歴右, "-", "-", 426, 34, "-", "-", "-")
-        ApplyLayout(tbr_履歴右, "-", "-", 423, 6, "-", "-", "-")
-        ApplyLayout(tb_履歴名l, "-", "-", 426, 34, "-", "-", "-")
-        ApplyLayout(tb_履歴名r, "-", "-", 426, 34, "-", "-", "-")
-        ApplyLayout(l_履歴名r, "-", "-", 426, 34, "-", "-", "-")
-        ApplyLayout(tbr_履歴名, "-", "-", 423, 6, "-", "-", "-")
-        ApplyLayout(l_履歴名l, "-", "-", 426, 34, "-", "-", "-")
-        ApplyLayout(lb_履歴キー左, "-", "-", 426, 34, "-", "-", "-")
-        ApplyLayout(lb_履歴キー右, "-", "-", 426, 34, "-", "-", "-")
-        ApplyLayout(tb_履歴キーl, 520, 256, 120, 40, "MS UI Gothic", 15.0F, "R")
-        ApplyLayout(l_履歴キーR, 0, 272, 24, 24, "MS UI Gothic", 15.75F, "R")
-        ApplyLayout(l_履歴p_p_l, 528, 64, 120, 28, "-", "-", "-")
-        ApplyLayout(l_履歴p_l, 376, 64, 136, 24, "-", "-", "-")
-        ApplyLayout(l_履歴p_r, 361, 193, 72, 27, "-", "-", "-")
-        ApplyLayout(pb_履歴p_r, 192, 192, 72, 27, "-", "-", "-")
-        ApplyLayout(l_履歴p_l2, 361, 161, 72, 27, "-", "-", "-")
-        ApplyLayout(pb_履歴p_l2, 192, 160, 72, 27, "-", "-", "-")
-        ApplyLayout(tbr_履歴p, 297, 193, 68, 24, "-", "-", "-")
-        ApplyLayout(pb_履歴p_l, 128, 192, 68, 24, "-", "-", "-")
-        ApplyLayout(tb_履歴p, 296, 160, 68, 24, "-", "-", "-")
-        ApplyLayout(pb_履歴p_r2, 128, 160, 68, 24, "-", "-", "-")
-        ApplyLayout(l_履歴p_p_r, 528, 224, 120, 28, "-", "-", "-")
-        ApplyLayout(tb_履歴p_r, 416, 224, 107, 20, "MS UI Gothic", 12.0F, "R")
-        ApplyLayout(tb_履歴p_l3, 328, 224, 91, 20, "MS UI Gothic", 12.0F, "R")
-        ApplyLayout(tb_履歴p_l2, 256, 224, 75, 20, "MS UI Gothic", 12.0F, "R")
-        ApplyLayout(tb_履歴p_l, 200, 224, 59, 20, "MS UI Gothic", 12.0F, "R")
-        ApplyLayout(tbr履歴p_r, 160, 224, 43, 20, "MS UI Gothic", 12.0F, "R")
-        ApplyLayout(tbr履歴p_l2, 112, 224, 53, 20, "MS UI Gothic", 12.0F, "R")
-        ApplyLayout(l_履歴p_p, 16, 224, 68, 24, "-", "-", "-")
-        ApplyLayout(tb_履歴p_p, 120, 64, 105, 24, "-", "-", "-")
-        ApplyLayout(nud_履歴Top, 128, 16, 40, 32, "MS UI Gothic", 9.0F, "R")
-        ApplyLayout(nud_履歴left, 208, 16, 40, 32, "MS UI Gothic", 9.0F, "R")
-        ApplyLayout(nud_履歴Height, 168, 16, 40, 32, "MS UI Gothic", 9.0F, "R")
-        ApplyLayout(tb_履歴p_history, 120, 128, 192, 27, "-", "-", "-")
-        ApplyLayout(nud_履歴Interval, 336, 96, 192, 27, "-", "-", "-")
-        ApplyLayout(tb_履歴p_backcolor, 120, 96, 192, 27, "-", "-", "-")
-        ApplyLayout(tb_履歴p_fit, 528, 192, 120, 28, "-", "-", "-")
-        ApplyLayout(tb_履歴p_top, 528, 160, 120, 28, "-", "-", "-")
-        ApplyLayout(tb_履歴p_back, 528, 128, 120, 28, "-", "-", "-")
-        ApplyLayout(tb_履歴p_right, 528, 96, 120, 28, "-", "-", "-")
-        ApplyLayout(l_履歴p_height, 16, 128, 108, 24, "-", "-", "-")
-        ApplyLayout(l_履歴p_left, 16, 96, 108, 24, "-", "-", "-")
-        ApplyLayout(tbr_履歴p_Top, 312, 96, 24, 24, "-", "-", "-")
-        ApplyLayout(l_履歴設定, 16, 8, 240, 48, "-", "-", "-")
-        ApplyLayout(nud_履歴small, 264, 16, 224, 24, "-", "-", "-")
-        ApplyLayout(cb_履歴p_同期, 16, 64, 68, 24, "-", "-", "-")
-        ApplyLayout(tb_履歴p_zoom, 16, 192, 100, 24, "-", "-", "-")
-        ApplyLayout(nud_履歴p_拡大縮小速度, 16, 160, 100, 24, "-", "-", "-")
-        ApplyLayout(nud_履歴center, 336, 128, 192, 27, "-", "-", "-")
-        ApplyLayout(l_履歴右2, 272, 192, 24, 24, "-", "-", "-")
-        ApplyLayout(l_履歴右3, 272, 160, 24, 24, "-", "-", "-")
-        ApplyLayout(tb_履歴p_下, 312, 128, 24, 24, "-", "-", "-")
+        ApplyLayout(ContentPanel, "-", "-", 640, 296, "MS UI Gothic", 15.0, "R")
+        ApplyLayout(NoneMenuItem, "-", "-", 166, 34, "-", "-", "-")
+        ApplyLayout(MainContextMenu, "-", "-", 427, 572, "メイリオ", 15.0F, "-")
+        ApplyLayout(FolderNameMenuItem, "-", "-", 426, 34, "-", "-", "-")
+        ApplyLayout(ShowFileNameMenuItem, "-", "-", 426, 34, "-", "-", "-")
+        ApplyLayout(ViewInViewerMenuItem, "-", "-", 426, 34, "-", "-", "-")
+        ApplyLayout(InvertSelectionMenuItem, "-", "-", 426, 34, "-", "-", "-")
+        ApplyLayout(FourthSeparator, "-", "-", 423, 6, "-", "-", "-")
+        ApplyLayout(ExcludeExactMatchMenuItem, "-", "-", 426, 34, "-", "-", "-")
+        ApplyLayout(KeepDuplicatesMenuItem, "-", "-", 426, 34, "-", "-", "-")
+        ApplyLayout(FirstSeparator, "-", "-", 423, 6, "-", "-", "-")
+        ApplyLayout(SelectImageFolderMenuItem, "-", "-", 426, 34, "-", "-", "-")
+        ApplyLayout(CompareImageFolderMenuItem, "-", "-", 426, 34, "-", "-", "-")
+        ApplyLayout(SelectSameFileNameMenuItem, "-", "-", 426, 34, "-", "-", "-")
+        ApplyLayout(SelectSameContentMenuItem, "-", "-", 426, 34, "-", "-", "-")
+        ApplyLayout(SecondSeparator, "-", "-", 423, 6, "-", "-", "-")
+        ApplyLayout(CopyImageToDesktopMenuItem, "-", "-", 426, 34, "-", "-", "-")
+        ApplyLayout(ExcludeImageMenuItem, "-", "-", 426, 34, "-", "-", "-")
+        ApplyLayout(SendImageToTrashMenuItem, "-", "-", 426, 34, "-", "-", "-")
+        ApplyLayout(ThirdSeparator, "-", "-", 423, 6, "-", "-", "-")
+        ApplyLayout(CopySelectedToDesktopMenuItem, "-", "-", 426, 34, "-", "-", "-")
+        ApplyLayout(ExcludeAllSelectedMenuItem, "-", "-", 426, 34, "-", "-", "-")
+        ApplyLayout(TrashAllSelectedMenuItem, "-", "-", 426, 34, "-", "-", "-")
+        ApplyLayout(SortButton, 520, 256, 120, 40, "MS UI Gothic", 15.0F, "R")
+        ApplyLayout(VerticalLabel, 0, 272, 24, 24, "MS UI Gothic", 15.75F, "R")
+        ApplyLayout(MatchGifLabel, 528, 64, 120, 28, "-", "-", "-")
+        ApplyLayout(GifAnimationCheckBox, 376, 64, 136, 24, "-", "-", "-")
+        ApplyLayout(YMaxNumeric, 361, 193, 72, 27, "-", "-", "-")
+        ApplyLayout(YMinNumeric, 192, 192, 72, 27, "-", "-", "-")
+        ApplyLayout(XMaxNumeric, 361, 161, 72, 27, "-", "-", "-")
+        ApplyLayout(XMinNumeric, 192, 160, 72, 27, "-", "-", "-")
+        ApplyLayout(YMaxCheckBox, 297, 193, 68, 24, "-", "-", "-")
+        ApplyLayout(YMinCheckBox, 128, 192, 68, 24, "-", "-", "-")
+        ApplyLayout(XMaxCheckBox, 296, 160, 68, 24, "-", "-", "-")
+        ApplyLayout(XMinCheckBox, 128, 160, 68, 24, "-", "-", "-")
+        ApplyLayout(MatchRatingLabel, 528, 224, 120, 28, "-", "-", "-")
+        ApplyLayout(Rating5CheckBox, 416, 224, 107, 20, "MS UI Gothic", 12.0F, "R")
+        ApplyLayout(Rating4CheckBox, 328, 224, 91, 20, "MS UI Gothic", 12.0F, "R")
+        ApplyLayout(Rating3CheckBox, 256, 224, 75, 20, "MS UI Gothic", 12.0F, "R")
+        ApplyLayout(Rating2CheckBox, 200, 224, 59, 20, "MS UI Gothic", 12.0F, "R")
+        ApplyLayout(Rating1CheckBox, 160, 224, 43, 20, "MS UI Gothic", 12.0F, "R")
+        ApplyLayout(NoRatingCheckBox, 112, 224, 53, 20, "MS UI Gothic", 12.0F, "R")
+        ApplyLayout(RatingCheckBox, 16, 224, 68, 24, "-", "-", "-")
+        ApplyLayout(EnlargeCheckBox, 120, 64, 105, 24, "-", "-", "-")
+        ApplyLayout(SelectOnlyButton, 128, 16, 40, 32, "MS UI Gothic", 9.0F, "R")
+        ApplyLayout(ExcludeButton, 208, 16, 40, 32, "MS UI Gothic", 9.0F, "R")
+        ApplyLayout(AddOnlyButton, 168, 16, 40, 32, "MS UI Gothic", 9.0F, "R")
+        ApplyLayout(UpdatedBeforePicker, 120, 128, 192, 27, "-", "-", "-")
+        ApplyLayout(CreatedAfterPicker, 336, 96, 192, 27, "-", "-", "-")
+        ApplyLayout(CreatedBeforePicker, 120, 96, 192, 27, "-", "-", "-")
+        ApplyLayout(MatchYLabel, 528, 192, 120, 28, "-", "-", "-")
+        ApplyLayout(MatchXLabel, 528, 160, 120, 28, "-", "-", "-")
+        ApplyLayout(MatchUpdatedLabel, 528, 128, 120, 28, "-", "-", "-")
+        ApplyLayout(MatchCreatedLabel, 528, 96, 120, 28, "-", "-", "-")
+        ApplyLayout(UpdatedTimeCheckBox, 16, 128, 108, 24, "-", "-", "-")
+        ApplyLayout(CreatedTimeCheckBox, 16, 96, 108, 24, "-", "-", "-")
+        ApplyLayout(Label作成_, 312, 96, 24, 24, "-", "-", "-")
+        ApplyLayout(SelectByConditionButton, 16, 8, 240, 48, "-", "-", "-")
+        ApplyLayout(PlannedSelectionLabel, 264, 16, 224, 24, "-", "-", "-")
+        ApplyLayout(DateCheckBox, 16, 64, 68, 24, "-", "-", "-")
+        ApplyLayout(YRangeCheckBox, 16, 192, 100, 24, "-", "-", "-")
+        ApplyLayout(XRangeCheckBox, 16, 160, 100, 24, "-", "-", "-")
+        ApplyLayout(UpdatedAfterPicker, 336, 128, 192, 27, "-", "-", "-")
+        ApplyLayout(YRangeLabel, 272, 192, 24, 24, "-", "-", "-")
+        ApplyLayout(XRangeLabel, 272, 160, 24, 24, "-", "-", "-")
+        ApplyLayout(UpdatedLabel, 312, 128, 24, 24, "-", "-", "-")
         IsFontSet = False
         IsInitialized = False
     End Sub
@@ -82,11 +82,11 @@ Partial Class MainForm
     Private Sub OnExcludeDuplicatesChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ExcludeDuplicatesCheckBox.CheckedChanged
         ' The checkbox works as a one-shot trigger. Unchecking it below raises this event again,
         ' which returns here.
-        If Not cb_重複.Checked Then Exit Sub
+        If Not ExcludeDuplicatesCheckBox.Checked Then Exit Sub
 
         RemoveDuplicates()
-        cb_重複.Checked = False
-        cb_重複.Refresh()
+        ExcludeDuplicatesCheckBox.Checked = False
+        ExcludeDuplicatesCheckBox.Refresh()
     End Sub
     Private Sub OnExcludeExactMatchClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ExcludeExactMatchMenuItem.Click
 
@@ -98,7 +98,7 @@ Partial Class MainForm
     End Sub
 
     Private Sub OnMultiDisplayToggled(ByVal sender As Object, ByVal e As System.EventArgs) Handles MultiDisplayCheckBox.CheckedChanged
-        If cb_全画面.Checked Then
+        If MultiDisplayCheckBox.Checked Then
             AppState.IsLoading = True
             AppState.SelectedIndex = 1
         Else
@@ -119,11 +119,11 @@ Partial Class MainForm
             sz = AppState.BigImageWindow.Size
             AppState.BigImageWindow.Opacity = 0.01
             AppState.BigImageWindow.WindowState = FormWindowState.Normal
-            cmb_画面.SelectedIndex = 1
+            MultiDisplayComboBox.SelectedIndex = 1
             Dim targetScreen As Screen
             ' The combo items must be Screen objects, and there must be at least two of them,
             ' because index 1 is selected above.
-            targetScreen = CType(cmb_画面.Items(AppState.SelectedIndex), Screen)
+            targetScreen = CType(MultiDisplayComboBox.Items(AppState.SelectedIndex), Screen)
             AppState.BigImageWindow.WindowState = FormWindowState.Normal
             AppState.BigImageWindow.Size = sz
             AppState.BigImageWindow.Location = targetScreen.Bounds.Location
@@ -179,13 +179,13 @@ Partial Class MainForm
                 Width = rec.Width
                 Left = 0
                 Top = rec.Height - MinimumSize.Height
-                Height = MinimumSize.Height - p_上部.Top
+                Height = MinimumSize.Height - AllPictureBox.Top
                 AppState.BigImageWindow.Shown = True
                 AppState.BigImageWindow.Show()
                 AppState.BigImageWindow.Left = 0
                 AppState.BigImageWindow.Width = rec.Width
                 AppState.BigImageWindow.Top = 0
-                AppState.BigImageWindow.Height = rec.Height - ClientSize.Height + p_上部.Top - (Height - ClientSize.Height)
+                AppState.BigImageWindow.Height = rec.Height - ClientSize.Height + AllPictureBox.Top - (Height - ClientSize.Height)
             End If
         End If
         AppState.BigImageWindow.Opacity = 1

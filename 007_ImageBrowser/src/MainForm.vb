@@ -55,15 +55,15 @@ Partial Public Class MainForm
             CreateShortcut(DataFolder, Application.ExecutablePath, Application.ExecutablePath)
         End If
 
-        ScreenComboBox.DropDownStyle = ComboBoxStyle.DropDownList
-        ScreenComboBox.DisplayMember = "DeviceName"
-        ScreenComboBox.DataSource = Screen.AllScreens
-        ScreenComboBox.Top -= 500
+        MultiDisplayComboBox.DropDownStyle = ComboBoxStyle.DropDownList
+        MultiDisplayComboBox.DisplayMember = "DeviceName"
+        MultiDisplayComboBox.DataSource = Screen.AllScreens
+        MultiDisplayComboBox.Top -= 500
         ' With a single monitor there is nothing to choose, so the screen checkbox is hidden.
-        If ScreenComboBox.Items.Count <= 1 Then
-            ScreenCheckBox.Visible = False
+        If MultiDisplayComboBox.Items.Count <= 1 Then
+            MultiDisplayCheckBox.Visible = False
         Else
-            ScreenCheckBox.Checked = True
+            MultiDisplayCheckBox.Checked = True
         End If
 
         Me.MinimumSize = New Size(550, 600)
@@ -82,42 +82,42 @@ Partial Public Class MainForm
         _Bounds = UserSettings.DisplayHelper.ComputerHost.Screen.Bounds
         ' The size filter defaults to the screen size as the maximum and a quarter of it as the
         ' minimum. For example, 1920 x 1080 gives 480..1920 by 270..1080.
-        MaxWidthUpDown.Value = _Bounds.Width
-        MinWidthUpDown.Value = _Bounds.Width / 4
-        MaxHeightUpDown.Value = _Bounds.Height
-        MinHeightUpDown.Value = _Bounds.Height / 4
-        UpdatedToPicker.Value = _Today
-        CreatedToPicker.Value = _Today
+        XMaxNumeric.Value = _Bounds.Width
+        XMinNumeric.Value = _Bounds.Width / 4
+        YMaxNumeric.Value = _Bounds.Height
+        YMinNumeric.Value = _Bounds.Height / 4
+        UpdatedAfterPicker.Value = _Today
+        CreatedAfterPicker.Value = _Today
         _From = DateAdd(DateInterval.Year, -10, _Today)
-        UpdatedFromPicker.Value = _From
-        CreatedFromPicker.Value = _From
+        UpdatedBeforePicker.Value = _From
+        CreatedBeforePicker.Value = _From
 
-        ' Aligns the bottom of SlidePanel with the bottom of SlideBasePanel. Heights 300 and 100
+        ' Aligns the bottom of ContentPanel with the bottom of VerticalLabel. Heights 300 and 100
         ' give Top = -200. This is repeated after each layout change.
-        Dim _Diff As Integer = SlidePanel.Height - SlideBasePanel.Height
-        SlidePanel.Top = 0 - _Diff
+        Dim _Diff As Integer = ContentPanel.Height - VerticalLabel.Height
+        ContentPanel.Top = 0 - _Diff
 
-        ImageOpenDialog.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.MyPictures)
-        ListOpenDialog.InitialDirectory = DataFolder
-        ListSaveDialog.InitialDirectory = DataFolder
+        OpenFileDialog.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.MyPictures)
+        OpenListDialog.InitialDirectory = DataFolder
+        SaveListDialog.InitialDirectory = DataFolder
         ' The first filter entry accepts both list formats, followed by an entry for each one
         ' alone.
-        ListOpenDialog.Filter = "Plist/Glist形式|*" & PlistExtension & ";*" & GlistExtension & ";"
-        ListOpenDialog.Filter &= "|Plist形式|*" & PlistExtension & ";|Glist形式|*" & GlistExtension & ";"
-        ListSaveDialog.Filter = "Plist形式|*" & PlistExtension & ";"
-        ListOpenDialog.FileName = CurrentPath
-        ListSaveDialog.FileName = CurrentPath
+        OpenListDialog.Filter = "Plist/Glist形式|*" & PlistExtension & ";*" & GlistExtension & ";"
+        OpenListDialog.Filter &= "|Plist形式|*" & PlistExtension & ";|Glist形式|*" & GlistExtension & ";"
+        SaveListDialog.Filter = "Plist形式|*" & PlistExtension & ";"
+        OpenListDialog.FileName = CurrentPath
+        SaveListDialog.FileName = CurrentPath
 
-        AddButton.Enabled = True
+        LoadListButton.Enabled = True
         SaveListButton.Enabled = False
-        ListContextMenu.Enabled = False
-        DropPanel.AllowDrop = True
-        AddButton.AllowDrop = True
-        AddFileButton.AllowDrop = True
-        AddFolderButton.AllowDrop = True
+        MainContextMenu.Enabled = False
+        AllPictureBox.AllowDrop = True
+        LoadListButton.AllowDrop = True
+        LoadFileButton.AllowDrop = True
+        LoadFolderButton.AllowDrop = True
 
-        PreviewPictureBox.Height = ClientSize.Height - PreviewPictureBox.Top
-        StepX = PreviewPictureBox.Width
+        VerticalBarPictureBox.Height = ClientSize.Height - VerticalBarPictureBox.Top
+        StepX = VerticalBarPictureBox.Width
 
         FolderLabel.Text = "フォルダ未定"
         FileNameLabel.Text = "ファイル名未定"
@@ -151,8 +151,8 @@ Partial Public Class MainForm
             InitializeLayout()
             ' Menu fonts are 15 pt times the scale from UpdateFontSizes.
             Dim _Font As New Font(Control.DefaultFont.Name, 15 * AppState.MinScale * AppState.MaxScale)
-            ListContextMenu.Font = _Font
-            TopMenu.Font = _Font
+            MainContextMenu.Font = _Font
+            DummyContextMenu.Font = _Font
             Dim _Area As Rectangle = UserSettings.DisplayHelper.ComputerHost.Screen.WorkingArea
             Dim _X As Integer = CInt((_Area.Width - Me.Width) / 2)
             Dim _Y As Integer = CInt((_Area.Height - Me.Height) / 2)
@@ -164,13 +164,13 @@ Partial Public Class MainForm
             Opacity = 0.01
             Me.Show()
             Application.DoEvents()
-            PreviewPictureBox.Height = ClientSize.Height - PreviewPictureBox.Top
-            StepX = PreviewPictureBox.Width
+            VerticalBarPictureBox.Height = ClientSize.Height - VerticalBarPictureBox.Top
+            StepX = VerticalBarPictureBox.Width
             System.Threading.Thread.Sleep(1000)
         End If
 
         IsEnabled = False
-        ListPictureBox.Focus()
+        AllPictureBox.Focus()
         LoadingLabel.Visible = False
         _IsFile = False
 
@@ -215,7 +215,7 @@ Partial Public Class MainForm
                 Else
                     HasDroppedPath = True
                     OpenFileClick(sender, e)
-                    ViewerCheckBox.Checked = True
+                    LaunchViewerCheckBox.Checked = True
                     RequestImageRefresh()
                     _IsFile = True
                 End If
@@ -229,9 +229,9 @@ Partial Public Class MainForm
                 Me.Location = New Point(_CX, _CY)
             End If
 
-            Dim _Diff2 As Integer = SlidePanel.Height - SlideBasePanel.Height
-            SlidePanel.Top = 0 - _Diff2
-            SlidePanel.Refresh()
+            Dim _Diff2 As Integer = ContentPanel.Height - VerticalLabel.Height
+            ContentPanel.Top = 0 - _Diff2
+            ContentPanel.Refresh()
             HasDroppedPath = False
             AppState.BigImageWindow.Opacity = 1
             Opacity = 1
@@ -244,12 +244,12 @@ Partial Public Class MainForm
         End If
 
         InitializeLayout()
-        StepX = PreviewPictureBox.Width
+        StepX = VerticalBarPictureBox.Width
         InitializeControls()
         UpdateFontSizes()
         Location = Location
 
-        _Screen = CType(ScreenComboBox.Items(0), Screen)
+        _Screen = CType(MultiDisplayComboBox.Items(0), Screen)
         Dim _SX As Integer = CInt(_Screen.WorkingArea.Location.X + _Screen.WorkingArea.Width / 2 + Me.Width / 2)
         Dim _SY As Integer = CInt(_Screen.WorkingArea.Location.Y + _Screen.WorkingArea.Height / 2 + Me.Width / 2)
 
@@ -257,9 +257,9 @@ Partial Public Class MainForm
         Application.DoEvents()
         System.Threading.Thread.Sleep(1000)
 
-        Dim _Diff3 As Integer = SlidePanel.Height - SlideBasePanel.Height
-        SlidePanel.Top = 0 - _Diff3
-        SlidePanel.Refresh()
+        Dim _Diff3 As Integer = ContentPanel.Height - VerticalLabel.Height
+        ContentPanel.Top = 0 - _Diff3
+        ContentPanel.Refresh()
 
         Me.Width = Me.Width + 1
         If DroppedPath <> "" Then
@@ -311,8 +311,8 @@ Partial Public Class MainForm
             ' WaitOne(0) returns at once. False means another process owns the mutex, so this copy
             ' reports it and ends.
             ShowInTaskbar = True
-            StartupTimer.Interval = 8000
-            StartupTimer.Enabled = True
+            SecondTimer.Interval = 8000
+            SecondTimer.Enabled = True
 
             Dim _NowExeName As String = IO.Path.GetFileName(Application.ExecutablePath)
 
@@ -415,8 +415,8 @@ Partial Public Class MainForm
         ScrollPosition = _a
 
 
-        ListPictureBox.Refresh()
-        PreviewPictureBox.Refresh()
+        AllPictureBox.Refresh()
+        VerticalBarPictureBox.Refresh()
         LastViewedTime = Now
         CurrentItemIndex = ItemCount
         IsSorted = False
@@ -424,23 +424,23 @@ Partial Public Class MainForm
 
     Private Sub ClearDetails()
 
-        NameLabel.Text = "なし"
-        FolderNameLabel.Text = "なし"
+        FileNameLabel.Text = "なし"
+        FolderLabel.Text = "なし"
         SizeLabel.Text = "なし"
-        ModifiedLabel.Text = "更新日時 なし"
+        UpdatedTimeLabel.Text = "更新日時 なし"
         CreatedLabel.Text = "作成日時 なし"
-        MatchLabel1.Text = "該当 なし"
-        MatchLabel2.Text = "該当 なし"
-        MatchLabel3.Text = "該当 なし"
-        MatchLabel4.Text = "該当 なし"
-        MatchLabel5.Text = "該当 なし"
-        MatchLabel6.Text = "該当 なし"
-        MatchLabel7.Text = "該当 なし"
-        SelectionCountLabel.Text = "選択数  該当 なし"
-        StatusLabel.Text = "該当 なし"
-        StatusLabel.ForeColor = Control.DefaultForeColor
+        MatchCreatedLabel.Text = "該当 なし"
+        MatchUpdatedLabel.Text = "該当 なし"
+        MatchXLabel.Text = "該当 なし"
+        MatchYLabel.Text = "該当 なし"
+        MatchRatingLabel.Text = "該当 なし"
+        MatchGifLabel.Text = "該当 なし"
+        PlannedSelectionLabel.Text = "該当 なし"
+        SelectedCountLabel.Text = "選択数  該当 なし"
+        PlannedSelectionLabel.Text = "該当 なし"
+        PlannedSelectionLabel.ForeColor = Control.DefaultForeColor
 
-        MarkCheckBox.Checked = False
+        ShowDummySelectedCheckBox.Checked = False
 
     End Sub
 
@@ -471,7 +471,7 @@ Partial Public Class MainForm
             AppState.BigImageWindow.Shown = False
             AppState.BigImageWindow.Hide()
             IsBusy = False
-            ViewerCheckBox.Checked = False
+            LaunchViewerCheckBox.Checked = False
         End If
 
         Me.Hide()
@@ -494,7 +494,7 @@ Partial Public Class MainForm
             AppState.BigImageWindow.Shown = False
             AppState.BigImageWindow.Hide()
             IsBusy = False
-            ViewerCheckBox.Checked = False
+            LaunchViewerCheckBox.Checked = False
         End If
 
         Dim _fname() As String
@@ -514,7 +514,7 @@ Partial Public Class MainForm
 
         If Directory.Exists(DroppedPath) Then
             HasDroppedPath = True
-            FolderDialog.SelectedPath = DroppedPath
+            FolderBrowser.SelectedPath = DroppedPath
             OpenFolderClick(sender, e)
         ElseIf File.Exists(DroppedPath) Then
             AppState.ImageCache.TryAddImage(DroppedPath)
@@ -693,10 +693,10 @@ Partial Public Class MainForm
     Public Sub OpenPath(sPath As String)
 
         If File.Exists(sPath) = True Then
-            ' Nothing changes when the image is refused. LoadButton stays disabled while the
+            ' Nothing changes when the image is refused. LoadFolderButton stays disabled while the
             ' filters are applied.
             If AppState.ImageCache.TryAddImage(sPath) = True Then
-                LoadButton.Enabled = False
+                LoadFolderButton.Enabled = False
                 UpdateSelectionCount()
                 IsLoading = True
                 IsSelecting = True
@@ -704,10 +704,10 @@ Partial Public Class MainForm
                 IsPaused = True
 
                 ApplyFilters()
-                LoadButton.Enabled = True
+                LoadFolderButton.Enabled = True
             End If
         ElseIf Directory.Exists(sPath) = True Then
-            LoadButton.Enabled = False
+            LoadFolderButton.Enabled = False
             LoadDirectory(sPath)
             UpdateSelectionCount()
             IsLoading = True
@@ -715,12 +715,12 @@ Partial Public Class MainForm
             IsDirty = True
             IsPaused = True
             ApplyFilters()
-            LoadButton.Enabled = True
+            LoadFolderButton.Enabled = True
         End If
     End Sub
     Private Sub OnListMouseDown(sender As Object, e As MouseEventArgs) Handles AllPictureBox.MouseDown
         IsMarked = False
-        ListPictureBox.Focus()
+        AllPictureBox.Focus()
         Dim _X, _Y, _t, _l, _MousePos As Integer
         If AppState.EntryCount >= 2 Then
             ' The context menu is attached once, the first time the list holds at least two
@@ -728,7 +728,7 @@ Partial Public Class MainForm
             Static StaticFlagOne As Boolean = False
             If StaticFlagOne = False Then
                 StaticFlagOne = True
-                ListPictureBox.ContextMenuStrip = ListContextMenu
+                AllPictureBox.ContextMenuStrip = MainContextMenu
             End If
         End If
 

@@ -82,7 +82,7 @@ Public Class PhotoMetadata
             End If
         End If
         If System.IO.File.Exists(ファイル名) = False Then
-            My.Forms.MainForm.StatusTimer.Enabled = True
+            My.Forms.MainForm.SecondTimer.Enabled = True
             AppState.StatusText = "実行に必要なファイルが見つかりません"
             MsgBox(AppState.StatusText)
             My.Forms.MainForm.ExitApplication()
@@ -808,7 +808,7 @@ JumpOut_垂直方向の解像度評価:
             If System.IO.File.Exists(一覧ファイル) = False Then
                 一覧ファイル = System.IO.Path.GetDirectoryName(Application.StartupPath) & "\Data\" & AppState.ItemListFileName
                 If System.IO.File.Exists(一覧ファイル) = False Then
-                    My.Forms.MainForm.StatusTimer.Enabled = True
+                    My.Forms.MainForm.SecondTimer.Enabled = True
                     AppState.StatusText = "Plopaty項目一覧.dat が見つかりません"
                     MsgBox(AppState.StatusText)
                     My.Forms.MainForm.ExitApplication()
@@ -899,7 +899,7 @@ JumpOut_垂直方向の解像度評価:
         Exit Sub
 
 読込エラー:
-        My.Forms.MainForm.StatusTimer.Enabled = True
+        My.Forms.MainForm.SecondTimer.Enabled = True
         AppState.StatusText = "Plopately項目一覧.txt が正常に読み込めません"
         MsgBox(AppState.StatusText)
         My.Forms.MainForm.ExitApplication()

@@ -339,7 +339,7 @@ Public Class TrayForm
         End If
 
         If AppState.EntryCount >= 1 Then
-            My.Forms.MainForm.BaseFormPanel.ContextMenuStrip = My.Forms.MainForm.FormListView
+            My.Forms.MainForm.AllPictureBox.ContextMenuStrip = My.Forms.MainForm.MainContextMenu
         End If
 
     End Sub
