@@ -848,7 +848,7 @@ ritn:
         ViewerWindowInstance.RefreshWindowState()
     End Sub
 
-    Private Sub OnCloseClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles iok.Click                 '閉じる起点、フォルダー閉じる処理無し
+    Private Sub OnCloseClick(ByVal sender As System.Object, ByVal e As System.EventArgs)                 '閉じる起点、フォルダー閉じる処理無し
         _trayIcon.Dispose()
         DeleteViewerDataFile()
         NotYetText = "閉じるClick"

@@ -5,7 +5,6 @@ Partial Class ViewerForm
 
     Friend WithEvents BackgroundWorker1 As System.ComponentModel.BackgroundWorker
     Friend WithEvents ViewPicture As System.Windows.Forms.PictureBox
-    Friend WithEvents iok As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents CreateIniFileMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents StartLockedMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents StartUnlockedMenuItem As System.Windows.Forms.ToolStripMenuItem
@@ -15,7 +14,8 @@ Partial Class ViewerForm
     Private Sub BindControls()
         BackgroundWorker1 = ReadWorker
         ViewPicture = PictureBox
-        iok = CloseMenuItem
+        ' Added after HandleCloseWithMessage (Handles CloseMenuItem.Click), which ends the program first.
+        AddHandler CloseMenuItem.Click, AddressOf OnCloseClick
         CreateIniFileMenuItem = SavePositionMenuItem
     End Sub
 
