@@ -36,7 +36,7 @@ Partial Public Class MainForm2
         _isSelectionAll = True
         _autoCloseGuard = True
     End Sub
-    Private Sub OnDropDownOpened(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles isq.Click
+    Private Sub OnDropDownOpened(ByVal sender As System.Object, ByVal e As System.EventArgs)
     End Sub
     Public Sub ResetContextMenu()
         'いつもコンテキストメニュー(cm)が使用できるように閉じる作業
@@ -367,7 +367,7 @@ Partial Public Class MainForm2
         EnsureMaskImages()
         If ViewerState.IsBorderVisible Then ReapplyMask()
     End Sub
-    Private Sub OnResetMaskClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ivs.Click, ResetMaskToCardsMenuItem.Click
+    Private Sub OnResetMaskClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ResetMaskToCardsMenuItem.Click
         Dim dialog As MaskTypeDialog
         Dim caption As String = "現在の型マスクを削除して初期マスクに戻しますか"
         ' Answering No leaves the mask and its cache untouched.

@@ -85,12 +85,10 @@ Partial Class MainForm2
     Friend WithEvents RevertItem2 As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents RevertItem3 As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents GifSettingsMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents isq As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents EasyTracingMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents EasyTracingMenuItem2 As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ReversedMaskBarItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents LoadMaskMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents ivs As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ResetMaskToCardsMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ResetMaskToBallMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ResetMaskToTranslucentMenuItem As System.Windows.Forms.ToolStripMenuItem
