@@ -86,9 +86,9 @@ Partial Public Class ImageBrowserForm
     ''' <summary>
     ''' The Clone calls give each form its own Bitmap objects, separate from the resource images.
     ''' </summary>
-    Public LeftImage As Bitmap = CType(c.IconResources.LeftIcon.Clone, Bitmap)
-    Public PlaceholderImage As Bitmap = CType(c.IconResources.PlaceholderIcon.Clone, Bitmap)
-    Public CenterImage As Bitmap = CType(c.IconResources.CenterIcon.Clone, Bitmap)
+    Public LeftImage As Bitmap = CType(AppResources.IconResources.LeftIcon.Clone, Bitmap)
+    Public PlaceholderImage As Bitmap = CType(AppResources.IconResources.PlaceholderIcon.Clone, Bitmap)
+    Public CenterImage As Bitmap = CType(AppResources.IconResources.CenterIcon.Clone, Bitmap)
     Public IsDirty As Boolean = False
     ''' <summary>
     ''' Holds six elements, indexes 0 through 5.
@@ -118,7 +118,7 @@ Partial Public Class ImageBrowserForm
     ''' This wraps the first frame-dimension GUID of the image. For an animated GIF that is the time
     ''' dimension, which frames are counted and selected by.
     ''' </summary>
-    Private _frameDimension As FrameDimension = New FrameDimension(c.IconResources.AnimatedImage.FrameDimensionsList(0))
+    Private _frameDimension As FrameDimension = New FrameDimension(AppResources.IconResources.AnimatedImage.FrameDimensionsList(0))
 
     Public IsAutoPlay As Boolean = True
 

@@ -470,8 +470,8 @@ L1:
             Me.Text = "半透明Viewer透過"
             ' Each owner gets its own Clone of the resource icon rather than sharing one Icon
             ' object.
-            Me.Icon = CType(c.IconResources.TransparentIcon.Clone, System.Drawing.Icon)
-            App.Settings.Core.Imaging2.CanvasController.Icon = CType(c.IconResources.TransparentIcon.Clone, System.Drawing.Icon)
+            Me.Icon = CType(AppResources.IconResources.TransparentIcon.Clone, System.Drawing.Icon)
+            App.Settings.Core.Imaging2.CanvasController.Icon = CType(AppResources.IconResources.TransparentIcon.Clone, System.Drawing.Icon)
 
             If ViewerState.IsStartupShown = False Then
                 ViewerState.IsPasteVisible = False

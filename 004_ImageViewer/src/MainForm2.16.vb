@@ -116,7 +116,7 @@ Partial Public Class MainForm2
                 TopMost = False
                 ViewerState.IsLoopingEnabled = False
                 ViewerState.CanvasInstance.Text = "半透明Viewer透過"
-                ViewerState.MainFormInstance.ApplyIcon(c.IconResources.TransparentIcon, ViewerState.CanvasInstance)
+                ViewerState.MainFormInstance.ApplyIcon(AppResources.IconResources.TransparentIcon, ViewerState.CanvasInstance)
                 NavigatePage(0)
                 ViewerState.SecondViewerInstance.Hide()
                 ViewerState.SecondViewerInstance.RedrawView()

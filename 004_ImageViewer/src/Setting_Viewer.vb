@@ -57,7 +57,7 @@ Partial Public Class ViewerForm
     Public ElapsedMs As Integer = 0
     Public FrameDelayMs As Integer = 80
     Public FramesSkipped As Integer = 0
-    Private _frameDimension As FrameDimension = New FrameDimension(c.IconResources.AnimationImage.FrameDimensionsList(0))
+    Private _frameDimension As FrameDimension = New FrameDimension(AppResources.IconResources.AnimationImage.FrameDimensionsList(0))
     Public CurrentFile As String = "#"
     Public SkipDelay As Boolean = False
     Public StartTime As DateTime = Now

@@ -50,7 +50,7 @@ Public Class ThumbnailBarForm
     Private _scrollTotal As Integer = 0
     Private _isScrolling As Boolean = False
 
-    Private _frameDimension As FrameDimension = New FrameDimension(c.IconResources.DefaultIcon.FrameDimensionsList(0))
+    Private _frameDimension As FrameDimension = New FrameDimension(AppResources.IconResources.DefaultIcon.FrameDimensionsList(0))
     Private _highlightColor As Color = Color.Red
     Private _suppressFrame As Boolean
     Private _frameIndex As Integer = 0

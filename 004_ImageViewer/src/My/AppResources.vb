@@ -1,6 +1,6 @@
 ''' <summary>
-''' The icon and image resources under the names the forms use (c.IconResources is this module,
-''' through the project's import alias c). kaf, kag and kah are the View, 透過 and 非表示 icons.
+''' The icon and image resources under the names the forms use (AppResources.IconResources).
+''' kaf, kag and kah are the View, 透過 and 非表示 icons.
 ''' </summary>
 Module AppResources
 
