@@ -7,10 +7,6 @@ Public Class MainForm
         target.Icon = icon
     End Sub
 
-    Public Sub hnt(ByVal icon As Icon, ByVal target As Form)
-        SetFormIcon(icon, target)
-    End Sub
-
     Public Sub ApplyIcon(ByVal icon As Icon, ByVal target As Form)
         SetFormIcon(icon, target)
     End Sub

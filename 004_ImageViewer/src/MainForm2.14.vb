@@ -610,7 +610,7 @@ Partial Public Class MainForm2
 
         Me.Text = ("半透明Viewer非表示？？ ")
         ' IsLayoutWrapped is True only while hidden; both show modes clear it.
-        ViewerState.CanvasInstance.Text = "非表示" : ViewerState.MainFormInstance.hnt(AppResources.IconResources.kah, ViewerState.CanvasInstance) : ViewerState.IsLayoutWrapped = True
+        ViewerState.CanvasInstance.Text = "非表示" : ViewerState.MainFormInstance.SetFormIcon(AppResources.IconResources.HiddenIcon, ViewerState.CanvasInstance) : ViewerState.IsLayoutWrapped = True
         ViewerState.WatcherInstance.Hide() : ViewerState.ViewerWindowInstance.Hide()
         ' The see-through view is hidden too, as the other two modes pair the windows.
         ViewerState.SecondViewerInstance.Hide()
@@ -622,7 +622,7 @@ Partial Public Class MainForm2
 
     Private Sub ShowViewer()
         Me.Text = ("半透明Viewer表示 ")
-        ViewerState.CanvasInstance.Text = "View " : ViewerState.MainFormInstance.hnt(AppResources.IconResources.kaf, ViewerState.CanvasInstance) : ViewerState.IsLayoutWrapped = False
+        ViewerState.CanvasInstance.Text = "View " : ViewerState.MainFormInstance.SetFormIcon(AppResources.IconResources.ViewIcon, ViewerState.CanvasInstance) : ViewerState.IsLayoutWrapped = False
         ' Normal view: IsLoopingEnabled True shows ViewerWindowInstance and hides
         ' SecondViewerInstance, the same pairing RunLayerSwitch uses.
         ViewerState.WatcherInstance.Hide() : ViewerState.IsLoopingEnabled = True : ViewerState.SecondViewerInstance.Hide() : ViewerState.ViewerWindowInstance.Show() : ViewerState.IsLoopingEnabled = True
@@ -632,7 +632,7 @@ Partial Public Class MainForm2
     Private Sub ShowTransparentView2()
 
         Me.Text = ("半透明Viewer透過表示 ")
-        ViewerState.CanvasInstance.Text = "透過 " : ViewerState.MainFormInstance.hnt(AppResources.IconResources.kag, ViewerState.CanvasInstance) : ViewerState.IsLayoutWrapped = False
+        ViewerState.CanvasInstance.Text = "透過 " : ViewerState.MainFormInstance.SetFormIcon(AppResources.IconResources.TransparentIcon, ViewerState.CanvasInstance) : ViewerState.IsLayoutWrapped = False
         ' Transparent view uses the reverse pairing.
         ViewerState.WatcherInstance.Hide() : ViewerState.IsLoopingEnabled = False : ViewerState.ViewerWindowInstance.Hide() : ViewerState.SecondViewerInstance.Show() : ViewerState.IsLoopingEnabled = False
         CanvasController.tb(0)

@@ -1,6 +1,5 @@
 ''' <summary>
 ''' The icon and image resources under the names the forms use (AppResources.IconResources).
-''' kaf, kag and kah are the View, 透過 and 非表示 icons.
 ''' </summary>
 Module AppResources
 
@@ -12,19 +11,13 @@ Module AppResources
             End Get
         End Property
 
-        Public Shared ReadOnly Property kaf As Icon
+        Public Shared ReadOnly Property ViewIcon As Icon
             Get
                 Return My.Resources.IconView
             End Get
         End Property
 
-        Public Shared ReadOnly Property kag As Icon
-            Get
-                Return My.Resources.IconTransparent
-            End Get
-        End Property
-
-        Public Shared ReadOnly Property kah As Icon
+        Public Shared ReadOnly Property HiddenIcon As Icon
             Get
                 Return My.Resources.IconHidden
             End Get
