@@ -368,14 +368,14 @@ Partial Public Class MainForm2
         If ViewerState.IsBorderVisible Then ReapplyMask()
     End Sub
     Private Sub OnResetMaskClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ResetMaskToCardsMenuItem.Click
-        Dim dialog As MaskTypeDialog
+        Dim generator As MaskImageGenerator
         Dim caption As String = "現在の型マスクを削除して初期マスクに戻しますか"
         ' Answering No leaves the mask and its cache untouched.
         If ViewerState.ShowMessageBox(caption, MsgBoxStyle.YesNo) = MsgBoxResult.No Then
             Exit Sub
         End If
-        dialog = New MaskTypeDialog()
-        dialog.hun(False)
+        generator = New MaskImageGenerator()
+        generator.GenerateAll(False)
         Dim posPath As String
         Dim folder As String = ViewerState.AppDataFolder
         posPath = folder + "\MaskAllPos.png"
@@ -386,13 +386,13 @@ Partial Public Class MainForm2
         ViewerState.ShowMessageBox("型マスクを初期化しました")
     End Sub
     Private Sub OnResetMaskToBallClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ResetMaskToBallMenuItem.Click
-        Dim dialog As MaskTypeDialog
+        Dim generator As MaskImageGenerator
         Dim caption As String = "現在の型マスクを削除して球技状マスクに戻しますか"
         If ViewerState.ShowMessageBox(caption, MsgBoxStyle.YesNo) = MsgBoxResult.No Then
             Exit Sub
         End If
-        dialog = New MaskTypeDialog()
-        dialog.hun(True)
+        generator = New MaskImageGenerator()
+        generator.GenerateAll(True)
         Dim posPath As String
         Dim folder As String = ViewerState.AppDataFolder
         posPath = folder + "\MaskAllPos.png"
@@ -403,14 +403,14 @@ Partial Public Class MainForm2
         ViewerState.ShowMessageBox("型マスクを初期化しました")
     End Sub
     Private Sub OnResetMaskWithInit(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ResetMaskToTranslucentMenuItem.Click
-        Dim dialog As MaskTypeDialog
+        Dim generator As MaskImageGenerator
         Dim caption As String = "現在の型マスクを削除して球技状マスクに戻しますか"
         If ViewerState.ShowMessageBox(caption, MsgBoxStyle.YesNo) = MsgBoxResult.No Then
             Exit Sub
         End If
-        dialog = New MaskTypeDialog()
-        dialog.hun(False)
-        dialog.hva()
+        generator = New MaskImageGenerator()
+        generator.GenerateAll(False)
+        generator.ProcessMaskFolder()
         Dim posPath As String
         Dim folder As String = ViewerState.AppDataFolder
         posPath = folder + "\MaskAllPos.png"

@@ -1,7 +1,8 @@
 ''' <summary>
 ''' 型読込: the mask sheet, cg000.png to cg009.png of the data folder in 5 columns by 2 rows. A click
-''' on a cell loads a picture chosen in the file dialog into that mask (512 x 512, as MaskTypeDialog
-''' writes them); 取得 loads a given file into the cell _個数番号 (the /FREAD argument).
+''' on a cell loads a picture chosen in the file dialog into that mask (512 x 512, as
+''' MaskImageGenerator writes them); 取得 loads a given file into the cell _個数番号 (the /FREAD
+''' argument).
 ''' </summary>
 Public Class MaskDialog
     Inherits Form

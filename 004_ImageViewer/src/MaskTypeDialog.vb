@@ -1,23 +1,14 @@
 ' The mask set (cg000.png-cg009.png) is written by part 012's MaskImageGenerator, taken from 012's
-' folder; this part calls it MaskTypeDialog (an Import alias in ImageViewer.vbproj) and calls it
-' under these names: True gives the ball masks (球技), False the initial set; hva reads the user
-' masks of the 型マスク folder.
+' folder; this part calls its GenerateAll also under these names: True gives the ball masks (球技),
+' False the initial set.
 Partial Public Class MaskImageGenerator
 
     Public Sub Initialize(ByVal s As Boolean)
         GenerateAll(s)
     End Sub
 
-    Public Sub hun(ByVal s As Boolean)
-        GenerateAll(s)
-    End Sub
-
     Public Sub CreateDefaultMask(ByVal s As Boolean)
         GenerateAll(s)
-    End Sub
-
-    Public Sub hva()
-        ProcessMaskFolder()
     End Sub
 
 End Class

@@ -212,14 +212,14 @@ Partial Public Class OptionsForm
     Private Sub OnInitialMaskClick(sender As Object, e As EventArgs) Handles OkButton.Click
         ViewerState.IsTopMost = False
         ViewerState.ViewerWindowInstance.TopMost = False
-        Dim dialog As MaskTypeDialog
+        Dim generator As MaskImageGenerator
         Dim message As String = "現在の型マスクを削除して初期マスクに戻しますか"
         If _isMoving Then
             message = "現在の型マスクを削除して球技状マスクに戻しますか"
         End If
         If ViewerState.ConfirmBox(message, MsgBoxStyle.YesNo) = MsgBoxResult.No Then Exit Sub
-        dialog = New MaskTypeDialog()
-        dialog.CreateDefaultMask(_isMoving)
+        generator = New MaskImageGenerator()
+        generator.CreateDefaultMask(_isMoving)
         BuildMaskGrid()
         Dim maskPath As String
         Dim folder As String = ViewerState.AppDataFolder

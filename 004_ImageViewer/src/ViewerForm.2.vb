@@ -200,11 +200,10 @@ Partial Public Class ViewerForm
 
         Dim tCP As String = ViewerState.AppDataFolder & "\cg000.png"
 
-        ' When cg000.png is missing from the app data folder, the mask dialog initialises the
-        ' masks.
+        ' When cg000.png is missing from the app data folder, the mask writer writes the masks.
         If Not System.IO.File.Exists(tCP) Then
-            Dim maskDialog As New MaskTypeDialog()
-            maskDialog.Initialize(True)
+            Dim maskGenerator As New MaskImageGenerator()
+            maskGenerator.Initialize(True)
         End If
 
         ViewerState.CanvasInstance.PrepareCanvas()
