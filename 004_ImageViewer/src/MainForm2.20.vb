@@ -519,7 +519,7 @@ Partial Public Class MainForm2
         If Not System.IO.Directory.Exists(folder) Then
             System.IO.Directory.CreateDirectory(folder)
         End If
-        iox.InitialDirectory = folder
+        OpenImageDialog.InitialDirectory = folder
         ' If the folder cannot be listed, the method exits before any flags change. ExportFolder
         ' takes the first file in whatever order GetFiles returns.
         Try

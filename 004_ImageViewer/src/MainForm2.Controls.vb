@@ -119,12 +119,6 @@ Partial Class MainForm2
         End Get
     End Property
 
-    Friend ReadOnly Property iox As System.Windows.Forms.OpenFileDialog
-        Get
-            Return OpenFileDialog1
-        End Get
-    End Property
-
     Friend ReadOnly Property RefreshTimer As System.Windows.Forms.Timer
         Get
             Return Timer2
@@ -144,12 +138,6 @@ Partial Class MainForm2
     End Property
 
     Friend ReadOnly Property QuickContextMenu As System.Windows.Forms.ContextMenuStrip
-        Get
-            Return ContextMenuStripEasy
-        End Get
-    End Property
-
-    Friend ReadOnly Property ipp As System.Windows.Forms.ContextMenuStrip
         Get
             Return ContextMenuStripEasy
         End Get
@@ -311,12 +299,6 @@ Partial Class MainForm2
         End Get
     End Property
 
-    Friend ReadOnly Property ipe As System.Windows.Forms.ToolStripMenuItem
-        Get
-            Return T一巡のみToolStripMenuItem
-        End Get
-    End Property
-
     Friend ReadOnly Property ShowNumberMenuItem As System.Windows.Forms.ToolStripMenuItem
         Get
             Return T番号表示ToolStripMenuItem
@@ -330,12 +312,6 @@ Partial Class MainForm2
     End Property
 
     Friend ReadOnly Property TrackingMenuItem As System.Windows.Forms.ToolStripMenuItem
-        Get
-            Return T番号表示ToolStripMenuItem
-        End Get
-    End Property
-
-    Friend ReadOnly Property ipd As System.Windows.Forms.ToolStripMenuItem
         Get
             Return T番号表示ToolStripMenuItem
         End Get
@@ -365,12 +341,6 @@ Partial Class MainForm2
         End Get
     End Property
 
-    Friend ReadOnly Property iph As System.Windows.Forms.ToolStripMenuItem
-        Get
-            Return Ｔ番号を中央へToolStripMenuItem
-        End Get
-    End Property
-
     Friend ReadOnly Property NumberBottomRightMenuItem As System.Windows.Forms.ToolStripMenuItem
         Get
             Return Ｔ番号を右下へToolStripMenuItem
@@ -390,12 +360,6 @@ Partial Class MainForm2
     End Property
 
     Friend ReadOnly Property AltDisplayMenuItem As System.Windows.Forms.ToolStripMenuItem
-        Get
-            Return Ｔ番号を右下へToolStripMenuItem
-        End Get
-    End Property
-
-    Friend ReadOnly Property ipi As System.Windows.Forms.ToolStripMenuItem
         Get
             Return Ｔ番号を右下へToolStripMenuItem
         End Get
@@ -425,12 +389,6 @@ Partial Class MainForm2
         End Get
     End Property
 
-    Friend ReadOnly Property ipg As System.Windows.Forms.ToolStripMenuItem
-        Get
-            Return T画面全体ToolStripMenuItem
-        End Get
-    End Property
-
     Friend ReadOnly Property ScreenSaverOption As System.Windows.Forms.ToolStripMenuItem
         Get
             Return MenuItem153
@@ -443,27 +401,9 @@ Partial Class MainForm2
         End Get
     End Property
 
-    Friend ReadOnly Property ixj As System.Windows.Forms.ToolStripMenuItem
-        Get
-            Return MenuItem153
-        End Get
-    End Property
-
-    Friend ReadOnly Property itq As System.Windows.Forms.ToolStripMenuItem
-        Get
-            Return MenuItem55
-        End Get
-    End Property
-
     Friend ReadOnly Property TopMostMenuItem As System.Windows.Forms.ToolStripMenuItem
         Get
             Return MenuItem55
-        End Get
-    End Property
-
-    Friend ReadOnly Property itx As System.Windows.Forms.ToolStripMenuItem
-        Get
-            Return MenuItem622
         End Get
     End Property
 
@@ -488,12 +428,6 @@ Partial Class MainForm2
     Friend ReadOnly Property itp As System.Windows.Forms.ToolStripMenuItem
         Get
             Return MenuItem54
-        End Get
-    End Property
-
-    Friend ReadOnly Property itr As System.Windows.Forms.ToolStripMenuItem
-        Get
-            Return MenuItem56
         End Get
     End Property
 
@@ -668,18 +602,6 @@ Partial Class MainForm2
     Friend ReadOnly Property irx As System.Windows.Forms.ToolStripMenuItem
         Get
             Return MenuItem15
-        End Get
-    End Property
-
-    Friend ReadOnly Property irz As System.Windows.Forms.ToolStripMenuItem
-        Get
-            Return MenuItem16
-        End Get
-    End Property
-
-    Friend ReadOnly Property isa As System.Windows.Forms.ToolStripMenuItem
-        Get
-            Return MenuItem17
         End Get
     End Property
 

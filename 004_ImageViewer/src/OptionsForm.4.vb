@@ -80,7 +80,7 @@ Partial Public Class OptionsForm
         LayoutCombo.SelectedIndex = 0
 
         OptionCheck22.Checked = ViewerWindowInstance.TopMost
-        ViewerWindowInstance.itq.Checked = OptionCheck22.Checked
+        ViewerWindowInstance.TopMostMenuItem.Checked = OptionCheck22.Checked
         RefreshControls()
 
         If IsCursorHidden Then
@@ -266,7 +266,7 @@ Partial Public Class OptionsForm
     End Sub
     Private Sub UpdateControlStates()
         Dim togeru As Boolean = False
-        If ViewerWindowInstance.itx.Text = "切り抜き" Then
+        If ViewerWindowInstance.CropMenuItem.Text = "切り抜き" Then
             OptionCheck32.Enabled = True
         Else
             OptionCheck32.Enabled = False
@@ -292,7 +292,7 @@ Partial Public Class OptionsForm
         v = ViewerWindowInstance.ayk
         If IsFadeEnabled Then v = False
         ' Replaces the Enabled value set from the text comparison at the top of this method.
-        OptionCheck32.Enabled = ViewerWindowInstance.itx.Enabled
+        OptionCheck32.Enabled = ViewerWindowInstance.CropMenuItem.Enabled
 
         OptionCheck33.Enabled = v
         OptionCheck34.Enabled = v
@@ -379,8 +379,8 @@ Partial Public Class OptionsForm
         OptionCheck17.Checked = ViewerWindowInstance.ixk.Checked
         OptionCheck21.Checked = ViewerWindowInstance.ito.Checked
         OptionCheck23.Checked = ViewerWindowInstance.itp.Checked
-        OptionCheck22.Checked = ViewerWindowInstance.itq.Checked
-        OptionCheck24.Checked = ViewerWindowInstance.itr.Checked
+        OptionCheck22.Checked = ViewerWindowInstance.TopMostMenuItem.Checked
+        OptionCheck24.Checked = ViewerWindowInstance.ClickSoundMenuItem.Checked
         OptionCheck35.Checked = ViewerWindowInstance.izt.Checked
         OptionCheck18.Checked = ViewerWindowInstance.ixi.Checked
 
@@ -489,7 +489,7 @@ Partial Public Class OptionsForm
         OptionCheck30.Checked = ViewerWindowInstance.isz.Checked
         ValueScrollBar.Value = AlphaMax
 
-        OptionCheckBox23.Checked = ViewerWindowInstance.ixj.Checked
+        OptionCheckBox23.Checked = ViewerWindowInstance.ScreenSaverItem.Checked
 
         ChoiceComboBox01.SelectedIndex = 0
 
@@ -519,8 +519,8 @@ Partial Public Class OptionsForm
 
         HintLabel08.Text = ViewerWindowInstance.irt.Text
 
-        HintLabel10.Text = ViewerWindowInstance.irz.Text
-        HintLabel09.Text = ViewerWindowInstance.isa.Text
+        HintLabel10.Text = ViewerWindowInstance.OpenInAppMenuItem.Text
+        HintLabel09.Text = ViewerWindowInstance.ShowInExplorerMenuItem.Text
 
         OptionCheckBox25.Checked = IsAudioOn
         OptionCheckBox27.Checked = ViewerWindowInstance.isy.Checked

@@ -793,7 +793,7 @@ Partial Public Class OptionsForm
         Me.Close()
         ViewerWindowInstance.OnCropButtonClick(sender, e)
         System.Threading.Thread.Sleep(200)
-        ViewerWindowInstance.ScreenPictureBox.ContextMenuStrip = ViewerWindowInstance.ipp
+        ViewerWindowInstance.ScreenPictureBox.ContextMenuStrip = ViewerWindowInstance.QuickContextMenu
     End Sub
 
 

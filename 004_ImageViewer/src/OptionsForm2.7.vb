@@ -368,7 +368,7 @@ Partial Public Class OptionsForm2
     Private Sub ToggleSharedOption(ByVal sender As Object, ByVal e As EventArgs) Handles ThirdOptionCheck.CheckedChanged
         If _suppressEvents Then Exit Sub
         ViewerState.IsHistoryEnabled = ThirdOptionCheck.Checked
-        ViewerState.ViewerWindowInstance.ipe.Checked = ViewerState.IsHistoryEnabled
+        ViewerState.ViewerWindowInstance.LoopOnceMenuItem.Checked = ViewerState.IsHistoryEnabled
         ViewerState.ViewerWindowInstance.MenuItem483.Checked = ViewerState.IsHistoryEnabled
         App.Settings.Core.Imaging2.CanvasController.ti()
     End Sub
@@ -380,14 +380,14 @@ Partial Public Class OptionsForm2
             Exit Sub
         End If
         MainForm2.AllowTransparency = FourthOptionCheck.Checked
-        ViewerState.ViewerWindowInstance.ipg.Checked = MainForm2.AllowTransparency
+        ViewerState.ViewerWindowInstance.TransparencyMenuItem.Checked = MainForm2.AllowTransparency
         ViewerState.ViewerWindowInstance.MenuItem522.Checked = MainForm2.AllowTransparency
         App.Settings.Core.Imaging2.CanvasController.ti()
     End Sub
     Private Sub ToggleOptionC(ByVal sender As Object, ByVal e As EventArgs) Handles FifthOptionCheck.CheckedChanged
         If _suppressEvents Then Exit Sub
         ViewerState.IsTrackingEnabled = FifthOptionCheck.Checked
-        ViewerState.ViewerWindowInstance.ipd.Checked = ViewerState.IsTrackingEnabled
+        ViewerState.ViewerWindowInstance.ShowNumberMenuItem.Checked = ViewerState.IsTrackingEnabled
         ViewerState.ViewerWindowInstance.MenuItem493.Checked = ViewerState.IsTrackingEnabled
         ' The display-mode radios are enabled only while tracking is on.
         SecondOptionRadio.Enabled = ViewerState.IsTrackingEnabled
@@ -400,18 +400,18 @@ Partial Public Class OptionsForm2
         If _suppressEvents Then Exit Sub
 
         MainForm2.AltDisplayMode = False
-        ViewerState.ViewerWindowInstance.iph.Checked = True
+        ViewerState.ViewerWindowInstance.NumberCenterMenuItem.Checked = True
         ViewerState.ViewerWindowInstance.MenuItem503.Checked = True
-        ViewerState.ViewerWindowInstance.ipi.Checked = False
+        ViewerState.ViewerWindowInstance.NumberBottomRightMenuItem.Checked = False
         ViewerState.ViewerWindowInstance.MenuItem513.Checked = False
         App.Settings.Core.Imaging2.CanvasController.ti()
     End Sub
     Private Sub EnableAlternateMode(ByVal sender As Object, ByVal e As EventArgs) Handles SecondOptionRadio.CheckedChanged
         If _suppressEvents Then Exit Sub
         MainForm2.AltDisplayMode = True
-        ViewerState.ViewerWindowInstance.iph.Checked = False
+        ViewerState.ViewerWindowInstance.NumberCenterMenuItem.Checked = False
         ViewerState.ViewerWindowInstance.MenuItem503.Checked = False
-        ViewerState.ViewerWindowInstance.ipi.Checked = True
+        ViewerState.ViewerWindowInstance.NumberBottomRightMenuItem.Checked = True
         ViewerState.ViewerWindowInstance.MenuItem513.Checked = True
         App.Settings.Core.Imaging2.CanvasController.ti()
 
