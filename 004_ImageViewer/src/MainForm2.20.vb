@@ -900,7 +900,7 @@ Partial Public Class MainForm2
 
         ' With one pair or fewer nothing is changed, not even the enabled state of FrameTimer.
         If pairCount <= 1 Then Exit Sub
-        menuFont = ipx.Font
+        menuFont = MaskCropMenuItem.Font
         ViewerState.ImageNormal = New Bitmap(ViewerState.SelectedIndex, ViewerState.PreviousIndex)
 
         bwj(ViewerState.ImageNormal)

@@ -407,25 +407,25 @@ Partial Class MainForm2
         End Get
     End Property
 
-    Friend ReadOnly Property ixh As System.Windows.Forms.ToolStripMenuItem
+    Friend ReadOnly Property FitLongerSideMenuItem As System.Windows.Forms.ToolStripMenuItem
         Get
             Return MenuItem133
         End Get
     End Property
 
-    Friend ReadOnly Property ixk As System.Windows.Forms.ToolStripMenuItem
+    Friend ReadOnly Property CornerButtonsMenuItem As System.Windows.Forms.ToolStripMenuItem
         Get
             Return MenuItem163
         End Get
     End Property
 
-    Friend ReadOnly Property ito As System.Windows.Forms.ToolStripMenuItem
+    Friend ReadOnly Property LargeMenuTextMenuItem As System.Windows.Forms.ToolStripMenuItem
         Get
             Return MenuItem53
         End Get
     End Property
 
-    Friend ReadOnly Property itp As System.Windows.Forms.ToolStripMenuItem
+    Friend ReadOnly Property ZoomBeyondDesktopMenuItem As System.Windows.Forms.ToolStripMenuItem
         Get
             Return MenuItem54
         End Get
@@ -437,169 +437,169 @@ Partial Class MainForm2
         End Get
     End Property
 
-    Friend ReadOnly Property izt As System.Windows.Forms.ToolStripMenuItem
+    Friend ReadOnly Property CopyOriginalToDesktopMenuItem As System.Windows.Forms.ToolStripMenuItem
         Get
             Return ZoomInItem
         End Get
     End Property
 
-    Friend ReadOnly Property ixi As System.Windows.Forms.ToolStripMenuItem
+    Friend ReadOnly Property StepOriginalSizeMenuItem As System.Windows.Forms.ToolStripMenuItem
         Get
             Return MenuItem143
         End Get
     End Property
 
-    Friend ReadOnly Property iwh As System.Windows.Forms.ToolStripMenuItem
+    Friend ReadOnly Property OriginalSizeMenuItem As System.Windows.Forms.ToolStripMenuItem
         Get
             Return MenuItem552
         End Get
     End Property
 
-    Friend ReadOnly Property iwg As System.Windows.Forms.ToolStripMenuItem
+    Friend ReadOnly Property DesktopSizeMenuItem As System.Windows.Forms.ToolStripMenuItem
         Get
             Return MenuItem542
         End Get
     End Property
 
-    Friend ReadOnly Property ixz As System.Windows.Forms.ToolStripMenuItem
+    Friend ReadOnly Property ShowClockMenuItem As System.Windows.Forms.ToolStripMenuItem
         Get
             Return MenuItem293
         End Get
     End Property
 
-    Friend ReadOnly Property iya As System.Windows.Forms.ToolStripMenuItem
+    Friend ReadOnly Property RecommendedClockMenuItem As System.Windows.Forms.ToolStripMenuItem
         Get
             Return MenuItem303
         End Get
     End Property
 
-    Friend ReadOnly Property iyd As System.Windows.Forms.ToolStripMenuItem
+    Friend ReadOnly Property DigitalClockMenuItem As System.Windows.Forms.ToolStripMenuItem
         Get
             Return MenuItem323
         End Get
     End Property
 
-    Friend ReadOnly Property iyc As System.Windows.Forms.ToolStripMenuItem
+    Friend ReadOnly Property ClockTicksMenuItem As System.Windows.Forms.ToolStripMenuItem
         Get
             Return MenuItem313
         End Get
     End Property
 
-    Friend ReadOnly Property iye As System.Windows.Forms.ToolStripMenuItem
+    Friend ReadOnly Property SecondHandMenuItem As System.Windows.Forms.ToolStripMenuItem
         Get
             Return MenuItem333
         End Get
     End Property
 
-    Friend ReadOnly Property iyg As System.Windows.Forms.ToolStripMenuItem
+    Friend ReadOnly Property CoarseClockMenuItem As System.Windows.Forms.ToolStripMenuItem
         Get
             Return MenuItem353
         End Get
     End Property
 
-    Friend ReadOnly Property ixv As System.Windows.Forms.ToolStripMenuItem
+    Friend ReadOnly Property KeepTintMenuItem As System.Windows.Forms.ToolStripMenuItem
         Get
             Return MenuItem263
         End Get
     End Property
 
-    Friend ReadOnly Property iyf As System.Windows.Forms.ToolStripMenuItem
+    Friend ReadOnly Property ShowDateMenuItem As System.Windows.Forms.ToolStripMenuItem
         Get
             Return MenuItem343
         End Get
     End Property
 
-    Friend ReadOnly Property isv As System.Windows.Forms.ToolStripMenuItem
+    Friend ReadOnly Property CircleFileNameMenuItem As System.Windows.Forms.ToolStripMenuItem
         Get
             Return MenuItem35
         End Get
     End Property
 
-    Friend ReadOnly Property isw As System.Windows.Forms.ToolStripMenuItem
+    Friend ReadOnly Property SlowCircleMenuItem As System.Windows.Forms.ToolStripMenuItem
         Get
             Return MenuItem36
         End Get
     End Property
 
-    Friend ReadOnly Property isz As System.Windows.Forms.ToolStripMenuItem
+    Friend ReadOnly Property CircleOriginalSizeMenuItem As System.Windows.Forms.ToolStripMenuItem
         Get
             Return MenuItem39
         End Get
     End Property
 
-    Friend ReadOnly Property isy As System.Windows.Forms.ToolStripMenuItem
+    Friend ReadOnly Property CircleImageNameMenuItem As System.Windows.Forms.ToolStripMenuItem
         Get
             Return MenuItem38
         End Get
     End Property
 
-    Friend ReadOnly Property itb As System.Windows.Forms.ToolStripMenuItem
+    Friend ReadOnly Property SortByNameMenuItem As System.Windows.Forms.ToolStripMenuItem
         Get
             Return MenuItem41
         End Get
     End Property
 
-    Friend ReadOnly Property itc As System.Windows.Forms.ToolStripMenuItem
+    Friend ReadOnly Property SortBySizeMenuItem As System.Windows.Forms.ToolStripMenuItem
         Get
             Return MenuItem42
         End Get
     End Property
 
-    Friend ReadOnly Property ite As System.Windows.Forms.ToolStripMenuItem
+    Friend ReadOnly Property SortByModifiedMenuItem As System.Windows.Forms.ToolStripMenuItem
         Get
             Return MenuItem44
         End Get
     End Property
 
-    Friend ReadOnly Property itd As System.Windows.Forms.ToolStripMenuItem
+    Friend ReadOnly Property SortByCreatedMenuItem As System.Windows.Forms.ToolStripMenuItem
         Get
             Return MenuItem43
         End Get
     End Property
 
-    Friend ReadOnly Property itf As System.Windows.Forms.ToolStripMenuItem
+    Friend ReadOnly Property SortRandomMenuItem As System.Windows.Forms.ToolStripMenuItem
         Get
             Return MenuItem45
         End Get
     End Property
 
-    Friend ReadOnly Property irr As System.Windows.Forms.ToolStripMenuItem
+    Friend ReadOnly Property SoftwareNameMenuItem As System.Windows.Forms.ToolStripMenuItem
         Get
             Return MenuItem09
         End Get
     End Property
 
-    Friend ReadOnly Property irs As System.Windows.Forms.ToolStripMenuItem
+    Friend ReadOnly Property FileNameMenuItem As System.Windows.Forms.ToolStripMenuItem
         Get
             Return MenuItem10
         End Get
     End Property
 
-    Friend ReadOnly Property irt As System.Windows.Forms.ToolStripMenuItem
+    Friend ReadOnly Property InstallerMenuItem As System.Windows.Forms.ToolStripMenuItem
         Get
             Return MenuItem11
         End Get
     End Property
 
-    Friend ReadOnly Property iru As System.Windows.Forms.ToolStripMenuItem
+    Friend ReadOnly Property VersionMenuItem As System.Windows.Forms.ToolStripMenuItem
         Get
             Return MenuItem12
         End Get
     End Property
 
-    Friend ReadOnly Property irv As System.Windows.Forms.ToolStripMenuItem
+    Friend ReadOnly Property CreatedDateMenuItem As System.Windows.Forms.ToolStripMenuItem
         Get
             Return MenuItem13
         End Get
     End Property
 
-    Friend ReadOnly Property irw As System.Windows.Forms.ToolStripMenuItem
+    Friend ReadOnly Property InstallDateMenuItem As System.Windows.Forms.ToolStripMenuItem
         Get
             Return MenuItem14
         End Get
     End Property
 
-    Friend ReadOnly Property irx As System.Windows.Forms.ToolStripMenuItem
+    Friend ReadOnly Property CopyrightMenuItem As System.Windows.Forms.ToolStripMenuItem
         Get
             Return MenuItem15
         End Get
@@ -653,7 +653,7 @@ Partial Class MainForm2
         End Get
     End Property
 
-    Friend ReadOnly Property ipx As System.Windows.Forms.ToolStripMenuItem
+    Friend ReadOnly Property MaskCropMenuItem As System.Windows.Forms.ToolStripMenuItem
         Get
             Return MenuItem362
         End Get

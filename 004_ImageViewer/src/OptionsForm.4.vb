@@ -375,14 +375,14 @@ Partial Public Class OptionsForm
         Section06.Refresh()
         Section09.Refresh()
 
-        OptionCheck16.Checked = ViewerWindowInstance.ixh.Checked
-        OptionCheck17.Checked = ViewerWindowInstance.ixk.Checked
-        OptionCheck21.Checked = ViewerWindowInstance.ito.Checked
-        OptionCheck23.Checked = ViewerWindowInstance.itp.Checked
+        OptionCheck16.Checked = ViewerWindowInstance.FitLongerSideMenuItem.Checked
+        OptionCheck17.Checked = ViewerWindowInstance.CornerButtonsMenuItem.Checked
+        OptionCheck21.Checked = ViewerWindowInstance.LargeMenuTextMenuItem.Checked
+        OptionCheck23.Checked = ViewerWindowInstance.ZoomBeyondDesktopMenuItem.Checked
         OptionCheck22.Checked = ViewerWindowInstance.TopMostMenuItem.Checked
         OptionCheck24.Checked = ViewerWindowInstance.ClickSoundMenuItem.Checked
-        OptionCheck35.Checked = ViewerWindowInstance.izt.Checked
-        OptionCheck18.Checked = ViewerWindowInstance.ixi.Checked
+        OptionCheck35.Checked = ViewerWindowInstance.CopyOriginalToDesktopMenuItem.Checked
+        OptionCheck18.Checked = ViewerWindowInstance.StepOriginalSizeMenuItem.Checked
 
         OptionCheck16.Refresh()
         OptionCheck17.Refresh()
@@ -393,8 +393,8 @@ Partial Public Class OptionsForm
         OptionCheck35.Refresh()
         OptionCheck18.Refresh()
 
-        OptionCheck02.Checked = ViewerWindowInstance.iwh.Checked
-        OptionCheck01.Checked = ViewerWindowInstance.iwg.Checked
+        OptionCheck02.Checked = ViewerWindowInstance.OriginalSizeMenuItem.Checked
+        OptionCheck01.Checked = ViewerWindowInstance.DesktopSizeMenuItem.Checked
         OptionCheck02.Refresh()
         OptionCheck01.Refresh()
 
@@ -411,14 +411,14 @@ Partial Public Class OptionsForm
         OptionRadio02.Refresh()
 
 
-        OptionCheck04.Checked = ViewerWindowInstance.ixz.Checked
-        OptionCheck06.Checked = ViewerWindowInstance.iya.Checked
-        OptionCheck09.Checked = ViewerWindowInstance.iyd.Checked
-        OptionCheck08.Checked = ViewerWindowInstance.iyc.Checked
-        OptionCheck07.Checked = ViewerWindowInstance.iye.Checked
-        OptionCheck05.Checked = ViewerWindowInstance.iyg.Checked
-        OptionCheck14.Checked = ViewerWindowInstance.ixv.Checked
-        OptionCheckBox29.Checked = ViewerWindowInstance.iyf.Checked
+        OptionCheck04.Checked = ViewerWindowInstance.ShowClockMenuItem.Checked
+        OptionCheck06.Checked = ViewerWindowInstance.RecommendedClockMenuItem.Checked
+        OptionCheck09.Checked = ViewerWindowInstance.DigitalClockMenuItem.Checked
+        OptionCheck08.Checked = ViewerWindowInstance.ClockTicksMenuItem.Checked
+        OptionCheck07.Checked = ViewerWindowInstance.SecondHandMenuItem.Checked
+        OptionCheck05.Checked = ViewerWindowInstance.CoarseClockMenuItem.Checked
+        OptionCheck14.Checked = ViewerWindowInstance.KeepTintMenuItem.Checked
+        OptionCheckBox29.Checked = ViewerWindowInstance.ShowDateMenuItem.Checked
 
         Dim opacityValue As Integer
         opacityValue = ViewerWindowInstance.atq
@@ -440,15 +440,15 @@ Partial Public Class OptionsForm
 
         ' The first checked item in this order wins. With none checked, OptionRadio07 is the
         ' default.
-        If ViewerWindowInstance.itb.Checked Then
+        If ViewerWindowInstance.SortByNameMenuItem.Checked Then
             OptionRadio07.Checked = True
-        ElseIf ViewerWindowInstance.itc.Checked Then
+        ElseIf ViewerWindowInstance.SortBySizeMenuItem.Checked Then
             OptionRadio08.Checked = True
-        ElseIf ViewerWindowInstance.ite.Checked Then
+        ElseIf ViewerWindowInstance.SortByModifiedMenuItem.Checked Then
             OptionRadio06.Checked = True
-        ElseIf ViewerWindowInstance.itd.Checked Then
+        ElseIf ViewerWindowInstance.SortByCreatedMenuItem.Checked Then
             OptionRadio05.Checked = True
-        ElseIf ViewerWindowInstance.itf.Checked Then
+        ElseIf ViewerWindowInstance.SortRandomMenuItem.Checked Then
             OptionRadio04.Checked = True
         Else
             OptionRadio07.Checked = True
@@ -484,9 +484,9 @@ Partial Public Class OptionsForm
         End Select
 
 
-        OptionCheck28.Checked = ViewerWindowInstance.isv.Checked
-        OptionCheck29.Checked = ViewerWindowInstance.isw.Checked
-        OptionCheck30.Checked = ViewerWindowInstance.isz.Checked
+        OptionCheck28.Checked = ViewerWindowInstance.CircleFileNameMenuItem.Checked
+        OptionCheck29.Checked = ViewerWindowInstance.SlowCircleMenuItem.Checked
+        OptionCheck30.Checked = ViewerWindowInstance.CircleOriginalSizeMenuItem.Checked
         ValueScrollBar.Value = AlphaMax
 
         OptionCheckBox23.Checked = ViewerWindowInstance.ScreenSaverItem.Checked
@@ -509,21 +509,21 @@ Partial Public Class OptionsForm
         OptionCheckBox23.Refresh()
 
 
-        HintLabel03.Text = ViewerWindowInstance.irr.Text
-        HintLabel02.Text = ViewerWindowInstance.irs.Text
-        HintLabel01.Text = ViewerWindowInstance.iru.Text
+        HintLabel03.Text = ViewerWindowInstance.SoftwareNameMenuItem.Text
+        HintLabel02.Text = ViewerWindowInstance.FileNameMenuItem.Text
+        HintLabel01.Text = ViewerWindowInstance.VersionMenuItem.Text
 
-        HintLabel05.Text = ViewerWindowInstance.irv.Text
-        HintLabel06.Text = ViewerWindowInstance.irw.Text
-        HintLabel07.Text = ViewerWindowInstance.irx.Text
+        HintLabel05.Text = ViewerWindowInstance.CreatedDateMenuItem.Text
+        HintLabel06.Text = ViewerWindowInstance.InstallDateMenuItem.Text
+        HintLabel07.Text = ViewerWindowInstance.CopyrightMenuItem.Text
 
-        HintLabel08.Text = ViewerWindowInstance.irt.Text
+        HintLabel08.Text = ViewerWindowInstance.InstallerMenuItem.Text
 
         HintLabel10.Text = ViewerWindowInstance.OpenInAppMenuItem.Text
         HintLabel09.Text = ViewerWindowInstance.ShowInExplorerMenuItem.Text
 
         OptionCheckBox25.Checked = IsAudioOn
-        OptionCheckBox27.Checked = ViewerWindowInstance.isy.Checked
+        OptionCheckBox27.Checked = ViewerWindowInstance.CircleImageNameMenuItem.Checked
 
         '最低透明度
         MinOpacityScroll.Value = ActionCount
