@@ -8,9 +8,9 @@ Public Class FileSorter
 #Region "Sort By CreationTime"
     Public Sub SortByCreationTime()
         ' c is the last index, so an empty list gives -1 and every loop is skipped.
-        Dim c As Integer = ViewerState.ThumbnailInstance.egt.Length - 1
-        For i As Integer = 0 To ViewerState.ThumbnailInstance.egt.Length - 1
-            Dim sname As String = ViewerState.ThumbnailInstance.egt(i)
+        Dim c As Integer = ViewerState.ThumbnailInstance.Files.Length - 1
+        For i As Integer = 0 To ViewerState.ThumbnailInstance.Files.Length - 1
+            Dim sname As String = ViewerState.ThumbnailInstance.Files(i)
             If System.IO.File.Exists(sname) Then
                 Dim dtm As DateTime = System.IO.File.GetCreationTime(sname)
                 ViewerState.PictureEntries(i).htu = ViewerState.ZoomInstance.FormatDateText(dtm.ToString)
@@ -51,9 +51,9 @@ Public Class FileSorter
 #End Region
 #Region "Sort By LastWriteTime"
     Public Sub SortByModifiedTime()
-        Dim c As Integer = ViewerState.ThumbnailInstance.egt.Length - 1
-        For i As Integer = 0 To ViewerState.ThumbnailInstance.egt.Length - 1
-            Dim sname As String = ViewerState.ThumbnailInstance.egt(i)
+        Dim c As Integer = ViewerState.ThumbnailInstance.Files.Length - 1
+        For i As Integer = 0 To ViewerState.ThumbnailInstance.Files.Length - 1
+            Dim sname As String = ViewerState.ThumbnailInstance.Files(i)
             If System.IO.File.Exists(sname) Then
                 Dim dtm As DateTime = System.IO.File.GetLastWriteTime(sname)
                 ViewerState.PictureEntries(i).htt = ViewerState.ZoomInstance.FormatDateText(dtm.ToString)
@@ -92,9 +92,9 @@ Public Class FileSorter
     ''' Only stores the names and resets hua to the identity; nothing is sorted here.
     ''' </summary>
     Public Sub SetFileNames()
-        Dim c As Integer = ViewerState.ThumbnailInstance.egt.Length - 1
-        For i As Integer = 0 To ViewerState.ThumbnailInstance.egt.Length - 1
-            Dim sname As String = ViewerState.ThumbnailInstance.egt(i)
+        Dim c As Integer = ViewerState.ThumbnailInstance.Files.Length - 1
+        For i As Integer = 0 To ViewerState.ThumbnailInstance.Files.Length - 1
+            Dim sname As String = ViewerState.ThumbnailInstance.Files(i)
             If System.IO.File.Exists(sname) Then
                 ViewerState.PictureEntries(i).htr = System.IO.Path.GetFileName(sname)
             Else
@@ -112,9 +112,9 @@ Public Class FileSorter
 #End Region
 #Region "Sort By Size"
     Public Sub SortByImageSize()
-        Dim c As Integer = ViewerState.ThumbnailInstance.egt.Length - 1
-        For i As Integer = 0 To ViewerState.ThumbnailInstance.egt.Length - 1
-            Dim sname As String = ViewerState.ThumbnailInstance.egt(i)
+        Dim c As Integer = ViewerState.ThumbnailInstance.Files.Length - 1
+        For i As Integer = 0 To ViewerState.ThumbnailInstance.Files.Length - 1
+            Dim sname As String = ViewerState.ThumbnailInstance.Files(i)
             Dim w As Integer, h As Integer
             If System.IO.File.Exists(sname) Then
                 Try
@@ -167,7 +167,7 @@ eChk:
 #End Region
 #Region "Shuffle"
     Public Sub ShuffleOrder()
-        Dim c As Integer = ViewerState.ThumbnailInstance.egt.Length - 1
+        Dim c As Integer = ViewerState.ThumbnailInstance.Files.Length - 1
         For i As Integer = 0 To c
             Dim c2 As Integer = i
             ViewerState.FrameInfos(i).hue = c2

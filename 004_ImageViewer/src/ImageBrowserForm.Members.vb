@@ -12,15 +12,6 @@ Partial Public Class ImageBrowserForm
         End Set
     End Property
 
-    Public Property egt As String()
-        Get
-            Return FilePaths
-        End Get
-        Set(value As String())
-            FilePaths = value
-        End Set
-    End Property
-
     Public Property FileNames As String()
         Get
             Return FilePaths

@@ -303,7 +303,7 @@ Partial Public Class OptionsForm2
                             ' and its thumbnail path matches FilePath. fm limits it to one marker
                             ' per pass.
                             If ViewerState.PictureEntries(ptr).htr = Path.GetFileName(ViewerState.FilePath) _
-                                    AndAlso ViewerState.ThumbnailInstance.egt(ptr) = ViewerState.FilePath _
+                                    AndAlso ViewerState.ThumbnailInstance.Files(ptr) = ViewerState.FilePath _
                                     AndAlso Not fm Then
                                 s += "* * * * * * * * * * * * * * * * *  ここから開始  * * * * * * * * * * * * * * * * * " & vbCrLf
                                 fm = True
