@@ -488,7 +488,7 @@ Partial Public Class MainForm2
         dialog.ShowDialog()
         ' On this path CloseWindow runs and _inRenameDialog stays True with TopMost off, which keeps
         ' CanAutoHide returning False.
-        If dialog.ezh Then
+        If dialog.IsRenamed Then
             CanvasController.tb(0)
             CanvasController.qb()
             ViewerState.NotYetText = "ファイル名変更"

@@ -1,11 +1,11 @@
 ''' <summary>
-''' ファイル名を変更する: renames the shown picture's file in its folder. ezh is True once the file
-''' was renamed; ViewerState.FilePath then holds the new path.
+''' ファイル名を変更する: renames the shown picture's file in its folder. IsRenamed is True once the
+''' file was renamed; ViewerState.FilePath then holds the new path.
 ''' </summary>
 Public Class RenameDialog
     Inherits Form
 
-    Public ezh As Boolean
+    Public IsRenamed As Boolean
     Friend WithEvents NameTextBox As New TextBox
     Friend WithEvents OkButton As New Button
     Friend WithEvents CancelButton2 As New Button
@@ -44,7 +44,7 @@ Public Class RenameDialog
         End If
         IO.File.Move(ViewerState.FilePath, newPath)
         ViewerState.FilePath = newPath
-        ezh = True
+        IsRenamed = True
         Close()
     End Sub
 
