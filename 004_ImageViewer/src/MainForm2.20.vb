@@ -903,7 +903,7 @@ Partial Public Class MainForm2
         menuFont = MaskCropMenuItem.Font
         ViewerState.ImageNormal = New Bitmap(ViewerState.SelectedIndex, ViewerState.PreviousIndex)
 
-        bwj(ViewerState.ImageNormal)
+        DrawView(ViewerState.ImageNormal)
 
         _busyFlag = True
 
