@@ -717,7 +717,7 @@ Z10:
 X0:
         App.Settings.Core.Imaging2.CanvasController.ino.Enabled = True
         ViewerState.NotYetText = "Plopately項目一覧.txt が正常に読み込めません" : ViewerState.hni(ViewerState.NotYetText)
-        App.Settings.Core.Imaging2.CanvasController.px()
+        App.Settings.Core.Imaging2.CanvasController.ShutdownApp()
 
     End Sub
 

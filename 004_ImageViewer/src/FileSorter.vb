@@ -40,7 +40,7 @@ Public Class FileSorter
                     End If
                 Catch ex As Exception
                     ' A failed comparison does not stop the sort; the pair is left unswapped.
-                    App.Settings.Core.Imaging2.CanvasController.px()
+                    App.Settings.Core.Imaging2.CanvasController.ShutdownApp()
                 End Try
             Next
             ' Progress text after each outer pass; 10 pictures give "0/9 /4" through "9/9 /4".
@@ -79,7 +79,7 @@ Public Class FileSorter
                         ViewerState.FrameInfos(ii).hub = ix
                     End If
                 Catch ex As Exception
-                    App.Settings.Core.Imaging2.CanvasController.px()
+                    App.Settings.Core.Imaging2.CanvasController.ShutdownApp()
                 End Try
             Next
             ViewerState.HelpFileName = i & "/" & c & " /4"

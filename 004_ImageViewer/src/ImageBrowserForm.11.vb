@@ -46,7 +46,7 @@ Partial Public Class ImageBrowserForm
                             Dim itemIndex As Integer = ResolveItemIndex(cellIndex, resolveFlag)
                             If cellIndex <= lastIndex And itemIndex <= lastIndex Then
                                 Dim itemPath As String = FilePaths(itemIndex)
-                                If itemPath = App.Settings.Core.Imaging2.CanvasController.ku Then
+                                If itemPath = App.Settings.Core.Imaging2.CanvasController.CurrentFilePath Then
                                     BandOffset = u
                                     RowIndex = q
                                     PageIndex = p
@@ -400,7 +400,7 @@ Partial Public Class ImageBrowserForm
         MainForm2._isAppIdle = False
 
         MainPictureBox.Hide()
-        App.Settings.Core.Imaging2.CanvasController.ti()
+        App.Settings.Core.Imaging2.CanvasController.SaveSettings2()
         RefreshTimer.Enabled = True
 
     End Sub

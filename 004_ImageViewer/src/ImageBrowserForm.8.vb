@@ -281,8 +281,8 @@ a1281:
     Private Sub OnShowLabelsChanged(ByVal sender As Object, ByVal e As EventArgs) Handles CheckedMenuItemOne.CheckedChanged
         'ファイル名表示 or 日時表示
         ViewerState.ThumbnailInstance.IsEnabledMode = CheckedMenuItemOne.Checked
-        App.Settings.Core.Imaging2.CanvasController.sv()
-        App.Settings.Core.Imaging2.CanvasController.ti()
+        App.Settings.Core.Imaging2.CanvasController.SaveSettings()
+        App.Settings.Core.Imaging2.CanvasController.SaveSettings2()
         _isClosing = False
         IsActive = True
         RefreshDisplay()
@@ -290,8 +290,8 @@ a1281:
     Private Sub OnSortOrderChanged(ByVal sender As Object, ByVal e As EventArgs) Handles CheckedMenuItemTwo.CheckedChanged
         '入れ替えモード 
         ViewerState.IsSettingsAutoLoad = CheckedMenuItemTwo.Checked
-        App.Settings.Core.Imaging2.CanvasController.sv()
-        App.Settings.Core.Imaging2.CanvasController.ti()
+        App.Settings.Core.Imaging2.CanvasController.SaveSettings()
+        App.Settings.Core.Imaging2.CanvasController.SaveSettings2()
         _isClosing = False
         RefreshDisplay()
     End Sub
@@ -533,7 +533,7 @@ b1:
         MenuItemTen.Checked = ViewerState.IsConfirmDelete
 
         MenuItemThirtyEight.Checked = ViewerState.IsConfirmDelete
-        App.Settings.Core.Imaging2.CanvasController.ti()
+        App.Settings.Core.Imaging2.CanvasController.SaveSettings2()
         If ViewerState.IsModifierDown = True Or ViewerState.IsKeyDown = True Then
             '常時静止中ならストップをカウンタ10に
             ViewerState.ViewerWindowInstance._rotationAngle = 10
@@ -548,7 +548,7 @@ b1:
         MenuItemTen.Checked = ViewerState.IsConfirmDelete
 
         MenuItemThirtyEight.Checked = ViewerState.IsConfirmDelete
-        App.Settings.Core.Imaging2.CanvasController.ti()
+        App.Settings.Core.Imaging2.CanvasController.SaveSettings2()
         If ViewerState.IsModifierDown = True Or ViewerState.IsKeyDown = True Then
             '常時静止中ならストップをカウンタ10に
             ViewerState.ViewerWindowInstance._rotationAngle = 10
@@ -561,7 +561,7 @@ b1:
         ViewerState.ViewerWindowInstance.MenuItem37.Checked = ViewerState.IsAudioOn
         MenuItemEleven.BackColor = Control.DefaultBackColor
         MenuItemEleven.ForeColor = Control.DefaultForeColor
-        App.Settings.Core.Imaging2.CanvasController.ti()
+        App.Settings.Core.Imaging2.CanvasController.SaveSettings2()
         IsActive = True
         RefreshDisplay()
         If ViewerState.IsPreview AndAlso ViewerState.IsAudioOn = False Then
@@ -582,7 +582,7 @@ b1:
         '次回開いた時からこの設定を残す
         ViewerState.IsClickSound = MenuItemTwelve.Checked
         ViewerState.ViewerWindowInstance.MenuItem38.Checked = ViewerState.IsClickSound
-        App.Settings.Core.Imaging2.CanvasController.ti()
+        App.Settings.Core.Imaging2.CanvasController.SaveSettings2()
         ViewerState.ViewerWindowInstance._rotationAngle = 10
         RefreshDisplay2()
     End Sub
@@ -612,7 +612,7 @@ b1:
     End Sub
     Private Sub OnPauseClicked(ByVal sender As Object, ByVal e As EventArgs) Handles MenuItemFourteen.Click, MenuItemThirtySix.Click
         '水面表示枠内を再描画 
-        App.Settings.Core.Imaging2.CanvasController.px()
+        App.Settings.Core.Imaging2.CanvasController.ShutdownApp()
     End Sub
     Private Sub OnNextClicked(ByVal sender As Object, ByVal e As EventArgs) Handles MenuItemSixteen.Click
         SpinByCount(StepCount)
@@ -1031,7 +1031,7 @@ found:
         MenuItemTwentyFour.Checked = False
 
 
-        App.Settings.Core.Imaging2.CanvasController.ti()
+        App.Settings.Core.Imaging2.CanvasController.SaveSettings2()
     End Sub
     Private Sub RefreshDisplay2()
         '現在位置がずれている可能性あり 
@@ -1058,7 +1058,7 @@ found:
         ViewerState.IsEditable = MenuItemTwentyFive.Checked
         ViewerState.ViewerWindowInstance.MenuItem143.Checked = ViewerState.IsEditable
 
-        App.Settings.Core.Imaging2.CanvasController.ti()
+        App.Settings.Core.Imaging2.CanvasController.SaveSettings2()
         RefreshDisplay2()
     End Sub
     Private Sub OnFormMoved(ByVal sender As Object, ByVal e As EventArgs) Handles Me.LocationChanged

@@ -34,14 +34,14 @@ Partial Public Class MainForm2
                 CheckMaxWidth(CInt(ViewerState.ZoomX))
                 If ViewerState.IsLoopingEnabled Then
                     ViewerState.SecondViewerInstance.Hide()
-                    CanvasController.qe()
+                    CanvasController.UpdateScreenLayout()
                     ' The Bitmap follows the current SelectedIndex and PreviousIndex; both must be
                     ' positive.
                     ViewerState.ImageNormal = New Bitmap(ViewerState.SelectedIndex, ViewerState.PreviousIndex)
                     ViewerState.ViewerWindowInstance.Show()
                 Else
                     ViewerState.ViewerWindowInstance.Hide()
-                    CanvasController.qe()
+                    CanvasController.UpdateScreenLayout()
                     ViewerState.ImageNormal = New Bitmap(ViewerState.SelectedIndex, ViewerState.PreviousIndex)
                     ViewerState.SecondViewerInstance.Show()
                 End If
@@ -53,29 +53,29 @@ Partial Public Class MainForm2
 
                 ViewerState.IsSecureMode = True
                 Me.Location = New Point(ViewerState.UndoDepth, ViewerState.RedoDepth)
-                CanvasController.iog.Checked = True : CanvasController.ioh.Checked = False
+                CanvasController.NormalDisplayMenuItem.Checked = True : CanvasController.MultiDisplayMenuItem.Checked = False
                 If ViewerState.IsLoopingEnabled Then '表示側を透明に
                     ViewerState.SecondViewerInstance.Hide()
-                    CanvasController.qe()
+                    CanvasController.UpdateScreenLayout()
                     ViewerState.ViewerWindowInstance.Show()
                 Else 'イメージ側を透明に
                     ViewerState.ViewerWindowInstance.Hide()
-                    CanvasController.qe()
+                    CanvasController.UpdateScreenLayout()
                     ViewerState.SecondViewerInstance.Show()
                 End If
                 'もしイメージ拡大枠の位置指定があれば
-                CanvasController.qe()
+                CanvasController.UpdateScreenLayout()
                 If ViewerState.IsGridEnabled = True Then
                     Me.Location = New Point(ViewerState.SearchHits * 0, ViewerState.SearchStart * 0)
 
-                    CanvasController.qi("LocationSetから")
+                    CanvasController.ApplyLayout("LocationSetから")
                     Me.Location = New Point(0, 0)
 
                     '中心座標からの位置計算
                     Dim positionSum As Single = ViewerState.ZoomX + ViewerState.ZoomY + ViewerState.PanX + ViewerState.PanY
                 Else
                     Me.Location = New Point(0, 0)
-                    CanvasController.qi("LocationSetから")                 'ロケーション設定
+                    CanvasController.ApplyLayout("LocationSetから")                 'ロケーション設定
                     Me.Location = New Point(0, 0)
                     RefreshWindowState()
                 End If
@@ -109,12 +109,12 @@ Partial Public Class MainForm2
             Else
                 '複数モニター
                 CheckMaxWidth(CInt(ViewerState.ZoomX))
-                CanvasController.qe()
+                CanvasController.UpdateScreenLayout()
 
                 ViewerState.ImageNormal = New Bitmap(ViewerState.SelectedIndex, ViewerState.PreviousIndex)
                 CheckMaxWidth(CInt(ViewerState.ZoomX))
                 'イメージ側を透過に
-                CanvasController.iog.Checked = False : CanvasController.ioh.Checked = True
+                CanvasController.NormalDisplayMenuItem.Checked = False : CanvasController.MultiDisplayMenuItem.Checked = True
                 Try   'シングルモニターの変更に伴い追加
                     Dim screenPair As ViewerState.RectPair = ViewerState.RectPairs(ViewerState.ClickCount)
                     Dim topLeft As New Point(screenPair.ScreenBounds.X, screenPair.ScreenBounds.Y)
@@ -123,13 +123,13 @@ Partial Public Class MainForm2
                     '複数モニター
                     If ViewerState.IsGridEnabled = True Then
                         Me.Location = topLeft
-                        CanvasController.qi("マルチから")
+                        CanvasController.ApplyLayout("マルチから")
                         Me.Location = topLeft
                     Else
                         CheckMaxWidth(CInt(ViewerState.ZoomX))
                         'ロケーション設定
                         Me.Location = topLeft
-                        CanvasController.qi("Layerから")
+                        CanvasController.ApplyLayout("Layerから")
                         Me.Location = topLeft
                         CheckMaxWidth(CInt(ViewerState.ZoomX))
                     End If
@@ -321,7 +321,7 @@ Partial Public Class MainForm2
                 ViewerState.NotYetText = "※ デスクトップの向きが変更されたので強制終了します"
                 ViewerState.ShowMessageBox(ViewerState.NotYetText)
                 CanvasController.tb(0)
-                CanvasController.qb() : CloseWindow()
+                CanvasController.SaveSettings() : CloseWindow()
             End If
         End If
 
@@ -397,7 +397,7 @@ Partial Public Class MainForm2
 
             ViewerState.ShowMessageBox(ViewerState.NotYetText)
             CanvasController.tb(0)
-            CanvasController.qb()
+            CanvasController.SaveSettings()
 
             CloseWindow()
         End If
@@ -490,7 +490,7 @@ Partial Public Class MainForm2
         Dim wasFadeEnabled As Boolean = ViewerState.IsFadeEnabled
         ' The fade flag is taken from this menu item's check state for the rest of the refresh.
         ViewerState.IsFadeEnabled = MenuItem54.Checked
-        CanvasController.ti()
+        CanvasController.SaveSettings2()
         Dim savedAngle As Integer = ViewerState.AlarmMinutes
         Dim aspectBefore As Single
 
@@ -664,7 +664,7 @@ Partial Public Class MainForm2
         ViewerState.AlarmMinutes = (ViewerState.AlarmMinutes + 360) Mod 360
 
 
-        CanvasController.sz()
+        CanvasController.ResetZoom()
         ColorTables.IsPaletteDirty = True
 
         RefreshLayerView()
@@ -695,7 +695,7 @@ Partial Public Class MainForm2
         ViewerState.AlarmMinutes = (ViewerState.AlarmMinutes + 360) Mod 360
 
 
-        CanvasController.sz()
+        CanvasController.ResetZoom()
         ColorTables.IsPaletteDirty = True
 
         RefreshLayerView()
@@ -736,7 +736,7 @@ Partial Public Class MainForm2
 
         symbols = "↶↷⇔⇅↻"
 
-        CanvasController.sz()
+        CanvasController.ResetZoom()
         ColorTables.IsPaletteDirty = True
 
         RefreshLayerView()

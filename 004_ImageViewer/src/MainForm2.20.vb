@@ -229,7 +229,7 @@ Partial Public Class MainForm2
             ViewerState.IsActionUndoable = False
             CanvasController.ry(ViewerState.ImageHover, index, ViewerState.IsActionUndoable)
         End If
-        CanvasController.sz()
+        CanvasController.ResetZoom()
         RedrawPicture()
         ColorTables.IsPaletteDirty = True
         ResetSlideshowState()
@@ -339,7 +339,7 @@ Partial Public Class MainForm2
             ViewerState.IsActionUndoable = True
             CanvasController.ry(ViewerState.ImageHover, index, ViewerState.IsActionUndoable)
         End If
-        CanvasController.sz()
+        CanvasController.ResetZoom()
         RedrawPicture()
         ColorTables.IsPaletteDirty = True
         ResetSlideshowState()
@@ -457,7 +457,7 @@ Partial Public Class MainForm2
         If e.Button = MouseButtons.None Then Exit Sub
         ViewerState.ActionCount = level
         MinOpacity = level
-        CanvasController.ti()
+        CanvasController.SaveSettings2()
         IsImageLoaded = False
         ' With no cell chosen (-1) only the level is stored. Otherwise the chosen cell is
         ' re-applied with its saved undo flag.
@@ -467,13 +467,13 @@ Partial Public Class MainForm2
         Else
             CanvasController.ry(ViewerState.ImageHover, ViewerState.ActionIndex, True)
         End If
-        CanvasController.sz()
+        CanvasController.ResetZoom()
         RedrawPicture()
         ColorTables.IsPaletteDirty = True
 
         ViewerState.ViewerWindowInstance.Refresh()
         ViewerState.ViewerWindowInstance.ScreenPictureBox.Focus()
-        CanvasController.ti()
+        CanvasController.SaveSettings2()
     End Sub
     Private Sub OnStrokeClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SlowMaskCutMenuItem.Click
         _isPreviewVisible = True
@@ -490,7 +490,7 @@ Partial Public Class MainForm2
         ' CanAutoHide returning False.
         If dialog.IsRenamed Then
             CanvasController.tb(0)
-            CanvasController.qb()
+            CanvasController.SaveSettings()
             ViewerState.NotYetText = "ファイル名変更"
             CloseWindow()
             Exit Sub

@@ -489,7 +489,7 @@ Partial Public Class OptionsDialog
                 ' because ReturnToPosition places the dialog on RetryCount.
                 If ViewerState.IsReady Then ViewerState.RetryCount = ViewerState.ClickCount
 
-                Global.App.Settings.Core.Imaging2.CanvasController.qe()
+                Global.App.Settings.Core.Imaging2.CanvasController.UpdateScreenLayout()
 
                 ReturnToPosition()
 
@@ -536,7 +536,7 @@ Partial Public Class OptionsDialog
                         ViewerState.ViewerWindowInstance.UpdateImageDisplay()
                         If ViewerState.IsReady Then ViewerState.RetryCount = ViewerState.ClickCount
 
-                        Global.App.Settings.Core.Imaging2.CanvasController.qe()
+                        Global.App.Settings.Core.Imaging2.CanvasController.UpdateScreenLayout()
 
                         ReturnToPosition()
 
@@ -616,47 +616,47 @@ Partial Public Class OptionsDialog
             Case "おまかせ", "おまかせ品質"
                 ViewerState.ActionPriority = 0
                 ViewerState.ViewerWindowInstance.RedrawPicture()
-                Global.App.Settings.Core.Imaging2.CanvasController.ti()
+                Global.App.Settings.Core.Imaging2.CanvasController.SaveSettings2()
 
             Case "通常", "通常品質"
                 ViewerState.ActionPriority = 1
                 ViewerState.ViewerWindowInstance.RedrawPicture()
-                Global.App.Settings.Core.Imaging2.CanvasController.ti()
+                Global.App.Settings.Core.Imaging2.CanvasController.SaveSettings2()
 
             Case "モザイク", "弱モザイク状"
                 ViewerState.ActionPriority = 2
                 ViewerState.ViewerWindowInstance.RedrawPicture()
-                Global.App.Settings.Core.Imaging2.CanvasController.ti()
+                Global.App.Settings.Core.Imaging2.CanvasController.SaveSettings2()
 
             Case "高品質"
                 ViewerState.ActionPriority = 4
                 ViewerState.ViewerWindowInstance.RedrawPicture()
-                Global.App.Settings.Core.Imaging2.CanvasController.ti()
+                Global.App.Settings.Core.Imaging2.CanvasController.SaveSettings2()
 
             Case "低品質"
                 ViewerState.ActionPriority = 3
                 ViewerState.ViewerWindowInstance.RedrawPicture()
-                Global.App.Settings.Core.Imaging2.CanvasController.ti()
+                Global.App.Settings.Core.Imaging2.CanvasController.SaveSettings2()
 
             Case "拡大用高品質2", "品質BL"
                 ViewerState.ActionPriority = 5
                 ViewerState.ViewerWindowInstance.RedrawPicture()
-                Global.App.Settings.Core.Imaging2.CanvasController.ti()
+                Global.App.Settings.Core.Imaging2.CanvasController.SaveSettings2()
 
             Case "拡大用高品質3", "品質BC"
                 ViewerState.ActionPriority = 6
                 ViewerState.ViewerWindowInstance.RedrawPicture()
-                Global.App.Settings.Core.Imaging2.CanvasController.ti()
+                Global.App.Settings.Core.Imaging2.CanvasController.SaveSettings2()
 
             Case "縮小用高品質2", "高品質HQBL"
                 ViewerState.ActionPriority = 7
                 ViewerState.ViewerWindowInstance.RedrawPicture()
-                Global.App.Settings.Core.Imaging2.CanvasController.ti()
+                Global.App.Settings.Core.Imaging2.CanvasController.SaveSettings2()
 
             Case "縮小用高品質3", "高品質HQBC"
                 ViewerState.ActionPriority = 8
                 ViewerState.ViewerWindowInstance.RedrawPicture()
-                Global.App.Settings.Core.Imaging2.CanvasController.ti()
+                Global.App.Settings.Core.Imaging2.CanvasController.SaveSettings2()
         End Select
 
     End Sub
@@ -1495,7 +1495,7 @@ Partial Public Class OptionsDialog
         ViewerState.IsReady = SameDialogCheckBox.Checked
 
         ViewerState.ViewerWindowInstance.UpdateImageDisplay()
-        Global.App.Settings.Core.Imaging2.CanvasController.qe()
+        Global.App.Settings.Core.Imaging2.CanvasController.UpdateScreenLayout()
         UpdateBaseScale()
         If _isLarge = True Then
             _scaleFactor = CSng(1.5 * _baseScale)
@@ -1511,7 +1511,7 @@ Partial Public Class OptionsDialog
 
         AnimateCursorMove()
 
-        Global.App.Settings.Core.Imaging2.CanvasController.ti()
+        Global.App.Settings.Core.Imaging2.CanvasController.SaveSettings2()
 
         Me.Opacity = 1
         _countdown = 10

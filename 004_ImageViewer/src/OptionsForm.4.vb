@@ -41,7 +41,7 @@ Partial Public Class OptionsForm
 
     Private Sub HandleFormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         ViewerWindowInstance.apx = False
-        Call App.Settings.Core.Imaging2.CanvasController.ti()
+        Call App.Settings.Core.Imaging2.CanvasController.SaveSettings2()
         IsCursorLocked = False
 
         ViewerWindowInstance.bea = True

@@ -107,7 +107,7 @@ Partial Public Class OptionsForm
     ''' </summary>
     Private Sub CloseAndOpenHome(ByVal sender As Object, ByVal e As System.EventArgs) Handles HomeButton.Click
         Me.Close()
-        App.Settings.Core.Imaging2.CanvasController.px()
+        App.Settings.Core.Imaging2.CanvasController.ShutdownApp()
     End Sub
 
 
@@ -1080,7 +1080,7 @@ Partial Public Class OptionsForm
         LabelSize = Val(t)
 
 
-        App.Settings.Core.Imaging2.CanvasController.ti()
+        App.Settings.Core.Imaging2.CanvasController.SaveSettings2()
 
     End Sub
 

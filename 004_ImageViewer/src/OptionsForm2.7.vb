@@ -370,7 +370,7 @@ Partial Public Class OptionsForm2
         ViewerState.IsHistoryEnabled = ThirdOptionCheck.Checked
         ViewerState.ViewerWindowInstance.LoopOnceMenuItem.Checked = ViewerState.IsHistoryEnabled
         ViewerState.ViewerWindowInstance.MenuItem483.Checked = ViewerState.IsHistoryEnabled
-        App.Settings.Core.Imaging2.CanvasController.ti()
+        App.Settings.Core.Imaging2.CanvasController.SaveSettings2()
     End Sub
     Private Sub ToggleOptionB(ByVal sender As Object, ByVal e As EventArgs) Handles FourthOptionCheck.CheckedChanged
         ' This exclusion with EleventhOptionCheck runs before the suppress guard, so it holds even
@@ -382,7 +382,7 @@ Partial Public Class OptionsForm2
         MainForm2.AllowTransparency = FourthOptionCheck.Checked
         ViewerState.ViewerWindowInstance.TransparencyMenuItem.Checked = MainForm2.AllowTransparency
         ViewerState.ViewerWindowInstance.MenuItem522.Checked = MainForm2.AllowTransparency
-        App.Settings.Core.Imaging2.CanvasController.ti()
+        App.Settings.Core.Imaging2.CanvasController.SaveSettings2()
     End Sub
     Private Sub ToggleOptionC(ByVal sender As Object, ByVal e As EventArgs) Handles FifthOptionCheck.CheckedChanged
         If _suppressEvents Then Exit Sub
@@ -392,7 +392,7 @@ Partial Public Class OptionsForm2
         ' The display-mode radios are enabled only while tracking is on.
         SecondOptionRadio.Enabled = ViewerState.IsTrackingEnabled
         FirstOptionRadio.Enabled = ViewerState.IsTrackingEnabled
-        App.Settings.Core.Imaging2.CanvasController.ti()
+        App.Settings.Core.Imaging2.CanvasController.SaveSettings2()
     End Sub
     Private Sub DisableAlternateMode(ByVal sender As Object, ByVal e As EventArgs) Handles FirstOptionRadio.CheckedChanged
         ' There is no Checked test here, so this runs when FirstOptionRadio is unchecked as well
@@ -404,7 +404,7 @@ Partial Public Class OptionsForm2
         ViewerState.ViewerWindowInstance.MenuItem503.Checked = True
         ViewerState.ViewerWindowInstance.NumberBottomRightMenuItem.Checked = False
         ViewerState.ViewerWindowInstance.MenuItem513.Checked = False
-        App.Settings.Core.Imaging2.CanvasController.ti()
+        App.Settings.Core.Imaging2.CanvasController.SaveSettings2()
     End Sub
     Private Sub EnableAlternateMode(ByVal sender As Object, ByVal e As EventArgs) Handles SecondOptionRadio.CheckedChanged
         If _suppressEvents Then Exit Sub
@@ -413,7 +413,7 @@ Partial Public Class OptionsForm2
         ViewerState.ViewerWindowInstance.MenuItem503.Checked = False
         ViewerState.ViewerWindowInstance.NumberBottomRightMenuItem.Checked = True
         ViewerState.ViewerWindowInstance.MenuItem513.Checked = True
-        App.Settings.Core.Imaging2.CanvasController.ti()
+        App.Settings.Core.Imaging2.CanvasController.SaveSettings2()
 
     End Sub
     Private Sub UpdateScrollOffset(ByVal sender As Object, ByVal e As EventArgs) Handles SixthOptionCheck.CheckedChanged
@@ -423,7 +423,7 @@ Partial Public Class OptionsForm2
         Else
             ViewerState.PasteLevel = HorizontalScrollBar.Value * -1
         End If
-        App.Settings.Core.Imaging2.CanvasController.ti()
+        App.Settings.Core.Imaging2.CanvasController.SaveSettings2()
     End Sub
     Private Sub SelectModeZero(ByVal sender As Object, ByVal e As EventArgs) Handles ThirdOptionRadio.CheckedChanged
         ' CheckedChanged also fires on the radio being cleared. This test keeps only the newly

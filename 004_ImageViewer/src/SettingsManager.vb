@@ -65,7 +65,7 @@ Public Class SettingsManager
             MsgBox("Webp設定に問題が発生しましたWebPを再設定して下さい")
             '再起動を促す
             ResetAndRestart()
-            CanvasController.px()
+            CanvasController.ShutdownApp()
         End If
     End Sub
 
@@ -292,7 +292,7 @@ Public Class SettingsManager
             MsgBox("Web設定に問題が発生しましたWebPを再設定して下さい")
             '再起動を促す
             ResetAndRestart()
-            CanvasController.px()
+            CanvasController.ShutdownApp()
         End If
         ' After a failed check this is reached only if ResetAndRestart and px both return.
         MsgBox("正常です")
@@ -331,7 +331,7 @@ Public Class SettingsManager
             MsgBox("Web設定に問題が発生しましたWebPを再設定して下さい")
             '再起動を促す
             ResetAndRestart()
-            CanvasController.px()
+            CanvasController.ShutdownApp()
         End If
         MsgBox("正常です")
     End Sub
