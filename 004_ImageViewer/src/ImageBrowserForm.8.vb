@@ -645,7 +645,7 @@ b1:
         Dim currentFile As String = ""
         bp = steps * -30 'クリック分加算
         currentFile = ViewerState.FilePath
-        App.Settings.Core.Imaging2.CanvasController.tb(0)
+        App.Settings.Core.Imaging2.CanvasController.UpdateTrayText(0)
         AutoSpinStarted = False
         _needsRedraw = True
         _isAnimating = True

@@ -320,7 +320,7 @@ Partial Public Class MainForm2
                 Me.TopMost = True
                 ViewerState.NotYetText = "※ デスクトップの向きが変更されたので強制終了します"
                 ViewerState.ShowMessageBox(ViewerState.NotYetText)
-                CanvasController.tb(0)
+                CanvasController.UpdateTrayText(0)
                 CanvasController.SaveSettings() : CloseWindow()
             End If
         End If
@@ -396,7 +396,7 @@ Partial Public Class MainForm2
             Me.TopMost = True
 
             ViewerState.ShowMessageBox(ViewerState.NotYetText)
-            CanvasController.tb(0)
+            CanvasController.UpdateTrayText(0)
             CanvasController.SaveSettings()
 
             CloseWindow()
@@ -598,7 +598,7 @@ Partial Public Class MainForm2
         ViewerState.SelectedStarIndex = 0
 
         RedrawPicture()
-        CanvasController.tb(0)
+        CanvasController.UpdateTrayText(0)
 
     End Sub
 
@@ -617,7 +617,7 @@ Partial Public Class MainForm2
         OverlayState.IsSuspended = False
         ViewerState.HistoryInstance.Hide()
 
-        CanvasController.tb(0)
+        CanvasController.UpdateTrayText(0)
     End Sub
 
     Private Sub ShowViewer()
@@ -626,7 +626,7 @@ Partial Public Class MainForm2
         ' Normal view: IsLoopingEnabled True shows ViewerWindowInstance and hides
         ' SecondViewerInstance, the same pairing RunLayerSwitch uses.
         ViewerState.WatcherInstance.Hide() : ViewerState.IsLoopingEnabled = True : ViewerState.SecondViewerInstance.Hide() : ViewerState.ViewerWindowInstance.Show() : ViewerState.IsLoopingEnabled = True
-        CanvasController.tb(0)
+        CanvasController.UpdateTrayText(0)
     End Sub
 
     Private Sub ShowTransparentView2()
@@ -635,7 +635,7 @@ Partial Public Class MainForm2
         ViewerState.CanvasInstance.Text = "透過 " : ViewerState.MainFormInstance.SetFormIcon(AppResources.IconResources.TransparentIcon, ViewerState.CanvasInstance) : ViewerState.IsLayoutWrapped = False
         ' Transparent view uses the reverse pairing.
         ViewerState.WatcherInstance.Hide() : ViewerState.IsLoopingEnabled = False : ViewerState.ViewerWindowInstance.Hide() : ViewerState.SecondViewerInstance.Show() : ViewerState.IsLoopingEnabled = False
-        CanvasController.tb(0)
+        CanvasController.UpdateTrayText(0)
     End Sub
 
 

@@ -489,7 +489,7 @@ Partial Public Class MainForm2
         ' On this path CloseWindow runs and _inRenameDialog stays True with TopMost off, which keeps
         ' CanAutoHide returning False.
         If dialog.IsRenamed Then
-            CanvasController.tb(0)
+            CanvasController.UpdateTrayText(0)
             CanvasController.SaveSettings()
             ViewerState.NotYetText = "ファイル名変更"
             CloseWindow()

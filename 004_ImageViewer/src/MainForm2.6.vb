@@ -169,7 +169,7 @@ afterEdge:
                     If ViewerState.IsCursorOverridden = False Then
                         ViewerState.ViewerWindowInstance.ScreenPictureBox.Focus()
                     End If
-                    App.Settings.Core.Imaging2.CanvasController.tb(4)
+                    App.Settings.Core.Imaging2.CanvasController.UpdateTrayText(4)
                 End If
             End If
 
