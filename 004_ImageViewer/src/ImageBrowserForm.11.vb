@@ -383,8 +383,8 @@ Partial Public Class ImageBrowserForm
         ViewerState.TimerInstance.fns = CurrentIndex
 
         ViewerState.ViewerWindowInstance.IsDragging = False
-        ViewerState.TimerInstance.fqg()
-        ViewerState.TimerInstance.fqc()
+        ViewerState.TimerInstance.LoadThumbnails()
+        ViewerState.TimerInstance.LayoutAndShowWindow()
         ViewerState.IsExportConfirmed = True
 
         ' Puts back the position captured on entry, so the grid keeps the tile that was picked.

@@ -824,7 +824,7 @@ Partial Public Class MainForm2
         ViewerState.TimerInstance.foz = True
         _isPreviewDone = True
         _isPreviewError = True
-        ViewerState.TimerInstance.frg(e.X)
+        ViewerState.TimerInstance.SetMouseOrigin(e.X)
         _isPreviewError = False
         _isPreviewDone = False
         ViewerState.IsActionSkipped = False
@@ -832,7 +832,7 @@ Partial Public Class MainForm2
     End Sub
     Private Sub OnPenClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles PictureBoxBarT矢印含む.MouseEnter
         _isPreviewDone = True
-        ViewerState.TimerInstance.frj()
+        ViewerState.TimerInstance.ShowStrip()
         _dragMode = True
         RedrawPicture()
         _isPreviewDone = False
@@ -841,7 +841,7 @@ Partial Public Class MainForm2
     End Sub
     Private Sub OnPenRelease(ByVal sender As Object, ByVal e As System.EventArgs) Handles PictureBoxBarT矢印含む.MouseLeave
         _isPreviewDone = True
-        ViewerState.TimerInstance.frm()
+        ViewerState.TimerInstance.HideStrip()
         _dragMode = False
         RedrawPicture()
         _isPreviewDone = False
@@ -856,7 +856,7 @@ Partial Public Class MainForm2
         End If
 
         _isPreviewDone = True
-        ViewerState.TimerInstance.fro(e.X, e.Y)
+        ViewerState.TimerInstance.HandleMouseMove(e.X, e.Y)
         _isPreviewDone = False
         BringViewToFront()
     End Sub

@@ -48,32 +48,12 @@ Partial Class ThumbnailBarForm
         ResetThumbnails()
     End Sub
 
-    Public Sub fqg()
-        LoadThumbnails()
-    End Sub
-
-    Public Sub fqc()
+    Public Sub LayoutAndShowWindow()
         LayoutWindow()
         ShowWindow()
     End Sub
 
     ' The picture window's pen events on the strip.
-    Public Sub frg(ByVal x As Integer)
-        SetMouseOrigin(x)
-    End Sub
-
-    Public Sub frj()
-        ShowStrip()
-    End Sub
-
-    Public Sub frm()
-        HideStrip()
-    End Sub
-
-    Public Sub fro(ByVal x As Integer, ByVal y As Integer)
-        HandleMouseMove(x, y)
-    End Sub
-
     Public Sub ClickBarAt(ByVal x As Integer)
         OnBarClick(x)
     End Sub
