@@ -2,7 +2,7 @@ Partial Class ControlPanelForm
 
     ' The pad's open state (_isShown, cleared as it closes): while set, the tray's pad and settings
     ' items stay disabled.
-    Public Property ffm As Boolean
+    Public Property IsPadOpen As Boolean
         Get
             Return _isShown
         End Get
@@ -126,10 +126,6 @@ Partial Class ControlPanelForm
         JumpTo(x, y)
     End Sub
 
-    Public Sub fjm(ByVal x As Integer, ByVal y As Integer)
-        JumpTo(x, y)
-    End Sub
-
     Public Sub MoveWindowTo(ByVal x As Integer, ByVal y As Integer)
         AnimateMoveTo(x, y)
     End Sub
@@ -149,22 +145,6 @@ Partial Class ControlPanelForm
 
     Public Sub ArrangeControls()
         ShowPanelLayout()
-    End Sub
-
-    Public Sub fht()
-        ShowPanelLayout()
-    End Sub
-
-    Public Sub fjl()
-        ShowPanelLayout()
-    End Sub
-
-    Public Sub fjn()
-        UpdateLabels()
-    End Sub
-
-    Public Sub fik()
-        UpdateLabels()
     End Sub
 
 End Class

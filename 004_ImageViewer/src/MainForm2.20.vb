@@ -639,7 +639,7 @@ Partial Public Class MainForm2
         Shell(trayPath, AppWinStyle.MinimizedFocus, False, -1)
     End Sub
     Private Sub OnPanelClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        ViewerState.ColorPickerInstance.fht()
+        ViewerState.ColorPickerInstance.ShowPanelLayout()
     End Sub
     ''' <summary>
     ''' Any one of the listed states vetoes auto-hide. True is returned only from the geometric

@@ -1091,7 +1091,7 @@ Partial Public Class OptionsDialog
             ViewerState.ColorPickerInstance.joe.Visible = False
             ViewerState.ColorPickerInstance.job.Visible = False
         End If
-        ViewerState.ColorPickerInstance.fjn()
+        ViewerState.ColorPickerInstance.UpdateLabels()
         Me.Close()
     End Sub
 
@@ -1099,13 +1099,13 @@ Partial Public Class OptionsDialog
         _countdown = 0
         ViewerState.ColorPickerInstance.Location = Me.Location
         ViewerState.ColorPickerInstance.Show()
-        ViewerState.ColorPickerInstance.fik()
+        ViewerState.ColorPickerInstance.UpdateLabels()
         If ViewerState.IsCursorLoading Then
             ViewerState.ColorPickerInstance.joc.Visible = False
             ViewerState.ColorPickerInstance.joe.Visible = False
             ViewerState.ColorPickerInstance.job.Visible = False
         End If
-        ViewerState.ColorPickerInstance.fjn()
+        ViewerState.ColorPickerInstance.UpdateLabels()
         Me.Close()
     End Sub
 

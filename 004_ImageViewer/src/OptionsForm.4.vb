@@ -61,8 +61,8 @@ Partial Public Class OptionsForm
             WatcherInstance.Hide()
         End If
 
-        If ColorPickerInstance.ffm Then
-            ColorPickerInstance.ffm = False
+        If ColorPickerInstance.IsPadOpen Then
+            ColorPickerInstance.IsPadOpen = False
             ColorPickerInstance.Hide()
         End If
 

@@ -892,7 +892,7 @@ ritn:
         CanvasInstance.ctn = False                             ' yohakutou
 
         IsPreview = False
-        ColorPickerInstance.fjl()
+        ColorPickerInstance.ShowPanelLayout()
         ColorPickerInstance.jos.Visible = IsCursorWrapped
         Dim hmp As Integer
         Dim hmq As Integer
@@ -903,7 +903,7 @@ ritn:
                 ColorPickerInstance.joe.Visible = False
                 ColorPickerInstance.job.Visible = False
             End If
-            ColorPickerInstance.fjn()
+            ColorPickerInstance.UpdateLabels()
         Catch ex As Exception
         End Try
 
@@ -917,9 +917,9 @@ ritn:
         hmp = ColorPickerInstance.Left
         hmq = ColorPickerInstance.Top
         ColorPickerInstance.Refresh()
-        ColorPickerInstance.fjm(hmp + 40, hmq + 10)
+        ColorPickerInstance.JumpTo(hmp + 40, hmq + 10)
         IsCaptureSaved = False
-        ColorPickerInstance.ffm = True
+        ColorPickerInstance.IsPadOpen = True
         If IsCursorWrapped = True Then ViewerWindowInstance.SendToBack()
     End Sub
 
@@ -1006,7 +1006,7 @@ ritn:
         menusEnabled = True
         If IsGridRotated = True Then menusEnabled = False
         If IsCursorLocked = True Then menusEnabled = False
-        If ColorPickerInstance.ffm = True Then menusEnabled = False
+        If ColorPickerInstance.IsPadOpen = True Then menusEnabled = False
         If IsActionDone = True Then menusEnabled = False
         If IsScreenCaptured = True Then menusEnabled = False
         If IsPasteToolFound = True Then menusEnabled = False
