@@ -599,7 +599,7 @@ b1:
             ViewerState.ViewerWindowInstance.ResetViewItem.Enabled = True
             ViewerState.ViewerWindowInstance.MenuItem52.Enabled = True
             ViewerState.IsExportOverwrite = False
-            ViewerState.CanvasInstance.cyb()
+            ViewerState.CanvasInstance.RestoreFromHidden()
             ViewerState.ViewerWindowInstance.ScreenPictureBox.Focus()
 
             Me.Hide()

@@ -562,7 +562,7 @@ Partial Public Class MainForm2
         ViewerState.IsModifierDown = False
         ViewerState.IsCursorFrozen = True
         LayerContextMenu.Hide()
-        ViewerState.CanvasInstance.cxs()
+        ViewerState.CanvasInstance.ApplyTransparency()
         ViewerState.IsScreenDimmed = True
         RedrawPicture()
         _isPreviewBlank = True
@@ -614,7 +614,7 @@ Partial Public Class MainForm2
         ViewerState.ViewerWindowInstance.RedrawPicture()
         ViewerState.SecondViewerInstance.RedrawPicture()
         ViewerState.ViewerWindowInstance.Hide()
-        ViewerState.CanvasInstance.cxs()
+        ViewerState.CanvasInstance.ApplyTransparency()
         ViewerState.IsScreenDimmed = True
         _isPreviewBlank = True
         IsDirty = False

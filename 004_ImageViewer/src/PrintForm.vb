@@ -56,7 +56,7 @@ Public Class PrintForm
 
         ViewerState.IsAlwaysOnTop = True
 
-        Call ViewerState.CanvasInstance.cxt()
+        Call ViewerState.CanvasInstance.ShowWindowNormal()
 
         ' Cancelling keeps the form, PrintDoc and its printer settings alive, so the form is
         ' hidden and shown again instead of rebuilt.

@@ -111,11 +111,6 @@ Partial Class ThumbnailForm
         RenderThumbnail()
     End Sub
 
-    ' A doodle made or read shows on the see-through picture window, as 透過 does.
-    Public Sub cxs()
-        ApplyTransparency()
-    End Sub
-
     Public Sub FinishCanvas()
         CaptureThumbnail()
     End Sub
@@ -138,17 +133,6 @@ Partial Class ThumbnailForm
 
     Public Sub ResetCanvas()
         ResetViewerWindows()
-    End Sub
-
-    ''' <summary>
-    ''' Shows the View window again (its normal state).
-    ''' </summary>
-    Public Sub cxt()
-        ShowWindowNormal()
-    End Sub
-
-    Public Sub cyb()
-        RestoreFromHidden()
     End Sub
 
     Public Sub ShowOverlayCanvas()

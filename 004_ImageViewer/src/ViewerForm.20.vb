@@ -805,7 +805,7 @@ ritn:
         IsWheelZoom = False                              'hide Lupe
         IsClosing = False
         CanvasInstance.ctn = False                             '--- yohakutou
-        CanvasInstance.cxt()
+        CanvasInstance.ShowWindowNormal()
 
         ViewerWindowInstance._isPreviewVisible = False
         ViewerWindowInstance._isHistogramClip = True
