@@ -32,10 +32,6 @@ Partial Public Class ScreenLayout
         Return GetCurrentIndex()
     End Function
 
-    Public Function hve() As Integer
-        Return GetCurrentIndex()
-    End Function
-
 End Class
 
 Partial Public Class CursorTracker2

@@ -18,8 +18,4 @@ Partial Public Class CursorTracker
         Return ComposeOverlay(rImg, fromX, fromY)
     End Function
 
-    Public Function gqm(ByVal rImg As Bitmap, ByVal fromX As Single, ByVal fromY As Single) As Bitmap
-        Return ComposeOverlay(rImg, fromX, fromY)
-    End Function
-
 End Class

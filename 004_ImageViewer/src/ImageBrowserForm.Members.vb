@@ -58,12 +58,6 @@ Partial Public Class ImageBrowserForm
         End Get
     End Property
 
-    Public ReadOnly Property ehf As Integer
-        Get
-            Return EntryCount
-        End Get
-    End Property
-
     ' Values kept per entry of the list.
     Public Notes(0) As String
     Public Comments(0) As String
@@ -349,10 +343,6 @@ Partial Public Class ImageBrowserForm
 
     Public Sub Unfreeze()
         LayoutFrozen = False
-    End Sub
-
-    Public Sub ese()
-        Refresh()
     End Sub
 
 

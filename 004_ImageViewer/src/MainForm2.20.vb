@@ -587,10 +587,10 @@ Partial Public Class MainForm2
         ViewerState.TooltipText = "フォルダ　-　なし"
         ViewerState.LabelSeed = " - - - "
         ViewerState.CanvasInstance.jbs.Text = "落書き"
-        DrawingResources.Canvas.gao()
+        DrawingResources.Canvas.BeginSession()
         DrawingResources.Canvas.ShowDialog()
         ' Read only after the modal canvas closes. AlphaMax and RedMax both take this value.
-        Dim alpha As Integer = DrawingResources.Canvas.fzl
+        Dim alpha As Integer = DrawingResources.Canvas.Alpha
         ViewerState.IsWebpAllowed = True
         ViewerState.IsEditable = True
         ViewerState.ViewerWindowInstance.MenuItem143.Checked = ViewerState.IsEditable

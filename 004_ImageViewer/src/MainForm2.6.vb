@@ -48,7 +48,7 @@ jump2:
         End If
 
 
-        If ViewerState.StatusLogInstance.xb = True Then Exit Sub
+        If ViewerState.StatusLogInstance.IsOpen = True Then Exit Sub
 
         If IsPanning = True Then Exit Sub
         If ViewerState.IsAutoPlay = True Then Exit Sub

@@ -159,7 +159,7 @@ Partial Public Class OptionsDialog
 
         ApplyLayout()
 
-        If ViewerState.ThumbnailInstance.ehf <= 1 Then
+        If ViewerState.ThumbnailInstance.EntryCount <= 1 Then
 
             CircleRadio.Enabled = False
             Radio36Button.Enabled = False

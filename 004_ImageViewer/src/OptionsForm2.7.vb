@@ -805,7 +805,7 @@ Partial Public Class OptionsForm2
                 ViewerState.ZoomY = ViewerState.FilterLevel / 2 - ViewerState.PanY / 2 + ViewerState.SearchStart
             End If
 
-            ViewerState.ThumbnailInstance.ese()
+            ViewerState.ThumbnailInstance.Refresh()
             ViewerState.ViewerWindowInstance.RedrawPicture()
 
         End If

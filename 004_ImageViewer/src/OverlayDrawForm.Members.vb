@@ -50,12 +50,6 @@ Partial Public Class OverlayDrawForm
         End Set
     End Property
 
-    Public ReadOnly Property fzl As Integer
-        Get
-            Return Alpha
-        End Get
-    End Property
-
     ''' <summary>
     ''' The doodle layer.
     ''' </summary>
@@ -80,10 +74,6 @@ Partial Public Class OverlayDrawForm
 
     Public Sub UpdateDisplay()
         RenderOverlay()
-    End Sub
-
-    Public Sub gao()
-        BeginSession()
     End Sub
 
     ''' <summary>

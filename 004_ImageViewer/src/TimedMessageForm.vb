@@ -35,12 +35,6 @@ Public Class TimedMessageForm
         End Get
     End Property
 
-    Public ReadOnly Property xb As Boolean
-        Get
-            Return IsOpen
-        End Get
-    End Property
-
     ''' <summary>
     ''' The text of the message now waiting ("" when none).
     ''' </summary>

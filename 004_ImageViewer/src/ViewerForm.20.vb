@@ -358,7 +358,7 @@ org:
         End If
 
         If IsToolHidden = True Or SelectedStarIndex = 3 Then
-            frameImage = ConverterInstance.gqm(frameImage, AlphaMax, ActionCount)           'フォトレタッチ
+            frameImage = ConverterInstance.ApplyMask(frameImage, AlphaMax, ActionCount)           'フォトレタッチ
         End If
 
 
@@ -964,7 +964,7 @@ ritn:
         ElseIf _cursorInside = True Then
         ElseIf IsPasteLocked = False Then
             IsBackupEnabled = False                                     '二度目のボタンクリックでもとに戻す
-            ClickCount = ExportDialogStateInstance.hve()
+            ClickCount = ExportDialogStateInstance.GetScreenIndex()
             UpdateScreenLayout()
             ApplyLayout("")
             ZoomX = (SearchEnd / 2) - (PanX / 2) + UndoDepth
