@@ -649,7 +649,7 @@ Partial Public Class MainForm2
 
         ViewerState.IsRowSelect = False '枠描画を考慮
 
-        ' Set for the transform and redraw, cleared after bwl.
+        ' Set for the transform and redraw, cleared after RedrawImage.
         ViewerState.IsLayoutVertical = True
 
         ' ImageDisabled is turned first so LayoutColumns and LayoutRows take its rotated size.
@@ -668,7 +668,7 @@ Partial Public Class MainForm2
         ColorTables.IsPaletteDirty = True
 
         RefreshLayerView()
-        RedrawPicture() : ViewerState.ViewerWindowInstance.bwl() : ViewerState.IsLayoutVertical = False
+        RedrawPicture() : ViewerState.ViewerWindowInstance.RedrawImage() : ViewerState.IsLayoutVertical = False
         If ViewerState.IsCommandHidden Then
             ViewerState.IsToolbarVisible = True
 
@@ -699,7 +699,7 @@ Partial Public Class MainForm2
         ColorTables.IsPaletteDirty = True
 
         RefreshLayerView()
-        RedrawPicture() : ViewerState.ViewerWindowInstance.bwl() : ViewerState.IsLayoutVertical = False
+        RedrawPicture() : ViewerState.ViewerWindowInstance.RedrawImage() : ViewerState.IsLayoutVertical = False
         If ViewerState.IsCommandHidden Then
             ViewerState.IsToolbarVisible = True
 
@@ -740,7 +740,7 @@ Partial Public Class MainForm2
         ColorTables.IsPaletteDirty = True
 
         RefreshLayerView()
-        RedrawPicture() : ViewerState.ViewerWindowInstance.bwl() : ViewerState.IsLayoutVertical = False
+        RedrawPicture() : ViewerState.ViewerWindowInstance.RedrawImage() : ViewerState.IsLayoutVertical = False
         If ViewerState.IsCommandHidden Then
             ViewerState.IsToolbarVisible = True
 

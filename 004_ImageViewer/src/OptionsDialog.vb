@@ -599,7 +599,7 @@ Partial Public Class OptionsDialog
         Select Case selected
 
             Case "右90度回転"
-                ViewerState.ViewerWindowInstance.cbf(sender, e)
+                ViewerState.ViewerWindowInstance.OnRotateRight90Click(sender, e)
 
             Case "左90度回転"
                 ViewerState.ViewerWindowInstance.OnRotate90Click(sender, e)
@@ -1045,7 +1045,7 @@ Partial Public Class OptionsDialog
 
         Select Case selected
             Case "右90度回転"
-                ViewerState.ViewerWindowInstance.cbf(sender, e)
+                ViewerState.ViewerWindowInstance.OnRotateRight90Click(sender, e)
             Case "左90度回転"
                 ViewerState.ViewerWindowInstance.OnRotate90Click(sender, e)
             Case "180度回転"

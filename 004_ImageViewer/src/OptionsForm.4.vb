@@ -52,7 +52,7 @@ Partial Public Class OptionsForm
         Me.Opacity = 0.01
 
 
-        ViewerWindowInstance.cbj()
+        ViewerWindowInstance.PrepareModeChecks()
 
         Me.Location = New Point(DisplayWidth, DisplayHeight)
 
@@ -118,7 +118,7 @@ Partial Public Class OptionsForm
         ' Clone gives this PictureBox its own image, separate from ImageHover.
         IconPictureBox.Image = CType(ImageHover.Clone, Image)
 
-        If ViewerWindowInstance.bem Then
+        If ViewerWindowInstance.IsPreviewVisible Then
             MainTabs.SelectedTab = AdvancedTab
         End If
 
@@ -331,14 +331,14 @@ Partial Public Class OptionsForm
         End If
 
 
-        OptionCheckBox24.Visible = ViewerWindowInstance.cdp()
+        OptionCheckBox24.Visible = ViewerWindowInstance.HasFileDetailTool()
 
 
         OptionCheckBox31.Checked = IsCursorHidden
         OptionCheck19.Enabled = IsCompact
         OptionCheck03.Enabled = Not ViewerWindowInstance.amz
 
-        OptionCheck35.Enabled = ViewerWindowInstance.ayl
+        OptionCheck35.Enabled = ViewerWindowInstance.IsCopyEnabled
 
         If IsCursorCustom Then
             Section02.Enabled = False

@@ -464,7 +464,7 @@ Partial Public Class OptionsForm
         If _ignoreEvents = True Then Exit Sub
         OptionCheckBox16.Refresh()
         If OptionCheckBox16.Checked = False Then Exit Sub
-        ViewerWindowInstance.cbf(sender, e)
+        ViewerWindowInstance.OnRotateRight90Click(sender, e)
         OptionCheckBox16.Checked = False
     End Sub
 

@@ -31,7 +31,7 @@ Partial Public Class ViewerForm
     End Sub
 
     Private Sub WaitThenClose()
-        ViewerState.ViewerWindowInstance.ceo()
+        ViewerState.ViewerWindowInstance.EndLoading()
 
         Dim lastTime As Date
         lastTime = Now
@@ -40,16 +40,16 @@ Partial Public Class ViewerForm
         Dim current As Date
         count = 2
         limit = ViewerState.PasteRowOffset
-        ' ceo is called once before the loop, then once each time the clock's second changes,
-        ' polling every 100 ms, until count passes PasteRowOffset. With PasteRowOffset 5 that
-        ' makes five calls over about four seconds; below 2, only the first call runs.
+        ' EndLoading is called once before the loop, then once each time the clock's second
+        ' changes, polling every 100 ms, until count passes PasteRowOffset. With PasteRowOffset 5
+        ' that makes five calls over about four seconds; below 2, only the first call runs.
         Do Until count > limit
             current = Now
             If lastTime.Second = current.Second Then
                 System.Threading.Thread.Sleep(100)
             Else
                 lastTime = current
-                ViewerState.ViewerWindowInstance.ceo()
+                ViewerState.ViewerWindowInstance.EndLoading()
                 count = count + 1
             End If
         Loop
