@@ -13,10 +13,10 @@ Public Class FileSorter
             Dim sname As String = ViewerState.ThumbnailInstance.Files(i)
             If System.IO.File.Exists(sname) Then
                 Dim dtm As DateTime = System.IO.File.GetCreationTime(sname)
-                ViewerState.PictureEntries(i).htu = ViewerState.ZoomInstance.FormatDateText(dtm.ToString)
+                ViewerState.PictureEntries(i).CreatedDate = ViewerState.ZoomInstance.FormatDateText(dtm.ToString)
             Else
                 Dim dtm As DateTime = DateAdd(DateInterval.Year, 100, Now)
-                ViewerState.PictureEntries(i).htu = ViewerState.ZoomInstance.FormatDateText(dtm.ToString)
+                ViewerState.PictureEntries(i).CreatedDate = ViewerState.ZoomInstance.FormatDateText(dtm.ToString)
             End If
         Next
         ' Starts the position list as the identity, 0..c.
@@ -31,9 +31,9 @@ Public Class FileSorter
                 Try
                     Dim ix As Integer, iy As Integer
                     ix = ViewerState.FrameInfos(i).huc
-                    Dim d1 As String = ViewerState.PictureEntries(ix).htu
+                    Dim d1 As String = ViewerState.PictureEntries(ix).CreatedDate
                     iy = ViewerState.FrameInfos(ii).huc
-                    Dim d2 As String = ViewerState.PictureEntries(iy).htu
+                    Dim d2 As String = ViewerState.PictureEntries(iy).CreatedDate
                     If d1 < d2 Then
                         ViewerState.FrameInfos(i).huc = iy
                         ViewerState.FrameInfos(ii).huc = ix
@@ -56,10 +56,10 @@ Public Class FileSorter
             Dim sname As String = ViewerState.ThumbnailInstance.Files(i)
             If System.IO.File.Exists(sname) Then
                 Dim dtm As DateTime = System.IO.File.GetLastWriteTime(sname)
-                ViewerState.PictureEntries(i).htt = ViewerState.ZoomInstance.FormatDateText(dtm.ToString)
+                ViewerState.PictureEntries(i).ModifiedDate = ViewerState.ZoomInstance.FormatDateText(dtm.ToString)
             Else
                 Dim dtm As DateTime = DateAdd(DateInterval.Year, 100, Now)
-                ViewerState.PictureEntries(i).htt = ViewerState.ZoomInstance.FormatDateText(dtm.ToString)
+                ViewerState.PictureEntries(i).ModifiedDate = ViewerState.ZoomInstance.FormatDateText(dtm.ToString)
             End If
         Next
         For i As Integer = 0 To c
@@ -71,9 +71,9 @@ Public Class FileSorter
                 Try
                     Dim ix As Integer, iy As Integer
                     ix = ViewerState.FrameInfos(i).hub
-                    Dim d1 As String = ViewerState.PictureEntries(ix).htt
+                    Dim d1 As String = ViewerState.PictureEntries(ix).ModifiedDate
                     iy = ViewerState.FrameInfos(ii).hub
-                    Dim d2 As String = ViewerState.PictureEntries(iy).htt
+                    Dim d2 As String = ViewerState.PictureEntries(iy).ModifiedDate
                     If d1 < d2 Then
                         ViewerState.FrameInfos(i).hub = iy
                         ViewerState.FrameInfos(ii).hub = ix
@@ -96,11 +96,11 @@ Public Class FileSorter
         For i As Integer = 0 To ViewerState.ThumbnailInstance.Files.Length - 1
             Dim sname As String = ViewerState.ThumbnailInstance.Files(i)
             If System.IO.File.Exists(sname) Then
-                ViewerState.PictureEntries(i).htr = System.IO.Path.GetFileName(sname)
+                ViewerState.PictureEntries(i).ShownName = System.IO.Path.GetFileName(sname)
             Else
                 Dim dtm As DateTime = DateAdd(DateInterval.Year, 100, Now)
                 ' A missing file keeps a fixed placeholder name.
-                ViewerState.PictureEntries(i).htr = "****.***"
+                ViewerState.PictureEntries(i).ShownName = "****.***"
             End If
         Next
         For i As Integer = 0 To c
@@ -133,15 +133,15 @@ Public Class FileSorter
                     h = 0
                 End Try
 eChk:
-                ViewerState.PictureEntries(i).hts = w
-                ViewerState.PictureEntries(i).htv = h
+                ViewerState.PictureEntries(i).ListText = w
+                ViewerState.PictureEntries(i).Height = h
                 ' Area plus a small width term, so equal areas order by width. 800x600 gives
                 ' 480000.008 and 600x800 gives 480000.006.
-                ViewerState.PictureEntries(i).htw = w * h + w / 100000.0
+                ViewerState.PictureEntries(i).FileSize = w * h + w / 100000.0
             Else
-                ViewerState.PictureEntries(i).hts = 999999
-                ViewerState.PictureEntries(i).htv = 999999
-                ViewerState.PictureEntries(i).htw = 999999.0 * 999999.0 + 999999.0 / 100000.0
+                ViewerState.PictureEntries(i).ListText = 999999
+                ViewerState.PictureEntries(i).Height = 999999
+                ViewerState.PictureEntries(i).FileSize = 999999.0 * 999999.0 + 999999.0 / 100000.0
             End If
         Next
         For i As Integer = 0 To c
@@ -152,9 +152,9 @@ eChk:
             For ii As Integer = 0 To c
                 Dim ix As Integer, iy As Integer
                 ix = ViewerState.FrameInfos(i).hud
-                Dim d1 As Double = ViewerState.PictureEntries(ix).htw
+                Dim d1 As Double = ViewerState.PictureEntries(ix).FileSize
                 iy = ViewerState.FrameInfos(ii).hud
-                Dim d2 As Double = ViewerState.PictureEntries(iy).htw
+                Dim d2 As Double = ViewerState.PictureEntries(iy).FileSize
                 If d1 < d2 Then
                     ViewerState.FrameInfos(i).hud = iy
                     ViewerState.FrameInfos(ii).hud = ix

@@ -237,23 +237,23 @@ a1281:
                     ' The first assignment is overwritten at once, as in case 4. Its lookup of
                     ' PictureEntries(index) can still throw, though, and that sends control to the
                     ' fallback below.
-                    ViewerState.ViewerWindowInstance.CurrentDisplayName = ViewerState.PictureEntries(index).htr
-                    ViewerState.ViewerWindowInstance.CurrentDisplayName = ViewerState.PictureEntries(po).htr
+                    ViewerState.ViewerWindowInstance.CurrentDisplayName = ViewerState.PictureEntries(index).ShownName
+                    ViewerState.ViewerWindowInstance.CurrentDisplayName = ViewerState.PictureEntries(po).ShownName
                 Case 3
                     po = ViewerState.FrameInfos(index).hud
-                    ViewerState.ViewerWindowInstance.CurrentDisplayName = ViewerState.PictureEntries(po).txt & ","
-                    ViewerState.ViewerWindowInstance.CurrentDisplayName += ViewerState.PictureEntries(po).htv
+                    ViewerState.ViewerWindowInstance.CurrentDisplayName = ViewerState.PictureEntries(po).Width & ","
+                    ViewerState.ViewerWindowInstance.CurrentDisplayName += ViewerState.PictureEntries(po).Height
                     ViewerState.ViewerWindowInstance.CurrentDisplayName += Path.GetFileName(FilePaths(po)) & "  ," & CStr(po)
                 Case 1
                     po = ViewerState.FrameInfos(index).hub
-                    ViewerState.ViewerWindowInstance.CurrentDisplayName = ViewerState.PictureEntries(po).htt
+                    ViewerState.ViewerWindowInstance.CurrentDisplayName = ViewerState.PictureEntries(po).ModifiedDate
                 Case 2
                     po = ViewerState.FrameInfos(index).huc
-                    ViewerState.ViewerWindowInstance.CurrentDisplayName = ViewerState.PictureEntries(po).htu
+                    ViewerState.ViewerWindowInstance.CurrentDisplayName = ViewerState.PictureEntries(po).CreatedDate
                 Case 4
                     po = ViewerState.FrameInfos(index).hue
-                    ViewerState.ViewerWindowInstance.CurrentDisplayName = ViewerState.PictureEntries(index).htr
-                    ViewerState.ViewerWindowInstance.CurrentDisplayName = ViewerState.PictureEntries(po).htr
+                    ViewerState.ViewerWindowInstance.CurrentDisplayName = ViewerState.PictureEntries(index).ShownName
+                    ViewerState.ViewerWindowInstance.CurrentDisplayName = ViewerState.PictureEntries(po).ShownName
             End Select
         Catch ex As Exception
 

@@ -267,13 +267,13 @@ Partial Public Class OptionsForm2
                         Case 3
                             ptr = ViewerState.FrameInfos(imfptr).hud
                             st1 = "(" & Strings.Right("   " & ViewerState.PictureEntries(ptr).ImageWidth, 4) + ","
-                            st1 = st1 & Strings.Right("   " & ViewerState.PictureEntries(ptr).htv, 4) + ")  "
+                            st1 = st1 & Strings.Right("   " & ViewerState.PictureEntries(ptr).Height, 4) + ")  "
                         Case 1 '更新日時
                             ptr = ViewerState.FrameInfos(imfptr).hub
-                            st1 = Mid(ViewerState.PictureEntries(ptr).htt, 3, 8) & "  "
+                            st1 = Mid(ViewerState.PictureEntries(ptr).ModifiedDate, 3, 8) & "  "
                         Case 2 '作成日時
                             ptr = ViewerState.FrameInfos(imfptr).huc
-                            st1 = Mid(ViewerState.PictureEntries(ptr).htu, 3, 8) & "  "
+                            st1 = Mid(ViewerState.PictureEntries(ptr).CreatedDate, 3, 8) & "  "
                         Case 4
                             ptr = ViewerState.FrameInfos(imfptr).hue
                     End Select
@@ -282,15 +282,15 @@ Partial Public Class OptionsForm2
                     ' ", followed by 8 characters of htt and 8 of htu, each taken from the third
                     ' character on.
                     st1 = "(" & Strings.Right("   " & ViewerState.PictureEntries(ptr).ImageWidth, 4) + ","
-                    st1 = st1 & Strings.Right("   " & ViewerState.PictureEntries(ptr).htv, 4) + ")  "
-                    st1 = st1 & Mid(ViewerState.PictureEntries(ptr).htt, 3, 8) & "  "
-                    st1 = st1 & Mid(ViewerState.PictureEntries(ptr).htu, 3, 8) & "  "
+                    st1 = st1 & Strings.Right("   " & ViewerState.PictureEntries(ptr).Height, 4) + ")  "
+                    st1 = st1 & Mid(ViewerState.PictureEntries(ptr).ModifiedDate, 3, 8) & "  "
+                    st1 = st1 & Mid(ViewerState.PictureEntries(ptr).CreatedDate, 3, 8) & "  "
                     ' ptr is still -10 only when SelectedToolIndex is outside 0 to 4.
                     If ptr <> -10 Then 'チェックがセットしていれば
                         If ViewFlags.ActiveSlots(ptr) Then
-                            st = ViewerState.PictureEntries(ptr).htr
+                            st = ViewerState.PictureEntries(ptr).ShownName
                             st = System.IO.Path.GetFileName(st)
-                            If ViewerState.PictureEntries(ptr).hts <> "" Then st = ViewerState.PictureEntries(ptr).hts
+                            If ViewerState.PictureEntries(ptr).ListText <> "" Then st = ViewerState.PictureEntries(ptr).ListText
                             If st1 <> "" Then st = st1 & st
                             st3 = ViewFlags.Names(ptr)
                             ' A non-empty name in ViewFlags.Names replaces the file name, but the
@@ -302,7 +302,7 @@ Partial Public Class OptionsForm2
                             ' The start marker goes just before the current file when it is shown
                             ' and its thumbnail path matches FilePath. fm limits it to one marker
                             ' per pass.
-                            If ViewerState.PictureEntries(ptr).htr = Path.GetFileName(ViewerState.FilePath) _
+                            If ViewerState.PictureEntries(ptr).ShownName = Path.GetFileName(ViewerState.FilePath) _
                                     AndAlso ViewerState.ThumbnailInstance.Files(ptr) = ViewerState.FilePath _
                                     AndAlso Not fm Then
                                 s += "* * * * * * * * * * * * * * * * *  ここから開始  * * * * * * * * * * * * * * * * * " & vbCrLf
@@ -314,7 +314,7 @@ Partial Public Class OptionsForm2
                             ' followCount then counts the visible entries after it, and on the
                             ' second pass the marker goes where the file would have been, unless
                             ' one is already placed.
-                            If ViewerState.PictureEntries(ptr).htr = Path.GetFileName(ViewerState.FilePath) Then
+                            If ViewerState.PictureEntries(ptr).ShownName = Path.GetFileName(ViewerState.FilePath) Then
                                 matchIndex = imfptr
                                 followCount = 0
                                 If nm <> 1 And fm2 = False AndAlso fm = False Then

@@ -101,8 +101,8 @@ Partial Module ViewerState
         End Property
     End Structure
 
-    ' PictureEntry: one picture of the list. FileName (htr) and FileSize (htw, width x height) are the
-    ' name and size sort keys; the dates are the text the sorts compare.
+    ' PictureEntry: one picture of the list. FileName (ShownName) and FileSize (width x height) are
+    ' the name and size sort keys; the dates are the text the sorts compare.
     Partial Public Structure PictureEntry
         Public Width As Integer
         Public Height As Integer
@@ -116,7 +116,7 @@ Partial Module ViewerState
             End Set
         End Property
         Public DisplayName As String
-        Public Property htr As String
+        Public Property ShownName As String
             Get
                 ' The file reader fills FullPath; the name sort fills FileName.
                 If FileName = "" Then Return IO.Path.GetFileName(FullPath)
@@ -126,17 +126,9 @@ Partial Module ViewerState
                 FileName = value
             End Set
         End Property
-        ' hts: the text the slideshow settings' list shows instead of the file name when it is set
-        ' (the size sort writes the width there).
-        Public hts As String
-        Public Property txt As Integer
-            Get
-                Return Width
-            End Get
-            Set(value As Integer)
-                Width = value
-            End Set
-        End Property
+        ' ListText: the text the slideshow settings' list shows instead of the file name when it is
+        ' set (the size sort writes the width there).
+        Public ListText As String
         Public Property ImageWidth As Integer
             Get
                 Return Width
@@ -159,14 +151,6 @@ Partial Module ViewerState
             End Get
             Set(value As Integer)
                 Width = value
-            End Set
-        End Property
-        Public Property htv As Integer
-            Get
-                Return Height
-            End Get
-            Set(value As Integer)
-                Height = value
             End Set
         End Property
         Public Property ImageHeight As Integer
@@ -193,28 +177,12 @@ Partial Module ViewerState
                 Height = value
             End Set
         End Property
-        Public Property htw As Double
-            Get
-                Return FileSize
-            End Get
-            Set(value As Double)
-                FileSize = value
-            End Set
-        End Property
         Public Property Area As Double
             Get
                 Return FileSize
             End Get
             Set(value As Double)
                 FileSize = value
-            End Set
-        End Property
-        Public Property htt As String
-            Get
-                Return ModifiedDate
-            End Get
-            Set(value As String)
-                ModifiedDate = value
             End Set
         End Property
         Public Property UpdatedAt As String
@@ -239,14 +207,6 @@ Partial Module ViewerState
             End Get
             Set(value As String)
                 ModifiedDate = value
-            End Set
-        End Property
-        Public Property htu As String
-            Get
-                Return CreatedDate
-            End Get
-            Set(value As String)
-                CreatedDate = value
             End Set
         End Property
         Public Property CreatedAt As String
