@@ -502,14 +502,14 @@ Partial Public Class MainForm2
             If HasCropped Then
             Else
                 If (ViewerState.ImageHover.Width) > ViewerState.SelectedIndex Or ViewerState.ImageHover.Height > ViewerState.PreviousIndex Then
-                    CanvasController.qq(ViewerState.ImageHover)
-                    CanvasController.qq(ViewerState.ImageHover)
+                    CanvasController.ShrinkBitmap(ViewerState.ImageHover)
+                    CanvasController.ShrinkBitmap(ViewerState.ImageHover)
                 End If
 
                 ViewerState.ImageHover = ViewerState.IconHelp.Clone()
                 IsRotationPending = True
                 If ViewerState.IsWebpAllowed Then
-                    CanvasController.tx(ViewerState.ImageHover) : ViewerState.IconHelp = ViewerState.ImageHover.Clone
+                    CanvasController.RotateForOrientation(ViewerState.ImageHover) : ViewerState.IconHelp = ViewerState.ImageHover.Clone
                 End If
                 IsRotationPending = False
             End If
@@ -547,12 +547,12 @@ Partial Public Class MainForm2
         End If
         IsRotationPending = True
         LoadCurrentImage()
-        CanvasController.qq(ViewerState.ImageHover)
+        CanvasController.ShrinkBitmap(ViewerState.ImageHover)
 
         If ViewerState.IsFadeEnabled = False Then
             If (ViewerState.ImageHover.Width) > ViewerState.SelectedIndex Or ViewerState.ImageHover.Height > ViewerState.PreviousIndex Then
-                CanvasController.qq(ViewerState.ImagePressed)
-                CanvasController.qq(ViewerState.ImageHover)
+                CanvasController.ShrinkBitmap(ViewerState.ImagePressed)
+                CanvasController.ShrinkBitmap(ViewerState.ImageHover)
             End If
         End If
 

@@ -306,7 +306,7 @@ Partial Public Class MainForm2
         grPos.Dispose()
         grNeg.Dispose()
         ' Only the negative bar goes through rx before both bars are written to the cache.
-        CanvasController.rx(_maskNegative)
+        CanvasController.InvertColors(_maskNegative)
         _maskPositive.Save(posPath)
         _maskNegative.Save(negPath)
 

@@ -287,7 +287,7 @@ Partial Public Class OptionsDialog
     Private Sub ComboBox_DropDownClosed(ByVal sender As Object, ByVal e As System.EventArgs) Handles BlurComboBox.DropDownClosed, PositionComboBox.DropDownClosed, RotationComboBox.DropDownClosed, OpacityComboBox.DropDownClosed, ModeComboBox.DropDownClosed
         ViewerState.IsBusy = False
 
-        Global.App.Settings.Core.Imaging2.CanvasController.wr()
+        Global.App.Settings.Core.Imaging2.CanvasController.HideThumbnailWindows()
 
         ViewerState.IsBusy = False
 
@@ -341,11 +341,11 @@ Partial Public Class OptionsDialog
 
     Private Sub PositionComboBox_MouseEnter(sender As Object, e As EventArgs) Handles PositionComboBox.MouseEnter
         _countdown = 10
-        Global.App.Settings.Core.Imaging2.CanvasController.wq()
+        Global.App.Settings.Core.Imaging2.CanvasController.ShowThumbnailWindows()
     End Sub
 
     Private Sub PositionComboBox_MouseLeave(sender As Object, e As EventArgs) Handles PositionComboBox.MouseLeave
-        Global.App.Settings.Core.Imaging2.CanvasController.wr()
+        Global.App.Settings.Core.Imaging2.CanvasController.HideThumbnailWindows()
     End Sub
 
     Private Sub PositionComboBox_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles PositionComboBox.SelectedIndexChanged
@@ -353,7 +353,7 @@ Partial Public Class OptionsDialog
         ViewerState.IsBusy = False
         If PositionComboBox.SelectedIndex = 0 Then Exit Sub
 
-        Global.App.Settings.Core.Imaging2.CanvasController.wr()
+        Global.App.Settings.Core.Imaging2.CanvasController.HideThumbnailWindows()
 
         _countdown = 10
 
