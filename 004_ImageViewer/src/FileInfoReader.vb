@@ -36,7 +36,7 @@ Public Class FileInfoReader
 
     Public Sub ReadFileDetails(ByVal s As String)
         getdictorynum()
-        s = App.Settings.Core.Imaging2.CanvasController.uh("計測.jpg", True)
+        s = App.Settings.Core.Imaging2.CanvasController.FindDataFile("計測.jpg", True)
         ViewerState.EmptyValue = s
         Dim fol As String
         Dim fil As String
@@ -638,7 +638,7 @@ Public Class FileInfoReader
 
     Private Sub getdictorynum()
         '辞書ファイル読み込み　開始
-        Dim fn As String = App.Settings.Core.Imaging2.CanvasController.uh(ViewerState.PlopatyListFileName, True)
+        Dim fn As String = App.Settings.Core.Imaging2.CanvasController.FindDataFile(ViewerState.PlopatyListFileName, True)
         Dim fingc As Integer = FreeFile()
         Dim c As Integer = 0
 

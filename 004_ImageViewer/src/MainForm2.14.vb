@@ -575,16 +575,16 @@ Partial Public Class MainForm2
 
             End If
             ' All four images get the same rotation so they stay aligned.
-            CanvasController.ua(ViewerState.ImageHover, rotation)
-            CanvasController.ua(ViewerState.ImagePressed, rotation)
-            CanvasController.ua(ViewerState.IconHelp, rotation)
-            CanvasController.ua(ViewerState.ImageDisabled, rotation)
+            CanvasController.TurnPicture(ViewerState.ImageHover, rotation)
+            CanvasController.TurnPicture(ViewerState.ImagePressed, rotation)
+            CanvasController.TurnPicture(ViewerState.IconHelp, rotation)
+            CanvasController.TurnPicture(ViewerState.ImageDisabled, rotation)
 
             If isMirrored Then
-                CanvasController.ua(ViewerState.ImageHover, -1)
-                CanvasController.ua(ViewerState.ImagePressed, -1)
-                CanvasController.ua(ViewerState.IconHelp, -1)
-                CanvasController.ua(ViewerState.ImageDisabled, -1)
+                CanvasController.TurnPicture(ViewerState.ImageHover, -1)
+                CanvasController.TurnPicture(ViewerState.ImagePressed, -1)
+                CanvasController.TurnPicture(ViewerState.IconHelp, -1)
+                CanvasController.TurnPicture(ViewerState.ImageDisabled, -1)
             End If
 
             aspectAfter = ViewerState.ImageHover.Width / (ViewerState.ImageHover.Height + 0.1) * 1000
@@ -653,10 +653,10 @@ Partial Public Class MainForm2
         ViewerState.IsLayoutVertical = True
 
         ' ImageDisabled is turned first so LayoutColumns and LayoutRows take its rotated size.
-        CanvasController.ua(ViewerState.ImageDisabled, "下")
+        CanvasController.TurnPicture(ViewerState.ImageDisabled, "下")
         ViewerState.LayoutColumns = ViewerState.ImageDisabled.Width : ViewerState.LayoutRows = ViewerState.ImageDisabled.Height
-        CanvasController.ua(ViewerState.ImageHover, "下") : CanvasController.ua(ViewerState.ImagePressed, "下")
-        CanvasController.ua(ViewerState.IconHelp, "下")
+        CanvasController.TurnPicture(ViewerState.ImageHover, "下") : CanvasController.TurnPicture(ViewerState.ImagePressed, "下")
+        CanvasController.TurnPicture(ViewerState.IconHelp, "下")
         ViewerState.AlarmMinutes += 180
 
         ' Keeps the angle in 0 to 359 for any value down to -360. Example: 300 + 180 = 480, and
@@ -686,10 +686,10 @@ Partial Public Class MainForm2
 
         ViewerState.IsLayoutVertical = True
 
-        CanvasController.ua(ViewerState.ImageDisabled, "左")
+        CanvasController.TurnPicture(ViewerState.ImageDisabled, "左")
         ViewerState.LayoutColumns = ViewerState.ImageDisabled.Width : ViewerState.LayoutRows = ViewerState.ImageDisabled.Height
-        CanvasController.ua(ViewerState.ImageHover, "左") : CanvasController.ua(ViewerState.ImagePressed, "左")
-        CanvasController.ua(ViewerState.IconHelp, "左")
+        CanvasController.TurnPicture(ViewerState.ImageHover, "左") : CanvasController.TurnPicture(ViewerState.ImagePressed, "左")
+        CanvasController.TurnPicture(ViewerState.IconHelp, "左")
         ViewerState.AlarmMinutes += 90
 
         ViewerState.AlarmMinutes = (ViewerState.AlarmMinutes + 360) Mod 360
@@ -716,10 +716,10 @@ Partial Public Class MainForm2
 
         ViewerState.IsLayoutVertical = True
 
-        CanvasController.ua(ViewerState.ImageDisabled, "鏡")
+        CanvasController.TurnPicture(ViewerState.ImageDisabled, "鏡")
         ViewerState.LayoutColumns = ViewerState.ImageDisabled.Width : ViewerState.LayoutRows = ViewerState.ImageDisabled.Height
-        CanvasController.ua(ViewerState.ImageHover, "鏡") : CanvasController.ua(ViewerState.ImagePressed, "鏡")
-        CanvasController.ua(ViewerState.IconHelp, "鏡")
+        CanvasController.TurnPicture(ViewerState.ImageHover, "鏡") : CanvasController.TurnPicture(ViewerState.ImagePressed, "鏡")
+        CanvasController.TurnPicture(ViewerState.IconHelp, "鏡")
         Dim symbols As String
         ' Toggles the mirror mark: a multiple of 10 gains 5 and a value ending in 5 loses it, e.g.
         ' 90 becomes 95 and 95 becomes 90. Rotations add multiples of 90, so the mark survives

@@ -227,7 +227,7 @@ Partial Public Class MainForm2
             ResetContextMenu()
             ViewerState.IsRowSelect = False
             ViewerState.IsActionUndoable = False
-            CanvasController.ry(ViewerState.ImageHover, index, ViewerState.IsActionUndoable)
+            CanvasController.CutWithMask(ViewerState.ImageHover, index, ViewerState.IsActionUndoable)
         End If
         CanvasController.ResetZoom()
         RedrawPicture()
@@ -337,7 +337,7 @@ Partial Public Class MainForm2
             ResetContextMenu()
             ViewerState.IsRowSelect = False
             ViewerState.IsActionUndoable = True
-            CanvasController.ry(ViewerState.ImageHover, index, ViewerState.IsActionUndoable)
+            CanvasController.CutWithMask(ViewerState.ImageHover, index, ViewerState.IsActionUndoable)
         End If
         CanvasController.ResetZoom()
         RedrawPicture()
@@ -463,9 +463,9 @@ Partial Public Class MainForm2
         ' re-applied with its saved undo flag.
         If ViewerState.ActionIndex = -1 Then Exit Sub
         If ViewerState.IsActionUndoable = False Then
-            CanvasController.ry(ViewerState.ImageHover, ViewerState.ActionIndex, False)
+            CanvasController.CutWithMask(ViewerState.ImageHover, ViewerState.ActionIndex, False)
         Else
-            CanvasController.ry(ViewerState.ImageHover, ViewerState.ActionIndex, True)
+            CanvasController.CutWithMask(ViewerState.ImageHover, ViewerState.ActionIndex, True)
         End If
         CanvasController.ResetZoom()
         RedrawPicture()
