@@ -22,7 +22,7 @@ Public Class FileSorter
         ' Starts the position list as the identity, 0..c.
         For i As Integer = 0 To c
             Dim c2 As Integer = i
-            ViewerState.FrameInfos(i).huc = c2
+            ViewerState.FrameInfos(i).CreatedOrder = c2
         Next
         ' Compares every pair (i, ii), swapping whenever the key at i is smaller, which leaves the
         ' keys in ascending order. Keys are compared as strings, so the order follows their text.
@@ -30,13 +30,13 @@ Public Class FileSorter
             For ii As Integer = 0 To c
                 Try
                     Dim ix As Integer, iy As Integer
-                    ix = ViewerState.FrameInfos(i).huc
+                    ix = ViewerState.FrameInfos(i).CreatedOrder
                     Dim d1 As String = ViewerState.PictureEntries(ix).CreatedDate
-                    iy = ViewerState.FrameInfos(ii).huc
+                    iy = ViewerState.FrameInfos(ii).CreatedOrder
                     Dim d2 As String = ViewerState.PictureEntries(iy).CreatedDate
                     If d1 < d2 Then
-                        ViewerState.FrameInfos(i).huc = iy
-                        ViewerState.FrameInfos(ii).huc = ix
+                        ViewerState.FrameInfos(i).CreatedOrder = iy
+                        ViewerState.FrameInfos(ii).CreatedOrder = ix
                     End If
                 Catch ex As Exception
                     ' A failed comparison does not stop the sort; the pair is left unswapped.
@@ -64,19 +64,19 @@ Public Class FileSorter
         Next
         For i As Integer = 0 To c
             Dim c2 As Integer = i
-            ViewerState.FrameInfos(i).hub = c2
+            ViewerState.FrameInfos(i).DateOrder = c2
         Next
         For i As Integer = 0 To c
             For ii As Integer = 0 To c
                 Try
                     Dim ix As Integer, iy As Integer
-                    ix = ViewerState.FrameInfos(i).hub
+                    ix = ViewerState.FrameInfos(i).DateOrder
                     Dim d1 As String = ViewerState.PictureEntries(ix).ModifiedDate
-                    iy = ViewerState.FrameInfos(ii).hub
+                    iy = ViewerState.FrameInfos(ii).DateOrder
                     Dim d2 As String = ViewerState.PictureEntries(iy).ModifiedDate
                     If d1 < d2 Then
-                        ViewerState.FrameInfos(i).hub = iy
-                        ViewerState.FrameInfos(ii).hub = ix
+                        ViewerState.FrameInfos(i).DateOrder = iy
+                        ViewerState.FrameInfos(ii).DateOrder = ix
                     End If
                 Catch ex As Exception
                     App.Settings.Core.Imaging2.CanvasController.ShutdownApp()
@@ -89,7 +89,7 @@ Public Class FileSorter
 #End Region
 #Region "Sort By Name"
     ''' <summary>
-    ''' Only stores the names and resets hua to the identity; nothing is sorted here.
+    ''' Only stores the names and resets NameOrder to the identity; nothing is sorted here.
     ''' </summary>
     Public Sub SetFileNames()
         Dim c As Integer = ViewerState.ThumbnailInstance.Files.Length - 1
@@ -105,7 +105,7 @@ Public Class FileSorter
         Next
         For i As Integer = 0 To c
             Dim c2 As Integer = i
-            ViewerState.FrameInfos(i).hua = c2
+            ViewerState.FrameInfos(i).NameOrder = c2
         Next
         ViewerState.IsGridLined = False
     End Sub
@@ -146,18 +146,18 @@ eChk:
         Next
         For i As Integer = 0 To c
             Dim c2 As Integer = i
-            ViewerState.FrameInfos(i).hud = c2
+            ViewerState.FrameInfos(i).SizeOrder = c2
         Next
         For i As Integer = 0 To c
             For ii As Integer = 0 To c
                 Dim ix As Integer, iy As Integer
-                ix = ViewerState.FrameInfos(i).hud
+                ix = ViewerState.FrameInfos(i).SizeOrder
                 Dim d1 As Double = ViewerState.PictureEntries(ix).FileSize
-                iy = ViewerState.FrameInfos(ii).hud
+                iy = ViewerState.FrameInfos(ii).SizeOrder
                 Dim d2 As Double = ViewerState.PictureEntries(iy).FileSize
                 If d1 < d2 Then
-                    ViewerState.FrameInfos(i).hud = iy
-                    ViewerState.FrameInfos(ii).hud = ix
+                    ViewerState.FrameInfos(i).SizeOrder = iy
+                    ViewerState.FrameInfos(ii).SizeOrder = ix
                 End If
             Next
             ViewerState.HelpFileName = i & "/" & c & " /5"
@@ -170,7 +170,7 @@ eChk:
         Dim c As Integer = ViewerState.ThumbnailInstance.Files.Length - 1
         For i As Integer = 0 To c
             Dim c2 As Integer = i
-            ViewerState.FrameInfos(i).hue = c2
+            ViewerState.FrameInfos(i).ShuffledOrder = c2
         Next
         ' Always makes 101 random swap attempts, whatever the list length; a pair with the same
         ' index is skipped.
@@ -180,10 +180,10 @@ eChk:
             Dim i2 As Integer = Int((c + 1) * Rnd())
             If i1 <> i2 AndAlso (i1 <= c And i2 <= c) Then
                 Dim ix As Integer, iy As Integer
-                ix = ViewerState.FrameInfos(i1).hue
-                iy = ViewerState.FrameInfos(i2).hue
-                ViewerState.FrameInfos(i1).hue = iy
-                ViewerState.FrameInfos(i2).hue = ix
+                ix = ViewerState.FrameInfos(i1).ShuffledOrder
+                iy = ViewerState.FrameInfos(i2).ShuffledOrder
+                ViewerState.FrameInfos(i1).ShuffledOrder = iy
+                ViewerState.FrameInfos(i2).ShuffledOrder = ix
             End If
         Next
         ViewerState.IsGridLined = False

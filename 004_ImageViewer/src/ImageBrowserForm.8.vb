@@ -208,15 +208,15 @@ a1281:
             Try
                 Select Case ViewerState.SelectedToolIndex
                     Case 0
-                        po = ViewerState.FrameInfos(index).hua
+                        po = ViewerState.FrameInfos(index).NameOrder
                     Case 3
-                        po = ViewerState.FrameInfos(index).hud
+                        po = ViewerState.FrameInfos(index).SizeOrder
                     Case 1
-                        po = ViewerState.FrameInfos(index).hub
+                        po = ViewerState.FrameInfos(index).DateOrder
                     Case 2
-                        po = ViewerState.FrameInfos(index).huc
+                        po = ViewerState.FrameInfos(index).CreatedOrder
                     Case 4
-                        po = ViewerState.FrameInfos(index).hue
+                        po = ViewerState.FrameInfos(index).ShuffledOrder
                 End Select
             Catch ex As Exception
                 po = index
@@ -233,25 +233,25 @@ a1281:
         Try
             Select Case ViewerState.SelectedToolIndex
                 Case 0
-                    po = ViewerState.FrameInfos(index).hua
+                    po = ViewerState.FrameInfos(index).NameOrder
                     ' The first assignment is overwritten at once, as in case 4. Its lookup of
                     ' PictureEntries(index) can still throw, though, and that sends control to the
                     ' fallback below.
                     ViewerState.ViewerWindowInstance.CurrentDisplayName = ViewerState.PictureEntries(index).ShownName
                     ViewerState.ViewerWindowInstance.CurrentDisplayName = ViewerState.PictureEntries(po).ShownName
                 Case 3
-                    po = ViewerState.FrameInfos(index).hud
+                    po = ViewerState.FrameInfos(index).SizeOrder
                     ViewerState.ViewerWindowInstance.CurrentDisplayName = ViewerState.PictureEntries(po).Width & ","
                     ViewerState.ViewerWindowInstance.CurrentDisplayName += ViewerState.PictureEntries(po).Height
                     ViewerState.ViewerWindowInstance.CurrentDisplayName += Path.GetFileName(FilePaths(po)) & "  ," & CStr(po)
                 Case 1
-                    po = ViewerState.FrameInfos(index).hub
+                    po = ViewerState.FrameInfos(index).DateOrder
                     ViewerState.ViewerWindowInstance.CurrentDisplayName = ViewerState.PictureEntries(po).ModifiedDate
                 Case 2
-                    po = ViewerState.FrameInfos(index).huc
+                    po = ViewerState.FrameInfos(index).CreatedOrder
                     ViewerState.ViewerWindowInstance.CurrentDisplayName = ViewerState.PictureEntries(po).CreatedDate
                 Case 4
-                    po = ViewerState.FrameInfos(index).hue
+                    po = ViewerState.FrameInfos(index).ShuffledOrder
                     ViewerState.ViewerWindowInstance.CurrentDisplayName = ViewerState.PictureEntries(index).ShownName
                     ViewerState.ViewerWindowInstance.CurrentDisplayName = ViewerState.PictureEntries(po).ShownName
             End Select

@@ -259,23 +259,23 @@ Partial Public Class OptionsForm2
                 ptr = -10
                 st1 = ""
                 Try
-                    ' The FrameInfos field used depends on the sort mode: 0 hua, 1 hub, 2 huc, 3
-                    ' hud, 4 hue.
+                    ' The FrameInfos field used depends on the sort mode: 0 NameOrder, 1 DateOrder, 2
+                    ' CreatedOrder, 3 SizeOrder, 4 ShuffledOrder.
                     Select Case ViewerState.SelectedToolIndex
                         Case 0 '参照順
-                            ptr = ViewerState.FrameInfos(imfptr).hua
+                            ptr = ViewerState.FrameInfos(imfptr).NameOrder
                         Case 3
-                            ptr = ViewerState.FrameInfos(imfptr).hud
+                            ptr = ViewerState.FrameInfos(imfptr).SizeOrder
                             st1 = "(" & Strings.Right("   " & ViewerState.PictureEntries(ptr).ImageWidth, 4) + ","
                             st1 = st1 & Strings.Right("   " & ViewerState.PictureEntries(ptr).Height, 4) + ")  "
                         Case 1 '更新日時
-                            ptr = ViewerState.FrameInfos(imfptr).hub
+                            ptr = ViewerState.FrameInfos(imfptr).DateOrder
                             st1 = Mid(ViewerState.PictureEntries(ptr).ModifiedDate, 3, 8) & "  "
                         Case 2 '作成日時
-                            ptr = ViewerState.FrameInfos(imfptr).huc
+                            ptr = ViewerState.FrameInfos(imfptr).CreatedOrder
                             st1 = Mid(ViewerState.PictureEntries(ptr).CreatedDate, 3, 8) & "  "
                         Case 4
-                            ptr = ViewerState.FrameInfos(imfptr).hue
+                            ptr = ViewerState.FrameInfos(imfptr).ShuffledOrder
                     End Select
                     ' These lines overwrite whatever the Select built, so every mode lists the
                     ' same columns. For example, a width of 640 and htv of 480 give "( 640, 480)

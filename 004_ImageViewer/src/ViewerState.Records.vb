@@ -294,14 +294,6 @@ Partial Module ViewerState
     ' FrameInfo: the list's display orders, one per sort (SelectedToolIndex 0 name, 1 modified,
     ' 2 created, 3 size, 4 random); Caption holds the sorted path.
     Partial Public Structure FrameInfo
-        Public Property hua As Integer
-            Get
-                Return PositionX
-            End Get
-            Set(value As Integer)
-                PositionX = value
-            End Set
-        End Property
         Public Property NameOrder As Integer
             Get
                 Return PositionX
@@ -324,14 +316,6 @@ Partial Module ViewerState
             End Get
             Set(value As Integer)
                 PositionX = value
-            End Set
-        End Property
-        Public Property hub As Integer
-            Get
-                Return PositionY
-            End Get
-            Set(value As Integer)
-                PositionY = value
             End Set
         End Property
         Public Property DateOrder As Integer
@@ -358,7 +342,7 @@ Partial Module ViewerState
                 PositionY = value
             End Set
         End Property
-        Public Property huc As Integer
+        Public Property CreatedOrder As Integer
             Get
                 Return Width
             End Get
@@ -406,14 +390,6 @@ Partial Module ViewerState
                 Width = value
             End Set
         End Property
-        Public Property hud As Integer
-            Get
-                Return Height
-            End Get
-            Set(value As Integer)
-                Height = value
-            End Set
-        End Property
         Public Property SizeOrder As Integer
             Get
                 Return Height
@@ -444,14 +420,6 @@ Partial Module ViewerState
             End Get
             Set(value As Integer)
                 Height = value
-            End Set
-        End Property
-        Public Property hue As Integer
-            Get
-                Return Duration
-            End Get
-            Set(value As Integer)
-                Duration = value
             End Set
         End Property
         Public Property ShuffledOrder As Integer
