@@ -716,7 +716,7 @@ Z10:
 
 X0:
         App.Settings.Core.Imaging2.CanvasController.ino.Enabled = True
-        ViewerState.NotYetText = "Plopately項目一覧.txt が正常に読み込めません" : ViewerState.hni(ViewerState.NotYetText)
+        ViewerState.NotYetText = "Plopately項目一覧.txt が正常に読み込めません" : ViewerState.ShowWarning(ViewerState.NotYetText)
         App.Settings.Core.Imaging2.CanvasController.ShutdownApp()
 
     End Sub

@@ -21,7 +21,7 @@ Partial Public Class ViewerForm
                 exeName = System.IO.Path.GetFileName(Application.ExecutablePath)
                 RefreshTimer.Interval = 5000
                 RefreshTimer.Enabled = True
-                ViewerState.hni(optionText & vbCrLf & "このコマンドラインオプションは" & vbCrLf & "「" & exeName & "」専用でないのが明白なので使用できません")
+                ViewerState.ShowWarning(optionText & vbCrLf & "このコマンドラインオプションは" & vbCrLf & "「" & exeName & "」専用でないのが明白なので使用できません")
                 ' End follows Close and terminates the process at once, so nothing after this line
                 ' runs.
                 Me.Close()

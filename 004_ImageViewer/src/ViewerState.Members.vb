@@ -63,10 +63,6 @@ Partial Module ViewerState
         Return ShowAlertMessage(message, style)
     End Function
 
-    Public Function hni(message As String, Optional style As MsgBoxStyle = MsgBoxStyle.OkOnly) As MsgBoxResult
-        Return ShowAlertMessage(message, style)
-    End Function
-
     Public Function ForceQuit(message As String, Optional style As MsgBoxStyle = MsgBoxStyle.OkOnly) As MsgBoxResult
         Return ShowAlertMessage(message, style)
     End Function
