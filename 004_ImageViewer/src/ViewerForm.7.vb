@@ -286,10 +286,10 @@ nexx:
     '　画像Reload　　　成功したらメモリー再読込みは生じない
     Public Function LoadImage(ByVal fileName As Object)
 
-        ' a3s is the smaller of SelectedIndex and PreviousIndex and serves as the height limit in
-        ' the tall-image tests.
-        Dim a3s As Integer = ViewerState.PreviousIndex
-        If ViewerState.SelectedIndex < ViewerState.PreviousIndex Then a3s = ViewerState.SelectedIndex
+        ' heightLimit is the smaller of SelectedIndex and PreviousIndex and serves as the height
+        ' limit in the tall-image tests.
+        Dim heightLimit As Integer = ViewerState.PreviousIndex
+        If ViewerState.SelectedIndex < ViewerState.PreviousIndex Then heightLimit = ViewerState.SelectedIndex
 
         WaitForDragDropFileRelease()
         SaveDragDropFile()
@@ -389,24 +389,24 @@ nexx:
 sukippup:
 
 
-        Dim kaa As String
-        Dim kag As String
+        Dim imageFolder As String
+        Dim paintFolder As String
         ' If the directory cannot be read, the paint-folder and tall-image checks are skipped and
         ' the method goes straight to the file size.
         Try
-            kaa = Path.GetDirectoryName(CStr(fileName)).ToLower()
+            imageFolder = Path.GetDirectoryName(CStr(fileName)).ToLower()
         Catch bora As Exception
             GoTo jump9990
         End Try
 
         ' Both sides are lowercased, so the paint folder is matched regardless of case.
-        kag = (Environment.GetFolderPath(Environment.SpecialFolder.MyPictures) + "\Viewer保存\落書き").ToLower()
+        paintFolder = (Environment.GetFolderPath(Environment.SpecialFolder.MyPictures) + "\Viewer保存\落書き").ToLower()
 
         InPaintFolder = False
 
         If ViewerState.IsStartupShown = True Then
 
-            If kaa = kag Then
+            If imageFolder = paintFolder Then
                 InPaintFolder = True
                 ViewerState.IsPasteHidden = True
                 ViewerState.IsGridVisible = True
@@ -428,9 +428,9 @@ sukippup:
                     ' The prompt is offered only for images more than twice as tall as wide,
                     ' outside paint mode, and when no paste or layer state is active.
                     If bmp.Width * 2 < bmp.Height AndAlso ViewerState.IsAutoSave = False AndAlso ViewerState.IsLayerLocked = False AndAlso ViewerState.PasteDepth <= -1 AndAlso ViewerState.PasteTarget = -1 Then
-                        ' Example: 1000x2600 passes the first test when a3s <= 2600, because 2500
-                        ' <= 2600.
-                        If (bmp.Width * 2.5 <= bmp.Height And bmp.Height >= a3s * 1) OrElse (bmp.Width * 2 <= bmp.Height And bmp.Height >= a3s * 1.5) OrElse (bmp.Width * 1.4 < bmp.Height And ViewerState.ViewerWindowInstance.FitToScreen = True) Then
+                        ' Example: 1000x2600 passes the first test when heightLimit <= 2600,
+                        ' because 2500 <= 2600.
+                        If (bmp.Width * 2.5 <= bmp.Height And bmp.Height >= heightLimit * 1) OrElse (bmp.Width * 2 <= bmp.Height And bmp.Height >= heightLimit * 1.5) OrElse (bmp.Width * 1.4 < bmp.Height And ViewerState.ViewerWindowInstance.FitToScreen = True) Then
                             Dim s As String
                             s = "画像が縦長なので、縦読マンガ画像として読み込みますか"
 
@@ -451,7 +451,7 @@ sukippup:
                 End If
             End If
         Else
-            If kaa = kag Then
+            If imageFolder = paintFolder Then
                 If ViewerState.IsWebpAllowed = True And ViewerState.IsEditable = True Then
                     InPaintFolder = True
                 End If
@@ -659,7 +659,7 @@ jump9990:
         If ViewerState.IsExportOverwrite = True Or ViewerState.IsAutoSave = False Then
             ViewerState.IsCursorWrapped = False
         Else
-            If (ViewerState.ImageHover.Width * 2.5 <= ViewerState.ImageHover.Height And ViewerState.ImageHover.Height >= a3s * 1) OrElse (ViewerState.ImageHover.Width * 2 <= ViewerState.ImageHover.Height And ViewerState.ImageHover.Height >= a3s * 1.5) OrElse (ViewerState.ImageHover.Width * 1.4 < ViewerState.ImageHover.Height And ViewerState.ViewerWindowInstance.FitToScreen = True) Then
+            If (ViewerState.ImageHover.Width * 2.5 <= ViewerState.ImageHover.Height And ViewerState.ImageHover.Height >= heightLimit * 1) OrElse (ViewerState.ImageHover.Width * 2 <= ViewerState.ImageHover.Height And ViewerState.ImageHover.Height >= heightLimit * 1.5) OrElse (ViewerState.ImageHover.Width * 1.4 < ViewerState.ImageHover.Height And ViewerState.ViewerWindowInstance.FitToScreen = True) Then
                 ResetLayout = False
                 ViewerState.IsEditable = False   '外部・輸入後処理
                 ViewerState.IsCursorWrapped = True
