@@ -1,5 +1,5 @@
 Public Class FileInfoReader
-    Private mlod As New Shell32.ShellClass
+    Private _shell As New Shell32.ShellClass
     Public RatingColumn As Integer = 0
     Public Rating As Integer = -1
     Public DimensionsColumn As Integer = 0
@@ -43,7 +43,7 @@ Public Class FileInfoReader
         Dim objFldr As Shell32.Folder
         fol = System.IO.Path.GetDirectoryName(s)
         fil = System.IO.Path.GetFileName(s)
-        objFldr = mlod.NameSpace(fol)
+        objFldr = _shell.NameSpace(fol)
         Dim nmFi As Shell32.FolderItem = objFldr.ParseName(fil)
 
         '--------------------------------------------------------------------------
@@ -424,7 +424,7 @@ Public Class FileInfoReader
         Dim fil As String
         fol = System.IO.Path.GetDirectoryName(s)
         fil = System.IO.Path.GetFileName(s)
-        Dim objFldr As Shell32.Folder = mlod.NameSpace(fol)
+        Dim objFldr As Shell32.Folder = _shell.NameSpace(fol)
         Dim un As Shell32.FolderItem = objFldr.ParseName(fil)
         Dim st1 As String = objFldr.GetDetailsOf(un, OrientationColumn).ToString
         If st1 = "標準" Then
@@ -486,7 +486,7 @@ Public Class FileInfoReader
         Dim nmFi As Shell32.FolderItem
         If RatingColumn < 0 Then
             Rating = 0
-            objFldr = mlod.NameSpace(System.IO.Path.GetDirectoryName(s))
+            objFldr = _shell.NameSpace(System.IO.Path.GetDirectoryName(s))
             nmFi = objFldr.ParseName(System.IO.Path.GetFileName(s))
         Else
             If System.IO.File.Exists(s) = False Then
@@ -497,7 +497,7 @@ Public Class FileInfoReader
             Dim fil As String
             fol = System.IO.Path.GetDirectoryName(s)
             fil = System.IO.Path.GetFileName(s)
-            objFldr = mlod.NameSpace(fol)
+            objFldr = _shell.NameSpace(fol)
             nmFi = objFldr.ParseName(fil)
             mae = ChrW(&H200E)
             Dim st1 As String = objFldr.GetDetailsOf(nmFi, RatingColumn).ToString
