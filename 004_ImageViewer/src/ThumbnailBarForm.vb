@@ -1491,7 +1491,7 @@ SkipRotation:
                 Dim X_Set As Integer = CInt((_cursorCell + 3) * _cellSize + _cellSize / 2)
                 If NeedsRedraw Then
 
-                    Dim yos As Integer = CInt(2)
+                    Dim yos As Integer = 2
                     ' The pen is 5 pixels wide (1 + 2 + 2), and the rectangle is cellSize - 5
                     ' wide.
                     g.DrawRectangle(New Pen(Color.Yellow, 1 + yos + yos), X_Set + yos, 0 + yos, _cellSize - yos + yos - 5, _cellSize - yos - yos - 1)

@@ -1029,7 +1029,7 @@ ritn:
             ' If creating the font fails, as with a size that is not positive, size 12 is used.
             CType(IconContextMenu, ToolStripDropDown).Font = New Font(Control.DefaultFont.Name, 38 * LabelScale)
         Catch ex As Exception
-            CType(IconContextMenu, ToolStripDropDown).Font = New Font(Control.DefaultFont.Name, CInt(12))
+            CType(IconContextMenu, ToolStripDropDown).Font = New Font(Control.DefaultFont.Name, 12)
         End Try
         CanvasInstance.ctn = True
 
