@@ -48,24 +48,6 @@ Partial Class ControlPanelForm
         End Get
     End Property
 
-    Friend ReadOnly Property joc As Button
-        Get
-            Return Button進む
-        End Get
-    End Property
-
-    Friend ReadOnly Property joe As Button
-        Get
-            Return Button戻る
-        End Get
-    End Property
-
-    Friend ReadOnly Property job As Button
-        Get
-            Return Button円
-        End Get
-    End Property
-
     ' The manga-scroll arrows, shown over the pad only while IsCursorWrapped.
     Friend ReadOnly Property jos As Panel
         Get

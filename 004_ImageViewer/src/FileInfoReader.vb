@@ -715,7 +715,7 @@ Z10:
         Exit Sub
 
 X0:
-        App.Settings.Core.Imaging2.CanvasController.ino.Enabled = True
+        App.Settings.Core.Imaging2.CanvasController.QuitTimer.Enabled = True
         ViewerState.NotYetText = "Plopately項目一覧.txt が正常に読み込めません" : ViewerState.ShowWarning(ViewerState.NotYetText)
         App.Settings.Core.Imaging2.CanvasController.ShutdownApp()
 

@@ -190,12 +190,6 @@ Partial Public Class ImageBrowserForm
         End Get
     End Property
 
-    Friend ReadOnly Property jju As ToolStripMenuItem
-        Get
-            Return MenuItemEleven
-        End Get
-    End Property
-
     Friend ReadOnly Property ClickSoundItem As ToolStripMenuItem
         Get
             Return MenuItemTwelve

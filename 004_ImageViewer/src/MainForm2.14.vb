@@ -316,7 +316,7 @@ Partial Public Class MainForm2
                 End If
             End If
             If _isCacheRetry Then
-                CanvasController.ino.Enabled = True
+                CanvasController.QuitTimer.Enabled = True
                 Me.TopMost = True
                 ViewerState.NotYetText = "※ デスクトップの向きが変更されたので強制終了します"
                 ViewerState.ShowMessageBox(ViewerState.NotYetText)
@@ -331,14 +331,14 @@ Partial Public Class MainForm2
             If isNewSecond Then
                 Dim pairCount As Integer = ViewerState.RectPairs.Count
                 If pairCount >= 1 Then
-                    CanvasController.inz.FormattingEnabled = True
-                    CanvasController.inz.DropDownStyle = ComboBoxStyle.DropDownList 'ComboBoxをDropDownListにする
-                    CanvasController.inz.DisplayMember = "DeviceName"
+                    CanvasController.MdComboBox.FormattingEnabled = True
+                    CanvasController.MdComboBox.DropDownStyle = ComboBoxStyle.DropDownList 'ComboBoxをDropDownListにする
+                    CanvasController.MdComboBox.DisplayMember = "DeviceName"
                     ' Binding to Screen.AllScreens on each pass makes the item list reflect the
                     ' current monitors before comparing.
-                    CanvasController.inz.DataSource = Screen.AllScreens
+                    CanvasController.MdComboBox.DataSource = Screen.AllScreens
 
-                    Dim itemCount As Integer = CanvasController.inz.Items.Count
+                    Dim itemCount As Integer = CanvasController.MdComboBox.Items.Count
 
                     ' In the rotated state the per-monitor comparison is skipped.
                     If ViewerState.IsRotated Then Exit For
@@ -349,7 +349,7 @@ Partial Public Class MainForm2
                         Dim savedPair As ViewerState.RectPair = ViewerState.RectPairs(ViewerState.ClickCount)
                         ' An index beyond the list throws and the Catch treats it as a size
                         ' change.
-                        Dim currentScreen As Screen = CanvasController.inz.Items(ViewerState.ClickCount)
+                        Dim currentScreen As Screen = CanvasController.MdComboBox.Items(ViewerState.ClickCount)
                         If savedPair.ScreenBounds.Width <> currentScreen.Bounds.Width Then sizeChange = 1 : Exit For
                         If savedPair.ScreenBounds.Height <> currentScreen.Bounds.Height Then sizeChange = 1 : Exit For
                         If savedPair.ScreenBounds.X <> currentScreen.Bounds.X Then sizeChange = 1 : Exit For
@@ -392,7 +392,7 @@ Partial Public Class MainForm2
             Else
                 ViewerState.NotYetText = "※ デスクトップサイズが変更されたので強制終了します"
             End If
-            CanvasController.ino.Enabled = True
+            CanvasController.QuitTimer.Enabled = True
             Me.TopMost = True
 
             ViewerState.ShowMessageBox(ViewerState.NotYetText)

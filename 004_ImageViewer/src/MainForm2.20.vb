@@ -89,7 +89,7 @@ Partial Public Class MainForm2
             If _histogramRowCount > limit Then
                 ViewerState.ViewerWindowInstance.Hide()
                 ViewerState.SecondViewerInstance.Hide()
-                CanvasController.ino.Enabled = True
+                CanvasController.QuitTimer.Enabled = True
                 ViewerState.ShowMessageBox("操作困難な状態が長時間続いているので、安全のために強制終了します")
                 CloseWindow()
             End If

@@ -1087,9 +1087,9 @@ Partial Public Class OptionsDialog
         ViewerState.ColorPickerInstance.Location = Me.Location
         ViewerState.ColorPickerInstance.Show()
         If ViewerState.IsCursorLoading Then
-            ViewerState.ColorPickerInstance.joc.Visible = False
-            ViewerState.ColorPickerInstance.joe.Visible = False
-            ViewerState.ColorPickerInstance.job.Visible = False
+            ViewerState.ColorPickerInstance.Button進む.Visible = False
+            ViewerState.ColorPickerInstance.Button戻る.Visible = False
+            ViewerState.ColorPickerInstance.Button円.Visible = False
         End If
         ViewerState.ColorPickerInstance.UpdateLabels()
         Me.Close()
@@ -1101,9 +1101,9 @@ Partial Public Class OptionsDialog
         ViewerState.ColorPickerInstance.Show()
         ViewerState.ColorPickerInstance.UpdateLabels()
         If ViewerState.IsCursorLoading Then
-            ViewerState.ColorPickerInstance.joc.Visible = False
-            ViewerState.ColorPickerInstance.joe.Visible = False
-            ViewerState.ColorPickerInstance.job.Visible = False
+            ViewerState.ColorPickerInstance.Button進む.Visible = False
+            ViewerState.ColorPickerInstance.Button戻る.Visible = False
+            ViewerState.ColorPickerInstance.Button円.Visible = False
         End If
         ViewerState.ColorPickerInstance.UpdateLabels()
         Me.Close()

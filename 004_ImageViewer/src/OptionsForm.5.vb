@@ -949,11 +949,11 @@ Partial Public Class OptionsForm
 
     ''' <summary>
     ''' There is no _ignoreEvents guard, so changes made from code are copied to IsAudioOn and
-    ''' ThumbnailInstance.jju as well.
+    ''' ThumbnailInstance.AudioItem as well.
     ''' </summary>
     Private Sub SyncOption65(ByVal sender As Object, ByVal e As System.EventArgs) Handles OptionCheckBox25.CheckedChanged
         IsAudioOn = OptionCheckBox25.Checked
-        ThumbnailInstance.jju.Checked = IsAudioOn
+        ThumbnailInstance.AudioItem.Checked = IsAudioOn
     End Sub
 
     ''' <summary>

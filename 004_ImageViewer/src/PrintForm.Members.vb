@@ -9,12 +9,6 @@ Partial Public Class PrintForm
         End Get
     End Property
 
-    Friend ReadOnly Property jml As PictureBox
-        Get
-            Return PreviewPicture
-        End Get
-    End Property
-
     Public Sub UpdatePosition()
         CenterOnMainForm()
     End Sub

@@ -707,10 +707,10 @@ Public Class PrintForm
 
         If ViewerState.HistoryCursor = 0 Then
             OverlayState.OverlayBitmap = ViewerState.ViewerWindowInstance.ApplyImageEffects(ViewerState.ImageHover)
-            ViewerState.HistoryInstance.jml.Image = DirectCast(OverlayState.OverlayBitmap.Clone, Image)
+            ViewerState.HistoryInstance.PreviewBox.Image = DirectCast(OverlayState.OverlayBitmap.Clone, Image)
         Else
             OverlayState.OverlayBitmap = ViewerState.ViewerWindowInstance.RenderPair(ViewerState.ImageHover, ViewerState.ImageDisabled)
-            ViewerState.HistoryInstance.jml.Image = DirectCast(ViewerState.ViewerWindowInstance.ThumbnailImage.Clone, Image)
+            ViewerState.HistoryInstance.PreviewBox.Image = DirectCast(ViewerState.ViewerWindowInstance.ThumbnailImage.Clone, Image)
         End If
     End Sub
 

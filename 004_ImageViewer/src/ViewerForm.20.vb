@@ -899,9 +899,9 @@ ritn:
         Try
             ColorPickerInstance.Show()
             If IsCursorLoading = True Then
-                ColorPickerInstance.joc.Visible = False
-                ColorPickerInstance.joe.Visible = False
-                ColorPickerInstance.job.Visible = False
+                ColorPickerInstance.Button進む.Visible = False
+                ColorPickerInstance.Button戻る.Visible = False
+                ColorPickerInstance.Button円.Visible = False
             End If
             ColorPickerInstance.UpdateLabels()
         Catch ex As Exception
