@@ -49,7 +49,7 @@ Partial Class ControlPanelForm
     End Property
 
     ' The manga-scroll arrows, shown over the pad only while IsCursorWrapped.
-    Friend ReadOnly Property jos As Panel
+    Friend ReadOnly Property MangaScrollPanel As Panel
         Get
             Return Panel1
         End Get

@@ -232,7 +232,7 @@ Partial Public Class ImageBrowserForm
         End Get
     End Property
 
-    Friend ReadOnly Property jlj As ToolStripMenuItem
+    Friend ReadOnly Property OriginalSizeLayoutItem As ToolStripMenuItem
         Get
             Return MenuItemThirtyEight
         End Get

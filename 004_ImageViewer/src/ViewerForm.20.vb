@@ -893,7 +893,7 @@ ritn:
 
         IsPreview = False
         ColorPickerInstance.ShowPanelLayout()
-        ColorPickerInstance.jos.Visible = IsCursorWrapped
+        ColorPickerInstance.MangaScrollPanel.Visible = IsCursorWrapped
         Dim hmp As Integer
         Dim hmq As Integer
         Try

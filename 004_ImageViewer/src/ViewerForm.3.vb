@@ -388,14 +388,14 @@ HN4:
             ViewerState.IsWindowed = False
             ViewerState.ViewerWindowInstance.MenuItem39.Text = "円陣左右表示時元型サイズ表示"
             ViewerState.ThumbnailInstance.MenuItem62.Text = "左右表示時元型サイズ表示"
-            ViewerState.ThumbnailInstance.jlj.Text = "左右表示時元型サイズ表示"
+            ViewerState.ThumbnailInstance.OriginalSizeLayoutItem.Text = "左右表示時元型サイズ表示"
 
         Else
 
             ViewerState.IsWindowed = True
             ViewerState.ViewerWindowInstance.MenuItem39.Text = "円陣上下表示時元型サイズ表示"
             ViewerState.ThumbnailInstance.MenuItem62.Text = "上下表示時元型サイズ表示"
-            ViewerState.ThumbnailInstance.jlj.Text = "上下表示時元型サイズ表示"
+            ViewerState.ThumbnailInstance.OriginalSizeLayoutItem.Text = "上下表示時元型サイズ表示"
         End If
 
         If ViewerState.TotalCount <> 800 Then
