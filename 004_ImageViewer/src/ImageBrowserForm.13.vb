@@ -265,7 +265,7 @@ Partial Public Class ImageBrowserForm
   ''' <summary>
   ''' Disables this form and drops TopMost on both windows before showing it again.
   ''' </summary>
-  Private Sub RestoreAndShow(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RestoreButton.Click, RestoreMenuItem.Click
+  Private Sub RestoreAndShow(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SimplePrintCircleMenuItem.Click, SimplePrintMenuItem.Click
 
     Me.Enabled = False
 

@@ -12,8 +12,6 @@ Partial Class ImageBrowserForm
     Friend WithEvents OpenWithMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents OpenFileMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents CopyToDesktopButton As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents RestoreButton As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents RestoreMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents DeleteButton As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents TileContextMenu As System.Windows.Forms.ContextMenuStrip
     Friend WithEvents ResetButton As System.Windows.Forms.Button
@@ -43,8 +41,6 @@ Partial Class ImageBrowserForm
         OpenWithMenuItem = MenuItemThirtyThree
         OpenFileMenuItem = OpenMenuItem
         CopyToDesktopButton = MenuItemForty
-        RestoreButton = SimplePrintCircleMenuItem2
-        RestoreMenuItem = SimplePrintMenuItem2
         DeleteButton = DeleteCircleMenuItem2
         TileContextMenu = ToolbarContextMenu
         ResetButton = ForceQuitButton2
