@@ -1021,8 +1021,8 @@ found:
         MenuItemTwentyFour.Checked = True
     End Sub
     ''' <summary>
-    ''' Unchecks all four speed items before the caller checks its own. ti() runs here, after the
-    ''' caller has already set LabelSize.
+    ''' Unchecks all four speed items before the caller checks its own. SaveSettings2() runs here,
+    ''' after the caller has already set LabelSize.
     ''' </summary>
     Private Sub ClearSpeedChecks()
         MenuItemTwentyOne.Checked = False

@@ -278,9 +278,9 @@ Partial Public Class OptionsForm2
                             ptr = ViewerState.FrameInfos(imfptr).ShuffledOrder
                     End Select
                     ' These lines overwrite whatever the Select built, so every mode lists the
-                    ' same columns. For example, a width of 640 and htv of 480 give "( 640, 480)
-                    ' ", followed by 8 characters of htt and 8 of htu, each taken from the third
-                    ' character on.
+                    ' same columns. For example, a width of 640 and Height of 480 give "( 640, 480)
+                    ' ", followed by 8 characters of ModifiedDate and 8 of CreatedDate, each taken
+                    ' from the third character on.
                     st1 = "(" & Strings.Right("   " & ViewerState.PictureEntries(ptr).ImageWidth, 4) + ","
                     st1 = st1 & Strings.Right("   " & ViewerState.PictureEntries(ptr).Height, 4) + ")  "
                     st1 = st1 & Mid(ViewerState.PictureEntries(ptr).ModifiedDate, 3, 8) & "  "
