@@ -95,8 +95,7 @@ Partial Public Class MainForm2
         ' source that is set, in the order pointer drag, modifier, key, history, then clears all
         ' six flags. IsCursorFrozen alone restores nothing. Wheel up leaves the flags set and only
         ' redraws.
-        Dim t As Boolean = ViewerState.IsPointerMoved Or ViewerState.IsMouseDown Or ViewerState.IsKeyDown Or ViewerState.IsModifierDown Or ViewerState.IsCursorFrozen Or ViewerState.IsHistoryFull
-        If t Then
+        If ViewerState.IsPointerMoved Or ViewerState.IsMouseDown Or ViewerState.IsKeyDown Or ViewerState.IsModifierDown Or ViewerState.IsCursorFrozen Or ViewerState.IsHistoryFull Then
             If MouseWheelX < 0 Then
                 If ViewerState.IsPointerMoved Then
                     ViewerState.PanX = ViewerState.DragEndX
