@@ -2,7 +2,7 @@ Partial Class ControlPanelForm
 
     ' The pad's open state (_isShown, cleared as it closes): while set, the tray's pad and settings
     ' items stay disabled.
-    Public Property ffm As Boolean
+    Public Property IsPadOpen As Boolean
         Get
             Return _isShown
         End Get
@@ -48,26 +48,8 @@ Partial Class ControlPanelForm
         End Get
     End Property
 
-    Friend ReadOnly Property joc As Button
-        Get
-            Return Button進む
-        End Get
-    End Property
-
-    Friend ReadOnly Property joe As Button
-        Get
-            Return Button戻る
-        End Get
-    End Property
-
-    Friend ReadOnly Property job As Button
-        Get
-            Return Button円
-        End Get
-    End Property
-
     ' The manga-scroll arrows, shown over the pad only while IsCursorWrapped.
-    Friend ReadOnly Property jos As Panel
+    Friend ReadOnly Property MangaScrollPanel As Panel
         Get
             Return Panel1
         End Get
@@ -126,10 +108,6 @@ Partial Class ControlPanelForm
         JumpTo(x, y)
     End Sub
 
-    Public Sub fjm(ByVal x As Integer, ByVal y As Integer)
-        JumpTo(x, y)
-    End Sub
-
     Public Sub MoveWindowTo(ByVal x As Integer, ByVal y As Integer)
         AnimateMoveTo(x, y)
     End Sub
@@ -149,22 +127,6 @@ Partial Class ControlPanelForm
 
     Public Sub ArrangeControls()
         ShowPanelLayout()
-    End Sub
-
-    Public Sub fht()
-        ShowPanelLayout()
-    End Sub
-
-    Public Sub fjl()
-        ShowPanelLayout()
-    End Sub
-
-    Public Sub fjn()
-        UpdateLabels()
-    End Sub
-
-    Public Sub fik()
-        UpdateLabels()
     End Sub
 
 End Class

@@ -1,5 +1,5 @@
 Public Class FileInfoReader
-    Private mlod As New Shell32.ShellClass
+    Private _shell As New Shell32.ShellClass
     Public RatingColumn As Integer = 0
     Public Rating As Integer = -1
     Public DimensionsColumn As Integer = 0
@@ -36,14 +36,14 @@ Public Class FileInfoReader
 
     Public Sub ReadFileDetails(ByVal s As String)
         getdictorynum()
-        s = App.Settings.Core.Imaging2.CanvasController.uh("計測.jpg", True)
+        s = App.Settings.Core.Imaging2.CanvasController.FindDataFile("計測.jpg", True)
         ViewerState.EmptyValue = s
         Dim fol As String
         Dim fil As String
         Dim objFldr As Shell32.Folder
         fol = System.IO.Path.GetDirectoryName(s)
         fil = System.IO.Path.GetFileName(s)
-        objFldr = mlod.NameSpace(fol)
+        objFldr = _shell.NameSpace(fol)
         Dim nmFi As Shell32.FolderItem = objFldr.ParseName(fil)
 
         '--------------------------------------------------------------------------
@@ -424,7 +424,7 @@ Public Class FileInfoReader
         Dim fil As String
         fol = System.IO.Path.GetDirectoryName(s)
         fil = System.IO.Path.GetFileName(s)
-        Dim objFldr As Shell32.Folder = mlod.NameSpace(fol)
+        Dim objFldr As Shell32.Folder = _shell.NameSpace(fol)
         Dim un As Shell32.FolderItem = objFldr.ParseName(fil)
         Dim st1 As String = objFldr.GetDetailsOf(un, OrientationColumn).ToString
         If st1 = "標準" Then
@@ -486,7 +486,7 @@ Public Class FileInfoReader
         Dim nmFi As Shell32.FolderItem
         If RatingColumn < 0 Then
             Rating = 0
-            objFldr = mlod.NameSpace(System.IO.Path.GetDirectoryName(s))
+            objFldr = _shell.NameSpace(System.IO.Path.GetDirectoryName(s))
             nmFi = objFldr.ParseName(System.IO.Path.GetFileName(s))
         Else
             If System.IO.File.Exists(s) = False Then
@@ -497,7 +497,7 @@ Public Class FileInfoReader
             Dim fil As String
             fol = System.IO.Path.GetDirectoryName(s)
             fil = System.IO.Path.GetFileName(s)
-            objFldr = mlod.NameSpace(fol)
+            objFldr = _shell.NameSpace(fol)
             nmFi = objFldr.ParseName(fil)
             mae = ChrW(&H200E)
             Dim st1 As String = objFldr.GetDetailsOf(nmFi, RatingColumn).ToString
@@ -638,7 +638,7 @@ Public Class FileInfoReader
 
     Private Sub getdictorynum()
         '辞書ファイル読み込み　開始
-        Dim fn As String = App.Settings.Core.Imaging2.CanvasController.uh(ViewerState.PlopatyListFileName, True)
+        Dim fn As String = App.Settings.Core.Imaging2.CanvasController.FindDataFile(ViewerState.PlopatyListFileName, True)
         Dim fingc As Integer = FreeFile()
         Dim c As Integer = 0
 
@@ -715,9 +715,9 @@ Z10:
         Exit Sub
 
 X0:
-        App.Settings.Core.Imaging2.CanvasController.ino.Enabled = True
-        ViewerState.NotYetText = "Plopately項目一覧.txt が正常に読み込めません" : ViewerState.hni(ViewerState.NotYetText)
-        App.Settings.Core.Imaging2.CanvasController.px()
+        App.Settings.Core.Imaging2.CanvasController.QuitTimer.Enabled = True
+        ViewerState.NotYetText = "Plopately項目一覧.txt が正常に読み込めません" : ViewerState.ShowWarning(ViewerState.NotYetText)
+        App.Settings.Core.Imaging2.CanvasController.ShutdownApp()
 
     End Sub
 

@@ -208,15 +208,15 @@ a1281:
             Try
                 Select Case ViewerState.SelectedToolIndex
                     Case 0
-                        po = ViewerState.FrameInfos(index).hua
+                        po = ViewerState.FrameInfos(index).NameOrder
                     Case 3
-                        po = ViewerState.FrameInfos(index).hud
+                        po = ViewerState.FrameInfos(index).SizeOrder
                     Case 1
-                        po = ViewerState.FrameInfos(index).hub
+                        po = ViewerState.FrameInfos(index).DateOrder
                     Case 2
-                        po = ViewerState.FrameInfos(index).huc
+                        po = ViewerState.FrameInfos(index).CreatedOrder
                     Case 4
-                        po = ViewerState.FrameInfos(index).hue
+                        po = ViewerState.FrameInfos(index).ShuffledOrder
                 End Select
             Catch ex As Exception
                 po = index
@@ -233,27 +233,27 @@ a1281:
         Try
             Select Case ViewerState.SelectedToolIndex
                 Case 0
-                    po = ViewerState.FrameInfos(index).hua
+                    po = ViewerState.FrameInfos(index).NameOrder
                     ' The first assignment is overwritten at once, as in case 4. Its lookup of
                     ' PictureEntries(index) can still throw, though, and that sends control to the
                     ' fallback below.
-                    ViewerState.ViewerWindowInstance.CurrentDisplayName = ViewerState.PictureEntries(index).htr
-                    ViewerState.ViewerWindowInstance.CurrentDisplayName = ViewerState.PictureEntries(po).htr
+                    ViewerState.ViewerWindowInstance.CurrentDisplayName = ViewerState.PictureEntries(index).ShownName
+                    ViewerState.ViewerWindowInstance.CurrentDisplayName = ViewerState.PictureEntries(po).ShownName
                 Case 3
-                    po = ViewerState.FrameInfos(index).hud
-                    ViewerState.ViewerWindowInstance.CurrentDisplayName = ViewerState.PictureEntries(po).txt & ","
-                    ViewerState.ViewerWindowInstance.CurrentDisplayName += ViewerState.PictureEntries(po).htv
+                    po = ViewerState.FrameInfos(index).SizeOrder
+                    ViewerState.ViewerWindowInstance.CurrentDisplayName = ViewerState.PictureEntries(po).Width & ","
+                    ViewerState.ViewerWindowInstance.CurrentDisplayName += ViewerState.PictureEntries(po).Height
                     ViewerState.ViewerWindowInstance.CurrentDisplayName += Path.GetFileName(FilePaths(po)) & "  ," & CStr(po)
                 Case 1
-                    po = ViewerState.FrameInfos(index).hub
-                    ViewerState.ViewerWindowInstance.CurrentDisplayName = ViewerState.PictureEntries(po).htt
+                    po = ViewerState.FrameInfos(index).DateOrder
+                    ViewerState.ViewerWindowInstance.CurrentDisplayName = ViewerState.PictureEntries(po).ModifiedDate
                 Case 2
-                    po = ViewerState.FrameInfos(index).huc
-                    ViewerState.ViewerWindowInstance.CurrentDisplayName = ViewerState.PictureEntries(po).htu
+                    po = ViewerState.FrameInfos(index).CreatedOrder
+                    ViewerState.ViewerWindowInstance.CurrentDisplayName = ViewerState.PictureEntries(po).CreatedDate
                 Case 4
-                    po = ViewerState.FrameInfos(index).hue
-                    ViewerState.ViewerWindowInstance.CurrentDisplayName = ViewerState.PictureEntries(index).htr
-                    ViewerState.ViewerWindowInstance.CurrentDisplayName = ViewerState.PictureEntries(po).htr
+                    po = ViewerState.FrameInfos(index).ShuffledOrder
+                    ViewerState.ViewerWindowInstance.CurrentDisplayName = ViewerState.PictureEntries(index).ShownName
+                    ViewerState.ViewerWindowInstance.CurrentDisplayName = ViewerState.PictureEntries(po).ShownName
             End Select
         Catch ex As Exception
 
@@ -281,8 +281,8 @@ a1281:
     Private Sub OnShowLabelsChanged(ByVal sender As Object, ByVal e As EventArgs) Handles CheckedMenuItemOne.CheckedChanged
         'ファイル名表示 or 日時表示
         ViewerState.ThumbnailInstance.IsEnabledMode = CheckedMenuItemOne.Checked
-        App.Settings.Core.Imaging2.CanvasController.sv()
-        App.Settings.Core.Imaging2.CanvasController.ti()
+        App.Settings.Core.Imaging2.CanvasController.SaveSettings()
+        App.Settings.Core.Imaging2.CanvasController.SaveSettings2()
         _isClosing = False
         IsActive = True
         RefreshDisplay()
@@ -290,8 +290,8 @@ a1281:
     Private Sub OnSortOrderChanged(ByVal sender As Object, ByVal e As EventArgs) Handles CheckedMenuItemTwo.CheckedChanged
         '入れ替えモード 
         ViewerState.IsSettingsAutoLoad = CheckedMenuItemTwo.Checked
-        App.Settings.Core.Imaging2.CanvasController.sv()
-        App.Settings.Core.Imaging2.CanvasController.ti()
+        App.Settings.Core.Imaging2.CanvasController.SaveSettings()
+        App.Settings.Core.Imaging2.CanvasController.SaveSettings2()
         _isClosing = False
         RefreshDisplay()
     End Sub
@@ -533,7 +533,7 @@ b1:
         MenuItemTen.Checked = ViewerState.IsConfirmDelete
 
         MenuItemThirtyEight.Checked = ViewerState.IsConfirmDelete
-        App.Settings.Core.Imaging2.CanvasController.ti()
+        App.Settings.Core.Imaging2.CanvasController.SaveSettings2()
         If ViewerState.IsModifierDown = True Or ViewerState.IsKeyDown = True Then
             '常時静止中ならストップをカウンタ10に
             ViewerState.ViewerWindowInstance._rotationAngle = 10
@@ -548,7 +548,7 @@ b1:
         MenuItemTen.Checked = ViewerState.IsConfirmDelete
 
         MenuItemThirtyEight.Checked = ViewerState.IsConfirmDelete
-        App.Settings.Core.Imaging2.CanvasController.ti()
+        App.Settings.Core.Imaging2.CanvasController.SaveSettings2()
         If ViewerState.IsModifierDown = True Or ViewerState.IsKeyDown = True Then
             '常時静止中ならストップをカウンタ10に
             ViewerState.ViewerWindowInstance._rotationAngle = 10
@@ -561,7 +561,7 @@ b1:
         ViewerState.ViewerWindowInstance.MenuItem37.Checked = ViewerState.IsAudioOn
         MenuItemEleven.BackColor = Control.DefaultBackColor
         MenuItemEleven.ForeColor = Control.DefaultForeColor
-        App.Settings.Core.Imaging2.CanvasController.ti()
+        App.Settings.Core.Imaging2.CanvasController.SaveSettings2()
         IsActive = True
         RefreshDisplay()
         If ViewerState.IsPreview AndAlso ViewerState.IsAudioOn = False Then
@@ -582,7 +582,7 @@ b1:
         '次回開いた時からこの設定を残す
         ViewerState.IsClickSound = MenuItemTwelve.Checked
         ViewerState.ViewerWindowInstance.MenuItem38.Checked = ViewerState.IsClickSound
-        App.Settings.Core.Imaging2.CanvasController.ti()
+        App.Settings.Core.Imaging2.CanvasController.SaveSettings2()
         ViewerState.ViewerWindowInstance._rotationAngle = 10
         RefreshDisplay2()
     End Sub
@@ -599,7 +599,7 @@ b1:
             ViewerState.ViewerWindowInstance.ResetViewItem.Enabled = True
             ViewerState.ViewerWindowInstance.MenuItem52.Enabled = True
             ViewerState.IsExportOverwrite = False
-            ViewerState.CanvasInstance.cyb()
+            ViewerState.CanvasInstance.RestoreFromHidden()
             ViewerState.ViewerWindowInstance.ScreenPictureBox.Focus()
 
             Me.Hide()
@@ -612,7 +612,7 @@ b1:
     End Sub
     Private Sub OnPauseClicked(ByVal sender As Object, ByVal e As EventArgs) Handles MenuItemFourteen.Click, MenuItemThirtySix.Click
         '水面表示枠内を再描画 
-        App.Settings.Core.Imaging2.CanvasController.px()
+        App.Settings.Core.Imaging2.CanvasController.ShutdownApp()
     End Sub
     Private Sub OnNextClicked(ByVal sender As Object, ByVal e As EventArgs) Handles MenuItemSixteen.Click
         SpinByCount(StepCount)
@@ -645,7 +645,7 @@ b1:
         Dim currentFile As String = ""
         bp = steps * -30 'クリック分加算
         currentFile = ViewerState.FilePath
-        App.Settings.Core.Imaging2.CanvasController.tb(0)
+        App.Settings.Core.Imaging2.CanvasController.UpdateTrayText(0)
         AutoSpinStarted = False
         _needsRedraw = True
         _isAnimating = True
@@ -1021,8 +1021,8 @@ found:
         MenuItemTwentyFour.Checked = True
     End Sub
     ''' <summary>
-    ''' Unchecks all four speed items before the caller checks its own. ti() runs here, after the
-    ''' caller has already set LabelSize.
+    ''' Unchecks all four speed items before the caller checks its own. SaveSettings2() runs here,
+    ''' after the caller has already set LabelSize.
     ''' </summary>
     Private Sub ClearSpeedChecks()
         MenuItemTwentyOne.Checked = False
@@ -1031,7 +1031,7 @@ found:
         MenuItemTwentyFour.Checked = False
 
 
-        App.Settings.Core.Imaging2.CanvasController.ti()
+        App.Settings.Core.Imaging2.CanvasController.SaveSettings2()
     End Sub
     Private Sub RefreshDisplay2()
         '現在位置がずれている可能性あり 
@@ -1058,7 +1058,7 @@ found:
         ViewerState.IsEditable = MenuItemTwentyFive.Checked
         ViewerState.ViewerWindowInstance.MenuItem143.Checked = ViewerState.IsEditable
 
-        App.Settings.Core.Imaging2.CanvasController.ti()
+        App.Settings.Core.Imaging2.CanvasController.SaveSettings2()
         RefreshDisplay2()
     End Sub
     Private Sub OnFormMoved(ByVal sender As Object, ByVal e As EventArgs) Handles Me.LocationChanged

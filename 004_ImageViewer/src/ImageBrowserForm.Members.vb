@@ -12,15 +12,6 @@ Partial Public Class ImageBrowserForm
         End Set
     End Property
 
-    Public Property egt As String()
-        Get
-            Return FilePaths
-        End Get
-        Set(value As String())
-            FilePaths = value
-        End Set
-    End Property
-
     Public Property FileNames As String()
         Get
             Return FilePaths
@@ -64,12 +55,6 @@ Partial Public Class ImageBrowserForm
         Get
             If FilePaths Is Nothing Then Return 0
             Return FilePaths.Length
-        End Get
-    End Property
-
-    Public ReadOnly Property ehf As Integer
-        Get
-            Return EntryCount
         End Get
     End Property
 
@@ -205,12 +190,6 @@ Partial Public Class ImageBrowserForm
         End Get
     End Property
 
-    Friend ReadOnly Property jju As ToolStripMenuItem
-        Get
-            Return MenuItemEleven
-        End Get
-    End Property
-
     Friend ReadOnly Property ClickSoundItem As ToolStripMenuItem
         Get
             Return MenuItemTwelve
@@ -253,7 +232,7 @@ Partial Public Class ImageBrowserForm
         End Get
     End Property
 
-    Friend ReadOnly Property jlj As ToolStripMenuItem
+    Friend ReadOnly Property OriginalSizeLayoutItem As ToolStripMenuItem
         Get
             Return MenuItemThirtyEight
         End Get
@@ -358,10 +337,6 @@ Partial Public Class ImageBrowserForm
 
     Public Sub Unfreeze()
         LayoutFrozen = False
-    End Sub
-
-    Public Sub ese()
-        Refresh()
     End Sub
 
 

@@ -119,12 +119,6 @@ Partial Class MainForm2
         End Get
     End Property
 
-    Friend ReadOnly Property iox As System.Windows.Forms.OpenFileDialog
-        Get
-            Return OpenFileDialog1
-        End Get
-    End Property
-
     Friend ReadOnly Property RefreshTimer As System.Windows.Forms.Timer
         Get
             Return Timer2
@@ -144,12 +138,6 @@ Partial Class MainForm2
     End Property
 
     Friend ReadOnly Property QuickContextMenu As System.Windows.Forms.ContextMenuStrip
-        Get
-            Return ContextMenuStripEasy
-        End Get
-    End Property
-
-    Friend ReadOnly Property ipp As System.Windows.Forms.ContextMenuStrip
         Get
             Return ContextMenuStripEasy
         End Get
@@ -311,12 +299,6 @@ Partial Class MainForm2
         End Get
     End Property
 
-    Friend ReadOnly Property ipe As System.Windows.Forms.ToolStripMenuItem
-        Get
-            Return T一巡のみToolStripMenuItem
-        End Get
-    End Property
-
     Friend ReadOnly Property ShowNumberMenuItem As System.Windows.Forms.ToolStripMenuItem
         Get
             Return T番号表示ToolStripMenuItem
@@ -330,12 +312,6 @@ Partial Class MainForm2
     End Property
 
     Friend ReadOnly Property TrackingMenuItem As System.Windows.Forms.ToolStripMenuItem
-        Get
-            Return T番号表示ToolStripMenuItem
-        End Get
-    End Property
-
-    Friend ReadOnly Property ipd As System.Windows.Forms.ToolStripMenuItem
         Get
             Return T番号表示ToolStripMenuItem
         End Get
@@ -365,12 +341,6 @@ Partial Class MainForm2
         End Get
     End Property
 
-    Friend ReadOnly Property iph As System.Windows.Forms.ToolStripMenuItem
-        Get
-            Return Ｔ番号を中央へToolStripMenuItem
-        End Get
-    End Property
-
     Friend ReadOnly Property NumberBottomRightMenuItem As System.Windows.Forms.ToolStripMenuItem
         Get
             Return Ｔ番号を右下へToolStripMenuItem
@@ -390,12 +360,6 @@ Partial Class MainForm2
     End Property
 
     Friend ReadOnly Property AltDisplayMenuItem As System.Windows.Forms.ToolStripMenuItem
-        Get
-            Return Ｔ番号を右下へToolStripMenuItem
-        End Get
-    End Property
-
-    Friend ReadOnly Property ipi As System.Windows.Forms.ToolStripMenuItem
         Get
             Return Ｔ番号を右下へToolStripMenuItem
         End Get
@@ -425,12 +389,6 @@ Partial Class MainForm2
         End Get
     End Property
 
-    Friend ReadOnly Property ipg As System.Windows.Forms.ToolStripMenuItem
-        Get
-            Return T画面全体ToolStripMenuItem
-        End Get
-    End Property
-
     Friend ReadOnly Property ScreenSaverOption As System.Windows.Forms.ToolStripMenuItem
         Get
             Return MenuItem153
@@ -443,57 +401,33 @@ Partial Class MainForm2
         End Get
     End Property
 
-    Friend ReadOnly Property ixj As System.Windows.Forms.ToolStripMenuItem
-        Get
-            Return MenuItem153
-        End Get
-    End Property
-
-    Friend ReadOnly Property itq As System.Windows.Forms.ToolStripMenuItem
-        Get
-            Return MenuItem55
-        End Get
-    End Property
-
     Friend ReadOnly Property TopMostMenuItem As System.Windows.Forms.ToolStripMenuItem
         Get
             Return MenuItem55
         End Get
     End Property
 
-    Friend ReadOnly Property itx As System.Windows.Forms.ToolStripMenuItem
-        Get
-            Return MenuItem622
-        End Get
-    End Property
-
-    Friend ReadOnly Property ixh As System.Windows.Forms.ToolStripMenuItem
+    Friend ReadOnly Property FitLongerSideMenuItem As System.Windows.Forms.ToolStripMenuItem
         Get
             Return MenuItem133
         End Get
     End Property
 
-    Friend ReadOnly Property ixk As System.Windows.Forms.ToolStripMenuItem
+    Friend ReadOnly Property CornerButtonsMenuItem As System.Windows.Forms.ToolStripMenuItem
         Get
             Return MenuItem163
         End Get
     End Property
 
-    Friend ReadOnly Property ito As System.Windows.Forms.ToolStripMenuItem
+    Friend ReadOnly Property LargeMenuTextMenuItem As System.Windows.Forms.ToolStripMenuItem
         Get
             Return MenuItem53
         End Get
     End Property
 
-    Friend ReadOnly Property itp As System.Windows.Forms.ToolStripMenuItem
+    Friend ReadOnly Property ZoomBeyondDesktopMenuItem As System.Windows.Forms.ToolStripMenuItem
         Get
             Return MenuItem54
-        End Get
-    End Property
-
-    Friend ReadOnly Property itr As System.Windows.Forms.ToolStripMenuItem
-        Get
-            Return MenuItem56
         End Get
     End Property
 
@@ -503,183 +437,171 @@ Partial Class MainForm2
         End Get
     End Property
 
-    Friend ReadOnly Property izt As System.Windows.Forms.ToolStripMenuItem
+    Friend ReadOnly Property CopyOriginalToDesktopMenuItem As System.Windows.Forms.ToolStripMenuItem
         Get
             Return ZoomInItem
         End Get
     End Property
 
-    Friend ReadOnly Property ixi As System.Windows.Forms.ToolStripMenuItem
+    Friend ReadOnly Property StepOriginalSizeMenuItem As System.Windows.Forms.ToolStripMenuItem
         Get
             Return MenuItem143
         End Get
     End Property
 
-    Friend ReadOnly Property iwh As System.Windows.Forms.ToolStripMenuItem
+    Friend ReadOnly Property OriginalSizeMenuItem As System.Windows.Forms.ToolStripMenuItem
         Get
             Return MenuItem552
         End Get
     End Property
 
-    Friend ReadOnly Property iwg As System.Windows.Forms.ToolStripMenuItem
+    Friend ReadOnly Property DesktopSizeMenuItem As System.Windows.Forms.ToolStripMenuItem
         Get
             Return MenuItem542
         End Get
     End Property
 
-    Friend ReadOnly Property ixz As System.Windows.Forms.ToolStripMenuItem
+    Friend ReadOnly Property ShowClockMenuItem As System.Windows.Forms.ToolStripMenuItem
         Get
             Return MenuItem293
         End Get
     End Property
 
-    Friend ReadOnly Property iya As System.Windows.Forms.ToolStripMenuItem
+    Friend ReadOnly Property RecommendedClockMenuItem As System.Windows.Forms.ToolStripMenuItem
         Get
             Return MenuItem303
         End Get
     End Property
 
-    Friend ReadOnly Property iyd As System.Windows.Forms.ToolStripMenuItem
+    Friend ReadOnly Property DigitalClockMenuItem As System.Windows.Forms.ToolStripMenuItem
         Get
             Return MenuItem323
         End Get
     End Property
 
-    Friend ReadOnly Property iyc As System.Windows.Forms.ToolStripMenuItem
+    Friend ReadOnly Property ClockTicksMenuItem As System.Windows.Forms.ToolStripMenuItem
         Get
             Return MenuItem313
         End Get
     End Property
 
-    Friend ReadOnly Property iye As System.Windows.Forms.ToolStripMenuItem
+    Friend ReadOnly Property SecondHandMenuItem As System.Windows.Forms.ToolStripMenuItem
         Get
             Return MenuItem333
         End Get
     End Property
 
-    Friend ReadOnly Property iyg As System.Windows.Forms.ToolStripMenuItem
+    Friend ReadOnly Property CoarseClockMenuItem As System.Windows.Forms.ToolStripMenuItem
         Get
             Return MenuItem353
         End Get
     End Property
 
-    Friend ReadOnly Property ixv As System.Windows.Forms.ToolStripMenuItem
+    Friend ReadOnly Property KeepTintMenuItem As System.Windows.Forms.ToolStripMenuItem
         Get
             Return MenuItem263
         End Get
     End Property
 
-    Friend ReadOnly Property iyf As System.Windows.Forms.ToolStripMenuItem
+    Friend ReadOnly Property ShowDateMenuItem As System.Windows.Forms.ToolStripMenuItem
         Get
             Return MenuItem343
         End Get
     End Property
 
-    Friend ReadOnly Property isv As System.Windows.Forms.ToolStripMenuItem
+    Friend ReadOnly Property CircleFileNameMenuItem As System.Windows.Forms.ToolStripMenuItem
         Get
             Return MenuItem35
         End Get
     End Property
 
-    Friend ReadOnly Property isw As System.Windows.Forms.ToolStripMenuItem
+    Friend ReadOnly Property SlowCircleMenuItem As System.Windows.Forms.ToolStripMenuItem
         Get
             Return MenuItem36
         End Get
     End Property
 
-    Friend ReadOnly Property isz As System.Windows.Forms.ToolStripMenuItem
+    Friend ReadOnly Property CircleOriginalSizeMenuItem As System.Windows.Forms.ToolStripMenuItem
         Get
             Return MenuItem39
         End Get
     End Property
 
-    Friend ReadOnly Property isy As System.Windows.Forms.ToolStripMenuItem
+    Friend ReadOnly Property CircleImageNameMenuItem As System.Windows.Forms.ToolStripMenuItem
         Get
             Return MenuItem38
         End Get
     End Property
 
-    Friend ReadOnly Property itb As System.Windows.Forms.ToolStripMenuItem
+    Friend ReadOnly Property SortByNameMenuItem As System.Windows.Forms.ToolStripMenuItem
         Get
             Return MenuItem41
         End Get
     End Property
 
-    Friend ReadOnly Property itc As System.Windows.Forms.ToolStripMenuItem
+    Friend ReadOnly Property SortBySizeMenuItem As System.Windows.Forms.ToolStripMenuItem
         Get
             Return MenuItem42
         End Get
     End Property
 
-    Friend ReadOnly Property ite As System.Windows.Forms.ToolStripMenuItem
+    Friend ReadOnly Property SortByModifiedMenuItem As System.Windows.Forms.ToolStripMenuItem
         Get
             Return MenuItem44
         End Get
     End Property
 
-    Friend ReadOnly Property itd As System.Windows.Forms.ToolStripMenuItem
+    Friend ReadOnly Property SortByCreatedMenuItem As System.Windows.Forms.ToolStripMenuItem
         Get
             Return MenuItem43
         End Get
     End Property
 
-    Friend ReadOnly Property itf As System.Windows.Forms.ToolStripMenuItem
+    Friend ReadOnly Property SortRandomMenuItem As System.Windows.Forms.ToolStripMenuItem
         Get
             Return MenuItem45
         End Get
     End Property
 
-    Friend ReadOnly Property irr As System.Windows.Forms.ToolStripMenuItem
+    Friend ReadOnly Property SoftwareNameMenuItem As System.Windows.Forms.ToolStripMenuItem
         Get
             Return MenuItem09
         End Get
     End Property
 
-    Friend ReadOnly Property irs As System.Windows.Forms.ToolStripMenuItem
+    Friend ReadOnly Property FileNameMenuItem As System.Windows.Forms.ToolStripMenuItem
         Get
             Return MenuItem10
         End Get
     End Property
 
-    Friend ReadOnly Property irt As System.Windows.Forms.ToolStripMenuItem
+    Friend ReadOnly Property InstallerMenuItem As System.Windows.Forms.ToolStripMenuItem
         Get
             Return MenuItem11
         End Get
     End Property
 
-    Friend ReadOnly Property iru As System.Windows.Forms.ToolStripMenuItem
+    Friend ReadOnly Property VersionMenuItem As System.Windows.Forms.ToolStripMenuItem
         Get
             Return MenuItem12
         End Get
     End Property
 
-    Friend ReadOnly Property irv As System.Windows.Forms.ToolStripMenuItem
+    Friend ReadOnly Property CreatedDateMenuItem As System.Windows.Forms.ToolStripMenuItem
         Get
             Return MenuItem13
         End Get
     End Property
 
-    Friend ReadOnly Property irw As System.Windows.Forms.ToolStripMenuItem
+    Friend ReadOnly Property InstallDateMenuItem As System.Windows.Forms.ToolStripMenuItem
         Get
             Return MenuItem14
         End Get
     End Property
 
-    Friend ReadOnly Property irx As System.Windows.Forms.ToolStripMenuItem
+    Friend ReadOnly Property CopyrightMenuItem As System.Windows.Forms.ToolStripMenuItem
         Get
             Return MenuItem15
-        End Get
-    End Property
-
-    Friend ReadOnly Property irz As System.Windows.Forms.ToolStripMenuItem
-        Get
-            Return MenuItem16
-        End Get
-    End Property
-
-    Friend ReadOnly Property isa As System.Windows.Forms.ToolStripMenuItem
-        Get
-            Return MenuItem17
         End Get
     End Property
 
@@ -731,7 +653,7 @@ Partial Class MainForm2
         End Get
     End Property
 
-    Friend ReadOnly Property ipx As System.Windows.Forms.ToolStripMenuItem
+    Friend ReadOnly Property MaskCropMenuItem As System.Windows.Forms.ToolStripMenuItem
         Get
             Return MenuItem362
         End Get

@@ -48,7 +48,7 @@ jump2:
         End If
 
 
-        If ViewerState.StatusLogInstance.xb = True Then Exit Sub
+        If ViewerState.StatusLogInstance.IsOpen = True Then Exit Sub
 
         If IsPanning = True Then Exit Sub
         If ViewerState.IsAutoPlay = True Then Exit Sub
@@ -169,7 +169,7 @@ afterEdge:
                     If ViewerState.IsCursorOverridden = False Then
                         ViewerState.ViewerWindowInstance.ScreenPictureBox.Focus()
                     End If
-                    App.Settings.Core.Imaging2.CanvasController.tb(4)
+                    App.Settings.Core.Imaging2.CanvasController.UpdateTrayText(4)
                 End If
             End If
 

@@ -36,7 +36,7 @@ Partial Public Class MainForm2
         _isSelectionAll = True
         _autoCloseGuard = True
     End Sub
-    Private Sub OnDropDownOpened(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles isq.Click
+    Private Sub OnDropDownOpened(ByVal sender As System.Object, ByVal e As System.EventArgs)
     End Sub
     Public Sub ResetContextMenu()
         'いつもコンテキストメニュー(cm)が使用できるように閉じる作業
@@ -89,7 +89,7 @@ Partial Public Class MainForm2
             If _histogramRowCount > limit Then
                 ViewerState.ViewerWindowInstance.Hide()
                 ViewerState.SecondViewerInstance.Hide()
-                CanvasController.ino.Enabled = True
+                CanvasController.QuitTimer.Enabled = True
                 ViewerState.ShowMessageBox("操作困難な状態が長時間続いているので、安全のために強制終了します")
                 CloseWindow()
             End If
@@ -227,9 +227,9 @@ Partial Public Class MainForm2
             ResetContextMenu()
             ViewerState.IsRowSelect = False
             ViewerState.IsActionUndoable = False
-            CanvasController.ry(ViewerState.ImageHover, index, ViewerState.IsActionUndoable)
+            CanvasController.CutWithMask(ViewerState.ImageHover, index, ViewerState.IsActionUndoable)
         End If
-        CanvasController.sz()
+        CanvasController.ResetZoom()
         RedrawPicture()
         ColorTables.IsPaletteDirty = True
         ResetSlideshowState()
@@ -306,7 +306,7 @@ Partial Public Class MainForm2
         grPos.Dispose()
         grNeg.Dispose()
         ' Only the negative bar goes through rx before both bars are written to the cache.
-        CanvasController.rx(_maskNegative)
+        CanvasController.InvertColors(_maskNegative)
         _maskPositive.Save(posPath)
         _maskNegative.Save(negPath)
 
@@ -337,9 +337,9 @@ Partial Public Class MainForm2
             ResetContextMenu()
             ViewerState.IsRowSelect = False
             ViewerState.IsActionUndoable = True
-            CanvasController.ry(ViewerState.ImageHover, index, ViewerState.IsActionUndoable)
+            CanvasController.CutWithMask(ViewerState.ImageHover, index, ViewerState.IsActionUndoable)
         End If
-        CanvasController.sz()
+        CanvasController.ResetZoom()
         RedrawPicture()
         ColorTables.IsPaletteDirty = True
         ResetSlideshowState()
@@ -367,15 +367,15 @@ Partial Public Class MainForm2
         EnsureMaskImages()
         If ViewerState.IsBorderVisible Then ReapplyMask()
     End Sub
-    Private Sub OnResetMaskClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ivs.Click, ResetMaskToCardsMenuItem.Click
-        Dim dialog As MaskTypeDialog
+    Private Sub OnResetMaskClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ResetMaskToCardsMenuItem.Click
+        Dim generator As MaskImageGenerator
         Dim caption As String = "現在の型マスクを削除して初期マスクに戻しますか"
         ' Answering No leaves the mask and its cache untouched.
         If ViewerState.ShowMessageBox(caption, MsgBoxStyle.YesNo) = MsgBoxResult.No Then
             Exit Sub
         End If
-        dialog = New MaskTypeDialog()
-        dialog.hun(False)
+        generator = New MaskImageGenerator()
+        generator.GenerateAll(False)
         Dim posPath As String
         Dim folder As String = ViewerState.AppDataFolder
         posPath = folder + "\MaskAllPos.png"
@@ -386,13 +386,13 @@ Partial Public Class MainForm2
         ViewerState.ShowMessageBox("型マスクを初期化しました")
     End Sub
     Private Sub OnResetMaskToBallClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ResetMaskToBallMenuItem.Click
-        Dim dialog As MaskTypeDialog
+        Dim generator As MaskImageGenerator
         Dim caption As String = "現在の型マスクを削除して球技状マスクに戻しますか"
         If ViewerState.ShowMessageBox(caption, MsgBoxStyle.YesNo) = MsgBoxResult.No Then
             Exit Sub
         End If
-        dialog = New MaskTypeDialog()
-        dialog.hun(True)
+        generator = New MaskImageGenerator()
+        generator.GenerateAll(True)
         Dim posPath As String
         Dim folder As String = ViewerState.AppDataFolder
         posPath = folder + "\MaskAllPos.png"
@@ -403,14 +403,14 @@ Partial Public Class MainForm2
         ViewerState.ShowMessageBox("型マスクを初期化しました")
     End Sub
     Private Sub OnResetMaskWithInit(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ResetMaskToTranslucentMenuItem.Click
-        Dim dialog As MaskTypeDialog
+        Dim generator As MaskImageGenerator
         Dim caption As String = "現在の型マスクを削除して球技状マスクに戻しますか"
         If ViewerState.ShowMessageBox(caption, MsgBoxStyle.YesNo) = MsgBoxResult.No Then
             Exit Sub
         End If
-        dialog = New MaskTypeDialog()
-        dialog.hun(False)
-        dialog.hva()
+        generator = New MaskImageGenerator()
+        generator.GenerateAll(False)
+        generator.ProcessMaskFolder()
         Dim posPath As String
         Dim folder As String = ViewerState.AppDataFolder
         posPath = folder + "\MaskAllPos.png"
@@ -457,23 +457,23 @@ Partial Public Class MainForm2
         If e.Button = MouseButtons.None Then Exit Sub
         ViewerState.ActionCount = level
         MinOpacity = level
-        CanvasController.ti()
+        CanvasController.SaveSettings2()
         IsImageLoaded = False
         ' With no cell chosen (-1) only the level is stored. Otherwise the chosen cell is
         ' re-applied with its saved undo flag.
         If ViewerState.ActionIndex = -1 Then Exit Sub
         If ViewerState.IsActionUndoable = False Then
-            CanvasController.ry(ViewerState.ImageHover, ViewerState.ActionIndex, False)
+            CanvasController.CutWithMask(ViewerState.ImageHover, ViewerState.ActionIndex, False)
         Else
-            CanvasController.ry(ViewerState.ImageHover, ViewerState.ActionIndex, True)
+            CanvasController.CutWithMask(ViewerState.ImageHover, ViewerState.ActionIndex, True)
         End If
-        CanvasController.sz()
+        CanvasController.ResetZoom()
         RedrawPicture()
         ColorTables.IsPaletteDirty = True
 
         ViewerState.ViewerWindowInstance.Refresh()
         ViewerState.ViewerWindowInstance.ScreenPictureBox.Focus()
-        CanvasController.ti()
+        CanvasController.SaveSettings2()
     End Sub
     Private Sub OnStrokeClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SlowMaskCutMenuItem.Click
         _isPreviewVisible = True
@@ -488,9 +488,9 @@ Partial Public Class MainForm2
         dialog.ShowDialog()
         ' On this path CloseWindow runs and _inRenameDialog stays True with TopMost off, which keeps
         ' CanAutoHide returning False.
-        If dialog.ezh Then
-            CanvasController.tb(0)
-            CanvasController.qb()
+        If dialog.IsRenamed Then
+            CanvasController.UpdateTrayText(0)
+            CanvasController.SaveSettings()
             ViewerState.NotYetText = "ファイル名変更"
             CloseWindow()
             Exit Sub
@@ -519,7 +519,7 @@ Partial Public Class MainForm2
         If Not System.IO.Directory.Exists(folder) Then
             System.IO.Directory.CreateDirectory(folder)
         End If
-        iox.InitialDirectory = folder
+        OpenImageDialog.InitialDirectory = folder
         ' If the folder cannot be listed, the method exits before any flags change. ExportFolder
         ' takes the first file in whatever order GetFiles returns.
         Try
@@ -562,7 +562,7 @@ Partial Public Class MainForm2
         ViewerState.IsModifierDown = False
         ViewerState.IsCursorFrozen = True
         LayerContextMenu.Hide()
-        ViewerState.CanvasInstance.cxs()
+        ViewerState.CanvasInstance.ApplyTransparency()
         ViewerState.IsScreenDimmed = True
         RedrawPicture()
         _isPreviewBlank = True
@@ -587,10 +587,10 @@ Partial Public Class MainForm2
         ViewerState.TooltipText = "フォルダ　-　なし"
         ViewerState.LabelSeed = " - - - "
         ViewerState.CanvasInstance.jbs.Text = "落書き"
-        DrawingResources.Canvas.gao()
+        DrawingResources.Canvas.BeginSession()
         DrawingResources.Canvas.ShowDialog()
         ' Read only after the modal canvas closes. AlphaMax and RedMax both take this value.
-        Dim alpha As Integer = DrawingResources.Canvas.fzl
+        Dim alpha As Integer = DrawingResources.Canvas.Alpha
         ViewerState.IsWebpAllowed = True
         ViewerState.IsEditable = True
         ViewerState.ViewerWindowInstance.MenuItem143.Checked = ViewerState.IsEditable
@@ -614,7 +614,7 @@ Partial Public Class MainForm2
         ViewerState.ViewerWindowInstance.RedrawPicture()
         ViewerState.SecondViewerInstance.RedrawPicture()
         ViewerState.ViewerWindowInstance.Hide()
-        ViewerState.CanvasInstance.cxs()
+        ViewerState.CanvasInstance.ApplyTransparency()
         ViewerState.IsScreenDimmed = True
         _isPreviewBlank = True
         IsDirty = False
@@ -639,7 +639,7 @@ Partial Public Class MainForm2
         Shell(trayPath, AppWinStyle.MinimizedFocus, False, -1)
     End Sub
     Private Sub OnPanelClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        ViewerState.ColorPickerInstance.fht()
+        ViewerState.ColorPickerInstance.ShowPanelLayout()
     End Sub
     ''' <summary>
     ''' Any one of the listed states vetoes auto-hide. True is returned only from the geometric
@@ -824,7 +824,7 @@ Partial Public Class MainForm2
         ViewerState.TimerInstance.foz = True
         _isPreviewDone = True
         _isPreviewError = True
-        ViewerState.TimerInstance.frg(e.X)
+        ViewerState.TimerInstance.SetMouseOrigin(e.X)
         _isPreviewError = False
         _isPreviewDone = False
         ViewerState.IsActionSkipped = False
@@ -832,7 +832,7 @@ Partial Public Class MainForm2
     End Sub
     Private Sub OnPenClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles PictureBoxBarT矢印含む.MouseEnter
         _isPreviewDone = True
-        ViewerState.TimerInstance.frj()
+        ViewerState.TimerInstance.ShowStrip()
         _dragMode = True
         RedrawPicture()
         _isPreviewDone = False
@@ -841,7 +841,7 @@ Partial Public Class MainForm2
     End Sub
     Private Sub OnPenRelease(ByVal sender As Object, ByVal e As System.EventArgs) Handles PictureBoxBarT矢印含む.MouseLeave
         _isPreviewDone = True
-        ViewerState.TimerInstance.frm()
+        ViewerState.TimerInstance.HideStrip()
         _dragMode = False
         RedrawPicture()
         _isPreviewDone = False
@@ -856,7 +856,7 @@ Partial Public Class MainForm2
         End If
 
         _isPreviewDone = True
-        ViewerState.TimerInstance.fro(e.X, e.Y)
+        ViewerState.TimerInstance.HandleMouseMove(e.X, e.Y)
         _isPreviewDone = False
         BringViewToFront()
     End Sub
@@ -900,10 +900,10 @@ Partial Public Class MainForm2
 
         ' With one pair or fewer nothing is changed, not even the enabled state of FrameTimer.
         If pairCount <= 1 Then Exit Sub
-        menuFont = ipx.Font
+        menuFont = MaskCropMenuItem.Font
         ViewerState.ImageNormal = New Bitmap(ViewerState.SelectedIndex, ViewerState.PreviousIndex)
 
-        bwj(ViewerState.ImageNormal)
+        DrawView(ViewerState.ImageNormal)
 
         _busyFlag = True
 

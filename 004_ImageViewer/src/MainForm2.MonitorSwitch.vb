@@ -34,14 +34,14 @@ Partial Public Class MainForm2
                 CheckMaxWidth(CInt(ViewerState.ZoomX))
                 If ViewerState.IsLoopingEnabled Then
                     ViewerState.SecondViewerInstance.Hide()
-                    CanvasController.qe()
+                    CanvasController.UpdateScreenLayout()
                     ' The Bitmap follows the current SelectedIndex and PreviousIndex; both must be
                     ' positive.
                     ViewerState.ImageNormal = New Bitmap(ViewerState.SelectedIndex, ViewerState.PreviousIndex)
                     ViewerState.ViewerWindowInstance.Show()
                 Else
                     ViewerState.ViewerWindowInstance.Hide()
-                    CanvasController.qe()
+                    CanvasController.UpdateScreenLayout()
                     ViewerState.ImageNormal = New Bitmap(ViewerState.SelectedIndex, ViewerState.PreviousIndex)
                     ViewerState.SecondViewerInstance.Show()
                 End If
@@ -53,29 +53,29 @@ Partial Public Class MainForm2
 
                 ViewerState.IsSecureMode = True
                 Me.Location = New Point(ViewerState.UndoDepth, ViewerState.RedoDepth)
-                CanvasController.iog.Checked = True : CanvasController.ioh.Checked = False
+                CanvasController.NormalDisplayMenuItem.Checked = True : CanvasController.MultiDisplayMenuItem.Checked = False
                 If ViewerState.IsLoopingEnabled Then '表示側を透明に
                     ViewerState.SecondViewerInstance.Hide()
-                    CanvasController.qe()
+                    CanvasController.UpdateScreenLayout()
                     ViewerState.ViewerWindowInstance.Show()
                 Else 'イメージ側を透明に
                     ViewerState.ViewerWindowInstance.Hide()
-                    CanvasController.qe()
+                    CanvasController.UpdateScreenLayout()
                     ViewerState.SecondViewerInstance.Show()
                 End If
                 'もしイメージ拡大枠の位置指定があれば
-                CanvasController.qe()
+                CanvasController.UpdateScreenLayout()
                 If ViewerState.IsGridEnabled = True Then
                     Me.Location = New Point(ViewerState.SearchHits * 0, ViewerState.SearchStart * 0)
 
-                    CanvasController.qi("LocationSetから")
+                    CanvasController.ApplyLayout("LocationSetから")
                     Me.Location = New Point(0, 0)
 
                     '中心座標からの位置計算
                     Dim positionSum As Single = ViewerState.ZoomX + ViewerState.ZoomY + ViewerState.PanX + ViewerState.PanY
                 Else
                     Me.Location = New Point(0, 0)
-                    CanvasController.qi("LocationSetから")                 'ロケーション設定
+                    CanvasController.ApplyLayout("LocationSetから")                 'ロケーション設定
                     Me.Location = New Point(0, 0)
                     RefreshWindowState()
                 End If
@@ -109,12 +109,12 @@ Partial Public Class MainForm2
             Else
                 '複数モニター
                 CheckMaxWidth(CInt(ViewerState.ZoomX))
-                CanvasController.qe()
+                CanvasController.UpdateScreenLayout()
 
                 ViewerState.ImageNormal = New Bitmap(ViewerState.SelectedIndex, ViewerState.PreviousIndex)
                 CheckMaxWidth(CInt(ViewerState.ZoomX))
                 'イメージ側を透過に
-                CanvasController.iog.Checked = False : CanvasController.ioh.Checked = True
+                CanvasController.NormalDisplayMenuItem.Checked = False : CanvasController.MultiDisplayMenuItem.Checked = True
                 Try   'シングルモニターの変更に伴い追加
                     Dim screenPair As ViewerState.RectPair = ViewerState.RectPairs(ViewerState.ClickCount)
                     Dim topLeft As New Point(screenPair.ScreenBounds.X, screenPair.ScreenBounds.Y)
@@ -123,13 +123,13 @@ Partial Public Class MainForm2
                     '複数モニター
                     If ViewerState.IsGridEnabled = True Then
                         Me.Location = topLeft
-                        CanvasController.qi("マルチから")
+                        CanvasController.ApplyLayout("マルチから")
                         Me.Location = topLeft
                     Else
                         CheckMaxWidth(CInt(ViewerState.ZoomX))
                         'ロケーション設定
                         Me.Location = topLeft
-                        CanvasController.qi("Layerから")
+                        CanvasController.ApplyLayout("Layerから")
                         Me.Location = topLeft
                         CheckMaxWidth(CInt(ViewerState.ZoomX))
                     End If
@@ -316,12 +316,12 @@ Partial Public Class MainForm2
                 End If
             End If
             If _isCacheRetry Then
-                CanvasController.ino.Enabled = True
+                CanvasController.QuitTimer.Enabled = True
                 Me.TopMost = True
                 ViewerState.NotYetText = "※ デスクトップの向きが変更されたので強制終了します"
                 ViewerState.ShowMessageBox(ViewerState.NotYetText)
-                CanvasController.tb(0)
-                CanvasController.qb() : CloseWindow()
+                CanvasController.UpdateTrayText(0)
+                CanvasController.SaveSettings() : CloseWindow()
             End If
         End If
 
@@ -331,14 +331,14 @@ Partial Public Class MainForm2
             If isNewSecond Then
                 Dim pairCount As Integer = ViewerState.RectPairs.Count
                 If pairCount >= 1 Then
-                    CanvasController.inz.FormattingEnabled = True
-                    CanvasController.inz.DropDownStyle = ComboBoxStyle.DropDownList 'ComboBoxをDropDownListにする
-                    CanvasController.inz.DisplayMember = "DeviceName"
+                    CanvasController.MdComboBox.FormattingEnabled = True
+                    CanvasController.MdComboBox.DropDownStyle = ComboBoxStyle.DropDownList 'ComboBoxをDropDownListにする
+                    CanvasController.MdComboBox.DisplayMember = "DeviceName"
                     ' Binding to Screen.AllScreens on each pass makes the item list reflect the
                     ' current monitors before comparing.
-                    CanvasController.inz.DataSource = Screen.AllScreens
+                    CanvasController.MdComboBox.DataSource = Screen.AllScreens
 
-                    Dim itemCount As Integer = CanvasController.inz.Items.Count
+                    Dim itemCount As Integer = CanvasController.MdComboBox.Items.Count
 
                     ' In the rotated state the per-monitor comparison is skipped.
                     If ViewerState.IsRotated Then Exit For
@@ -349,7 +349,7 @@ Partial Public Class MainForm2
                         Dim savedPair As ViewerState.RectPair = ViewerState.RectPairs(ViewerState.ClickCount)
                         ' An index beyond the list throws and the Catch treats it as a size
                         ' change.
-                        Dim currentScreen As Screen = CanvasController.inz.Items(ViewerState.ClickCount)
+                        Dim currentScreen As Screen = CanvasController.MdComboBox.Items(ViewerState.ClickCount)
                         If savedPair.ScreenBounds.Width <> currentScreen.Bounds.Width Then sizeChange = 1 : Exit For
                         If savedPair.ScreenBounds.Height <> currentScreen.Bounds.Height Then sizeChange = 1 : Exit For
                         If savedPair.ScreenBounds.X <> currentScreen.Bounds.X Then sizeChange = 1 : Exit For
@@ -392,12 +392,12 @@ Partial Public Class MainForm2
             Else
                 ViewerState.NotYetText = "※ デスクトップサイズが変更されたので強制終了します"
             End If
-            CanvasController.ino.Enabled = True
+            CanvasController.QuitTimer.Enabled = True
             Me.TopMost = True
 
             ViewerState.ShowMessageBox(ViewerState.NotYetText)
-            CanvasController.tb(0)
-            CanvasController.qb()
+            CanvasController.UpdateTrayText(0)
+            CanvasController.SaveSettings()
 
             CloseWindow()
         End If
@@ -490,7 +490,7 @@ Partial Public Class MainForm2
         Dim wasFadeEnabled As Boolean = ViewerState.IsFadeEnabled
         ' The fade flag is taken from this menu item's check state for the rest of the refresh.
         ViewerState.IsFadeEnabled = MenuItem54.Checked
-        CanvasController.ti()
+        CanvasController.SaveSettings2()
         Dim savedAngle As Integer = ViewerState.AlarmMinutes
         Dim aspectBefore As Single
 
@@ -502,14 +502,14 @@ Partial Public Class MainForm2
             If HasCropped Then
             Else
                 If (ViewerState.ImageHover.Width) > ViewerState.SelectedIndex Or ViewerState.ImageHover.Height > ViewerState.PreviousIndex Then
-                    CanvasController.qq(ViewerState.ImageHover)
-                    CanvasController.qq(ViewerState.ImageHover)
+                    CanvasController.ShrinkBitmap(ViewerState.ImageHover)
+                    CanvasController.ShrinkBitmap(ViewerState.ImageHover)
                 End If
 
                 ViewerState.ImageHover = ViewerState.IconHelp.Clone()
                 IsRotationPending = True
                 If ViewerState.IsWebpAllowed Then
-                    CanvasController.tx(ViewerState.ImageHover) : ViewerState.IconHelp = ViewerState.ImageHover.Clone
+                    CanvasController.RotateForOrientation(ViewerState.ImageHover) : ViewerState.IconHelp = ViewerState.ImageHover.Clone
                 End If
                 IsRotationPending = False
             End If
@@ -547,12 +547,12 @@ Partial Public Class MainForm2
         End If
         IsRotationPending = True
         LoadCurrentImage()
-        CanvasController.qq(ViewerState.ImageHover)
+        CanvasController.ShrinkBitmap(ViewerState.ImageHover)
 
         If ViewerState.IsFadeEnabled = False Then
             If (ViewerState.ImageHover.Width) > ViewerState.SelectedIndex Or ViewerState.ImageHover.Height > ViewerState.PreviousIndex Then
-                CanvasController.qq(ViewerState.ImagePressed)
-                CanvasController.qq(ViewerState.ImageHover)
+                CanvasController.ShrinkBitmap(ViewerState.ImagePressed)
+                CanvasController.ShrinkBitmap(ViewerState.ImageHover)
             End If
         End If
 
@@ -575,16 +575,16 @@ Partial Public Class MainForm2
 
             End If
             ' All four images get the same rotation so they stay aligned.
-            CanvasController.ua(ViewerState.ImageHover, rotation)
-            CanvasController.ua(ViewerState.ImagePressed, rotation)
-            CanvasController.ua(ViewerState.IconHelp, rotation)
-            CanvasController.ua(ViewerState.ImageDisabled, rotation)
+            CanvasController.TurnPicture(ViewerState.ImageHover, rotation)
+            CanvasController.TurnPicture(ViewerState.ImagePressed, rotation)
+            CanvasController.TurnPicture(ViewerState.IconHelp, rotation)
+            CanvasController.TurnPicture(ViewerState.ImageDisabled, rotation)
 
             If isMirrored Then
-                CanvasController.ua(ViewerState.ImageHover, -1)
-                CanvasController.ua(ViewerState.ImagePressed, -1)
-                CanvasController.ua(ViewerState.IconHelp, -1)
-                CanvasController.ua(ViewerState.ImageDisabled, -1)
+                CanvasController.TurnPicture(ViewerState.ImageHover, -1)
+                CanvasController.TurnPicture(ViewerState.ImagePressed, -1)
+                CanvasController.TurnPicture(ViewerState.IconHelp, -1)
+                CanvasController.TurnPicture(ViewerState.ImageDisabled, -1)
             End If
 
             aspectAfter = ViewerState.ImageHover.Width / (ViewerState.ImageHover.Height + 0.1) * 1000
@@ -598,7 +598,7 @@ Partial Public Class MainForm2
         ViewerState.SelectedStarIndex = 0
 
         RedrawPicture()
-        CanvasController.tb(0)
+        CanvasController.UpdateTrayText(0)
 
     End Sub
 
@@ -610,32 +610,32 @@ Partial Public Class MainForm2
 
         Me.Text = ("半透明Viewer非表示？？ ")
         ' IsLayoutWrapped is True only while hidden; both show modes clear it.
-        ViewerState.CanvasInstance.Text = "非表示" : ViewerState.MainFormInstance.hnt(c.IconResources.kah, ViewerState.CanvasInstance) : ViewerState.IsLayoutWrapped = True
+        ViewerState.CanvasInstance.Text = "非表示" : ViewerState.MainFormInstance.SetFormIcon(AppResources.IconResources.HiddenIcon, ViewerState.CanvasInstance) : ViewerState.IsLayoutWrapped = True
         ViewerState.WatcherInstance.Hide() : ViewerState.ViewerWindowInstance.Hide()
         ' The see-through view is hidden too, as the other two modes pair the windows.
         ViewerState.SecondViewerInstance.Hide()
         OverlayState.IsSuspended = False
         ViewerState.HistoryInstance.Hide()
 
-        CanvasController.tb(0)
+        CanvasController.UpdateTrayText(0)
     End Sub
 
     Private Sub ShowViewer()
         Me.Text = ("半透明Viewer表示 ")
-        ViewerState.CanvasInstance.Text = "View " : ViewerState.MainFormInstance.hnt(c.IconResources.kaf, ViewerState.CanvasInstance) : ViewerState.IsLayoutWrapped = False
+        ViewerState.CanvasInstance.Text = "View " : ViewerState.MainFormInstance.SetFormIcon(AppResources.IconResources.ViewIcon, ViewerState.CanvasInstance) : ViewerState.IsLayoutWrapped = False
         ' Normal view: IsLoopingEnabled True shows ViewerWindowInstance and hides
         ' SecondViewerInstance, the same pairing RunLayerSwitch uses.
         ViewerState.WatcherInstance.Hide() : ViewerState.IsLoopingEnabled = True : ViewerState.SecondViewerInstance.Hide() : ViewerState.ViewerWindowInstance.Show() : ViewerState.IsLoopingEnabled = True
-        CanvasController.tb(0)
+        CanvasController.UpdateTrayText(0)
     End Sub
 
     Private Sub ShowTransparentView2()
 
         Me.Text = ("半透明Viewer透過表示 ")
-        ViewerState.CanvasInstance.Text = "透過 " : ViewerState.MainFormInstance.hnt(c.IconResources.kag, ViewerState.CanvasInstance) : ViewerState.IsLayoutWrapped = False
+        ViewerState.CanvasInstance.Text = "透過 " : ViewerState.MainFormInstance.SetFormIcon(AppResources.IconResources.TransparentIcon, ViewerState.CanvasInstance) : ViewerState.IsLayoutWrapped = False
         ' Transparent view uses the reverse pairing.
         ViewerState.WatcherInstance.Hide() : ViewerState.IsLoopingEnabled = False : ViewerState.ViewerWindowInstance.Hide() : ViewerState.SecondViewerInstance.Show() : ViewerState.IsLoopingEnabled = False
-        CanvasController.tb(0)
+        CanvasController.UpdateTrayText(0)
     End Sub
 
 
@@ -649,14 +649,14 @@ Partial Public Class MainForm2
 
         ViewerState.IsRowSelect = False '枠描画を考慮
 
-        ' Set for the transform and redraw, cleared after bwl.
+        ' Set for the transform and redraw, cleared after RedrawImage.
         ViewerState.IsLayoutVertical = True
 
         ' ImageDisabled is turned first so LayoutColumns and LayoutRows take its rotated size.
-        CanvasController.ua(ViewerState.ImageDisabled, "下")
+        CanvasController.TurnPicture(ViewerState.ImageDisabled, "下")
         ViewerState.LayoutColumns = ViewerState.ImageDisabled.Width : ViewerState.LayoutRows = ViewerState.ImageDisabled.Height
-        CanvasController.ua(ViewerState.ImageHover, "下") : CanvasController.ua(ViewerState.ImagePressed, "下")
-        CanvasController.ua(ViewerState.IconHelp, "下")
+        CanvasController.TurnPicture(ViewerState.ImageHover, "下") : CanvasController.TurnPicture(ViewerState.ImagePressed, "下")
+        CanvasController.TurnPicture(ViewerState.IconHelp, "下")
         ViewerState.AlarmMinutes += 180
 
         ' Keeps the angle in 0 to 359 for any value down to -360. Example: 300 + 180 = 480, and
@@ -664,11 +664,11 @@ Partial Public Class MainForm2
         ViewerState.AlarmMinutes = (ViewerState.AlarmMinutes + 360) Mod 360
 
 
-        CanvasController.sz()
+        CanvasController.ResetZoom()
         ColorTables.IsPaletteDirty = True
 
         RefreshLayerView()
-        RedrawPicture() : ViewerState.ViewerWindowInstance.bwl() : ViewerState.IsLayoutVertical = False
+        RedrawPicture() : ViewerState.ViewerWindowInstance.RedrawImage() : ViewerState.IsLayoutVertical = False
         If ViewerState.IsCommandHidden Then
             ViewerState.IsToolbarVisible = True
 
@@ -686,20 +686,20 @@ Partial Public Class MainForm2
 
         ViewerState.IsLayoutVertical = True
 
-        CanvasController.ua(ViewerState.ImageDisabled, "左")
+        CanvasController.TurnPicture(ViewerState.ImageDisabled, "左")
         ViewerState.LayoutColumns = ViewerState.ImageDisabled.Width : ViewerState.LayoutRows = ViewerState.ImageDisabled.Height
-        CanvasController.ua(ViewerState.ImageHover, "左") : CanvasController.ua(ViewerState.ImagePressed, "左")
-        CanvasController.ua(ViewerState.IconHelp, "左")
+        CanvasController.TurnPicture(ViewerState.ImageHover, "左") : CanvasController.TurnPicture(ViewerState.ImagePressed, "左")
+        CanvasController.TurnPicture(ViewerState.IconHelp, "左")
         ViewerState.AlarmMinutes += 90
 
         ViewerState.AlarmMinutes = (ViewerState.AlarmMinutes + 360) Mod 360
 
 
-        CanvasController.sz()
+        CanvasController.ResetZoom()
         ColorTables.IsPaletteDirty = True
 
         RefreshLayerView()
-        RedrawPicture() : ViewerState.ViewerWindowInstance.bwl() : ViewerState.IsLayoutVertical = False
+        RedrawPicture() : ViewerState.ViewerWindowInstance.RedrawImage() : ViewerState.IsLayoutVertical = False
         If ViewerState.IsCommandHidden Then
             ViewerState.IsToolbarVisible = True
 
@@ -716,10 +716,10 @@ Partial Public Class MainForm2
 
         ViewerState.IsLayoutVertical = True
 
-        CanvasController.ua(ViewerState.ImageDisabled, "鏡")
+        CanvasController.TurnPicture(ViewerState.ImageDisabled, "鏡")
         ViewerState.LayoutColumns = ViewerState.ImageDisabled.Width : ViewerState.LayoutRows = ViewerState.ImageDisabled.Height
-        CanvasController.ua(ViewerState.ImageHover, "鏡") : CanvasController.ua(ViewerState.ImagePressed, "鏡")
-        CanvasController.ua(ViewerState.IconHelp, "鏡")
+        CanvasController.TurnPicture(ViewerState.ImageHover, "鏡") : CanvasController.TurnPicture(ViewerState.ImagePressed, "鏡")
+        CanvasController.TurnPicture(ViewerState.IconHelp, "鏡")
         Dim symbols As String
         ' Toggles the mirror mark: a multiple of 10 gains 5 and a value ending in 5 loses it, e.g.
         ' 90 becomes 95 and 95 becomes 90. Rotations add multiples of 90, so the mark survives
@@ -736,11 +736,11 @@ Partial Public Class MainForm2
 
         symbols = "↶↷⇔⇅↻"
 
-        CanvasController.sz()
+        CanvasController.ResetZoom()
         ColorTables.IsPaletteDirty = True
 
         RefreshLayerView()
-        RedrawPicture() : ViewerState.ViewerWindowInstance.bwl() : ViewerState.IsLayoutVertical = False
+        RedrawPicture() : ViewerState.ViewerWindowInstance.RedrawImage() : ViewerState.IsLayoutVertical = False
         If ViewerState.IsCommandHidden Then
             ViewerState.IsToolbarVisible = True
 

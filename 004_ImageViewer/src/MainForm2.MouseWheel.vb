@@ -95,8 +95,7 @@ Partial Public Class MainForm2
         ' source that is set, in the order pointer drag, modifier, key, history, then clears all
         ' six flags. IsCursorFrozen alone restores nothing. Wheel up leaves the flags set and only
         ' redraws.
-        Dim t As Boolean = ViewerState.IsPointerMoved Or ViewerState.IsMouseDown Or ViewerState.IsKeyDown Or ViewerState.IsModifierDown Or ViewerState.IsCursorFrozen Or ViewerState.IsHistoryFull
-        If t Then
+        If ViewerState.IsPointerMoved Or ViewerState.IsMouseDown Or ViewerState.IsKeyDown Or ViewerState.IsModifierDown Or ViewerState.IsCursorFrozen Or ViewerState.IsHistoryFull Then
             If MouseWheelX < 0 Then
                 If ViewerState.IsPointerMoved Then
                     ViewerState.PanX = ViewerState.DragEndX
@@ -470,8 +469,8 @@ L1:
             Me.Text = "半透明Viewer透過"
             ' Each owner gets its own Clone of the resource icon rather than sharing one Icon
             ' object.
-            Me.Icon = CType(c.IconResources.TransparentIcon.Clone, System.Drawing.Icon)
-            App.Settings.Core.Imaging2.CanvasController.Icon = CType(c.IconResources.TransparentIcon.Clone, System.Drawing.Icon)
+            Me.Icon = CType(AppResources.IconResources.TransparentIcon.Clone, System.Drawing.Icon)
+            App.Settings.Core.Imaging2.CanvasController.Icon = CType(AppResources.IconResources.TransparentIcon.Clone, System.Drawing.Icon)
 
             If ViewerState.IsStartupShown = False Then
                 ViewerState.IsPasteVisible = False

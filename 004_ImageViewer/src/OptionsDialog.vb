@@ -159,7 +159,7 @@ Partial Public Class OptionsDialog
 
         ApplyLayout()
 
-        If ViewerState.ThumbnailInstance.ehf <= 1 Then
+        If ViewerState.ThumbnailInstance.EntryCount <= 1 Then
 
             CircleRadio.Enabled = False
             Radio36Button.Enabled = False
@@ -287,7 +287,7 @@ Partial Public Class OptionsDialog
     Private Sub ComboBox_DropDownClosed(ByVal sender As Object, ByVal e As System.EventArgs) Handles BlurComboBox.DropDownClosed, PositionComboBox.DropDownClosed, RotationComboBox.DropDownClosed, OpacityComboBox.DropDownClosed, ModeComboBox.DropDownClosed
         ViewerState.IsBusy = False
 
-        Global.App.Settings.Core.Imaging2.CanvasController.wr()
+        Global.App.Settings.Core.Imaging2.CanvasController.HideThumbnailWindows()
 
         ViewerState.IsBusy = False
 
@@ -341,11 +341,11 @@ Partial Public Class OptionsDialog
 
     Private Sub PositionComboBox_MouseEnter(sender As Object, e As EventArgs) Handles PositionComboBox.MouseEnter
         _countdown = 10
-        Global.App.Settings.Core.Imaging2.CanvasController.wq()
+        Global.App.Settings.Core.Imaging2.CanvasController.ShowThumbnailWindows()
     End Sub
 
     Private Sub PositionComboBox_MouseLeave(sender As Object, e As EventArgs) Handles PositionComboBox.MouseLeave
-        Global.App.Settings.Core.Imaging2.CanvasController.wr()
+        Global.App.Settings.Core.Imaging2.CanvasController.HideThumbnailWindows()
     End Sub
 
     Private Sub PositionComboBox_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles PositionComboBox.SelectedIndexChanged
@@ -353,7 +353,7 @@ Partial Public Class OptionsDialog
         ViewerState.IsBusy = False
         If PositionComboBox.SelectedIndex = 0 Then Exit Sub
 
-        Global.App.Settings.Core.Imaging2.CanvasController.wr()
+        Global.App.Settings.Core.Imaging2.CanvasController.HideThumbnailWindows()
 
         _countdown = 10
 
@@ -489,7 +489,7 @@ Partial Public Class OptionsDialog
                 ' because ReturnToPosition places the dialog on RetryCount.
                 If ViewerState.IsReady Then ViewerState.RetryCount = ViewerState.ClickCount
 
-                Global.App.Settings.Core.Imaging2.CanvasController.qe()
+                Global.App.Settings.Core.Imaging2.CanvasController.UpdateScreenLayout()
 
                 ReturnToPosition()
 
@@ -536,7 +536,7 @@ Partial Public Class OptionsDialog
                         ViewerState.ViewerWindowInstance.UpdateImageDisplay()
                         If ViewerState.IsReady Then ViewerState.RetryCount = ViewerState.ClickCount
 
-                        Global.App.Settings.Core.Imaging2.CanvasController.qe()
+                        Global.App.Settings.Core.Imaging2.CanvasController.UpdateScreenLayout()
 
                         ReturnToPosition()
 
@@ -599,7 +599,7 @@ Partial Public Class OptionsDialog
         Select Case selected
 
             Case "右90度回転"
-                ViewerState.ViewerWindowInstance.cbf(sender, e)
+                ViewerState.ViewerWindowInstance.OnRotateRight90Click(sender, e)
 
             Case "左90度回転"
                 ViewerState.ViewerWindowInstance.OnRotate90Click(sender, e)
@@ -616,47 +616,47 @@ Partial Public Class OptionsDialog
             Case "おまかせ", "おまかせ品質"
                 ViewerState.ActionPriority = 0
                 ViewerState.ViewerWindowInstance.RedrawPicture()
-                Global.App.Settings.Core.Imaging2.CanvasController.ti()
+                Global.App.Settings.Core.Imaging2.CanvasController.SaveSettings2()
 
             Case "通常", "通常品質"
                 ViewerState.ActionPriority = 1
                 ViewerState.ViewerWindowInstance.RedrawPicture()
-                Global.App.Settings.Core.Imaging2.CanvasController.ti()
+                Global.App.Settings.Core.Imaging2.CanvasController.SaveSettings2()
 
             Case "モザイク", "弱モザイク状"
                 ViewerState.ActionPriority = 2
                 ViewerState.ViewerWindowInstance.RedrawPicture()
-                Global.App.Settings.Core.Imaging2.CanvasController.ti()
+                Global.App.Settings.Core.Imaging2.CanvasController.SaveSettings2()
 
             Case "高品質"
                 ViewerState.ActionPriority = 4
                 ViewerState.ViewerWindowInstance.RedrawPicture()
-                Global.App.Settings.Core.Imaging2.CanvasController.ti()
+                Global.App.Settings.Core.Imaging2.CanvasController.SaveSettings2()
 
             Case "低品質"
                 ViewerState.ActionPriority = 3
                 ViewerState.ViewerWindowInstance.RedrawPicture()
-                Global.App.Settings.Core.Imaging2.CanvasController.ti()
+                Global.App.Settings.Core.Imaging2.CanvasController.SaveSettings2()
 
             Case "拡大用高品質2", "品質BL"
                 ViewerState.ActionPriority = 5
                 ViewerState.ViewerWindowInstance.RedrawPicture()
-                Global.App.Settings.Core.Imaging2.CanvasController.ti()
+                Global.App.Settings.Core.Imaging2.CanvasController.SaveSettings2()
 
             Case "拡大用高品質3", "品質BC"
                 ViewerState.ActionPriority = 6
                 ViewerState.ViewerWindowInstance.RedrawPicture()
-                Global.App.Settings.Core.Imaging2.CanvasController.ti()
+                Global.App.Settings.Core.Imaging2.CanvasController.SaveSettings2()
 
             Case "縮小用高品質2", "高品質HQBL"
                 ViewerState.ActionPriority = 7
                 ViewerState.ViewerWindowInstance.RedrawPicture()
-                Global.App.Settings.Core.Imaging2.CanvasController.ti()
+                Global.App.Settings.Core.Imaging2.CanvasController.SaveSettings2()
 
             Case "縮小用高品質3", "高品質HQBC"
                 ViewerState.ActionPriority = 8
                 ViewerState.ViewerWindowInstance.RedrawPicture()
-                Global.App.Settings.Core.Imaging2.CanvasController.ti()
+                Global.App.Settings.Core.Imaging2.CanvasController.SaveSettings2()
         End Select
 
     End Sub
@@ -1045,7 +1045,7 @@ Partial Public Class OptionsDialog
 
         Select Case selected
             Case "右90度回転"
-                ViewerState.ViewerWindowInstance.cbf(sender, e)
+                ViewerState.ViewerWindowInstance.OnRotateRight90Click(sender, e)
             Case "左90度回転"
                 ViewerState.ViewerWindowInstance.OnRotate90Click(sender, e)
             Case "180度回転"
@@ -1087,11 +1087,11 @@ Partial Public Class OptionsDialog
         ViewerState.ColorPickerInstance.Location = Me.Location
         ViewerState.ColorPickerInstance.Show()
         If ViewerState.IsCursorLoading Then
-            ViewerState.ColorPickerInstance.joc.Visible = False
-            ViewerState.ColorPickerInstance.joe.Visible = False
-            ViewerState.ColorPickerInstance.job.Visible = False
+            ViewerState.ColorPickerInstance.Button進む.Visible = False
+            ViewerState.ColorPickerInstance.Button戻る.Visible = False
+            ViewerState.ColorPickerInstance.Button円.Visible = False
         End If
-        ViewerState.ColorPickerInstance.fjn()
+        ViewerState.ColorPickerInstance.UpdateLabels()
         Me.Close()
     End Sub
 
@@ -1099,13 +1099,13 @@ Partial Public Class OptionsDialog
         _countdown = 0
         ViewerState.ColorPickerInstance.Location = Me.Location
         ViewerState.ColorPickerInstance.Show()
-        ViewerState.ColorPickerInstance.fik()
+        ViewerState.ColorPickerInstance.UpdateLabels()
         If ViewerState.IsCursorLoading Then
-            ViewerState.ColorPickerInstance.joc.Visible = False
-            ViewerState.ColorPickerInstance.joe.Visible = False
-            ViewerState.ColorPickerInstance.job.Visible = False
+            ViewerState.ColorPickerInstance.Button進む.Visible = False
+            ViewerState.ColorPickerInstance.Button戻る.Visible = False
+            ViewerState.ColorPickerInstance.Button円.Visible = False
         End If
-        ViewerState.ColorPickerInstance.fjn()
+        ViewerState.ColorPickerInstance.UpdateLabels()
         Me.Close()
     End Sub
 
@@ -1495,7 +1495,7 @@ Partial Public Class OptionsDialog
         ViewerState.IsReady = SameDialogCheckBox.Checked
 
         ViewerState.ViewerWindowInstance.UpdateImageDisplay()
-        Global.App.Settings.Core.Imaging2.CanvasController.qe()
+        Global.App.Settings.Core.Imaging2.CanvasController.UpdateScreenLayout()
         UpdateBaseScale()
         If _isLarge = True Then
             _scaleFactor = CSng(1.5 * _baseScale)
@@ -1511,7 +1511,7 @@ Partial Public Class OptionsDialog
 
         AnimateCursorMove()
 
-        Global.App.Settings.Core.Imaging2.CanvasController.ti()
+        Global.App.Settings.Core.Imaging2.CanvasController.SaveSettings2()
 
         Me.Opacity = 1
         _countdown = 10

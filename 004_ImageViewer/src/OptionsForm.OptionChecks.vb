@@ -107,7 +107,7 @@ Partial Public Class OptionsForm
     ''' </summary>
     Private Sub CloseAndOpenHome(ByVal sender As Object, ByVal e As System.EventArgs) Handles HomeButton.Click
         Me.Close()
-        App.Settings.Core.Imaging2.CanvasController.px()
+        App.Settings.Core.Imaging2.CanvasController.ShutdownApp()
     End Sub
 
 
@@ -464,7 +464,7 @@ Partial Public Class OptionsForm
         If _ignoreEvents = True Then Exit Sub
         OptionCheckBox16.Refresh()
         If OptionCheckBox16.Checked = False Then Exit Sub
-        ViewerWindowInstance.cbf(sender, e)
+        ViewerWindowInstance.OnRotateRight90Click(sender, e)
         OptionCheckBox16.Checked = False
     End Sub
 
@@ -793,7 +793,7 @@ Partial Public Class OptionsForm
         Me.Close()
         ViewerWindowInstance.OnCropButtonClick(sender, e)
         System.Threading.Thread.Sleep(200)
-        ViewerWindowInstance.ScreenPictureBox.ContextMenuStrip = ViewerWindowInstance.ipp
+        ViewerWindowInstance.ScreenPictureBox.ContextMenuStrip = ViewerWindowInstance.QuickContextMenu
     End Sub
 
 
@@ -949,11 +949,11 @@ Partial Public Class OptionsForm
 
     ''' <summary>
     ''' There is no _ignoreEvents guard, so changes made from code are copied to IsAudioOn and
-    ''' ThumbnailInstance.jju as well.
+    ''' ThumbnailInstance.AudioItem as well.
     ''' </summary>
     Private Sub SyncOption65(ByVal sender As Object, ByVal e As System.EventArgs) Handles OptionCheckBox25.CheckedChanged
         IsAudioOn = OptionCheckBox25.Checked
-        ThumbnailInstance.jju.Checked = IsAudioOn
+        ThumbnailInstance.AudioItem.Checked = IsAudioOn
     End Sub
 
     ''' <summary>
@@ -1080,7 +1080,7 @@ Partial Public Class OptionsForm
         LabelSize = Val(t)
 
 
-        App.Settings.Core.Imaging2.CanvasController.ti()
+        App.Settings.Core.Imaging2.CanvasController.SaveSettings2()
 
     End Sub
 

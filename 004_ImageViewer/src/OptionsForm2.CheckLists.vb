@@ -259,38 +259,38 @@ Partial Public Class OptionsForm2
                 ptr = -10
                 st1 = ""
                 Try
-                    ' The FrameInfos field used depends on the sort mode: 0 hua, 1 hub, 2 huc, 3
-                    ' hud, 4 hue.
+                    ' The FrameInfos field used depends on the sort mode: 0 NameOrder, 1 DateOrder, 2
+                    ' CreatedOrder, 3 SizeOrder, 4 ShuffledOrder.
                     Select Case ViewerState.SelectedToolIndex
                         Case 0 '参照順
-                            ptr = ViewerState.FrameInfos(imfptr).hua
+                            ptr = ViewerState.FrameInfos(imfptr).NameOrder
                         Case 3
-                            ptr = ViewerState.FrameInfos(imfptr).hud
+                            ptr = ViewerState.FrameInfos(imfptr).SizeOrder
                             st1 = "(" & Strings.Right("   " & ViewerState.PictureEntries(ptr).ImageWidth, 4) + ","
-                            st1 = st1 & Strings.Right("   " & ViewerState.PictureEntries(ptr).htv, 4) + ")  "
+                            st1 = st1 & Strings.Right("   " & ViewerState.PictureEntries(ptr).Height, 4) + ")  "
                         Case 1 '更新日時
-                            ptr = ViewerState.FrameInfos(imfptr).hub
-                            st1 = Mid(ViewerState.PictureEntries(ptr).htt, 3, 8) & "  "
+                            ptr = ViewerState.FrameInfos(imfptr).DateOrder
+                            st1 = Mid(ViewerState.PictureEntries(ptr).ModifiedDate, 3, 8) & "  "
                         Case 2 '作成日時
-                            ptr = ViewerState.FrameInfos(imfptr).huc
-                            st1 = Mid(ViewerState.PictureEntries(ptr).htu, 3, 8) & "  "
+                            ptr = ViewerState.FrameInfos(imfptr).CreatedOrder
+                            st1 = Mid(ViewerState.PictureEntries(ptr).CreatedDate, 3, 8) & "  "
                         Case 4
-                            ptr = ViewerState.FrameInfos(imfptr).hue
+                            ptr = ViewerState.FrameInfos(imfptr).ShuffledOrder
                     End Select
                     ' These lines overwrite whatever the Select built, so every mode lists the
-                    ' same columns. For example, a width of 640 and htv of 480 give "( 640, 480)
-                    ' ", followed by 8 characters of htt and 8 of htu, each taken from the third
-                    ' character on.
+                    ' same columns. For example, a width of 640 and Height of 480 give "( 640, 480)
+                    ' ", followed by 8 characters of ModifiedDate and 8 of CreatedDate, each taken
+                    ' from the third character on.
                     st1 = "(" & Strings.Right("   " & ViewerState.PictureEntries(ptr).ImageWidth, 4) + ","
-                    st1 = st1 & Strings.Right("   " & ViewerState.PictureEntries(ptr).htv, 4) + ")  "
-                    st1 = st1 & Mid(ViewerState.PictureEntries(ptr).htt, 3, 8) & "  "
-                    st1 = st1 & Mid(ViewerState.PictureEntries(ptr).htu, 3, 8) & "  "
+                    st1 = st1 & Strings.Right("   " & ViewerState.PictureEntries(ptr).Height, 4) + ")  "
+                    st1 = st1 & Mid(ViewerState.PictureEntries(ptr).ModifiedDate, 3, 8) & "  "
+                    st1 = st1 & Mid(ViewerState.PictureEntries(ptr).CreatedDate, 3, 8) & "  "
                     ' ptr is still -10 only when SelectedToolIndex is outside 0 to 4.
                     If ptr <> -10 Then 'チェックがセットしていれば
                         If ViewFlags.ActiveSlots(ptr) Then
-                            st = ViewerState.PictureEntries(ptr).htr
+                            st = ViewerState.PictureEntries(ptr).ShownName
                             st = System.IO.Path.GetFileName(st)
-                            If ViewerState.PictureEntries(ptr).hts <> "" Then st = ViewerState.PictureEntries(ptr).hts
+                            If ViewerState.PictureEntries(ptr).ListText <> "" Then st = ViewerState.PictureEntries(ptr).ListText
                             If st1 <> "" Then st = st1 & st
                             st3 = ViewFlags.Names(ptr)
                             ' A non-empty name in ViewFlags.Names replaces the file name, but the
@@ -302,8 +302,8 @@ Partial Public Class OptionsForm2
                             ' The start marker goes just before the current file when it is shown
                             ' and its thumbnail path matches FilePath. fm limits it to one marker
                             ' per pass.
-                            If ViewerState.PictureEntries(ptr).htr = Path.GetFileName(ViewerState.FilePath) _
-                                    AndAlso ViewerState.ThumbnailInstance.egt(ptr) = ViewerState.FilePath _
+                            If ViewerState.PictureEntries(ptr).ShownName = Path.GetFileName(ViewerState.FilePath) _
+                                    AndAlso ViewerState.ThumbnailInstance.Files(ptr) = ViewerState.FilePath _
                                     AndAlso Not fm Then
                                 s += "* * * * * * * * * * * * * * * * *  ここから開始  * * * * * * * * * * * * * * * * * " & vbCrLf
                                 fm = True
@@ -314,7 +314,7 @@ Partial Public Class OptionsForm2
                             ' followCount then counts the visible entries after it, and on the
                             ' second pass the marker goes where the file would have been, unless
                             ' one is already placed.
-                            If ViewerState.PictureEntries(ptr).htr = Path.GetFileName(ViewerState.FilePath) Then
+                            If ViewerState.PictureEntries(ptr).ShownName = Path.GetFileName(ViewerState.FilePath) Then
                                 matchIndex = imfptr
                                 followCount = 0
                                 If nm <> 1 And fm2 = False AndAlso fm = False Then
@@ -368,9 +368,9 @@ Partial Public Class OptionsForm2
     Private Sub ToggleSharedOption(ByVal sender As Object, ByVal e As EventArgs) Handles ThirdOptionCheck.CheckedChanged
         If _suppressEvents Then Exit Sub
         ViewerState.IsHistoryEnabled = ThirdOptionCheck.Checked
-        ViewerState.ViewerWindowInstance.ipe.Checked = ViewerState.IsHistoryEnabled
+        ViewerState.ViewerWindowInstance.LoopOnceMenuItem.Checked = ViewerState.IsHistoryEnabled
         ViewerState.ViewerWindowInstance.MenuItem483.Checked = ViewerState.IsHistoryEnabled
-        App.Settings.Core.Imaging2.CanvasController.ti()
+        App.Settings.Core.Imaging2.CanvasController.SaveSettings2()
     End Sub
     Private Sub ToggleOptionB(ByVal sender As Object, ByVal e As EventArgs) Handles FourthOptionCheck.CheckedChanged
         ' This exclusion with EleventhOptionCheck runs before the suppress guard, so it holds even
@@ -380,19 +380,19 @@ Partial Public Class OptionsForm2
             Exit Sub
         End If
         MainForm2.AllowTransparency = FourthOptionCheck.Checked
-        ViewerState.ViewerWindowInstance.ipg.Checked = MainForm2.AllowTransparency
+        ViewerState.ViewerWindowInstance.TransparencyMenuItem.Checked = MainForm2.AllowTransparency
         ViewerState.ViewerWindowInstance.MenuItem522.Checked = MainForm2.AllowTransparency
-        App.Settings.Core.Imaging2.CanvasController.ti()
+        App.Settings.Core.Imaging2.CanvasController.SaveSettings2()
     End Sub
     Private Sub ToggleOptionC(ByVal sender As Object, ByVal e As EventArgs) Handles FifthOptionCheck.CheckedChanged
         If _suppressEvents Then Exit Sub
         ViewerState.IsTrackingEnabled = FifthOptionCheck.Checked
-        ViewerState.ViewerWindowInstance.ipd.Checked = ViewerState.IsTrackingEnabled
+        ViewerState.ViewerWindowInstance.ShowNumberMenuItem.Checked = ViewerState.IsTrackingEnabled
         ViewerState.ViewerWindowInstance.MenuItem493.Checked = ViewerState.IsTrackingEnabled
         ' The display-mode radios are enabled only while tracking is on.
         SecondOptionRadio.Enabled = ViewerState.IsTrackingEnabled
         FirstOptionRadio.Enabled = ViewerState.IsTrackingEnabled
-        App.Settings.Core.Imaging2.CanvasController.ti()
+        App.Settings.Core.Imaging2.CanvasController.SaveSettings2()
     End Sub
     Private Sub DisableAlternateMode(ByVal sender As Object, ByVal e As EventArgs) Handles FirstOptionRadio.CheckedChanged
         ' There is no Checked test here, so this runs when FirstOptionRadio is unchecked as well
@@ -400,20 +400,20 @@ Partial Public Class OptionsForm2
         If _suppressEvents Then Exit Sub
 
         MainForm2.AltDisplayMode = False
-        ViewerState.ViewerWindowInstance.iph.Checked = True
+        ViewerState.ViewerWindowInstance.NumberCenterMenuItem.Checked = True
         ViewerState.ViewerWindowInstance.MenuItem503.Checked = True
-        ViewerState.ViewerWindowInstance.ipi.Checked = False
+        ViewerState.ViewerWindowInstance.NumberBottomRightMenuItem.Checked = False
         ViewerState.ViewerWindowInstance.MenuItem513.Checked = False
-        App.Settings.Core.Imaging2.CanvasController.ti()
+        App.Settings.Core.Imaging2.CanvasController.SaveSettings2()
     End Sub
     Private Sub EnableAlternateMode(ByVal sender As Object, ByVal e As EventArgs) Handles SecondOptionRadio.CheckedChanged
         If _suppressEvents Then Exit Sub
         MainForm2.AltDisplayMode = True
-        ViewerState.ViewerWindowInstance.iph.Checked = False
+        ViewerState.ViewerWindowInstance.NumberCenterMenuItem.Checked = False
         ViewerState.ViewerWindowInstance.MenuItem503.Checked = False
-        ViewerState.ViewerWindowInstance.ipi.Checked = True
+        ViewerState.ViewerWindowInstance.NumberBottomRightMenuItem.Checked = True
         ViewerState.ViewerWindowInstance.MenuItem513.Checked = True
-        App.Settings.Core.Imaging2.CanvasController.ti()
+        App.Settings.Core.Imaging2.CanvasController.SaveSettings2()
 
     End Sub
     Private Sub UpdateScrollOffset(ByVal sender As Object, ByVal e As EventArgs) Handles SixthOptionCheck.CheckedChanged
@@ -423,7 +423,7 @@ Partial Public Class OptionsForm2
         Else
             ViewerState.PasteLevel = HorizontalScrollBar.Value * -1
         End If
-        App.Settings.Core.Imaging2.CanvasController.ti()
+        App.Settings.Core.Imaging2.CanvasController.SaveSettings2()
     End Sub
     Private Sub SelectModeZero(ByVal sender As Object, ByVal e As EventArgs) Handles ThirdOptionRadio.CheckedChanged
         ' CheckedChanged also fires on the radio being cleared. This test keeps only the newly
@@ -805,7 +805,7 @@ Partial Public Class OptionsForm2
                 ViewerState.ZoomY = ViewerState.FilterLevel / 2 - ViewerState.PanY / 2 + ViewerState.SearchStart
             End If
 
-            ViewerState.ThumbnailInstance.ese()
+            ViewerState.ThumbnailInstance.Refresh()
             ViewerState.ViewerWindowInstance.RedrawPicture()
 
         End If

@@ -56,7 +56,7 @@ Public Class PrintForm
 
         ViewerState.IsAlwaysOnTop = True
 
-        Call ViewerState.CanvasInstance.cxt()
+        Call ViewerState.CanvasInstance.ShowWindowNormal()
 
         ' Cancelling keeps the form, PrintDoc and its printer settings alive, so the form is
         ' hidden and shown again instead of rebuilt.
@@ -707,10 +707,10 @@ Public Class PrintForm
 
         If ViewerState.HistoryCursor = 0 Then
             OverlayState.OverlayBitmap = ViewerState.ViewerWindowInstance.ApplyImageEffects(ViewerState.ImageHover)
-            ViewerState.HistoryInstance.jml.Image = DirectCast(OverlayState.OverlayBitmap.Clone, Image)
+            ViewerState.HistoryInstance.PreviewBox.Image = DirectCast(OverlayState.OverlayBitmap.Clone, Image)
         Else
             OverlayState.OverlayBitmap = ViewerState.ViewerWindowInstance.RenderPair(ViewerState.ImageHover, ViewerState.ImageDisabled)
-            ViewerState.HistoryInstance.jml.Image = DirectCast(ViewerState.ViewerWindowInstance.ThumbnailImage.Clone, Image)
+            ViewerState.HistoryInstance.PreviewBox.Image = DirectCast(ViewerState.ViewerWindowInstance.ThumbnailImage.Clone, Image)
         End If
     End Sub
 

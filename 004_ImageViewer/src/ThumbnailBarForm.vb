@@ -50,7 +50,7 @@ Public Class ThumbnailBarForm
     Private _scrollTotal As Integer = 0
     Private _isScrolling As Boolean = False
 
-    Private _frameDimension As FrameDimension = New FrameDimension(c.IconResources.DefaultIcon.FrameDimensionsList(0))
+    Private _frameDimension As FrameDimension = New FrameDimension(AppResources.IconResources.DefaultIcon.FrameDimensionsList(0))
     Private _highlightColor As Color = Color.Red
     Private _suppressFrame As Boolean
     Private _frameIndex As Integer = 0
@@ -1491,7 +1491,7 @@ SkipRotation:
                 Dim X_Set As Integer = CInt((_cursorCell + 3) * _cellSize + _cellSize / 2)
                 If NeedsRedraw Then
 
-                    Dim yos As Integer = CInt(2)
+                    Dim yos As Integer = 2
                     ' The pen is 5 pixels wide (1 + 2 + 2), and the rectangle is cellSize - 5
                     ' wide.
                     g.DrawRectangle(New Pen(Color.Yellow, 1 + yos + yos), X_Set + yos, 0 + yos, _cellSize - yos + yos - 5, _cellSize - yos - yos - 1)

@@ -358,7 +358,7 @@ org:
         End If
 
         If IsToolHidden = True Or SelectedStarIndex = 3 Then
-            frameImage = ConverterInstance.gqm(frameImage, AlphaMax, ActionCount)           'フォトレタッチ
+            frameImage = ConverterInstance.ApplyMask(frameImage, AlphaMax, ActionCount)           'フォトレタッチ
         End If
 
 
@@ -805,7 +805,7 @@ ritn:
         IsWheelZoom = False                              'hide Lupe
         IsClosing = False
         CanvasInstance.ctn = False                             '--- yohakutou
-        CanvasInstance.cxt()
+        CanvasInstance.ShowWindowNormal()
 
         ViewerWindowInstance._isPreviewVisible = False
         ViewerWindowInstance._isHistogramClip = True
@@ -848,7 +848,7 @@ ritn:
         ViewerWindowInstance.RefreshWindowState()
     End Sub
 
-    Private Sub OnCloseClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles iok.Click                 '閉じる起点、フォルダー閉じる処理無し
+    Private Sub OnCloseClick(ByVal sender As System.Object, ByVal e As System.EventArgs)                 '閉じる起点、フォルダー閉じる処理無し
         _trayIcon.Dispose()
         DeleteViewerDataFile()
         NotYetText = "閉じるClick"
@@ -892,18 +892,18 @@ ritn:
         CanvasInstance.ctn = False                             ' yohakutou
 
         IsPreview = False
-        ColorPickerInstance.fjl()
-        ColorPickerInstance.jos.Visible = IsCursorWrapped
+        ColorPickerInstance.ShowPanelLayout()
+        ColorPickerInstance.MangaScrollPanel.Visible = IsCursorWrapped
         Dim hmp As Integer
         Dim hmq As Integer
         Try
             ColorPickerInstance.Show()
             If IsCursorLoading = True Then
-                ColorPickerInstance.joc.Visible = False
-                ColorPickerInstance.joe.Visible = False
-                ColorPickerInstance.job.Visible = False
+                ColorPickerInstance.Button進む.Visible = False
+                ColorPickerInstance.Button戻る.Visible = False
+                ColorPickerInstance.Button円.Visible = False
             End If
-            ColorPickerInstance.fjn()
+            ColorPickerInstance.UpdateLabels()
         Catch ex As Exception
         End Try
 
@@ -917,9 +917,9 @@ ritn:
         hmp = ColorPickerInstance.Left
         hmq = ColorPickerInstance.Top
         ColorPickerInstance.Refresh()
-        ColorPickerInstance.fjm(hmp + 40, hmq + 10)
+        ColorPickerInstance.JumpTo(hmp + 40, hmq + 10)
         IsCaptureSaved = False
-        ColorPickerInstance.ffm = True
+        ColorPickerInstance.IsPadOpen = True
         If IsCursorWrapped = True Then ViewerWindowInstance.SendToBack()
     End Sub
 
@@ -964,7 +964,7 @@ ritn:
         ElseIf _cursorInside = True Then
         ElseIf IsPasteLocked = False Then
             IsBackupEnabled = False                                     '二度目のボタンクリックでもとに戻す
-            ClickCount = ExportDialogStateInstance.hve()
+            ClickCount = ExportDialogStateInstance.GetScreenIndex()
             UpdateScreenLayout()
             ApplyLayout("")
             ZoomX = (SearchEnd / 2) - (PanX / 2) + UndoDepth
@@ -1006,7 +1006,7 @@ ritn:
         menusEnabled = True
         If IsGridRotated = True Then menusEnabled = False
         If IsCursorLocked = True Then menusEnabled = False
-        If ColorPickerInstance.ffm = True Then menusEnabled = False
+        If ColorPickerInstance.IsPadOpen = True Then menusEnabled = False
         If IsActionDone = True Then menusEnabled = False
         If IsScreenCaptured = True Then menusEnabled = False
         If IsPasteToolFound = True Then menusEnabled = False
@@ -1029,7 +1029,7 @@ ritn:
             ' If creating the font fails, as with a size that is not positive, size 12 is used.
             CType(IconContextMenu, ToolStripDropDown).Font = New Font(Control.DefaultFont.Name, 38 * LabelScale)
         Catch ex As Exception
-            CType(IconContextMenu, ToolStripDropDown).Font = New Font(Control.DefaultFont.Name, CInt(12))
+            CType(IconContextMenu, ToolStripDropDown).Font = New Font(Control.DefaultFont.Name, 12)
         End Try
         CanvasInstance.ctn = True
 
