@@ -43,11 +43,11 @@ Public Class MarkMakerForm
                  "HGS明朝B",
                  "HGP明朝E",
                  "HGS創英ﾌﾟﾚｾﾞﾝｽEB"}
-    Private _presetScriptFonts() As Object = {
+    Private _presetFonts2() As Object = {
                 "HG正楷書体",
                 "HGP祥南行書体",
                 "HGP教科書体"}
-    Private _presetOtherFonts() As Object = {}
+    Private _presetFonts3() As Object = {}
 
     Private Sub Form1_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
 
@@ -609,8 +609,8 @@ Public Class MarkMakerForm
 
     ''' <summary>
     ''' Lists the installed font families that can draw the badge character, puts those named in
-    ''' _presetFonts, _presetScriptFonts and _presetOtherFonts into the used list as well, and
-    ''' lists the families that fail in ErrorList.
+    ''' _presetFonts, _presetFonts2 and _presetFonts3 into the used list as well, and lists the
+    ''' families that fail in ErrorList.
     ''' </summary>
     Private Sub FillFontLists()
         Dim g As Graphics = Graphics.FromImage(New Bitmap(10, 10))
@@ -618,7 +618,7 @@ Public Class MarkMakerForm
             Try
                 g.DrawString(_character, New Font(ff.Name, 20), Brushes.Black, 0, 0)
                 FontList.Items.Add(ff.Name)
-                If _presetFonts.Contains(ff.Name) OrElse _presetScriptFonts.Contains(ff.Name) OrElse _presetOtherFonts.Contains(ff.Name) Then
+                If _presetFonts.Contains(ff.Name) OrElse _presetFonts2.Contains(ff.Name) OrElse _presetFonts3.Contains(ff.Name) Then
                     UsedFontList.Items.Add(ff.Name)
                 End If
             Catch ex As Exception
