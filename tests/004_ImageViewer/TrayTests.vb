@@ -14,7 +14,7 @@ Public Class TrayRun
             "value:Arrows=ControlPanelForm.Panel1.Visible", "value:Original=ControlPanelForm.Button元型.Visible", "close:ControlPanelForm",
             "do:Imaging2.CanvasController.IconContextMenu.Show", "sleep:1", "get:Viewer.OpenSimpleButtonMenuItem.Enabled",
             "get:Viewer.OpenSettingsMenuItem.Enabled", "do:Imaging2.CanvasController.IconContextMenu.Close",
-            "click:OpenSettingsMenuItem", "sleep:2", "report", "close:OptionsForm", "sleep:1", "value:Menu=MainForm2.PictureBoxScreen.ContextMenuStrip.Items",
+            "click:OpenSettingsMenuItem", "wait:ViewerState.SecondViewerInstance.Visible=True", "sleep:2", "report", "close:OptionsForm", "sleep:1", "value:Menu=MainForm2.PictureBoxScreen.ContextMenuStrip.Items",
             "answer:No", "click:HibernateMenuItem", "report",
             "answer:Yes", "click:HibernateMenuItem", "report",
             "raise:NormalDisplayMenuItem", "report",
