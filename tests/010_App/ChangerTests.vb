@@ -437,6 +437,22 @@ Public Class ChangerTests
     End Sub
 
     <Fact>
+    Public Sub Close_SavesAChosenFolderWithACommaInItsNameWhichTheNextStartShows()
+        WriteSettings(Folder("red", Color.Red, Color.Red, Color.Red))
+        Dim form = Start()
+        Dim chosen = Folder("yellow,green", Color.Yellow, Color.Yellow, Color.Yellow)
+        FolderChoices.Enqueue(chosen)
+        form.ChangeFolderButton.PerformClick()
+        form.CenterRadio.Checked = True
+        form.Close()
+
+        Dim again = Start()
+        Assert.Equal(chosen, again.FolderPathLabel.Text)
+        Assert.Equal(Color.Yellow.ToArgb(), Center(again.ImageView.Image))
+        Assert.True(again.CenterRadio.Checked)
+    End Sub
+
+    <Fact>
     Public Sub IdleForAMinute_MinimizesTheFormWhileTheOverlayIsShown()
         WriteSettings(Folder("red", Color.Red, Color.Red, Color.Red))
         Dim form = Start()

@@ -183,8 +183,7 @@ Partial Public Class SettingsStore
     End Sub
 
     ''' <summary>
-    ''' Index 0 takes the header, so items land at 1 to SettingデータSum2. Input ends a value at a
-    ''' comma too, splitting such a value into two items.
+    ''' Index 0 takes the header, so items land at 1 to SettingデータSum2.
     ''' </summary>
     Private Sub SettingDataGet()
         _loadStatus = SaveStatus.Ok
@@ -194,7 +193,7 @@ Partial Public Class SettingsStore
         SettingFreefile = FreeFile() '開いてないファイル番号を返す
 
         FileOpen(SettingFreefile, _settingsPath, OpenMode.Input) 'ファイルを読み込むモード
-        Input(SettingFreefile, SettingData1) '1 行の入力文字列を読み込んで SettingData1 変数に格納
+        SettingData1 = LineInput(SettingFreefile) '1 行の入力文字列を読み込んで SettingData1 変数に格納
         If SettingData1 <> settingファイル見本First Then
             _loadStatus = SaveStatus.FormatMismatch
         End If
@@ -206,7 +205,7 @@ Partial Public Class SettingsStore
             End If
 
             settingデータArray(SettingデータSum2) = SettingData1
-            Input(SettingFreefile, SettingData1)
+            SettingData1 = LineInput(SettingFreefile)
         End While
 
         FileClose(SettingFreefile) 'ファイルを閉じる
@@ -274,7 +273,7 @@ Partial Public Class SettingsStore
         Dim tmpSumOfDataEndLine As Integer = 0 'データー数
 
         Do While Not (EOF(SettingFF))
-            Input(SettingFF, Work) '1 行の入力文字列を読み込んで Work 変数に格納
+            Work = LineInput(SettingFF) '1 行の入力文字列を読み込んで Work 変数に格納
             tmpSumOfData = tmpSumOfData + 1
             If Work = settingファイル見本First Then Okfirst = True
             If Work = settingファイル見本End Then
