@@ -1125,8 +1125,12 @@ Public Class BigImageForm
         End Select
 
         ' Outside level 1 the Paint handler draws the image itself, so the box only needs the
-        ' small blank bitmap.
-        BigPictureBox.Image = CType(BigCGGazoBitmapS.Clone, Image)
+        ' small blank bitmap; at level 1 the box shows its own clone of ViewerBitmap.
+        If AppState.QualityLevel = 1 Then
+            BigPictureBox.Image = CType(AppState.ViewerBitmap.Clone, Image)
+        Else
+            BigPictureBox.Image = CType(BigCGGazoBitmapS.Clone, Image)
+        End If
 
         画像品質DEBUG = "画像品質 : " & AppState.QualityNames(AppState.QualityLevel)
 

@@ -102,6 +102,19 @@ Public Class BrowseTests
     End Sub
 
     <Fact>
+    Public Sub ViewerKeepsShowingThePictureWhenNormalQualityIsChosen()
+        Main.LaunchViewerCheckBox.Checked = True
+        Dim viewer = AppState.BigImageWindow
+        viewer.NormalQualityItem.PerformClick()
+        Dim box = viewer.BigPictureBox
+        Using shown As New Bitmap(box.Width, box.Height)
+            box.DrawToBitmap(shown, New Rectangle(Point.Empty, box.Size))
+            Assert.Equal(AppState.ViewerBitmap.GetPixel(50, 40), shown.GetPixel(box.Width \ 2, box.Height \ 2))
+        End Using
+        viewer.Close()
+    End Sub
+
+    <Fact>
     Public Sub ViewerPlaysAnAnimatedGif()
         Main.OpenPath(AnimatedGif(Folder, "anim.gif"))
         Field("_currentIndex") = Array.FindIndex(AppState.Entries, Function(e) e.Name = "anim.gif")
