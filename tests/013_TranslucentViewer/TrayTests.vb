@@ -243,12 +243,16 @@ Public Class TrayTests
     End Sub
 
     <Fact>
-    Public Sub ANewViewerCommandOptionGoesToTileOneWhenAcceptedAndTheFileIsTaken()
+    Public Sub ANewViewerCommandOptionGoesToTileOneWhenAcceptedAndTheFileIsTakenOnceWritten()
         Dim cmd = ViewerOptions.ViewerDataFolderDirect & "\Viewerコマンド今のOption.dat"
         Dim tick = Sub()
                        GetType(TrayOptionsForm).GetField("timer5秒開始時", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(F, Now)
                        Raise(F.Timer5秒, "Tick")
                    End Sub
+        ' A file that is made but not yet written waits for the next tick.
+        File.WriteAllText(cmd, "")
+        tick()
+        Assert.True(File.Exists(cmd))
         File.WriteAllText(cmd, "/K150/J10" & vbCrLf)
         Answer(Yes)
         tick()

@@ -1235,8 +1235,15 @@ Partial Public Class TrayOptionsForm
             Dim f一覧 As Boolean
             Dim buf As String
             Dim px As Integer = FreeFile()
-            FileOpen(px, tempコマンドオプションファイル, OpenMode.Input)
-            buf = LineInput(px)
+            ' A file that 012's Viewerコマンド設定 has made but not yet written, or still holds,
+            ' is left for the next tick.
+            Try
+                FileOpen(px, tempコマンドオプションファイル, OpenMode.Input)
+                buf = LineInput(px)
+            Catch ex As Exception
+                FileClose(px)
+                Exit Sub
+            End Try
             Dim i, j As Integer
             Dim b4 As String
             FileClose(px)
