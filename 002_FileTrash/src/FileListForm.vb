@@ -992,14 +992,14 @@ Public Class FileListForm
                 size = FileLen(fファイルパスオリジナル)
                 DisplayState.Items(SharedState.Counter).ファイルサイズ = size
                 DisplayState.Items(SharedState.Counter).ファイルサイズstr = ファイルサイズstr(size)
-                DisplayState.Items(a).階層の深さ = CountPathSeparators(f)
+                DisplayState.Items(SharedState.Counter).階層の深さ = CountPathSeparators(f)
 
                 Dim dt As DateTime
                 dt = File.GetCreationTime(fファイルパスオリジナル)
-                DisplayState.Items(a).createファイル作成日時 = 日時str(dt)
+                DisplayState.Items(SharedState.Counter).createファイル作成日時 = 日時str(dt)
 
                 dt = File.GetLastWriteTime(fファイルパスオリジナル)
-                DisplayState.Items(a).last更新日時 = 日時str(dt)
+                DisplayState.Items(SharedState.Counter).last更新日時 = 日時str(dt)
                 ' True means a file already sits at the original path. Such an entry is drawn in
                 ' blue, counted as invalid and cannot be checked.
                 If File.Exists(f) Then

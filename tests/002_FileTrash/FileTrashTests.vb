@@ -132,6 +132,25 @@ Public Class FileTrashTests
     End Sub
 
     <Fact>
+    Public Sub PickDrive_FileGoneDuringScan_ListsTheOthersWithTheirDepthAndDates()
+        MakeTrash("a.txt", "b.txt", "c.txt")
+        Dim second As String = Directory.GetFiles(Path.Combine(Drive, "ゴミ箱もどき"))(1)
+        ' The second file goes once the first is listed, before the scan reaches it.
+        Dim handler As EventHandler = Sub(s, e) If SharedState.ProgressForm.Text.StartsWith("_ファイル検索 +0 (0/") Then File.Delete(second)
+        AddHandler SharedState.ProgressForm.TextChanged, handler
+        Try
+            Dim list = OpenList()
+            Assert.Equal(2, DisplayState.Items.Length)
+            For Each i In DisplayState.Items
+                Assert.Equal(list.CountPathSeparators(i.フルパス), i.階層の深さ)
+                Assert.Equal({17, 17}, {Len(i.createファイル作成日時), Len(i.last更新日時)})   ' "yy/MM/dd HH:mm:ss"
+            Next
+        Finally
+            RemoveHandler SharedState.ProgressForm.TextChanged, handler
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ClickCheckBox_ChecksEntry_RefusesOneWhoseOriginalPlaceIsTaken()
         MakeTrash("a.txt", "taken.txt")
         File.WriteAllText(Path.Combine(Drive, "taken.txt"), "now")
