@@ -39,6 +39,8 @@ Public Class TrashRestoreForm
         Next i
         ' RestoreFromTrash strips this trailing "_", so both sides must change together.
         StrPath = folder_name & "\" & StrPath & "_"
+        ' A file trashed again from the same path replaces the older copy kept under that name.
+        If IO.File.Exists(StrPath) Then IO.File.Delete(StrPath)
         IO.File.Move(path, StrPath) 'ファイルを移動させる（リネームの場合は別名）
     End Sub
 

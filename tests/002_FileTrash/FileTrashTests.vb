@@ -279,4 +279,25 @@ Public Class FileTrashTests
         form.Close()
         Directory.Delete(Path.GetDirectoryName(kept))
     End Sub
+
+    <Fact>
+    Public Sub TrashRestoreForm_SamePathTrashedAgain_KeepsTheNewerCopy()
+        Dim form As New TrashRestoreForm
+        form.Show()
+        Directory.CreateDirectory(Drive)
+        Dim source As String = Drive.Replace("/", "\") & "\one.txt"
+        Dim kept As String = Path.Combine(Application.StartupPath, "ゴミ箱もどき", source.Replace("\", "￥") & "_")
+        Try
+            File.WriteAllText(Drive & "/one.txt", "old")
+            form.MoveToTrash(source)
+            File.WriteAllText(Drive & "/one.txt", "new")
+            form.MoveToTrash(source)
+            Assert.Equal("new", File.ReadAllText(kept))
+            Assert.False(File.Exists(Drive & "/one.txt"))
+        Finally
+            File.Delete(kept)
+            form.Close()
+            Directory.Delete(Path.GetDirectoryName(kept))
+        End Try
+    End Sub
 End Class
