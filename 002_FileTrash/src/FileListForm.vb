@@ -1481,7 +1481,8 @@ Public Class FileListForm
     ''' Maps a file name in the bin folder back to its original full path. A trailing "_" is
     ''' dropped. A full-width yen sign becomes a backslash and a full-width colon becomes ":". A
     ''' doubled full-width character stands for one literal full-width character. For example,
-    ''' "C：￥dir￥a.txt_" gives "C:\dir\a.txt", and "a￥￥b" gives "a￥b".
+    ''' "C：￥dir￥a.txt_" gives "C:\dir\a.txt", and "a￥￥b" gives "a￥b". A lone "：" between two "￥"
+    ''' is dropped: it marks a "\" followed by "\" or "￥", so "a￥：￥￥b" gives "a\￥b".
     ''' </summary>
     Public Function DecodeFileName(ByVal 元ファイル As String) As String
 
@@ -1510,6 +1511,8 @@ Public Class FileListForm
                 If s2 = "：：" Then
                     s = "："
                     i = i + 1
+                ElseIf Mid(" " + fn, i, 3) = "￥：￥" Then
+                    s = ""
                 Else
                     s = ":"
                 End If

@@ -18,7 +18,9 @@ Public Class TrashRestoreForm
     End Sub
     ''' <summary>
     ''' Folds the full path into one file name: "\" becomes "￥", ":" becomes "：", and an existing
-    ''' "￥" or "：" is doubled. Example: "C:\a\b.txt" becomes "C：￥a￥b.txt_".
+    ''' "￥" or "：" is doubled. Example: "C:\a\b.txt" becomes "C：￥a￥b.txt_". A "\" followed by "\"
+    ''' or "￥" also gets a lone "：", so "\￥" ("￥：￥￥") and "￥\" ("￥￥￥") differ; in a name written
+    ''' without it, "￥：￥" would stand for "\:\", which no Windows path holds.
     ''' </summary>
     Sub MoveToTrash(ByVal path As String)
         Dim StrPath As String = ""          'ちょっと加工した文字列
@@ -28,6 +30,7 @@ Public Class TrashRestoreForm
             StrPath_Moto = Mid(path, i, 1)
             If StrPath_Moto = "\" Then
                 StrPath_Moto = "￥"
+                If Mid(path, i + 1, 1) = "\" Or Mid(path, i + 1, 1) = "￥" Then StrPath_Moto = "￥："
             ElseIf StrPath_Moto = ":" Then
                 StrPath_Moto = "："
             ElseIf StrPath_Moto = "￥" Then
@@ -73,6 +76,8 @@ Public Class TrashRestoreForm
                 StrPath_2 = Mid((FileName & " "), i, 2)
                 If StrPath_2 = "：：" Then
                     StrPath_Moto = "：" : i += 1
+                ElseIf Mid(" " & FileName, i, 3) = "￥：￥" Then
+                    StrPath_Moto = ""   ' the mark MoveToTrash puts after a "\" that a "\" or "￥" follows
                 Else
                     StrPath_Moto = ":"
                 End If

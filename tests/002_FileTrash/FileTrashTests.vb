@@ -150,6 +150,21 @@ Public Class FileTrashTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' "a￥b.txt" is kept as "a￥￥b.txt", "d\￥x.txt" as "d￥：￥￥x.txt" (a lone "：" marks a "\"
+    ''' that a "\" or "￥" follows).
+    ''' </summary>
+    <Fact>
+    Public Sub PickDrive_ReadsYenSignsInKeptNames_AndRestoresANameThatStartsWithOne()
+        MakeTrash("a￥￥b.txt", "d/：￥￥x.txt")
+        Dim list = OpenList()
+        Assert.True(IndexOf("a￥b.txt") >= 0)
+        DisplayState.Items(IndexOf("d/￥x.txt")).チェック済 = True
+        Answer = DialogResult.Yes
+        list.RestoreAllCheckBox.Checked = True
+        Assert.Equal("d/：￥￥x.txt", File.ReadAllText(Path.Combine(Drive, "d", "￥x.txt")))
+    End Sub
+
     <Fact>
     Public Sub ClickCheckBox_ChecksEntry_RefusesOneWhoseOriginalPlaceIsTaken()
         MakeTrash("a.txt", "taken.txt")
@@ -278,6 +293,24 @@ Public Class FileTrashTests
         File.Delete(kept)
         form.Close()
         Directory.Delete(Path.GetDirectoryName(kept))
+    End Sub
+
+    <Fact>
+    Public Sub TrashRestoreForm_RestoresPathsWithASeparatorBeforeAYenSignOrASeparator()
+        Dim form As New TrashRestoreForm
+        form.Show()
+        Dim folder As String = Drive.Replace("/", "\")
+        Directory.CreateDirectory(Drive)
+        For Each name In {"￥1.txt", "a￥.txt", "2.txt"}
+            File.WriteAllText(Drive & "/" & name, name)
+        Next
+        form.MoveToTrash(folder & "\￥1.txt")
+        form.MoveToTrash(folder & "\a￥.txt")
+        form.MoveToTrash(folder & "\\2.txt")
+        form.RestoreAllFiles()
+        Assert.Equal({"￥1.txt", "a￥.txt", "2.txt"}, {"￥1.txt", "a￥.txt", "2.txt"}.Select(Function(n) If(File.Exists(Drive & "/" & n), File.ReadAllText(Drive & "/" & n), "")))
+        form.Close()
+        Directory.Delete(Path.Combine(Application.StartupPath, "ゴミ箱もどき"))
     End Sub
 
     <Fact>
