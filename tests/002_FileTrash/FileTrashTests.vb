@@ -132,6 +132,40 @@ Public Class FileTrashTests
     End Sub
 
     <Fact>
+    Public Sub PickDrive_FileGoneDuringScan_ListsTheOthersWithTheirDepthAndDates()
+        MakeTrash("a.txt", "b.txt", "c.txt")
+        Dim second As String = Directory.GetFiles(Path.Combine(Drive, "ゴミ箱もどき"))(1)
+        ' The second file goes once the first is listed, before the scan reaches it.
+        Dim handler As EventHandler = Sub(s, e) If SharedState.ProgressForm.Text.StartsWith("_ファイル検索 +0 (0/") Then File.Delete(second)
+        AddHandler SharedState.ProgressForm.TextChanged, handler
+        Try
+            Dim list = OpenList()
+            Assert.Equal(2, DisplayState.Items.Length)
+            For Each i In DisplayState.Items
+                Assert.Equal(list.CountPathSeparators(i.フルパス), i.階層の深さ)
+                Assert.Equal({17, 17}, {Len(i.createファイル作成日時), Len(i.last更新日時)})   ' "yy/MM/dd HH:mm:ss"
+            Next
+        Finally
+            RemoveHandler SharedState.ProgressForm.TextChanged, handler
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' "a￥b.txt" is kept as "a￥￥b.txt", "d\￥x.txt" as "d￥：￥￥x.txt" (a lone "：" marks a "\"
+    ''' that a "\" or "￥" follows).
+    ''' </summary>
+    <Fact>
+    Public Sub PickDrive_ReadsYenSignsInKeptNames_AndRestoresANameThatStartsWithOne()
+        MakeTrash("a￥￥b.txt", "d/：￥￥x.txt")
+        Dim list = OpenList()
+        Assert.True(IndexOf("a￥b.txt") >= 0)
+        DisplayState.Items(IndexOf("d/￥x.txt")).チェック済 = True
+        Answer = DialogResult.Yes
+        list.RestoreAllCheckBox.Checked = True
+        Assert.Equal("d/：￥￥x.txt", File.ReadAllText(Path.Combine(Drive, "d", "￥x.txt")))
+    End Sub
+
+    <Fact>
     Public Sub ClickCheckBox_ChecksEntry_RefusesOneWhoseOriginalPlaceIsTaken()
         MakeTrash("a.txt", "taken.txt")
         File.WriteAllText(Path.Combine(Drive, "taken.txt"), "now")
@@ -259,5 +293,44 @@ Public Class FileTrashTests
         File.Delete(kept)
         form.Close()
         Directory.Delete(Path.GetDirectoryName(kept))
+    End Sub
+
+    <Fact>
+    Public Sub TrashRestoreForm_RestoresPathsWithASeparatorBeforeAYenSignOrASeparator()
+        Dim form As New TrashRestoreForm
+        form.Show()
+        Dim folder As String = Drive.Replace("/", "\")
+        Directory.CreateDirectory(Drive)
+        For Each name In {"￥1.txt", "a￥.txt", "2.txt"}
+            File.WriteAllText(Drive & "/" & name, name)
+        Next
+        form.MoveToTrash(folder & "\￥1.txt")
+        form.MoveToTrash(folder & "\a￥.txt")
+        form.MoveToTrash(folder & "\\2.txt")
+        form.RestoreAllFiles()
+        Assert.Equal({"￥1.txt", "a￥.txt", "2.txt"}, {"￥1.txt", "a￥.txt", "2.txt"}.Select(Function(n) If(File.Exists(Drive & "/" & n), File.ReadAllText(Drive & "/" & n), "")))
+        form.Close()
+        Directory.Delete(Path.Combine(Application.StartupPath, "ゴミ箱もどき"))
+    End Sub
+
+    <Fact>
+    Public Sub TrashRestoreForm_SamePathTrashedAgain_KeepsTheNewerCopy()
+        Dim form As New TrashRestoreForm
+        form.Show()
+        Directory.CreateDirectory(Drive)
+        Dim source As String = Drive.Replace("/", "\") & "\one.txt"
+        Dim kept As String = Path.Combine(Application.StartupPath, "ゴミ箱もどき", source.Replace("\", "￥") & "_")
+        Try
+            File.WriteAllText(Drive & "/one.txt", "old")
+            form.MoveToTrash(source)
+            File.WriteAllText(Drive & "/one.txt", "new")
+            form.MoveToTrash(source)
+            Assert.Equal("new", File.ReadAllText(kept))
+            Assert.False(File.Exists(Drive & "/one.txt"))
+        Finally
+            File.Delete(kept)
+            form.Close()
+            Directory.Delete(Path.GetDirectoryName(kept))
+        End Try
     End Sub
 End Class
