@@ -417,6 +417,7 @@ WaitLoop:
 
             If chr = "\" Then
                 chr = "￥"
+                If Mid(filePath, i + 1, 1) = "\" Or Mid(filePath, i + 1, 1) = "￥" Then chr = "￥："
             ElseIf chr = ":" Then
 
                 chr = "："
@@ -463,9 +464,11 @@ WaitLoop:
 
             ' Encodes the full source path into one file name: "\" becomes "￥", ":" becomes "：",
             ' and an existing "￥" or "：" is doubled. For example, "E:\a\b.txt" becomes
-            ' "E：￥a￥b.txt_".
+            ' "E：￥a￥b.txt_". A "\" followed by "\" or "￥" also gets a lone "：", so "\￥"
+            ' ("￥：￥￥") and "￥\" ("￥￥￥") differ.
             If chr = "\" Then
                 chr = "￥"
+                If Mid(filePath, i + 1, 1) = "\" Or Mid(filePath, i + 1, 1) = "￥" Then chr = "￥："
 
             ElseIf chr = ":" Then
 
@@ -544,6 +547,8 @@ WaitLoop:
                 If pair = "：：" Then
                     chr = "："
                     i = i + 1
+                ElseIf Mid(" " & storedName, i, 3) = "￥：￥" Then
+                    chr = ""   ' the mark the trash puts after a "\" that a "\" or "￥" follows
                 Else
                     chr = ":"
                 End If
