@@ -437,17 +437,17 @@ Public Class CursorTracker
 
 
         Dim curtim As DateTime = Now()
-        Dim ltim As Single
-        Dim currenttime As Single
+        Dim ltim As Double
+        Dim currenttime As Double
         ' Seconds since the start of the month; at a month change the difference goes negative and
         ' is clamped below.
-        currenttime = CSng((((curtim.Day * 24 + curtim.Hour) * 60 + curtim.Minute) * 60 + _
+        currenttime = CDbl((((curtim.Day * 24 + curtim.Hour) * 60 + curtim.Minute) * 60 + _
                      curtim.Second) + curtim.Millisecond / 1000)
         ' Initialised once, one second ahead, so the first call's step is clamped to 0.001 s.
-        Static lastTime As Single = currenttime + 1.0F
+        Static lastTime As Double = currenttime + 1.0
         ltim = currenttime - lastTime
         If ltim <= 0.001 Then
-            ltim = 0.001F
+            ltim = 0.001
         End If
         lastTime = currenttime
 
