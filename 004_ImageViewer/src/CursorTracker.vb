@@ -506,7 +506,8 @@ Public Class CursorTracker
                     shiftHeld = False
                 End If
             End If
-
+        Else
+            shiftHeld = False
         End If
 
 
