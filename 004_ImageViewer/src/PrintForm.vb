@@ -743,10 +743,11 @@ Public Class PrintForm
         Dim stri_name As String : stri_name = System.IO.Path.GetFileNameWithoutExtension(ViewerState.FilePath)
         Dim stri As String = System.IO.Path.GetExtension(ViewerState.FilePath)
 
-        Dim lo As Integer = 1
+        Dim lo As Integer = Len(stri_name)
 
         ' Names of 10 or more characters are cut to the longest prefix whose text plus "～" stays
-        ' under 70% of the preview width. Setting i to 100000 ends the loop.
+        ' under 70% of the preview width; a name that fits stays whole. Setting i to 100000 ends
+        ' the loop.
         If Len(stri_name) >= 10 Then
 
             For i As Integer = 1 To Len(stri_name)
@@ -760,7 +761,7 @@ Public Class PrintForm
 
             Next
 
-            stri_name = Mid(stri_name, 1, lo) + "～"
+            If lo < Len(stri_name) Then stri_name = Mid(stri_name, 1, lo) + "～"
         End If
         stri_name = stri_name + stri
 

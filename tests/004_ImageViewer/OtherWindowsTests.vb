@@ -378,4 +378,15 @@ Public Class OtherWindowsTests
         Assert.Contains("TimeSignalForm", signal.Report()("forms"))
     End Sub
 
+#Region "Print preview's file name"
+
+    <Fact>
+    Public Sub APrintNameOfTenOrMoreCharactersThatFitsIsShownWhole()
+        ' "holidayphoto" (12 characters) with its "～" takes well under 70% of the 205 px preview.
+        Dim run As New ViewerRun(Q(Folder.Picture(Pictures & "/holidayphoto.png", 320, 240, Color.Red, Color.Blue)), "wait;do:ViewerWindowInstance.ZoomOutItem;sleep:3;read:HistoryInstance.表示ファイル名" & Quit)
+        Assert.Equal("holidayphoto.png", Value(run, "HistoryInstance.表示ファイル名"))
+    End Sub
+
+#End Region
+
 End Class
