@@ -31,13 +31,15 @@ Partial Public Class ImageBrowserForm
         Dim canvasW, canvasH As Integer
         canvasW = 533 / DisplayScale
         canvasH = ptYr / DisplayScale
-        ' abu is always True here, so a new bitmap is created on every call. Its size fixes the
-        ' frame, icon and centre-text positions. Example: DisplayScale 2 gives 266 by 272 when
-        ' ptYr is 544.
+        ' abu is always True here, so a new bitmap is created on every call and the one it
+        ' replaces is disposed. Its size fixes the frame, icon and centre-text positions. Example:
+        ' DisplayScale 2 gives 266 by 272 when ptYr is 544.
         Dim abu As Boolean = 1
         If abu Then
             abu = False
+            Dim oldCanvas As Bitmap = _canvasBitmap
             _canvasBitmap = New Bitmap(canvasW, canvasH)
+            oldCanvas.Dispose()
         End If
         If ViewerState.IsExportConfirmed Then
             ' The same gray fill runs again at the end, so while export is confirmed the canvas
