@@ -32,12 +32,12 @@ Partial Public Class ViewerForm
         For i = 0 To values.Length - 1 Step 4
 
             Dim tmp As Integer
-            ' Only the first byte of each pixel is inverted and copied to all three colour bytes,
-            ' so the result is grey. Alpha is untouched. Example: 200 becomes 55 in every channel.
+            ' Each of the three colour bytes is inverted; alpha is untouched. Example: red
+            ' (255, 0, 0) becomes cyan (0, 255, 255).
             tmp = 255 - values(i)
             values(i) = CType(tmp, Byte)
-            values(i + 1) = CType(tmp, Byte)
-            values(i + 2) = CType(tmp, Byte)
+            values(i + 1) = CType(255 - values(i + 1), Byte)
+            values(i + 2) = CType(255 - values(i + 2), Byte)
         Next
         Marshal.Copy(values, 0, scan0, compCount)
         as1.UnlockBits(data1)
