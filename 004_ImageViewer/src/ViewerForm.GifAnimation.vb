@@ -197,10 +197,10 @@ ritn:
                 ' 3723004.
                 nt = dt.Millisecond + dt.Second * 1000 + dt.Minute * 60 * 1000 + dt.Hour * 3600 * 1000
                 nt2 = _lastAccessed.Millisecond + _lastAccessed.Second * 1000 + _lastAccessed.Minute * 60 * 1000 + _lastAccessed.Hour * 3600 * 1000
-                ' When the reading goes backwards, 60000 is taken off the earlier one so a drop of
-                ' less than a minute still gives a positive gap.
+                ' When the reading goes backwards (the clock passed midnight), a day is taken off
+                ' the earlier one so the gap is still the time since then.
                 If nt < nt2 Then
-                    nt2 = nt2 - 60000
+                    nt2 = nt2 - 86400000
                 End If
                 pt = nt - nt2
                 LastFrameMs = pt                                              'アニメーション表示時間台帳加算
@@ -231,7 +231,7 @@ ritn:
             ktk = Now.Millisecond + Now.Second * 1000 + Now.Minute * 60 * 1000 + Now.Hour * 3600 * 1000
 
             If _staticStartMs > ktk Then                                  'Fpsタイマー調整
-                _staticStartMs = _staticStartMs - 60000
+                _staticStartMs = _staticStartMs - 86400000
             End If
             delta = ktk - _staticStartMs
             ' Capping the gap at 2 s keeps a long pause from skipping a burst of frames on resume.
@@ -389,7 +389,7 @@ org:
         ft = dt.Millisecond + dt.Second * 1000 + dt.Minute * 60 * 1000 + dt.Hour * 3600 * 1000              'gifアニメーション時間
         ft2 = _lastAccessed.Millisecond + _lastAccessed.Second * 1000 + _lastAccessed.Minute * 60 * 1000 + _lastAccessed.Hour * 3600 * 1000
         If ft > ft2 Then
-            ft = ft - 60000
+            ft = ft - 86400000
         End If
         ' Render time of this frame, from dt to _lastAccessed, capped at 2000 ms.
         fpt = ft2 - ft
