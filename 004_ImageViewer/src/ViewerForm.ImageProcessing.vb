@@ -199,7 +199,7 @@ Partial Public Class ViewerForm
 
                     stmp = VB.Mid(ShortcutArguments, Len(ShortcutArguments), 1)
                     If stmp = igoru Then
-                        For iii = Len(ShortcutArguments) To Len(ShortcutArguments) - 7
+                        For iii = Len(ShortcutArguments) To Len(ShortcutArguments) - 7 Step -1
                             stmp = VB.Mid(ShortcutArguments, iii, 1)
                             If stmp = "." Then
                                 pos_s = False
