@@ -80,7 +80,8 @@ Partial Public Class ViewerForm
         Do While (True)
             ' The first try uses the bare name, then appends 2, 3 and so on: "cat.gif" becomes
             ' "cat2.gif" if "cat.gif" is already in the Gif folder. A failed copy waits 200 ms and
-            ' moves on to the next number.
+            ' moves on to the next number; one that left no file there (the picture is gone or the
+            ' folder takes no files) fails under any name, so the picture is not played.
             np = cn & "\" & fn & fcntstr & ext                                  'ファイル名に数字追加( 1.gif, 12.gif）
             If IO.File.Exists(np) = True Then
                 fcnt += 1
@@ -89,6 +90,7 @@ Partial Public Class ViewerForm
                 Try
                     FileCopy(filePath, np)                                      'Gifファイルコピー
                 Catch ex As Exception
+                    If IO.File.Exists(np) = False Then IsBusy = False : GoTo ritn
                     Thread.Sleep(200)
                     fcnt += 1
                     fcntstr = fcnt.ToString
