@@ -371,7 +371,8 @@ h1:
         smp3 = New Font(smp1.Name, smp1.Size * 2)
         MenuItem362.Font = smp3
         MenuItem372.Font = smp3
-        MenuItem442.Width = MenuItem442.Width * 2
+        ' Twice the width its text needs, not twice the width that a previous call left.
+        MenuItem442.Width = MenuItem442.GetPreferredSize(Size.Empty).Width * 2
         _isRefreshing = False
         _fontChanged = False
 
