@@ -528,7 +528,11 @@ Partial Public Class MainForm2
             ViewerState.ZoomY = ViewerState.ReplaceCount - ViewerState.PanY - 16.0F
             RedrawView()
         End If
-        Process.Start(appPath, """" & ViewerState.FilePath & """")
+        Try
+            Process.Start(appPath, """" & ViewerState.FilePath & """")
+        Catch ex As Exception
+            CanvasController.ReportResult(1)
+        End Try
         Me.Enabled = True
     End Sub
 
