@@ -394,6 +394,7 @@ lp2:
         Dim myBitmap As Bitmap  'ビットマップ作成
 
         Dim cropRect As New Rectangle(ox, oy, tx - ox, ty - oy)
+        Dim cnt As Int32 = 50
 lp1:
         Try
 
@@ -402,8 +403,8 @@ lp1:
             myBitmap = ViewerState.ImageDisabled.Clone(cropRect, PixelFormat.Format32bppArgb)
 
         Catch ex As Exception
-            ' This uses the same shrink rule as CropAndSave but has no attempt counter, so the
-            ' loop is left only when Clone succeeds.
+            ' This uses the same shrink rule and attempt counter as CropAndSave. After 50 failures
+            ' nothing is saved, an alert sounds and cropping goes on.
             tx = tx - 1
             If ox = tx Then
                 tx = tx + 1
@@ -413,6 +414,11 @@ lp1:
                 ty = ty + 1
             End If
 
+            cnt = cnt - 1
+            If cnt <= 0 Then
+                App.Settings.Core.Imaging2.CanvasController.ReportResult(1)
+                Exit Sub
+            End If
             GoTo lp1
         End Try
 
