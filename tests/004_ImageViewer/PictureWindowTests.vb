@@ -990,3 +990,56 @@ Public Class MiscTests
 End Class
 
 #End Region
+
+#Region "A tool that does not start, and a crop frame beyond the picture"
+
+Public Class FailingStepsRun
+    Inherits PictureRun
+    Public ReadOnly Detail As ViewerRun
+
+    Public Sub New()
+        ' ファイル詳細情報表示.exe stands beside the viewer (so 詳細 is offered) but is an empty file,
+        ' which does not start.
+        Dim tool = Path.Combine(ViewerRun.Beside, "ファイル詳細情報表示.exe")
+        Dim kept = File.Exists(tool)
+        If kept Then File.Move(tool, tool & ".kept")
+        File.WriteAllBytes(tool, {})
+        Try
+            Detail = New ViewerRun(Q(A()), "wait;open;click:Layer.MenuItem18;sleep:2;mark:detail;get:Layer.Enabled;click:Layer.RotateRightItem", WithDesktop())
+        Finally
+            File.Delete(tool)
+            If kept Then File.Move(tool & ".kept", tool)
+        End Try
+        ' The frame's corners as a capture leaves them (taken as they are), beyond the picture.
+        Start(Q(A()), "open", "click:Layer.MenuItem012", "sleep:1", "open", "click:Layer.MenuItem622", "sleep:2",
+            "put:ViewerWindowInstance.IsSuspended=True", "put:ViewerWindowInstance.SelectionLeft=3000", "put:ViewerWindowInstance.SelectionRight=3200",
+            "put:ViewerWindowInstance.SelectionTop=3000", "put:ViewerWindowInstance.SelectionBottom=3200",
+            "click:Layer.K切り抜いて保存ToolStripMenuItem", "sleep:2", "mark:beyond", "get:Layer.PictureBoxScreen.ContextMenuStrip.Name",
+            "click:Layer.K切り抜きをやめるToolStripMenuItem")
+    End Sub
+End Class
+
+Public Class FailingStepsTests
+    Implements IClassFixture(Of FailingStepsRun)
+    Private ReadOnly R As FailingStepsRun
+
+    Public Sub New(ByVal run As FailingStepsRun)
+        R = run
+    End Sub
+
+    <Fact>
+    Public Sub ADetailToolThatDoesNotStartLeavesThePictureWindowEnabled()
+        Dim detail = R.Detail.Reports().First(Function(r) r.ContainsKey("mark") AndAlso r("mark") = "detail")
+        Assert.Equal("True", detail("Layer.Enabled"))
+    End Sub
+
+    <Fact>
+    Public Sub CropAndSaveGivesUpOnAFrameBeyondThePicture()
+        ' The viewer answers again (it does not hang), saves nothing and stays cropping.
+        Assert.Equal("ContextMenuStrip切り抜き", R.At("beyond")("Layer.PictureBoxScreen.ContextMenuStrip.Name"))
+        Assert.False(Directory.Exists(R.Run.Home & "/Pictures/Viewer保存/切り抜き"))
+        Assert.True(R.Run.ExitedByItself)
+    End Sub
+End Class
+
+#End Region
