@@ -38,6 +38,26 @@ Public Class OtherWindowsTests
 
     Private Const Quit As String = ";raise:ExitMenuItem"
 
+    ''' <summary>
+    ''' Four frames (red, green, blue, yellow) of 0.5 s each.
+    ''' </summary>
+    Private Function FourFrames() As String
+        Dim gif = Pictures & "/four.gif"
+        File.WriteAllBytes(gif, Convert.FromBase64String("R0lGODlhKAAeAPAAAP8AAAAAACH5BAAyAAAAIf8LTkVUU0NBUEUyLjADAQAAACwAAAAAKAAeAAACIYSPqcvtD6OctNqLs968+w+G4kiW5omm6sq27gvH8kxzBQAh+QQAMgAAACwAAAAAKAAeAIAA/wAAAAACIYSPqcvtD6OctNqLs968+w+G4kiW5omm6sq27gvH8kxzBQAh+QQAMgAAACwAAAAAKAAeAIAAAP8AAAACIYSPqcvtD6OctNqLs968+w+G4kiW5omm6sq27gvH8kxzBQAh+QQAMgAAACwAAAAAKAAeAID//wAAAAACIYSPqcvtD6OctNqLs968+w+G4kiW5omm6sq27gvH8kxzBQA7"))
+        Return gif
+    End Function
+
+    ''' <summary>
+    ''' A home whose trajectory folder holds the editor's "#2左右.dat" as 軌跡1.
+    ''' </summary>
+    Private Function TrajectoryHome() As String
+        Dim home = Folder.Make()
+        Dim tracks = home & "/.config/Galrero/Viewer軌跡"
+        Directory.CreateDirectory(tracks)
+        File.Copy(Path.Combine(ViewerRun.Beside, "軌跡Data", "#2左右.dat"), tracks & "/軌跡1.dat")
+        Return home
+    End Function
+
     <Fact>
     Public Sub TheCircleListShowsTheFolderAndTheChosenPictureGoesToTheViewer()
         ' 一覧円陣表示, then a click on the third circle (c.png, left of the wheel), then 一覧円陣を閉じる.
@@ -238,9 +258,7 @@ Public Class OtherWindowsTests
 
     <Fact>
     Public Sub AGifPlaysAtItsDelayAndTheGifWindowDoublesItSkipsFramesAndOnlyHidesOnClose()
-        ' Four frames (red, green, blue, yellow) of 0.5 s each.
-        Dim gif = Pictures & "/four.gif"
-        File.WriteAllBytes(gif, Convert.FromBase64String("R0lGODlhKAAeAPAAAP8AAAAAACH5BAAyAAAAIf8LTkVUU0NBUEUyLjADAQAAACwAAAAAKAAeAAACIYSPqcvtD6OctNqLs968+w+G4kiW5omm6sq27gvH8kxzBQAh+QQAMgAAACwAAAAAKAAeAIAA/wAAAAACIYSPqcvtD6OctNqLs968+w+G4kiW5omm6sq27gvH8kxzBQAh+QQAMgAAACwAAAAAKAAeAIAAAP8AAAACIYSPqcvtD6OctNqLs968+w+G4kiW5omm6sq27gvH8kxzBQAh+QQAMgAAACwAAAAAKAAeAID//wAAAAACIYSPqcvtD6OctNqLs968+w+G4kiW5omm6sq27gvH8kxzBQA7"))
+        Dim gif = FourFrames()
         Dim run As New ViewerRun(Q(gif), "wait;mark:Normal;sleep:5;do:ViewerWindowInstance.MenuItem102;sleep:2;read:LoaderInstance.Visible;do:LoaderInstance.Speed2xRadio;sleep:1;mark:Fast;sleep:5;" &
             "read:LoaderInstance.FrameCountLabel.Text;do:LoaderInstance.FrameSkipCheckBox;sleep:1;read:LoaderInstance.FrameCountLabel.Text;close:AnimationSettingsForm;sleep:1;read:LoaderInstance.Visible;read:LoaderInstance.IsDisposed" & Quit, wait:=False)
         Dim normal = Frames(run, "Normal")
@@ -256,6 +274,18 @@ Public Class OtherWindowsTests
         Assert.Matches("^\(\d+\)[1-4]/4$", Value(run, "LoaderInstance.FrameCountLabel.Text", 1))
         Assert.Equal("False", Value(run, "LoaderInstance.Visible", 1))
         Assert.Equal("False", Value(run, "LoaderInstance.IsDisposed"))
+    End Sub
+
+    <Fact>
+    Public Sub AGifIsShownWhenTheDataFolderTakesNoCopyOfIt()
+        Dim home = Folder.Make()
+        Dim data = home & "/.config/Galrero/半透明Viewer_"
+        Directory.CreateDirectory(data)
+        ' The Gif folder, where the viewer copies a GIF to play it, on a file system that takes no files.
+        Process.Start("ln", "-s /proc " & Q(data & "/Gif")).WaitForExit()
+        Dim run As New ViewerRun(Q(FourFrames()), "wait;report;click:ExitMenuItem", home)
+        Assert.True(run.ExitedByItself)
+        Assert.Equal("40x30", run.Report()("picture"))
     End Sub
 
     ''' <summary>
@@ -348,14 +378,22 @@ Public Class OtherWindowsTests
 
     <Fact>
     Public Sub ATrajectoryOfTheEditorMovesThePicture()
-        Dim home = Folder.Make()
-        Dim tracks = home & "/.config/Galrero/Viewer軌跡"
-        Directory.CreateDirectory(tracks)
-        File.Copy(Path.Combine(ViewerRun.Beside, "軌跡Data", "#2左右.dat"), tracks & "/軌跡1.dat")
+        Dim home = TrajectoryHome()
         Dim run As New ViewerRun(Q(FourPictures()) & " /軌跡1", "wait;read:PasteDepth;read:ZoomX;sleep:1;read:ZoomX;sleep:1;read:ZoomX" & Quit, home)
         Assert.Equal("1", Value(run, "PasteDepth"))
         ' Left and right across the screen: the picture stands somewhere else each second.
         Assert.Equal(3, Values(run, "ZoomX").Distinct().Count())
+    End Sub
+
+    <Fact>
+    Public Sub AGifOnATrajectoryPlaysOnOnceTheClockHasPassedMidnight()
+        Dim home = TrajectoryHome()
+        ' The last frame was drawn just before midnight, and the clock now reads the next day.
+        Dim beforeMidnight = Date.Today.AddMilliseconds(-100).ToString("yyyy-MM-ddTHH:mm:ss.fff")
+        Dim run As New ViewerRun(Q(FourFrames()) & " /軌跡1", "wait;put:Imaging2.CanvasController._lastAccessed=" & beforeMidnight &
+            String.Concat(Enumerable.Repeat(";read:CursorHeight", 8)) & Quit, home)
+        Assert.Equal(8, Values(run, "CursorHeight").Count)
+        Assert.True(Values(run, "CursorHeight").Distinct().Count() > 1, String.Join(",", Values(run, "CursorHeight")))
     End Sub
 
     <Fact>

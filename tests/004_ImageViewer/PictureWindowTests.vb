@@ -693,14 +693,10 @@ End Class
 
 #End Region
 
-#Region "The start form's picture jobs: reversed mask bar, GIF copy and timing, a shortcut in a folder"
+#Region "The start form's picture jobs: reversed mask bar, a shortcut in a folder"
 
 Public Class StartFormPictureJobTests
     Private ReadOnly Pictures As String = Folder.Make()
-
-    Private Shared Function Read(ByVal run As ViewerRun, ByVal key As String) As String()
-        Return Directory.GetFiles(run.ReportFolder, "*.txt").SelectMany(Function(f) File.ReadAllLines(f)).Where(Function(l) l.StartsWith(key & "=")).Select(Function(l) l.Substring(key.Length + 1)).ToArray()
-    End Function
 
     <Fact>
     Public Sub TheReversedMaskBarShowsAColourMaskAsItsNegative()
@@ -715,41 +711,6 @@ Public Class StartFormPictureJobTests
         End Using
     End Sub
 
-    ''' <summary>
-    ''' Four frames (red, green, blue, yellow) of 0.5 s each.
-    ''' </summary>
-    Private Function FourFrames() As String
-        Dim gif = Pictures & "/four.gif"
-        File.WriteAllBytes(gif, Convert.FromBase64String("R0lGODlhKAAeAPAAAP8AAAAAACH5BAAyAAAAIf8LTkVUU0NBUEUyLjADAQAAACwAAAAAKAAeAAACIYSPqcvtD6OctNqLs968+w+G4kiW5omm6sq27gvH8kxzBQAh+QQAMgAAACwAAAAAKAAeAIAA/wAAAAACIYSPqcvtD6OctNqLs968+w+G4kiW5omm6sq27gvH8kxzBQAh+QQAMgAAACwAAAAAKAAeAIAAAP8AAAACIYSPqcvtD6OctNqLs968+w+G4kiW5omm6sq27gvH8kxzBQAh+QQAMgAAACwAAAAAKAAeAID//wAAAAACIYSPqcvtD6OctNqLs968+w+G4kiW5omm6sq27gvH8kxzBQA7"))
-        Return gif
-    End Function
-
-    <Fact>
-    Public Sub AGifOnATrajectoryPlaysOnOnceTheClockHasPassedMidnight()
-        Dim home = Folder.Make()
-        Dim tracks = home & "/.config/Galrero/Viewer軌跡"
-        Directory.CreateDirectory(tracks)
-        File.Copy(Path.Combine(ViewerRun.Beside, "軌跡Data", "#2左右.dat"), tracks & "/軌跡1.dat")
-        ' The last frame was drawn just before midnight, and the clock now reads the next day.
-        Dim beforeMidnight = Date.Today.AddMilliseconds(-100).ToString("yyyy-MM-ddTHH:mm:ss.fff")
-        Dim run As New ViewerRun(Q(FourFrames()) & " /軌跡1", "wait;put:Imaging2.CanvasController._lastAccessed=" & beforeMidnight &
-            String.Concat(Enumerable.Repeat(";read:CursorHeight", 8)) & ";raise:ExitMenuItem", home)
-        Assert.Equal(8, Read(run, "CursorHeight").Length)
-        Assert.True(Read(run, "CursorHeight").Distinct().Count() > 1, String.Join(",", Read(run, "CursorHeight")))
-    End Sub
-
-    <Fact>
-    Public Sub AGifIsShownWhenTheDataFolderTakesNoCopyOfIt()
-        Dim home = Folder.Make()
-        Dim data = home & "/.config/Galrero/半透明Viewer_"
-        Directory.CreateDirectory(data)
-        ' The Gif folder, where the viewer copies a GIF to play it, on a file system that takes no files.
-        Process.Start("ln", "-s /proc " & Q(data & "/Gif")).WaitForExit()
-        Dim run As New ViewerRun(Q(FourFrames()), "wait;report;click:ExitMenuItem", home)
-        Assert.True(run.ExitedByItself)
-        Assert.Equal("40x30", run.Report()("picture"))
-    End Sub
-
     <Fact>
     Public Sub AFolderWithAViewerShortcutThatQuotesThePictureLastShowsThatPicture()
         Dim picture = Folder.Picture(Pictures & "/a.png", 320, 240, Color.Red, Color.Blue)
@@ -758,7 +719,7 @@ Public Class StartFormPictureJobTests
         File.WriteAllText(links & "/a.lnk", "[WScript.Shell shortcut]" & vbLf & "TargetPath=" & ViewerRun.Beside & "/半透明Viewer2.exe" & vbLf &
             "Arguments=/K50 ""/T"" " & Q(picture) & vbLf)
         Dim run As New ViewerRun(Q(links), "wait;report;click:ExitMenuItem")
-        Assert.Empty(Read(run, "message"))
+        Assert.Empty(PictureRun.MessagesOf(run))
         Assert.Equal(picture, run.Report()("file"))
     End Sub
 End Class
