@@ -37,7 +37,9 @@ Public Class OverlayPanel
     End Sub
 
     Private Sub TakeRequest(ByVal sender As Object, ByVal e As EventArgs) Handles RequestTimer.Tick
-        If _taking Then Exit Sub
+        ' A restore of the thumbnail that its slide tick has not yet taken (the tray's 設定画面を開く
+        ' makes one) goes first: the settings screen locks the display mode while it is open.
+        If _taking OrElse ViewerState.CanvasInstance.WindowState = FormWindowState.Normal Then Exit Sub
         Dim viewer As MainForm2 = ViewerState.ViewerWindowInstance
         _taking = True
         Try
