@@ -114,9 +114,13 @@ Module Program
     Private Function IsReady() As Boolean
         If (Now - Started).TotalSeconds < 3 OrElse ViewerState.IsStartupShown Then Return False
         ' The start has read everything once _exitRequested is set; a start that skips that
-        ' reading (a see-through start) is taken as ready once a picture window has stood 10 s.
+        ' reading (a see-through start) is taken as ready once a picture window has stood 10 s,
+        ' the start form's Load has returned and no reading runs. On a busy machine a reading
+        ' start is still in one of them then: this clock ticks in the Load's DoEvents, and
+        ' ReadWorker reads after the Load.
         Dim finished = GetType(ViewerForm).GetField("_exitRequested", BindingFlags.Instance Or BindingFlags.NonPublic)
         If CBool(finished.GetValue(Viewer)) Then Return True
+        If Viewer.ReadWorker.IsBusy OrElse New StackTrace().GetFrames().Any(Function(f) f.GetMethod().DeclaringType Is GetType(ViewerForm) AndAlso f.GetMethod().Name = "OnStartup") Then Return False
         Return (Now - Started).TotalSeconds >= 10 AndAlso (ViewerState.ViewerWindowInstance.Visible OrElse ViewerState.SecondViewerInstance.Visible)
     End Function
 
