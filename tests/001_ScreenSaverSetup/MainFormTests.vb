@@ -43,7 +43,7 @@ Public Class MainFormTests
         AddHandler timer.Tick, Sub()
                                    timer.Stop()
                                    Dim dialog = Application.OpenForms(Application.OpenForms.Count - 1)
-                                   If dialog.AcceptButton IsNot Nothing Then dialog.AcceptButton.PerformClick()
+                                   If dialog.AcceptButton IsNot Nothing Then AnswerWithThumbnailsHeld(dialog, Sub() dialog.AcceptButton.PerformClick())
                                End Sub
         timer.Start()
         Return timer

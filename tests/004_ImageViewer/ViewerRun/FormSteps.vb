@@ -41,7 +41,7 @@ Friend Module FormSteps
                 ' The open file dialog takes the name given (or the one it offers) and is accepted.
                 For Each dialog In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().Name = "DialogForm").ToList()
                     If arg <> "" Then dialog.Controls.OfType(Of ComboBox)().First(Function(c) c.Text.EndsWith(Path.GetExtension(arg)) AndAlso Not c.Text.Contains("*")).Text = arg
-                    CType(dialog.AcceptButton, Button).PerformClick()
+                    AnswerWithThumbnailsHeld(dialog, Sub() CType(dialog.AcceptButton, Button).PerformClick())
                 Next
         End Select
     End Sub

@@ -396,7 +396,8 @@ Module Program
     End Sub
 
     ''' <summary>
-    ''' A file dialog (Mono's DialogForm) that is open takes the next file a choose step gave.
+    ''' A file dialog (Mono's DialogForm) that is open takes the next file a choose step gave,
+    ''' answered with its thumbnail maker held (MonoFileDialog.vb).
     ''' </summary>
     Private Sub CheckFileDialog()
         If Choices.Count = 0 Then Exit Sub
@@ -413,7 +414,7 @@ Module Program
         ' The file name box is the one that can be typed into.
         Dim box = boxes.First(Function(b) b.DropDownStyle = ComboBoxStyle.DropDown)
         box.Text = Choices.Dequeue()
-        dialog.BeginInvoke(New Action(Sub() CType(dialog.AcceptButton, Button).PerformClick()))
+        dialog.BeginInvoke(New Action(Sub() AnswerWithThumbnailsHeld(dialog, Sub() CType(dialog.AcceptButton, Button).PerformClick())))
     End Sub
 
     Private Sub CheckMessage()
