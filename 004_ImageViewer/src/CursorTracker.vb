@@ -260,6 +260,7 @@ Public Class CursorTracker
                 tx = 0
             End If
         Catch ex As Exception
+            strokImg.Dispose() : marimg.Dispose()
             re = rImg
             Return re
         End Try
@@ -293,6 +294,7 @@ Public Class CursorTracker
         ImageAttr.SetColorKey(KeyColor, KeyColor)
         cm = New System.Drawing.Imaging.ColorMatrix()
 
+        g.Dispose()
         g = Graphics.FromImage(strokImg)
         g.DrawImage(bg, ra, 0, 0, bg.Width, bg.Height, GraphicsUnit.Pixel, ImageAttr)
 
@@ -300,6 +302,7 @@ Public Class CursorTracker
         Dim bg2 As Bitmap
         bg2 = New Bitmap(rImg.Width, rImg.Height)
         'ImageオブジェクトのGraphicsオブジェクトを作成する
+        g.Dispose()
         g = Graphics.FromImage(bg2)
         'Bitmapオブジェクトに描画する
 
@@ -317,6 +320,7 @@ Public Class CursorTracker
         ImageAttr2.SetColorKey(KeyColor, KeyColor)
         cm2 = New System.Drawing.Imaging.ColorMatrix()
 
+        g.Dispose()
         g = Graphics.FromImage(marimg)
         g.DrawImage(bg2, ra2, 0, 0, bg2.Width, bg2.Height, GraphicsUnit.Pixel, ImageAttr2)
 
@@ -326,6 +330,7 @@ Public Class CursorTracker
         Dim bg3 As Bitmap
         bg3 = New Bitmap(rImg.Width, rImg.Height)
         'ImageオブジェクトのGraphicsオブジェクトを作成する
+        g.Dispose()
         g = Graphics.FromImage(bg3)
         'Bitmapオブジェクトに描画する
 
@@ -348,6 +353,8 @@ Public Class CursorTracker
         ImageAttr3.SetColorMatrix(cm3)
         g.DrawImage(marimg, ra3, 0, 0, rImg.Width, rImg.Height, GraphicsUnit.Pixel, ImageAttr3)
 
+        g.Dispose() : bg.Dispose() : bg2.Dispose() : strokImg.Dispose() : marimg.Dispose()
+        ImageAttr.Dispose() : ImageAttr2.Dispose() : ImageAttr3.Dispose()
         Return bg3
 
     End Function

@@ -791,6 +791,7 @@ X0:
                     Tags = "GIF動画 " & sec & " 秒"
                 End If
             End If
+            objImg.Dispose()
         End If
     End Sub
 

@@ -670,6 +670,7 @@ ShowAndRestart:
     ''' </summary>
     Private Sub CropToSquare(ByRef image As Bitmap)
         Dim source As Bitmap = image.Clone
+        image.Dispose()
         If source.Width >= source.Height Then
             image = New Bitmap(source.Height, source.Height)
             Dim canvas As Graphics = Graphics.FromImage(image)

@@ -105,7 +105,8 @@ Partial Public Class ViewerForm
 
         Try
             ' From here on frames are read from the copy, and the frame count is checked again on
-            ' it.
+            ' it. The image read from the user's file is let go first.
+            CursorBitmap.Dispose()
             CursorBitmap = Image.FromFile(np)
         Catch ex As Exception
             IsBusy = False
@@ -298,6 +299,7 @@ org:
         Try
             CursorBitmap.SelectActiveFrame(_frameDimension, CursorHeight)
         Catch ex As Exception
+            frameGraphics.Dispose() : frameImage.Dispose()
             GoTo ritn
         End Try
 
@@ -334,6 +336,7 @@ org:
 
 
         frameGraphics.DrawImage(CursorBitmap, 0, 0, CursorBitmap.Width, CursorBitmap.Height)
+        frameGraphics.Dispose()
 
         'フレーム数表示
         If IsCursorCaptured = True Then
@@ -360,7 +363,9 @@ org:
         End If
 
         If IsToolHidden = True Or SelectedStarIndex = 3 Then
+            Dim unmasked As Bitmap = frameImage
             frameImage = ConverterInstance.ApplyMask(frameImage, AlphaMax, ActionCount)           'フォトレタッチ
+            If frameImage IsNot unmasked Then unmasked.Dispose()
         End If
 
 
@@ -447,6 +452,7 @@ org:
                 rc = New Rectangle(0, 0, ImageHover.Width, ImageHover.Height)
                 frameGraphics.DrawImage(_overlayImage, rc, 0, 0, ImageHover.Width, ImageHover.Height,
                           GraphicsUnit.Pixel, ia)
+                frameGraphics.Dispose()
             End If
         End If
 
@@ -503,6 +509,7 @@ ritn:
         Dim source As Bitmap = frameImage
         Dim cropRect As Rectangle = New Rectangle(cropLeft, cropTop, cropRight - cropLeft, cropBottom - cropTop)
         cropped = source.Clone(cropRect, PixelFormat.Format32bppArgb)
+        source.Dispose()
 
         frameImage = cropped.Clone
 
@@ -590,6 +597,7 @@ ritn:
         Dim source As Bitmap = frameImage
         Dim cropRect As Rectangle = New Rectangle(cropLeft, cropTop, cropRight - cropLeft, cropBottom - cropTop)
         cropped = source.Clone(cropRect, PixelFormat.Format32bppArgb)
+        source.Dispose()
 
         frameImage = cropped.Clone
 
