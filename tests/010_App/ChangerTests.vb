@@ -502,6 +502,14 @@ Public Class ChangerTests
     End Sub
 
     <Fact>
+    Public Sub SettingsFileWithATextFitMode_StartsWithTheDefaultFitMode()
+        WriteSettings(Folder("red", Color.Red, Color.Red, Color.Red))
+        File.WriteAllLines(AppData & "/透け紙Changer.dat", SettingsLines().Select(Function(line, i) If(i = 3, "abc", line)))
+        Dim form = Start()
+        Assert.True(form.FullFillRadio.Checked)
+    End Sub
+
+    <Fact>
     Public Sub IntervalComboBox_ReadsTheFullWidthNumberAndTheUnit()
         WriteSettings(Folder("red", Color.Red, Color.Red, Color.Red), timed:=True)
         Dim form = Start()

@@ -137,8 +137,8 @@ Partial Public Class SettingsStore
         End If
         J = J + 1
         If J <= SettingデータSum2 Then
-            ' Plain CInt throws on text that is not a number.
-            TmpStr = settingデータArray(J) : AppGlobals._fitMode = CInt(TmpStr)
+            ' ParseDouble never throws; text that is not a number gives 0, which EnsureDefaults makes 6.
+            TmpStr = settingデータArray(J) : AppGlobals._fitMode = CInt(ParseDouble(TmpStr))
         End If
         J = J + 1
         If J <= SettingデータSum2 Then
