@@ -374,9 +374,9 @@ Partial Public Class CurveEditorForm
         PrintLine(fileNum, MotionData.PositionKeys.Length - 1)
 
         For posIndex = 0 To MotionData.PositionKeys.Length - 1
-            ' Right keeps only the last N characters, so short values are right-aligned and longer
-            ' ones are cut from the left: 1234567 in a 6-wide field is written as 234567.
-            text = Microsoft.VisualBasic.Right("   " & posIndex, 3) & "," & Microsoft.VisualBasic.Right("     " & MotionData.PositionKeys(posIndex).PositionX, 6) & "," & Microsoft.VisualBasic.Right("    " & MotionData.PositionKeys(posIndex).StartFrame, 4) & "," & Microsoft.VisualBasic.Right("    " & MotionData.PositionKeys(posIndex).EndFrame, 4) & "," & Microsoft.VisualBasic.Right("     " & MotionData.PositionKeys(posIndex).PositionY, 6)
+            ' Right keeps the last N characters, N at least the value's length, so short values are
+            ' right-aligned and longer ones are written whole: 1234567 in a 6-wide field is 1234567.
+            text = Microsoft.VisualBasic.Right("   " & posIndex, 3) & "," & Microsoft.VisualBasic.Right("     " & MotionData.PositionKeys(posIndex).PositionX, Math.Max(6, Len(CStr(MotionData.PositionKeys(posIndex).PositionX)))) & "," & Microsoft.VisualBasic.Right("    " & MotionData.PositionKeys(posIndex).StartFrame, Math.Max(4, Len(CStr(MotionData.PositionKeys(posIndex).StartFrame)))) & "," & Microsoft.VisualBasic.Right("    " & MotionData.PositionKeys(posIndex).EndFrame, Math.Max(4, Len(CStr(MotionData.PositionKeys(posIndex).EndFrame)))) & "," & Microsoft.VisualBasic.Right("     " & MotionData.PositionKeys(posIndex).PositionY, Math.Max(6, Len(CStr(MotionData.PositionKeys(posIndex).PositionY))))
             PrintLine(fileNum, text)
         Next
 
@@ -386,7 +386,7 @@ Partial Public Class CurveEditorForm
         PrintLine(fileNum, MotionData.ScaleKeys.Length - 1)
 
         For scaleIndex = 0 To MotionData.ScaleKeys.Length - 1
-            text = Microsoft.VisualBasic.Right("  " & scaleIndex, 3) & "," & Microsoft.VisualBasic.Right("    " & MotionData.ScaleKeys(scaleIndex).ValueX, 6) & "," & Microsoft.VisualBasic.Right("   " & MotionData.ScaleKeys(scaleIndex).KeyStart, 4) & "," & Microsoft.VisualBasic.Right("    " & MotionData.ScaleKeys(scaleIndex).ValueY, 6)
+            text = Microsoft.VisualBasic.Right("  " & scaleIndex, 3) & "," & Microsoft.VisualBasic.Right("    " & MotionData.ScaleKeys(scaleIndex).ValueX, Math.Max(6, Len(CStr(MotionData.ScaleKeys(scaleIndex).ValueX)))) & "," & Microsoft.VisualBasic.Right("   " & MotionData.ScaleKeys(scaleIndex).KeyStart, Math.Max(4, Len(CStr(MotionData.ScaleKeys(scaleIndex).KeyStart)))) & "," & Microsoft.VisualBasic.Right("    " & MotionData.ScaleKeys(scaleIndex).ValueY, Math.Max(6, Len(CStr(MotionData.ScaleKeys(scaleIndex).ValueY))))
             PrintLine(fileNum, text)
         Next
 
@@ -396,7 +396,7 @@ Partial Public Class CurveEditorForm
         PrintLine(fileNum, MotionData.RotateKeys.Length - 1)
 
         For rotateIndex = 0 To MotionData.RotateKeys.Length - 1
-            text = Microsoft.VisualBasic.Right("  " & rotateIndex, 3) & "," & Microsoft.VisualBasic.Right("    " & MotionData.RotateKeys(rotateIndex).ValueX, 6) & "," & Microsoft.VisualBasic.Right("   " & MotionData.RotateKeys(rotateIndex).KeyEnd, 4) & "," & Microsoft.VisualBasic.Right("    " & MotionData.RotateKeys(rotateIndex).ValueY, 6)
+            text = Microsoft.VisualBasic.Right("  " & rotateIndex, 3) & "," & Microsoft.VisualBasic.Right("    " & MotionData.RotateKeys(rotateIndex).ValueX, Math.Max(6, Len(CStr(MotionData.RotateKeys(rotateIndex).ValueX)))) & "," & Microsoft.VisualBasic.Right("   " & MotionData.RotateKeys(rotateIndex).KeyEnd, Math.Max(4, Len(CStr(MotionData.RotateKeys(rotateIndex).KeyEnd)))) & "," & Microsoft.VisualBasic.Right("    " & MotionData.RotateKeys(rotateIndex).ValueY, Math.Max(6, Len(CStr(MotionData.RotateKeys(rotateIndex).ValueY))))
             PrintLine(fileNum, text)
         Next
 
@@ -406,7 +406,7 @@ Partial Public Class CurveEditorForm
         PrintLine(fileNum, MotionData.AlphaKeys.Length - 1)
 
         For alphaIndex = 0 To MotionData.AlphaKeys.Length - 1
-            text = Microsoft.VisualBasic.Right("  " & alphaIndex, 3) & "," & Microsoft.VisualBasic.Right("    " & MotionData.AlphaKeys(alphaIndex).ValueX, 6) & "," & Microsoft.VisualBasic.Right("   " & MotionData.AlphaKeys(alphaIndex).Step, 4) & "," & Microsoft.VisualBasic.Right("    " & MotionData.AlphaKeys(alphaIndex).ValueY, 6)
+            text = Microsoft.VisualBasic.Right("  " & alphaIndex, 3) & "," & Microsoft.VisualBasic.Right("    " & MotionData.AlphaKeys(alphaIndex).ValueX, Math.Max(6, Len(CStr(MotionData.AlphaKeys(alphaIndex).ValueX)))) & "," & Microsoft.VisualBasic.Right("   " & MotionData.AlphaKeys(alphaIndex).Step, Math.Max(4, Len(CStr(MotionData.AlphaKeys(alphaIndex).Step)))) & "," & Microsoft.VisualBasic.Right("    " & MotionData.AlphaKeys(alphaIndex).ValueY, Math.Max(6, Len(CStr(MotionData.AlphaKeys(alphaIndex).ValueY))))
             PrintLine(fileNum, text)
         Next
 

@@ -147,6 +147,20 @@ Public Class FormTests
     End Sub
 
     <Fact>
+    Public Sub TimeRatio_SessionTrajectoryReloadsValuesWiderThanTheirFields()
+        PathOf(20, 20, 80, 20)
+        PositionKeys(1).PositionX = 100000 : RotateKeys(1).KeyEnd = -1000
+        F.MenuItem302.PerformClick()
+        Dim ratio As RatioForm = Application.OpenForms.OfType(Of RatioForm).Last()
+        ratio.RatioUpDown.Value = 10
+        ratio.RunButton.PerformClick()
+        PathOf(1, 2, 3, 4)
+        Tracker.LoadTrajectory(AppState.TranslucentSessionPath & "/軌跡作成中.dat")
+        Assert.Equal(1000000, PositionKeys(1).PositionX)
+        Assert.Equal(-1000, RotateKeys(1).KeyEnd)
+    End Sub
+
+    <Fact>
     Public Sub ViewMenu_TogglesGridCirclesAndLabelsAndShowsTheNumericEditor()
         Dim before As Boolean() = {F.MenuItem05.Checked, F.MenuItem06.Checked, F.MenuItem112.Checked}
         F.MenuItem05.PerformClick()
