@@ -639,7 +639,7 @@ Partial Public Class MainForm2
 
             Else
 
-                If ActionIndex = -1 Then
+                If ActionIndex <> -1 Then
                     CanvasController.ApplyFilter(ImageHover, ActionIndex, IsActionUndoable)
                 End If
             End If

@@ -798,8 +798,8 @@ Partial Public Class MainForm2
             End If
         End If
         Dim divisor As Integer = 5
-        Dim pixelX As Integer = CInt(Int(_currentSelection / divisor))
-        Dim pixelY As Integer = CInt(Int(_currentSelection / divisor))
+        Dim pixelX As Integer = CInt(Int(offsetX / divisor))
+        Dim pixelY As Integer = CInt(Int(offsetY / divisor))
         Dim pixel As Color
         ' Out-of-range coordinates or a GetPixel failure fall through to True.
         If 0 <= pixelX And pixelX <= PreviewImage.Width - 1 And 0 <= pixelY And pixelY <= PreviewImage.Height - 1 Then
